@@ -1,0 +1,323 @@
+Imports DocumentFormat.OpenXml
+Imports DocumentFormat.OpenXml.Drawing
+Imports DW = DocumentFormat.OpenXml.Drawing.Wordprocessing
+Imports D = DocumentFormat.OpenXml.Drawing
+Imports PIC = DocumentFormat.OpenXml.Drawing.Pictures
+Imports WORD = DocumentFormat.OpenXml.Wordprocessing
+Imports OFFICE2010 = DocumentFormat.OpenXml.Office2010
+
+''' <summary>
+''' Turns an embedded image part into a WORD.Drawing, either inline with the text or anchored
+''' and square-wrapped, depending on the position info.
+''' </summary>
+Public Class WordImage
+    Private _relationshipID As String
+    Private _imageName As String
+    Private _width As Long
+    Private _height As Long
+    Private _positionInfo As WordImagePosition
+
+    ''' <summary>
+    ''' Width and height are converted to EMU once, here. positionInfo is kept as a reference
+    ''' and read only when CreateOpenXMLImage runs, so later changes to it still take effect; a
+    ''' Nothing value fails there, not here.
+    ''' </summary>
+    Sub New(relationshipID As String, imageName As String, widthInCM As Decimal,
+                heightInCM As Decimal, positionInfo As WordImagePosition)
+        ' Must be the relationship ID of an image part related to the part that will hold this
+        ' drawing, otherwise the picture has no source.
+        _relationshipID = relationshipID
+        _imageName = imageName
+        _width = UnitConverter.CMToEMU(widthInCM)
+        _height = UnitConverter.CMToEMU(heightInCM)
+        _positionInfo = positionInfo
+    End Sub
+
+    ''' <summary>
+    ''' Each call builds a new element tree, so the result can be appended to one run without
+    ''' detaching it from an earlier one.
+    ''' </summary>
+    Public Function CreateOpenXMLImage() As WORD.Drawing
+        Dim result As WORD.Drawing
+        If _positionInfo.IsWrapped Then
+            result = CreateWrappedImage()
+        Else
+            result = CreateNonWrappedImage()
+        End If
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' The inline picture flows like a character of text: no distances from text and no effect
+    ''' extent, so the line height grows to fit the image.
+    ''' </summary>
+    Private Function CreateNonWrappedImage() As WORD.Drawing
+        Return New WORD.Drawing(New OpenXmlElement() {
+                                New DW.Inline(
+                                        New DW.Extent() With {.Cx = _width, .Cy = _height},
+                                        New DW.EffectExtent() With {
+                                            .LeftEdge = 0L,
+                                            .TopEdge = 0L,
+                                            .RightEdge = 0L,
+                                            .BottomEdge = 0L
+                                            },
+                                        New DW.DocProperties() With {
+                                            .Id = CType(1UI, System.UInt32),
+                                            .Name = _imageName},
+                                        New DW.NonVisualGraphicFrameDrawingProperties(
+                                            New GraphicFrameLocks() With {.NoChangeAspect = True}),
+                                        New Graphic(
+                                            New GraphicData(
+                                                New PIC.Picture(
+                                                    New PIC.NonVisualPictureProperties(
+                                                        New PIC.NonVisualDrawingProperties() With {
+                                                            .Id = CType(0UI, System.UInt32),
+                                                            .Name = _imageName},
+                                                        New PIC.NonVisualPictureDrawingProperties()
+                                                        ),
+                                                    New PIC.BlipFill(
+                                                        New Blip(
+                                                            New BlipExtensionList(
+                                                                New BlipExtension() With {
+                                                                    .Uri = "{28A0092B-C50C-407E-A947-70E740481C1C}"}
+                                                                )
+                                                            ) With {.Embed = _relationshipID, .CompressionState = BlipCompressionValues.Print},
+                                                        New Stretch(
+                                                            New FillRectangle())),
+                                                    New PIC.ShapeProperties(
+                                                        New Transform2D(
+                                                            New Offset() With {
+                                                                .X = 0L,
+                                                                .Y = 0L},
+                                                            New Extents() With {
+                                                                .Cx = _width,
+                                                                .Cy = _height}),
+                                                        New PresetGeometry(
+                                                            New AdjustValueList()) With {.Preset = ShapeTypeValues.Rectangle}
+                                                        )
+                                                    )
+                                                ) With {.Uri = "http://schemas.openxmlformats.org/drawingml/2006/picture"}
+                                            )
+                                        ) With {
+                                .DistanceFromTop = 0UI,
+                                .DistanceFromBottom = 0UI,
+                                .DistanceFromLeft = 0UI,
+                                .DistanceFromRight = 0UI
+        }})
+    End Function
+
+    ''' <summary>
+    ''' The anchored picture is positioned by offsets and text wraps around it. The tree is
+    ''' built bottom-up and each parent's children are appended in schema order.
+    ''' </summary>
+    Private Function CreateWrappedImage() As WORD.Drawing
+        ' The anchor keeps 114300 EMU (0.3175 cm at 914400 EMU per inch) between the image and
+        ' the wrapped text on the left and right, and none above or below.
+        Dim element = New WORD.Drawing()
+        ' Create the Drawing.
+        Dim element1 =
+             New DW.Anchor() With {
+                .DistanceFromTop = 0UI,
+                .DistanceFromBottom = 0UI,
+                .DistanceFromLeft = CType(114300, System.UInt32),
+                .DistanceFromRight = CType(114300, System.UInt32),
+                .SimplePos = CType(False, System.Boolean),
+                .RelativeHeight = CType(251658240, System.UInt32),
+                .BehindDoc = CType(False, System.Boolean),
+                .Locked = CType(False, System.Boolean),
+                .LayoutInCell = CType(True, System.Boolean),
+                .AllowOverlap = CType(True, System.Boolean),
+                .EditId = "67522DA1",
+                .AnchorId = "1045F845"
+             }
+
+        ' SimplePos is False, so Word ignores this element and uses positionH and positionV.
+        ' The schema still requires it to be present.
+        Dim element2 =
+            New DW.SimplePosition With {.X = 0L, .Y = 0L}
+
+        ' X is measured from the left edge of the text column, not from the page.
+        Dim element3 =
+             New DW.HorizontalPosition(
+                 New DW.PositionOffset() With {
+                    .Text = _positionInfo.XinEMU.ToString()
+                 }) With {.RelativeFrom = DW.HorizontalRelativePositionValues.Column}
+
+        ' Y is measured from the top of the paragraph that holds the anchor, so the image
+        ' moves with that paragraph.
+        Dim element4 =
+            New DW.VerticalPosition(
+                    New DW.PositionOffset() With {.Text = _positionInfo.YinEMU.ToString()}
+                                    ) With {.RelativeFrom = DW.VerticalRelativePositionValues.Paragraph}
+
+
+        ' This outer extent sets the laid-out size. It must match the shape extents below, or
+        ' the picture is scaled.
+        Dim element5 =
+        New DW.Extent() With {
+             .Cx = _width,
+             .Cy = _height
+        }
+
+        ' Unlike the inline case, the right and bottom edges reserve 9525 EMU beyond the
+        ' extent.
+        Dim element6 =
+            New DW.EffectExtent() With {
+                .LeftEdge = 0L,
+                .TopEdge = 0L,
+                .RightEdge = 9525L,
+                .BottomEdge = 9525L
+              }
+
+        ' Text flows around the image's bounding box on both sides.
+        Dim element7 =
+            New DW.WrapSquare() With {.WrapText = DW.WrapTextValues.BothSides}
+
+        Dim element8 =
+            New DW.DocProperties() With {
+               .Id = CType(1UI, System.UInt32),
+               .Name = _imageName
+            }
+
+        Dim element9 = New DW.NonVisualGraphicFrameDrawingProperties()
+
+        ' Locks the aspect ratio when the picture is resized in Word. It has no effect on the
+        ' size set here.
+        Dim frameLocks = New D.GraphicFrameLocks() With {.NoChangeAspect = True}
+
+        frameLocks.AddNamespaceDeclaration("a", "http://schemas.openxmlformats.org/drawingml/2006/main")
+
+        element9.Append(frameLocks)
+
+        Dim element10 = New D.Graphic()
+
+        element10.AddNamespaceDeclaration("a", "http://schemas.openxmlformats.org/drawingml/2006/main")
+
+        Dim element11 =
+            New D.GraphicData() With {.Uri = "http://schemas.openxmlformats.org/drawingml/2006/picture"}
+
+        Dim element12 = New PIC.Picture()
+
+        element12.AddNamespaceDeclaration("pic", "http://schemas.openxmlformats.org/drawingml/2006/picture")
+
+        Dim element13 = New PIC.NonVisualPictureProperties()
+
+
+        Dim element14 =
+             New PIC.NonVisualDrawingProperties() With {
+                .Id = CType(0UI, System.UInt32),
+                 .Name = _imageName}
+
+        Dim element15 = New PIC.NonVisualPictureDrawingProperties()
+
+        element13.Append(element14)
+
+        element13.Append(element15)
+
+        Dim element16 = New PIC.BlipFill()
+
+        Dim element17 = New D.Blip() With {.Embed = _relationshipID}
+
+        Dim element18 = New D.BlipExtensionList()
+
+        Dim element19 =
+            New D.BlipExtension() With {.Uri = "{28A0092B-C50C-407E-A947-70E740481C1C}"}
+
+        Dim element20 =
+            New OFFICE2010.Drawing.UseLocalDpi() With {.Val = CType(False, System.Boolean)}
+
+        element20.AddNamespaceDeclaration("a14", "http://schemas.microsoft.com/office/drawing/2010/main")
+
+        element19.Append(element20)
+
+        element18.Append(element19)
+
+        element17.Append(element18)
+
+        ' The image is stretched to fill the extents, so a width and height that don't match
+        ' the source ratio distort it.
+        Dim element21 = New D.Stretch()
+
+        Dim element22 = New D.FillRectangle()
+
+        element21.Append(element22)
+
+        element16.Append(element17)
+
+        element16.Append(element21)
+
+        Dim element23 = New PIC.ShapeProperties()
+
+        Dim element24 = New D.Transform2D()
+
+        Dim element25 =
+             New D.Offset() With {.X = 0L, .Y = 0L}
+
+        Dim element26 =
+             New D.Extents() With {.Cx = _width, .Cy = _height}
+
+        element24.Append(element25)
+
+        element24.Append(element26)
+
+        Dim element27 = New D.PresetGeometry() With {.Preset = D.ShapeTypeValues.Rectangle}
+
+        Dim element28 = New D.AdjustValueList()
+
+        element27.Append(element28)
+
+        element23.Append(element24)
+
+        element23.Append(element27)
+
+        element12.Append(element13)
+
+        element12.Append(element16)
+
+        element12.Append(element23)
+
+        element11.Append(element12)
+
+        element10.Append(element11)
+
+        Dim element29 =
+            New OFFICE2010.Word.Drawing.RelativeWidth() With {.ObjectId = OFFICE2010.Word.Drawing.SizeRelativeHorizontallyValues.Page}
+
+        Dim element30 =
+            New OFFICE2010.Word.Drawing.PercentageWidth() With {.Text = "0"}
+
+        element29.Append(element30)
+
+        Dim element31 =
+            New OFFICE2010.Word.Drawing.RelativeHeight() With {.RelativeFrom = OFFICE2010.Word.Drawing.SizeRelativeVerticallyValues.Page}
+
+        Dim element32 =
+             New OFFICE2010.Word.Drawing.PercentageHeight() With {.Text = "0"}
+
+        element31.Append(element32)
+
+        ' wp:anchor is a schema sequence: simplePos, positionH, positionV, extent,
+        ' effectExtent, wrap, docPr, then graphic. Appending in another order yields a
+        ' document Word may refuse to open.
+        element1.Append(element2)
+
+        element1.Append(element3)
+
+        element1.Append(element4)
+
+        element1.Append(element5)
+
+        element1.Append(element6)
+
+        element1.Append(element7)
+
+        element1.Append(element8)
+
+        element1.Append(element10)
+
+
+        element.Append(element1)
+        Return element
+    End Function
+
+End Class

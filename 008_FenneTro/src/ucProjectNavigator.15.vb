@@ -1,0 +1,4 @@
+Partial Class ucProjectNavigator
+    Implements ElteNex.UI.IEditorToolbar
+
+End Class

@@ -1,0 +1,13 @@
+''' <summary>
+''' Uses only the inherited BaseRepository operations; adds no custom queries.
+''' </summary>
+Public Class SpaceRepository
+    Inherits BaseRepository(Of Space)
+
+#Region "Constructors"
+    Public Sub New(ByVal objSpec As Specification, ByVal objConnection As IDbConnection)
+        MyBase.New(objSpec, objConnection)
+    End Sub
+#End Region
+
+End Class

@@ -1,0 +1,72 @@
+Imports System.Threading
+Imports System.Windows.Forms
+Imports System.Windows.Forms.Integration
+Imports System.Windows.Threading
+Imports SollaZa
+Imports SollaZa.SplashScreen
+
+Public Class SplashScreenManager
+    Implements ISplashScreenListener
+
+    Private Shared m_objWpfWindow As frmSplashScreen
+    Private Shared m_objSharedManager As SplashScreenManager
+
+
+    Public Shared Sub DisplaySplashScreen()
+        Cursor.Current = Cursors.WaitCursor
+
+        ' Create the manager before starting the thread; ShowSplashScreen hands it to the window
+        ' as its listener.
+        m_objSharedManager = New SplashScreenManager
+
+        Dim objThread As New Thread(New ThreadStart(AddressOf ShowSplashScreen))
+        ' WPF windows need a single-threaded apartment, so the splash thread must be STA.
+        objThread.SetApartmentState(ApartmentState.STA)
+        objThread.Start()
+        Application.DoEvents()
+
+    End Sub
+
+    Public Shared Sub CloseSplashScreen()
+        If m_objWpfWindow IsNot Nothing Then
+            ' The window belongs to the splash thread, so closing goes through its Dispatcher and
+            ' waits until done.
+            m_objWpfWindow.Dispatcher.Invoke(New MethodInvoker(AddressOf DestroySplashScreen))
+        End If
+    End Sub
+
+    Public Shared Sub ShowSplashScreenMessage(ByVal strMessage As String)
+        ' Messages sent before the splash thread creates the window are dropped.
+        If m_objWpfWindow IsNot Nothing Then
+            m_objWpfWindow.ShowMessage(strMessage)
+        End If
+    End Sub
+
+    Private Shared Sub DestroySplashScreen()
+        m_objWpfWindow.Close()
+        m_objWpfWindow = Nothing
+
+        Application.ExitThread()
+
+        m_objSharedManager = Nothing
+    End Sub
+
+    Private Shared Sub ShowSplashScreen()
+        m_objWpfWindow = New frmSplashScreen(m_objSharedManager)
+        ElementHost.EnableModelessKeyboardInterop(m_objWpfWindow)
+
+        m_objWpfWindow.SetApplicationInfo(My.Application.Info)
+        m_objWpfWindow.Show()
+        m_objWpfWindow.ShowMessage("Starting")
+
+        ' Message loop for the splash thread; it ends when DestroySplashScreen calls ExitThread.
+        Application.Run()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub CloseApp(sender As Object, e As EventArgs) Implements ISplashScreenListener.CloseApp
+        SplashScreenManager.CloseSplashScreen()
+        Application.Exit()
+    End Sub
+
+End Class

@@ -1,0 +1,147 @@
+Namespace Enums
+Public Module modEnum
+
+    ''' <summary>
+    ''' Values 0 to 7 equal the Windows Forms DialogResult values, so a cast between the two keeps
+    ''' its meaning; renumbering breaks that.
+    ''' </summary>
+    Public Enum QUAVOVEXDialogResult
+        None = 0
+        OK = 1
+        Cancel = 2
+        Abort = 3
+        Retry = 4
+        Ignore = 5
+        Yes = 6
+        No = 7
+        Save = 8
+        DontSave = 9
+        Close = 10
+        Restart = 11
+        ViewAsTree = 12
+        ViewAsList = 13
+    End Enum
+
+    ''' <summary>
+    ''' Values 0 to 5 equal the Windows Forms MessageBoxButtons values; the explicit numbers, not
+    ''' declaration order, fix each member.
+    ''' </summary>
+    Public Enum QUAVOVEXMessageBoxButtons
+        AbortRetryIgnore = 2
+        OK = 0
+        OKCancel = 1
+        RetryCancel = 5
+        YesNo = 4
+        YesNoCancel = 3
+        SaveDontSave = 8
+        SaveDontSaveCancel = 9
+        Close = 10
+        CloseCancel = 11
+        RefreshClose = 12
+        Cancel = 13
+        AddRefreshCancel = 14
+        OverwriteCancel = 15
+        DeleteAndSaveCancel = 16
+        OpenRefreshCancel = 17
+        CloseEditorsAcceptAllCancel = 18
+        SaveCloseEditorsAcceptAllCancel = 19
+        AcceptAllCancel = 20
+        RestartClose = 21
+        ExportOmission = 22
+        NavigatorView = 23
+    End Enum
+
+    Public Enum SaveDialogResult
+        DontSave = 0
+        Save = 1
+        Cancel = 2
+        Refresh = 3
+        Ignore = 4
+    End Enum
+
+    Public Enum SMOErrorHandler
+        IOException
+        XMLSchemaException
+        CommonException
+    End Enum
+
+    Public Enum ProjectDetailEditorTypes
+        General
+        Contract
+        Dates
+        Documents
+        Money
+        Sections
+        Spaces
+    End Enum
+
+    ''' <summary>
+    ''' Starts at 1, so the default 0 matches no member.
+    ''' </summary>
+    Public Enum QUAVOVEXPlusTagTypes
+        ManufacturerName = 1
+        ProductReference = 2
+    End Enum
+
+    ''' <summary>
+    ''' Powers of two so tags combine with Or, e.g. ContractorsChoice Or AsExisting = 10; without a
+    ''' Flags attribute that value prints as 10.
+    ''' </summary>
+    Public Enum QUAVOVEXSpecialTagTypes
+        SubmitProposals = 1
+        ContractorsChoice = 2           ' .. indicates that product or system should be selected by contractor
+        ContractorsDesign = 4           ' .. indicates that component or assembly should be designed by contractor
+        AsExisting = 8                  ' .. indicates that an existing item should remain or be maintained
+        ManufacturersStandard = 16      ' .. indicates that a contractor should assemble an item in accordance with manufacturer`s detailed written instructions
+    End Enum
+
+    ''' <summary>
+    ''' One bit each, &amp;H1 to &amp;H100; all nine together make &amp;H1FF, 511.
+    ''' </summary>
+    Public Enum ClauseTypesWithinClassificationItem
+        SystemOutline = &H1
+        SystemPerfomance = &H2
+        Product = &H4
+        Fabrication = &H8
+        Execution = &H10
+        SystemCompletion = &H20
+        FM = &H40
+        Demolition = &H80
+        Prelim = &H100
+    End Enum
+
+    Public Enum ExternalLinkType
+        URL = 1
+        File = 2
+        MailTo = 3
+    End Enum
+
+    ''' <summary>
+    ''' No explicit values, so members number from 0 in order; inserting one shifts every later
+    ''' stored number.
+    ''' </summary>
+    Public Enum PostRemoveAction
+        OpenSystem
+        OpenSection
+        OpenSchedule
+        Visualise
+        RemoveSystem
+        RemoveSection
+        AddToOfficeMaster
+        Duplicate
+        Unschedule
+        RemoveUnscheduled
+        OpenUnscheduled
+        AddSystem
+        AddSection
+        AsClause
+    End Enum
+
+    Public Enum GuidanceDataSource
+        None
+        ThisProject
+        AllProjects
+    End Enum
+
+End Module
+End Namespace

@@ -1,0 +1,5 @@
+Namespace QUAVOVEXOnlineService
+Partial Public Class LinkInfo
+
+End Class
+End Namespace

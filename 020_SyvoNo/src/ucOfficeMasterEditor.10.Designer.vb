@@ -1,0 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class ucOfficeMasterEditor
+    Inherits System.Windows.Forms.UserControl
+End Class

@@ -1,0 +1,4 @@
+Partial Class ucPublishBackstage
+    Inherits System.Windows.Forms.UserControl
+
+End Class
