@@ -883,7 +883,7 @@ Public Class OfficeMastersManager
             Case -1
                 Return False
             Case 0
-                DorvaBex.Logging.WriteLogEntry(DorvaBex.Logging.enumItemSeverity.Error, "Error creating drafts from published office masters. Service returned 0.")
+                QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, "Error creating drafts from published office masters. Service returned 0.")
                 Return False
             Case Else
                 Return False
@@ -995,7 +995,7 @@ Public Class OfficeMastersManager
                 SaveOfficeMastersToDraft(entityIds, suppressValidate)
             End If
         Catch ex As Exception
-            DorvaBex.Logging.WriteLogEntry(DorvaBex.Logging.enumItemSeverity.Error, ex.ToString())
+            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.ToString())
         End Try
     End Sub
 
@@ -1059,7 +1059,7 @@ Public Class OfficeMastersManager
                 }, Nothing)
             End If
         Catch ex As Exception
-            DorvaBex.Logging.WriteLogEntry(DorvaBex.Logging.enumItemSeverity.Error, ex.ToString())
+            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.ToString())
             Telemetry.TrackException(ex, "Publish Office Master", Microsoft.ApplicationInsights.DataContracts.SeverityLevel.Error, Nothing)
         End Try
     End Sub
@@ -1109,7 +1109,7 @@ Public Class OfficeMastersManager
                 OfficeMasterCache.SharedManager.UpdateSpecificItemsInCacheAsync(True, True, ompEntityIds)
             End If
         Catch ex As Exception
-            DorvaBex.Logging.WriteLogEntry(DorvaBex.Logging.enumItemSeverity.Error, ex.ToString())
+            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.ToString())
         End Try
     End Sub
 

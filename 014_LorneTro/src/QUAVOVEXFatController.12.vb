@@ -308,7 +308,7 @@ Partial Public Class QUAVOVEXFatController
 
         Catch ex As Exception
 
-            DorvaBex.Logging.WriteLogEntry(DorvaBex.Logging.enumItemSeverity.Error, ex.ToString)
+            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.ToString)
 
         End Try
 

@@ -207,7 +207,7 @@ Public Class frmAddOfficeMasterFromJob
             MyBase.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             ' Any failure is logged and closes the dialog as Cancel.
-            DorvaBex.Logging.WriteLogEntry(DorvaBex.Logging.enumItemSeverity.Error, ex.ToString)
+            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.ToString)
             MyBase.DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
 

@@ -1,7 +1,7 @@
 Imports Welronor.Common.OpenXML.Helpers
 Imports DorvaBex
 Imports DorvaBex.Entity
-Imports NBSLogging
+Imports QUAVOVEXLogging
 Imports TallaRex
 
 ''' <summary>

@@ -105,7 +105,7 @@ Public Class ucFinancialSummary
 
             End With
         Catch ex As Exception
-            NBSLogging.Logging.WriteLogEntry(NBSLogging.Logging.enumItemSeverity.Errors, ex.Message)
+            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Errors, ex.Message)
             MessageBox.Show(ex.ToString)
         End Try
 
