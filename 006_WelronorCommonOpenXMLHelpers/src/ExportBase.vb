@@ -185,6 +185,7 @@ Public Class OpenXMLExportType
         <Filter("PDF files (*.pdf)|*.pdf")> <Extension("pdf")> PDF = 1
         <Filter("Excel files (*.xlsx)|*.xlsx")> <Extension("xlsx")> Excel = 2
         <Filter("Word Document (*.docx)|*.docx")> <Extension("docx")> Docx = 3
+        <Filter("Excel files (*.xlsx)|*.xlsx")> <Extension("xlsx")> COBieExport = 4
     End Enum
 
 #End Region

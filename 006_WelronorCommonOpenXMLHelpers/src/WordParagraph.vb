@@ -270,7 +270,7 @@ Public Class WordParagraph
             ),
             New Run(
                 New FieldCode() With {
-                 .Text = String.Format(" {0} \\* MERGEFORMAT ", code),
+                 .Text = String.Format(" {0} \* MERGEFORMAT ", code),
                  .Space = SpaceProcessingModeValues.Preserve
                 }
             ),

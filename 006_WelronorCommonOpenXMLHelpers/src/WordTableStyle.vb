@@ -199,6 +199,53 @@ Public Class WordTableStyle
     End Sub
 
     ''' <summary>
+    ''' Builds the table style. As for WordDefinedFontStyle, the written priority is one lower than
+    ''' UIPriority. Unset borders are written as no border.
+    ''' </summary>
+    Public Function CreateOpenXMLStyle() As Style
+        Dim style As New Style() With {
+            .Type = StyleValues.Table,
+            .StyleId = Me.ID,
+            .StyleName = New StyleName() With {.Val = Me.Name}
+        }
+
+        If Me.BasedOn IsNot Nothing Then
+            style.BasedOn = New BasedOn() With {.Val = Me.BasedOn}
+        End If
+
+        If Me.UIPriority.HasValue Then
+            style.UIPriority = New UIPriority() With {.Val = Me.UIPriority.Value - 1}
+        End If
+
+        If Me.IsHidden Then
+            style.SemiHidden = New SemiHidden()
+        End If
+
+        If Me.SpacingBefore.HasValue OrElse Me.SpacingAfter.HasValue OrElse Me.Line.HasValue Then
+            style.StyleParagraphProperties = New StyleParagraphProperties(GetSpacing())
+        End If
+
+        InitialiseBorderObjects()
+
+        Dim tableProperties As New StyleTableProperties(New TableBorders(
+            New TopBorder() With {.Val = Me.TopBorder.Style, .Size = CUInt(Me.TopBorder.Size)},
+            New LeftBorder() With {.Val = Me.LeftBorder.Style, .Size = CUInt(Me.LeftBorder.Size)},
+            New BottomBorder() With {.Val = Me.BottomBorder.Style, .Size = CUInt(Me.BottomBorder.Size)},
+            New RightBorder() With {.Val = Me.RightBorder.Style, .Size = CUInt(Me.RightBorder.Size)},
+            New InsideHorizontalBorder() With {.Val = Me.InnerHorizontalBorder.Style, .Size = CUInt(Me.InnerHorizontalBorder.Size)},
+            New InsideVerticalBorder() With {.Val = Me.InnerVerticalBorder.Style, .Size = CUInt(Me.InnerVerticalBorder.Size)}))
+
+        Dim margins As TableCellMarginDefault = GetTableCellMarginDefault()
+        If margins IsNot Nothing Then
+            tableProperties.Append(margins)
+        End If
+
+        style.StyleTableProperties = tableProperties
+
+        Return style
+    End Function
+
+    ''' <summary>
     ''' Properties passed ByRef are copied back through their setters after the call, so any border
     ''' still Nothing becomes a no-border style; borders already set are written back unchanged.
     ''' </summary>

@@ -86,15 +86,16 @@ namespace JalriVik.Insights.Client
         }
 
         /// <summary>
-        /// The message and severity override the defaults on the exception telemetry. Extra
+        /// The message, where given, and severity override the defaults on the exception telemetry. Extra
         /// properties are copied one by one, and a null dictionary adds nothing.
         /// </summary>
-        public static void TrackException(Exception ex, string message, SeverityLevel level = SeverityLevel.Error, Dictionary<string, string> properties = null)
+        public static void TrackException(Exception ex, string message = null, SeverityLevel level = SeverityLevel.Error, Dictionary<string, string> properties = null)
         {
             var telemetry = new ExceptionTelemetry(ex)
             {
                 SeverityLevel = level,
-                Message = message
+                // Without a message of its own, the exception's message is kept.
+                Message = message ?? ex.Message
             };
 
             if (properties != null)

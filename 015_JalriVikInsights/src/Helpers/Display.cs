@@ -31,13 +31,25 @@ namespace JalriVik.Insights.Helpers
         {
             var g = System.Drawing.Graphics.FromHwnd(System.IntPtr.Zero);
             var desktop = g.GetHdc();
-            int LogicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
-            int PhysicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPVERTRES);
+            float screenScalingFactor = 0;
+            bool hasGdi = true;
+            try
+            {
+                int LogicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
+                int PhysicalScreenHeight = GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPVERTRES);
+                screenScalingFactor = (float)PhysicalScreenHeight / (float)LogicalScreenHeight;
+            }
+            catch (System.EntryPointNotFoundException)
+            {
+                hasGdi = false;
+            }
             
             // Both capabilities are read before the device context is released, because the handle
             // is invalid after release.
             g.ReleaseHdc(desktop);
-            float screenScalingFactor = (float)PhysicalScreenHeight / (float)LogicalScreenHeight;
+            // No gdi32 here (Mono): the scaling is the display's dots per inch over the 96 of an
+            // unscaled screen.
+            if (!hasGdi) screenScalingFactor = g.DpiY / 96f;
 
             return string.Format("{0:P2}", screenScalingFactor);
         }

@@ -12,8 +12,11 @@ namespace JalriVik.Insights.Helpers
         public static string GetOperatingSystemVersion()
         {
             var searcher = new ManagementObjectSearcher("SELECT * FROM Win32_OperatingSystem");
+            ManagementObject osVersion;
             // If the query returns no entry, every part below is null and the result is " - ..".
-            var osVersion = searcher.Get().Cast<ManagementObject>().FirstOrDefault();
+            // Where there is no WMI (Mono), the runtime's own name for the system is used.
+            try { osVersion = searcher.Get().Cast<ManagementObject>().FirstOrDefault(); }
+            catch (System.NotImplementedException) { return System.Environment.OSVersion.VersionString; }
             string caption = osVersion?.Properties["Caption"].Value.ToString();
             string version = osVersion?.Properties["Version"].Value.ToString();
             string spMajor = osVersion?.Properties["ServicePackMajorVersion"].Value.ToString();
