@@ -9,9 +9,10 @@ namespace JalriVik.Search.Controllers
     public class SearchController
     {
         /// <summary>
-        /// Query-parser special characters that are escaped with a backslash before parsing.
+        /// Query-parser special characters that are escaped with a backslash before parsing; the
+        /// slash opens a regular expression since Lucene.Net 4.
         /// </summary>
-        private const string IllegalCharactersPattern = @"[~\^\-\|\\=\\&\+\:\?\{\}\*\!\$\£\%\[\]\(\)\""\\]";
+        private const string IllegalCharactersPattern = @"[~\^\-\/\|\\=\\&\+\:\?\{\}\*\!\$\£\%\[\]\(\)\""\\]";
         private const string IllegalCharactersReplacement = @"\$&";
         private readonly SearchService _searchService;
 

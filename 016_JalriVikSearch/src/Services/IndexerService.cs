@@ -5,6 +5,7 @@ using Lucene.Net.Analysis;
 using Lucene.Net.Documents;
 using Lucene.Net.Index;
 using Lucene.Net.Store;
+using Lucene.Net.Util;
 using JalriVik.Search.Documents;
 
 namespace JalriVik.Search.Services
@@ -16,7 +17,7 @@ namespace JalriVik.Search.Services
         /// <summary>
         /// Index path is shared with SearchService, which reads from the same folder.
         /// </summary>
-        public static readonly string IndexLocation = $@"{Path.GetTempPath()}\JalriVikIndexes\";
+        public static readonly string IndexLocation = Path.Combine(Path.GetTempPath(), "JalriVikIndexes");
         private readonly CustomSnowballAnalyzer _analyzer = new CustomSnowballAnalyzer();
 
         /// <summary>
@@ -71,7 +72,7 @@ namespace JalriVik.Search.Services
             using (var indexWriter = CreateWriter(IndexLocation, _analyzer, overwrite))
             {
                 action.Invoke(indexWriter);
-                indexWriter.Optimize();
+                indexWriter.ForceMerge(1);
                 indexWriter.Commit();
                 indexWriter.Dispose();
             }
@@ -81,8 +82,8 @@ namespace JalriVik.Search.Services
         {
             // A fresh index is created when none exists yet, even if overwrite is false; otherwise
             // overwrite wipes existing documents.
-            var createIndex = !IndexReader.IndexExists(GetDirectory(IndexLocation)) || overwrite;
-            return new IndexWriter(GetDirectory(path), analyzer, createIndex, IndexWriter.MaxFieldLength.UNLIMITED);
+            var createIndex = !DirectoryReader.IndexExists(GetDirectory(IndexLocation)) || overwrite;
+            return new IndexWriter(GetDirectory(path), new IndexWriterConfig(LuceneVersion.LUCENE_48, analyzer) { OpenMode = createIndex ? OpenMode.CREATE : OpenMode.APPEND });
         }
 
         private FSDirectory GetDirectory(string path)

@@ -4,11 +4,11 @@ using System.IO;
 using Lucene.Net.Analysis;
 using Lucene.Net.Documents;
 using Lucene.Net.Index;
-using Lucene.Net.QueryParsers;
+using Lucene.Net.QueryParsers.Classic;
 using Lucene.Net.Search;
 using Lucene.Net.Store;
 using JalriVik.Search.Documents;
-using Version = Lucene.Net.Util.Version;
+using Version = Lucene.Net.Util.LuceneVersion;
 
 namespace JalriVik.Search.Services
 {
@@ -30,12 +30,13 @@ namespace JalriVik.Search.Services
             return ExecuteSearch(s => s.Search(query, HitCount).ScoreDocs);
         }
 
-        private IEnumerable<ClauseDocument> ExecuteSearch(Func<Searcher, ScoreDoc[]> searchAction)
+        private IEnumerable<ClauseDocument> ExecuteSearch(Func<IndexSearcher, ScoreDoc[]> searchAction)
         {
             // With no index on disk, an empty list is returned instead of opening a searcher.
-            if (IndexReader.IndexExists(GetDirectory(IndexerService.IndexLocation)))
+            if (DirectoryReader.IndexExists(GetDirectory(IndexerService.IndexLocation)))
             {
-                using (var searcher = CreateSearcher(IndexerService.IndexLocation))
+                var searcher = CreateSearcher(IndexerService.IndexLocation);
+                using (searcher.IndexReader)
                 {
                    var results = searchAction.Invoke(searcher);
                     // Mapping happens before the searcher is disposed, since stored fields are
@@ -46,7 +47,7 @@ namespace JalriVik.Search.Services
             return new List<ClauseDocument>();
         }
 
-        private IEnumerable<ClauseDocument> Map(IEnumerable<ScoreDoc> documents, Searcher s)
+        private IEnumerable<ClauseDocument> Map(IEnumerable<ScoreDoc> documents, IndexSearcher s)
         {
             var clauseList = new List<ClauseDocument>();
             foreach (var result in documents)
@@ -62,13 +63,13 @@ namespace JalriVik.Search.Services
         {
             // Parse throws ParseException on malformed syntax, so callers escape special
             // characters first.
-            return new MultiFieldQueryParser(Version.LUCENE_30, fields, _analyzer).Parse(term);
+            return new MultiFieldQueryParser(Version.LUCENE_48, fields, _analyzer).Parse(term);
         }
 
         private IndexSearcher CreateSearcher(string indexLocation)
         {
             // Opened read-only, so searches never write to the index.
-            return new IndexSearcher(GetDirectory(indexLocation), true);
+            return new IndexSearcher(DirectoryReader.Open(GetDirectory(indexLocation)));
         }
 
         private FSDirectory GetDirectory(string path)
