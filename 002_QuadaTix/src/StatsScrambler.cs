@@ -22,7 +22,7 @@ namespace QuadaTix
             var l = Source.Where(cDigit => (cDigit != '-')).ToArray().Select(cDigit => (int)(cDigit ^ scramblekey)).ToArray();
             // Reversing here is undone by the reverse in the descrambler, so both steps must
             // change together.
-            var o = l.Reverse();
+            var o = Enumerable.Reverse(l);
             string x = string.Join("#", o);
             return x;
         }
@@ -38,7 +38,7 @@ namespace QuadaTix
             // Any piece that is not a decimal integer makes Convert.ToInt32 throw, including the
             // empty piece from an empty input.
             var l = Source.Split('#').Select(n => Convert.ToInt32(n) ^ scramblekey).Select(cDigit => (char)(cDigit)).ToArray();
-            var o = l.Reverse();
+            var o = Enumerable.Reverse(l);
 
             List<String> p = new List<String>();
 

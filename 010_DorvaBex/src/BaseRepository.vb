@@ -66,12 +66,14 @@ Public Class BaseRepository(Of T As Class)
                 Next
 
                 ' Only the first row is mapped; any further matching rows are ignored.
-                Dim dr = objCmd.ExecuteReader()
+                Using dr = objCmd.ExecuteReader()
                 If dr.Read Then
 
-                    Dim objTmp As Object = m_bizObjMapperFactory.MapBusinessObject(dr)
+                    Dim objTmp As QUAVOVEXSpecObject = m_bizObjMapperFactory.MapBusinessObject(dr)
+                    objTmp.ParentSpec = m_objSpec
                     objItemGot = TryCast(objTmp, T)
                 End If
+                End Using
             End Using
 
         Catch ex As SQLiteException
@@ -94,7 +96,7 @@ Public Class BaseRepository(Of T As Class)
     ''' A Nothing predicate returns every row. Otherwise the filter runs in memory after the whole
     ''' table has been read.
     ''' </summary>
-    Public Function GetAll(ByVal predicate As Func(Of T, Boolean)) As List(Of T) Implements IRepository(Of T).GetAll
+    Public Function GetAll(Optional ByVal predicate As Func(Of T, Boolean) = Nothing) As List(Of T) Implements IRepository(Of T).GetAll
         Dim lstItemsGot As New List(Of T)
 
         Try
@@ -108,7 +110,8 @@ Public Class BaseRepository(Of T As Class)
                 Dim adrSpecObjNodes As IDataReader = objCmd.ExecuteReader
 
                 While adrSpecObjNodes.Read
-                    Dim objTmp As Object = m_bizObjMapperFactory.MapBusinessObject(adrSpecObjNodes)
+                    Dim objTmp As QUAVOVEXSpecObject = m_bizObjMapperFactory.MapBusinessObject(adrSpecObjNodes)
+                    objTmp.ParentSpec = m_objSpec
                     Dim objItem As T = TryCast(objTmp, T)
                     ' A mapped object that is not a T is still added, as Nothing, and the
                     ' predicate will receive it.

@@ -161,7 +161,7 @@ Public Class BuildListOfLockedItems
         For Each checkoutItem In lockedItems
             Dim listItem = GetDefaultListItem(checkoutItem)
 
-            For Each configuration In configurations
+            For Each configuration As ConfigurationFunction In configurations
                 If (configuration.Invoke(checkoutItem, listItem)) Then
                     Exit For
                 End If

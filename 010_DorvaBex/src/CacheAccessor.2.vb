@@ -15,7 +15,6 @@ Imports DorvaBex.ReportServices
 Imports QUAVOVEXSpecificationUpdater
 
 Partial Public Class CacheAccessor
-    Private Property _objSpec As Specification
 
 #Region "Cache Priming"
 
@@ -88,7 +87,7 @@ Partial Public Class CacheAccessor
             PrimeDrawingAndDocumentLinks(documentId)
 
             'get the document link records for the doc
-            Dim KeywordIdList As List(Of Guid) = (From docLinks In Read(Of DrawingAndDocumentLinkInfo)() Where docLinks.SectionID = documentId Select docLinks.KeywordID).ToList
+            Dim KeywordIdList As List(Of Guid) = (From docLinks In Read(Of DrawingAndDocumentLinkInfo)() Where docLinks.DocumentID = documentId Select docLinks.KeywordID).ToList
 
             Dim keywords As List(Of Keyword)
             ' With no links for the document, the database is never opened.
@@ -238,7 +237,7 @@ Partial Public Class CacheAccessor
     Public Sub PrimeCacheForLabels()
         Try
             'Clear the labels from the cache. this is to remove any label changes that may have happened in other settings flows (outside of the Specifcation Object).
-            ClearCache(Of Label)(Nothing)
+            ClearCache(Of Label)(Guid.Empty)
             Using dbConnection As IDbConnection = ConnectionFactory.GetIDBConnection(_objSpec.URL)
                 dbConnection.Open()
                 PrimeCacheUsingRepository(Of Label)(dbConnection, False, Nothing)
@@ -459,7 +458,7 @@ Partial Public Class CacheAccessor
                 dbConnection.Open()
                 ' The external document cache is cleared before reloading. Documents in the
                 ' save queue are then skipped, so they are not in the cache after this call.
-                ClearCache(Of ExternalDocument)(Nothing)
+                ClearCache(Of ExternalDocument)(Guid.Empty)
                 Using externalDocumentrepo = New ExternalDocumentRepository(_objSpec, dbConnection)
                     externalDocuments = externalDocumentrepo.GetAllExternalDocuments()
                 End Using

@@ -132,7 +132,7 @@ Partial Public Class CacheAccessor
                 conn.Open()
 
                 'Clear the pre-existing cache
-                ClearCache(Of DrawingAndDocument)(Nothing)
+                ClearCache(Of DrawingAndDocument)(Guid.Empty)
 
                 Using documentRepo = New DrawingAndDocumentRepository(_objSpec, conn)
                     docs = documentRepo.GetAll(Nothing)
@@ -169,7 +169,7 @@ Partial Public Class CacheAccessor
                 conn.Open()
 
                 'Clear the pre-existing cache
-                ClearCache(Of DrawingAndDocument)(Nothing)
+                ClearCache(Of DrawingAndDocument)(Guid.Empty)
 
                 Using drawingsAndDocumentRepository = New DrawingAndDocumentRepository(_objSpec, conn)
                     drawingsAndDocuments = drawingsAndDocumentRepository.GetAll(Nothing)
@@ -182,7 +182,7 @@ Partial Public Class CacheAccessor
 
                 Next
 
-                ClearCache(Of DrawingAndDocumentLinkInfo)(Nothing)
+                ClearCache(Of DrawingAndDocumentLinkInfo)(Guid.Empty)
 
                 Using linkRepo = New DrawingAndDocumentLinkInfoRepository(_objSpec, conn)
                     drawingAndDocumentKeywordLinkList = linkRepo.GetAll(Nothing)
@@ -318,7 +318,7 @@ Partial Public Class CacheAccessor
                 ' Links are cleared here but manufacturers are not. With replaceExistingObject
                 ' False, edited manufacturers stay in the cache while the links are rebuilt from
                 ' the database.
-                ClearCache(Of ManufacturerLinkInfo)(Nothing)
+                ClearCache(Of ManufacturerLinkInfo)(Guid.Empty)
 
                 Using manlinkRepo = New ManufacturerLinkInfoRepository(_objSpec, conn)
                     manufKeywordLinkList = manlinkRepo.GetAll(Nothing)
@@ -365,7 +365,7 @@ Partial Public Class CacheAccessor
 
             ' The cache is cleared before the connection opens. If the open fails, this type is
             ' left empty in the cache.
-            ClearCache(Of SpaceEntityLinkInfo)(Nothing)
+            ClearCache(Of SpaceEntityLinkInfo)(Guid.Empty)
 
             Using conn = Factories.ConnectionFactory.GetIDBConnection(_objSpec.URL)
                 conn.Open()
@@ -386,7 +386,7 @@ Partial Public Class CacheAccessor
 
         Try
 
-            ClearCache(Of Space)(Nothing)
+            ClearCache(Of Space)(Guid.Empty)
 
             Using conn = Factories.ConnectionFactory.GetIDBConnection(_objSpec.URL)
                 conn.Open()
@@ -410,7 +410,7 @@ Partial Public Class CacheAccessor
 
         Try
 
-            ClearCache(Of DrawingAndDocumentLinkInfo)(Nothing)
+            ClearCache(Of DrawingAndDocumentLinkInfo)(Guid.Empty)
 
             Using conn = Factories.ConnectionFactory.GetIDBConnection(_objSpec.URL)
                 conn.Open()
@@ -502,7 +502,7 @@ Partial Public Class CacheAccessor
                 'prime all the entities 
                 PrimeCacheUsingRepository(Of Entity)(conn)
                 'First clear any pre existing keywordLinkInfo
-                ClearCache(Of KeywordLinkInfo)(Nothing)
+                ClearCache(Of KeywordLinkInfo)(Guid.Empty)
 
                 'prime the cache with all of the keywordLinkInfo items
                 PrimeCacheUsingRepository(Of KeywordLinkInfo)(conn, True)

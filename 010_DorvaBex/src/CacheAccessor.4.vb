@@ -9,7 +9,6 @@ Imports JalriVik.Search
 
 Partial Public Class CacheAccessor
 
-    Private Property _objSpec As Specification
 
 #Region "Priming the cache"
 
@@ -264,11 +263,11 @@ Partial Public Class CacheAccessor
                 Case 3
                     ' Drawings and spaces are emptied from the cache first, so the editor sees
                     ' only what the database holds now.
-                    ClearCache(Of DrawingAndDocument)(Nothing)
+                    ClearCache(Of DrawingAndDocument)(Guid.Empty)
                     PrimeCacheUsingRepository(Of DrawingAndDocument)(conn, False)
                     success = _objSpec.MultiplayerManager.CreateFlag(BinaryFlagType.DrawingsAndDocumentsAreOpen, False)
                 Case 6
-                    ClearCache(Of Space)(Nothing)
+                    ClearCache(Of Space)(Guid.Empty)
                     PrimeCacheUsingRepository(Of Space)(conn, False)
                     success = _objSpec.MultiplayerManager.CreateFlag(BinaryFlagType.SpacePropertiesIsOpen, False)
                 Case Else
@@ -435,9 +434,9 @@ Partial Public Class CacheAccessor
 
                 ' Only a System gathers children through the parent-system links primed above. Any
                 ' other type loads just itself.
-                If objEntity.Type = EntityType.System Then
+                If objEntity.Type = Entity.enumEntityType.SystemOutline Then
                     Dim parentSystemID As Guid = objEntity.EntityID
-                    Dim childEntities = (From e As EntityParentSystemLinkInfo In Read(Of EntityParentSystemLinkInfo)() Where e.ParentSystemID = parentSystemID Select e.EntityID).ToList()
+                    Dim childEntities = (From e As EntityParentSystemLinkInfo In Read(Of EntityParentSystemLinkInfo)() Where e.SystemID = parentSystemID Select e.EntityID).ToList()
 
                     ' These are child IDs that other users currently hold checked out.
                     Dim checkedOutEntities = (From f In _objSpec.MultiplayerManager.GetAllCheckoutsForOtherUsers(childEntities) Select f.ID).ToList()

@@ -8,7 +8,6 @@ Imports DorvaBex.Factories
 Partial Public Class CacheAccessor
 
 
-    Private Property _objSpec As Specification
 
 #Region "Refresh/Reset"
 
@@ -300,7 +299,7 @@ Partial Public Class CacheAccessor
             ' well, if possible
             Dim EntityId As Guid = objEntity.EntityID
 
-            Dim ClauseEntryIds As List(Of Guid) = (From CEInfo In Read(Of EntityParentSystemLinkInfo)() Where CEInfo.ChildEntityID = EntityId Select ClauseEntryId = CEInfo.EntityID).ToList
+            Dim ClauseEntryIds As List(Of Guid) = (From CEInfo In Read(Of EntityParentSystemLinkInfo)() Where CEInfo.EntityID = EntityId Select ClauseEntryId = CEInfo.EntityID).ToList
             ' The system itself is placed at index 0, so it is cached and counted as the first
             ' progress step. This makes childCount always at least 1.
             ClauseEntryIds.Insert(0, objEntity.EntityID) ' Move source system to the beginning of list

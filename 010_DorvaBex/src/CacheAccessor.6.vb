@@ -48,7 +48,7 @@ Partial Public Class CacheAccessor
 
             '----------------------------------------------------------------------------------------------------------------
 
-            ClearCache(Of ClassificationItemEntityLinkInfo)(Nothing)
+            ClearCache(Of ClassificationItemEntityLinkInfo)(Guid.Empty)
             ' The link cache is cleared and primed again before this section's links are read
             ' below, so it holds only links just read from conn.
             PrimeCacheUsingRepository(Of ClassificationItemEntityLinkInfo)(conn, True, Nothing)
@@ -153,7 +153,7 @@ Partial Public Class CacheAccessor
                     ' each pass.
                     PrimeCacheUsingRepository(Of ContractLinkInfo)(conn,
                                                                    True,
-                                                                   Function(f) f.FromEntityID = entityID)
+                                                                   Function(f) f.EntityID = entityID)
                 End If
 
             Next entityID

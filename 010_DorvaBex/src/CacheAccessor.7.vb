@@ -127,8 +127,8 @@ Partial Public Class CacheAccessor
     Public Sub Clear(Of T As QUAVOVEXSpecObject)(predicate As Func(Of T, Boolean))
         Dim objType As Type = GetType(T)
 
-        ' The type must already be a key in the cache, or the indexer throws; ClearCache(Of T)
-        ' checks this before calling.
+        ' With nothing of the type cached there is nothing to clear.
+        If Not _objCache.ContainsKey(objType) Then Return
         Dim lsObjs As List(Of T) = (From items As T In _objCache(objType).Values.Cast(Of Object)()
                                     Where predicate(items)
                                     Select items).ToList

@@ -165,7 +165,7 @@ Partial Public Class CacheAccessor
             Dim allEntitiesInSystems = Read(Of Entity)().OrderBy(Function(f) f.Notation).ThenBy(Function(f) f.Title).ToList()
             ' Runs on another thread while the tables below load. currentPercentage is passed by
             ' value, so the task starts from the value it has at this point.
-            Dim simulateProgress = New System.Threading.Tasks.Task(Sub() SimulateProgressForPrimingEntities(allEntitiesInSystems, ct, currentPercentage, actionLists.First(Function(f) f.Key = "clauses").Value), ct)
+            Dim simulateProgress = New System.Threading.Tasks.Task(Sub() SimulateProgressForPrimingEntities(allEntitiesInSystems, ct, currentPercentage, actionLists.First(Function(f) f.Key = "clauses").Value))
 
             simulateProgress.Start()
 
@@ -334,7 +334,7 @@ Partial Public Class CacheAccessor
 
                 ' Cleared before repriming so that links removed in the sync do not stay in the
                 ' cache.
-                ClearCache(Of ClassificationItemEntityLinkInfo)(Nothing)
+                ClearCache(Of ClassificationItemEntityLinkInfo)(Guid.Empty)
 
                 'Prime the classification item/entity link info into cache
                 PrimeCacheUsingRepository(Of ClassificationItemEntityLinkInfo)(objConn, True, Nothing)

@@ -8,7 +8,6 @@ Partial Public Class CacheAccessor
 
 #Region "       Declarations            "
 
-    Private Property _objSpec As Specification
 #End Region
 
 

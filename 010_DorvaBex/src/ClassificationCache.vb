@@ -54,7 +54,7 @@ Public Class ClassificationItemRepository
                 ' Bound as a parameter, so the guidance ID is compared exactly as given.
                 cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id", guidanceId))
 
-                Dim reader As IDataReader = cmd.ExecuteReader()
+                Using reader As IDataReader = cmd.ExecuteReader()
 
                 ' Read the first one.  We only expect one record in the result
                 If (reader.Read()) Then
@@ -66,6 +66,7 @@ Public Class ClassificationItemRepository
                     item.IsPersisted = True
                     classificationItem = item
                 End If
+                End Using
             End Using
 
         Catch ex As SQLiteException

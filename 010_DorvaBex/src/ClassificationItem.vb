@@ -11,7 +11,7 @@ Imports System.Windows.Forms
 ''' underscore-separated parts, and related objects are read from the parent specification's
 ''' cache.
 ''' </summary>
-Public Class ClassificationItem
+Partial Public Class ClassificationItem
     Inherits QUAVOVEXSpecObject
     Implements ICheckOutable
     Implements IHasUserGuidance
@@ -139,7 +139,7 @@ Public Class ClassificationItem
     ''' <summary>
     ''' GenericId is the same value as ClassificationItemID.
     ''' </summary>
-    Public Property GenericId() As Guid
+    Public Property GenericId() As Guid Implements IHasUserGuidance.GenericId
         Get
             Return ClassificationItemID
         End Get
@@ -540,7 +540,7 @@ Public Class ClassificationItem
             If Not m_objParentClassificationItemID.Equals(value) Then
                 Dim oldValue As Guid? = m_objParentClassificationItemID
                 m_objParentClassificationItemID = value
-                OnPropertyChanged("ParentClassificationItemID", oldValue)
+                OnPropertyChanged("ParentID", oldValue)
             End If
         End Set
     End Property
@@ -614,7 +614,7 @@ Public Class ClassificationItem
     Public Function GetChildClassificationItems(Optional ByVal filterExcluded As Boolean = True) As ClassificationItem()
         ' return children
         Dim classificationItems As IEnumerable(Of ClassificationItem) = Me.ParentSpec.CacheAccessor.Read(Of ClassificationItem).
-            Where(Function(ci As ClassificationItem) ci.ParentClassificationItemID = Me.ClassificationItemID)
+            Where(Function(ci As ClassificationItem) ci.ParentClassificationItemID.Equals(Me.ClassificationItemID))
         Dim sorted = classificationItems.OrderBy(Function(ci) ci.Notation).ToArray()
         If filterExcluded Then
             Return sorted.Where(Function(ci) Not ci.IsExcluded).ToArray()
@@ -841,7 +841,7 @@ Public Class ClassificationItem
                     ' Only prelim and system entities are removed here, but every entity's ID
                     ' goes into the delete notification.
                     If TypeOf child Is PreliminaryEntity Then
-                        DirectCast(child, PreliminaryEntity).Remove(, True, hardRemove, hardRemove, False)
+                        DirectCast(child, PreliminaryEntity).Remove(Nothing, True, hardRemove, hardRemove, False)
                     ElseIf TypeOf child Is SystemEntity Then
                         DirectCast(child, SystemEntity).Remove(listener, False, totalItemsToRemove, index, False, 0)
                     End If
@@ -871,7 +871,7 @@ Public Class ClassificationItem
 
             ' The item's outstanding validate actions have been removed just before this, with
             ' the same hard or soft setting.
-            itemToRemove.Remove(, True, hardRemove, hardRemove)
+            itemToRemove.Remove(Nothing, True, hardRemove, hardRemove)
         End If
 
         ' Only entity IDs from this level's direct child clauses are listed. Each recursive
@@ -889,7 +889,7 @@ Public Class ClassificationItem
         Dim children As Integer = GetChildClassificationItems(True).Length
         If children = 0 Then
 
-            Remove(, True, False, False)
+            Remove(Nothing, True, False, False)
 
             ' An item with no parent ID stops the climb.
             If Not IsNothing(ParentClassificationItemID) Then
@@ -903,7 +903,7 @@ Public Class ClassificationItem
         Dim outstandingValidateActions As List(Of ValidateAction) = ParentSpec.GetOutstandingValidateActions(itemToClear.ClassificationItemID)
 
         For Each outstandingValidateAction As ValidateAction In outstandingValidateActions
-            outstandingValidateAction.Remove(, True, hardRemove, hardRemove)
+            outstandingValidateAction.Remove(Nothing, True, hardRemove, hardRemove)
         Next
     End Sub
 
@@ -1712,7 +1712,7 @@ Public Class ClassificationItem
 
 
         ' isSystem is True only when every entity, excluded ones included, has type Normal.
-        Dim outputScheduleXml = <Sched isSystem=<%= Not objEntities.Any(Function(e) e.Type <> Entity.enumEntityType.Normal) %>
+        Dim outputScheduleXml = <Sched isSystem=<%= Not objEntities.Any(Function(e) e.Type <> Entity.enumEntityType.SystemOutline) %>
                                         ci=<%= Me.Notation %>>
                                         <Entities><%= objEntityIDElements %></Entities>
                                         <UsedBy><%= objUsedByIDElements %></UsedBy>
@@ -2022,7 +2022,7 @@ Public Class ClassificationItem
                     AndAlso
                     (IsNothing(a.ValidateGuidanceLink.ValidatePollingID) OrElse
                     Not a.ValidateGuidanceLink.ValidatePollingID = incompletePollingId) _
-                    AndAlso a.ActionStatus = ValidateActionMinimiser.ValidateAction.EnumActionStatus.OutStanding).Select(Function(a) _
+                    AndAlso a.ActionStatus = ValidateAction.ValidateActionStatus.Pending).Select(Function(a) _
                     a.ParentSystemOrPrelimNotation).Any
 
         Catch ex As Exception
@@ -2046,8 +2046,8 @@ Public Class ClassificationItem
             Dim objValidateActions As IEnumerable(Of ValidateAction) = _
                 Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)().Where( _
                     Function(a) a.ParentSystemOrPrelimID = Me.ClassificationItemID AndAlso _
-                        a.ValidateGuidanceLink.ValidateFlagType = ValidateActionMinimiser.cValidateFlagType.AddedClause AndAlso _
-                        a.ActionStatus = ValidateActionMinimiser.ValidateAction.EnumActionStatus.OutStanding AndAlso _
+                        a.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_NEW AndAlso _
+                        a.ActionStatus = ValidateAction.ValidateActionStatus.Pending AndAlso _
                         Not a.IsParked)
 
             For Each objValidateAction As ValidateAction In objValidateActions

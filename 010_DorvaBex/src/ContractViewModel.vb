@@ -77,7 +77,7 @@ Public Class ContractViewModel
     ''' Returns True only when a CheckedOut flag exists; otherwise user, machine and time are
     ''' cleared. The lock count is not touched.
     ''' </summary>
-    Public Function UpdateCheckedOutInformation() As Boolean Implements ICheckOutable.UpdateCheckedOutInformation
+    Public Function UpdateCheckedOutInformation() As Boolean
 
         Dim objFlagItem As SelmeLia.IFlagItem
         objFlagItem = Me.ParentSpec.MultiplayerManager.GetFlag(SelmeLia.BinaryFlagType.CheckedOut)

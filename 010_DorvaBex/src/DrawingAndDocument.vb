@@ -122,7 +122,7 @@ Public Class DrawingAndDocument
     End Property
 
     ''' <summary>
-    ''' Reports its change under "PurposeEnum", while the Purpose setter reports "Purpose".
+    ''' Reports its change under "Purpose", the column it is stored in.
     ''' </summary>
     Public Property PurposeInternal() As Nullable(Of Integer)
         Get
@@ -132,7 +132,7 @@ Public Class DrawingAndDocument
             If Not m_intPurpose.Equals(value) Then
                 Dim intOldValue As Nullable(Of Integer) = m_intPurpose
                 m_intPurpose = value
-                OnPropertyChanged("PurposeEnum", intOldValue)
+                OnPropertyChanged("Purpose", intOldValue)
             End If
         End Set
     End Property

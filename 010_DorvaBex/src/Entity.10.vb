@@ -33,13 +33,13 @@ Partial Public MustInherit Class Entity
 #Region "Shared/Static Methods"
 
     Private Function GetEntitiesXMLInGroup(objEntities As List(Of Entity), enmType As Entity.enumEntityType, bIsRevision As Boolean) As Object
-        For Each aEntity As Entity In objEntities.Where(Function(x) x.Type = enmType AndAlso x.IsRevision = bIsRevision)
+        For Each aEntity As Entity In objEntities.Where(Function(x) x.Type = enmType)
             ' The flag is set before the query below is enumerated; the returned sequence is
-            ' deferred, so GetEntityXML runs only when the caller enumerates it.
+            ' deferred, so the XML is built only when the caller enumerates it.
             aEntity.IncludeValidateInfo = Me.IncludeValidateInfo
         Next
 
-        Return objEntities.Where(Function(x) x.Type = enmType AndAlso x.IsRevision = bIsRevision).OrderBy(Function(x) x.Notation).ThenBy(Function(y) y.SortOrder).Select(Function(x) x.GetEntityXML)
+        Return objEntities.Where(Function(x) x.Type = enmType).OrderBy(Function(x) x.Notation).ThenBy(Function(y) y.SortOrder).Select(Function(x) If(bIsRevision, x.GetXMLForRevision, x.GetXML))
     End Function
 
     ''' <summary>
@@ -144,7 +144,7 @@ Partial Public MustInherit Class Entity
     Public Overloads Shared Function GetEntityIdsByNotation(ByVal spec As Specification, ByVal notation As String, Optional objConnection As IDbConnection = Nothing) As List(Of Guid)
 
         Dim cachedEntities As New List(Of EntityParentSystemLinkInfo)
-        cachedEntities = spec.CacheAccessor.Read(Of EntityParentSystemLinkInfo)().Where(Function(ent) ent.Notation = notation).Select(Function(ents) ents).ToList()
+        cachedEntities = spec.CacheAccessor.Read(Of EntityParentSystemLinkInfo)().Where(Function(ent) ent.EntityLink.Notation = notation).Select(Function(ents) ents).ToList()
         Dim binaryEntIds As List(Of Guid)
         Dim checkedOutEntityIDs As List(Of Guid)
         Dim totalCheckedOutEntityIDs As List(Of Guid)
@@ -316,7 +316,7 @@ Partial Public MustInherit Class Entity
         End If
 
         ' Checked the cache.
-        Dim queryableTypeKeywords = ParentSpec.CacheAccessor.Read(Of Keyword)().Where(Function(k) k.ID = Me.Notation & "_U_Tpe").OrderBy(Function(k) k.KeywordValue.Length).ThenBy(Function(k) k.KeywordValue)
+        Dim queryableTypeKeywords = ParentSpec.CacheAccessor.Read(Of Keyword)().Where(Function(k) k.QUAVOVEXKeywordID = Me.Notation & "_U_Tpe").OrderBy(Function(k) k.KeywordValue.Length).ThenBy(Function(k) k.KeywordValue)
         Dim lastKeywordInCache As Keyword = queryableTypeKeywords.LastOrDefault
 
         ' If the cache contains higher identifiers, return that.

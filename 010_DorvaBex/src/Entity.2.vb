@@ -33,7 +33,7 @@ Partial Public MustInherit Class Entity
             End If
         Next
         Dim entityType As String
-        If Me.Type = enumEntityTypes.SYSTEM Then
+        If Me.Type = enumEntityType.SystemOutline Then
             entityType = "SYSTEM"
         Else
             entityType = "CLAUSE"
@@ -67,16 +67,16 @@ Partial Public MustInherit Class Entity
                 tpe.Add(entityType)
                 PInf.Add(tpe)
                 Dim classGroup As New XElement(XName.Get("ClsG", ""))
-                classGroup.Add(Me.Item(ClassificationItem.enumCawsLevel.Group))
+                classGroup.Add(Me.CAWSNotation(ClassificationItem.enumCawsLevel.Group))
                 PInf.Add(classGroup)
                 Dim classSubGroup = New XElement(XName.Get("ClsSG", ""))
-                classSubGroup.Add(Me.Item(ClassificationItem.enumCawsLevel.SubGroup))
+                classSubGroup.Add(Me.CAWSNotation(ClassificationItem.enumCawsLevel.SubGroup))
                 PInf.Add(classSubGroup)
                 Dim classWorkSection = New XElement(XName.Get("ClsWS", ""))
-                classWorkSection.Add(Me.Item(ClassificationItem.enumCawsLevel.Worksection))
+                classWorkSection.Add(Me.CAWSNotation(ClassificationItem.enumCawsLevel.Worksection))
                 PInf.Add(classWorkSection)
                 Dim classClauseNumber = New XElement(XName.Get("ClsNum", ""))
-                classClauseNumber.Add(Me.Item(ClassificationItem.enumCawsLevel.Clause))
+                classClauseNumber.Add(Me.CAWSNotation(ClassificationItem.enumCawsLevel.Clause))
                 PInf.Add(classClauseNumber)
                 Dim classClauseSuffix = New XElement(XName.Get("ClsSuf", ""))
                 ' ClsSuf is always written with no content.
@@ -334,7 +334,7 @@ Partial Public MustInherit Class Entity
         For Each ent In lstEntities
             ' Matching is by EntityID. If several items share an ID, the first one wins. Entities
             ' with no item have their checkout fields cleared.
-            Dim isCheckedOut = checkoutItems.FirstOrDefault(Function(n) n.Item = ent.EntityID)
+            Dim isCheckedOut = checkoutItems.FirstOrDefault(Function(n) n.ID = ent.EntityID)
             If isCheckedOut IsNot Nothing Then
                 ent.CheckedOutTime = isCheckedOut.LastModified
                 ent.CheckedOutUserId = isCheckedOut.User
@@ -381,7 +381,7 @@ Partial Public MustInherit Class Entity
                 ' i always indexes the same item as ent, because both walk lstEntities in order.
                 Dim i = 0
                 For Each ent In lstEntities
-                    Dim isCheckedOut = entities.FirstOrDefault(Function(n) n.Item = ent.EntityID)
+                    Dim isCheckedOut = entities.FirstOrDefault(Function(n) n.ID = ent.EntityID)
                     ' Entities missing from the checkout result keep their previous checked-out
                     ' values, unlike UpdateCheckoutInformation, which clears them.
                     If isCheckedOut IsNot Nothing Then

@@ -46,7 +46,7 @@ Partial Public MustInherit Class Entity
             ' from the result keep their previous checkout details.
             For Each item As Entity In lstEntities
                 ' load binary item to sync checkout information
-                Dim itm = binarycheckedout.Where(Function(c) c.EntityId = item.EntityID).FirstOrDefault()
+                Dim itm = binarycheckedout.Where(Function(c) c.ID = item.EntityID).FirstOrDefault()
                 If itm IsNot Nothing Then
                     ' set checkout information to current item
                     lstEntities(i).CheckedOutTime = itm.LastModified
@@ -106,7 +106,7 @@ Partial Public MustInherit Class Entity
                 ' rethrow below.
                 For Each linkedItem As Entity In linkedItemsAll.ToArray
                     ' load binary item to sync checkout information
-                    Dim checkedoutLinkedItem = binarycheckedout.First(Function(c) c.EntityId = linkedItem.EntityID)
+                    Dim checkedoutLinkedItem = binarycheckedout.First(Function(c) c.ID = linkedItem.EntityID)
                     ' Index 0 is this entity when it was inserted at the front above. Its checkout
                     ' details are set on Me directly rather than through the list.
                     If i = 0 Then
@@ -321,7 +321,7 @@ Partial Public MustInherit Class Entity
 
         For Each objKeyword As Keyword In lstCheckedOutKeywords
             ' The whole DrawingAndDocumentLinkInfo cache is read once per keyword.
-            lstLinks.AddRange((From i In ParentSpec.CacheAccessor.Read(Of DrawingAndDocumentLinkInfo)() Where i.ParentKeywordID = objKeyword.KeywordID Select i).ToList())
+            lstLinks.AddRange((From i In ParentSpec.CacheAccessor.Read(Of DrawingAndDocumentLinkInfo)() Where i.KeywordID = objKeyword.KeywordID Select i).ToList())
         Next
 
         Return lstLinks
@@ -511,7 +511,7 @@ Partial Public MustInherit Class Entity
                                                                     ' ItemId of a multiplayer item with ActionType 2.
                                                                     ' IDs reached by the walk without such an item are
                                                                     ' not returned.
-                                                                    Return ci.ItemId = c.EntityID
+                                                                    Return ci.ID = c.EntityID
                                                                 End Function) IsNot Nothing).Distinct.ToList()
 
         Return lstEntities

@@ -66,7 +66,7 @@ Partial Public MustInherit Class Entity
                 objEntitiesParsed.Add(ent.EntityID, ent)
                 ' Because the parsed check above runs first, an entity reaches this test only
                 ' once. A System ends its branch, and any other type recurses upward.
-                If ent.Type = enumEntityType.System AndAlso objParentSystems.ContainsKey(ent.EntityID) = False Then
+                If ent.Type = enumEntityType.SystemOutline AndAlso objParentSystems.ContainsKey(ent.EntityID) = False Then
                     'is this a system entity type? add it and spider no further
                     objParentSystems.Add(ent.EntityID, ent)
                 Else

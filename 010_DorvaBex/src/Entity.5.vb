@@ -316,7 +316,7 @@ Partial Public MustInherit Class Entity
         If Not String.IsNullOrEmpty(strContractNumber) Then
             ' No alternative number is found when the spec has no contract number or no link
             ' matches it.
-            Dim objContractLink = ParentSpec.CacheAccessor.Read(Of ContractLinkInfo).Where(Function(l) l.EntityID = EntityID AndAlso l.ContractNo = strContractNumber).Select(Function(l) l).FirstOrDefault
+            Dim objContractLink = ParentSpec.CacheAccessor.Read(Of ContractLinkInfo).Where(Function(l) l.EntityID = EntityID AndAlso l.ContractLink.ContractNumber = strContractNumber).Select(Function(l) l).FirstOrDefault
             If objContractLink IsNot Nothing Then
                 intAlternativeNumber = objContractLink.AlternativeNum
             End If

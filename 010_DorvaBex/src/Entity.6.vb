@@ -93,7 +93,7 @@ Partial Public MustInherit Class Entity
             ' An ID is returned when fewer than two of the merged links name it as
             ' ParentEntityID, so one link means removal and two or more keep it. IDs with no
             ' links at all are always returned.
-            If objAllKeywordLinks.Where(Function(kwl) kwl.ParentEntityID = objClauseID).Count < 2 Then
+            If objAllKeywordLinks.Where(Function(kwl) kwl.ParentKeyword.ParentEntityID = objClauseID).Count < 2 Then
                 objRemoveClauses.Add(objClauseID.ToString)
             End If
         Next
@@ -121,7 +121,7 @@ Partial Public MustInherit Class Entity
             Dim lstEntities As List(Of Entity) = objSpec.GetEntitiesByCawsNotation(strCawsNotation)
             Dim lstEntityIds As IEnumerable(Of Guid) = From e In lstEntities
                                                        Select e.EntityID
-            Dim lstCheckoutItems As IQueryable(Of Guid) = From e In objSpec.MultiplayerManager.GetItemsByNotation(strCawsNotation, CheckoutAction.CHECKOUT_ADD)
+            Dim lstCheckoutItems As IQueryable(Of Guid) = From e In objSpec.MultiplayerManager.GetItemsByNotation(strCawsNotation, CheckoutAction.CheckoutAdd)
                                                           Select e.ID
             ' Union counts an ID once even if it is both saved and pending as a checkout add.
             ' For example, 3 saved clauses plus 1 new pending add gives 4.
@@ -204,7 +204,7 @@ Partial Public MustInherit Class Entity
         If objEditorIDs Is Nothing Then
             ' System entities keep Nothing as their editor list. Other entities default to
             ' their direct parent systems.
-            objEditorIDs = If(Me.Type = enumEntityType.itemTypeSystem, Nothing, Me.GetParentSystemIDs.ToList)
+            objEditorIDs = If(Me.Type = enumEntityType.SystemOutline, Nothing, Me.GetParentSystemIDs.ToList)
         End If
         MyBase.Add(bSuppressNotification, objEditorIDs, saveQueueItemType)
 
@@ -257,7 +257,7 @@ Partial Public MustInherit Class Entity
         ' Only requested actions where this entity is the parent or the item are considered.
         Dim lstValidateActions As List(Of ValidateAction) = (From v In Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)()
                                                              Where (v.ParentEntityID = Me.EntityID Or v.ItemID = Me.EntityID) _
-                                                               And v.ActionStatus = ValidateAction.Status.StatusRequested
+                                                               And v.ActionStatus = ValidateAction.ValidateActionStatus.Pending
                                                              Select v).ToList
 
         Dim parked As Boolean
@@ -336,7 +336,7 @@ Partial Public MustInherit Class Entity
             Dim parentEntities As List(Of Entity) = objEntity.GetParentEntities.Distinct.ToList
             Dim lstEntitiesToRemove As New List(Of Entity)
             For Each p As Entity In parentEntities
-                If p.Type = enumEntityType.itemTypeSystem Then
+                If p.Type = enumEntityType.SystemOutline Then
                     Dim ps As SystemEntity = CType(p, SystemEntity)
                     ' A system parent's link is dropped only if that system is one of
                     ' parentSystemIDs. It must also be a structural save, or the system must
@@ -352,7 +352,7 @@ Partial Public MustInherit Class Entity
                 End If
             Next
             For Each p In lstEntitiesToRemove
-                Dim kwlink = objEntity.GetAllKeywordLinks.Where(Function(f) f.ParentEntityID = p.EntityID)
+                Dim kwlink = objEntity.GetAllKeywordLinks.Where(Function(f) f.ParentKeyword.ParentEntityID = p.EntityID)
                 Dim keywords = (From f In kwlink
                                 Select f.ParentKeyword).ToList
                 For Each k As Keyword In keywords
@@ -366,7 +366,7 @@ Partial Public MustInherit Class Entity
         For Each objEntity In lstChildEntities
             ' System children are never removed through this recursion, and other children
             ' only when UsedByCount is zero.
-            If objEntity.Type = enumEntityType.itemTypeSystem Then Continue For
+            If objEntity.Type = enumEntityType.SystemOutline Then Continue For
             If objEntity.UsedByCount = 0 Then
                 objEntity.RemoveEntitySpidered(parentSystemIDs, isStructuralSave, binaryFileFlags, listener, totalEntitiesToRemove, index, removedIDs)
             End If
@@ -403,7 +403,7 @@ Partial Public MustInherit Class Entity
 
         If lstEntitiesToRemove.Any Then
             For Each parentEntity As Entity In lstEntitiesToRemove
-                Dim kwlink = Me.GetAllKeywordLinks.Where(Function(f) f.ParentEntityID = parentEntity.EntityID)
+                Dim kwlink = Me.GetAllKeywordLinks.Where(Function(f) f.ParentKeyword.ParentEntityID = parentEntity.EntityID)
                 Dim keywords = (From f In kwlink
                                 Select f.ParentKeyword).ToList
 

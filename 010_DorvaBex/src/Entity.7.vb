@@ -156,7 +156,7 @@ Partial Public MustInherit Class Entity
 
       ' The most recently modified record for that source is the one used.
       Dim objLastValidateGuidance As ValidateGuidance =
-          (From vg As ValidateGuidance In Me.ParentSpec.CacheAccessor.Read(Of ValidateGuidance)() Where vg.QUAVOVEXSourceItemID = intGuidanceSource Order By vg.LastModifiedDate Descending).FirstOrDefault()
+          (From vg As ValidateGuidance In Me.ParentSpec.CacheAccessor.Read(Of ValidateGuidance)() Where vg.SourceItemID = intGuidanceSource Order By vg.LastModifiedDate Descending).FirstOrDefault()
 
       If objLastValidateGuidance IsNot Nothing Then
         Return objLastValidateGuidance.LastModifiedDate.GetValueOrDefault
@@ -209,7 +209,7 @@ Partial Public MustInherit Class Entity
       Dim bHasValidateAction = False
       ' A plain entity counts only its own actions in an outstanding or flag-update-list
       ' outstanding state.
-      If Me.Type = enumEntityType.entity Then
+      If Me.Type = enumEntityType.Generic Then
         bHasValidateAction = (From act As ValidateAction In Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)()
                               Where Me.EntityID = act.EntityID AndAlso act.ValidatePollingID = intValidateActionPollingID AndAlso
                   (act.State = ValidateAction.OutStandingStatus OrElse act.State = ValidateAction.FlagUpdateListOutStandingStatus)).Any
@@ -363,7 +363,7 @@ Partial Public MustInherit Class Entity
         Me.Title = newTitle
         If Me.ParentSpec.IsOfficeMasterEditor Then
           Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-          objValidateGuidance.ValidateFlagType = CInt(enumFlagType.Title_Change)
+          objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RENAMED)
           objValidateGuidance.LastModifiedDate = Date.Now()
           objValidateGuidance.SourceItemID = EntityID
           objValidateGuidance.TechnicalChangeType = 1
@@ -389,7 +389,7 @@ Partial Public MustInherit Class Entity
         clauseRestructured = True
         If Me.ParentSpec.IsOfficeMasterEditor Then
           Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-          objValidateGuidance.ValidateFlagType = CInt(enumFlagType.RestructureEntity)
+          objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED)
           objValidateGuidance.LastModifiedDate = Date.Now()
           objValidateGuidance.SourceItemID = EntityID
           objValidateGuidance.TechnicalChangeType = 1
@@ -420,14 +420,14 @@ Partial Public MustInherit Class Entity
 
           If strOldNumberPartsForRes <> strNewNumberPartsForRes Then
             Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-            objValidateGuidance.ValidateFlagType = CInt(enumFlagType.AlteredSystemCodePolicy)
+            objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RECLASSIFIED_NEW)
             objValidateGuidance.LastModifiedDate = Date.Now()
             objValidateGuidance.SourceItemID = EntityID
             objValidateGuidance.TechnicalChangeType = 1
             lstReclassifyValidateGuidance.Add(objValidateGuidance)
           Else
             Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-            objValidateGuidance.ValidateFlagType = CInt(enumFlagType.Renumber)
+            objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED)
             objValidateGuidance.LastModifiedDate = Date.Now()
             objValidateGuidance.SourceItemID = EntityID
             objValidateGuidance.TechnicalChangeType = 1
@@ -571,10 +571,10 @@ Partial Public MustInherit Class Entity
             Where
               act.ValidatePollingID = intValidateActionPollingID AndAlso
               act.EntityID = Me.EntityID AndAlso
-                  (act.ValidateFlagType = enumFlagType.Renumber OrElse
-                   act.ValidateFlagType = enumFlagType.Renumber_SubClause OrElse
-                   act.ValidateFlagType = enumFlagType.Renumber_AchievedAsSubClause OrElse
-                   act.ValidateFlagType = enumFlagType.RestructureEntity)).Any
+                  (act.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED OrElse
+                   act.ValidateFlagType = ValidateUtil.ActionType.UPDATE_SUBCLAUSE_RENUMBERED OrElse
+                   act.ValidateFlagType = ValidateUtil.ActionType.UPDATE_RENUMBERED_AS_SUBCLAUSE OrElse
+                   act.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED)).Any
 
 
   End Function
@@ -633,7 +633,7 @@ Partial Public MustInherit Class Entity
     '' Added OM Filter to list of all queued Entities.
     For Each objparentEntity In objParentEntities
       '' If this entity is Entity Type then it doesn't have any further descendants.
-      If objparentEntity.Type <> enumEntityType.entity Then
+      If objparentEntity.Type <> enumEntityType.Generic Then
         For Each objChildEntity As Entity In GetAllDescendants(objparentEntity)
           ' Contains relies on Equals, so a child reached through two parents is listed once.
           ' Each check scans the list, so large inputs cost quadratic time.
@@ -687,7 +687,7 @@ Partial Public MustInherit Class Entity
         End If
       Next
 
-      For Each entityId In parentSystemIdsByEntityId.Keys
+      For Each entityId As Guid In parentSystemIdsByEntityId.Keys
         If updateProgress IsNot Nothing Then
           updateProgress(entitiesToSync.FirstOrDefault(Function(e) Equals(e.EntityID, entityId)))
         End If

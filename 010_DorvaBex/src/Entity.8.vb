@@ -131,7 +131,7 @@ Partial Public MustInherit Class Entity
 
         ' Only the System type is written as SYSTEM. Every other type, including preliminaries, is
         ' written as CLAUSE.
-        If Me.Type = Entity.EntityTypes.System Then
+        If Me.Type = Entity.enumEntityType.SystemOutline Then
             sEntityType = "SYSTEM"
         Else
             sEntityType = "CLAUSE"
@@ -186,10 +186,10 @@ Partial Public MustInherit Class Entity
                 <Ent>
                     <PInf>
                         <Tpe><%= sEntityType %></Tpe>
-                        <ClsG><%= Me(ClassificationItem.enumCawsLevel.Group) %></ClsG>
-                        <ClsSG><%= Me(ClassificationItem.enumCawsLevel.SubGroup) %></ClsSG>
-                        <ClsWS><%= Me(ClassificationItem.enumCawsLevel.Worksection) %></ClsWS>
-                        <ClsNum><%= Me(ClassificationItem.enumCawsLevel.Clause) %></ClsNum>
+                        <ClsG><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Group) %></ClsG>
+                        <ClsSG><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.SubGroup) %></ClsSG>
+                        <ClsWS><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Worksection) %></ClsWS>
+                        <ClsNum><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Clause) %></ClsNum>
                         <ClsSuf><%= Me.DisplaySuffix %></ClsSuf>
                         <Ttl><%= Me.Title %></Ttl>
                         <FullClauseTitle><%= Me.ClauseTitleFull %></FullClauseTitle>
@@ -233,10 +233,10 @@ Partial Public MustInherit Class Entity
             <Ent>
                 <PInf>
                     <Tpe><%= sEntityType %></Tpe>
-                    <ClsG><%= Me(ClassificationItem.enumCawsLevel.Group) %></ClsG>
-                    <ClsSG><%= Me(ClassificationItem.enumCawsLevel.SubGroup) %></ClsSG>
-                    <ClsWS><%= Me(ClassificationItem.enumCawsLevel.Worksection) %></ClsWS>
-                    <ClsNum><%= Me(ClassificationItem.enumCawsLevel.Clause) %></ClsNum>
+                    <ClsG><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Group) %></ClsG>
+                    <ClsSG><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.SubGroup) %></ClsSG>
+                    <ClsWS><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Worksection) %></ClsWS>
+                    <ClsNum><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Clause) %></ClsNum>
                     <ClsSuf><%= Me.DisplaySuffix %></ClsSuf>
                     <Ttl><%= Me.Title %></Ttl>
                 </PInf>

@@ -71,9 +71,9 @@ Partial Public MustInherit Class Entity
                      <QUAVOVEXPage xmlns="">
                          <PInf>
                              <Tpe>SYSTEM</Tpe>
-                             <ClsG><%= Me(ClassificationItem.enumCawsLevel.Group) %></ClsG>
-                             <ClsSG><%= Me(ClassificationItem.enumCawsLevel.SubGroup) %></ClsSG>
-                             <ClsWS><%= Me(ClassificationItem.enumCawsLevel.Worksection) %></ClsWS>
+                             <ClsG><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Group) %></ClsG>
+                             <ClsSG><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.SubGroup) %></ClsSG>
+                             <ClsWS><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Worksection) %></ClsWS>
                              <Ttl><%= Me.Title %></Ttl>
                              <checkedOutUserId><%= Me.CheckedOutUserId %></checkedOutUserId>
                              <checkedOutTime><%= If(Me.CheckedOutTime.HasValue, Me.CheckedOutTime.Value.ToString("G"), "") %></checkedOutTime>
@@ -227,9 +227,9 @@ Partial Public MustInherit Class Entity
             <QUAVOVEXPage xmlns="">
                 <PInf>
                     <Tpe>SYSTEM</Tpe>
-                    <ClsG><%= Me(ClassificationItem.enumCawsLevel.Group) %></ClsG>
-                    <ClsSG><%= Me(ClassificationItem.enumCawsLevel.SubGroup) %></ClsSG>
-                    <ClsWS><%= Me(ClassificationItem.enumCawsLevel.Worksection) %></ClsWS>
+                    <ClsG><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Group) %></ClsG>
+                    <ClsSG><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.SubGroup) %></ClsSG>
+                    <ClsWS><%= Me.CAWSNotation(ClassificationItem.enumCawsLevel.Worksection) %></ClsWS>
                     <Ttl><%= Me.Title %></Ttl>
                     <checkedOutUserId><%= Me.CheckedOutUserId %></checkedOutUserId>
                     <checkedOutTime><%= If(Me.CheckedOutTime.HasValue, Me.CheckedOutTime.Value.ToString("G"), "") %></checkedOutTime>

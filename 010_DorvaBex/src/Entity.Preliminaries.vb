@@ -207,7 +207,7 @@ Public Class PreliminaryEntity
     Private Function GetOutstandingValidateActions(ByVal includeChildValidateActions As Boolean) As List(Of ValidateAction)
 
         ' Office masters are looked up by OfficeMasterID, which must then have a value.
-        Dim entityId = If(Me.IsOfficeMaster, Me.OfficeMasterID, EntityID)
+        Dim entityId = If(Me.IsOfficeMaster, Me.OfficeMasterID, Me.EntityID)
         Return ParentSpec.GetOutstandingValidateActions(entityId.Value, includeChildValidateActions, Me.IsBasedOnOfficeMaster(True))
     End Function
 End Class

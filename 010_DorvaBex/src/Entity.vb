@@ -84,7 +84,7 @@ Partial Public MustInherit Class Entity
 
 #Region "Properties"
 
-   Public Property GenericId() As Guid
+   Public Property GenericId() As Guid Implements IHasUserGuidance.GenericId
       Get
          ' Going through EntityID keeps any override of it and its change notification.
          Return EntityID
@@ -167,7 +167,7 @@ Partial Public MustInherit Class Entity
                Dim objKeyword As Keyword = GetIdentifierKeyword()
 
                ' A missing or hidden identifier keyword leaves the suffix hidden.
-               If objKeyword IsNot Nothing AndAlso objKeyword.KeywordStatus = Keyword.enumKeywordStatuses.visible Then
+               If objKeyword IsNot Nothing AndAlso objKeyword.KeywordStatus = Keyword.KeywordStatuses.Visible Then
                   bShow = True
                End If
             End If
@@ -183,7 +183,7 @@ Partial Public MustInherit Class Entity
 
          ' Only a type keyword whose status is visible counts; a missing keyword counts as hidden.
          Dim objKeyword As Keyword = GetLatestTypeKeyword()
-         If objKeyword IsNot Nothing AndAlso objKeyword.KeywordStatus = Keyword.enumKeywordStatuses.visible Then
+         If objKeyword IsNot Nothing AndAlso objKeyword.KeywordStatus = Keyword.KeywordStatuses.Visible Then
             bIsTypeKeywordVisible = True
          Else
             bIsTypeKeywordVisible = False

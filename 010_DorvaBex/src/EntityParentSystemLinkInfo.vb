@@ -6,6 +6,7 @@ Public Class EntityParentSystemLinkInfo
 
 	Private m_objEntityID As Guid
 	Private m_objSystemID As Guid
+	Private m_bIsExcluded As Boolean
 
 
 #Region "Public Properties"

@@ -23,7 +23,7 @@ Public Class EntityRepository
             Using idbCommand As IDbCommand = Factories.ConnectionFactory.GetIDBCommand(m_objSpec.URL, sqlStatement, m_objConnection)
                 idbCommand.Parameters.Add(Factories.ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id", id))
 
-                Dim dataReader As IDataReader = idbCommand.ExecuteReader
+                Using dataReader As IDataReader = idbCommand.ExecuteReader
                 If dataReader.Read Then
 
                     ' Checked before mapping, so an entity without a primary classification
@@ -44,6 +44,7 @@ Public Class EntityRepository
 
                     result = obj
                 End If
+                End Using
             End Using
         Catch sqlliteExp As SQLiteException
             ' The SQLiteException handler must stay before the general one, or the general

@@ -75,7 +75,7 @@ Partial Public Class Keyword
             ' Get the external documents
             Dim keywordIdText As String = KeywordID.ToString
             Dim linkedRefs As ExternalDocument() = (From ed In ParentSpec.CacheAccessor.Read(Of ExternalDocument)()
-                                                    Where ed.ParentEntityID = keywordIdText).ToArray
+                                                    Where ed.ReferenceID = keywordIdText).ToArray
             Dim cmdRefList As New List(Of ExternalDocument)
             Dim removeList As New List(Of ExternalDocument)
 
@@ -105,7 +105,7 @@ Partial Public Class Keyword
             ' references new to the XML get added.
             For Each ltmpRef As ExternalDocument In linkedRefs
                 Dim matchingKeyword As ExternalDocument = (From ckw In cmdRefList
-                                                           Where ckw.ParentEntityID = ltmpRef.ParentEntityID AndAlso ckw.QUAVOVEXReferenceID = ltmpRef.QUAVOVEXReferenceID).FirstOrDefault
+                                                           Where ckw.ReferenceID = ltmpRef.ReferenceID AndAlso ckw.LinkID = ltmpRef.LinkID).FirstOrDefault
 
                 If matchingKeyword Is Nothing Then
                     removeList.Add(ltmpRef)
@@ -220,7 +220,7 @@ Partial Public Class Keyword
             If xd.Descendants(XName.Get("EL", "")).Any() Then
                 For Each el As XElement In xd.Descendants(XName.Get("EL", ""))
                     Dim matchExternalID = el.@id
-                    Dim externalDocuments = (From ed In ParentSpec.CacheAccessor.Read(Of ExternalDocument)() Where ed.QUAVOVEXReferenceID = matchExternalID).ToList()
+                    Dim externalDocuments = (From ed In ParentSpec.CacheAccessor.Read(Of ExternalDocument)() Where ed.LinkID = matchExternalID).ToList()
                     ' Worked example: six documents share a reference ID and three non-excluded
                     ' entities share the parent's notation, so 6 / 3 = 2 are returned. The Double
                     ' is narrowed to Integer with banker's rounding, so 2.5 gives 2 and 3.5 gives
@@ -251,7 +251,7 @@ Partial Public Class Keyword
         Next
     End Sub
 
-    Public Overridable Function GetUserGuidance() As UserGuidance()
+    Public Overridable Function GetUserGuidance() As UserGuidance() Implements IHasUserGuidance.GetUserGuidance
         Return (From ug In ParentSpec.CacheAccessor.Read(Of UserGuidance)()
                 Where ug.KeywordID = KeywordID AndAlso Not ug.IsExcluded).ToArray
     End Function
@@ -267,7 +267,7 @@ Partial Public Class Keyword
 
     Public Function GetLocalSuggestedValues(objType As LocalSuggestedValue.LocalSuggestedValueTypes) As LocalSuggestedValue
         ' First match, or Nothing when none exists.
-        Return (From lsv In ParentSpec.CacheAccessor.Read(Of LocalSuggestedValue)() Where lsv.KeywordID = KeywordID AndAlso lsv.LookupNBTpe = objType).FirstOrDefault()
+        Return (From lsv In ParentSpec.CacheAccessor.Read(Of LocalSuggestedValue)() Where lsv.KeywordID = KeywordID AndAlso lsv.Type = objType).FirstOrDefault()
     End Function
 
 #End Region
@@ -286,7 +286,7 @@ Partial Public Class Keyword
                 If foundEntity IsNot Nothing Then
                     Dim descendants = Entity.GetAllDescendants(foundEntity)
                     ' Action entities are left out of the parent-system sync.
-                    Dim descendantPhysicalEntities As List(Of Entity) = (descendants.Where(Function(ent) ent.Type <> Entity.EntityTypes.Action)).ToList()
+                    Dim descendantPhysicalEntities As List(Of Entity) = (descendants.Where(Function(ent) ent.Type <> Entity.enumEntityType.Execution)).ToList()
 
                     Dim keywordLinkInfoToRemove As KeywordLinkInfo = Me.GetKeywordLink(foundEntity.EntityID)
                     If keywordLinkInfoToRemove IsNot Nothing Then
@@ -394,7 +394,7 @@ Partial Public Class Keyword
 
             Dim blnCurrentExcludeStatus As Boolean = If(Changes.ContainsKey("Excluded"), Changes("Excluded"), Excluded)
             Dim userActions = (From v In ParentSpec.CacheAccessor.Read(Of ValidateAction)() _
-                        Where v.ItemID = KeywordID AndAlso v.ActionStatus = Specification.ValidateActionStatus.PendingAction Select v).ToList()
+                        Where v.ItemID = KeywordID AndAlso v.ActionStatus = ValidateAction.ValidateActionStatus.Pending Select v).ToList()
 
             If userActions.Any Then
                 Dim isParked As Boolean = False
@@ -473,7 +473,7 @@ Partial Public Class Keyword
         End If
     End Sub
 
-    Public Sub Remove(ByVal objEditorIDs As List(Of Guid), ByVal isStructural As Boolean)
+    Public Overloads Sub Remove(ByVal objEditorIDs As List(Of Guid), ByVal isStructural As Boolean)
 
         ' Dependents are removed before the keyword itself. Pending actions are always removed as
         ' non-structural.
@@ -506,7 +506,7 @@ Partial Public Class Keyword
 
     Private Function GetPendingUpdateActions() As IEnumerable(Of ValidateAction)
         Return From action In ParentSpec.CacheAccessor.Read(Of ValidateAction)()
-               Where action.ItemID = KeywordID AndAlso action.ActionStatus = Specification.ValidateActionStatus.PendingAction
+               Where action.ItemID = KeywordID AndAlso action.ActionStatus = ValidateAction.ValidateActionStatus.Pending
     End Function
 
     Public Sub RemoveWithChildren(ByVal objEditorIDs As List(Of Guid), ByVal isStructural As Boolean, Optional ByVal hardRemove As Boolean = False, Optional ByVal removeFromCache As Boolean = False)

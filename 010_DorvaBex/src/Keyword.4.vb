@@ -48,7 +48,7 @@ Partial Public Class Keyword
     ''' </summary>
     Public Function HasOutstandingValidateActions() As Boolean
         Try
-            Dim strPollingID As String = Me.ParentSpec.GetIncompleteValidatePollingIDOrEmpty
+            Dim strPollingID As String = Me.ParentSpec.GetIncompleteValidatePollingIDOrEmpty.ToString
             Dim lstGuidance = Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)().Where(
                 Function(vg)
                     Return vg.ValidatePollingID.ToString.Equals(strPollingID) AndAlso vg.ItemID.Equals(Me.KeywordID)
@@ -177,10 +177,10 @@ Partial Public Class Keyword
 
                 If Me.ParentSpec.IsOfficeMasterEditor Then
                     lstVgRename = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-                    lstVgRename.ValidateFlagType = ValidateFlagType.KeywordChange
+                    lstVgRename.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_RENAMED_OM
                     lstVgRename.LastModifiedDate = Date.Now
                     lstVgRename.SourceItemID = Me.KeywordID
-                    lstVgRename.TechnicalChangeType = TechnicalChangeType.Presentation
+                    lstVgRename.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Presentation
 
                     lstValidateGuidanceItems.Add(lstVgRename)
                 End If
@@ -222,10 +222,10 @@ Partial Public Class Keyword
 
                 If Me.ParentSpec.IsOfficeMasterEditor Then
                     Dim lstVgDef As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-                    lstVgDef.ValidateFlagType = ValidateFlagType.DefaultValue
+                    lstVgDef.ValidateFlagType = ValidateUtil.ActionType.UPDATE_DVAL_UPDATED
                     lstVgDef.LastModifiedDate = Date.Now
                     lstVgDef.SourceItemID = Me.KeywordID
-                    lstVgDef.TechnicalChangeType = TechnicalChangeType.Presentation
+                    lstVgDef.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Presentation
 
                     lstValidateGuidanceItems.Add(lstVgDef)
                 End If
@@ -239,10 +239,10 @@ Partial Public Class Keyword
 
                 If Me.ParentSpec.IsOfficeMasterEditor Then
                     Dim lstVgMod As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-                    lstVgMod.ValidateFlagType = ValidateFlagType.AddItem
+                    lstVgMod.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_ADDED
                     lstVgMod.LastModifiedDate = Date.Now
                     lstVgMod.SourceItemID = Me.KeywordID
-                    lstVgMod.TechnicalChangeType = TechnicalChangeType.Presentation
+                    lstVgMod.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Presentation
 
                     lstValidateGuidanceItems.Add(lstVgMod)
                 End If
@@ -512,11 +512,11 @@ Partial Public Class Keyword
         'Add flag for Validate Guidance
         If Me.ParentSpec.IsOfficeMasterEditor Then
             Dim lstVg As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-            lstVg.ValidateFlagType = ValidateFlagType.DeleteItem
+            lstVg.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_REMOVED
 
             lstVg.LastModifiedDate = Date.Now
             lstVg.SourceItemID = Me.KeywordID
-            lstVg.TechnicalChangeType = TechnicalChangeType.Presentation
+            lstVg.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Presentation
             lstVg.Add(True, Nothing, SaveListItemType.Structural)
         End If
 
@@ -595,7 +595,7 @@ Partial Public Class Keyword
     ''' With bCheckParentOMTest set, no keyword counts as office master based while the office
     ''' master itself is being edited.
     ''' </summary>
-    Public Function IsBasedOnOfficeMaster(Optional bCheckParentOMTest As Boolean = True) As Boolean Implements IHasUserGuidance.IsBasedOnOfficeMaster
+    Public Function IsBasedOnOfficeMaster(Optional bCheckParentOMTest As Boolean = True) As Boolean
         If bCheckParentOMTest Then
             Return (Me.OfficeMasterID.GetValueOrDefault <> Guid.Empty) AndAlso Not Me.ParentSpec.IsOfficeMasterEditor
         Else
@@ -608,7 +608,7 @@ Partial Public Class Keyword
     ''' Does not affect children of a keyword/section.
     ''' </summary>
     ''' <param name="strNewNumber">The new 4 number</param>
-    Public Overloads Sub UpdateQUAVOVEXKeywordIDAndGuidanceID(strNewNumber As String, Optional editorIds As List(Of Guid) = Nothing, Optional saveListType As SaveListItemType = SaveListItemType.Editor) Implements IHasUserGuidance.UpdateQUAVOVEXKeywordIDAndGuidanceID
+    Public Overloads Sub UpdateQUAVOVEXKeywordIDAndGuidanceID(strNewNumber As String, Optional editorIds As List(Of Guid) = Nothing, Optional saveListType As SaveListItemType = SaveListItemType.Editor)
         QUAVOVEXLogging.Logging.WriteLogEntry(Logging.enumItemSeverity.Information, "Updating QUAVOVEX Keyword ID and Guidance ID for """ & Me.KeywordID.ToString)
 
         Dim strNewGuidanceID As String = Me.GuidanceID
@@ -644,7 +644,7 @@ Partial Public Class Keyword
     ''' Returns the Validate Guidance associated with this item.
     ''' </summary>
     ''' <returns>Returns the list of ValidateGuidance for this item</returns>
-    Public Function GetValidateGuidanceForOfficeMasters() As List(Of ValidateGuidance) Implements IHasUserGuidance.GetValidateGuidanceForOfficeMasters
+    Public Function GetValidateGuidanceForOfficeMasters() As List(Of ValidateGuidance)
         Try
             Dim lstVGs As New List(Of ValidateGuidance)
             lstVGs.AddRange(Me.ParentSpec.GetValidateGuidanceByItemID(Me.KeywordID))
@@ -674,7 +674,7 @@ Partial Public Class Keyword
             strClientMachineName = Environment.MachineName
         End If
         For Each objEntity As Entity In objEntities
-            If objEntity.Type = Entity.EntityTypes.Standard Then
+            If objEntity.Type = Entity.enumEntityType.SystemOutline Then
                 For Each objKeyword As Keyword In objEntity.GetUniversalKeywords()
                     objKeyword.CheckedOutUserId = sLoggedInUserID
                     objKeyword.CheckedOutTime = dtLatestTime

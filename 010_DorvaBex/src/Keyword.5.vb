@@ -568,7 +568,7 @@ Partial Public Class Keyword
         ' InsertKeywordAfter supplies the parent keyword, and the copy is made under it with the
         ' editor IDs and structural flag passed through.
         Return InsertKeywordAfter(Function(parentKeyword)
-                                      Return parentKeyword.InsertKeywordCopy(keywordToCopy, parentKeyword.ParentSpecId, editorIds, isStructural, False, New Hashtable(), True, False)
+                                      Return keywordToCopy.Clone(parentKeyword.ParentEntityID.GetValueOrDefault, parentKeyword.ParentKeywordID.GetValueOrDefault, editorIds, True, True)
                                   End Function,
                                   editorIds,
                                   isStructural)

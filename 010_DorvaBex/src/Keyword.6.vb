@@ -15,11 +15,6 @@ Partial Public Class Keyword
         UserAuthored = 5
     End Enum
 
-    Public Property ParentEntityID As Guid?
-    Public Property ParentKeywordID As Guid?
-    Public Overridable Property SourceKeywordID As Guid?
-    Public ReadOnly Property ParentEntity As Entity
-    Public ReadOnly Property ParentKeyword As Keyword
 
     Public Enum KeywordStatuses
         Excluded = -1
@@ -220,7 +215,7 @@ Partial Public Class Keyword
             kli.Add(False, editorIds, saveListType)
 
             ' Library entities get no parent-system links.
-            If retKW.ParentEntity.Type <> Entity.enumEntityType.Library Then
+            If retKW.ParentEntity.Type <> Entity.enumEntityType.Preliminary Then
                 For Each parentSystemID In (retKW.ParentEntity.GetParentSystemIDs.Distinct(kl.ChildEntity.GetParentSystemIDs.ToList).ToList())
                     Dim currentSystem = DirectCast(ParentSpec.GetEntityByID(parentSystemID), SystemEntity)
                     If currentSystem IsNot Nothing Then

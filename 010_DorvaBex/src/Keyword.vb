@@ -478,12 +478,12 @@ Partial Public Class Keyword
     End Property
 
     ''' <summary>
-    ''' Only the QUAVOVEX status counts as visible. The Visible member returns False here.
+    ''' Only the Visible status counts as visible.
     ''' </summary>
     Public ReadOnly Property IsVisible() As Boolean
         Get
             Select Case KeywordStatus
-                Case KeywordStatuses.QUAVOVEX
+                Case KeywordStatuses.Visible
                     Return True
                 Case Else
                     Return False

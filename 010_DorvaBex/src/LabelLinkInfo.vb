@@ -3,7 +3,7 @@
 ''' ClassificationItem ID, depending on which factory built the link. Equals, GetHashCode and
 ''' EntityKey use only the LabelID and EntityID pair.
 ''' </summary>
-Public Class LabelLinkInfo
+Partial Public Class LabelLinkInfo
     Inherits QUAVOVEXSpecObject
 
 #Region " Properties "
@@ -220,7 +220,7 @@ Public Class LabelLinkInfo
             If Not Value = m_strIdentifier Then
                 Dim strOldValue As String = m_strIdentifier
                 m_strIdentifier = Value
-                Me.OnPropertyChanged("Identifier", strOldValue)
+                Me.OnPropertyChanged("IdentifierTextValue", strOldValue)
             End If
         End Set
     End Property

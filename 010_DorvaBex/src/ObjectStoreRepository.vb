@@ -25,7 +25,7 @@ Public Class ObjectStoreRepository
             Using cmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSql, m_objConnection)
                 cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id", objectID))
 
-                Dim reader As IDataReader = cmd.ExecuteReader
+                Using reader As IDataReader = cmd.ExecuteReader
                 If reader.Read Then
                     ' Mapped with MapObjectStore instead of the generic MapBusinessObject used by
                     ' the other repositories.
@@ -34,6 +34,7 @@ Public Class ObjectStoreRepository
                     bizObj.IsPersisted = True
                     result = bizObj
                 End If
+                End Using
             End Using
         Catch ex As SQLiteException
             ' SQLiteErrorCode.Locked and Busy are the same codes 6 and 5 that the other

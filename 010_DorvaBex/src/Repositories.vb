@@ -382,12 +382,13 @@ Public Class SpecificationRepository
             Dim strSQL = "SELECT ""DatabaseVersion"" FROM ""Document"" WHERE ""ID"" = @id"
             Using objCommand As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
                 objCommand.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id", (id)))
-                Dim reader As IDataReader = objCommand.ExecuteReader
+                Using reader As IDataReader = objCommand.ExecuteReader
                 If reader.Read Then
                     ' The If expression yields Object here, and its assignment to a String relies
                     ' on Option Strict being off for the implicit conversion.
                     strVersion = If(IsDBNull(reader!DatabaseVersion), String.Empty, reader!DatabaseVersion)
                 End If
+                End Using
             End Using
         Catch ex As SQLiteException
             If ex.ResultCode = SQLiteErrorCode.Locked Then
@@ -413,11 +414,12 @@ Public Class SpecificationRepository
             Dim strSQL = "SELECT ""ContractInfo"" FROM ""Document"" WHERE ""ID"" = @id"
             Using objCommand As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
                 objCommand.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id", (id)))
-                Dim reader As IDataReader = objCommand.ExecuteReader
+                Using reader As IDataReader = objCommand.ExecuteReader
                 If reader.Read Then
                     ' As above, the Object result is converted to String implicitly.
                     strContractInfo = If(IsDBNull(reader!ContractInfo), String.Empty, reader!ContractInfo)
                 End If
+                End Using
             End Using
         Catch ex As SQLiteException
             If ex.ResultCode = SQLiteErrorCode.Locked Then

@@ -21,7 +21,7 @@ Partial Public Class Specification
 #End Region
 
     Public Function GetUserGuidanceChildNotesByEntityGuidanceID(strGuidanceID As String) As UserGuidance()
-        Return CacheAccessor.Read(Of UserGuidance).Where(Function(ug As UserGuidance) ug.EntityGuidanceGuid = strGuidanceID).ToArray()
+        Return CacheAccessor.Read(Of UserGuidance).Where(Function(ug As UserGuidance) ug.Notation = strGuidanceID).ToArray()
     End Function
 
     Public Function GetKeywordByQUAVOVEXKeywordID(strQUAVOVEXKeywordID As String) As Keyword
@@ -82,7 +82,7 @@ Partial Public Class Specification
 #Region "Contract Related Functions..."
 
     Public Overloads Function GetContractByNumber(strContractNumber As String) As Contract
-        Return CacheAccessor.Read(Of Contract).Where(Function(c) c.Number = strContractNumber).Select(Function(c) CType(c, Contract)).FirstOrDefault()
+        Return CacheAccessor.Read(Of Contract).Where(Function(c) c.ContractNumber = strContractNumber).Select(Function(c) CType(c, Contract)).FirstOrDefault()
     End Function
 
     Public Function GetScheduleByID(objID As Guid) As Schedule
@@ -138,7 +138,7 @@ Partial Public Class Specification
 
         ' Only keywords whose SelectionModeMask is in intMasks are returned, whatever else is
         ' already in the cache.
-        Return CacheAccessor.Read(Of Keyword).Where(Function(k) intMasks.Contains(k.SelectionModeMask)).ToArray()
+        Return CacheAccessor.Read(Of Keyword).Where(Function(k) intMasks.Contains(k.SelectionMode)).ToArray()
 
     End Function
 
@@ -221,7 +221,7 @@ Partial Public Class Specification
 
         ' e.Argument must be indexable: element 0 is the ICacheProgress listener and element 1 is
         ' the worker id string, both late-bound.
-        Dim listener As DorvaBex.Factories.ICacheProgress = e.Argument(0)
+        Dim listener As DorvaBex.ICacheProgress = e.Argument(0)
         Dim specWorkerId As String = e.Argument(1)
 
         Try
@@ -235,7 +235,7 @@ Partial Public Class Specification
 
     End Sub
 
-    Public Function GetKeywordsWithBrokenLinks(Optional listener As DorvaBex.Factories.ICacheProgress = Nothing) As List(Of Keyword)
+    Public Function GetKeywordsWithBrokenLinks(Optional listener As DorvaBex.ICacheProgress = Nothing) As List(Of Keyword)
         Dim foundLinks As New List(Of Keyword)
         Try
 
@@ -280,7 +280,7 @@ Partial Public Class Specification
                         Dim blIsBroken As Boolean = False
 
                         'now, does the clause link guid exist in the list of active clause links?
-                        If Not activeClauseLinksInSpec.Where(Function(kl) kl.LinkID = objParentEntityID).Select(Function(lnk) lnk).Any() Then
+                        If Not activeClauseLinksInSpec.Where(Function(kl) kl.ChildEntityID = objParentEntityID).Select(Function(lnk) lnk).Any() Then
                             blIsBroken = True
                         Else
                             'does the target clause still exist and is it not excluded?
@@ -518,15 +518,14 @@ Partial Public Class Specification
 
         ' Clearing before priming means every call reloads user guidance instead of returning
         ' earlier cached items.
-        CacheAccessor.ClearCache(Of UserGuidance)(Nothing)
+        CacheAccessor.ClearCache(Of UserGuidance)(Guid.Empty)
 
         CacheAccessor.PrimeCacheForUserGuidance()
 
         strLoggedInUserId = UserUtility.LoggedInUserID
 
-        ' Keeps only guidance whose EntityGuidanceGuid equals the logged-in user id and which has
-        ' no FormatTagGuid.
-        Return CacheAccessor.Read(Of UserGuidance).Where(Function(u) u.EntityGuidanceGuid = strLoggedInUserId AndAlso String.IsNullOrWhiteSpace(u.FormatTagGuid)).ToArray
+        ' Keeps only guidance added by the logged-in user.
+        Return CacheAccessor.Read(Of UserGuidance).Where(Function(u) u.AddedBy = strLoggedInUserId).ToArray
 
     End Function
 

@@ -251,7 +251,7 @@ Partial Public Class Specification
             'Adds the child entity to entitiesForCheckout if the link is being created against a system.
             'Checkout the system-entity link later,
             'once the spec is refreshed with the system.
-            If Not objCurrentSystemOrPrelimID.Equals(Guid.Empty) AndAlso Not CacheAccessor.Read(Of EntityParentSystemLinkInfo)().Where(Function(epsl) epsl.ChildEntity.ID = objLink.ChildEntityID AndAlso epsl.ParentSystemInfo.ID = objCurrentSystemOrPrelimID).Any Then
+            If Not objCurrentSystemOrPrelimID.Equals(Guid.Empty) AndAlso Not CacheAccessor.Read(Of EntityParentSystemLinkInfo)().Where(Function(epsl) epsl.EntityID = objLink.ChildEntityID AndAlso epsl.SystemID = objCurrentSystemOrPrelimID).Any Then
                 ' An entity is collected only when a system or prelim ID is given and the entity
                 ' has no link to that system yet, so already linked entities are not checked out
                 ' again.
@@ -354,8 +354,8 @@ Partial Public Class Specification
 
             ' isRenumbered is True if any guidance for the clause is a renumbering or a
             ' reclassification as new. It is assigned before the dictionary is built.
-            isRenumbered = validateGuidancesForClause.Any(Function(vg) vg.ActionType = CType(actionTypeFilterArgs(0), ValidateUtil.ActionType) OrElse
-                                                              vg.ActionType = CType(actionTypeFilterArgs(1), ValidateUtil.ActionType))
+            isRenumbered = validateGuidancesForClause.Any(Function(vg) vg.ValidateFlagType = CType(actionTypeFilterArgs(0), ValidateUtil.ActionType) OrElse
+                                                              vg.ValidateFlagType = CType(actionTypeFilterArgs(1), ValidateUtil.ActionType))
 
             ' Each source item maps to its distinct guidance IDs. Distinct is deferred, so it runs
             ' each time a value is enumerated. A clause with no actions gives an empty dictionary
@@ -401,7 +401,7 @@ Partial Public Class Specification
             ' No ordering is applied, so the first matching polling record in cache order supplies
             ' the date.
             Dim dateLastSuccess As DateTime? = CacheAccessor.Read(Of ValidatePolling) _
-                                                              .Where(Function(vp) vp.ValidateServerID = strServerID) _
+                                                              .Where(Function(vp) vp.ServerID = strServerID) _
                                                               .Select(Function(vp) vp.StartDate).FirstOrDefault()
             ' A missing record and a MinValue start date both fall back to DateCreated, so
             ' DateCreated is returned whenever no real poll date is stored.
@@ -439,7 +439,7 @@ Partial Public Class Specification
     Public Function HasOutstandingValidateActions(Optional enmSourceType As OutstandingValidateSummary.SourceType = OutstandingValidateSummary.SourceType.NotSet) As Boolean
 
         'Always exclude incomplete action from the record.
-        Dim strIncomplete As String = GetIncompleteValidatePollingIDOrEmpty()
+        Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
         'If enumSourceType set set to not set, ignore type when checking.
         If enmSourceType = OutstandingValidateSummary.SourceType.NotSet Then
@@ -462,7 +462,7 @@ Partial Public Class Specification
     ''' <remarks></remarks>
     Public Function SystemHasOutstandingValidateActions(objSystemID As Guid) As Boolean
         'Always exclude incomplete action from the record.
-        Dim strIncomplete As String = GetIncompleteValidatePollingIDOrEmpty()
+        Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
         ' ParentSystemOrPrelimID is nullable, and an action with no parent compares as Nothing, so
         ' it is never matched.
@@ -476,7 +476,7 @@ Partial Public Class Specification
     ''' <returns>System.Collections.Generic.List(System.Guid).</returns>
     Public Function GetSystemOrPrelimIDsWithOutstandingValidateActions() As List(Of Guid)
         'Always exclude incomplete action from the record.
-        Dim strIncomplete As String = GetIncompleteValidatePollingIDOrEmpty()
+        Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
         ' Distinct runs before the filter, and both Nothing and Guid.Empty are dropped by it. For
         ' example, A, Nothing, A, Guid.Empty, B gives A and B.
@@ -496,7 +496,7 @@ Partial Public Class Specification
 
         Dim bHasOutStandingValidateActions As Boolean = False
         'Always exclude incomplete action from the record.
-        Dim strIncomplete As String = GetIncompleteValidatePollingIDOrEmpty()
+        Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
         Try
 
@@ -513,7 +513,7 @@ Partial Public Class Specification
                     ' Only split-contract responsibility changes are checked against the current
                     ' contract. Any other outstanding action for this prelim work section makes
                     ' the result True at once, whatever the contract.
-                    If objValidateAction.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.FlagType.SPLIT_CONTRACT_RESPONSIBILITY_CHANGE Then
+                    If objValidateAction.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.ActionType.SPLIT_CONTRACT_RESPONSIBILITY_CHANGE Then
                         'no xml so there is nothing to check for this action
                         If String.IsNullOrEmpty(objValidateAction.AdditionalInfo) Then
                             Continue For
@@ -568,7 +568,7 @@ Partial Public Class Specification
     ''' <returns>List of validate actions</returns>
     Public Function GetOutstandingValidateActions(Optional intFilterByServiceLevel As Integer = -1) As List(Of ValidateAction)
         'Always exclude incomplete action from the record.
-        Dim strIncomplete As String = GetIncompleteValidatePollingIDOrEmpty()
+        Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
         ' Retrieve active validate actions
         Dim validateActionList As List(Of ValidateAction) = CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ValidatePollingID <> strIncomplete).ToList
@@ -592,7 +592,7 @@ Partial Public Class Specification
     ''' <returns>List of Validate Actions.</returns>
     Public Function GetOutstandingValidateActions(itemIds As List(Of Guid)) As List(Of ValidateAction)
         'Always exclude incomplete action from the record.
-        Dim strIncomplete As String = GetIncompleteValidatePollingIDOrEmpty()
+        Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
         ' Retrieve active validate actions filtered against specified item list
         Return CacheAccessor.Read(Of ValidateAction) _
@@ -610,7 +610,7 @@ Partial Public Class Specification
     Public Function GetOutstandingValidateActions(parentSystemID As Guid) As List(Of ValidateAction)
 
         'Always exclude incomplete action from the record.
-        Dim strIncomplete As String = GetIncompleteValidatePollingIDOrEmpty()
+        Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
         ' Retrieve active validate actions
         Return CacheAccessor.Read(Of ValidateAction) _
                             .Where(Function(va) va.ParentSystemOrPrelimID = parentSystemID AndAlso va.ValidatePollingID <> strIncomplete) _
@@ -645,7 +645,7 @@ Partial Public Class Specification
     Public Function GetOutstandingValidateActions(itemId As Guid, includeChildActions As Boolean, isBasedOnOfficeMaster As Boolean) As List(Of ValidateAction)
 
         'Always exclude incomplete action from the record.
-        Dim strIncomplete As String = GetIncompleteValidatePollingIDOrEmpty()
+        Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
         Dim validateActions As List(Of ValidateAction) = Me.CacheAccessor.Read(Of ValidateAction)() _
             .Where(Function(va) va.ItemID = itemId AndAlso va.ValidatePollingID <> strIncomplete).ToList
@@ -676,9 +676,9 @@ Partial Public Class Specification
         If basedOnOfficeMaster Then
             ' Callers compare the integer form against ValidateAction.SourceType, so these enum
             ' values must match the stored numbers.
-            Return Convert.ToInt32(ValidateUtil.SourceType.VCRef)
+            Return Convert.ToInt32(ValidateUtil.SourceType.OfficeMaster)
         Else
-            Return Convert.ToInt32(ValidateUtil.SourceType.VCPred)
+            Return Convert.ToInt32(ValidateUtil.SourceType.NBS)
         End If
     End Function
 
@@ -688,19 +688,17 @@ Partial Public Class Specification
     ''' <returns>Returns a list of validate actions.</returns>
     Public Function GetOutstandingRefDocValidateActions(Optional intFilterByServiceLevel As Integer = -1) As List(Of ValidateAction)
 
-        ' Below, RemoveAll keeps an action only when its ItemType is none of the listed values and
-        ' it either has a Requirement whose Entity is set, or has no Requirement but has an
-        ' Entity. This grouping comes from AndAlso binding tighter than OrElse.
+        ' Below, RemoveAll keeps an action only when it is on a clause of the job.
         Try
             'Always exclude incomplete action from the record.
-            Dim strIncomplete As String = GetIncompleteValidatePollingIDOrEmpty()
+            Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
             'Initiate list of validateactions
             Dim lstValidateActions As List(Of ValidateAction) = Me.CacheAccessor.Read(Of ValidateAction)() _
                                                                  .Where(Function(va) va.ValidatePollingID <> strIncomplete).ToList
 
             'get all items that are ref docs at present excluding documents linked to requirements. #10972
-            lstValidateActions.RemoveAll(Function(x) x.ItemType = 101 OrElse x.ItemType = &H4 OrElse x.ItemType = 252 OrElse x.Entity Is Nothing AndAlso x.Requirement Is Nothing OrElse Not x.Requirement Is Nothing AndAlso x.Requirement.Entity Is Nothing)
+            lstValidateActions.RemoveAll(Function(x) x.Entity Is Nothing)
 
             'filter by services level if specified 
             If intFilterByServiceLevel <> -1 Then

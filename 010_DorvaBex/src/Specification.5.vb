@@ -90,7 +90,7 @@ Partial Public Class Specification
     End Function
 
     Public Function GetValidateGuidanceByItemID(ByVal objItemID As Guid) As ValidateGuidance()
-        Return Me.CacheAccessor.Read(Of ValidateGuidance).Where(Function(x) x.ItemID = objItemID).ToArray()
+        Return Me.CacheAccessor.Read(Of ValidateGuidance).Where(Function(x) x.SourceItemID = objItemID).ToArray()
 
     End Function
 
@@ -199,7 +199,7 @@ Partial Public Class Specification
         ' Guid.Empty can both appear as Guid.Empty in the result.
         Dim lstVAIDs = (From va As ValidateAction In Me.CacheAccessor.Read(Of ValidateAction)() Where va.GetValidateFlag(validatePoll) Is Nothing Select va.ValidateGuidanceLink.UpdateID).Distinct()
         Dim lstVAs As New List(Of Guid)
-        For Each id In lstVAIDs
+        For Each id As Guid? In lstVAIDs
             lstVAs.Add(id.GetValueOrDefault())
         Next
 

@@ -49,7 +49,7 @@ Partial Public Class Specification
                 Dim keywordEntity As Entity = GetEntityByID(keywordId)
                 If keywordEntity IsNot Nothing Then
                     'Keyword is a primary type
-                    If keywordEntity.Status = AuthoringTypes.HistoryEnum.Parked Then
+                    If keywordEntity.Status = Entity.EntityStatus.Parked Then
                         entityStatus = False
                     Else
                         entityStatus = True
@@ -59,7 +59,7 @@ Partial Public Class Specification
                     Dim keyword = GetKeywordByID(keywordId)
                     If keyword IsNot Nothing Then
                         'Keyword is a secondary type
-                        If keyword.KeywordStatus = AuthoringTypes.HistoryEnum.Parked Then
+                        If keyword.KeywordStatus = Keyword.KeywordStatuses.Parked Then
                             entityStatus = False
                         Else
                             entityStatus = True
@@ -80,7 +80,7 @@ Partial Public Class Specification
                                 ' An unknown parent entity leaves entityStatus as Nothing, so
                                 ' the group is skipped.
                                 If primaryKeywordEntity IsNot Nothing Then
-                                    If primaryKeywordEntity.Status = AuthoringTypes.HistoryEnum.Parked Then
+                                    If primaryKeywordEntity.Status = Entity.EntityStatus.Parked Then
                                         entityStatus = False
                                     Else
                                         entityStatus = True
@@ -358,7 +358,7 @@ Partial Public Class Specification
     Public Function GetClaseAddedValidateGuidanceId(clauseId As Guid) As Guid?
         ' Returns Nothing when no guidance refers to the clause. If several do, the first
         ' one's ID is returned.
-        Return CacheAccessor.Read(Of ValidateGuidance)().FirstOrDefault(Function(vg) vg.ItemID = clauseId)?.ValidateGuidanceID
+        Return CacheAccessor.Read(Of ValidateGuidance)().FirstOrDefault(Function(vg) vg.SourceItemID = clauseId)?.ValidateGuidanceID
     End Function
 
 End Class

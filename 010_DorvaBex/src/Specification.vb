@@ -789,7 +789,7 @@ Partial Public Class Specification
     ''' </remarks>
     Private m_strCheckedOutUserId As String
 
-    Public Property CheckedOutUserId As String
+    Public Property CheckedOutUserId As String Implements ICheckOutable.CheckedOutUserId
         Get
             Return m_strCheckedOutUserId
         End Get
@@ -812,7 +812,7 @@ Partial Public Class Specification
     ''' <summary>
     ''' Machine name that checked this spec out
     ''' </summary>
-    Public Property CheckedOutMachine As String
+    Public Property CheckedOutMachine As String Implements ICheckOutable.CheckedOutMachine
         Get
             Return m_strCheckedOutMachine
         End Get
@@ -829,7 +829,7 @@ Partial Public Class Specification
 
     Private m_objCheckedOutTime As Date?
 
-    Public Property CheckedOutTime As Date?
+    Public Property CheckedOutTime As Date? Implements ICheckOutable.CheckedOutTime
         Get
             Return m_objCheckedOutTime
         End Get
@@ -855,7 +855,7 @@ Partial Public Class Specification
     ''' <summary>
     ''' Nullable: Nothing means no count has been recorded, which is not the same as zero.
     ''' </summary>
-    Public Property CheckedOutLockCount As Integer?
+    Public Property CheckedOutLockCount As Integer? Implements ICheckOutable.CheckedOutLockCount
         Get
             Return m_intCheckedOutLockCount
         End Get
@@ -1073,7 +1073,7 @@ Partial Public Class Specification
             connection.Open()
             Using repo = New KeywordRepository(Me, connection)
 
-                For Each id In objKeywordIDs
+                For Each id As Guid In objKeywordIDs
                     Dim objKeywordKey = GetEntityKey(Of Keyword)(id)
                     Dim kw = CacheAccessor.Read(Of Keyword)(objKeywordKey)
                     If kw Is Nothing Then kw = repo.Get(id)
@@ -1218,9 +1218,8 @@ Partial Public Class Specification
     ''' </summary>
     Public Function GetUserGuidanceNoteByKeywordGuidanceID(strGuidanceID As String) As UserGuidance
 
-        ' Looks up by key, so it returns at most one note, or Nothing.
-        Dim objUserGuidanceKey As Integer = GetEntityKey(Of UserGuidance)(strGuidanceID)
-        Return CacheAccessor.Read(Of UserGuidance)(objUserGuidanceKey)
+        ' Returns at most one note, or Nothing.
+        Return CacheAccessor.Read(Of UserGuidance)().FirstOrDefault(Function(u) u.Notation = strGuidanceID)
 
     End Function
 
@@ -1231,7 +1230,7 @@ Partial Public Class Specification
 
         ' Returns every cached note with this guidance ID. The array is empty, not Nothing, when
         ' none match.
-        Return (From UserGuidance In Me.CacheAccessor.Read(Of UserGuidance)() Where (UserGuidance.GuidanceID = strGuidanceID)).ToArray
+        Return (From UserGuidance In Me.CacheAccessor.Read(Of UserGuidance)() Where (UserGuidance.Notation = strGuidanceID)).ToArray
 
     End Function
 

@@ -111,7 +111,7 @@ Public Class SystemEntity
         If listener IsNot Nothing Then
             If showStartEndMessage Then
                 InitRemoveSystemProgress()
-                listener.ReportProgress(percentageOverride, New String() {$"Removing {Entity.FormatedNotation} {Entity.ClauseTitleFull}", "Initialising..."})
+                listener.ReportProgress(percentageOverride, New String() {$"Removing {FormatedNotation} {ClauseTitleFull}", "Initialising..."})
 
             End If
 
@@ -141,7 +141,7 @@ Public Class SystemEntity
         ' counter are passed down.
         RemoveEntitySpidered(New List(Of Guid) From {EntityID}, True, objTransactionList, listener, totalItemsToRemove, index)
 
-        ValidateActionHelper.CurrentActionHelper().Init(ParentSpec, EntityID, {EntityID})
+        ValidateActionHelper.CurrentActionHelper().Init(ParentSpec, EntityID, {EntityID}, False, False, False)
         ValidateActionHelper.CurrentActionHelper().RemoveValidateActionsForSystem()
 
         LastModifiedUserID = UserUtility.LoggedInUserID
@@ -153,7 +153,7 @@ Public Class SystemEntity
             If showStartEndMessage Then
                 ' The saving message is always reported at 90, whatever percentage override was
                 ' given.
-                listener.ReportProgress(90, New String() {$"Removing {Entity.FormatedNotation} {Entity.ClauseTitleFull}", "Saving"})
+                listener.ReportProgress(90, New String() {$"Removing {FormatedNotation} {ClauseTitleFull}", "Saving"})
             End If
         End If
 
@@ -187,7 +187,7 @@ Public Class SystemEntity
         Dim intNumOfTimesToClone As Integer = e.Argument(1)
         Dim objList As New List(Of SystemEntity)
 
-        objICacheProgress.Worker.ReportProgress(10, New String() {$"Duplicating {Entity.FormatedNotation} {Entity.ClauseTitleFull}", "Duplicating..."})
+        objICacheProgress.Worker.ReportProgress(10, New String() {$"Duplicating {FormatedNotation} {ClauseTitleFull}", "Duplicating..."})
 
         UpdateCheckedOutInformation()
         ' The entity is loaded into the cache only when neither the machine nor the user matches
@@ -196,7 +196,7 @@ Public Class SystemEntity
             ParentSpec.CacheAccessor.LoadEntityIntoCache(Me)
         End If
         ' Need to prime the cache in here (QUAVOVEX-3923), not done it in the .clone() method because otherwise each clone call would hit the database
-        Using objConn = ParentSpec.URL.GetIDBConnection
+        Using objConn = ConnectionFactory.GetIDBConnection(ParentSpec.URL)
             objConn.Open()
             ParentSpec.CacheAccessor.PrimeCacheForUniversalKeyword(objConn)
 
@@ -212,14 +212,14 @@ Public Class SystemEntity
             ' Clone steps fill 10 to 86 percent. With four clones they report 29, 48, 67 and 86,
             ' and each value is converted to an integer when reported.
             objCurrentStep = ((76 / intNumOfTimesToClone) * i) + 10
-            objICacheProgress.Worker.ReportProgress(objCurrentStep, New String() {$"Duplicating {Entity.FormatedNotation} {Entity.ClauseTitleFull}", $"Duplicating: {i} of {intNumOfTimesToClone} ({objCloneEntity.Suffix})"})
+            objICacheProgress.Worker.ReportProgress(objCurrentStep, New String() {$"Duplicating {FormatedNotation} {ClauseTitleFull}", $"Duplicating: {i} of {intNumOfTimesToClone} ({objCloneEntity.Suffix})"})
             ' Cancel is checked after the clone is built and reported, so the clone built in that
             ' pass is left out of the list.
             If objICacheProgress.Cancel Then Exit For
             objList.Add(objCloneEntity)
         Next
         If objICacheProgress.Cancel = False Then
-            objICacheProgress.Worker.ReportProgress(95, New String() {$"Duplicating {Entity.FormatedNotation} {Entity.ClauseTitleFull}", "Finalising..."})
+            objICacheProgress.Worker.ReportProgress(95, New String() {$"Duplicating {FormatedNotation} {ClauseTitleFull}", "Finalising..."})
             Dim objUserInfo As New Hashtable
             objUserInfo.Add("Specification", ParentSpec)
             objUserInfo.Add("OriginalSystemEntity", Me)
@@ -229,7 +229,7 @@ Public Class SystemEntity
             NotificationCentre.DefaultCentre.PostNotification("EntityDataMapper.CloneSystemEntity", objList, objUserInfo)
             ParentSpec.SaveListManager.SaveStructure()
 
-            objICacheProgress.Worker.ReportProgress(99, New String() {$"Duplicating {Entity.FormatedNotation} {Entity.ClauseTitleFull}", "Finalising..."})
+            objICacheProgress.Worker.ReportProgress(99, New String() {$"Duplicating {FormatedNotation} {ClauseTitleFull}", "Finalising..."})
             Return objList
         Else
             ' On cancel the result is Nothing, not the partial list, and e.Cancel is set for the
@@ -299,7 +299,7 @@ Public Class SystemEntity
 
             ' The suffix actually used is the type identifier from the Add action, and it replaces
             ' the one computed above.
-            strNewSuffix = (From f In objNewSystem.AddToBinary(newsuffix:=strNewSuffix) Where f.ActionType = Data.ValidateActionType.Add).FirstOrDefault.TypeIdentifier
+            strNewSuffix = (From f In objNewSystem.AddToBinary(Guid.Empty, True, strNewSuffix) Where f.ActionType = SelmeLia.CheckoutAction.CheckoutAdd).FirstOrDefault.TypeIdentifier
 
             objNewSystem.Add(True)
 
@@ -309,13 +309,13 @@ Public Class SystemEntity
                 ' Only root keywords are cloned directly. Keywords that have a parent are skipped
                 ' here.
                 If ks.ParentKeyword Is Nothing Then
-                    ks.Clone(objNewSystem)
+                    ks.Clone(objNewSystem, Nothing)
                 End If
             Next
 
             'Set the suffix on the new entity object and associated keywords
             If Not String.IsNullOrEmpty(strNewSuffix) AndAlso objHighestSuffixEntity IsNot Nothing Then
-                objNewSystem.SetSuffix(objHighestSuffixEntity, strNewSuffix)
+                objNewSystem.SetSuffix(objHighestSuffixEntity, strNewSuffix, True)
             End If
             ' This runs even when no suffix was set above.
             MakeSuffixVisible(objNewSystem)

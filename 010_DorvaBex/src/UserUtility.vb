@@ -12,7 +12,7 @@ Public MustInherit Class UserUtility
 			Dim result As String = ""
 			' Each property gives "" or 0 when no user is signed in, so callers cannot tell that
 			' case from a real empty value.
-			Dim loggedInUer As Core.User = QUAVOVEXSpecMan.LoggedInUser
+			Dim loggedInUer As User = QUAVOVEXSpecMan.LoggedInUser
 			If loggedInUer IsNot Nothing Then
 				result = loggedInUer.UserEmail
 			End If
@@ -24,7 +24,7 @@ Public MustInherit Class UserUtility
 		Get
 			Dim result As String = ""
 
-			Dim loggedInUser As Core.User = QUAVOVEXSpecMan.LoggedInUser
+			Dim loggedInUser As User = QUAVOVEXSpecMan.LoggedInUser
 			If loggedInUser IsNot Nothing Then
 				' The alias is taken from UserID, not from the email.
 				result = loggedInUser.UserID
@@ -38,7 +38,7 @@ Public MustInherit Class UserUtility
 		Get
 			Dim result As Integer = 0
 
-			Dim loggedInUser As Core.User = QUAVOVEXSpecMan.LoggedInUser
+			Dim loggedInUser As User = QUAVOVEXSpecMan.LoggedInUser
 			If loggedInUser IsNot Nothing Then
 				result = loggedInUser.ServiceLevel
 			End If

@@ -198,7 +198,7 @@ Public Class ValidateActionHelper
         Dim listOfOutstandingValidateGuidanceRecordsToResolve = (
             From candidate In Specification.CacheAccessor.Read(Of ValidateAction)
             Where listOfItemsToFind.Contains(candidate.ItemID) AndAlso
-                candidate.ActionStatus = ValidateActionStatus.UNRESOLVED AndAlso
+                candidate.ActionStatus = ValidateAction.ValidateActionStatus.Pending AndAlso
                 candidate.ValidateGuidanceLink.ValidatePollingID <> isCurrentValidatePollingID).ToList
 
         ' The fallback runs only when nothing was found for a single item. It takes unresolved
@@ -208,7 +208,7 @@ Public Class ValidateActionHelper
 
             '..heading updated and child entity inserted by the merge
             Dim listOfChildEntityActions = (From candidate In Specification.CacheAccessor.Read(Of ValidateAction)
-                                           Where candidate.ParentSystemOrPrelimID = ItemID AndAlso candidate.ActionStatus = ValidateActionStatus.UNRESOLVED).ToList
+                                           Where candidate.ParentSystemOrPrelimID = ItemID AndAlso candidate.ActionStatus = ValidateAction.ValidateActionStatus.Pending).ToList
 
             For Each action In listOfChildEntityActions
 
@@ -235,9 +235,9 @@ Public Class ValidateActionHelper
             End If
 
             If IsAccepted Then
-                action.ActionStatus = ValidateActionStatus.ACCEPTED
+                action.ActionStatus = ValidateAction.ValidateActionStatus.Accepted
             Else
-                action.ActionStatus = ValidateActionStatus.REJECTED
+                action.ActionStatus = ValidateAction.ValidateActionStatus.Rejected
             End If
 
             If Specification.IsOfficeMasterEditor Then
@@ -468,7 +468,7 @@ Public Class ValidateActionHelper
             ovg.SourceItemID = itemId
             ovg.TechnicalChangeType = 1
             ovg.GuidanceXML = guidanceXML
-            ovg.SourceType = ValidateUtil.ValidateGuidanceSource.OFFICE_MASTER
+            ovg.SourceType = ValidateUtil.SourceType.OfficeMaster
             ' If Add throws, the catch returns False even though the fields were already set.
             ovg.Add(False, Nothing, SaveListItemType.Structural)
             Return True

@@ -101,7 +101,7 @@ Public MustInherit Class ValidateActionMinimiser
 
                         Select Case intActionType
                             'Deleted clauses, deleted clause items, removed default values and temp deleted clause items
-                            Case ActionType.UPDATE_CLS_REMOVED, ActionType.UPDATE_CI_REMOVED, ActionType.UPDATE_DVAL_REMOVED, ActionType.UPDATE_CI_TEMP_DELETED
+                            Case ValidateUtil.ActionType.UPDATE_CLS_REMOVED, ValidateUtil.ActionType.UPDATE_CI_REMOVED, ValidateUtil.ActionType.UPDATE_DVAL_REMOVED, ValidateUtil.ActionType.UPDATE_CI_TEMP_DELETED
 
                                 Dim xMinimisedActionsRoot As XElement = xMinimisedActions.Elements("MinimisedActions").First()
                                 Dim xVA As XElement = New XElement("Action",

@@ -808,7 +808,7 @@ Public Class ValidateDownloadHelper
                 End If
 
                 objNewValidateAction = New ValidateAction With {
-                        .ActionStatus = ValidateAction.ActionStatuses.Unprocessed,
+                        .ActionStatus = ValidateAction.ValidateActionStatus.Pending,
                         .DateCreated = Date.Now,
                         .DateLastModified = Date.Now,
                         .ItemID = objDerivedItem.ItemID,
@@ -972,7 +972,7 @@ Public Class ValidateDownloadHelper
 
                                 ' Create, build and add the new validate action
                                 objNewValidateAction = New ValidateAction With {
-                                    .ActionStatus = ValidateAction.ActionStatuses.Unprocessed,
+                                    .ActionStatus = ValidateAction.ValidateActionStatus.Pending,
                                     .DateCreated = Date.Now,
                                     .DateLastModified = Date.Now,
                                     .ItemID = objKeyword.KeywordID,
@@ -1038,7 +1038,7 @@ Public Class ValidateDownloadHelper
                     ' Add root action item for the system update.
                     ' Do not use the item ID as this could change; the action is linked to the parent system instead.
                     objNewValidateAction = New ValidateAction With {
-                        .ActionStatus = ValidateAction.ActionStatuses.Unprocessed,
+                        .ActionStatus = ValidateAction.ValidateActionStatus.Pending,
                         .DateCreated = Date.Now,
                         .DateLastModified = Date.Now,
                         .ItemID = Guid.Empty,

@@ -251,7 +251,7 @@ End Class
 ''' <summary>
 ''' One action under a guidance record. Its state is held in ActionStatus as an integer.
 ''' </summary>
-Public Class ValidateAction
+Partial Public Class ValidateAction
     Inherits QUAVOVEXSpecObject
 
     Private m_objValidateActionID As Guid

@@ -194,8 +194,8 @@ Public MustInherit Class ValidateReportGenerator
 
         ' Renumber flags are matched on ItemID only, so a parent's renumber does not mark its
         ' children.
-        Dim bHasValidateRenumber As Boolean = lstValidateActions.Where(Function(a) (a.ValidateGuidanceLink.ValidateFlagType = ValidateFlagTypeItemChange.AreaCategoryRenumbers _
-                                                                           Or a.ValidateGuidanceLink.ValidateFlagType = ValidateFlagTypeItemChange.SubClauseRenumbers) _
+        Dim bHasValidateRenumber As Boolean = lstValidateActions.Where(Function(a) (a.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.ActionType.UPDATE_AREA_CATEGORY_RENUMBERED _
+                                                                           Or a.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.ActionType.UPDATE_SUBCLAUSE_RENUMBERED) _
                                                                            And a.ItemID = objEntity.EntityID).Any
 
         Return _
@@ -236,7 +236,7 @@ Public MustInherit Class ValidateReportGenerator
                             New XElement("Notation", strNotation),
                             New XElement("Title", objAdded.Title),
                             New XElement("NoOfChanges", 1),
-                            New XElement("ClauseType", EntityTypeEnum.EditableItem)
+                            New XElement("ClauseType", Entity.enumEntityType.Generic)
                         )
     End Function
 #End Region

@@ -25,7 +25,29 @@ Public NotInheritable Class ValidateUtil
         UPDATE_CLS_RESTRUCTURED = 27
         UPDATE_CI_REINTRODUCED = 28
         UPDATE_CI_TEMP_DELETED = 29
-        UPDATE_CI_RENAMED_NBS = 30
+        UPDATE_CI_RENAMED_QUAVOVEX = 30
+
+        ' Flag types that the code raises or reads under these names and that had no number.
+        UPDATE_SUBCLAUSE_RENUMBERED = 31
+        UPDATE_RENUMBERED_AS_SUBCLAUSE = 32
+        UPDATE_AREA_CATEGORY_RENUMBERED = 33
+        SPLIT_CONTRACT_RESPONSIBILITY_CHANGE = 34
+        ENTRY_ADDED = 35
+        ENTRY_UPDATED = 36
+        ENTRY_REMOVED = 37
+        ENTRY_EXCLUDED = 38
+        ENTRY_UNEXCLUDED = 39
+        EXEMPT_KEYWORD = 40
+        ADD_SYSTEM = 41
+        UPDATE_SYSTEM = 42
+        ADD_KEYWORD = 43
+        ADD_ADVANCED_KEYWORD = 44
+    End Enum
+
+    ''' <summary>Whether a content change alters the technical content or only its presentation.</summary>
+    Public Enum TechnicalChangeType
+        Presentation = 0
+        Technical = 1
     End Enum
 
     ''' <summary>
@@ -66,7 +88,7 @@ End Class
 Public Class ValidateAddedKeywordWrapper
 
     Public Property KeywordID As Guid
-    Public Property NBSKeywordID As String
+    Public Property QUAVOVEXKeywordID As String
     Public Property KeywordName As String
     Public Property KeywordValue As String
     ''' <summary>
@@ -79,11 +101,11 @@ Public Class ValidateAddedKeywordWrapper
     Public Property GuidanceID As String
     Public Property Constraint As Nullable(Of Integer)
     Public Property HasSVals As Nullable(Of Boolean)
-    Public Property ParentNBSKeywordID As String
+    Public Property ParentQUAVOVEXKeywordID As String
     Public Property ParentEntityNotation As String
     Public Property KeywordType As Nullable(Of Short)
-    Public Property LastModifiedNBSAuthorID As String
-    Public Property LastModifiedNBSEditorID As String
+    Public Property LastModifiedQUAVOVEXAuthorID As String
+    Public Property LastModifiedQUAVOVEXEditorID As String
     Public Property LastModifiedDate As Nullable(Of DateTime)
     Public Property IsComponent As Nullable(Of Boolean)
     Public Property IsAppearsWith As Boolean
@@ -128,7 +150,7 @@ Public Class ValidateItemWrapper
 
     Public Enum SourceType
         NotSet = 0
-        NBS = 1
+        QUAVOVEX = 1
         OfficeMaster = 2
     End Enum
 
@@ -149,6 +171,6 @@ Public Class ValidateItemWrapper
     Public IsParked As Nullable(Of Boolean)
     Public IsExcluded As Nullable(Of Boolean)
     Public ContractCode As String
-    Public IsEntitySetAsNBSPlus As Boolean
+    Public IsEntitySetAsQUAVOVEXPlus As Boolean
 
 End Class

@@ -45,7 +45,7 @@ Public Class SaveDeleteDlgDTO
                     '                In this scenario we want to avoid nesting in the child scope items for each of the item strings as we may lose p an item string which is actually the child of another parent in the link table
                     possibleChildrenAndParents.AddRange(e.GetChildEntitiesViaLinkTable)
                 Else
-                    possibleChildrenAndParents.AddRange(e.GetChildEntities(nestChildren:=True))
+                    possibleChildrenAndParents.AddRange(e.GetChildEntities(bSpiderChildren:=True))
 
                 End If
                 ' Each removed entity goes to the front of the list, ahead of the children

@@ -18,7 +18,7 @@ Public Class SqlLiteBusinessObjectMapperFactory
     ''' This sets which Map function MapBusinessObject calls, so set it before any mapping call. The
     ''' setter reads BaseType on the value, so the value must not be Nothing.
     ''' </summary>
-    Property FactoryType As Type
+    Property FactoryType As Type Implements IBusinessObjectMapperFactory.FactoryType
         Get
             Return _objType
         End Get
@@ -33,7 +33,7 @@ Public Class SqlLiteBusinessObjectMapperFactory
     End Property
 
     'Methods
-    Function MapBusinessObject(objDALObject As IDataReader) As QUAVOVEXSpecObject
+    Function MapBusinessObject(objDALObject As IDataReader) As QUAVOVEXSpecObject Implements IBusinessObjectMapperFactory.MapBusinessObject
         ' Select Case compares Type objects by equality, so a Case matches only the exact type it
         ' lists. A derived type matches only when the setter has already turned it into Entity. A
         ' new business type needs its own Case here and a Map function below, or it reaches Case
@@ -127,10 +127,9 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' In each If(IsDBNull(...), Nothing, CType(..., T)), Nothing takes the type T. For
             ' String, Date? or Guid? a DBNull column stays Nothing, but for Guid it becomes
             ' Guid.Empty. The initializer assigns in written order. SuppressPropertyChanged is set
-            ' True first and False last, so every field in between is set without raising change
-            ' notifications. A field moved after the closing False would raise one.
+            ' False last, which forgets the changes recorded while the fields were filled. A field
+            ' moved after it would be recorded as a change.
             Return New Classification With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ClassificationID = If(IsDBNull(objDALObject("ClassificationID")), Nothing, CType(objDALObject("ClassificationID"), Guid)),
                     .ClassificationName = If(IsDBNull(objDALObject("ClassificationName")), Nothing, CType(objDALObject("ClassificationName"), String)),
                     .Source = If(IsDBNull(objDALObject("Source")), Nothing, CType(objDALObject("Source"), String)),
@@ -160,7 +159,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' KeywordID and ClassificationItemID are Guid?, so they stay Nothing when the link
             ' column is empty.
             Return New UserGuidance With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                      .UserGuidanceID = If(IsDBNull(objDALObject("UserGuidanceID")), Nothing, CType(objDALObject("UserGuidanceID"), Guid)),
                     .EntityID = If(IsDBNull(objDALObject("EntityID")), Nothing, CType(objDALObject("EntityID"), Guid?)),
                     .KeywordID = If(IsDBNull(objDALObject("KeywordID")), Nothing, CType(objDALObject("KeywordID"), Guid?)),
@@ -199,7 +197,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' a null id fails the Guid cast and is reported through the Catch instead of mapping
             ' to Guid.Empty. Excluded is a non-nullable Boolean, so DBNull gives False.
             Return New ClassificationItem With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ClassificationItemID = CType(objDALObject("ClassificationItemID"), Guid),
                     .GuidanceID = If(IsDBNull(objDALObject("GuidanceID")), Nothing, CType(objDALObject("GuidanceID"), String)),
                     .Notation = If(IsDBNull(objDALObject("Notation")), Nothing, CType(objDALObject("Notation"), String)),
@@ -211,7 +208,7 @@ Public Class SqlLiteBusinessObjectMapperFactory
                     .SourceClassificationItemID = If(IsDBNull(objDALObject("SourceClassificationItemID")), Nothing, CType(objDALObject("SourceClassificationItemID"), Guid?)),
                     .CreatedDate = If(IsDBNull(objDALObject("CreatedDate")), Nothing, CType(objDALObject("CreatedDate"), Date?)),
                     .LastQUAVOVEXValidatedDate = If(IsDBNull(objDALObject("LastQUAVOVEXValidatedDate")), Nothing, CType(objDALObject("LastQUAVOVEXValidatedDate"), Date?)),
-                    .LastOMValidatedDate = If(IsDBNull(objDALObject("LastQUAVOVEXValidatedDate")), Nothing, CType(objDALObject("LastQUAVOVEXValidatedDate"), Date?)),
+                    .LastOMValidatedDate = If(IsDBNull(objDALObject("LastOMValidatedDate")), Nothing, CType(objDALObject("LastOMValidatedDate"), Date?)),
                     .ClassificationID = If(IsDBNull(objDALObject("ClassificationID")), Nothing, CType(objDALObject("ClassificationID"), Guid?)),
                     .ParentClassificationItemID = If(IsDBNull(objDALObject("ParentID")), Nothing, CType(objDALObject("ParentID"), Guid?)),
                     .SuppressPropertyChanged = False
@@ -234,7 +231,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' Both ids are non-nullable Guids, so a DBNull on either side gives Guid.Empty rather
             ' than Nothing.
             Return New ClassificationItemEntityLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ClassificationItemID = If(IsDBNull(objDALObject("ClassificationItemID")), Nothing, CType(objDALObject("ClassificationItemID"), Guid)),
                     .EntityID = If(IsDBNull(objDALObject("EntityID")), Nothing, CType(objDALObject("EntityID"), Guid)),
                     .SuppressPropertyChanged = False
@@ -256,7 +252,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' ContractID becomes Guid.Empty on DBNull, while ContractNumber and ContractName stay
             ' Nothing.
             Return New Contract With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ContractID = If(IsDBNull(objDALObject("ContractID")), Nothing, CType(objDALObject("ContractID"), Guid)),
                     .ContractNumber = If(IsDBNull(objDALObject("ContractNumber")), Nothing, CType(objDALObject("ContractNumber"), String)),
                     .ContractName = If(IsDBNull(objDALObject("ContractName")), Nothing, CType(objDALObject("ContractName"), String)),
@@ -280,7 +275,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' EntityID and ContractID become Guid.Empty on DBNull. AlternativeNum is Integer?, so
             ' an empty column stays Nothing.
             Return New ContractLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .EntityID = If(IsDBNull(objDALObject("EntityID")), Nothing, CType(objDALObject("EntityID"), Guid)),
                     .ContractID = If(IsDBNull(objDALObject("ContractID")), Nothing, CType(objDALObject("ContractID"), Guid)),
                     .AlternativeNum = If(IsDBNull(objDALObject("AlternativeNum")), Nothing, CType(objDALObject("AlternativeNum"), Integer?)),
@@ -328,7 +322,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
         Try
             ' Both ids are non-nullable Guids, so DBNull gives Guid.Empty.
             Return New DrawingAndDocumentLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .DocumentID = If(IsDBNull(objDALObject("DocumentID")), Nothing, CType(objDALObject("DocumentID"), Guid)),
                     .KeywordID = If(IsDBNull(objDALObject("KeywordID")), Nothing, CType(objDALObject("KeywordID"), Guid)),
                     .SuppressPropertyChanged = False
@@ -454,11 +447,10 @@ Public Class SqlLiteBusinessObjectMapperFactory
         Return obj
     End Function
 
-    Public Function MapEntityParentSystemLinkInfo(objDALObject As IDataReader) As EntityParentSystemLinkInfo
+    Public Function MapEntityParentSystemLinkInfo(objDALObject As IDataReader) As EntityParentSystemLinkInfo Implements IBusinessObjectMapperFactory.MapEntityParentSystemLinkInfo
         Try
             ' SystemID and EntityID become Guid.Empty on DBNull, and IsExcluded becomes False.
             Return New EntityParentSystemLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .EntityID = If(IsDBNull(objDALObject("EntityID")), Nothing, CType(objDALObject("EntityID"), Guid)),
                     .SystemID = If(IsDBNull(objDALObject("SystemID")), Nothing, CType(objDALObject("SystemID"), Guid)),
                     .IsExcluded = If(IsDBNull(objDALObject("IsExcluded")), Nothing, CType(objDALObject("IsExcluded"), Boolean)),
@@ -483,13 +475,11 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' from the property names. SourceDB is a non-nullable Short, so DBNull gives 0.
             ' Location is Integer?, so it stays Nothing.
             Return New ExternalDocument With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ExternalDocumentID = If(IsDBNull(objDALObject("externalDocumentId")), Nothing, CType(objDALObject("externalDocumentId"), Guid)),
                     .ReferenceID = If(IsDBNull(objDALObject("referenceID")), Nothing, CType(objDALObject("referenceID"), String)),
                     .LinkID = If(IsDBNull(objDALObject("linkId")), Nothing, CType(objDALObject("linkId"), String)),
                     .VisibleText = If(IsDBNull(objDALObject("visibleText")), Nothing, CType(objDALObject("visibleText"), String)),
                     .SourceDB = If(IsDBNull(objDALObject("sourceDB")), Nothing, CType(objDALObject("sourceDB"), Short)),
-                    .ReferenceID = If(IsDBNull(objDALObject("referenceID")), Nothing, CType(objDALObject("referenceID"), String)),
                     .Tpe = If(IsDBNull(objDALObject("tpe")), Nothing, CType(objDALObject("tpe"), String)),
                     .Tpe2 = If(IsDBNull(objDALObject("tpe2")), Nothing, CType(objDALObject("tpe2"), String)),
                     .GroupKey = If(IsDBNull(objDALObject("groupKey")), Nothing, CType(objDALObject("groupKey"), String)),
@@ -518,7 +508,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' Excluded give 0 and False on DBNull. The KeywordType column is read as Short? into
             ' InternalKeywordType, and NumericValue as Decimal?, both staying Nothing when empty.
             Return New Keyword With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .Constraint = If(IsDBNull(objDALObject("Constraint")), Nothing, CType(objDALObject("Constraint"), Integer?)),
                     .GuidanceID = If(IsDBNull(objDALObject("GuidanceID")), Nothing, CType(objDALObject("GuidanceID"), String)),
                     .IsEditableByDefault = If(IsDBNull(objDALObject("IsEditableByDefault")), Nothing, CType(objDALObject("IsEditableByDefault"), Boolean?)),
@@ -576,7 +565,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' ChildEntityID and ParentKeywordID become Guid.Empty on DBNull, and Excluded becomes
             ' False. SortOrder stays Nothing.
             Return New KeywordLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ChildEntityID = If(IsDBNull(objDALObject("ChildEntityID")), Nothing, CType(objDALObject("ChildEntityID"), Guid)),
                     .Excluded = If(IsDBNull(objDALObject("Excluded")), Nothing, CType(objDALObject("Excluded"), Boolean)),
                     .ParentKeywordID = If(IsDBNull(objDALObject("ParentKeywordID")), Nothing, CType(objDALObject("ParentKeywordID"), Guid)),
@@ -595,7 +583,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' LabelID becomes Guid.Empty on DBNull. Every other field is nullable and stays
             ' Nothing when empty.
             Return New Label With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .LabelID = If(IsDBNull(objDALObject("LabelID")), Nothing, CType(objDALObject("LabelID"), Guid)),
                     .Reason = If(IsDBNull(objDALObject("Reason")), Nothing, CType(objDALObject("Reason"), String)),
                     .RIBAPlanOfWorkStage = If(IsDBNull(objDALObject("RIBAPlanOfWorkStage")), Nothing, CType(objDALObject("RIBAPlanOfWorkStage"), String)),
@@ -620,7 +607,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' The IdentifierTextValue column fills the Identifier property. Both ids become
             ' Guid.Empty on DBNull, while the Boolean? and Integer? fields stay Nothing.
             Return New LabelLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                    .EntityID = If(IsDBNull(objDALObject("EntityID")), Nothing, CType(objDALObject("EntityID"), Guid)),
                     .LabelID = If(IsDBNull(objDALObject("LabelID")), Nothing, CType(objDALObject("LabelID"), Guid)),
                     .Status = If(IsDBNull(objDALObject("Status")), Nothing, CType(objDALObject("Status"), Integer?)),
@@ -648,7 +634,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' becomes the enum's zero value, not Nothing, so an empty column reads as that zero
             ' member. The LastModifedDate column and property are spelled as written here.
             Return New Report With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ReportID = If(IsDBNull(objDALObject("ReportID")), Nothing, CType(objDALObject("ReportID"), Guid)),
                     .ReportEnum = If(IsDBNull(objDALObject("ReportEnum")), Nothing, CType(objDALObject("ReportEnum"), Report.enumReportTypes)),
                     .CreatedUserID = If(IsDBNull(objDALObject("CreatedUserID")), Nothing, CType(objDALObject("CreatedUserID"), String)),
@@ -667,7 +652,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
         Try
             ' Both ids are non-nullable Guids, so DBNull gives Guid.Empty.
             Return New EntityReportLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ReportID = If(IsDBNull(objDALObject("ReportID")), Nothing, CType(objDALObject("ReportID"), Guid)),
                     .EntityID = If(IsDBNull(objDALObject("EntityID")), Nothing, CType(objDALObject("EntityID"), Guid)),
                     .SuppressPropertyChanged = False
@@ -682,7 +666,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
         Try
             ' ReportID becomes Guid.Empty on DBNull. The text, user and date fields stay Nothing.
             Return New PrintReport With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ReportID = If(IsDBNull(objDALObject("ReportID")), Nothing, CType(objDALObject("ReportID"), Guid)),
                     .Title = If(IsDBNull(objDALObject("Title")), Nothing, CType(objDALObject("Title"), String)),
                     .XML = If(IsDBNull(objDALObject("XML")), Nothing, CType(objDALObject("XML"), String)),
@@ -733,7 +716,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' Both fields are Strings, so a row with an empty OptionKey yields an Options whose
             ' key is Nothing.
             Return New Options With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .OptionKey = If(IsDBNull(objDALObject("OptionKey")), Nothing, CType(objDALObject("OptionKey"), String)),
                     .OptionValue = If(IsDBNull(objDALObject("OptionValue")), Nothing, CType(objDALObject("OptionValue"), String)),
                     .SuppressPropertyChanged = False
@@ -750,7 +732,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' filled from the column named CAWSNoation, so that exact column name must exist in
             ' the query.
             Return New Schedule With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ScheduleID = If(IsDBNull(objDALObject("ScheduleID")), Nothing, CType(objDALObject("ScheduleID"), Guid)),
                     .Title = If(IsDBNull(objDALObject("Title")), Nothing, CType(objDALObject("Title"), String)),
                     .IsVertical = If(IsDBNull(objDALObject("IsVertical")), Nothing, CType(objDALObject("IsVertical"), Boolean?)),
@@ -770,12 +751,11 @@ Public Class SqlLiteBusinessObjectMapperFactory
         End Try
     End Function
 
-    Public Function MapScheduleLinkInfo(objDALObject As IDataReader) As ScheduleLinkInfo
+    Public Function MapScheduleLinkInfo(objDALObject As IDataReader) As ScheduleLinkInfo Implements IBusinessObjectMapperFactory.MapScheduleLinkInfo
         Try
             ' ScheduleLinkInfo keeps Excluded as a non-nullable Boolean, so an empty column reads
             ' as not excluded.
             Return New ScheduleLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .EntityID = If(IsDBNull(objDALObject("EntityID")), Nothing, CType(objDALObject("EntityID"), Guid)),
                     .ScheduleID = If(IsDBNull(objDALObject("ScheduleID")), Nothing, CType(objDALObject("ScheduleID"), Guid)),
                     .Excluded = If(IsDBNull(objDALObject("Excluded")), Nothing, CType(objDALObject("Excluded"), Boolean)),
@@ -799,7 +779,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' before SuppressPropertyChanged is cleared, so it raises no change. ServiceLevel is a
             ' non-nullable Integer, so DBNull gives 0.
             Return New SourceDocument With {
-                    .SuppressPropertyChanged = True,
                     .LastModifiedDate = If(IsDBNull(objDALObject("LastModifiedDate")), Nothing, CType(objDALObject("LastModifiedDate"), Date?)),
                     .Path = If(IsDBNull(objDALObject("Path")), Nothing, CType(objDALObject("Path"), String)),
                     .ProjectNumber = If(IsDBNull(objDALObject("ProjectNumber")), Nothing, CType(objDALObject("ProjectNumber"), String)),
@@ -820,7 +799,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' ClassificationItemID and SourceID become Guid.Empty on DBNull. DateModified stays
             ' Nothing.
             Return New SourceDocumentCILinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ClassificationItemID = If(IsDBNull(objDALObject("ClassificationItemID")), Nothing, CType(objDALObject("ClassificationItemID"), Guid)),
                     .SourceID = If(IsDBNull(objDALObject("SourceID")), Nothing, CType(objDALObject("SourceID"), Guid)),
                     .DateModified = If(IsDBNull(objDALObject("DateModified")), Nothing, CType(objDALObject("DateModified"), Date?)),
@@ -837,7 +815,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' EntityID and SourceID become Guid.Empty on DBNull. Level and ParentEntityID are
             ' nullable and stay Nothing when empty.
             Return New SourceDocumentEntityLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .EntityID = If(IsDBNull(objDALObject("EntityID")), Nothing, CType(objDALObject("EntityID"), Guid)),
                     .SourceID = If(IsDBNull(objDALObject("SourceID")), Nothing, CType(objDALObject("SourceID"), Guid)),
                     .Level = If(IsDBNull(objDALObject("Level")), Nothing, CType(objDALObject("Level"), Integer?)),
@@ -871,7 +848,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
         Try
             ' Both ids are non-nullable Guids, so DBNull gives Guid.Empty.
             Return New SpaceEntityLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .SpaceID = If(IsDBNull(objDALObject("SpaceID")), Nothing, CType(objDALObject("SpaceID"), Guid)),
                     .EntityID = If(IsDBNull(objDALObject("EntityID")), Nothing, CType(objDALObject("EntityID"), Guid)),
                     .SuppressPropertyChanged = False
@@ -888,7 +864,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' to Specification.enumStages, and on DBNull it gives the enum's zero value. The
             ' remaining settings are nullable and stay Nothing when empty.
             Return New Specification With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ID = If(IsDBNull(objDALObject("ID")), Nothing, CType(objDALObject("ID"), Integer)),
                     .Suffix = If(IsDBNull(objDALObject("Suffix")), Nothing, CType(objDALObject("Suffix"), String)),
                     .DatabaseVersion = If(IsDBNull(objDALObject("DatabaseVersion")), Nothing, CType(objDALObject("DatabaseVersion"), String)),
@@ -932,7 +907,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' ValidatePollingID becomes Guid.Empty on DBNull. Complete is Boolean?, so an empty
             ' column stays Nothing rather than False.
             Return New ValidatePolling With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ValidatePollingID = If(IsDBNull(objDALObject("ValidatePollingID")), Nothing, CType(objDALObject("ValidatePollingID"), Guid)),
                     .StartDate = If(IsDBNull(objDALObject("StartDate")), Nothing, CType(objDALObject("StartDate"), Date?)),
                     .StartedByUserID = If(IsDBNull(objDALObject("StartedByUserID")), Nothing, CType(objDALObject("StartedByUserID"), String)),
@@ -952,7 +926,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' Long, the If yields a Long. The three leading ids are non-nullable Guids and become
             ' Guid.Empty on DBNull. ValidatePollingID and UpdateID stay Nothing.
             Return New ValidateGuidance With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ValidateGuidanceID = If(IsDBNull(objDALObject("ValidateGuidanceID")), Nothing, CType(objDALObject("ValidateGuidanceID"), Guid)),
                     .SourceItemID = If(IsDBNull(objDALObject("SourceItemID")), Nothing, CType(objDALObject("SourceItemID"), Guid)),
                     .DocumentItemID = If(IsDBNull(objDALObject("DocumentItemID")), Nothing, CType(objDALObject("DocumentItemID"), Guid)),
@@ -979,7 +952,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' ValidateActionID, ItemID and ValidateGuidanceID become Guid.Empty on DBNull, and
             ' IsParked becomes False. The parent ids are Guid? and stay Nothing.
             Return New ValidateAction With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ValidateActionID = If(IsDBNull(objDALObject("ValidateActionID")), Nothing, CType(objDALObject("ValidateActionID"), Guid)),
                     .ItemID = If(IsDBNull(objDALObject("ItemID")), Nothing, CType(objDALObject("ItemID"), Guid)),
                     .ParentEntityID = If(IsDBNull(objDALObject("ParentEntityID")), Nothing, CType(objDALObject("ParentEntityID"), Guid?)),
@@ -1009,7 +981,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
         Try
             ' ID is a non-nullable Integer, so DBNull gives 0. The text fields stay Nothing.
             Return New JobDetails With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ID = If(IsDBNull(objDALObject("ID")), Nothing, CType(objDALObject("ID"), Integer)),
                     .ProjectNumber = If(IsDBNull(objDALObject("ProjectNumber")), Nothing, CType(objDALObject("ProjectNumber"), String)),
                     .Title = If(IsDBNull(objDALObject("Title")), Nothing, CType(objDALObject("Title"), String)),
@@ -1031,7 +1002,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' ManufacturerID and KeywordID become Guid.Empty on DBNull. The XML and reference
             ' strings stay Nothing.
             Return New ManufacturerLinkInfo With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ManufacturerID = If(IsDBNull(objDALObject("ManufacturerID")), Nothing, CType(objDALObject("ManufacturerID"), Guid)),
                     .KeywordID = If(IsDBNull(objDALObject("KeywordID")), Nothing, CType(objDALObject("KeywordID"), Guid)),
                     .QUAVOVEXPlusProductXml = If(IsDBNull(objDALObject("QUAVOVEXPlusProductXml")), Nothing, CType(objDALObject("QUAVOVEXPlusProductXml"), String)),
@@ -1049,7 +1019,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
         Try
             ' KeywordID becomes Guid.Empty on DBNull. Type is Integer?, so it stays Nothing.
             Return New LocalSuggestedValue With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .KeywordID = If(IsDBNull(objDALObject("KeywordID")), Nothing, CType(objDALObject("KeywordID"), Guid)),
                     .Type = If(IsDBNull(objDALObject("Type")), Nothing, CType(objDALObject("Type"), Integer?)),
                     .SuggestedValue = If(IsDBNull(objDALObject("SuggestedValue")), Nothing, CType(objDALObject("SuggestedValue"), String)),
@@ -1068,7 +1037,6 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' stored integer to Manufacturer.ManufacturerTypes, and on DBNull it gives the enum's
             ' zero value. RPSID is Integer? and stays Nothing.
             Return New Manufacturer With {
-                    .SuppressPropertyChanged = True, 'suppress propogation of changes to master record
                     .ManufacturerID = If(IsDBNull(objDALObject("ManufacturerId")), Nothing, CType(objDALObject("ManufacturerId"), Guid)),
                     .QUAVOVEXPlusID = If(IsDBNull(objDALObject("QUAVOVEXPlusID")), Nothing, CType(objDALObject("QUAVOVEXPlusID"), String)),
                     .RPSID = If(IsDBNull(objDALObject("RPSID")), Nothing, CType(objDALObject("RPSID"), Integer?)),

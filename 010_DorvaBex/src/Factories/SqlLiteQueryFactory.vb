@@ -1388,7 +1388,7 @@ Namespace Factories
         End Function
 
         Private Function GetReportById_SqlLite(report As Report) As QueryObject
-            Dim sql As String = "SELECT ""ReportID"", ""ReportName"", ""ReportEnum"", ""CreatedUserID"", ""LastModifiedUserID"", ""CreatedDate"", ""LastModifiedDate""" &
+            Dim sql As String = "SELECT ""ReportID"", ""ReportName"", ""ReportEnum"", ""CreatedUserID"", ""LastModifiedUserID"", ""CreatedDate"", ""LastModifedDate""" &
                                 "FROM ""Report"" WHERE {0}"
             Dim paramList As Dictionary(Of String, Object) = GetMappedReportParameters(report, True)
             Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithWhereClause(sql, paramList)
@@ -1396,7 +1396,7 @@ Namespace Factories
         End Function
 
         Private Function GetAllReports_SqlLite() As QueryObject
-            Dim sql As String = "SELECT ""ReportID"", ""ReportName"", ""ReportEnum"", ""CreatedUserID"", ""LastModifiedUserID"", ""CreatedDate"", ""LastModifiedDate""" &
+            Dim sql As String = "SELECT ""ReportID"", ""ReportName"", ""ReportEnum"", ""CreatedUserID"", ""LastModifiedUserID"", ""CreatedDate"", ""LastModifedDate""" &
                                 "FROM ""Report"""
             Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithoutWhereClause(sql)
             Return returnQOBject

@@ -44,13 +44,13 @@ Public Class IndexService
 
     Private Sub IndexBasedOnActionType(action As SaveListManager.ActionTypes, clause As Entity)
         Select Case action
-            Case SaveListManager.ActionTypes.Add,
-                 SaveListManager.ActionTypes.Save
+            Case SaveListManager.ActionTypes.Create,
+                 SaveListManager.ActionTypes.Update
                 Dim clauseItems As List(Of Keyword) = clause.GetKeywords.ToList()
                 Dim document As ClauseDocument = CreateDocument(clause, clauseItems)
                 _controller.Update(document)
             Case SaveListManager.ActionTypes.Delete,
-                 SaveListManager.ActionTypes.UnLink
+                 SaveListManager.ActionTypes.SoftDelete
                 ' The entry is removed by EntityID as text, the same ID the document is built
                 ' with.
                 _controller.Delete(clause.EntityID.ToString())
@@ -71,7 +71,7 @@ Public Class IndexService
     Private Function GetDisplaySuffix(clauseItems As List(Of Keyword)) As String
         ' The first visible identifier keyword supplies the suffix. With none, the suffix is
         ' Nothing.
-        Return clauseItems.FirstOrDefault(Function(k) k.IsIdentifier = True AndAlso k IsNot Nothing AndAlso _
+        Return clauseItems.FirstOrDefault(Function(k) k IsNot Nothing AndAlso k.IsIdentifier.GetValueOrDefault AndAlso _
                                                      k.IsVisible = True)?.KeywordValueInnerText
     End Function
 End Class

@@ -20,6 +20,8 @@ Public Module modEnum
         Restart = 11
         ViewAsTree = 12
         ViewAsList = 13
+        Delete = 14
+        YesToAll = 15
     End Enum
 
     ''' <summary>
@@ -57,6 +59,22 @@ Public Module modEnum
         Cancel = 2
         Refresh = 3
         Ignore = 4
+        ' The names that other parts use for the same choices.
+        Yes = Save
+        ResultYes = Save
+        eSave = Save
+        No = DontSave
+        ResultNo = DontSave
+        eDiscard = DontSave
+        ResultCancel = Cancel
+        eCancel = Cancel
+        ' No choice made yet.
+        None = 5
+        NotDefined = None
+        ResultUndefined = None
+        Unspecified = None
+        DiscardOnlySpecific = 6
+        SaveSelected = 7
     End Enum
 
     Public Enum SMOErrorHandler
@@ -73,6 +91,24 @@ Public Module modEnum
         Money
         Sections
         Spaces
+        ' The names that other parts use for the same editors.
+        JobDetails = General
+        ProjectDetails = General
+        eProjectDetails = General
+        eContracts = Contract
+        ContractSelection = Contract
+        DrawingsAndDocuments = Documents
+        DrawingAndDocuments = Documents
+        DocumentsAndDrawings = Documents
+        eDocuments = Documents
+        Space = Spaces
+        eSpacesAggregations = Spaces
+        ProjectDetailSection
+        ProjectNotes
+        SiteRequirements
+        Abbreviations
+        Glossary
+        LookupTable
     End Enum
 
     ''' <summary>
@@ -81,6 +117,10 @@ Public Module modEnum
     Public Enum QUAVOVEXPlusTagTypes
         ManufacturerName = 1
         ProductReference = 2
+        Manufacturer = ManufacturerName
+        PRODUCT_REF = ProductReference
+        ManufacturerNodeClause = 3
+        ProductRefereneceNodeClause = 4
     End Enum
 
     ''' <summary>
@@ -93,6 +133,10 @@ Public Module modEnum
         ContractorsDesign = 4           ' .. indicates that component or assembly should be designed by contractor
         AsExisting = 8                  ' .. indicates that an existing item should remain or be maintained
         ManufacturersStandard = 16      ' .. indicates that a contractor should assemble an item in accordance with manufacturer`s detailed written instructions
+        ContractorDesign = ContractorsDesign
+        ExistingPermanentService = AsExisting
+        ManufacturerStandardSelections = ManufacturersStandard
+        ContractorNominatedProduct = 32
     End Enum
 
     ''' <summary>
@@ -108,12 +152,20 @@ Public Module modEnum
         FM = &H40
         Demolition = &H80
         Prelim = &H100
+        System = SystemOutline
+        SystemPerformance = SystemPerfomance
+        FacilitiesManagement = FM
+        ProjectManagement = Prelim
     End Enum
 
     Public Enum ExternalLinkType
         URL = 1
         File = 2
         MailTo = 3
+        Website = URL
+        ExternalWebLink = URL
+        Email = MailTo
+        EmailAddress = MailTo
     End Enum
 
     ''' <summary>
@@ -135,12 +187,29 @@ Public Module modEnum
         AddSystem
         AddSection
         AsClause
+        AddKeywordLink
+        AddSystemToOfficeMaster
+        DuplicateSystem
+        ReEdit
+        RemovePrelimSection
+        RemoveScheduleEntity
+        RemoveWorkSection
+        RenumberList
+        RepopulateTerms
+        DropReferencedSection
+        CloseTab
+        CloseVisualisation
     End Enum
 
     Public Enum GuidanceDataSource
         None
         ThisProject
         AllProjects
+        Cloud
+        Project
+        CustomJob
+        CustomCompany
+        UserGuidance
     End Enum
 
 End Module

@@ -18,7 +18,7 @@ Namespace QUAVOVEXOnlineService
         ''' Starts the call without blocking the caller. The result comes back through the completed
         ''' event, not as a return value, and this method returns before the service replies.
         ''' </summary>
-        Public Sub GetAllOfficeMastersLiteAsync(ByVal strToken As String, ByVal boolIncludeDrafts As Boolean, ByVal userState As Object)
+        Public Overloads Sub GetAllOfficeMastersLiteAsync(ByVal strToken As String, ByVal boolIncludeDrafts As Boolean, ByVal userState As Object)
             ' Each delegate is created only while it is still Nothing. The first Async call on an
             ' instance allocates it, and later calls reuse it. The check and the assignment are
             ' not locked. Two threads racing here each assign a delegate to the same method, so
@@ -44,7 +44,7 @@ Namespace QUAVOVEXOnlineService
         ''' failure is thrown here rather than returned. strToken is sent with every call, and this
         ''' client stores no token of its own.
         ''' </summary>
-        Public Function GetAllOfficeMastersLite2(ByVal strToken As String, ByVal boolDoNotUpdateValidate As Boolean, ByVal boolIncludeDrafts As Boolean) As DorvaBex.OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetAllOfficeMastersLite2
+        Public Function GetAllOfficeMastersLite2(ByVal strToken As String, ByVal boolDoNotUpdateValidate As Boolean, ByVal boolIncludeDrafts As Boolean) As OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetAllOfficeMastersLite2
             Return MyBase.Channel.GetAllOfficeMastersLite2(strToken, boolDoNotUpdateValidate, boolIncludeDrafts)
         End Function
         
@@ -60,7 +60,7 @@ Namespace QUAVOVEXOnlineService
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function EndGetAllOfficeMastersLite2(ByVal result As System.IAsyncResult) As DorvaBex.OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetAllOfficeMastersLite2
+        Public Function EndGetAllOfficeMastersLite2(ByVal result As System.IAsyncResult) As OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetAllOfficeMastersLite2
             Return MyBase.Channel.EndGetAllOfficeMastersLite2(result)
         End Function
         
@@ -83,7 +83,7 @@ Namespace QUAVOVEXOnlineService
         ''' so it must keep exactly one element holding the OfficeMasterInfoLite array.
         ''' </summary>
         Private Function OnEndGetAllOfficeMastersLite2(ByVal result As System.IAsyncResult) As Object()
-            Dim retVal As DorvaBex.OfficeMasterInfoLite() = Me.EndGetAllOfficeMastersLite2(result)
+            Dim retVal As OfficeMasterInfoLite() = Me.EndGetAllOfficeMastersLite2(result)
             Return New Object() {retVal}
         End Function
         
@@ -129,7 +129,7 @@ Namespace QUAVOVEXOnlineService
         ''' GetAllOfficeMastersLite2, and both Boolean flags are positional. Naming the arguments at
         ''' the call site guards against swapping them without a compile error.
         ''' </summary>
-        Public Function GetOfficeMastersLite(ByVal strToken As String, ByVal officeMasterIds() As System.Guid, ByVal boolDoNotUpdateValidate As Boolean, ByVal boolIncludeDrafts As Boolean) As DorvaBex.OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetOfficeMastersLite
+        Public Function GetOfficeMastersLite(ByVal strToken As String, ByVal officeMasterIds() As System.Guid, ByVal boolDoNotUpdateValidate As Boolean, ByVal boolIncludeDrafts As Boolean) As OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetOfficeMastersLite
             Return MyBase.Channel.GetOfficeMastersLite(strToken, officeMasterIds, boolDoNotUpdateValidate, boolIncludeDrafts)
         End Function
         
@@ -139,7 +139,7 @@ Namespace QUAVOVEXOnlineService
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function EndGetOfficeMastersLite(ByVal result As System.IAsyncResult) As DorvaBex.OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetOfficeMastersLite
+        Public Function EndGetOfficeMastersLite(ByVal result As System.IAsyncResult) As OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetOfficeMastersLite
             Return MyBase.Channel.EndGetOfficeMastersLite(result)
         End Function
         
@@ -155,7 +155,7 @@ Namespace QUAVOVEXOnlineService
         End Function
         
         Private Function OnEndGetOfficeMastersLite(ByVal result As System.IAsyncResult) As Object()
-            Dim retVal As DorvaBex.OfficeMasterInfoLite() = Me.EndGetOfficeMastersLite(result)
+            Dim retVal As OfficeMasterInfoLite() = Me.EndGetOfficeMastersLite(result)
             Return New Object() {retVal}
         End Function
         
@@ -190,7 +190,7 @@ Namespace QUAVOVEXOnlineService
         ''' take it first. All three parameters are String, so passing them in the wrong order
         ''' compiles without any warning.
         ''' </summary>
-        Public Function GetOfficeMastersPMClausesforWorkSection(ByVal strWorkectionNotation As String, ByVal strContractCode As String, ByVal strToken As String, ByVal boolIncludeDrafts As Boolean) As DorvaBex.OfficeMasterInfo() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetOfficeMastersPMClausesforWorkSection
+        Public Function GetOfficeMastersPMClausesforWorkSection(ByVal strWorkectionNotation As String, ByVal strContractCode As String, ByVal strToken As String, ByVal boolIncludeDrafts As Boolean) As OfficeMasterInfo() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetOfficeMastersPMClausesforWorkSection
             Return MyBase.Channel.GetOfficeMastersPMClausesforWorkSection(strWorkectionNotation, strContractCode, strToken, boolIncludeDrafts)
         End Function
         
@@ -200,7 +200,7 @@ Namespace QUAVOVEXOnlineService
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function EndGetOfficeMastersPMClausesforWorkSection(ByVal result As System.IAsyncResult) As DorvaBex.OfficeMasterInfo() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetOfficeMastersPMClausesforWorkSection
+        Public Function EndGetOfficeMastersPMClausesforWorkSection(ByVal result As System.IAsyncResult) As OfficeMasterInfo() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetOfficeMastersPMClausesforWorkSection
             Return MyBase.Channel.EndGetOfficeMastersPMClausesforWorkSection(result)
         End Function
         
@@ -216,7 +216,7 @@ Namespace QUAVOVEXOnlineService
         End Function
         
         Private Function OnEndGetOfficeMastersPMClausesforWorkSection(ByVal result As System.IAsyncResult) As Object()
-            Dim retVal As DorvaBex.OfficeMasterInfo() = Me.EndGetOfficeMastersPMClausesforWorkSection(result)
+            Dim retVal As OfficeMasterInfo() = Me.EndGetOfficeMastersPMClausesforWorkSection(result)
             Return New Object() {retVal}
         End Function
         
@@ -250,7 +250,7 @@ Namespace QUAVOVEXOnlineService
         ''' OfficeMasterInfo. Switching between the two means changing every place the result is
         ''' consumed, including which completed event and event args type is used.
         ''' </summary>
-        Public Function GetOfficeMastersPMClausesforWorkSection2(ByVal strWorkectionNotation As String, ByVal strContractCode As String, ByVal strToken As String, ByVal boolIncludeDrafts As Boolean) As DorvaBex.OfficeMasterInfoCompressed() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetOfficeMastersPMClausesforWorkSection2
+        Public Function GetOfficeMastersPMClausesforWorkSection2(ByVal strWorkectionNotation As String, ByVal strContractCode As String, ByVal strToken As String, ByVal boolIncludeDrafts As Boolean) As OfficeMasterInfoCompressed() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetOfficeMastersPMClausesforWorkSection2
             Return MyBase.Channel.GetOfficeMastersPMClausesforWorkSection2(strWorkectionNotation, strContractCode, strToken, boolIncludeDrafts)
         End Function
         
@@ -260,7 +260,7 @@ Namespace QUAVOVEXOnlineService
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function EndGetOfficeMastersPMClausesforWorkSection2(ByVal result As System.IAsyncResult) As DorvaBex.OfficeMasterInfoCompressed() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetOfficeMastersPMClausesforWorkSection2
+        Public Function EndGetOfficeMastersPMClausesforWorkSection2(ByVal result As System.IAsyncResult) As OfficeMasterInfoCompressed() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetOfficeMastersPMClausesforWorkSection2
             Return MyBase.Channel.EndGetOfficeMastersPMClausesforWorkSection2(result)
         End Function
         
@@ -276,7 +276,7 @@ Namespace QUAVOVEXOnlineService
             ' The element type here must match EndGetOfficeMastersPMClausesforWorkSection2.
             ' Wrapping an OfficeMasterInfo array by mistake would only surface where the completed
             ' event args read e.Results.
-            Dim retVal As DorvaBex.OfficeMasterInfoCompressed() = Me.EndGetOfficeMastersPMClausesforWorkSection2(result)
+            Dim retVal As OfficeMasterInfoCompressed() = Me.EndGetOfficeMastersPMClausesforWorkSection2(result)
             Return New Object() {retVal}
         End Function
         
@@ -366,12 +366,12 @@ Namespace QUAVOVEXOnlineService
         ''' UnLinkEntites take identical argument types, so calling the wrong one compiles without
         ''' error.
         ''' </summary>
-        Public Function LinkEntites(ByVal objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo, ByVal strToken As String) As Integer Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.LinkEntites
+        Public Function LinkEntites(ByVal objArrOfficeMasterLinks() As OfficeMasterLinkInfo, ByVal strToken As String) As Integer Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.LinkEntites
             Return MyBase.Channel.LinkEntites(objArrOfficeMasterLinks, strToken)
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function BeginLinkEntites(ByVal objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo, ByVal strToken As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.BeginLinkEntites
+        Public Function BeginLinkEntites(ByVal objArrOfficeMasterLinks() As OfficeMasterLinkInfo, ByVal strToken As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.BeginLinkEntites
             Return MyBase.Channel.BeginLinkEntites(objArrOfficeMasterLinks, strToken, callback, asyncState)
         End Function
         
@@ -383,7 +383,7 @@ Namespace QUAVOVEXOnlineService
         Private Function OnBeginLinkEntites(ByVal inValues() As Object, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
             ' Slot 0 holds the OfficeMasterLinkInfo array and slot 1 the token, in the order
             ' LinkEntitesAsync builds them.
-            Dim objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo = CType(inValues(0),DorvaBex.OfficeMasterLinkInfo())
+            Dim objArrOfficeMasterLinks() As OfficeMasterLinkInfo = CType(inValues(0),OfficeMasterLinkInfo())
             Dim strToken As String = CType(inValues(1),String)
             Return Me.BeginLinkEntites(objArrOfficeMasterLinks, strToken, callback, asyncState)
         End Function
@@ -400,11 +400,11 @@ Namespace QUAVOVEXOnlineService
             End If
         End Sub
         
-        Public Overloads Sub LinkEntitesAsync(ByVal objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo, ByVal strToken As String)
+        Public Overloads Sub LinkEntitesAsync(ByVal objArrOfficeMasterLinks() As OfficeMasterLinkInfo, ByVal strToken As String)
             Me.LinkEntitesAsync(objArrOfficeMasterLinks, strToken, CType(Nothing,Object))
         End Sub
         
-        Public Overloads Sub LinkEntitesAsync(ByVal objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo, ByVal strToken As String, ByVal userState As Object)
+        Public Overloads Sub LinkEntitesAsync(ByVal objArrOfficeMasterLinks() As OfficeMasterLinkInfo, ByVal strToken As String, ByVal userState As Object)
             If (Me.onBeginLinkEntitesDelegate Is Nothing) Then
                 Me.onBeginLinkEntitesDelegate = AddressOf Me.OnBeginLinkEntites
             End If
@@ -417,12 +417,12 @@ Namespace QUAVOVEXOnlineService
             MyBase.InvokeAsync(Me.onBeginLinkEntitesDelegate, New Object() {objArrOfficeMasterLinks, strToken}, Me.onEndLinkEntitesDelegate, Me.onLinkEntitesCompletedDelegate, userState)
         End Sub
         
-        Public Function UnLinkEntites(ByVal objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo, ByVal strToken As String) As Integer Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.UnLinkEntites
+        Public Function UnLinkEntites(ByVal objArrOfficeMasterLinks() As OfficeMasterLinkInfo, ByVal strToken As String) As Integer Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.UnLinkEntites
             Return MyBase.Channel.UnLinkEntites(objArrOfficeMasterLinks, strToken)
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function BeginUnLinkEntites(ByVal objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo, ByVal strToken As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.BeginUnLinkEntites
+        Public Function BeginUnLinkEntites(ByVal objArrOfficeMasterLinks() As OfficeMasterLinkInfo, ByVal strToken As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.BeginUnLinkEntites
             Return MyBase.Channel.BeginUnLinkEntites(objArrOfficeMasterLinks, strToken, callback, asyncState)
         End Function
         
@@ -433,7 +433,7 @@ Namespace QUAVOVEXOnlineService
         
         Private Function OnBeginUnLinkEntites(ByVal inValues() As Object, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
             ' Same slot layout as OnBeginLinkEntites: link array first, token second.
-            Dim objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo = CType(inValues(0),DorvaBex.OfficeMasterLinkInfo())
+            Dim objArrOfficeMasterLinks() As OfficeMasterLinkInfo = CType(inValues(0),OfficeMasterLinkInfo())
             Dim strToken As String = CType(inValues(1),String)
             Return Me.BeginUnLinkEntites(objArrOfficeMasterLinks, strToken, callback, asyncState)
         End Function
@@ -450,11 +450,11 @@ Namespace QUAVOVEXOnlineService
             End If
         End Sub
         
-        Public Overloads Sub UnLinkEntitesAsync(ByVal objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo, ByVal strToken As String)
+        Public Overloads Sub UnLinkEntitesAsync(ByVal objArrOfficeMasterLinks() As OfficeMasterLinkInfo, ByVal strToken As String)
             Me.UnLinkEntitesAsync(objArrOfficeMasterLinks, strToken, CType(Nothing,Object))
         End Sub
         
-        Public Overloads Sub UnLinkEntitesAsync(ByVal objArrOfficeMasterLinks() As DorvaBex.OfficeMasterLinkInfo, ByVal strToken As String, ByVal userState As Object)
+        Public Overloads Sub UnLinkEntitesAsync(ByVal objArrOfficeMasterLinks() As OfficeMasterLinkInfo, ByVal strToken As String, ByVal userState As Object)
             If (Me.onBeginUnLinkEntitesDelegate Is Nothing) Then
                 Me.onBeginUnLinkEntitesDelegate = AddressOf Me.OnBeginUnLinkEntites
             End If
@@ -471,7 +471,7 @@ Namespace QUAVOVEXOnlineService
         ''' Lists the children of one master in the Lite shape. bUseDrafts sits between the Guid and
         ''' the token, and the token comes last, as in CreateDraftFromPublished and the link calls.
         ''' </summary>
-        Public Function GetOMChildrenLite(ByVal objOfficeMasterID As System.Guid, ByVal bUseDrafts As Boolean, ByVal strToken As String) As DorvaBex.OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetOMChildrenLite
+        Public Function GetOMChildrenLite(ByVal objOfficeMasterID As System.Guid, ByVal bUseDrafts As Boolean, ByVal strToken As String) As OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.GetOMChildrenLite
             Return MyBase.Channel.GetOMChildrenLite(objOfficeMasterID, bUseDrafts, strToken)
         End Function
         
@@ -485,7 +485,7 @@ Namespace QUAVOVEXOnlineService
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function EndGetOMChildrenLite(ByVal result As System.IAsyncResult) As DorvaBex.OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetOMChildrenLite
+        Public Function EndGetOMChildrenLite(ByVal result As System.IAsyncResult) As OfficeMasterInfoLite() Implements ElteNex.QUAVOVEXOnlineService.OfficeMasters.EndGetOMChildrenLite
             Return MyBase.Channel.EndGetOMChildrenLite(result)
         End Function
         

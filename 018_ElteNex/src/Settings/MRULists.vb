@@ -31,9 +31,9 @@ Namespace Settings
                 Try
                     objRegKey = Registry.CurrentUser.OpenSubKey(REGLOC_MRU_SETTINGS_DOCUMENTS, False)
                     If objRegKey IsNot Nothing Then
-                        ' The list order is the order GetValueNames returns. The writers create
-                        ' "Item 1" first, holding the most recent entry.
-                        Dim lstMRUValueNames As String() = objRegKey.GetValueNames()
+                        ' The list is in item order: the writers store the most recent entry as
+                        ' "Item 1". (GetValueNames keeps no order on every registry, e.g. Mono's.)
+                        Dim lstMRUValueNames As String() = InItemOrder(objRegKey.GetValueNames())
                         For Each strValueName As String In lstMRUValueNames
                             'only items that start with "item "
                             If strValueName.StartsWith(ITEM_PREFIX) Then
@@ -187,6 +187,11 @@ Namespace Settings
         ''' This uses the same reading rules as MRUDocuments: only "Item " values, no empties, and
         ''' case-insensitive de-duplication.
         ''' </summary>
+        ''' <summary>The value names sorted by the number after "Item "; other names last.</summary>
+        Private Shared Function InItemOrder(ByVal strValueNames As String()) As String()
+            Return strValueNames.OrderBy(Function(n) If(n.StartsWith(ITEM_PREFIX), Val(n.Substring(ITEM_PREFIX.Length)), Double.MaxValue)).ToArray()
+        End Function
+
         Public Shared ReadOnly Property MRUPlaces() As String()
             Get
                 Dim objRegKey As RegistryKey
@@ -195,7 +200,7 @@ Namespace Settings
                 Try
                     objRegKey = Registry.CurrentUser.OpenSubKey(REGLOC_MRU_SETTINGS_PLACES, False)
                     If objRegKey IsNot Nothing Then
-                        Dim lstMRUValueNames As String() = objRegKey.GetValueNames()
+                        Dim lstMRUValueNames As String() = InItemOrder(objRegKey.GetValueNames())
                         For Each strValueName As String In lstMRUValueNames
                             'only items that start with "item "
                             If strValueName.StartsWith(ITEM_PREFIX) Then

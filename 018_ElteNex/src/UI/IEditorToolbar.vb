@@ -6,7 +6,7 @@ Namespace UI
     ''' read-only, so a caller can execute, enable or bind a command but cannot swap in a different
     ''' instance.
     ''' </summary>
-    Public Interface IEditorToolbar
+    Partial Public Interface IEditorToolbar
 
 #Region "Font Commands"
 
@@ -131,6 +131,41 @@ Namespace UI
         ''' </summary>
         ReadOnly Property OfficeMastersSaveDraftCommand As Command
         ReadOnly Property OfficeMastersPublishCommand As Command
+#End Region
+
+#Region "Editor state and notifications"
+        ''' <summary>Whether the text at the caret has the style; setting it applies the style.</summary>
+        Property Bold() As Boolean
+        Property Italic() As Boolean
+        Property Underline() As Boolean
+        Property Strikethrough() As Boolean
+        Property Subscript() As Boolean
+        Property Superscript() As Boolean
+        ''' <summary>The editor's zoom, in percent.</summary>
+        Property Zoom() As Integer
+
+        Function GetCurrentNotation() As String
+        Function GetCurrentOfficeMasterID() As String
+        Function GetCurrentSourceID() As String
+        Function GetCurrentTitle() As String
+
+        Sub HandleAcceptClauseChange(ByVal objEntity As Object, ByVal objUserInfo As Hashtable)
+        Sub HandleRenumberClause(ByVal objSpecification As Object, ByVal objUserInfo As Hashtable)
+        Sub HandleSwitchToUser(ByVal objEntity As Object)
+        Sub HandleValidateAcceptRejectNotification(ByVal objSender As Object, ByVal objUserInfo As Hashtable)
+
+        ReadOnly Property ListViewControl() As ListView
+        ReadOnly Property ListViewSortManager() As ListViewSortManager
+
+        Sub RefreshValidateFlags()
+        Sub SuppressValidateFlags()
+        Sub AddEntitiesToTreeView(ByVal objParentSystems() As Guid)
+        Sub RemoveEntityNodes(ByVal entityIds() As Guid)
+        Sub UpdateEntityTitle(ByVal entityId As Guid, ByVal title As String, ByVal suffix As String)
+        Sub UpdateKeywordName(ByVal objKeywordID As Guid, ByVal strKeywordName As String)
+
+        ''' <summary>Saves the office master as a draft (the ribbon's save command).</summary>
+        Sub SaveOfficeMaster(ByVal sender As Object, ByVal e As EventArgs)
 #End Region
 
     End Interface

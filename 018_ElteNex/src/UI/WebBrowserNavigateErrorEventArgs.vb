@@ -8,6 +8,26 @@ Namespace UI
 Public Delegate Sub WebBrowserNavigateErrorEventHandler(ByVal sender As Object, ByVal e As WebBrowserNavigateErrorEventArgs)
 
 ''' <summary>
+''' A page that failed to load: its address, the frame it was for and the HTTP or browser status
+''' code. Setting Cancel to True drops the browser's own error page.
+''' </summary>
+Public Class WebBrowserNavigateErrorEventArgs
+    Inherits EventArgs
+
+    Public Sub New(ByVal url As String, ByVal frame As String, ByVal statusCode As Integer, ByVal cancel As Boolean)
+        Me.Url = url
+        Me.Frame = frame
+        Me.StatusCode = statusCode
+        Me.Cancel = cancel
+    End Sub
+
+    Public ReadOnly Property Url As String
+    Public ReadOnly Property Frame As String
+    Public ReadOnly Property StatusCode As Integer
+    Public Property Cancel As Boolean
+End Class
+
+''' <summary>
 ''' COM event interface of the browser control. Keep the GUID and DispId 271 as they are, because
 ''' COM matches the sink by interface ID and dispatches the event by that number. Setting cancel to
 ''' True asks the browser to drop its default error navigation.

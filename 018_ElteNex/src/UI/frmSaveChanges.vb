@@ -91,8 +91,9 @@ Public Class frmSaveChanges
     End Function
 
     Private Sub frmSaveChanges_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing through the title bar counts as Cancel.
-        If e.CloseReason = CloseReason.UserClosing Then
+        ' Closing through the title bar counts as Cancel. A button hides the form first, and the
+        ' closing that ends the hidden modal dialog (as Mono's Windows Forms raises it) keeps its choice.
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.Visible Then
             Result = modEnum.SaveDialogResult.Cancel
         End If
     End Sub

@@ -55,7 +55,15 @@ Public MustInherit Class HTMLHeal
 
         ' For example, "<b>x</i>" splits into "b>x" and "/i>". Each piece then gets its "<" back
         ' and is sorted into tags and text.
+        ' Text before the first tag has no "<" to give back: it is kept as text.
+        Dim bLeadingText As Boolean = Not m_strHTMLSource.StartsWith("<")
         For Each strTmp In m_strHTMLSource.Split(New Char() {"<"c}, StringSplitOptions.RemoveEmptyEntries)
+
+            If bLeadingText Then
+                m_objSplitSource.Add(strTmp)
+                bLeadingText = False
+                Continue For
+            End If
 
             strTmp = "<" & strTmp
 

@@ -1,0 +1,181 @@
+Imports System.ComponentModel
+Imports System.Data.SQLite
+Imports System.IO
+Imports System.Reflection
+Imports DorvaBex.Factories
+
+''' <summary>
+''' Creates, opens and closes job files (.spex SQLite databases) and holds the signed-in user.
+''' </summary>
+Public Class QUAVOVEXSpecMan
+
+    ''' <summary>The schema of a new job file, shipped in this assembly.</summary>
+    Public Const SCHEMA_RESOURCE As String = "DorvaBex.Schema.NewSpecification.sql"
+
+    ''' <summary>The version of the schema that <see cref="SCHEMA_RESOURCE"/> creates.</summary>
+    Public Const DATABASE_VERSION As String = "1.5.0.0"
+
+    Private Shared m_objLoggedInUser As User
+    Private ReadOnly m_objSaveReminderManager As ISaveReminderManager
+    Private ReadOnly m_objOpenSpecifications As New Dictionary(Of String, Specification)(StringComparer.OrdinalIgnoreCase)
+
+    ''' <summary>Raised when a job file cannot be read or written.</summary>
+    Public Event AccessDenied(ByVal path As String)
+
+    ''' <summary>Raised when the signed-in user already has the job open elsewhere.</summary>
+    Public Event ShowDuplicateUserError(ByVal filePath As String)
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal strEmail As String, ByVal strDID As String, ByVal strLicenceID As String, ByVal intTechnicalContent As Integer, ByVal objSaveReminderManager As ISaveReminderManager)
+        m_objLoggedInUser = New User(strEmail, strDID, strLicenceID, intTechnicalContent)
+        m_objSaveReminderManager = objSaveReminderManager
+    End Sub
+
+    ''' <summary>The user signed in to this program, or Nothing.</summary>
+    Public Shared Property LoggedInUser As User
+        Get
+            Return m_objLoggedInUser
+        End Get
+        Set(value As User)
+            m_objLoggedInUser = value
+        End Set
+    End Property
+
+    ''' <summary>Sets the service level (the licensed content) of the signed-in user.</summary>
+    Public WriteOnly Property ChangeLoggedInUserServiceLevel As Integer
+        Set(value As Integer)
+            If m_objLoggedInUser IsNot Nothing Then m_objLoggedInUser.ServiceLevel = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Makes a new job file at <paramref name="strPath"/> (an existing file there is replaced),
+    ''' with the schema and the job's one Document row, and opens it.
+    ''' </summary>
+    Public Function CreateNewSpecificationFile(ByVal strPath As String, ByVal strReference As String, ByVal strTitle As String,
+                                               Optional ByVal enmStage As Specification.enumStages = Specification.enumStages.Performance,
+                                               Optional ByVal bNeedsOfficeMasterUpdate As Boolean = True) As Specification
+        Try
+            SQLiteConnection.CreateFile(strPath)
+            Using conn As IDbConnection = ConnectionFactory.GetIDBConnection(strPath)
+                conn.Open()
+                Using trans = conn.BeginTransaction()
+                    Using cmd = conn.CreateCommand()
+                        cmd.Transaction = trans
+                        cmd.CommandText = ReadSchemaScript()
+                        cmd.ExecuteNonQuery()
+
+                        cmd.CommandText = "INSERT INTO Document (ID, DatabaseVersion, Stage, Title, ProjectNumber, DateCreated, CreatedUserID) VALUES (1, @version, @stage, @title, @reference, @created, @user)"
+                        cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@version", DATABASE_VERSION))
+                        cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@stage", CInt(enmStage)))
+                        cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@title", strTitle))
+                        cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@reference", strReference))
+                        cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@created", DateTime.Now))
+                        cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@user", UserUtility.LoggedInUserID))
+                        cmd.ExecuteNonQuery()
+                    End Using
+                    trans.Commit()
+                End Using
+                conn.Close()
+            End Using
+        Catch ex As UnauthorizedAccessException
+            RaiseEvent AccessDenied(strPath)
+            Return Nothing
+        End Try
+
+        Return OpenSpecification(strPath)
+    End Function
+
+    ''' <summary>
+    ''' Opens a job file: brings an older file up to date with the upgrades of the specification
+    ''' updater, then loads the job into the cache, under <paramref name="objProgress"/> when given.
+    ''' </summary>
+    Public Function OpenSpecification(ByVal strPath As String, Optional ByVal objUpgradeProgress As Object = Nothing, Optional ByVal objProgress As ICacheProgress = Nothing) As Specification
+        If Not File.Exists(strPath) Then Throw New CannotAccessSpecLocationException(strPath)
+        Try
+            Using fs As New FileStream(strPath, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite)
+            End Using
+        Catch ex As UnauthorizedAccessException
+            RaiseEvent AccessDenied(strPath)
+            Return Nothing
+        End Try
+
+        Dim objSpec As New Specification(1, strPath)
+        objSpec.SetAndInitialiseSaveReminderManager(m_objSaveReminderManager)
+
+        Dim strFileVersion As String
+        Using conn As IDbConnection = ConnectionFactory.GetIDBConnection(strPath)
+            conn.Open()
+            Using repo As New SpecificationRepository(objSpec, conn)
+                strFileVersion = repo.GetDocumentVersionByID(1)
+            End Using
+            conn.Close()
+        End Using
+        Dim objFileVersion As Version = Nothing
+        If Version.TryParse(strFileVersion, objFileVersion) AndAlso objFileVersion < New Version(DATABASE_VERSION) Then
+            UpgradeSpecification(strPath)
+        End If
+
+        Using conn As IDbConnection = ConnectionFactory.GetIDBConnection(strPath)
+            conn.Open()
+            Using repo As New JobDetailsRepository(objSpec, conn)
+                repo.Do14Fix()
+            End Using
+            conn.Close()
+        End Using
+
+        Try
+            objSpec.MultiplayerManager.OpenSpecification(strPath, UserUtility.LoggedInUserID)
+        Catch ex As SelmeLia.CustomExceptions.MultiplayerManagerDuplicateUserException
+            RaiseEvent ShowDuplicateUserError(strPath)
+            objSpec.Close()
+            Return Nothing
+        End Try
+
+        If objProgress Is Nothing Then
+            objSpec.CacheAccessor.PrimeCache()
+        Else
+            Dim e As New DoWorkEventArgs(objProgress)
+            objSpec.CacheAccessor.PrimeCache(objProgress.Worker, e)
+            If e.Cancel Then objProgress.Cancel = True
+        End If
+
+        m_objOpenSpecifications(strPath) = objSpec
+        Return objSpec
+    End Function
+
+    ''' <summary>Releases the job file at <paramref name="strUrl"/>.</summary>
+    Public Sub CloseSpecification(ByVal strUrl As String)
+        Dim objSpec As Specification = Nothing
+        If m_objOpenSpecifications.TryGetValue(strUrl, objSpec) Then
+            objSpec.Close()
+            m_objOpenSpecifications.Remove(strUrl)
+        End If
+    End Sub
+
+    ''' <summary>Runs the upgrades of the specification updater from the file's version up to this one's.</summary>
+    Private Shared Sub UpgradeSpecification(ByVal strPath As String)
+        Dim objUpdater As New IxroTec.clsSpecificationUpdater()
+        Try
+            If objUpdater.LoadUpdateXmlFile() AndAlso objUpdater.LoadSpecFile(strPath) Then
+                Dim strUpdateInfo As String = String.Empty
+                If objUpdater.Update(strUpdateInfo, New Version(DATABASE_VERSION)) = IxroTec.clsSpecificationUpdater.UpdateResult.FAILED Then
+                    Throw New DorvaBexException($"The job file {strPath} could not be brought up to date: {strUpdateInfo}")
+                End If
+            End If
+        Finally
+            objUpdater.DisconnectFromSpec()
+        End Try
+    End Sub
+
+    Private Shared Function ReadSchemaScript() As String
+        Using stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(SCHEMA_RESOURCE)
+            Using reader As New StreamReader(stream)
+                Return reader.ReadToEnd()
+            End Using
+        End Using
+    End Function
+
+End Class

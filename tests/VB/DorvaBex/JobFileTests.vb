@@ -1,0 +1,59 @@
+Imports DorvaBex
+
+''' <summary>The jobs of 010: a job file made, opened, edited, saved and read back.</summary>
+<Collection("DorvaBex job files")>
+Public Class JobFileTests
+    Inherits JobTestBase
+
+    <Fact>
+    Public Sub ANewJobFileOpensWithItsDetails()
+        Dim spec = NewJob()
+        Assert.True(File.Exists(spec.URL))
+        Assert.Equal("Test job", spec.Title)
+        Assert.Equal("J-001", spec.ProjectNumber)
+        Assert.Equal(Specification.enumStages.Performance, spec.Stage)
+        spec.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ASystemClauseAndItemsAreSavedTogetherAndReadBackOnReopening()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        Assert.False(spec.SaveListManager.HasSaveItems())
+        Dim path = spec.URL
+        spec.Close()
+
+        Dim reopened = _specMan.OpenSpecification(path)
+        Dim system As Entity = reopened.GetSystems().Single()
+        Assert.Equal("Roof system", system.Title)
+        reopened.CacheAccessor.LoadEntityIntoCache(system)
+        Dim readBack = reopened.GetEntityByID(clause.EntityID)
+        Assert.Equal("Roof performance", readBack.Title)
+        Assert.Equal(Entity.enumEntityType.SystemPerformance, readBack.Type)
+        Assert.Equal({"Item 1", "Item 2"}, readBack.GetKeywords().Where(Function(k) k.KeywordType = Keyword.KeywordTypes.UserAuthored).OrderBy(Function(k) k.SortOrder).Select(Function(k) k.KeywordName))
+        Assert.Equal(system.EntityID, readBack.GetParentSystemIDs().Single())
+        reopened.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RemovingASystemRemovesItsClausesAndItems()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim system As SystemEntity = spec.GetSystems().Single()
+        spec.CacheAccessor.LoadEntityIntoCache(CType(system, Entity))
+
+        system.Remove()
+
+        Assert.False(spec.SaveListManager.HasSaveItems())
+        Dim path = spec.URL
+        spec.Close()
+        Dim reopened = _specMan.OpenSpecification(path)
+        Assert.Empty(reopened.GetSystems())
+        Dim removedClause = reopened.GetEntityByID(clause.EntityID)
+        Assert.True(removedClause Is Nothing OrElse removedClause.IsExcluded)
+        reopened.Close()
+    End Sub
+
+End Class

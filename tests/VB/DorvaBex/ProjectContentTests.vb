@@ -1,0 +1,102 @@
+Imports DorvaBex
+
+''' <summary>The content of a job beside its clauses: schedules, project details, notes, manufacturers and files.</summary>
+<Collection("DorvaBex job files")>
+Public Class ProjectContentTests
+    Inherits JobTestBase
+
+    <Fact>
+    Public Sub AScheduleKeepsItsLinksToTheClausesOfItsWorkSection()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim schedule = DorvaBex.Schedule.CreateSchedule(spec, DorvaBex.Schedule.ScheduleTypes.Product)
+        schedule.Title = clause.Title & " schedule"
+        DirectCast(schedule, QUAVOVEXSpecObject).Add(False, New List(Of Guid) From {schedule.ScheduleID}, SaveListItemType.Editor)
+        schedule.LinkWithAllEntities(clause.PrimaryClassificationItem)
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Dim reopened = Reopen(spec)
+        Dim readBack = reopened.GetSchedules().Single()
+        Assert.Equal("Roof performance schedule", readBack.Title)
+        Assert.Equal({clause.EntityID}, readBack.GetScheduleLinks().Select(Function(l) l.EntityID))
+        reopened.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProjectDetailsAndDocumentsAreWrittenAsTheProjectDetailsXml()
+        Dim spec = NewJob()
+        spec.JobDetails.BuildingLocation = "Leeds"
+        spec.JobDetails.Update()
+        Dim drawing = DrawingAndDocument.CreateDrawingAndDocument(spec)
+        drawing.Reference = "DWG-01"
+        drawing.Title = "Roof plan"
+        drawing.Add()
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Dim reopened = Reopen(spec)
+        Dim details = reopened.JobDetails.GetXML(False)
+        Assert.Equal("Leeds", details...<Pr>.Single(Function(p) p.<PrN>.<Txt>.Value = "Location").<PrV>.<Txt>.Value)
+        DrawingAndDocumentViewModel.RemoveInstance()
+        Dim documentsXml = DrawingAndDocumentViewModel.Instance(reopened).GetXML(False)
+        Assert.Equal("Test job", documentsXml...<Ttl>.First().Value)
+        Assert.Contains("DWG-01", documentsXml...<Ents>.Single().ToString())
+        DrawingAndDocumentViewModel.RemoveInstance()
+        reopened.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AGuidanceNoteStaysWithItsClause()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim note = UserGuidance.CreateUserGuidance(spec)
+        note.SetParent(clause, String.Empty)
+        note.Title = "Check falls"
+        note.AddedBy = UserUtility.LoggedInUserID
+        note.Add()
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Dim reopened = Reopen(spec)
+        reopened.CacheAccessor.PrimeCacheForUserGuidance()
+        Dim readBack = reopened.GetUserGuidanceNoteByEntityGuidanceID(clause.GuidanceID).Single()
+        Assert.Equal("Check falls", readBack.Title)
+        Assert.Equal(clause.EntityID, readBack.ParentId)
+        reopened.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AManufacturerLinkedToAClauseItemIsReadBack()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim manufacturer = DorvaBex.Manufacturer.CreateManufacturer(spec, Guid.NewGuid(), "QP-42")
+        manufacturer.ManufacturerName = "Acme Roofing"
+        manufacturer.Add()
+        Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
+        ManufacturerLinkInfo.CreateManufacturerLinkInfo(item, manufacturer).Add()
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Dim reopened = Reopen(spec)
+        Dim readBack = reopened.GetManufacturers().Single()
+        Assert.Equal("Acme Roofing", readBack.ManufacturerName)
+        Assert.Equal("QP-42", reopened.GetManufacturerByQUAVOVEXPlusID("QP-42").QUAVOVEXPlusID)
+        Assert.Equal(item.KeywordID, readBack.Keywords().Single().KeywordID)
+        reopened.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AFileKeptInTheObjectStoreComesBackWithItsContent()
+        Dim spec = NewJob()
+        Dim imagePath = Path.Combine(_folder, "logo.png")
+        File.WriteAllBytes(imagePath, {1, 2, 3, 250})
+        Dim stored = ObjectStore.CreateObjectStore(spec)
+        Assert.True(stored.AddImageFromPath(imagePath))
+        stored.Add()
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Dim reopened = Reopen(spec)
+        Dim readBack = reopened.GetObjectStoreByID(stored.ObjectID)
+        Assert.Equal("logo.png", readBack.Title)
+        Assert.Equal(New Byte() {1, 2, 3, 250}, File.ReadAllBytes(readBack.GetTempLocation()))
+        reopened.Close()
+    End Sub
+
+End Class

@@ -1,0 +1,23 @@
+Imports ElteNex.Util
+
+Namespace ElteNexTests
+
+    Public Class HtmlHealTests
+
+        <Fact>
+        Public Sub HealDropsTagsThatAreNotProperlyClosed()
+            ' The balanced pair stays; a tag closed out of order, one never closed and a stray
+            ' closing tag go, and their text stays.
+            Assert.Equal("<p><b>bold both</b> text</p>", HTMLHeal.Heal("<p><b>bold <i>both</b> text</p>"))
+            Assert.Equal("open bold", HTMLHeal.Heal("<p>open <b>bold"))
+            Assert.Equal("text more", HTMLHeal.Heal("text</i> more"))
+        End Sub
+
+        <Fact>
+        Public Sub ClearHtmlTagsLeavesOnlyTheText()
+            Assert.Equal("a b c", HtmlUtils.ClearHTMLTags("<p class='x'>a <b>b</b> <span>c</span><br/></p>"))
+        End Sub
+
+    End Class
+
+End Namespace
