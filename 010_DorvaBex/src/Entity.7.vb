@@ -170,7 +170,7 @@ Partial Public MustInherit Class Entity
   End Function
   ''' <summary>
   ''' Not filtered by entity. Returns every action in the spec with status 0 and a matching source
-  ''' type, for the current polling ID.
+  ''' type, leaving out those of the poll still in progress.
   ''' </summary>
   Public Function GetAllOutstandingUpdateActions() As List(Of ValidateAction)
     Dim intValidateActionPollingID As Guid = Me.ParentSpec.GetIncompleteValidatePollingIDOrEmpty
@@ -180,7 +180,7 @@ Partial Public MustInherit Class Entity
                Where
                      pendingAct.ActionStatus = 0 AndAlso
                      pendingAct.ValidateGuidanceLink.SourceType = Me.ParentSpec.GetSourceType(Me.IsBasedOnOfficeMaster)).ToList
-            Where act.ValidatePollingID = intValidateActionPollingID).ToList
+            Where act.ValidatePollingID <> intValidateActionPollingID).ToList
 
   End Function
 
@@ -211,7 +211,7 @@ Partial Public MustInherit Class Entity
       ' outstanding state.
       If Me.Type = enumEntityType.Generic Then
         bHasValidateAction = (From act As ValidateAction In Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)()
-                              Where Me.EntityID = act.EntityID AndAlso act.ValidatePollingID = intValidateActionPollingID AndAlso
+                              Where Me.EntityID = act.EntityID AndAlso act.ValidatePollingID <> intValidateActionPollingID AndAlso
                   (act.State = ValidateAction.OutStandingStatus OrElse act.State = ValidateAction.FlagUpdateListOutStandingStatus)).Any
       Else
         ' With children included, child actions count in the two outstanding states. The
@@ -220,14 +220,14 @@ Partial Public MustInherit Class Entity
           '' Include validate actions of this entity and all its children --> hences systemID
           bHasValidateAction = (From act As ValidateAction In Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)()
                                 Where act.CurrentParentSystemIDs.Contains(Me.EntityID) AndAlso
-                          act.ValidatePollingID = intValidateActionPollingID AndAlso
+                          act.ValidatePollingID <> intValidateActionPollingID AndAlso
                           ((act.EntityID <> Me.EntityID AndAlso (act.State = ValidateAction.OutStandingStatus OrElse act.State = ValidateAction.FlagUpdateListOutStandingStatus)) OrElse
                           (act.EntityID = Me.EntityID AndAlso (act.State = ValidateAction.OutStandingStatus OrElse act.State = ValidateAction.ParentOutStandingStatus OrElse act.State = ValidateAction.FlagUpdateListOutStandingStatus OrElse act.State = ValidateAction.FlagUpdateListParentOutStandingStatus)))).Any
         Else
           '' only for this entity
           bHasValidateAction = (From act As ValidateAction In Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)() Where
                                     Me.EntityID = act.EntityID AndAlso
-                                    act.ValidatePollingID = intValidateActionPollingID AndAlso
+                                    act.ValidatePollingID <> intValidateActionPollingID AndAlso
                                     Not (act.State = ValidateAction.ParentOutStandingStatus OrElse
                                          act.State = ValidateAction.FlagUpdateListOutStandingStatus _
                                      OrElse act.State = ValidateAction.FlagUpdateListParentOutStandingStatus
@@ -569,7 +569,7 @@ Partial Public MustInherit Class Entity
     ' RestructureEntity counts as a renumber for this check.
     Return (From act As ValidateAction In Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)()
             Where
-              act.ValidatePollingID = intValidateActionPollingID AndAlso
+              act.ValidatePollingID <> intValidateActionPollingID AndAlso
               act.EntityID = Me.EntityID AndAlso
                   (act.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED OrElse
                    act.ValidateFlagType = ValidateUtil.ActionType.UPDATE_SUBCLAUSE_RENUMBERED OrElse

@@ -43,15 +43,15 @@ Partial Public Class Keyword
     End Function
 
     ''' <summary>
-    ''' Review actions are matched by the string form of ValidatePollingID against the current
-    ''' incomplete polling ID, and by item ID.
+    ''' Review actions are matched by the string form of ValidatePollingID, leaving out those of the current
+    ''' incomplete poll, and by item ID.
     ''' </summary>
     Public Function HasOutstandingValidateActions() As Boolean
         Try
             Dim strPollingID As String = Me.ParentSpec.GetIncompleteValidatePollingIDOrEmpty.ToString
             Dim lstGuidance = Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)().Where(
                 Function(vg)
-                    Return vg.ValidatePollingID.ToString.Equals(strPollingID) AndAlso vg.ItemID.Equals(Me.KeywordID)
+                    Return Not vg.ValidatePollingID.ToString.Equals(strPollingID) AndAlso vg.ItemID.Equals(Me.KeywordID)
                 End Function)
             Return lstGuidance.Any
         Catch ex As Exception

@@ -102,9 +102,9 @@ Public Class QUAVOVEXSpecMan
             Return Nothing
         End Try
 
+        ' The job is its Document row: an older file is brought up to date first, then the
+        ' specification is read from the row and takes the file.
         Dim objSpec As New Specification(1, strPath)
-        objSpec.SetAndInitialiseSaveReminderManager(m_objSaveReminderManager)
-
         Dim strFileVersion As String
         Using conn As IDbConnection = ConnectionFactory.GetIDBConnection(strPath)
             conn.Open()
@@ -120,11 +120,20 @@ Public Class QUAVOVEXSpecMan
 
         Using conn As IDbConnection = ConnectionFactory.GetIDBConnection(strPath)
             conn.Open()
+            Using repo As New SpecificationRepository(objSpec, conn)
+                Dim objStored As Specification = repo.Get(objSpec)
+                If objStored IsNot Nothing Then
+                    objSpec.Close()
+                    objSpec = objStored
+                    objSpec.URL = strPath
+                End If
+            End Using
             Using repo As New JobDetailsRepository(objSpec, conn)
                 repo.Do14Fix()
             End Using
             conn.Close()
         End Using
+        objSpec.SetAndInitialiseSaveReminderManager(m_objSaveReminderManager)
 
         Try
             objSpec.MultiplayerManager.OpenSpecification(strPath, UserUtility.LoggedInUserID)

@@ -635,6 +635,7 @@ Public Class SqlLiteBusinessObjectMapperFactory
             ' member. The LastModifedDate column and property are spelled as written here.
             Return New Report With {
                     .ReportID = If(IsDBNull(objDALObject("ReportID")), Nothing, CType(objDALObject("ReportID"), Guid)),
+                    .ReportName = If(IsDBNull(objDALObject("ReportName")), Nothing, CType(objDALObject("ReportName"), String)),
                     .ReportEnum = If(IsDBNull(objDALObject("ReportEnum")), Nothing, CType(objDALObject("ReportEnum"), Report.enumReportTypes)),
                     .CreatedUserID = If(IsDBNull(objDALObject("CreatedUserID")), Nothing, CType(objDALObject("CreatedUserID"), String)),
                     .LastModifiedUserID = If(IsDBNull(objDALObject("LastModifiedUserID")), Nothing, CType(objDALObject("LastModifiedUserID"), String)),
