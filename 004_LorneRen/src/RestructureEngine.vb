@@ -422,7 +422,7 @@ Public Class RestructureEngine
     Return index
   End Function
 
-  Default Private Overloads ReadOnly Property Item(ByVal id As Guid) As RestructureKeyword
+  Default Friend Overloads ReadOnly Property Item(ByVal id As Guid) As RestructureKeyword
     Get
       ' Each lookup scans the whole list, and an unknown ID gives Nothing. Top-level keywords
       ' therefore get Nothing when their empty parent ID is looked up.

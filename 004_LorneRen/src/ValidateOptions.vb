@@ -382,7 +382,7 @@ Public Class ValidateOptions
     ''' </summary>
     ''' <param name="bCheckIfSuppressedOrHidden">Set to true if whether the spec is suppressed/hidden should be checked; otherwise, false</param>
     ''' <returns>true if this specification may be updated; otherwise, false</returns>
-    Public Function HasPermissionToUpdateSpecifications(bCheckIfSuppressedOrHidden As Boolean) As Boolean
+    Public Function HasPermissionToUpdateSpecifications(Optional bCheckIfSuppressedOrHidden As Boolean = False) As Boolean
         Dim bCanUpdateSpecifications As Boolean = NorleZo.PermissionsManager.SharedManager.CanUpdateSpecifications
         If bCheckIfSuppressedOrHidden Then
             bCanUpdateSpecifications = bCanUpdateSpecifications And (Not IsSuppressed) And (Not IsHidden)

@@ -21,6 +21,7 @@ Public Class QUAVOVEXNavigatorNodeTag
         NoPMContent
         ContractCommon
         ContractSpecific
+        Both = ContractCommon Or ContractSpecific
     End Enum
     Public Enum ChildItemOM
         NoOMContent
@@ -51,6 +52,17 @@ Public Class QUAVOVEXNavigatorNodeTag
         SpecWorkSection
         SpecSystem
         SpecClause
+        ' The names the host (014) uses for the same node types.
+        CAWSGroupNode = Group
+        CAWSSubGroupNode = SubGroup
+        CAWSWorkSectionNode = WorkSection
+        SystemNode = System
+        ProductNode = Clause
+        OfficeMastersSystem = System
+        OfficeMastersClause = Clause
+        EditableWorkSectionItemClause = Clause
+        ' A clause of this job, picked to be linked to a schedule.
+        ScheduleEntity = SpecClause
     End Enum
 #End Region
 

@@ -78,7 +78,7 @@ Partial Public Class clsClauseImporter
 
                         If Not String.IsNullOrEmpty(.CheckedOutUserId) Then
                             Dim objCheckoutItem = objNewEntity.ParentSpec.MultiplayerManager.CreateCheckoutItem(objNewEntity.EntityID, objNewEntity.Notation)
-                            objCheckoutItem.ActionType = CheckoutAction.Checkout
+                            objCheckoutItem.ActionType = CheckoutAction.CheckedOut
                             objCheckoutItem.User = .CheckedOutUserId
                             objCheckoutItem.MachineName = .CheckedOutMachine
                             objCheckoutItem.LastModified = .CheckedOutTime
@@ -93,7 +93,7 @@ Partial Public Class clsClauseImporter
                         .CheckedOutUserId = UserUtility.LoggedInUserID
 
                         Dim objCheckoutItem = objNewEntity.ParentSpec.MultiplayerManager.CreateCheckoutItem(objNewEntity.EntityID, objNewEntity.Notation)
-                        objCheckoutItem.ActionType = CheckoutAction.Checkout
+                        objCheckoutItem.ActionType = CheckoutAction.CheckedOut
                         objCheckoutItem.User = UserUtility.LoggedInUserID
                         objCheckoutItem.MachineName = Environment.MachineName
                         objCheckoutItem.LastModified = DateTime.Now
@@ -167,9 +167,9 @@ Partial Public Class clsClauseImporter
                     If Not objUserStateWrapper.IsUserClause AndAlso objUserStateWrapper.ClauseInfo.ClauseObject IsNot Nothing Then
                         If objUserStateWrapper.ClauseInfo.ClauseObject.OfficeMasterTags IsNot Nothing Then
                             For Each Tag As String In objUserStateWrapper.ClauseInfo.ClauseObject.OfficeMasterTags
-                                Dim report = Report.CreateReport(m_objUserSpecification)
+                                Dim report = DorvaBex.Report.CreateReport(m_objUserSpecification)
                                 report.ReportID = Guid.NewGuid
-                                report.ReportEnum = Report.enumReportTypes.OfficeMasterTag
+                                report.ReportEnum = DorvaBex.Report.enumReportTypes.OfficeMasterTag
                                 report.ReportName = Tag
                                 report.Add(True, editorIds, bIsStructural)
                                 objlstNewReports.Add(report)
@@ -261,7 +261,7 @@ Partial Public Class clsClauseImporter
             If bCheckoutClause Then
                 ' When bCheckoutClause is True, AddToBinary must return a Checkout item; its lock
                 ' details are copied onto the entity.
-                Dim objCheckedOutItem = listBinaryItems.Where(Function(x) x.ActionType = CheckoutAction.Checkout).FirstOrDefault
+                Dim objCheckedOutItem = listBinaryItems.Where(Function(x) x.ActionType = CheckoutAction.CheckedOut).FirstOrDefault
                 .CheckedOutTime = objCheckedOutItem.LastModified
                 .CheckedOutUserId = objCheckedOutItem.User
                 .CheckedOutMachine = objCheckedOutItem.MachineName

@@ -26,7 +26,7 @@ Public Class frmManageManufacturer
         m_objKeyword = objKeyword
 
         ' objKeyword must not be Nothing here, because ParentEntity is read without a check.
-        If objKeyword.ParentEntity.Type = SpecificationEntityTypes.AuthoringEnvironment Then
+        If objKeyword.ParentEntity.Type = Entity.enumEntityType.System Then
             lblProductReference.Text = "System reference"
         Else
             lblProductReference.Text = "Product reference"

@@ -55,7 +55,7 @@ Public Class ucJobDetails
             ElseIf objCommand Is ProjectDetailsShowDatesEditorCommand Then
                 enumEditorType = ProjectDetailEditorTypes.Dates
             ElseIf objCommand Is ProjectDetailsShowDocumentEditorCommand Then
-                enumEditorType = ProjectDetailEditorTypes.Documentation
+                enumEditorType = ProjectDetailEditorTypes.Documents
             ElseIf objCommand Is ProjectDetailsShowMoneyEditorCommand Then
                 enumEditorType = ProjectDetailEditorTypes.Money
             ElseIf objCommand Is ProjectDetailsShowSectionsEditorCommand Then

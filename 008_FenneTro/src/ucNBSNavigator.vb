@@ -1,12 +1,12 @@
 Imports DevComponents.AdvTree
 Imports ElteNex
-Imports ElteNex.NBSOnlineService
+Imports ElteNex.QUAVOVEXOnlineService
 Imports DorvaBex
 
 Imports NorleZo
 Imports DevComponents.DotNetBar
 
-Partial Public Class ucNBSNavigator
+Partial Public Class ucQUAVOVEXNavigator
     Inherits System.Windows.Forms.UserControl
 
 #Region "Methods"
@@ -20,18 +20,18 @@ Partial Public Class ucNBSNavigator
         'License levels need to be given focus now -
         'if the user doesn't have access to a particular click style in the lic, disable it.
 
-        Me.NBSNavigatorExpandCurrentNodeCommand.Enabled = False
+        Me.QUAVOVEXNavigatorExpandCurrentNodeCommand.Enabled = False
         ' Every command starts disabled, so each branch below only has to enable what the
         ' selection allows. Ribbon commands are never hidden, only disabled.
-        Me.NBSNavigatorExpandAllNodesCommand.Enabled = False
-        Me.NBSNavigatorCollapseCurrentNodeCommand.Enabled = False
-        Me.NBSNavigatorCollapseAllNodesCommand.Enabled = False
-        Me.NBSNavigatorAddToSpecCommand.Enabled = False
-        Me.NBSNavigatorAddSectionToSpecCommand.Enabled = False
-        Me.NBSNavigatorRemoveOfficeMasterCommand.Enabled = False
-        Me.NBSNavigatorOpenOfficeMasterCommand.Enabled = False
-        Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = False
-        Me.NBSNavigatorAddToJobWithCommand.Enabled = False
+        Me.QUAVOVEXNavigatorExpandAllNodesCommand.Enabled = False
+        Me.QUAVOVEXNavigatorCollapseCurrentNodeCommand.Enabled = False
+        Me.QUAVOVEXNavigatorCollapseAllNodesCommand.Enabled = False
+        Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
+        Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Enabled = False
+        Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Enabled = False
+        Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Enabled = False
+        Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = False
+        Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
         Me.RibbonRemoveOfficeMasterCommand.Enabled = False
         Me.RibbonAddToOfficeMasterCommand.Enabled = False
         Me.RibbonDuplicateOfficeMasterCommand.Enabled = False
@@ -42,20 +42,20 @@ Partial Public Class ucNBSNavigator
 
         ' Expand and collapse start visible. List view and tree view with nothing selected hide
         ' them again.
-        Me.NBSNavigatorExpandCurrentNodeCommand.Visible = True
-        Me.NBSNavigatorExpandAllNodesCommand.Visible = True
-        Me.NBSNavigatorCollapseCurrentNodeCommand.Visible = True
-        Me.NBSNavigatorCollapseAllNodesCommand.Visible = True
-        Me.NBSNavigatorAddToSpecCommand.Visible = False
-        Me.NBSNavigatorAddSectionToSpecCommand.Visible = False
-        Me.NBSNavigatorRemoveOfficeMasterCommand.Visible = False
-        Me.NBSNavigatorOpenOfficeMasterCommand.Visible = False
-        Me.NBSNavigatorAddToOfficeMasterCommand.Visible = False
-        Me.NBSNavigatorAddToJobWithCommand.Visible = False
+        Me.QUAVOVEXNavigatorExpandCurrentNodeCommand.Visible = True
+        Me.QUAVOVEXNavigatorExpandAllNodesCommand.Visible = True
+        Me.QUAVOVEXNavigatorCollapseCurrentNodeCommand.Visible = True
+        Me.QUAVOVEXNavigatorCollapseAllNodesCommand.Visible = True
+        Me.QUAVOVEXNavigatorAddToSpecCommand.Visible = False
+        Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Visible = False
+        Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Visible = False
+        Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Visible = False
+        Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = False
+        Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = False
         Me.biRefresh.Visible = False
         biViewClauseType.Visible = False
 
-        If _currentNavigationMode = NBSNavigatorModes.TreeView Then
+        If _currentNavigationMode = QUAVOVEXNavigatorModes.TreeView Then
 
             ' In read-only mode nothing below runs. Every add command stays hidden and disabled,
             ' and expand and collapse stay visible but disabled.
@@ -63,43 +63,43 @@ Partial Public Class ucNBSNavigator
 
                 biViewClauseType.Visible = True
 
-                Dim objNodeTag As NBSNavigatorNodeTag = Nothing
+                Dim objNodeTag As QUAVOVEXNavigatorNodeTag = Nothing
 
-                If tvNBS IsNot Nothing AndAlso tvNBS.SelectedNode IsNot Nothing Then
-                    objNodeTag = TryCast(tvNBS.SelectedNode.Tag, NBSNavigatorNodeTag)
+                If tvQUAVOVEX IsNot Nothing AndAlso tvQUAVOVEX.SelectedNode IsNot Nothing Then
+                    objNodeTag = TryCast(tvQUAVOVEX.SelectedNode.Tag, QUAVOVEXNavigatorNodeTag)
                 End If
 
                 If objNodeTag IsNot Nothing Then
 
                     ' The tree reports which expand and collapse actions apply to the current
                     ' node.
-                    Me.NBSNavigatorExpandCurrentNodeCommand.Enabled = Me.tvNBS.CanExpandNode
-                    Me.NBSNavigatorExpandAllNodesCommand.Enabled = Me.tvNBS.CanExpandAllNodes
-                    Me.NBSNavigatorCollapseCurrentNodeCommand.Enabled = Me.tvNBS.CanCollapseNode
-                    Me.NBSNavigatorCollapseAllNodesCommand.Enabled = Me.tvNBS.CanCollapseAllNodes
+                    Me.QUAVOVEXNavigatorExpandCurrentNodeCommand.Enabled = Me.tvQUAVOVEX.CanExpandNode
+                    Me.QUAVOVEXNavigatorExpandAllNodesCommand.Enabled = Me.tvQUAVOVEX.CanExpandAllNodes
+                    Me.QUAVOVEXNavigatorCollapseCurrentNodeCommand.Enabled = Me.tvQUAVOVEX.CanCollapseNode
+                    Me.QUAVOVEXNavigatorCollapseAllNodesCommand.Enabled = Me.tvQUAVOVEX.CanCollapseAllNodes
 
 
                     Select Case objNodeTag.NodeType
-                        Case NBSNavigatorNodeTag.NodeTypes.System
+                        Case QUAVOVEXNavigatorNodeTag.NodeTypes.System
 
                             If ServiceLevelUtil.HasServiceLevel(_licenceInfo.TechnicalContent, objNodeTag.ServiceLevel, True) Then
 
-                                Me.NBSNavigatorAddToSpecCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddToSpecCommand.Visible = True
                                 If SpecOpen Then
-                                    Me.NBSNavigatorAddToSpecCommand.Enabled = True
+                                    Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = True
 
                                     Me.RibbonAddToSpecCommand.Enabled = True
 
                                 Else
-                                    Me.NBSNavigatorAddToSpecCommand.Enabled = False
+                                    Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
 
                                     Me.RibbonAddToSpecCommand.Enabled = False
 
                                 End If
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = True
                                 If PermissionsManager.SharedManager.CanPerformOfficeMastersActions Then
                                     Me.RibbonAddToOfficeMasterCommand.Enabled = True
-                                    Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = True
+                                    Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = True
 
                                 End If
 
@@ -107,44 +107,44 @@ Partial Public Class ucNBSNavigator
                                 ' A system whose ClauseTypes equals 8 can still be added to office
                                 ' masters but never to the specification.
                                 If objNodeTag.ClauseTypes = 8 Then
-                                    Me.NBSNavigatorAddToSpecCommand.Enabled = False
+                                    Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
                                     Me.RibbonAddToSpecCommand.Enabled = False
 
                                 End If
 
                                 ' Only the label depends on the selection count. Enabled state
                                 ' still comes from the single SelectedNode tag.
-                                If tvNBS.SelectedNodes.Count > 1 Then
+                                If tvQUAVOVEX.SelectedNodes.Count > 1 Then
 
-                                    biNBSNavigatorAddSystem.Text = "Add systems to my job"
+                                    biQUAVOVEXNavigatorAddSystem.Text = "Add systems to my job"
                                 Else
-                                    biNBSNavigatorAddSystem.Text = "Add system to my job"
+                                    biQUAVOVEXNavigatorAddSystem.Text = "Add system to my job"
                                 End If
 
                                 ' Add-to-job-with applies only to clauses, so it is hidden for
                                 ' systems.
-                                Me.NBSNavigatorAddToJobWithCommand.Enabled = False
-                                Me.NBSNavigatorAddToJobWithCommand.Visible = False
+                                Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
+                                Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = False
 
                                 Me.RibbonAddToJobWithCommand.Enabled = False
                             End If
 
 
-                        Case NBSNavigatorNodeTag.NodeTypes.WorkSection
+                        Case QUAVOVEXNavigatorNodeTag.NodeTypes.WorkSection
 
                             ' A work section also needs WorkSectionIsEditable before it can be
                             ' added.
                             If ServiceLevelUtil.HasServiceLevel(_licenceInfo.TechnicalContent, objNodeTag.ServiceLevel, True) AndAlso objNodeTag.WorkSectionIsEditable Then
 
-                                Me.NBSNavigatorAddSectionToSpecCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Visible = True
                                 If SpecOpen Then
 
-                                    Me.NBSNavigatorAddSectionToSpecCommand.Enabled = True
+                                    Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Enabled = True
 
                                     Me.RibbonAddSectionToSpecCommand.Enabled = True
 
                                 Else
-                                    Me.NBSNavigatorAddSectionToSpecCommand.Enabled = False
+                                    Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Enabled = False
 
                                     Me.RibbonAddSectionToSpecCommand.Enabled = False
 
@@ -152,20 +152,20 @@ Partial Public Class ucNBSNavigator
                                 End If
 
                                 ' Work sections cannot be added to office masters.
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = False
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Visible = False
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = False
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = False
                                 Me.RibbonAddToOfficeMasterCommand.Enabled = False
-                                If tvNBS.SelectedNodes.Count > 1 Then
+                                If tvQUAVOVEX.SelectedNodes.Count > 1 Then
 
-                                    biNBSNavigatorAddSection.Text = "Add sections to my job"
+                                    biQUAVOVEXNavigatorAddSection.Text = "Add sections to my job"
                                 Else
-                                    biNBSNavigatorAddSection.Text = "Add section to my job"
+                                    biQUAVOVEXNavigatorAddSection.Text = "Add section to my job"
 
                                 End If
                             End If
 
-                        Case NBSNavigatorNodeTag.NodeTypes.Clause
-                            Me.NBSNavigatorAddToSpecCommand.Enabled = False
+                        Case QUAVOVEXNavigatorNodeTag.NodeTypes.Clause
+                            Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
                             Me.RibbonAddToSpecCommand.Enabled = False
 
                             If ServiceLevelUtil.HasServiceLevel(_licenceInfo.TechnicalContent, objNodeTag.ServiceLevel, True) Then
@@ -187,24 +187,24 @@ Partial Public Class ucNBSNavigator
                                 ' SpecOpen is tested first, and AndAlso skips the service call
                                 ' when no specification is open.
                                 If SpecOpen AndAlso nbsService.HasParentSystems(guidClauseID) Then
-                                    Me.NBSNavigatorAddToJobWithCommand.Enabled = True
-                                    Me.NBSNavigatorAddToJobWithCommand.Visible = True
+                                    Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = True
+                                    Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = True
 
                                     Me.RibbonAddToJobWithCommand.Enabled = True
 
 
                                 Else
-                                    Me.NBSNavigatorAddToJobWithCommand.Enabled = False
-                                    Me.NBSNavigatorAddToJobWithCommand.Visible = False
+                                    Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
+                                    Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = False
 
                                     Me.RibbonAddToJobWithCommand.Enabled = False
 
                                 End If
 
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = True
                                 If PermissionsManager.SharedManager.CanPerformOfficeMastersActions Then
                                     Me.RibbonAddToOfficeMasterCommand.Enabled = True
-                                    Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = True
+                                    Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = True
 
 
                                 End If
@@ -214,7 +214,7 @@ Partial Public Class ucNBSNavigator
                         ' Other node types (for example groups) keep the disabled add-to-spec
                         ' state from the reset.
                         Case Else
-                            Me.NBSNavigatorAddToSpecCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
 
                             Me.RibbonAddToSpecCommand.Enabled = False
 
@@ -228,28 +228,28 @@ Partial Public Class ucNBSNavigator
 
                             If Not objNodeTag.IsPublishedOfficeMaster Then 'not a published Office Master
 
-                                Me.NBSNavigatorAddToSpecCommand.Enabled = False
+                                Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
 
                                 Me.RibbonAddToSpecCommand.Enabled = False
 
-                                Me.NBSNavigatorAddSectionToSpecCommand.Enabled = False
+                                Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Enabled = False
 
                                 Me.RibbonAddSectionToSpecCommand.Enabled = False
 
-                                Me.NBSNavigatorAddToJobWithCommand.Enabled = False
-                                Me.NBSNavigatorAddToJobWithCommand.Visible = False
+                                Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
+                                Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = False
 
                                 Me.RibbonAddToJobWithCommand.Enabled = False
 
                             End If
 
                             If PermissionsManager.SharedManager.CanPerformOfficeMastersActions Then
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = True
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Visible = True
-                                Me.NBSNavigatorRemoveOfficeMasterCommand.Visible = True
-                                Me.NBSNavigatorRemoveOfficeMasterCommand.Enabled = True
-                                Me.NBSNavigatorOpenOfficeMasterCommand.Visible = True
-                                Me.NBSNavigatorOpenOfficeMasterCommand.Enabled = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Enabled = True
+                                Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Enabled = True
 
                                 Me.RibbonDuplicateOfficeMasterCommand.Enabled = True
                                 ' For an item that is already an office master, the ribbon add
@@ -264,25 +264,25 @@ Partial Public Class ucNBSNavigator
 
                             ' Without the service level only Open stays enabled. Add and Remove
                             ' stay visible but disabled, so the menu still lists them greyed out.
-                            Me.NBSNavigatorAddToSpecCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
 
                             Me.RibbonAddToSpecCommand.Enabled = False
 
-                            Me.NBSNavigatorAddSectionToSpecCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Enabled = False
 
                             Me.RibbonAddSectionToSpecCommand.Enabled = False
 
-                            Me.NBSNavigatorAddToJobWithCommand.Enabled = False
-                            Me.NBSNavigatorAddToJobWithCommand.Visible = False
+                            Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = False
 
                             Me.RibbonAddToJobWithCommand.Enabled = False
 
-                            Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = False
-                            Me.NBSNavigatorAddToOfficeMasterCommand.Visible = True
-                            Me.NBSNavigatorRemoveOfficeMasterCommand.Visible = True
-                            Me.NBSNavigatorRemoveOfficeMasterCommand.Enabled = False
-                            Me.NBSNavigatorOpenOfficeMasterCommand.Visible = True
-                            Me.NBSNavigatorOpenOfficeMasterCommand.Enabled = True
+                            Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = True
+                            Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Visible = True
+                            Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Visible = True
+                            Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Enabled = True
 
                             Me.RibbonDuplicateOfficeMasterCommand.Enabled = False
                             Me.RibbonAddToOfficeMasterCommand.Enabled = False
@@ -296,10 +296,10 @@ Partial Public Class ucNBSNavigator
 
                     'We only want to show the global commands contained within the menu
                     'if no nodes are selected.
-                    Me.NBSNavigatorExpandCurrentNodeCommand.Visible = False
-                    Me.NBSNavigatorExpandAllNodesCommand.Visible = False
-                    Me.NBSNavigatorCollapseCurrentNodeCommand.Visible = False
-                    Me.NBSNavigatorCollapseAllNodesCommand.Visible = False
+                    Me.QUAVOVEXNavigatorExpandCurrentNodeCommand.Visible = False
+                    Me.QUAVOVEXNavigatorExpandAllNodesCommand.Visible = False
+                    Me.QUAVOVEXNavigatorCollapseCurrentNodeCommand.Visible = False
+                    Me.QUAVOVEXNavigatorCollapseAllNodesCommand.Visible = False
                     ' Refresh is offered only when the tree has no selection.
                     Me.biRefresh.Enabled = True
                     Me.biRefresh.Visible = True
@@ -312,19 +312,19 @@ Partial Public Class ucNBSNavigator
 
 
             ' In list view expand and collapse are always hidden, whatever is selected.
-            Me.NBSNavigatorExpandCurrentNodeCommand.Visible = False
-            Me.NBSNavigatorExpandAllNodesCommand.Visible = False
-            Me.NBSNavigatorCollapseCurrentNodeCommand.Visible = False
-            Me.NBSNavigatorCollapseAllNodesCommand.Visible = False
+            Me.QUAVOVEXNavigatorExpandCurrentNodeCommand.Visible = False
+            Me.QUAVOVEXNavigatorExpandAllNodesCommand.Visible = False
+            Me.QUAVOVEXNavigatorCollapseCurrentNodeCommand.Visible = False
+            Me.QUAVOVEXNavigatorCollapseAllNodesCommand.Visible = False
 
-            Me.NBSNavigatorAddToSpecCommand.Visible = False
-            Me.NBSNavigatorAddSectionToSpecCommand.Visible = False
-            Me.NBSNavigatorAddToJobWithCommand.Enabled = False
-            Me.NBSNavigatorAddToJobWithCommand.Visible = False
+            Me.QUAVOVEXNavigatorAddToSpecCommand.Visible = False
+            Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Visible = False
+            Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
+            Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = False
 
             If Not _licenceInfo.ReadOnlyMode Then
                 biViewClauseType.Visible = True
-                Dim objNodeTag As NBSNavigatorNodeTag = Nothing
+                Dim objNodeTag As QUAVOVEXNavigatorNodeTag = Nothing
                 Dim lvwItemSystems As ListViewItem
 
                 If lvwSystems IsNot Nothing Then
@@ -332,7 +332,7 @@ Partial Public Class ucNBSNavigator
                     ' Nothing, and every command keeps its reset state.
                     If lvwSystems.SelectedItems IsNot Nothing AndAlso lvwSystems.SelectedItems.Count = 1 Then
                         lvwItemSystems = lvwSystems.SelectedItems(0)
-                        objNodeTag = TryCast(lvwItemSystems.Tag, NBSNavigatorNodeTag)
+                        objNodeTag = TryCast(lvwItemSystems.Tag, QUAVOVEXNavigatorNodeTag)
                     End If
 
                 End If
@@ -341,14 +341,14 @@ Partial Public Class ucNBSNavigator
 
 
                     Select Case objNodeTag.NodeType
-                        Case NBSNavigatorNodeTag.NodeTypes.Clause
+                        Case QUAVOVEXNavigatorNodeTag.NodeTypes.Clause
                             If ServiceLevelUtil.HasServiceLevel(_licenceInfo.TechnicalContent, objNodeTag.ServiceLevel, True) Then
 
                                 ' Here the context command is enabled regardless of permission.
                                 ' The final step at the end of the method disables and hides it
                                 ' when permission is missing.
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = True
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = True
                                 If PermissionsManager.SharedManager.CanPerformOfficeMastersActions Then
                                     Me.RibbonAddToOfficeMasterCommand.Enabled = True
                                 End If
@@ -360,7 +360,7 @@ Partial Public Class ucNBSNavigator
                                     ' List view maps only published office masters through the
                                     ' notation lookup. Unpublished ones use ClauseID directly.
                                     If objNodeTag.IsOfficeMaster AndAlso objNodeTag.IsPublishedOfficeMaster Then
-                                        guidClauseID = _nbsCawsServiceProvider.GetSourceIdForNotation(objNodeTag.ClauseGuidanceID)
+                                        guidClauseID = _quavovexCawsServiceProvider.GetSourceIdForNotation(objNodeTag.ClauseGuidanceID)
                                     Else
                                         guidClauseID = objNodeTag.ClauseID
                                     End If
@@ -368,83 +368,83 @@ Partial Public Class ucNBSNavigator
 
                                     ' There is no Else, so when no parent systems are found the
                                     ' command keeps the disabled state set at the top.
-                                    If _nbsCawsServiceProvider.CheckForParentSystems(guidClauseID) Then
-                                        Me.NBSNavigatorAddToJobWithCommand.Enabled = True
+                                    If _quavovexCawsServiceProvider.CheckForParentSystems(guidClauseID) Then
+                                        Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = True
 
                                         Me.RibbonAddToJobWithCommand.Enabled = True
 
                                     End If
                                 Else
-                                    Me.NBSNavigatorAddToJobWithCommand.Enabled = False
+                                    Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
 
                                     Me.RibbonAddToJobWithCommand.Enabled = False
 
                                 End If
                                 ' The command stays visible whether or not it was enabled.
-                                Me.NBSNavigatorAddToJobWithCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = True
 
                             Else
-                                Me.NBSNavigatorAddToJobWithCommand.Enabled = False
+                                Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
 
                                 Me.RibbonAddToJobWithCommand.Enabled = False
 
-                                Me.NBSNavigatorAddToJobWithCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = True
                             End If
 
-                        Case NBSNavigatorNodeTag.NodeTypes.System
+                        Case QUAVOVEXNavigatorNodeTag.NodeTypes.System
                             If ServiceLevelUtil.HasServiceLevel(_licenceInfo.TechnicalContent, objNodeTag.ServiceLevel, True) Then
-                                Me.NBSNavigatorAddToSpecCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddToSpecCommand.Visible = True
                                 If SpecOpen Then
-                                    Me.NBSNavigatorAddToSpecCommand.Enabled = True
+                                    Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = True
 
                                     Me.RibbonAddToSpecCommand.Enabled = True
 
                                 Else
-                                    Me.NBSNavigatorAddToSpecCommand.Enabled = False
+                                    Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
 
                                     Me.RibbonAddToSpecCommand.Enabled = False
 
                                 End If
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = True
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = True
                                 If PermissionsManager.SharedManager.CanPerformOfficeMastersActions Then
                                     Me.RibbonAddToOfficeMasterCommand.Enabled = True
                                 End If
 
                                 If lvwSystems.SelectedItems.Count > 1 Then
-                                    biNBSNavigatorAddSystem.Text = "Add systems to my job"
+                                    biQUAVOVEXNavigatorAddSystem.Text = "Add systems to my job"
 
                                 Else
-                                    biNBSNavigatorAddSystem.Text = "Add system to my job"
+                                    biQUAVOVEXNavigatorAddSystem.Text = "Add system to my job"
 
                                 End If
 
-                                Me.NBSNavigatorAddToJobWithCommand.Enabled = False
-                                Me.NBSNavigatorAddToJobWithCommand.Visible = False
+                                Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
+                                Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = False
 
                                 Me.RibbonAddToJobWithCommand.Enabled = False
                             End If
 
-                        Case NBSNavigatorNodeTag.NodeTypes.WorkSection
+                        Case QUAVOVEXNavigatorNodeTag.NodeTypes.WorkSection
                             If ServiceLevelUtil.HasServiceLevel(_licenceInfo.TechnicalContent, objNodeTag.ServiceLevel, True) AndAlso objNodeTag.WorkSectionIsEditable Then
-                                Me.NBSNavigatorAddSectionToSpecCommand.Visible = True
+                                Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Visible = True
                                 If SpecOpen Then
-                                    Me.NBSNavigatorAddSectionToSpecCommand.Enabled = True
+                                    Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Enabled = True
 
                                     Me.RibbonAddSectionToSpecCommand.Enabled = True
 
                                 Else
-                                    Me.NBSNavigatorAddSectionToSpecCommand.Enabled = False
+                                    Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Enabled = False
 
                                     Me.RibbonAddSectionToSpecCommand.Enabled = False
 
                                 End If
 
                                 If lvwSystems.SelectedItems.Count > 1 Then
-                                    biNBSNavigatorAddSection.Text = "Add sections to my job"
+                                    biQUAVOVEXNavigatorAddSection.Text = "Add sections to my job"
 
                                 Else
-                                    biNBSNavigatorAddSection.Text = "Add section to my job"
+                                    biQUAVOVEXNavigatorAddSection.Text = "Add section to my job"
 
                                 End If
                             End If
@@ -456,23 +456,23 @@ Partial Public Class ucNBSNavigator
 
                             If Not objNodeTag.IsPublishedOfficeMaster Then 'not a published Office Master
 
-                                Me.NBSNavigatorAddToSpecCommand.Enabled = False
+                                Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
 
                                 Me.RibbonAddToSpecCommand.Enabled = False
 
-                                Me.NBSNavigatorAddSectionToSpecCommand.Enabled = False
+                                Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Enabled = False
 
                                 Me.RibbonAddSectionToSpecCommand.Enabled = False
 
 
                             End If
                             If PermissionsManager.SharedManager.CanPerformOfficeMastersActions Then
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = True
-                                Me.NBSNavigatorAddToOfficeMasterCommand.Visible = True
-                                Me.NBSNavigatorRemoveOfficeMasterCommand.Visible = True
-                                Me.NBSNavigatorRemoveOfficeMasterCommand.Enabled = True
-                                Me.NBSNavigatorOpenOfficeMasterCommand.Visible = True
-                                Me.NBSNavigatorOpenOfficeMasterCommand.Enabled = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = True
+                                Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Enabled = True
+                                Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Visible = True
+                                Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Enabled = True
 
                                 Me.RibbonDuplicateOfficeMasterCommand.Enabled = True
                                 Me.RibbonAddToOfficeMasterCommand.Enabled = False
@@ -482,25 +482,25 @@ Partial Public Class ucNBSNavigator
                             End If
                         Else 'No Service Level
 
-                            Me.NBSNavigatorAddToSpecCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorAddToSpecCommand.Enabled = False
 
                             Me.RibbonAddToSpecCommand.Enabled = False
 
-                            Me.NBSNavigatorAddSectionToSpecCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Enabled = False
 
                             Me.RibbonAddSectionToSpecCommand.Enabled = False
 
-                            Me.NBSNavigatorAddToJobWithCommand.Enabled = False
-                            Me.NBSNavigatorAddToJobWithCommand.Visible = False
+                            Me.QUAVOVEXNavigatorAddToJobWithCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorAddToJobWithCommand.Visible = False
 
                             Me.RibbonAddToJobWithCommand.Enabled = False
 
-                            Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = False
-                            Me.NBSNavigatorAddToOfficeMasterCommand.Visible = True
-                            Me.NBSNavigatorRemoveOfficeMasterCommand.Visible = True
-                            Me.NBSNavigatorRemoveOfficeMasterCommand.Enabled = False
-                            Me.NBSNavigatorOpenOfficeMasterCommand.Visible = True
-                            Me.NBSNavigatorOpenOfficeMasterCommand.Enabled = True
+                            Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = True
+                            Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Visible = True
+                            Me.QUAVOVEXNavigatorRemoveOfficeMasterCommand.Enabled = False
+                            Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Visible = True
+                            Me.QUAVOVEXNavigatorOpenOfficeMasterCommand.Enabled = True
 
                             Me.RibbonDuplicateOfficeMasterCommand.Enabled = False
                             Me.RibbonAddToOfficeMasterCommand.Enabled = False
@@ -517,13 +517,13 @@ Partial Public Class ucNBSNavigator
             ' The flag is recomputed only in list view; tree view keeps the True set at the top.
             ' biViewClauseType is visible whenever the licence is not read-only, so the flag is
             ' False only in read-only mode. In that case a list right-click opens no menu.
-            m_bShowContextMenu = Me.NBSNavigatorExpandCurrentNodeCommand.Visible Or _
-            Me.NBSNavigatorExpandAllNodesCommand.Visible Or _
-            Me.NBSNavigatorCollapseCurrentNodeCommand.Visible Or _
-            Me.NBSNavigatorCollapseAllNodesCommand.Visible Or _
-            Me.NBSNavigatorAddToSpecCommand.Visible Or _
-            Me.NBSNavigatorAddSectionToSpecCommand.Visible Or _
-            Me.NBSNavigatorAddToOfficeMasterCommand.Visible Or _
+            m_bShowContextMenu = Me.QUAVOVEXNavigatorExpandCurrentNodeCommand.Visible Or _
+            Me.QUAVOVEXNavigatorExpandAllNodesCommand.Visible Or _
+            Me.QUAVOVEXNavigatorCollapseCurrentNodeCommand.Visible Or _
+            Me.QUAVOVEXNavigatorCollapseAllNodesCommand.Visible Or _
+            Me.QUAVOVEXNavigatorAddToSpecCommand.Visible Or _
+            Me.QUAVOVEXNavigatorAddSectionToSpecCommand.Visible Or _
+            Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible Or _
             Me.biViewClauseType.Visible
 
         End If
@@ -532,9 +532,9 @@ Partial Public Class ucNBSNavigator
         ' add-to-office-master command ended up enabled but the user lacks office master
         ' permission, it is both disabled and hidden. A command that is already disabled keeps
         ' whatever visibility the branches gave it.
-        If Me.NBSNavigatorAddToOfficeMasterCommand.Enabled Then
-            Me.NBSNavigatorAddToOfficeMasterCommand.Enabled = PermissionsManager.SharedManager.CanPerformOfficeMastersActions
-            Me.NBSNavigatorAddToOfficeMasterCommand.Visible = Me.NBSNavigatorAddToOfficeMasterCommand.Enabled
+        If Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled Then
+            Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled = PermissionsManager.SharedManager.CanPerformOfficeMastersActions
+            Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Visible = Me.QUAVOVEXNavigatorAddToOfficeMasterCommand.Enabled
         End If
 
     End Sub
@@ -548,7 +548,7 @@ Partial Public Class ucNBSNavigator
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub tvNBS_ItemDrag(ByVal sender As System.Object, ByVal e As DevComponents.AdvTree.AdvTreeMultiNodeCancelEventArgs) Handles tvNBS.BeforeNodeDragStart
+    Private Sub tvQUAVOVEX_ItemDrag(ByVal sender As System.Object, ByVal e As DevComponents.AdvTree.AdvTreeMultiNodeCancelEventArgs) Handles tvQUAVOVEX.BeforeNodeDragStart
         ' In CAWS browser mode the handler returns without setting e.Cancel.
         If _browserMode = enumMode.CAWSBrowser Then
             Return
@@ -556,12 +556,12 @@ Partial Public Class ucNBSNavigator
 
         If e.Nodes.Length = 1 Then
 
-            Dim objSelectedNodeTag As NBSNavigatorNodeTag = TryCast(e.Node.Tag, NBSNavigatorNodeTag)
+            Dim objSelectedNodeTag As QUAVOVEXNavigatorNodeTag = TryCast(e.Node.Tag, QUAVOVEXNavigatorNodeTag)
             If HasServiceLevelToAddNode(objSelectedNodeTag) Then
 
                 If objSelectedNodeTag IsNot Nothing Then
 
-                    If objSelectedNodeTag.NodeType = NBSNavigatorNodeTag.NodeTypes.System Then
+                    If objSelectedNodeTag.NodeType = QUAVOVEXNavigatorNodeTag.NodeTypes.System Then
 
                         ' Systems in group "00" are never draggable.
                         If objSelectedNodeTag.Group = "00" Then
@@ -569,7 +569,7 @@ Partial Public Class ucNBSNavigator
                             ' Control.DoDragDrop blocks until the drag ends. Starting it with
                             ' DragDropEffects.None means no drop target can accept the data.
                             ' Setting e.Cancel also stops the tree's own node drag.
-                            tvNBS.DoDragDrop(objSelectedNodeTag, DragDropEffects.None)
+                            tvQUAVOVEX.DoDragDrop(objSelectedNodeTag, DragDropEffects.None)
                             e.Cancel = True
 
                         Else
@@ -578,14 +578,14 @@ Partial Public Class ucNBSNavigator
                             If objSelectedNodeTag.IsOfficeMaster Then
                                 If objSelectedNodeTag.IsPublishedOfficeMaster Then
 
-                                    tvNBS.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
+                                    tvQUAVOVEX.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
                                 Else
 
                                     e.Cancel = True
                                 End If
 
                             Else
-                                tvNBS.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
+                                tvQUAVOVEX.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
                             End If
 
 
@@ -593,19 +593,19 @@ Partial Public Class ucNBSNavigator
 
                     Else
 
-                        If objSelectedNodeTag.NodeType = NBSNavigatorNodeTag.NodeTypes.WorkSection AndAlso objSelectedNodeTag.ClassificationItemType <> 0 Then
+                        If objSelectedNodeTag.NodeType = QUAVOVEXNavigatorNodeTag.NodeTypes.WorkSection AndAlso objSelectedNodeTag.ClassificationItemType <> 0 Then
                             'This creates clauses from user sections only which are in editing state.
-                            tvNBS.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
+                            tvQUAVOVEX.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
 
-                        ElseIf objSelectedNodeTag.NodeType = NBSNavigatorNodeTag.NodeTypes.Clause Then
+                        ElseIf objSelectedNodeTag.NodeType = QUAVOVEXNavigatorNodeTag.NodeTypes.Clause Then
 
                             'check if this has parents
-                            If CType(e.Node.Parent.Tag, NBSNavigatorNodeTag).NodeType = NBSNavigatorNodeTag.NodeTypes.WorkSection Then
+                            If CType(e.Node.Parent.Tag, QUAVOVEXNavigatorNodeTag).NodeType = QUAVOVEXNavigatorNodeTag.NodeTypes.WorkSection Then
                                 ' After this drag ends, execution continues into the
                                 ' parent-systems check below for the clause itself.
-                                Dim objWorkSectionNodeTag As NBSNavigatorNodeTag = CType(e.Node.Parent.Tag, NBSNavigatorNodeTag)
+                                Dim objWorkSectionNodeTag As QUAVOVEXNavigatorNodeTag = CType(e.Node.Parent.Tag, QUAVOVEXNavigatorNodeTag)
                                 If objWorkSectionNodeTag.ClassificationItemType <> 0 Then
-                                    tvNBS.DoDragDrop(objWorkSectionNodeTag, DragDropEffects.Copy)
+                                    tvQUAVOVEX.DoDragDrop(objWorkSectionNodeTag, DragDropEffects.Copy)
                                 End If
 
                             End If
@@ -626,11 +626,11 @@ Partial Public Class ucNBSNavigator
 
                                     If objSelectedNodeTag.IsPublishedOfficeMaster Then
 
-                                        tvNBS.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
+                                        tvQUAVOVEX.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
                                     End If
                                 Else
 
-                                    tvNBS.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
+                                    tvQUAVOVEX.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
                                 End If
 
                             End If
@@ -638,7 +638,7 @@ Partial Public Class ucNBSNavigator
 
                             ' Other node types (groups, and sections with ClassificationItemType
                             ' 0) are rejected.
-                            tvNBS.DoDragDrop(objSelectedNodeTag, DragDropEffects.None)
+                            tvQUAVOVEX.DoDragDrop(objSelectedNodeTag, DragDropEffects.None)
                             e.Cancel = True
                         End If
 
@@ -659,19 +659,19 @@ Partial Public Class ucNBSNavigator
             ' Only System nodes are kept from a multi-selection, and office master status is not
             ' checked here. For example, dragging two systems and one clause sends an array of two
             ' tags. Dragging only clauses gives an empty array, which is cancelled below.
-            Dim objSelectedNodeTags() As NBSNavigatorNodeTag
+            Dim objSelectedNodeTags() As QUAVOVEXNavigatorNodeTag
             objSelectedNodeTags = (From n As Node In e.Nodes
-                                  Where TypeOf (n.Tag) Is NBSNavigatorNodeTag AndAlso
-                                  DirectCast(n.Tag, NBSNavigatorNodeTag).NodeType = NBSNavigatorNodeTag.NodeTypes.System
-                                  Select DirectCast(n.Tag, NBSNavigatorNodeTag)).ToArray()
+                                  Where TypeOf (n.Tag) Is QUAVOVEXNavigatorNodeTag AndAlso
+                                  DirectCast(n.Tag, QUAVOVEXNavigatorNodeTag).NodeType = QUAVOVEXNavigatorNodeTag.NodeTypes.System
+                                  Select DirectCast(n.Tag, QUAVOVEXNavigatorNodeTag)).ToArray()
 
             ' The service level check runs on the filtered array. An empty array passes it and is
             ' caught by the length check.
             If HasServiceLevelToAddNode(objSelectedNodeTags) Then
                 If objSelectedNodeTags.Length > 0 Then
-                    ' The payload is an NBSNavigatorNodeTag array, one of the two types
-                    ' tvNBS_DragEnter looks for.
-                    tvNBS.DoDragDrop(objSelectedNodeTags, DragDropEffects.Copy)
+                    ' The payload is an QUAVOVEXNavigatorNodeTag array, one of the two types
+                    ' tvQUAVOVEX_DragEnter looks for.
+                    tvQUAVOVEX.DoDragDrop(objSelectedNodeTags, DragDropEffects.Copy)
                 Else
                     e.Cancel = True
                 End If
@@ -693,7 +693,7 @@ Partial Public Class ucNBSNavigator
     ''' <summary>
     ''' Without licence information nothing may be added.
     ''' </summary>
-    Private Function HasServiceLevelToAddNode(objItemTag As NBSNavigatorNodeTag) As Boolean
+    Private Function HasServiceLevelToAddNode(objItemTag As QUAVOVEXNavigatorNodeTag) As Boolean
         If _licenceInfo IsNot Nothing Then
             Return NorleZo.ServiceLevelUtil.HasServiceLevel(_licenceInfo.TechnicalContent, objItemTag.ServiceLevel, True)
         Else
@@ -705,9 +705,9 @@ Partial Public Class ucNBSNavigator
     ''' This is all or nothing: one tag without the service level blocks the whole set. An empty
     ''' array returns True.
     ''' </summary>
-    Private Function HasServiceLevelToAddNode(objItemTags As NBSNavigatorNodeTag()) As Boolean
+    Private Function HasServiceLevelToAddNode(objItemTags As QUAVOVEXNavigatorNodeTag()) As Boolean
         Dim hasServicelevelToAdd As Boolean = True
-        For Each objItemTag As NBSNavigatorNodeTag In objItemTags
+        For Each objItemTag As QUAVOVEXNavigatorNodeTag In objItemTags
             If Not HasServiceLevelToAddNode(objItemTag) Then
                 hasServicelevelToAdd = False
                 Exit For
@@ -720,23 +720,23 @@ Partial Public Class ucNBSNavigator
     ''' When the navigator's own payload enters the tree, the tree's drag-drop is switched off so
     ''' the items cannot be dropped back onto it. DragLeave switches it on again.
     ''' </summary>
-    Private Sub tvNBS_DragEnter(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles tvNBS.DragEnter
+    Private Sub tvQUAVOVEX_DragEnter(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles tvQUAVOVEX.DragEnter
         If e.Data IsNot Nothing Then
-            If e.Data.GetDataPresent(GetType(NBSNavigatorNodeTag)) OrElse e.Data.GetDataPresent(GetType(NBSNavigatorNodeTag())) Then
-                tvNBS.DragDropEnabled = False
+            If e.Data.GetDataPresent(GetType(QUAVOVEXNavigatorNodeTag)) OrElse e.Data.GetDataPresent(GetType(QUAVOVEXNavigatorNodeTag())) Then
+                tvQUAVOVEX.DragDropEnabled = False
             End If
         End If
 
     End Sub
 
-    Private Sub tvNBS_DragLeave(sender As Object, e As EventArgs) Handles tvNBS.DragLeave
-        tvNBS.DragDropEnabled = True
+    Private Sub tvQUAVOVEX_DragLeave(sender As Object, e As EventArgs) Handles tvQUAVOVEX.DragLeave
+        tvQUAVOVEX.DragDropEnabled = True
     End Sub
 
 
-    Private Sub tvNBS_NodeDragFeedback(ByVal sender As System.Object, _
+    Private Sub tvQUAVOVEX_NodeDragFeedback(ByVal sender As System.Object, _
                                     ByVal e As DevComponents.AdvTree.TreeDragFeedbackEventArgs) _
-    Handles tvNBS.NodeDragFeedback
+    Handles tvQUAVOVEX.NodeDragFeedback
         ' No node may be dropped onto another node, so dragging never reorders the tree.
         e.AllowDrop = False
 
@@ -744,12 +744,12 @@ Partial Public Class ucNBSNavigator
 
 #End Region
 
-#Region "NBS Navigator Double Click Node to open OM"
+#Region "QUAVOVEX Navigator Double Click Node to open OM"
 
-    Private Sub tvNBS_DoubleClick(sender As Object, e As EventArgs) Handles tvNBS.DoubleClick
+    Private Sub tvQUAVOVEX_DoubleClick(sender As Object, e As EventArgs) Handles tvQUAVOVEX.DoubleClick
 
-        If tvNBS.SelectedNode IsNot Nothing Then
-            Dim objSelectedNode As Node = tvNBS.SelectedNode
+        If tvQUAVOVEX.SelectedNode IsNot Nothing Then
+            Dim objSelectedNode As Node = tvQUAVOVEX.SelectedNode
 
             ' Office master nodes are recognised by "OM" in the image key, not by their tag. The
             ' tag is passed to the event as it stands.
@@ -763,22 +763,22 @@ Partial Public Class ucNBSNavigator
 
     End Sub
 
-    Private Sub tvNBS_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles tvNBS.MouseUp
+    Private Sub tvQUAVOVEX_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles tvQUAVOVEX.MouseUp
 
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
             ' A right-click on empty space clears the selection, so the menu shows only the global
             ' commands such as Refresh. A right-click does not select the node under the cursor;
             ' the existing selection is used.
-            If tvNBS.GetNodeAt(e.Location) Is Nothing Then
+            If tvQUAVOVEX.GetNodeAt(e.Location) Is Nothing Then
                 'If selection node is nothing then clear selected nodes collection.
-                tvNBS.SelectedNodes.Clear()
-                tvNBS.SelectedNode = Nothing
+                tvQUAVOVEX.SelectedNodes.Clear()
+                tvQUAVOVEX.SelectedNode = Nothing
             End If
 
             ' Availability must be refreshed before the popup so the menu matches the current
             ' selection. In tree view the menu always opens, without checking m_bShowContextMenu.
             UpdateCommandAvilability()
-            biNBSNavigatorRightClickMenu.Popup(Cursor.Position)
+            biQUAVOVEXNavigatorRightClickMenu.Popup(Cursor.Position)
 
         End If
 
@@ -802,12 +802,12 @@ Partial Public Class ucNBSNavigator
 
         ' This handler does not refresh availability itself. It relies on the flag from the last
         ' UpdateCommandAvilability call.
-        If _currentNavigationMode = NBSNavigatorModes.ListView _
-        AndAlso _browserMode = enumMode.LibraryBrowser _
+        If _currentNavigationMode = QUAVOVEXNavigatorModes.ListView _
+        AndAlso _browserMode = enumMode.Normal _
         AndAlso m_bShowContextMenu AndAlso _
         e.Button = Windows.Forms.MouseButtons.Right Then
 
-            biNBSNavigatorRightClickMenu.Popup(Cursor.Position)
+            biQUAVOVEXNavigatorRightClickMenu.Popup(Cursor.Position)
 
         End If
 
@@ -818,7 +818,7 @@ Partial Public Class ucNBSNavigator
     ''' Each load creates its own client with its own completion handler. The call is asynchronous,
     ''' so this method returns before any groups arrive.
     ''' </summary>
-    Private Sub LoadNBSGroupList(bIncludeRootNBSNode As Boolean)
+    Private Sub LoadQUAVOVEXGroupList(bIncludeRootQUAVOVEXNode As Boolean)
 
         lblLoading.Visible = True
 
@@ -826,9 +826,9 @@ Partial Public Class ucNBSNavigator
         AddHandler onSvc.GetGroupsCompleted, AddressOf Service_GetGroupsCompleted
 
         ' The tree is cleared before the request, so it stays empty while the call is in flight.
-        tvNBS.Nodes.Clear()
-        tvNBS.Cursor = Cursors.AppStarting
-        onSvc.GetGroupsAsync(bIncludeRootNBSNode)
+        tvQUAVOVEX.Nodes.Clear()
+        tvQUAVOVEX.Cursor = Cursors.AppStarting
+        onSvc.GetGroupsAsync(bIncludeRootQUAVOVEXNode)
 
     End Sub
 

@@ -5,7 +5,6 @@ Imports LorneRen
 Imports DevComponents.AdvTree
 Imports System.IO
 
-<ComVisible(True)> _
 <PermissionSet(SecurityAction.Demand, Name:="FullTrust")> _
 Partial Public Class ucProjectNavigator
     Inherits System.Windows.Forms.UserControl

@@ -325,7 +325,7 @@ Partial Public Class ucProjectNavigator
 #End Region
 
 #Region "List View"
-    Public ReadOnly Property ListViewControl() As ListView
+    Public ReadOnly Property ListViewControl() As ListView Implements ElteNex.UI.IEditorToolbar.ListViewControl
         Get
             Return lvwSystems
         End Get
@@ -359,7 +359,7 @@ Partial Public Class ucProjectNavigator
         End Get
     End Property
 
-    Public ReadOnly Property ListViewCheckedSystems() As DorvaBex.SystemEntity()
+    Public ReadOnly Property ListViewCheckedSystems() As DorvaBex.SystemEntity() Implements ElteNex.UI.IEditorToolbar.ListViewCheckedSystems
         Get
             Dim objSystemEntitys As New List(Of SystemEntity)
 
@@ -416,7 +416,7 @@ Partial Public Class ucProjectNavigator
 
         ' Only checkout entries whose action type is LocalExists are used here, so other entries
         ' never show as checked out in this view.
-        Dim checkedOutItems As List(Of ICheckoutItem) = m_objUserSpecification.MultiplayerManager.GetItems().Where(Function(x) x.ActionType = CheckoutItemTypes.LocalExists).ToList
+        Dim checkedOutItems As List(Of ICheckoutItem) = m_objUserSpecification.MultiplayerManager.GetItems().Where(Function(x) x.ActionType = CheckoutAction.CheckedOut).ToList
 
         Dim workSectionItems() As ListViewItem = _
             Me.AddWorksectionsToListView(checkedOutItems)

@@ -5,14 +5,12 @@ Imports ElteNex
 Imports ElteNex.Enums.modEnum
 Imports System.Security.Permissions
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 <PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
-<ComVisibleAttribute(True)>
 Partial Public Class ucProjectNavigator
     Inherits System.Windows.Forms.UserControl
     Implements UI.IEditorToolbar
 
-    Private Sub lvwSystems_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs)
+    Private Sub lvwSystems_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles lvwSystems.AfterLabelEdit
         Dim boolAllowEdit As Boolean = True
 
         If e.Item > -1 Then
@@ -42,7 +40,7 @@ Partial Public Class ucProjectNavigator
         ListViewUpdateCommandAvilability()
     End Sub
 
-    Private Sub lvwSystems_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub lvwSystems_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvwSystems.ColumnClick, lvSearchResults.ColumnClick
         Dim newSortOrder As SortOrder
 
         ' Clicking the stored sort column again flips Ascending to Descending, or back again. A
@@ -64,11 +62,11 @@ Partial Public Class ucProjectNavigator
         End If
     End Sub
 
-    Private Sub lvwSystems_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub lvwSystems_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lvwSystems.DragDrop, lvSearchResults.DragDrop
         HandleDragDrop(sender, e)
     End Sub
 
-    Private Sub lvwSystems_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub lvwSystems_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lvwSystems.DragOver, lvSearchResults.DragOver
         HandleDragOver(sender, e)
     End Sub
 
@@ -76,7 +74,7 @@ Partial Public Class ucProjectNavigator
         Help.HelpManager.ShowSupportWebsite(page)
     End Sub
 
-    Private Sub lvwSystems_ItemActivate(sender As Object, e As EventArgs)
+    Private Sub lvwSystems_ItemActivate(sender As Object, e As EventArgs) Handles lvwSystems.ItemActivate, lvSearchResults.ItemActivate
         OpenSystemOrClause()
     End Sub
 
@@ -117,7 +115,7 @@ Partial Public Class ucProjectNavigator
         End If
     End Sub
 
-    Private Sub lvwSystems_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lvwSystems_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvwSystems.MouseUp, lvSearchResults.MouseUp
         ' No context menu is shown in ListViewOnly mode or before a specification is loaded.
         ' Availability is refreshed first so the menu matches the current selection.
         If _currentMode <> ProjectNavigatorModes.ListViewOnly Then
@@ -131,7 +129,11 @@ Partial Public Class ucProjectNavigator
         End If
     End Sub
 
-    Private Sub lvwSystems_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lvSearchResults_ItemSelectionChanged(ByVal sender As Object, ByVal e As ListViewItemSelectionChangedEventArgs) Handles lvSearchResults.ItemSelectionChanged
+        ListViewUpdateCommandAvilability()
+    End Sub
+
+    Private Sub lvwSystems_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwSystems.SelectedIndexChanged
         Dim tItemInfo As LocalNodeTag = Nothing
 
         ' Commands are refreshed on every selection change, including when the selection becomes

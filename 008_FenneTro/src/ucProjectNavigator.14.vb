@@ -14,7 +14,6 @@ Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 
 
-<ComVisible(True)>
 <PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Public Class ucProjectNavigator
     Implements IEditorToolbar

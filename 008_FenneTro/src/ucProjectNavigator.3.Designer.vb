@@ -1,6 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-<System.CodeDom.Compiler.GeneratedCode("WinForms Designer", "")> _
-<System.Runtime.InteropServices.ComVisible(True)> _
 <System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
 Partial Class ucProjectNavigator
     Inherits System.Windows.Forms.UserControl

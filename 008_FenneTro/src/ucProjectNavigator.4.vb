@@ -12,24 +12,23 @@ Imports System.Drawing
 Imports System.Threading.Tasks
 Imports System.Threading
 
-<System.Runtime.InteropServices.ComVisible(True)>
 <System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Public Class ucProjectNavigator
     Inherits System.Windows.Forms.UserControl
     Implements IEditorToolbar
 
-    Public Event RemoveClassificationItem(ByVal sender As Object, ByVal e As EventArgs)
-    Public Event ScrollEditorToClause(ByVal objSender As Object, ByVal e As String)
-    Public Event CreateScheduleFromEntity(ByVal objSender As Object, ByVal e As CreateScheduleEventArgs)
-    Public Event RemoveEntityFromSchedule(ByVal objSender As Object, ByVal e As IDatabaseEntity)
-    Public Event AddNewSystem(sender As Object, e As IEntity)
-    Public Event RefreshNavigator(ByVal sender As Object, ByVal e As EventArgs)
-    Public Event AddEntityToOfficeMaster(ByVal objSender As Object, ByVal e As IDatabaseEntity)
-    Public Event ClauseDropped(objSender As Object, clause As Entity)
-    Public Event ScrollEditorToPrelim(ByVal objSender As Object, ByVal e As PrelimEventArgs)
+    Public Event RemoveClassificationItem(ByVal objClassificationItem As ClassificationItem)
+    Public Event ScrollEditorToClause(ByVal objParentSystem As SystemEntity, ByVal objEntity As Entity)
+    Public Event CreateScheduleFromEntity(ByVal objEntity As Entity)
+    Public Event RemoveEntityFromSchedule(ByVal objEntity As Entity, ByVal objSchedule As Schedule)
+    Public Event AddNewSystem(ByVal objWorkSection As ClassificationItem)
+    Public Event RefreshNavigator()
+    Public Event AddEntityToOfficeMaster(ByRef objSpecification As Specification, ByVal objEntityId As Guid, ByVal parentSystemId As Guid)
+    Public Event ClauseDropped()
+    Public Event ScrollEditorToPrelim(ByVal classificationItemId As Guid, ByVal objEntity As Entity)
     Public Event CheckedItemsChanged(ByVal sender As Object, ByVal e As ItemCheckedEventArgs)
 
-    Public Sub CheckedItemChanged(ByVal sender As Object, ByVal e As ItemCheckedEventArgs)
+    Public Sub CheckedItemChanged(ByVal sender As Object, ByVal e As ItemCheckedEventArgs) Handles lvwSystems.ItemChecked
         RaiseEvent CheckedItemsChanged(sender, e)
     End Sub
 
@@ -69,7 +68,7 @@ Partial Public Class ucProjectNavigator
         End If
     End Sub
 
-    Public Sub CancelSearch(sender As Object, args As EventArgs)
+    Public Sub CancelSearch(sender As Object, args As EventArgs) Handles txtSearch.ButtonCustom2Click
         SwitchNavigationMode(ProjectNavigatorModes.ListView)
     End Sub
 
@@ -86,7 +85,7 @@ Partial Public Class ucProjectNavigator
         UpdateNavigatorMode(mode)
     End Sub
 
-    Public Async Sub SearchJob_Click(sender As Object, args As EventArgs)
+    Public Async Sub SearchJob_Click(sender As Object, args As EventArgs) Handles txtSearch.ButtonCustomClick
         Await ExecuteSearch()
     End Sub
 
@@ -101,7 +100,8 @@ Partial Public Class ucProjectNavigator
         End If
     End Sub
 
-    Public Async Sub SearchJob_Enter(sender As Object, args As PreviewKeyDownEventArgs)
+    Public Async Sub SearchJob_Enter(sender As Object, args As PreviewKeyDownEventArgs) Handles txtSearch.PreviewKeyDown
+        If args.KeyCode <> Keys.Enter Then Return
         Await PopulateSearchView(Await Search)
     End Sub
 
@@ -113,7 +113,7 @@ Partial Public Class ucProjectNavigator
         End If
 
         UpdateListViewWithSearchResults(clauses)
-        UpdateNavigatorMode(ProjectNavigatorModes.Search)
+        UpdateNavigatorMode(ProjectNavigatorModes.SearchResults)
     End Function
 
     Private Sub UpdateListViewWithSearchResults(matchingClauses As List(Of Entity))
@@ -214,7 +214,7 @@ Partial Public Class ucProjectNavigator
         ' Headings are never listed, and addenda only with an addendum licence. Excluded
         ' clauses are dropped only when filterExcluded is True, so search results still show
         ' them.
-        Return clauses.Where(Function(clause) (filterExcluded = False OrElse clause.ApplicationState <> clause.enumApplicationState.EXCLUDED) AndAlso clause.IsHeading = False _
+        Return clauses.Where(Function(clause) (filterExcluded = False OrElse clause.Status <> Entity.EntityStatus.Excluded) AndAlso clause.IsHeading = False _
                                 AndAlso (Not clause.IsAddendum OrElse EntitlementValidation.HasAddendumLicence(m_objLicenceInfo))) _
                                 .Select(Function(clause) CreateClauseListViewItem(isValidateSurpressed, entCheckouts, clause)) _
                                 .ToList()

@@ -1,6 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-<System.CodeDom.Compiler.GeneratedCodeAttribute("WinForms Designer", "")> _
-<System.Runtime.InteropServices.ComVisibleAttribute(True)> _
 <System.Security.Permissions.PermissionSetAttribute(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
 Partial Class ucProjectNavigator
 

@@ -13,10 +13,10 @@ Partial Public Class ucProjectNavigator
 #Region "Commands - declarations and procedures"
 
     ' declare commands
-    Private WithEvents RibbonDeleteSystemCommand As DevComponents.DotNetBar.Command
-    Private WithEvents RibbonDeleteClauseCommand As DevComponents.DotNetBar.Command
-    Private WithEvents RibbonDeleteKeywordCommand As DevComponents.DotNetBar.Command
-    Private WithEvents RibbonDeleteGroupCommand As DevComponents.DotNetBar.Command
+    Public WithEvents RibbonDeleteSystemCommand As DevComponents.DotNetBar.Command
+    Public WithEvents RibbonDeleteClauseCommand As DevComponents.DotNetBar.Command
+    Public WithEvents RibbonDeleteKeywordCommand As DevComponents.DotNetBar.Command
+    Public WithEvents RibbonDeleteGroupCommand As DevComponents.DotNetBar.Command
 
     Private WithEvents ProjectRefreshCommand As DevComponents.DotNetBar.Command
     Private WithEvents ProjectViewAsCommand As DevComponents.DotNetBar.Command
@@ -38,22 +38,22 @@ Partial Public Class ucProjectNavigator
     Private WithEvents ProjectEditWorkSectionCommand As DevComponents.DotNetBar.Command
     Private WithEvents ProjectVisualiseSystemCommand As DevComponents.DotNetBar.Command
 
-    Private WithEvents ProjectViewModeTreeViewCommand As DevComponents.DotNetBar.Command
-    Private WithEvents ProjectViewModeListViewCommand As DevComponents.DotNetBar.Command
-    Private WithEvents ProjectViewRevisionHistoryRibbonCommand As DevComponents.DotNetBar.Command
+    Public WithEvents ProjectViewModeTreeViewCommand As DevComponents.DotNetBar.Command
+    Public WithEvents ProjectViewModeListViewCommand As DevComponents.DotNetBar.Command
+    Public WithEvents ProjectViewRevisionHistoryRibbonCommand As DevComponents.DotNetBar.Command
 
     Private WithEvents ProjectNewSystemCommand As DevComponents.DotNetBar.Command
     Private WithEvents ProjectRemoveFromScheduleCommand As DevComponents.DotNetBar.Command
     Private WithEvents ProjectCreateNewScheduleCommand As DevComponents.DotNetBar.Command
     Private WithEvents ProjectViewSystemCommand As DevComponents.DotNetBar.Command
     Private WithEvents ProjectViewWorksectionCommand As DevComponents.DotNetBar.Command
-    Private WithEvents RibbonVisualiseSystemCommand As DevComponents.DotNetBar.Command
+    Public WithEvents RibbonVisualiseSystemCommand As DevComponents.DotNetBar.Command
 
-    Private WithEvents RibbonNewSystemCommand As DevComponents.DotNetBar.Command
-    Private WithEvents RibbonDuplicateSystemCommand As DevComponents.DotNetBar.Command
+    Public WithEvents RibbonNewSystemCommand As DevComponents.DotNetBar.Command
+    Public WithEvents RibbonDuplicateSystemCommand As DevComponents.DotNetBar.Command
     Private WithEvents RibbonDuplicateSystemNTimesCommand As DevComponents.DotNetBar.Command
-    Private WithEvents RibbonScheduleClauseCommand As DevComponents.DotNetBar.Command
-    Private WithEvents RibbonUnScheduleClauseCommand As DevComponents.DotNetBar.Command
+    Public WithEvents RibbonScheduleClauseCommand As DevComponents.DotNetBar.Command
+    Public WithEvents RibbonUnScheduleClauseCommand As DevComponents.DotNetBar.Command
 
 
     ''' <summary>

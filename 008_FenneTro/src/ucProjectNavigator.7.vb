@@ -309,7 +309,7 @@ Partial Public Class ucProjectNavigator
         End If
     End Sub
 
-    Private Sub tvSpec_AfterCellEdit(ByVal sender As Object, ByVal e As DevComponents.AdvTree.CellEditEventArgs)
+    Private Sub tvSpec_AfterCellEdit(ByVal sender As Object, ByVal e As DevComponents.AdvTree.CellEditEventArgs) Handles tvSpec.AfterCellEdit
 
         ' The edit is rejected by default. It only goes through for a Clause or System node whose
         ' text really changed.
@@ -350,7 +350,7 @@ Partial Public Class ucProjectNavigator
         TreeViewUpdateCommandAvilability()
     End Sub
 
-    Private Sub tvSpec_AfterSelect(sender As Object, e As AdvTreeNodeEventArgs)
+    Private Sub tvSpec_AfterSelect(sender As Object, e As AdvTreeNodeEventArgs) Handles tvSpec.AfterNodeSelect
 
         Dim nodeTag As LocalNodeTag = Nothing
 
@@ -391,16 +391,16 @@ Partial Public Class ucProjectNavigator
 
     End Sub
 
-    Private Sub tvSpec_DragOver(ByVal sender As Object, ByVal e As DragEventArgs)
+    Private Sub tvSpec_DragOver(ByVal sender As Object, ByVal e As DragEventArgs) Handles tvSpec.DragOver
         HandleDragOver(sender, e)
     End Sub
 
-    Private Sub tvSpec_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs)
+    Private Sub tvSpec_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles tvSpec.DragDrop
         HandleDragDrop(sender, e)
     End Sub
 
 
-    Private Sub tvSpec_BeforeExpand(ByVal sender As Object, ByVal e As DevComponents.AdvTree.AdvTreeNodeEventArgs)
+    Private Sub tvSpec_BeforeExpand(ByVal sender As Object, ByVal e As DevComponents.AdvTree.AdvTreeNodeEventArgs) Handles tvSpec.BeforeExpand
 
         'Within the base architecture the tree will be populated with all nodes
         'When migrating to the scalable architecture we need to load the nodes on demand so when expansion occurs
@@ -416,7 +416,7 @@ Partial Public Class ucProjectNavigator
 
     End Sub
 
-    Private Sub tvSpec_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub tvSpec_DoubleClick(sender As Object, e As EventArgs) Handles tvSpec.DoubleClick
         Dim selectedNode As Node = tvSpec.SelectedNode
         If selectedNode IsNot Nothing Then
             Dim nodeTag As LocalNodeTag = TryCast(selectedNode.Tag, LocalNodeTag)
@@ -470,7 +470,7 @@ Partial Public Class ucProjectNavigator
         End If
     End Sub
 
-    Private Sub tvSpec_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub tvSpec_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles tvSpec.MouseUp
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
             If Me.m_objUserSpecification Is Nothing Then Exit Sub
             ' Right-clicking empty space clears the selection, so the popup menu offers only the
@@ -485,7 +485,7 @@ Partial Public Class ucProjectNavigator
         End If
     End Sub
 
-    Private Sub tvSpec_MouseMove(sender As Object, e As MouseEventArgs)
+    Private Sub tvSpec_MouseMove(sender As Object, e As MouseEventArgs) Handles tvSpec.MouseMove
         Dim nd As Node = tvSpec.GetNodeAt(e.X, e.Y)
 
         If Not nd Is Nothing AndAlso Not nd.Tag Is Nothing Then

@@ -514,7 +514,7 @@ Partial Public Class ucQUAVOVEXNavigator
 
         ' Clearing the sorter keeps items in the order they were inserted.
         lvwSystems.ListViewItemSorter = Nothing   ' disable listView ColumnClick function sorting 
-        lvwSystems.Sorting = SortOrder.None
+        lvwSystems.Sorting = System.Windows.Forms.SortOrder.None
         lvwSystems.EndUpdate()
 
         SetColumnIcon()

@@ -21,10 +21,10 @@ Partial Public Class ucQUAVOVEXNavigator
                 ' other than "OM" gets the resources icon. The text is cleared afterwards so only
                 ' the icon shows in that column.
                 If obj.SubItems(6).Text.Equals("OM") Then
-                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, 6, lvwSystems.SmallImageList.Images.IndexOfKey("OM"))
+                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, 6, lvwSystems.SmallImageList.Images.IndexOfKey("OM"), True)
                     obj.SubItems(6).Text = ""
                 Else
-                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, 6, lvwSystems.SmallImageList.Images.IndexOfKey("quavovex-resources"))
+                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, 6, lvwSystems.SmallImageList.Images.IndexOfKey("quavovex-resources"), True)
                     obj.SubItems(6).Text = ""
                 End If
             End If

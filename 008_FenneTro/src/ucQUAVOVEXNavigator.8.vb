@@ -481,7 +481,7 @@ Partial Public Class ucQUAVOVEXNavigator
             If tvQUAVOVEX.Visible Then
                 ' The view filter applies only in Tree mode, but office masters are refreshed
                 ' whenever the tree is visible.
-                If _browserMode = ucQUAVOVEXNavigator.enumMode.Tree Then
+                If _browserMode = ucQUAVOVEXNavigator.enumMode.Normal Then
 
                     ' The view filter runs first so that the office-master pass below can re-show
                     ' sections the filter hid.

@@ -43,6 +43,16 @@ Partial Public Class ClassificationItem
         PrelimContractSpecific = 1
         PrelimContractCommon = 2
         WorkSection = 3
+        ' Other parts' names for the stored types (issue 6).
+        QUAVOVEX = Normal : Classification = Normal
+        ContractSpecific = PrelimContractSpecific : ChangeSummary = PrelimContractSpecific
+        CLAUSE_SECTION = PrelimContractSpecific : PRELIM_SECTION = PrelimContractSpecific
+        ContractCommon = PrelimContractCommon : Standard = PrelimContractCommon : CLAUSE_CLASSIFICATION = PrelimContractCommon
+        ' Kinds the callers test for that no stored type names; numbered on from 10.
+        LinkableWS = 10 : WSLinkableWS = 11 : NonLinkableWS = 12 : ContractNotLinked = 13 : ArchitectsSpecs = 14
+        ExistingProject = 15 : ClassificationItemTypeSection = 16 : Schedule = 17 : ProjectManagementScope = 18
+        ClauseSubGroup = 19 : ClassificationItemGroup = 20 : Preliminaries = 21 : LeadIn = 22 : UserDefined = 23
+        SpecialItems = 24
     End Enum
 
     ''' <summary>
@@ -56,6 +66,9 @@ Partial Public Class ClassificationItem
         Clause = 3
         NoClauseNumber = 4
         ClauseDisplayForPrelims = 5
+        ' Other parts' names for these levels (issue 6).
+        GroupingLevel = Group : Work = SubGroup : Workresult = Worksection : FullWorkSection = NoClauseNumber
+        LVL3 = Worksection : LevelThree = Worksection : LVL5 = NoClauseNumber
     End Enum
 
     Public Sub New()

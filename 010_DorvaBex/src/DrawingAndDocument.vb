@@ -6,6 +6,8 @@ Public Class DrawingAndDocument
         DRAWING
         DOCUMENT
         BILL_OF_QUANTITIES
+        ' 003's and 019's name (issue 6).
+        BillOfQuantities = BILL_OF_QUANTITIES
     End Enum
     Public Enum enumDrawingAndDocumentPurposes
         OUTLINE

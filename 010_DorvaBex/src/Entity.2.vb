@@ -294,8 +294,8 @@ Partial Public MustInherit Class Entity
         End If
         ' A null editor list means every editor in the save list.
         If editorIDs Is Nothing Then editorIDs = Me.ParentSpec.SaveListManager.GetAllEditorIdsFromSaveList()
-        ' Only Item1 of each flag tuple is compared with the editor IDs.
-        Dim ret = flags.Where(Function(tpl) editorIDs.Contains(tpl.Item1)).Any()
+        ' Each flag is (item, parent system); the parent system is the editor that holds the add.
+        Dim ret = flags.Where(Function(tpl) editorIDs.Contains(tpl.Item2)).Any()
         Return ret
     End Function
 

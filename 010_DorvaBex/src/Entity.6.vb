@@ -121,9 +121,9 @@ Partial Public MustInherit Class Entity
             Dim lstEntities As List(Of Entity) = objSpec.GetEntitiesByCawsNotation(strCawsNotation)
             Dim lstEntityIds As IEnumerable(Of Guid) = From e In lstEntities
                                                        Select e.EntityID
-            Dim lstCheckoutItems As IQueryable(Of Guid) = From e In objSpec.MultiplayerManager.GetItemsByNotation(strCawsNotation, CheckoutAction.CheckoutAdd)
+            Dim lstCheckoutItems As IQueryable(Of Guid) = From e In objSpec.MultiplayerManager.GetItemsByNotation(strCawsNotation, CheckoutAction.Add)
                                                           Select e.ID
-            ' Union counts an ID once even if it is both saved and pending as a checkout add.
+            ' Union counts an ID once even if it is both saved and pending as an add.
             ' For example, 3 saved clauses plus 1 new pending add gives 4.
             Dim lstNextSort As IEnumerable(Of Guid) = lstEntityIds.Union(lstCheckoutItems)
             If Not lstNextSort Is Nothing AndAlso lstNextSort.Any = True Then

@@ -224,14 +224,11 @@ Partial Public MustInherit Class Entity
                           ((act.EntityID <> Me.EntityID AndAlso (act.State = ValidateAction.OutStandingStatus OrElse act.State = ValidateAction.FlagUpdateListOutStandingStatus)) OrElse
                           (act.EntityID = Me.EntityID AndAlso (act.State = ValidateAction.OutStandingStatus OrElse act.State = ValidateAction.ParentOutStandingStatus OrElse act.State = ValidateAction.FlagUpdateListOutStandingStatus OrElse act.State = ValidateAction.FlagUpdateListParentOutStandingStatus)))).Any
         Else
-          '' only for this entity
+          '' only for this entity: its own actions still outstanding (accepted and rejected ones are done)
           bHasValidateAction = (From act As ValidateAction In Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)() Where
                                     Me.EntityID = act.EntityID AndAlso
                                     act.ValidatePollingID <> intValidateActionPollingID AndAlso
-                                    Not (act.State = ValidateAction.ParentOutStandingStatus OrElse
-                                         act.State = ValidateAction.FlagUpdateListOutStandingStatus _
-                                     OrElse act.State = ValidateAction.FlagUpdateListParentOutStandingStatus
-                                         )).Any
+                                    act.State = ValidateAction.OutStandingStatus).Any
         End If
 
       End If

@@ -13,14 +13,46 @@ Partial Public Class Keyword
         Relational = 3
         QUAVOVEXPlus = 4
         UserAuthored = 5
+        ' Other parts' names for the five stored types (issue 6).
+        UniversalKeyword = Universal : NamedUniversal = Universal
+        Normal = QUAVOVEXAuthored : Standard = QUAVOVEXAuthored : ManualKeyword = QUAVOVEXAuthored
+        ForeignReference = Relational : LocalReference = Relational
+        QUAVOVEXPlusManufacturerReference = QUAVOVEXPlus : QUAVOVEXPlusManufacturerSystemReference = QUAVOVEXPlus
+        UserCreated = UserAuthored : UserKeyword = UserAuthored : kwUserDefined = UserAuthored
+        ' Kinds the callers test for or create that no stored type names; numbered on from 6.
+        kwParent = 6 : kwGuidanceNote = 7 : GuidanceNote = kwGuidanceNote : kwRichTextNote = 8
+        NoteToSpecifier = 9 : BulletedList = 10 : InternalKeyword = 11 : Identifier = 12
+        ClauseIdentifier = 13 : TypicalCaption = 14 : DefaultSpecialVariable = 15 : Text = 16
+        ScopeLevel = 17 : Substitutions = 18 : Hidden = 19 : Component = 20 : LicenceManagement = 21
+        AppearsWith = 22 : Print = 23 : Clause = 24 : Heading = 25 : Tpe = 26 : MustIncludeClause = 27
+        OptionToDeleteClause = 28 : OptionToSystemAddClause = 29 : VisibleOptionToSystemAddClause = 30
+        VisibleOptionFixedNoDefinedAnswer = 31
     End Enum
 
+
+    ''' <summary>
+    ''' The special value chosen for a clause item, as SelectionMode stores it: the numbers the
+    ''' superbox writes (ElteNex's QUAVOVEXSpecialTagTypes).
+    ''' </summary>
+    Public Enum enumSelectionMode
+        SubmitProposals = 1
+        ContractorChoice = 2
+        ContractorDesign = 4
+        Existing = 8
+        Manufacturer = 16
+    End Enum
 
     Public Enum KeywordStatuses
         Excluded = -1
         Visible = 0
         Parked = 1
         OverridenByQUAVOVEXPlus = 2
+        ' Other parts' names for the stored statuses (issue 6).
+        Active = Visible : Activated = Visible : None = Visible : Normal = Visible : NoStatus = Visible
+        Unspecified = Visible : Unknown = Visible : Accepted = Visible : eApplied = Visible : KeywordExists = Visible
+        Potential = Parked : Added = Parked
+        Deleted = Excluded : DeletedSuppressed = Excluded : Hidden = Excluded : All = Excluded : AllStatuses = Excluded
+        Draft = 3
     End Enum
 
 

@@ -17,6 +17,8 @@ Public Class LocalSuggestedValue
         ''' </summary>
         User = 0
         QUAVOVEXPlus = 1
+        ' Other parts' names (issue 6).
+        svPlain = User : FromQUAVOVEXPlus = QUAVOVEXPlus
     End Enum
 
     Private m_objKeywordID As Guid

@@ -328,7 +328,7 @@ Public Class Manufacturer
     Public Shared Function CreateManufacturer(objParentSpec As Specification, manufacturerID As Guid, quavovexPlusID As String) As Manufacturer
         Dim objManufacturer As New Manufacturer()
 
-        objManufacturer.ManufacturerID = Guid.NewGuid
+        objManufacturer.ManufacturerID = manufacturerID
         objManufacturer.QUAVOVEXPlusID = quavovexPlusID
         objManufacturer.ParentSpec = objParentSpec
 

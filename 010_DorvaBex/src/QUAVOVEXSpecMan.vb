@@ -157,10 +157,12 @@ Public Class QUAVOVEXSpecMan
 
     ''' <summary>Releases the job file at <paramref name="strUrl"/>.</summary>
     Public Sub CloseSpecification(ByVal strUrl As String)
-        Dim objSpec As Specification = Nothing
-        If m_objOpenSpecifications.TryGetValue(strUrl, objSpec) Then
-            objSpec.Close()
-            m_objOpenSpecifications.Remove(strUrl)
+        ' A job saved under another name is found by the path it has now.
+        Dim strKey As String = m_objOpenSpecifications.Where(Function(kv) String.Equals(kv.Key, strUrl, StringComparison.OrdinalIgnoreCase) OrElse
+                                                                 String.Equals(kv.Value.URL, strUrl, StringComparison.OrdinalIgnoreCase)).Select(Function(kv) kv.Key).FirstOrDefault()
+        If strKey IsNot Nothing Then
+            m_objOpenSpecifications(strKey).Close()
+            m_objOpenSpecifications.Remove(strKey)
         End If
     End Sub
 

@@ -31,6 +31,8 @@ Public Class SaveListManager
     Update
     SoftDelete
     Delete
+    ' Other parts' names (issue 6): a plain remove is a soft delete; removing all parent links deletes them.
+    Modify = Update : Removed = SoftDelete : Removed_AllParentSystemLinks = Delete
   End Enum
 
 #End Region

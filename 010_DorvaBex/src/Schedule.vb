@@ -498,6 +498,9 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
     Public Enum ScheduleTypes
         SystemOutline
         Product
+        ' Other parts' names for the two kinds (issue 6).
+        System = SystemOutline : SystemScehdule = SystemOutline : AttributeSchedule = SystemOutline
+        Clause = Product : Entity = Product : TechnicalDataSchedule = Product : QuantitySchedule = Product
     End Enum
 
     Public Property IncludeValidateInfo As Boolean = False

@@ -544,4 +544,41 @@ Partial Public Class Specification
 
 #End Region
 
+#Region "FindMatches"
+
+    ''' <summary>The project navigator's group title of each clause type (the titles of the system page's groups).</summary>
+    Private Shared ReadOnly m_dicHeadingOfType As New Dictionary(Of Entity.enumEntityType, String) From {
+        {Entity.enumEntityType.SystemOutline, "System outline"}, {Entity.enumEntityType.SystemPerformance, "System performance"},
+        {Entity.enumEntityType.ManufacturerProduct, "Products"}, {Entity.enumEntityType.Fabrication, "Custom made products"},
+        {Entity.enumEntityType.Execution, "Execution"}, {Entity.enumEntityType.SystemCompletion, "System completion"},
+        {Entity.enumEntityType.FacilitiesManagement, "System facility management"}, {Entity.enumEntityType.Preliminary, "Preliminaries"}}
+
+    ''' <summary>
+    ''' The job's clauses that the search index (kept by the save) finds for strSearch, keyed by
+    ''' EntityID: those whose text holds strSearch in one of the fields asked for, and whose type's
+    ''' group title is one of lstHeadings. An empty search finds nothing.
+    ''' </summary>
+    Public Function FindMatches(strSearch As String, bMatchCase As Boolean, bSearchTitles As Boolean, bSearchClauseItems As Boolean,
+                                bSearchSuffixes As Boolean, bSearchNotations As Boolean, lstHeadings As List(Of String),
+                                Optional ctx As Threading.CancellationToken = Nothing) As Dictionary(Of Guid, Entity)
+        Dim dicMatches As New Dictionary(Of Guid, Entity)
+        If String.IsNullOrWhiteSpace(strSearch) Then Return dicMatches
+        Dim comparison As StringComparison = If(bMatchCase, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
+        Dim holds As Func(Of String, Boolean) = Function(s) s IsNot Nothing AndAlso s.IndexOf(strSearch, comparison) >= 0
+        For Each doc In New JalriVik.Search.Controllers.SearchController().SearchByTerm(strSearch)
+            If ctx.IsCancellationRequested Then Exit For
+            Dim objEntity As Entity = GetEntityByID(doc.Id)
+            Dim strHeading As String = Nothing
+            If objEntity Is Nothing OrElse dicMatches.ContainsKey(doc.Id) OrElse Not m_dicHeadingOfType.TryGetValue(objEntity.Type, strHeading) OrElse
+               Not lstHeadings.Contains(strHeading) Then Continue For
+            If (bSearchTitles AndAlso holds(doc.Title)) OrElse (bSearchNotations AndAlso holds(doc.Notation)) OrElse (bSearchSuffixes AndAlso holds(doc.Suffix)) OrElse
+               (bSearchClauseItems AndAlso doc.ClauseItems IsNot Nothing AndAlso doc.ClauseItems.Any(Function(i) holds(i.Name) OrElse holds(i.Value))) Then
+                dicMatches.Add(doc.Id, objEntity)
+            End If
+        Next
+        Return dicMatches
+    End Function
+
+#End Region
+
 End Class

@@ -616,10 +616,16 @@ Partial Public Class Specification
         End Get
         Set(value As String)
             ' Unlike the other setters this raises no property change. It re-takes the file handle
-            ' on the new path. Assigning the same path again keeps the existing handle.
+            ' on the new path. Assigning the same path again keeps the existing handle. A job saved
+            ' under another name takes the multi-user manager along to the new file.
             If value <> m_strURL Then
+                Dim bMoved As Boolean = _multiplayerManager IsNot Nothing AndAlso Not String.IsNullOrEmpty(m_strURL)
                 m_strURL = value
                 CreateFileRenameLock()
+                If bMoved Then
+                    _multiplayerManager.CloseSpecification()
+                    _multiplayerManager.OpenSpecification(value, UserUtility.LoggedInUserID)
+                End If
             End If
         End Set
     End Property

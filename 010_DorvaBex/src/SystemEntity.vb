@@ -299,7 +299,7 @@ Public Class SystemEntity
 
             ' The suffix actually used is the type identifier from the Add action, and it replaces
             ' the one computed above.
-            strNewSuffix = (From f In objNewSystem.AddToBinary(Guid.Empty, True, strNewSuffix) Where f.ActionType = SelmeLia.CheckoutAction.CheckoutAdd).FirstOrDefault.TypeIdentifier
+            strNewSuffix = (From f In objNewSystem.AddToBinary(Guid.Empty, True, strNewSuffix) Where f.ActionType = SelmeLia.CheckoutAction.Add).FirstOrDefault.TypeIdentifier
 
             objNewSystem.Add(True)
 

@@ -7,6 +7,10 @@ Partial Public Class ValidateAction
     ' Statuses that mark an action as still to be decided. Pending is the one this version stores;
     ' the other three are kept apart so that callers that tell them from Pending still can.
     Public Const OutStandingStatus As Integer = ValidateActionStatus.Pending
+    ''' <summary>004's name for the status of an action still to be resolved (issue 6).</summary>
+    Enum ActionStatuses
+        Active = ValidateActionStatus.Pending
+    End Enum
     Public Const ParentOutStandingStatus As Integer = 3
     Public Const FlagUpdateListOutStandingStatus As Integer = 4
     Public Const FlagUpdateListParentOutStandingStatus As Integer = 5
@@ -69,4 +73,26 @@ Partial Public Class ValidateAction
         Return Nothing
     End Function
 
+End Class
+
+''' <summary>
+''' The sources a validate guidance comes from, as stored in ValidateGuidance.SourceType (the numbers
+''' of ValidateResultWrapper.SourceType), and the restructure of a clause by the program itself.
+''' </summary>
+Public NotInheritable Class ValidateGuidanceLink
+    Enum SourceTypes
+        NotSet = ValidateResultWrapper.SourceType.NotSet
+        QUAVOVEX = ValidateResultWrapper.SourceType.QUAVOVEX
+        OfficeMaster = ValidateResultWrapper.SourceType.OfficeMaster
+        ModelRestructure = 3
+    End Enum
+End Class
+
+''' <summary>The flag types that change a clause's text, as the clause preview (004) picks them out.</summary>
+Public NotInheritable Class ValidateActions
+    Enum ClauseCheckFlagTypes
+        DeletePara = ValidateUtil.ActionType.UPDATE_CI_REMOVED
+        AddParaWithGuidance = ValidateUtil.ActionType.UPDATE_CI_ADDED
+        RelatedTextCheck = 45
+    End Enum
 End Class

@@ -5,6 +5,21 @@
 Public Class ValidateGuidance
     Inherits QUAVOVEXSpecObject
 
+    ''' <summary>004's names for the flag types a restructure raises and reads (issue 6), as stored in ValidateFlagType.</summary>
+    Enum ValidateGuidanceFlagType
+        KeywordTextChanged = ValidateUtil.ActionType.UPDATE_CI_RENAMED_QUAVOVEX
+        KeywordValueChanged = ValidateUtil.ActionType.UPDATE_DVAL_UPDATED
+        KeywordValueAdded = ValidateUtil.ActionType.UPDATE_DVAL_ADDED
+        KeywordValueRemoved = ValidateUtil.ActionType.UPDATE_DVAL_REMOVED
+        RestructureSortOrder = ValidateUtil.ActionType.UPDATE_CI_MOVED
+        CreateNewItemRestructure = ValidateUtil.ActionType.UPDATE_CI_TEMP_DELETED
+    End Enum
+
+    ''' <summary>004's name for a change that is not technical (issue 6), as stored in TechnicalChangeType.</summary>
+    Enum TechnicalChangeTypes
+        NotTechnical = ValidateUtil.TechnicalChangeType.Presentation
+    End Enum
+
     Private m_objValidateGuidanceID As Guid
     Private m_objSourceItemID As Guid
     Private m_objDocumentItemID As Guid

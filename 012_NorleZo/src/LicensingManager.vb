@@ -216,10 +216,11 @@ Public Class LicensingManager
         Dim boolSuccess As Boolean = False
         Dim intNumberOfAllowedFailures As Integer = 0
         Dim intLoginTrial As Integer = 3
+        Dim boolCodeRefused As Boolean = False
 
         Try
             Do
-                frmLicenceInputForm.ShowDialog()
+                frmLicenceInputForm.ShowDialog(boolCodeRefused)
 
                 If Not objLicenceInfo.Result_Success Then
                     Exit Sub
@@ -237,7 +238,7 @@ Public Class LicensingManager
 
                 ' LicenceID and DataSourceID are copied from this call whatever its result, before
                 ' the result is checked.
-                Dim objUserLicence As LicenceInfo = objService.ReturnAllLicenceInfo(strLicenceID, objLicenceInfo.CurrentUser.EmailAddress)
+                Dim objUserLicence As QUAVOVEXSpecLicensingWebService.LicenceInfo = objService.ReturnAllLicenceInfo(strLicenceID, objLicenceInfo.CurrentUser.EmailAddress)
 
                 'wrapper for updating licence ID
                 objLicenceInfo.LicenceID = strLicenceID
@@ -393,11 +394,15 @@ Public Class LicensingManager
                         Exit Do
                     End If
 
-                Else
+                ElseIf objUserLicence.Result.Success Then
                     boolSuccess = True
 
                     CheckSubscriptionDates(objUserLicence, objLicenceInfo)
 
+                Else
+                    ' The service refused the licence code: ask for it again, showing the error.
+                    objLicenceInfo.Result_Success = False
+                    boolCodeRefused = True
                 End If
 
             Loop While Not boolSuccess
@@ -1681,11 +1686,11 @@ Public Class LicensingManager
                                                 Else
                                                     ReDim Preserve strExpiryReminders(strExpiryReminders.Length)
                                                 End If
-                                                strExpiryReminders(strExpiryReminders.Length - 1) = objLicenceInfo.LicenceID.ToLower & "||" & Now.AddDays(5).ToString("dd/MM/yyyy")
+                                                strExpiryReminders(strExpiryReminders.Length - 1) = QUAVOVEXEncrypt.Encrypt(objLicenceInfo.LicenceID.ToLower & "||" & Now.AddDays(5).ToString("dd/MM/yyyy"))
                                             Else
                                                 Dim intCount As Integer = 0
                                                 For Each strStoredReminder As String In strExpiryReminders
-                                                    If strStoredReminder.Split("|"c)(0).ToLower = objLicenceInfo.LicenceID.ToLower Then
+                                                    If QUAVOVEXEncrypt.Decrypt(strStoredReminder).Split("|"c)(0).ToLower = objLicenceInfo.LicenceID.ToLower Then
 
                                                         strExpiryReminders(intCount) = QUAVOVEXEncrypt.Encrypt(objLicenceInfo.LicenceID.ToLower & "||" & Now.AddDays(5).ToString("dd/MM/yyyy"))
                                                         Exit For
@@ -2380,8 +2385,9 @@ Public Class LicensingManager
     End Sub
 
     Private Function DoCheckOnTimerTick() As Boolean
-        ' m_objCurrentLicence must be set here, so the timer must only start after
-        ' DoSignInAndLicenceCheck has succeeded.
+        ' Without a licence from DoSignInAndLicenceCheck (read-only mode) no seat is held, so
+        ' there is nothing to poll and the check fails without a dialog.
+        If m_objCurrentLicence Is Nothing Then Return False
         Dim lstPingCheckReturnValues As List(Of PingReturnObject) = Ping(m_objCurrentLicence)
 
         Dim boolFatalErrorOccurred As Boolean = False
@@ -2817,7 +2823,7 @@ Public Class LicensingManager
     ''' </summary>
     Public Shared Function CalculateNoOfMonths(ByVal objStartDate As Date?, ByVal objEndDate As Date?) As Long?
         If objStartDate IsNot Nothing AndAlso objEndDate IsNot Nothing Then
-            Return DateDiff(DateInterval.Month, objStartDate, objEndDate)
+            Return DateDiff(DateInterval.Month, objStartDate.Value, objEndDate.Value)
         Else
             Return Nothing
         End If
@@ -2832,6 +2838,16 @@ Public Class LicensingManager
 
         ' quick-test that the service is a valid service otherwise return a meaningful error message
         Try
+            ' Mono finds the endpoint's contract by scanning the loaded assemblies and fails once for
+            ' each assembly whose types cannot load (WPF). It remembers each one, so trying again
+            ' gets past them, and later clients find the contract at once.
+            For Each objAssembly In AppDomain.CurrentDomain.GetAssemblies()
+                Try
+                    Dim objClient As New QUAVOVEXSpecLicensingWebService.PivotalLicensingWebServiceClient(OnlineResourceSettings.WebServiceEndpointName_Licencing)
+                    Exit For
+                Catch exLoad As System.Reflection.ReflectionTypeLoadException
+                End Try
+            Next
             ' ignore the newServiceReference object generated by the constructor - doing a successful run with the New is enough. 
             Dim newServiceReference As New QUAVOVEXSpecLicensingWebService.PivotalLicensingWebServiceClient(OnlineResourceSettings.WebServiceEndpointName_Licencing)
             boolResult = True

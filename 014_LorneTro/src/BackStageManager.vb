@@ -31,7 +31,8 @@ Public Class BackStageManager
 
         HookUpMRUEvents()
 
-        InitialiseAboutControl()
+        ' The about pages are WPF; where WPF is missing (Mono) the form has no host for them.
+        If m_objMainForm.ElementHost2 IsNot Nothing Then InitialiseAboutControl()
     End Sub
 #End Region
 
@@ -233,6 +234,10 @@ Public Class BackStageManager
         ' bCancel is never set, so this manager never blocks a close.
         m_objCurrentlyOpenedSpec = Nothing
 
+        If m_objMainForm.ElementHost2 IsNot Nothing Then ShowAboutPage()
+    End Sub
+
+    Private Sub ShowAboutPage()
         With CType(m_objMainForm.ElementHost2.Child, ucAbout)
             ' This leaves the help tab on a page that does not depend on the closed spec.
             .MoveToAboutPage()
@@ -263,7 +268,7 @@ Public Class BackStageManager
         If Not Me.disposedValue Then
             If disposing Then
                 DisposeMRUEvents()
-                DisposeAboutControl()
+                If m_objMainForm.ElementHost2 IsNot Nothing Then DisposeAboutControl()
             End If
         End If
         ' This is set even when disposing is False, so only the first call removes handlers.

@@ -20,12 +20,8 @@ Partial Class DocumentTabManager
 
 #Region " Member Variables "
 
-    Private Property m_objDockManager As DotNetBarManager
-    Private Property m_objDockTabs As Bar
-    ''' <summary>
-    ''' Tabs are tracked here as they are created, before their editor is attached.
-    ''' </summary>
-    Private Property m_objOpenDocumentTabs As System.Collections.ObjectModel.ObservableCollection(Of DockContainerItem)
+    ' m_objDockManager, m_objDockTabs and m_objOpenDocumentTabs (the tabs, tracked as they are
+    ' created, before their editor is attached) are the WithEvents fields of DocumentTabManager.vb.
 
 #End Region
 

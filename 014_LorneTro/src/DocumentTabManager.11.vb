@@ -18,9 +18,6 @@ Imports JalriVik.Insights
 
 Partial Class DocumentTabManager
 
-    Private Property m_objDockManager As DotNetBarManager
-    Private Property m_objDockTabs As Bar
-    Private Property m_objOpenDocumentTabs As System.Collections.ObjectModel.ObservableCollection(Of DockContainerItem)
 
     Public Function GetTabFromEditorID(editorId As String) As DockContainerItem
         ' Tab names must be unique across all bars. SingleOrDefault throws if two tabs share

@@ -149,26 +149,8 @@ Partial Public Class DocumentTabManager
         RaiseEvent OnValidateAcceptAllRefDocChanges(Me)
     End Sub
 
-    Dim WithEvents _RibbonShowDocumentListCommand As Command
-    Public Property RibbonShowDocumentListCommand() As Command
-        Get
-            Return _RibbonShowDocumentListCommand
-        End Get
-        Set(value As Command)
-            _RibbonShowDocumentListCommand = value
-        End Set
-    End Property
-
-    Dim WithEvents _RibbonShowDocumentCommand As Command
-
-    Public Property RibbonShowDocumentCommand() As Command
-        Get
-            Return _RibbonShowDocumentCommand
-        End Get
-        Set(value As Command)
-            _RibbonShowDocumentCommand = value
-        End Set
-    End Property
+    ' RibbonShowDocumentListCommand and RibbonShowDocumentCommand are the WithEvents fields of
+    ' DocumentTabManager.vb.
 
     ''' <summary>
     ''' The ribbon submenu mirrors m_objOpenDocumentTabs index for index. Removes use

@@ -399,4 +399,18 @@ Partial Public Class DocumentTabManager
         Return objDockTab
     End Function
 
+    ''' <summary>
+    ''' The name of the tab of an editor: tabs are named after the editor's ID, alone or after a
+    ''' prefix for their kind ("Sched_", "WorkSection_", "OM_", "Scope_", "ProjectDetails_"...). A
+    ''' tab named by the ID alone is preferred; with no open tab the ID itself is returned.
+    ''' </summary>
+    Private Function GetKeyFromGuid(ByVal editorID As Guid) As String
+        Dim strID As String = editorID.ToString()
+        Dim colNames As List(Of String) = (From bar In m_objDockManager.Bars.OfType(Of Bar)()
+                                           From tab In bar.Items.OfType(Of DockContainerItem)()
+                                           Select tab.Name).ToList()
+        If colNames.Contains(strID) Then Return strID
+        Return If(colNames.FirstOrDefault(Function(strName) strName IsNot Nothing AndAlso strName.EndsWith("_" & strID)), strID)
+    End Function
+
 End Class

@@ -6,7 +6,7 @@ Imports System.Collections
 
 Partial Public Class QUAVOVEXFatController
     Implements System.IDisposable
-    Implements ElteNex.INBSUIManager
+    Implements INBSUIManager
 
 #Region " ProjectNavigatorManager callbacks "
 

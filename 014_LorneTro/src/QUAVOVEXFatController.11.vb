@@ -303,6 +303,7 @@ Partial Public Class QUAVOVEXFatController
         m_objOwner.biEmptyValuesStatus.Visible = True
 
         UpdateStatusBarCheckingForEmptyValues()
+        CountEmptyValuesForStatusBar()
 
         With m_objOwner
             .liOMClauses.Visible = False

@@ -8,7 +8,8 @@ Imports SollaZa.SplashScreen
 Public Class SplashScreenManager
     Implements ISplashScreenListener
 
-    Private Shared m_objWpfWindow As frmSplashScreen
+    ' Typed Object (the window is a frmSplashScreen) so that the class loads where WPF is missing (Mono).
+    Private Shared m_objWpfWindow As Object
     Private Shared m_objSharedManager As SplashScreenManager
 
 

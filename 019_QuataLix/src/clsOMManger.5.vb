@@ -103,7 +103,7 @@ Partial Public Class clsOMManger
     ''' present compares them; no old value stores the new one directly. False means the user
     ''' cancelled or an error was shown.
     ''' </summary>
-    Friend Function SetEntityKeywordValue(objEntity As Entity, objKeyword As Keyword, objData As Hashtable, Optional saveType As SaveListItemType = SaveListItemType.Normal) As Boolean
+    Friend Function SetEntityKeywordValue(objEntity As Entity, objKeyword As Keyword, objData As Hashtable, Optional saveType As SaveListItemType = SaveListItemType.Editor) As Boolean
         Try
             ''' REFACTOR: OLD CLAUSES
             ''' we're using the legacy XML hashtable to pass the value from the UI,

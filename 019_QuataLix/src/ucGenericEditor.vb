@@ -1346,7 +1346,7 @@ Public Class ucGenericEditor
     ''' The getter returns the last state reported by the page. The setter stores nothing and is
     ''' ignored until the document has completed.
     ''' </summary>
-    Public Property Bold() As Boolean
+    Public Property Bold() As Boolean Implements IEditorToolbar.Bold
         Get
             Return m_bBold
         End Get
@@ -1364,7 +1364,7 @@ Public Class ucGenericEditor
         Me.Italic = Not m_objItalicCommand.Checked
     End Sub
 
-    Public Property Italic() As Boolean
+    Public Property Italic() As Boolean Implements IEditorToolbar.Italic
         Get
             Return m_bItalic
         End Get
@@ -1382,7 +1382,7 @@ Public Class ucGenericEditor
         Me.Underline = Not m_objUnderlineCommand.Checked
     End Sub
 
-    Public Property Underline() As Boolean
+    Public Property Underline() As Boolean Implements IEditorToolbar.Underline
         Get
             Return m_bUnderline
         End Get
@@ -1400,7 +1400,7 @@ Public Class ucGenericEditor
         Me.Strikethrough = Not m_objStrikethroughCommand.Checked
     End Sub
 
-    Public Property Strikethrough() As Boolean
+    Public Property Strikethrough() As Boolean Implements IEditorToolbar.Strikethrough
         Get
             Return m_bStrikethrough
         End Get
@@ -1417,7 +1417,7 @@ Public Class ucGenericEditor
         Me.Subscript = Not m_objSubscriptCommand.Checked
     End Sub
 
-    Public Property Subscript() As Boolean
+    Public Property Subscript() As Boolean Implements IEditorToolbar.Subscript
         Get
             Return m_bSubscript
         End Get
@@ -1434,7 +1434,7 @@ Public Class ucGenericEditor
         Me.Superscript = Not m_objSuperscriptCommand.Checked
     End Sub
 
-    Public Property Superscript() As Boolean
+    Public Property Superscript() As Boolean Implements IEditorToolbar.Superscript
         Get
             Return m_bSuperscript
         End Get
@@ -1449,7 +1449,7 @@ Public Class ucGenericEditor
     ''' The value is stored even before the document completes, but the browser is zoomed only when
     ''' the property is set after completion.
     ''' </summary>
-    Public Property Zoom() As Integer
+    Public Property Zoom() As Integer Implements IEditorToolbar.Zoom
         Get
             Return m_intZoom
         End Get
@@ -1823,7 +1823,7 @@ Public Class ucGenericEditor
         End Get
     End Property
 
-    Public ReadOnly Property InsetHyperlinkCommand As DevComponents.DotNetBar.Command Implements IEditorToolbar.InsertHyperlinkCommand
+    Public ReadOnly Property InsetHyperlinkCommand As DevComponents.DotNetBar.Command Implements IEditorToolbar.InsetHyperlinkCommand
         Get
             Return m_objInsertHyperlinkCommand
         End Get

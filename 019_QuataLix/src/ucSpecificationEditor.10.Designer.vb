@@ -1,5 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<Global.System.CodeDom.Compiler.GeneratedCode("WinForms Designer", "")>
 Partial Class ucSpecificationEditor
 
 End Class

@@ -641,7 +641,7 @@ Public Partial Class ucSpecificationEditor
     ''' and the keyword submenus are built at this point so they match the current selection. A
     ''' classification item keyword selection changes nothing here.
     ''' </summary>
-    Private Sub biScopeEditorContextMenu_PopupShowing(sender As Object, e As System.EventArgs)
+    Private Sub biScopeEditorContextMenu_PopupShowing(sender As Object, e As System.EventArgs) Handles biScopeEditorContextMenu.PopupShowing
 
         Select Case CurrentlySelectedType
 

@@ -252,7 +252,7 @@ Partial Class ucSpecificationEditor
     ''' selection type. It overrides whatever UpdateWorkSectionEditorContextMenu set for that
     ''' command.
     ''' </summary>
-    Private Sub biWorkSectionEditorContextMenu_PopupShowing(sender As Object, e As EventArgs)
+    Private Sub biWorkSectionEditorContextMenu_PopupShowing(sender As Object, e As EventArgs) Handles biWorkSectionEditorContextMenu.PopupShowing
         Select Case CurrentlySelectedType
             Case enSelectionTypes.Entity
                 m_objClauseGuidanceAddUserNoteCommand.Enabled = True
@@ -518,7 +518,7 @@ Partial Class ucSpecificationEditor
     ''' The menu state is chosen from the label text. Any other text leaves what
     ''' UpdateScheduleContextMenu set, apart from the ribbon copies at the end.
     ''' </summary>
-    Private Sub biScheduleEditorContextMenu_PopupShowing(sender As Object, e As EventArgs)
+    Private Sub biScheduleEditorContextMenu_PopupShowing(sender As Object, e As EventArgs) Handles biScheduleEditorContextMenu.PopupShowing
         Dim strSchedSelectedType As String = lblSchedSelectedType.Text
         Select Case strSchedSelectedType
             Case "excluded"

@@ -147,7 +147,7 @@ Partial Public Class ucSpecificationEditor
         biParkButtonDeleteKeyword.Command = Nothing
     End Sub
 
-    Private Sub biParkButtonContextMenu_PopupClose(sender As Object, e As EventArgs)
+    Private Sub biParkButtonContextMenu_PopupClose(sender As Object, e As EventArgs) Handles biParkButtonContextMenu.PopupClose
         _uiManager.UnParkMenuClosed()
     End Sub
 
@@ -261,7 +261,7 @@ Partial Public Class ucSpecificationEditor
         Dim preliminaryClause As PreliminaryEntity = _specification.GetEntityByID(prelimId)
 
         ' This object is passed to the PreliminaryEntity to do the deletion along with all children that may be impacted.
-        Dim saveDeleteDlgItem As New ElteNex.SaveDeleteDlgItems(preliminaryClause, Nothing)
+        Dim saveDeleteDlgItem As New ElteNex.SaveDeleteDlgItems(preliminaryClause, CType(Nothing, Entity))
 
         ' Display the user a dialog with the Delete recommendation.
         Dim deleteHelperFrm As New ElteNex.frmDelete(New List(Of SaveDeleteDlgItems) From {saveDeleteDlgItem}, ElteNex.frmAbstractSaveDelete.ItemType.Clause)
@@ -623,15 +623,15 @@ Partial Public Class ucSpecificationEditor
         RaiseEvent AddUserGuidanceNote(Me, objParentObject)
     End Sub
 
-    Private Sub EditUserNote(objParentObject As QUAVOVEXSpecObject, objUserGuidance As UserGuidance)
+    Private Sub EditUserNote(objParentObject As QUAVOVEXSpecObject, objUserGuidance As DorvaBex.UserGuidance)
         RaiseEvent EditUserGuidanceNote(Me, objParentObject, objUserGuidance)
     End Sub
 
-    Private Sub DeleteUserNote(objParentObject As QUAVOVEXSpecObject, objUserGuidance As UserGuidance)
+    Private Sub DeleteUserNote(objParentObject As QUAVOVEXSpecObject, objUserGuidance As DorvaBex.UserGuidance)
         RaiseEvent DeleteUserGuidanceNote(Me, objParentObject, objUserGuidance)
     End Sub
 
-    Private Sub tooltipDisplayDelay_Tick(sender As Object, e As EventArgs)
+    Private Sub tooltipDisplayDelay_Tick(sender As Object, e As EventArgs) Handles tooltipDisplayDelay.Tick
         ' The timer is stopped first so the tooltip is shown once per start.
         Me.tooltipDisplayDelay.Stop()
         Me.m_objToolTipProvider.Show()

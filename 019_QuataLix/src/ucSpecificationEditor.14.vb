@@ -11,21 +11,21 @@ Partial Public Class ucSpecificationEditor
     Implements IEditorToolbar
 
 #Region " Events "
-    Public Event OnValidateAcceptAndMoveNext()
-    Public Event OnValidateAcceptChange()
-    Public Event OnValidateAcceptAll()
-    Public Event OnValidateAcceptAllRefDocChanges()
+    Public Event OnValidateAcceptAndMoveNext(ByVal sender As Object, ByVal spec As Specification, ByVal selectedEntityID As Guid, ByVal selectedKeywordID As Guid)
+    Public Event OnValidateAcceptChange(ByVal sender As Object, ByVal spec As Specification, ByVal selectedEntityID As Guid, ByVal selectedKeywordID As Guid)
+    Public Event OnValidateAcceptAll(ByVal sender As Object)
+    Public Event OnValidateAcceptAllRefDocChanges(ByVal sender As Object)
 
-    Public Event OnValidateRejectAndMoveNext()
-    Public Event OnValidateRejectChange()
-    Public Event OnValidateShowReport()
-    Public Event OnValidateHideUpdates()
-    Public Event OnValidateSuppressUpdates()
+    Public Event OnValidateRejectAndMoveNext(ByVal sender As Object, ByVal spec As Specification, ByVal selectedEntityID As Guid, ByVal selectedKeywordID As Guid)
+    Public Event OnValidateRejectChange(ByVal sender As Object, ByVal spec As Specification, ByVal selectedEntityID As Guid, ByVal selectedKeywordID As Guid)
+    Public Event OnValidateShowReport(ByVal sender As Object)
+    Public Event OnValidateHideUpdates(ByVal sender As Object)
+    Public Event OnValidateSuppressUpdates(ByVal sender As Object)
 
-    Public Event OnDownloadCurrentClausePreview(ByVal sSectionId As String)
+    Public Event OnDownloadCurrentClausePreview(ByVal sender As Object, ByVal strQUAVOVEXSourceID As String, ByVal strOfficeMasterID As String, ByVal strNotation As String)
 
 #Region "Validate Section Changes"
-    Private Sub m_objOM_ValidateChanged(ByVal bIsParkStatusChange As Boolean)
+    Private Sub m_objOM_ValidateChanged(ByVal bIsParkStatusChange As Boolean) Handles m_objOM.ValidateChanged
         ' A park status change only redraws flags in the scope editor, but the panel below is
         ' refreshed for every editor type.
         If m_EditorType = EditorTypes.Scope And bIsParkStatusChange Then
@@ -56,7 +56,7 @@ Partial Public Class ucSpecificationEditor
     ''' <summary>
     ''' Suppressing hides the panel and clears all flags even while actions are still outstanding.
     ''' </summary>
-    Private Sub m_objOM_ValidateSuppressed()
+    Private Sub m_objOM_ValidateSuppressed() Handles m_objOM.ValidateSuppressed
         'PP-1542 Unschedule button is not removed after clicking Refresh button
         ShowValidateChangedPanel(False)
         UpdateValidateRibbonItems(ValidateActionAcceptType.None)
@@ -170,7 +170,7 @@ Partial Public Class ucSpecificationEditor
     End Function
 #End Region
 
-    Private Sub m_objOM_ClauseSwitchToUser(ByVal sender As Object)
+    Private Sub m_objOM_ClauseSwitchToUser(ByVal sender As Object) Handles m_objOM.ClauseSwitchToUser
         ' Nothing passes through as Nothing and is ignored, but a sender of another type makes
         ' CType throw.
         Dim objEntity As Entity = CType(sender, Entity)
@@ -178,14 +178,14 @@ Partial Public Class ucSpecificationEditor
             _uiManager.ClauseSwitchToUser(objEntity.EntityID)
         End If
     End Sub
-    Private Sub m_objOM_KeywordSwitchToUser(ByVal sender As Object)
+    Private Sub m_objOM_KeywordSwitchToUser(ByVal sender As Object) Handles m_objOM.KeywordSwitchToUser
         Dim objKeyword As Keyword = CType(sender, Keyword)
         If Not objKeyword Is Nothing Then
             _uiManager.KeywordSwitchToUser(objKeyword.KeywordID)
         End If
     End Sub
 
-    Private Sub m_objOM_ValidateAcceptReject(ByVal sender As Object)
+    Private Sub m_objOM_ValidateAcceptReject(ByVal sender As Object) Handles m_objOM.ValidateAcceptReject
         If m_EditorType = EditorTypes.Scope Then
             UpdateScopeEditorValidateFlags()
         Else
@@ -221,7 +221,7 @@ Partial Public Class ucSpecificationEditor
         End Try
     End Sub
 
-    Private Sub m_objOM_KeywordAcceptChange(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable)
+    Private Sub m_objOM_KeywordAcceptChange(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable) Handles m_objOM.KeywordAcceptChange
         Dim objKeyword As Keyword = CType(objSender, Keyword)
         If Not objKeyword Is Nothing Then
             ' A missing "Added" key converts to False.
@@ -271,7 +271,7 @@ Partial Public Class ucSpecificationEditor
         Return String.Empty
     End Function
 
-    Private Sub m_objOM_ClauseAcceptChange(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable)
+    Private Sub m_objOM_ClauseAcceptChange(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable) Handles m_objOM.ClauseAcceptChange
         Dim objEntity As Entity = CType(objSender, Entity)
         If Not objEntity Is Nothing Then
             ' In this case neither SystemUpdated nor the clause update runs.

@@ -20,7 +20,7 @@ Partial Public Class ucSpecificationEditor
 
 #Region "Validate Action Accept/Reject"
 
-    Private Sub m_objOM_ClauseRejectAdd(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable)
+    Private Sub m_objOM_ClauseRejectAdd(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable) Handles m_objOM.ClauseRejectAdd
         ' A missing key gives Nothing from the Hashtable, which the guard in
         ' RemovePendingClauseAdd ignores.
         Me.RemovePendingClauseAdd(objUserInfo.Item("ClauseSourceOrOfficeMasterID"))
@@ -38,7 +38,7 @@ Partial Public Class ucSpecificationEditor
 
 #Region "Clause renumbering"
 
-    Private Sub m_objOM_ClauseRenumber(lstUserClauses As List(Of Entity), ByVal strNewNumber As String)
+    Private Sub m_objOM_ClauseRenumber(lstUserClauses As List(Of Entity), ByVal strNewNumber As String) Handles m_objOM.ClauseRenumber
         ' Nothing or an empty list is ignored.
         If lstUserClauses IsNot Nothing AndAlso lstUserClauses.Count > 0 Then
             Dim bContainsWorksection As Boolean = lstUserClauses.Where(Function(e) e.Type = Entity.enumEntityType.Worksection).Any
@@ -279,7 +279,7 @@ Partial Public Class ucSpecificationEditor
 
 #End Region 'Validate Context Menu Commands
 
-    Private Sub m_objUI_ShowValidatePopupMenu(ByVal quavovexID As String, ByVal rect As System.Drawing.Rectangle)
+    Private Sub m_objUI_ShowValidatePopupMenu(ByVal quavovexID As String, ByVal rect As System.Drawing.Rectangle) Handles _uiManager.ShowValidatePopupMenu
         ' The point is in the editor's client coordinates, 3 pixels below the bottom edge of rect,
         ' converted to screen coordinates: a rect at (100, 40) with height 20 gives client point
         ' (100, 63).
@@ -287,16 +287,16 @@ Partial Public Class ucSpecificationEditor
         ShowValidateCustomContextMenu(pointTopIconBar)
     End Sub
 
-    Private Sub m_objUI_AcceptValidate(ByVal quavovexID As String)
+    Private Sub m_objUI_AcceptValidate(ByVal quavovexID As String) Handles _uiManager.AcceptValidate
         'Accept current change
         ValidateAcceptAndMoveNext(Me, Nothing)
     End Sub
 
-    Private Sub biValidateContextMenu_PopupClose(sender As Object, e As EventArgs)
+    Private Sub biValidateContextMenu_PopupClose(sender As Object, e As EventArgs) Handles biValidateContextMenu.PopupClose
         _uiManager.ValidateMenuClosed()
     End Sub
 
-    Private Sub m_objUI_DownloadCurrentClausePreview(strQUAVOVEXSourceID As String, strOfficeMasterID As String, strNotation As String)
+    Private Sub m_objUI_DownloadCurrentClausePreview(strQUAVOVEXSourceID As String, strOfficeMasterID As String, strNotation As String) Handles _uiManager.DownloadCurrentClausePreview
         RaiseEvent OnDownloadCurrentClausePreview(Me, strQUAVOVEXSourceID, strOfficeMasterID, strNotation)
     End Sub
 
@@ -373,11 +373,11 @@ Partial Public Class ucSpecificationEditor
         End Try
     End Sub
 
-    Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
         Me.DoRefreshEditor()
     End Sub
 
-    Private Sub btnUnschedule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnUnschedule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnschedule.Click
         Cursor.Current = Cursors.WaitCursor
         m_objOM.ScheduleRemoveEntity(m_selectedEntityGUID)
         Cursor.Current = Cursors.Default
@@ -584,7 +584,7 @@ Partial Public Class ucSpecificationEditor
         End Try
     End Sub
 
-    Private Sub m_objOM_LoadEditorProgress(objSender As Object, objUserInfo As Hashtable)
+    Private Sub m_objOM_LoadEditorProgress(objSender As Object, objUserInfo As Hashtable) Handles m_objOM.LoadEditorProgress
         If objUserInfo IsNot Nothing AndAlso objUserInfo.ContainsKey("Index") AndAlso objUserInfo.ContainsKey("Total") Then
             ' The Hashtable values are converted to Integer here, before UpdateLoadingProgress's
             ' Try, so a non-numeric Index or Total throws at this call and is not swallowed.
@@ -594,7 +594,7 @@ Partial Public Class ucSpecificationEditor
 
 #End Region 'Loading Progress Bar
 
-    Private Sub SuperTooltip1_BeforeTooltipDisplay(sender As Object, e As DevComponents.DotNetBar.SuperTooltipEventArgs)
+    Private Sub SuperTooltip1_BeforeTooltipDisplay(sender As Object, e As DevComponents.DotNetBar.SuperTooltipEventArgs) Handles SuperTooltip1.BeforeTooltipDisplay
         ' Only the "Validate" override sets a contextual help name; any other value leaves it
         ' unchanged.
         If _ToolTipHelpOveride = "Validate" Then
@@ -602,7 +602,7 @@ Partial Public Class ucSpecificationEditor
         End If
     End Sub
 
-    Private Sub SuperTooltip1_TooltipClosed(sender As Object, e As EventArgs)
+    Private Sub SuperTooltip1_TooltipClosed(sender As Object, e As EventArgs) Handles SuperTooltip1.TooltipClosed
         ' The help name is cleared when the tooltip closes so later help requests do not use the
         ' tooltip's context.
         ElteNex.Help.HelpManager.ContextualHelpName = String.Empty

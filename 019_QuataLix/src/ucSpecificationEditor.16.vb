@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ucSpecificationEditor
     Inherits System.Windows.Forms.UserControl
     Implements ElteNex.UI.IEditorToolbar
@@ -9,18 +8,18 @@ Partial Class ucSpecificationEditor
     ''' 3 pixels lower, so the menu opens just below the button. A rect at (100,40) with height 16
     ''' gives client point (100,59).
     ''' </summary>
-    Private Sub m_objUI_ShowParkButtonPopupMenu(ByVal quavovexID As String, rect As Rectangle)
+    Private Sub m_objUI_ShowParkButtonPopupMenu(ByVal quavovexID As String, rect As Rectangle) Handles _uiManager.ShowParkButtonPopupMenu
         Dim TargetPoint As System.Drawing.Point = wbEditor.PointToScreen(New Point(rect.X, rect.Y + rect.Height + 3))
         biParkButtonContextMenu.Popup(TargetPoint)
     End Sub
 
-    Private Sub m_objUI_EditorItemUpdated(ByVal UpdatedItemType As String, ByVal objData As System.Collections.Hashtable)
+    Private Sub m_objUI_EditorItemUpdated(ByVal UpdatedItemType As String, ByVal objData As System.Collections.Hashtable) Handles _uiManager.EditorItemUpdated
         Try
-            ' Pending window messages run first, so the null check on m_objUI below sees any
+            ' Pending window messages run first, so the null check on _uiManager below sees any
             ' change they made.
             System.Windows.Forms.Application.DoEvents()
 
-            If (m_objUI Is Nothing) Then
+            If (_uiManager Is Nothing) Then
                 Exit Sub
             End If
             ' bKeyword starts False, so the rename below happens only if the model call sets it.
@@ -31,12 +30,12 @@ Partial Class ucSpecificationEditor
             Dim bResult As Boolean = m_objOM.EditorItemUpdated(UpdatedItemType, objData, bKeyword, DorvaBex.SaveListItemType.None)
 
             If (bKeyword = True) Then
-                m_objUI.UpdatedKeywordName(objData.Item("GUID"), objData.Item("data"))
+                _uiManager.UpdatedKeywordName(objData.Item("GUID"), objData.Item("data"))
             End If
             ' When the model rejects the edit and the previous value was supplied, the view is
             ' reset to that value so it stops showing the rejected text.
             If (bResult = False) AndAlso (objData.ContainsKey("oldData")) Then
-                m_objUI.UpdatedKeyword(objData.Item("oldData"), objData.Item("GUID"), "", False, False)
+                _uiManager.UpdatedKeyword(objData.Item("oldData"), objData.Item("GUID"), "", False, False)
             End If
             UpdateContextMenu(True)
         Catch ex As Exception
@@ -44,7 +43,7 @@ Partial Class ucSpecificationEditor
         End Try
     End Sub
 
-    Private Sub m_objUI_SetKeywordStatus(ByVal strItemID As String, ByVal objNewStatus As DorvaBex.Keyword.KeywordStatuses, ByVal strEntityID As String, ByRef bResult As Boolean)
+    Private Sub m_objUI_SetKeywordStatus(ByVal strItemID As String, ByVal objNewStatus As DorvaBex.Keyword.KeywordStatuses, ByVal strEntityID As String, ByRef bResult As Boolean) Handles _uiManager.SetKeywordStatus
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         bResult = m_objOM.SetKeywordStatus(strItemID, objNewStatus, strEntityID, False)
 
@@ -55,7 +54,7 @@ Partial Class ucSpecificationEditor
             If (m_objSelectedKeyword Is Nothing) AndAlso (Not m_objSelectedClassificationItem Is Nothing) Then
                 strItemID = "CLA_" + strItemID + "_U_Des"
             End If
-            m_objUI.SetKeywordVisibility(strItemID, objNewStatus)
+            _uiManager.SetKeywordVisibility(strItemID, objNewStatus)
             UpdateContextMenu(False)
         End If
 
@@ -66,7 +65,7 @@ Partial Class ucSpecificationEditor
     ''' Keeps the cached format flag and the toolbar button's checked state in step with the
     ''' formatting the view reports. Unknown IDs are ignored.
     ''' </summary>
-    Private Sub m_objUI_FormatChange(ByVal strID As String, ByVal bSetTo As Boolean)
+    Private Sub m_objUI_FormatChange(ByVal strID As String, ByVal bSetTo As Boolean) Handles _uiManager.FormatChange
         Select Case strID
             Case "Bold"
                 m_bBold = bSetTo
@@ -95,7 +94,7 @@ Partial Class ucSpecificationEditor
     ''' IDs that are not GUIDs are ignored. Any exception from the lookup or from event handlers is
     ''' logged and swallowed.
     ''' </summary>
-    Private Sub m_objUI_ScrollToEntityInAnotherEditor(strEntityID As String)
+    Private Sub m_objUI_ScrollToEntityInAnotherEditor(strEntityID As String) Handles _uiManager.ScrollToEntityInAnotherEditor
         Try
             Dim EntityGuid As Guid
             If Not Guid.TryParse(strEntityID, EntityGuid) Then
@@ -108,7 +107,7 @@ Partial Class ucSpecificationEditor
         End Try
     End Sub
 
-    Private Sub m_objUI_ShowSchedule(strScheduleID As String)
+    Private Sub m_objUI_ShowSchedule(strScheduleID As String) Handles _uiManager.ShowSchedule
         Try
             Dim schGuid As Guid
             ' IDs that are not GUIDs are ignored. Lookup and handler exceptions are logged and
@@ -129,7 +128,7 @@ Partial Class ucSpecificationEditor
     ''' not read. For any other prefix, both arguments are still Nothing when EditUserNote is
     ''' called.
     ''' </summary>
-    Private Sub m_objUI_ViewUserComment(strEntityID As String, strElementID As String)
+    Private Sub m_objUI_ViewUserComment(strEntityID As String, strElementID As String) Handles _uiManager.ViewUserComment
         If (m_EditorType = EditorTypes.System) Then
             Dim objParentObject As DorvaBex.QUAVOVEXSpecObject = Nothing
             Dim objUserNote As DorvaBex.UserGuidance = Nothing
@@ -172,7 +171,7 @@ Partial Class ucSpecificationEditor
     ''' <summary>
     ''' Copy is allowed for any selection. Cut is allowed only when the selected field is editable.
     ''' </summary>
-    Private Sub m_objUI_TextSelected(bSelected As Boolean)
+    Private Sub m_objUI_TextSelected(bSelected As Boolean) Handles _uiManager.TextSelected
         If (bSelected = True) Then
             If (EditableField = True) Then
                 m_objCutCommand.Enabled = True
@@ -193,7 +192,7 @@ Partial Class ucSpecificationEditor
     ''' so a pending tooltip never fires with new content. Unknown types exit after that, which
     ''' cancels any pending tooltip without showing one.
     ''' </summary>
-    Private Sub m_objUI_ShowToolTip(ByVal strToolTipType As String, ByVal objLocation As System.Drawing.Rectangle)
+    Private Sub m_objUI_ShowToolTip(ByVal strToolTipType As String, ByVal objLocation As System.Drawing.Rectangle) Handles _uiManager.ShowToolTip
         Dim objTT As SuperTooltipInfo
         Dim strHeader As String = ""
         Dim strBody As String = ""
@@ -271,12 +270,12 @@ Partial Class ucSpecificationEditor
     ''' <summary>
     ''' Cancels a pending delayed show as well as hiding a visible tooltip.
     ''' </summary>
-    Private Sub m_objUI_HideToolTip()
+    Private Sub m_objUI_HideToolTip() Handles _uiManager.HideToolTip
         tooltipDisplayDelay.Stop()
         m_objToolTipProvider.Hide()
     End Sub
 
-    Private Sub m_objUI_SetEntityStatus(ByVal strEntityID As String, ByVal objStatus As DorvaBex.Entity.EntityStatus, ByRef bResult As Boolean)
+    Private Sub m_objUI_SetEntityStatus(ByVal strEntityID As String, ByVal objStatus As DorvaBex.Entity.EntityStatus, ByRef bResult As Boolean) Handles _uiManager.SetEntityStatus
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         bResult = m_objOM.SetEntityStatus(strEntityID, objStatus)
 
@@ -287,7 +286,7 @@ Partial Class ucSpecificationEditor
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
 
-    Private Sub m_objUI_AddNewType(ByVal strClassificationNotation As String)
+    Private Sub m_objUI_AddNewType(ByVal strClassificationNotation As String) Handles _uiManager.AddNewType
         If m_EditorType = EditorTypes.Schedule Then
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             Dim objClass As DorvaBex.ClassificationItem = m_objOM.GetSpecification().GetClassificationItemByCawsNotation(strClassificationNotation)
@@ -307,7 +306,7 @@ Partial Class ucSpecificationEditor
     ''' every editor type. m_objSelectedClassificationItem is left as it was, and the ID prefix in
     ''' m_objUI_SetKeywordStatus depends on that field.
     ''' </summary>
-    Private Sub m_objUI_HeadingMouseDown()
+    Private Sub m_objUI_HeadingMouseDown() Handles _uiManager.HeadingMouseDown
         UpdateFormattingItems(False)
         m_objPasteCommand.Enabled = False
         EditableField = False
@@ -325,16 +324,16 @@ Partial Class ucSpecificationEditor
         UpdateContextMenu(False)
     End Sub
 
-    Private Sub m_objOM_AddItem(ByVal elemXML As System.Xml.XmlReader, ByVal strElementID As String, ByVal strPrevElementID As String, ByVal objElementType As ElementTypes, ByVal bSkipUpdateEditorBindings As Boolean, replaceIfExists As Boolean)
-        m_objUI.AddItem(elemXML, strElementID, strPrevElementID, objElementType, bSkipUpdateEditorBindings, replaceIfExists)
+    Private Sub m_objOM_AddItem(ByVal elemXML As System.Xml.XmlReader, ByVal strElementID As String, ByVal strPrevElementID As String, ByVal objElementType As ElementTypes, ByVal bSkipUpdateEditorBindings As Boolean, replaceIfExists As Boolean) Handles m_objOM.AddItem
+        _uiManager.AddItem(elemXML, strElementID, strPrevElementID, objElementType, bSkipUpdateEditorBindings, replaceIfExists)
     End Sub
 
-    Private Sub m_objOM_AddKeywordItem(ByVal objKeyword As DorvaBex.Keyword, ByVal elemXML As System.Xml.XmlReader, ByVal strElementID As String, ByVal strPrevElementGuid As String, ByVal strEntityID As String, ByVal intOverrideBullet As Integer)
-        m_objUI.AddKeywordItem(objKeyword, elemXML, strElementID, strPrevElementGuid, strEntityID, intOverrideBullet)
+    Private Sub m_objOM_AddKeywordItem(ByVal objKeyword As DorvaBex.Keyword, ByVal elemXML As System.Xml.XmlReader, ByVal strElementID As String, ByVal strPrevElementGuid As String, ByVal strEntityID As String, ByVal intOverrideBullet As Integer) Handles m_objOM.AddKeywordItem
+        _uiManager.AddKeywordItem(objKeyword, elemXML, strElementID, strPrevElementGuid, strEntityID, intOverrideBullet)
     End Sub
 
-    Private Sub m_objOM_RemoveEntity(ByVal id As String, ByVal objUserData As System.Collections.Hashtable)
-        m_objUI.RemoveEntity(id)
+    Private Sub m_objOM_RemoveEntity(ByVal id As String, ByVal objUserData As System.Collections.Hashtable) Handles m_objOM.RemoveEntityElement
+        _uiManager.RemoveEntity(id)
 
         If objUserData.ContainsKey("ParentKeywordsUpdated") = True AndAlso objUserData.ContainsKey("Specification") Then
             ' With zero or one parent link, the selected keyword is left out of the refresh. With
@@ -384,19 +383,19 @@ Partial Class ucSpecificationEditor
             Else
                 elemXML = New XElement(XName.Get("Txt", ""))
             End If
-            m_objUI.UpdatedKeyword(elemXML, objKeyword.KeywordID.ToString(), objKeyword.UpdateInfoText, False, True)
+            _uiManager.UpdatedKeyword(elemXML, objKeyword.KeywordID.ToString(), objKeyword.UpdateInfoText, False, True)
         Next
     End Sub
     ''' <summary>
     ''' Schedule editors update every entity. Other editors skip any entity that has at least one
     ''' schedule link not excluded.
     ''' </summary>
-    Private Sub m_objOM_SpecificationStageChanged(ByVal objEntities() As DorvaBex.Entity, ByVal objKeywords() As DorvaBex.Keyword)
+    Private Sub m_objOM_SpecificationStageChanged(ByVal objEntities() As DorvaBex.Entity, ByVal objKeywords() As DorvaBex.Keyword) Handles m_objOM.SpecificationStageChanged
 
         If (Not objEntities Is Nothing) Then
             For Each objEntity As DorvaBex.Entity In objEntities
                 If (m_EditorType = EditorTypes.Schedule) Then
-                    m_objUI.SetEntityVisibility(objEntity.EntityID.ToString(), objEntity)
+                    _uiManager.SetEntityVisibility(objEntity.EntityID.ToString(), objEntity)
                 Else
                     Dim bScheduleLinked As Boolean = False
                     Dim schLinks As DorvaBex.ScheduleLinkInfo() = objEntity.GetScheduleLinks()
@@ -413,7 +412,7 @@ Partial Class ucSpecificationEditor
                     End If
 
                     If (bScheduleLinked = False) Then
-                        m_objUI.SetEntityVisibility(objEntity.EntityID.ToString(), objEntity)
+                        _uiManager.SetEntityVisibility(objEntity.EntityID.ToString(), objEntity)
                     End If
                 End If
             Next
@@ -421,16 +420,17 @@ Partial Class ucSpecificationEditor
 
         If (Not objKeywords Is Nothing) Then
             For Each objKW As DorvaBex.Keyword In objKeywords
-                m_objUI.SetKeywordVisibility(objKW.KeywordID.ToString(), objKW.KeywordStatus)
+                _uiManager.SetKeywordVisibility(objKW.KeywordID.ToString(), objKW.KeywordStatus)
             Next
         End If
     End Sub
 
+#If OTHER_VERSION Then ' another version of members built from ucSpecificationEditor.5.vb
     Private Sub m_objOM_RemoveClassificationItem(ByVal id As String)
         ' The view keys classification items with "-" in place of every "/", so "X/1" becomes
         ' "X-1".
         id = id.Replace("/", "-")
-        m_objUI.RemoveClassificationItem(id)
+        _uiManager.RemoveClassificationItem(id)
     End Sub
 
     Private Sub m_objOM_UpdatedKeyword(ByVal keyword As DorvaBex.Keyword, ByVal isStatusChanged As Boolean, ByVal isComponentChanged As Boolean)
@@ -443,17 +443,17 @@ Partial Class ucSpecificationEditor
         Dim objXElement As XElement = XElement.Parse(strKeywordValue, LoadOptions.PreserveWhitespace)
 
         If Not objXElement Is Nothing Then
-            m_objUI.UpdatedKeyword(objXElement, keyword.KeywordID.ToString(), keyword.UpdateInfoText, False, False)
+            _uiManager.UpdatedKeyword(objXElement, keyword.KeywordID.ToString(), keyword.UpdateInfoText, False, False)
         End If
 
         If (isStatusChanged = True) Then
-            m_objUI.SetKeywordVisibility(keyword.KeywordID.ToString(), keyword.KeywordStatus)
+            _uiManager.SetKeywordVisibility(keyword.KeywordID.ToString(), keyword.KeywordStatus)
         End If
 
         If (isComponentChanged = True) Then
             ' A component change requires IsComponent to hold a value; otherwise Value throws
             ' InvalidOperationException.
-            m_objUI.SetKeywordComponentState(keyword.KeywordID.ToString(), keyword.IsComponent.Value)
+            _uiManager.SetKeywordComponentState(keyword.KeywordID.ToString(), keyword.IsComponent.Value)
         End If
 
         If keyword.KeywordType = DorvaBex.Keyword.KeywordTypes.Text Then
@@ -461,9 +461,9 @@ Partial Class ucSpecificationEditor
             ' Identifier text keywords always use bullet style 4, whatever their level. A missing
             ' IsIdentifier counts as False.
             If keyword.IsIdentifier.GetValueOrDefault Then
-                m_objUI.SetKeywordBulletStyle(keyword.KeywordID.ToString, 4)
+                _uiManager.SetKeywordBulletStyle(keyword.KeywordID.ToString, 4)
             Else
-                m_objUI.SetKeywordBulletStyle(keyword.KeywordID.ToString, keyword.KeywordLevel)
+                _uiManager.SetKeywordBulletStyle(keyword.KeywordID.ToString, keyword.KeywordLevel)
             End If
 
         End If
@@ -474,13 +474,13 @@ Partial Class ucSpecificationEditor
             ' "<Txt />" has no <Man> child, so nothing happens there either.
             If Not (keyword.KeywordValue Is Nothing) Then
                 If (keyword.KeywordValue.Equals("<Txt />")) Then
-                    m_objUI.UpdateEntityFromQUAVOVEXPlus(keyword.ParentEntity.EntityID.ToString())
+                    _uiManager.UpdateEntityFromQUAVOVEXPlus(keyword.ParentEntity.EntityID.ToString())
                 Else
                     ' The <Man> axis selects child elements and never yields Nothing. The
                     ' @quavovexPlusID axis reads the attribute of the first match and returns
                     ' Nothing when there is no match.
                     If Not (objXElement Is Nothing) AndAlso Not (objXElement.<Man> Is Nothing) AndAlso Not (String.IsNullOrEmpty(objXElement.<Man>.@quavovexPlusID)) Then
-                        m_objUI.UpdateEntityToQUAVOVEXPlus(keyword.ParentEntity.EntityID.ToString())
+                        _uiManager.UpdateEntityToQUAVOVEXPlus(keyword.ParentEntity.EntityID.ToString())
                     End If
                 End If
             End If
@@ -491,7 +491,7 @@ Partial Class ucSpecificationEditor
     ''' Removal is passed to the view as status -1 rather than as a separate delete call.
     ''' </summary>
     Private Sub m_objOM_RemoveKeyword(ByVal strID As String)
-        m_objUI.SetKeywordVisibility(strID, -1)
+        _uiManager.SetKeywordVisibility(strID, -1)
     End Sub
 
     Private Sub m_objOM_ComplicatedKeywordUpdate(sender As Object, e As ElteNex.QUAVOVEXSuperBoxResultEventArgs)
@@ -499,27 +499,27 @@ Partial Class ucSpecificationEditor
     End Sub
 
     Private Sub m_objOM_UpdateEntityTitle(ByVal strGUID As String, ByVal objEntity As DorvaBex.Entity, bStatusChanged As Boolean)
-        m_objUI.UpdatedEntityTitle(strGUID, objEntity.Title, objEntity.DisplaySuffix)
+        _uiManager.UpdatedEntityTitle(strGUID, objEntity.Title, objEntity.DisplaySuffix)
 
         If (objEntity.ShowSuffix = True) Then
-            m_objUI.UpdateTypeKeyword(strGUID, True, objEntity.DisplaySuffix)
+            _uiManager.UpdateTypeKeyword(strGUID, True, objEntity.DisplaySuffix)
         End If
         If TypeOf objEntity Is DorvaBex.SystemEntity Then
             RaiseEvent SystemUpdated(Me, objEntity)
         End If
 
         If (objEntity.IsOfficeMaster = True) Then
-            m_objUI.UpdateEntityAsOM(objEntity.OfficeMasterID.ToString())
+            _uiManager.UpdateEntityAsOM(objEntity.OfficeMasterID.ToString())
         End If
 
         If bStatusChanged Then
-            m_objUI.SetEntityVisibility(strGUID, objEntity)
+            _uiManager.SetEntityVisibility(strGUID, objEntity)
 
             Dim scheduleLinks() As DorvaBex.ScheduleLinkInfo = objEntity.GetScheduleLinks()
             ' Schedule text is refreshed only outside schedule editors and only when at least one
             ' link is not excluded.
             If scheduleLinks.Any(Function(s) s.IsExcluded = False) AndAlso m_EditorType <> EditorTypes.Schedule Then
-                m_objUI.refreshScheduleTextVisibility(strGUID, objEntity)
+                _uiManager.refreshScheduleTextVisibility(strGUID, objEntity)
             End If
         End If
 
@@ -527,7 +527,7 @@ Partial Class ucSpecificationEditor
 
     Private Sub m_objOM_UpdateEntityAsOfficeMaster(entity As DorvaBex.Entity)
         If (entity.IsOfficeMaster = True) Then
-            m_objUI.UpdateEntityAsOM(entity.OfficeMasterID.ToString())
+            _uiManager.UpdateEntityAsOM(entity.OfficeMasterID.ToString())
         End If
     End Sub
 
@@ -545,7 +545,7 @@ Partial Class ucSpecificationEditor
     ''' </summary>
     Private Sub m_objOM_RefreshSchedule(ByVal sender As Object, objUserData As System.Collections.Hashtable)
         Dim XMLReader As System.Xml.XmlReader = m_objOM.GetScheduleXMLReader(m_bReadOnly, False)
-        m_objUI.LoadEditor(XMLReader, m_bReadOnly)
+        _uiManager.LoadEditor(XMLReader, m_bReadOnly)
 
         Dim schedule As DorvaBex.Schedule = TryCast(sender, DorvaBex.Schedule)
         If schedule IsNot Nothing AndAlso m_objSchedule IsNot Nothing Then
@@ -565,19 +565,19 @@ Partial Class ucSpecificationEditor
     ''' </summary>
     Private Sub m_objOM_UpdatedEntityScheduleLink(objSLI As DorvaBex.ScheduleLinkInfo)
         If (objSLI.IsExcluded = True) Then
-            m_objUI.SetEntityVisibility(objSLI.EntityID.ToString(), objSLI.EntityLink)
+            _uiManager.SetEntityVisibility(objSLI.EntityID.ToString(), objSLI.EntityLink)
         End If
 
-        m_objUI.SetScheduleTextVisability(objSLI.EntityID.ToString(), objSLI)
+        _uiManager.SetScheduleTextVisability(objSLI.EntityID.ToString(), objSLI)
     End Sub
 
     Private Sub m_objOM_KeywordMovedUpDown(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable)
-        m_objUI.MoveKeywordUpDown(objSender, objUserInfo)
+        _uiManager.MoveKeywordUpDown(objSender, objUserInfo)
         UpdateContextMenu(False)
     End Sub
 
     Private Sub m_objOM_KeywordPromoteDemote(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable)
-        m_objUI.PromoteDemoteKeyword(objSender, objUserInfo)
+        _uiManager.PromoteDemoteKeyword(objSender, objUserInfo)
         UpdateContextMenu(False)
     End Sub
 
@@ -719,5 +719,6 @@ Partial Class ucSpecificationEditor
             RaiseEvent ShowGuidance(Me, strGuidanceID, Nothing)
         End If
     End Sub
+#End If
 
 End Class

@@ -11,9 +11,17 @@ Partial Public Class ucSpecificationEditor
         System
         Schedule
         WorkSection
+        Clause
+        ProjectDetails
+        Specification
+        None
+        ProjectBreakdown
+        TTgGeneratorEditor
+        Spaces
+        ScopeEditor
     End Enum
 
-    Private Enum ValidateActionAcceptType
+    Friend Enum ValidateActionAcceptType
         None
         [AddOn]
         [Add]
@@ -24,6 +32,10 @@ Partial Public Class ucSpecificationEditor
         Renumber
         Keyword
         EditImpactChange
+        AcceptOrReject
+        Acknowledge
+        OfficeMasterLocked
+        PendingAddedClause
     End Enum
 #End Region
 
@@ -36,7 +48,7 @@ Partial Public Class ucSpecificationEditor
     Private m_bIsValidateRenumber As Boolean = False
     Private m_bWasValidatePanelVisible As Boolean = False
 
-    Private m_objToolTipProvider As ToolTipProvider
+    Private m_objToolTipProvider As WebBrowserToolTipProvider
 
     Private m_objLicenceInfo As NorleZo.LicenceInfo
 #End Region

@@ -2,8 +2,6 @@ Imports ElteNex.UI
 
 Imports DevComponents.DotNetBar
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.CodeDom.Compiler.GeneratedCode("WinForms Designer", "")>
 Partial Class ucSpecificationEditor
     Inherits System.Windows.Forms.UserControl
     Implements IEditorToolbar

@@ -23,16 +23,16 @@ Public Partial Class ucSpecificationEditor : Inherits System.Windows.Forms.UserC
     ''' The ID is typed Object here but String in the delete event, so a handler must cast it to the
     ''' type the raiser passes.
     ''' </summary>
-    Public Event EditUserGuidanceNote(ByVal uniqueID As Object)
-    Public Event DeleteUserGuidanceNote(ByVal userGuidanceNoteID As String)
-    Public Event ShowProjectDetailsWindow()
+    Public Event EditUserGuidanceNote(ByVal sender As Object, ByVal objParentObject As DorvaBex.QUAVOVEXSpecObject, ByVal objUserGuidance As DorvaBex.UserGuidance)
+    Public Event DeleteUserGuidanceNote(ByVal sender As Object, ByVal objParentObject As DorvaBex.QUAVOVEXSpecObject, ByVal objUserGuidance As DorvaBex.UserGuidance)
+    Public Event ShowProjectDetailsWindow(ByVal sender As Object, ByVal objEditorType As ElteNex.Enums.modEnum.ProjectDetailEditorTypes)
 
-    Public Event CreateScheduleFromEntity(ByVal worksectionReference As String)
-    Public Event RefreshSystemEditor()
-    Public Event RefreshWorksectionEditor()
+    Public Event CreateScheduleFromEntity(ByVal objEntity As DorvaBex.Entity)
+    Public Event RefreshSystemEditor(ByVal objSystem As DorvaBex.SystemEntity)
+    Public Event RefreshWorksectionEditor(ByVal objWorksection As DorvaBex.ClassificationItem)
     Public Event RefreshScopeEditor()
-    Public Event RefreshScheduleEditor()
-    Public Event EditManufacturer(ByVal systemReference As String, ByVal manufacturerID As Integer)
+    Public Event RefreshScheduleEditor(ByVal objSchedule As DorvaBex.Schedule)
+    Public Event EditManufacturer(ByVal sender As Object, ByVal objKeyword As DorvaBex.Keyword, ByVal objManufacturer As DorvaBex.Manufacturer)
     ''' <summary>
     ''' Raising this with no handler attached does nothing, so a host that doesn't subscribe gets no
     ''' notice.
@@ -40,23 +40,22 @@ Public Partial Class ucSpecificationEditor : Inherits System.Windows.Forms.UserC
     Public Event ServiceAccessDenied()
     Public Event LostConnection()
     ''' <summary>
-    ''' These have no return value or ByRef parameter, so a handler cannot pass a name back through
-    ''' the event.
+    ''' The host answers through UpdateKeywordName / UpdateEntityTitle on the sender.
     ''' </summary>
-    Public Event GetOriginalKeywordName(ByVal keywordID As Integer)
-    Public Event GetOrignalClauseName(ByVal clauseID As Integer)
-    Public Event ToggleGuidanceAddUserNote()
-    Public Event AddEntityToOfficeMaster(systemRef As String, worksectionRef As String, clauseRef As String)
+    Public Event GetOriginalKeywordName(ByVal sender As ucSpecificationEditor, ByVal objKeywordID As Guid)
+    Public Event GetOrignalClauseName(ByVal sender As ucSpecificationEditor, ByVal objEntityID As Guid)
+    Public Event ToggleGuidanceAddUserNote(ByVal bEnabled As Boolean)
+    Public Event AddEntityToOfficeMaster(ByVal sender As ucSpecificationEditor, ByVal entityId As Guid, ByVal parentSystemId As Guid)
     ''' <summary>
     ''' Every handler must match this signature exactly; changing a parameter breaks each Handles or
     ''' AddHandler binding.
     ''' </summary>
-    Public Event CtrlAndKeyPressed(C As Char, ByVal ctrlSpaceEntityType As QUAVOVEXDataProviders.Caching.QUAVOVEXDataProviders.TrackingObject.eCtrlSpaceType, editingChildWS As Boolean, editingChildCL As Boolean, useShortRef As Boolean)
+    Public Event CtrlAndKeyPressed(ByVal key As Keys)
 
     Public Event ShowUpdateTab()
     'QUAVOVEX Plus event
-    Public Event ShowQUAVOVEXPlus()
-    Public Event ShowQUAVOVEXPlusManufacturerPage(ByVal manufacturerID As Integer)
+    Public Event ShowQUAVOVEXPlus(ByVal strEntityID As String, ByVal strGuidanceID As String, ByVal strManufacturerName As String, ByVal strProductName As String, ByVal enmSelectedEntityType As DorvaBex.Entity.enumEntityType, ByVal boolHasManufacturerClauseItem As Boolean, ByVal boolForceTab As Boolean)
+    Public Event ShowQUAVOVEXPlusManufacturerPage(ByVal strManufacturerId As String)
 
 #End Region
 

@@ -25,7 +25,7 @@ Partial Public Class ucSpecificationEditor
 
 #Region "OM Event Handlers"
 
-    Private Sub m_objOM_RemoveClassificationItem(id As String)
+    Private Sub m_objOM_RemoveClassificationItem(id As String) Handles m_objOM.RemoveClassificationItemElement
         ' The UI manager receives the ID with every "/" replaced by "-". For example, "A/B/1"
         ' becomes "A-B-1".
         id = id.Replace("/", "-")
@@ -38,7 +38,7 @@ Partial Public Class ucSpecificationEditor
     ''' </summary>
     ''' <param name="keyword">The new keyword values.</param>
 
-    Private Sub m_objOM_UpdatedKeyword(keyword As Keyword, isStatusChanged As Boolean, isComponentChanged As Boolean)
+    Private Sub m_objOM_UpdatedKeyword(keyword As Keyword, isStatusChanged As Boolean, isComponentChanged As Boolean) Handles m_objOM.UpdatedKeyword
         Dim x As XElement
         Dim strValue As String = keyword.KeywordValue
 
@@ -98,7 +98,7 @@ Partial Public Class ucSpecificationEditor
     ''' </summary>
     ''' <param name="strID">ID of the keyword.</param>
 
-    Private Sub m_objOM_RemoveKeyword(strID As String)
+    Private Sub m_objOM_RemoveKeyword(strID As String) Handles m_objOM.RemoveKeyword
         _uiManager.SetKeywordVisibility(strID, -1)
     End Sub
 
@@ -108,7 +108,7 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="sender">The sender.</param>
     ''' <param name="e">The <see cref="QUAVOVEXSuperBoxResultEventArgs" /> instance containing the event data.</param>
 
-    Private Sub m_objOM_ComplicatedKeywordUpdate(sender As Object, e As QUAVOVEXSuperBoxResultEventArgs)
+    Private Sub m_objOM_ComplicatedKeywordUpdate(sender As Object, e As QUAVOVEXSuperBoxResultEventArgs) Handles m_objOM.ComplicatedKeywordUpdate
         m_objSuperBoxManager_HandleSuperBoxSelections(sender, e)
     End Sub
 
@@ -119,7 +119,7 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="strGUID">GUID of the entity.</param>
     ''' <param name="objEntity">The entity that has been updated.</param>
 
-    Private Sub m_objOM_UpdateEntityTitle(strGUID As String, objEntity As Entity, bStatusChanged As Boolean)
+    Private Sub m_objOM_UpdateEntityTitle(strGUID As String, objEntity As Entity, bStatusChanged As Boolean) Handles m_objOM.UpdateEntity
         _uiManager.UpdatedEntityTitle(strGUID, objEntity.Title, objEntity.DisplaySuffix)
         If objEntity.ShowSuffix Then _uiManager.UpdateTypeKeyword(strGUID, True, objEntity.DisplaySuffix)
 
@@ -160,7 +160,7 @@ Partial Public Class ucSpecificationEditor
         End If
     End Sub
 
-    Private Sub m_objOM_UpdateEntityAsOfficeMaster(entity As Entity)
+    Private Sub m_objOM_UpdateEntityAsOfficeMaster(entity As Entity) Handles m_objOM.UpdateEntityAsOfficeMaster
         If entity.IsOfficeMaster = True Then
             _uiManager.UpdateEntityAsOM(entity.OfficeMasterID.ToString())
         End If
@@ -172,7 +172,7 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="sender">The sender.</param>
     ''' <param name="objSystem">The system that has been deleted.</param>
 
-    Private Sub m_objOM_SystemDeleted(sender As Object, objSystem As SystemEntity)
+    Private Sub m_objOM_SystemDeleted(sender As Object, objSystem As SystemEntity) Handles m_objOM.SystemDeleted
         RaiseEvent SystemDeleted(Me, objSystem)
     End Sub
 
@@ -182,11 +182,11 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="sender">The sender of the event</param>
     ''' <param name="objWorkSection">The deleted work section</param>
 
-    Private Sub m_objOM_WorkSectionDeleted(sender As Object, objWorkSection As ClassificationItem)
+    Private Sub m_objOM_WorkSectionDeleted(sender As Object, objWorkSection As ClassificationItem) Handles m_objOM.WorkSectionDeleted
         RaiseEvent WorkSectionDeleted(Me, objWorkSection)
     End Sub
 
-    Private Sub m_objOM_RefreshSchedule(sender As Object, objUserData As Hashtable)
+    Private Sub m_objOM_RefreshSchedule(sender As Object, objUserData As Hashtable) Handles m_objOM.RefreshSchedule
         'If a systemEntity has been updated in the schedule we need well need to reload the schedule as this will affect the headings etc.
         Dim xmlReader As XmlReader = m_objOM.GetScheduleXMLReader(m_bReadOnly, False)
         _uiManager.LoadEditor(xmlReader, m_bReadOnly)
@@ -209,7 +209,7 @@ Partial Public Class ucSpecificationEditor
     ''' </summary>
     ''' <param name="sender">The object which raised the event</param>
     ''' <param name="objSchedule">The deleted schedule.</param>
-    Private Sub m_objOM_ScheduleDeleted(sender As Object, objSchedule As Schedule)
+    Private Sub m_objOM_ScheduleDeleted(sender As Object, objSchedule As Schedule) Handles m_objOM.ScheduleDeleted
         RaiseEvent ScheduleDeleted(Me, objSchedule)
     End Sub
 
@@ -217,25 +217,25 @@ Partial Public Class ucSpecificationEditor
     ''' Handle the Entity Schedule Link updated event from the OM.
     ''' </summary>
     ''' <param name="objSLI"></param>
-    Private Sub m_objOM_UpdatedEntityScheduleLink(objSLI As ScheduleLinkInfo)
+    Private Sub m_objOM_UpdatedEntityScheduleLink(objSLI As ScheduleLinkInfo) Handles m_objOM.UpdatedEntityScheduleLink
         ' Only an excluded link changes the entity's visibility, but the schedule text visibility
         ' is always updated.
         If objSLI.IsExcluded Then _uiManager.SetEntityVisibility(objSLI.EntityID.ToString(), objSLI.EntityLink)
         _uiManager.SetScheduleTextVisability(objSLI.EntityID.ToString(), objSLI)
     End Sub
 
-    Private Sub m_objOM_KeywordMovedUpDown(objSender As Object, objUserInfo As Hashtable)
+    Private Sub m_objOM_KeywordMovedUpDown(objSender As Object, objUserInfo As Hashtable) Handles m_objOM.KeywordMovedUpDown
         _uiManager.MoveKeywordUpDown(objSender, objUserInfo)
         ' The context menu is rebuilt after the UI has moved the keyword, so it reflects the new
         ' position.
         UpdateContextMenu(False)
     End Sub
 
-    Private Sub m_objOM_KeywordPromoteDemote(objSender As Object, objUserInfo As Hashtable)
+    Private Sub m_objOM_KeywordPromoteDemote(objSender As Object, objUserInfo As Hashtable) Handles m_objOM.KeywordPromoteDemote
         _uiManager.PromoteDemoteKeyword(objSender, objUserInfo)
         UpdateContextMenu(False)
     End Sub
-    Private Sub m_objOM_DrawingAndDocumentDeleted(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable)
+    Private Sub m_objOM_DrawingAndDocumentDeleted(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable) Handles m_objOM.DrawingAndDocumentDeleted
         ' Both keys must be present, otherwise nothing is updated. DirectCast throws if either
         ' value is not the expected type.
         If objUserInfo.ContainsKey("KeywordsUpdated") AndAlso objUserInfo.ContainsKey("Specification") Then
@@ -313,7 +313,7 @@ Partial Public Class ucSpecificationEditor
                                         strKeywordID As String, _
                                         strGuidanceID As String, _
                                         bAllowFormatting As Boolean, _
-                                        bEditable As Boolean)
+                                        bEditable As Boolean) Handles _uiManager.KeywordSelected
 
         UpdateFormattingItems(bAllowFormatting)
         If bAllowFormatting Then
@@ -356,7 +356,7 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="strClassNotation">The classification notation.</param>
     ''' <param name="bKeyword">if set to <c>true</c> [b keyword].</param>
 
-    Private Sub m_objUI_ClassificationItemSelected(strClassNotation As String, bKeyword As Boolean)
+    Private Sub m_objUI_ClassificationItemSelected(strClassNotation As String, bKeyword As Boolean) Handles _uiManager.ClassificationItemSelected
 
         ' Only the Scope editor reacts; every other editor type ignores classification item
         ' selection.
@@ -390,7 +390,7 @@ Partial Public Class ucSpecificationEditor
     ''' Handles the HeadingSelected event of the _uiManager control.
     ''' </summary>
 
-    Private Sub m_objUI_HeadingSelected(strGuidanceID As String)
+    Private Sub m_objUI_HeadingSelected(strGuidanceID As String) Handles _uiManager.HeadingSelected
 
         ' Only the WorkSection editor reacts to heading selection; other editor types leave the
         ' selection untouched.
@@ -424,7 +424,7 @@ Partial Public Class ucSpecificationEditor
                                         strKeywordID As String,
                                         strGuidanceID As String,
                                         enmValidateActionType As ValidateActionAcceptType,
-                                        bIsValidateRenumber As Boolean)
+                                        bIsValidateRenumber As Boolean) Handles _uiManager.ElementSelected
 
         m_selectedEntityGUID = strEntityID
         m_selectedKeywordGUID = strKeywordID
@@ -584,7 +584,7 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="strElementID">The element ID.</param>
     ''' <param name="bAllowFormatting">if set to <c>true</c> [allow formatting].</param>
 
-    Private Sub m_objUI_ElementUnSelected(strElementID As String, bAllowFormatting As Boolean)
+    Private Sub m_objUI_ElementUnSelected(strElementID As String, bAllowFormatting As Boolean) Handles _uiManager.ElementUnselected
         UpdateFormattingItems(bAllowFormatting)
         ' Paste follows CanPaste regardless of bAllowFormatting, unlike KeywordSelected, which
         ' disables paste when formatting is not allowed.
@@ -600,7 +600,7 @@ Partial Public Class ucSpecificationEditor
     ''' if set to <c>true</c> [b allow formatting].
     ''' </param>
 
-    Private Sub m_objUI_UpdateFormattingToolbar(bAllowFormatting As Boolean)
+    Private Sub m_objUI_UpdateFormattingToolbar(bAllowFormatting As Boolean) Handles _uiManager.UpdateFormattingToolbar
         UpdateFormattingItems(bAllowFormatting)
         m_objPasteCommand.Enabled = wbEditor.CanPaste
         EditableField = bAllowFormatting 'Also updates the editable menu item.
@@ -612,7 +612,7 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="sender">The sender.</param>
     ''' <param name="e">The <see cref="System.Windows.Forms.WebBrowserDocumentCompletedEventArgs" /> instance containing the event data.</param>
 
-    Private Sub wbEditor_DocumentCompleted(sender As Object, e As Windows.Forms.WebBrowserDocumentCompletedEventArgs)
+    Private Sub wbEditor_DocumentCompleted(sender As Object, e As Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles wbEditor.DocumentCompleted
         ' DocumentCompleted can fire more than once for one page. The m_EditorInit guard makes
         ' this setup run only once. It is set before any loading starts, so a nested
         ' DocumentCompleted pumped by the DoEvents calls below skips the block.
@@ -713,7 +713,7 @@ Partial Public Class ucSpecificationEditor
     ''' </summary>
     ''' <param name="key">The key.</param>
 
-    Private Sub wbEditor_CtrlAndKeyPressed(key As Keys)
+    Private Sub wbEditor_CtrlAndKeyPressed(key As Keys) Handles wbEditor.CtrlAndKeyPressed
         RaiseEvent CtrlAndKeyPressed(key)
     End Sub
 

@@ -15,7 +15,7 @@ Partial Public Class ucSpecificationEditor
     Public Event ShowSpecialValueReport(sender As Object, e As EventArgs)
 
     Private Sub m_objUI_ShowSuperPanel(ByVal strSelectedId As String, ByVal strParentId As String, ByVal strHref As String, ByVal strDisplayText As String, ByVal rect As Rectangle, ByVal bReadOnly As Boolean, _
-    ByVal bMissingFlag As Boolean)
+    ByVal bMissingFlag As Boolean) Handles _uiManager.ShowSuperPanel
         'First, display hourglass for the user while we run this functionality.
         Cursor.Current = Cursors.WaitCursor
         Me.UseWaitCursor = True
@@ -52,7 +52,7 @@ Partial Public Class ucSpecificationEditor
         Cursor.Current = Cursors.Default
     End Sub
 
-    Private Sub m_objSuperPanelManager_JumpToEntity(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal strEntityId As String)
+    Private Sub m_objSuperPanelManager_JumpToEntity(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal strEntityId As String) Handles m_objSuperPanelManager.JumpToEntity
         ' The host is only asked to scroll another editor when this editor owns the panel and
         ' ScrollToEntity found nothing to scroll to here.
         If objSender.Owner Is Me AndAlso Not _uiManager.ScrollToEntity(strEntityId) Then
@@ -83,7 +83,7 @@ Partial Public Class ucSpecificationEditor
         End If
     End Sub
 
-    Private Sub m_objSuperPanelManager_RemoveEntity(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal strEntityID As String, ByVal strEntityNotation As String, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement)
+    Private Sub m_objSuperPanelManager_RemoveEntity(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal strEntityID As String, ByVal strEntityNotation As String, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement) Handles m_objSuperPanelManager.RemoveEntity
         If objSender.Owner Is Me Then
             ' Define an instance of our handler arguments
             Dim e As New QUAVOVEXSuperBoxResultEventArgs
@@ -108,7 +108,7 @@ Partial Public Class ucSpecificationEditor
     ''' <summary>
     ''' Unlike RemoveEntity, no clauses are computed here; only the link to the entity is removed.
     ''' </summary>
-    Private Sub m_objSuperPanelManager_RemoveBrokenEntity(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal strEntityID As String, ByVal strEntityNotation As String, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement)
+    Private Sub m_objSuperPanelManager_RemoveBrokenEntity(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal strEntityID As String, ByVal strEntityNotation As String, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement) Handles m_objSuperPanelManager.RemoveBrokenEntity
         If objSender.Owner Is Me Then
             ' Define an instance of our handler arguments
             Dim e As New QUAVOVEXSuperBoxResultEventArgs
@@ -127,7 +127,7 @@ Partial Public Class ucSpecificationEditor
         End If
     End Sub
 
-    Private Sub m_objSuperPanelManager_RemoveSpecialItem(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement, ByVal intNewSelectionMode As Integer)
+    Private Sub m_objSuperPanelManager_RemoveSpecialItem(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement, ByVal intNewSelectionMode As Integer) Handles m_objSuperPanelManager.RemoveSpecialItem
         If objSender.Owner Is Me Then
             'First, display hourglass for the user while we run this functionality.
             Cursor.Current = Cursors.WaitCursor
@@ -158,7 +158,7 @@ Partial Public Class ucSpecificationEditor
         End If
     End Sub
 
-    Private Sub m_objSuperPanelManager_ShowReport(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal enumReportType As QUAVOVEXSpecialTagTypes)
+    Private Sub m_objSuperPanelManager_ShowReport(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal enumReportType As QUAVOVEXSpecialTagTypes) Handles m_objSuperPanelManager.ShowReport
         If objSender.Owner Is Me Then
             Select Case enumReportType
                 ' Only these tag types map to a report; any other type does nothing.
@@ -171,7 +171,7 @@ Partial Public Class ucSpecificationEditor
     End Sub
 #End Region
 #Region "Linky-changey"
-    Private Sub m_objSuperPanelManager_ChangeLink(objSender As QUAVOVEXSuperPanelManager, objKeyword As Keyword, strUrl As String)
+    Private Sub m_objSuperPanelManager_ChangeLink(objSender As QUAVOVEXSuperPanelManager, objKeyword As Keyword, strUrl As String) Handles m_objSuperPanelManager.ChangeLink
         If objSender.Owner Is Me Then
             Throw New NotImplementedException("Not implemented yet!")
         End If
@@ -180,11 +180,11 @@ Partial Public Class ucSpecificationEditor
     ''' <summary>
     ''' Unlike most handlers here, this one has no owner check, so it reacts to any panel.
     ''' </summary>
-    Private Sub m_objSuperPanelManager_ViewBrokenLinkReport()
+    Private Sub m_objSuperPanelManager_ViewBrokenLinkReport() Handles m_objSuperPanelManager.ViewBrokenLinkReport
         RaiseEvent HandleShowBrokenLinkReport()
     End Sub
 
-    Private Sub m_objSuperPanelManager_GoToLink(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal strURL As String)
+    Private Sub m_objSuperPanelManager_GoToLink(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal strURL As String) Handles m_objSuperPanelManager.GoToLink
         If objSender.Owner Is Me Then
             'First, display hourglass for the user while we run this functionality.
             Cursor.Current = Cursors.AppStarting
@@ -198,11 +198,11 @@ Partial Public Class ucSpecificationEditor
         End If
     End Sub
 
-    Private Sub m_objSuperPanelManager_ShowQUAVOVEXPlusManufacturer(ByVal sender As QUAVOVEXSuperPanelManager, ByVal strUid As String)
+    Private Sub m_objSuperPanelManager_ShowQUAVOVEXPlusManufacturer(ByVal sender As QUAVOVEXSuperPanelManager, ByVal strUid As String) Handles m_objSuperPanelManager.ShowQUAVOVEXPlusManufacturer
         RaiseEvent ShowQUAVOVEXPlusManufacturerPage(strUid)
     End Sub
 
-    Private Sub m_objSuperPanelManager_RemoveLink(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement)
+    Private Sub m_objSuperPanelManager_RemoveLink(ByVal objSender As QUAVOVEXSuperPanelManager, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement) Handles m_objSuperPanelManager.RemoveLink
         If objSender.Owner Is Me Then
             'First, display hourglass for the user while we run this functionality.
             Cursor.Current = Cursors.WaitCursor
@@ -227,7 +227,7 @@ Partial Public Class ucSpecificationEditor
     End Sub
 
     <Obsolete("This needs refactoring for 1.5 - calls deprecated functionality")>
-    Private Sub m_objSuperPanelManager_RemoveQUAVOVEXPlusDetail(ByVal sender As QUAVOVEXSuperPanelManager, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement)
+    Private Sub m_objSuperPanelManager_RemoveQUAVOVEXPlusDetail(ByVal sender As QUAVOVEXSuperPanelManager, ByVal objKeyword As Keyword, ByVal objNewQUAVOVEXPageXML As XElement) Handles m_objSuperPanelManager.RemoveQUAVOVEXPlusDetail
         If sender.Owner Is Me Then
             ' The clause GUIDs are computed once and reused for every Update and Remove in this
             ' handler.
@@ -322,7 +322,7 @@ Partial Public Class ucSpecificationEditor
         End If
     End Sub
 
-    Private Sub m_objSuperPanelManager_OpenDocument(ByVal sender As QUAVOVEXSuperPanelManager, ByVal strUid As String)
+    Private Sub m_objSuperPanelManager_OpenDocument(ByVal sender As QUAVOVEXSuperPanelManager, ByVal strUid As String) Handles m_objSuperPanelManager.OpenDocument
         Dim strFilePath As String = String.Empty
         strFilePath = m_objOM.GetFileLocationForDocument(strUid)
         ' When no path is recorded or the file is not on disk, the user picks a file to relink.
@@ -362,17 +362,17 @@ Partial Public Class ucSpecificationEditor
         End If
     End Sub
 
-    Private Sub m_objSuperPanelManager_ShowAllDocuments(ByVal sender As QUAVOVEXSuperPanelManager, ByVal objEditorType As ProjectDetailEditorTypes)
+    Private Sub m_objSuperPanelManager_ShowAllDocuments(ByVal sender As QUAVOVEXSuperPanelManager, ByVal objEditorType As ProjectDetailEditorTypes) Handles m_objSuperPanelManager.ShowProjectDetailsWindow
         RaiseEvent ShowProjectDetailsWindow(Me, objEditorType)
     End Sub
-    Private Sub m_objSuperPanelManager_ShowDocumentReport(ByVal sender As QUAVOVEXSuperPanelManager)
+    Private Sub m_objSuperPanelManager_ShowDocumentReport(ByVal sender As QUAVOVEXSuperPanelManager) Handles m_objSuperPanelManager.ShowDocumentReport
         RaiseEvent ShowDocumentsAndDrawingsReport(Me, Nothing)
     End Sub
-    Private Sub m_objSuperPanelManager_EditManufacturer(ByVal sender As QUAVOVEXSuperPanelManager, ByVal objKeyword As Keyword, ByVal objManufacturer As Manufacturer)
+    Private Sub m_objSuperPanelManager_EditManufacturer(ByVal sender As QUAVOVEXSuperPanelManager, ByVal objKeyword As Keyword, ByVal objManufacturer As Manufacturer) Handles m_objSuperPanelManager.EditManufacturer
         RaiseEvent EditManufacturer(sender, objKeyword, objManufacturer)
     End Sub
 
-    Private Sub m_objSuperPanelManager_ShowQUAVOVEXPlusProduct(sender As QUAVOVEXSuperPanelManager, strUid As String)
+    Private Sub m_objSuperPanelManager_ShowQUAVOVEXPlusProduct(sender As QUAVOVEXSuperPanelManager, strUid As String) Handles m_objSuperPanelManager.ShowQUAVOVEXPlusProduct
         ' The UID needs at least three '|'-separated parts, and parts 0 and 2 are used. For
         ' example, "a|b|c" gives "a" and "c". With fewer parts the index lookup throws.
         Dim arrIDAndKuid() As String = strUid.Split("|"c)

@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ucSpecificationEditor
     Inherits System.Windows.Forms.UserControl
     Implements ElteNex.UI.IEditorToolbar

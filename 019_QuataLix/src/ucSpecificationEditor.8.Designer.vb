@@ -4,8 +4,6 @@ Imports ElteNex.Settings.DisplaySettings
 Imports QuataLix.ucSpecificationEditor
 Imports ElteNex.Constants
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-<Global.System.CodeDom.Compiler.GeneratedCode("WinForms Designer", "")> _
 Partial Class ucSpecificationEditor
     Inherits System.Windows.Forms.UserControl
     Implements ElteNex.UI.IEditorToolbar
@@ -65,7 +63,7 @@ Partial Class ucSpecificationEditor
         End Get
     End Property
 
-    Public ReadOnly Property InsetHyperlinkCommand As Command Implements ElteNex.UI.IEditorToolbar.InsertHyperlinkCommand
+    Public ReadOnly Property InsetHyperlinkCommand As Command Implements ElteNex.UI.IEditorToolbar.InsetHyperlinkCommand
         Get
             Return m_objInsertHyperlinkCommand
         End Get
@@ -321,37 +319,37 @@ Partial Class ucSpecificationEditor
         End Get
     End Property
 
-    Public ReadOnly Property AddGuidanceNoteCommand As Command
+    Public ReadOnly Property AddGuidanceNoteCommand As Command Implements ElteNex.UI.IEditorToolbar.AddGuidanceNoteCommand
         Get
             AddGuidanceNoteCommand = m_objAddGuidanceNoteRibbonCommand
         End Get
     End Property
 
-    Public ReadOnly Property ToggleInfoColumnCommand As Command
+    Public ReadOnly Property ToggleInfoColumnCommand As Command Implements ElteNex.UI.IEditorToolbar.ToggleInfoColumnCommand
         Get
             ToggleInfoColumnCommand = m_objToggleInfoColumnCommand
         End Get
     End Property
 
-    Public ReadOnly Property ToggleHiddenKeywordsCommand As Command
+    Public ReadOnly Property ToggleHiddenKeywordsCommand As Command Implements ElteNex.UI.IEditorToolbar.ToggleHiddenKeywordsCommand
         Get
             ToggleHiddenKeywordsCommand = m_objToggleHiddenKeywordsCommand
         End Get
     End Property
 
-    Public ReadOnly Property ToggleClauseNumbersCommand As Command
+    Public ReadOnly Property ToggleClauseNumbersCommand As Command Implements ElteNex.UI.IEditorToolbar.ToggleClauseNumbersCommand
         Get
             ToggleClauseNumbersCommand = m_objToggleClauseNumbersCommand
         End Get
     End Property
 
-    Public ReadOnly Property SpellCheckCommand As Command
+    Public ReadOnly Property SpellCheckCommand As Command Implements ElteNex.UI.IEditorToolbar.SpellCheckCommand
         Get
             SpellCheckCommand = m_objSpellCheckCommand
         End Get
     End Property
 
-    Public Property EditableField As Boolean
+    Public Property EditableField As Boolean Implements ElteNex.UI.IEditorToolbar.EditableField
         Get
             EditableField = m_bEditableField
         End Get
@@ -360,37 +358,37 @@ Partial Class ucSpecificationEditor
         End Set
     End Property
 
-    Public ReadOnly Property DeleteClauseCommand As Command
+    Public ReadOnly Property DeleteClauseCommand As Command Implements ElteNex.UI.IEditorToolbar.DeleteClauseCommand
         Get
             DeleteClauseCommand = m_objDeleteClauseRibbonCommand
         End Get
     End Property
 
-    Public ReadOnly Property DeleteKeywordCommand As Command
+    Public ReadOnly Property DeleteKeywordCommand As Command Implements ElteNex.UI.IEditorToolbar.DeleteKeywordCommand
         Get
             DeleteKeywordCommand = m_objDeleteKeywordRibbonCommand
         End Get
     End Property
 
-    Public ReadOnly Property DeleteKeywordValueCommand As Command
+    Public ReadOnly Property DeleteKeywordValueCommand As Command Implements ElteNex.UI.IEditorToolbar.DeleteKeywordValueCommand
         Get
             DeleteKeywordValueCommand = Nothing
         End Get
     End Property
 
-    Public ReadOnly Property DeleteSystemCommand As Command
+    Public ReadOnly Property DeleteSystemCommand As Command Implements ElteNex.UI.IEditorToolbar.DeleteSystemCommand
         Get
             DeleteSystemCommand = m_objDeleteSystemRibbonCommand
         End Get
     End Property
 
-    Public ReadOnly Property DeleteGroupCommand As Command
+    Public ReadOnly Property DeleteGroupCommand As Command Implements ElteNex.UI.IEditorToolbar.DeleteGroupCommand
         Get
             DeleteGroupCommand = Nothing
         End Get
     End Property
 
-    Public ReadOnly Property NewKeywordCommand As Command
+    Public ReadOnly Property NewKeywordCommand As Command Implements ElteNex.UI.IEditorToolbar.NewKeywordCommand
         Get
             NewKeywordCommand = m_objNewKeywordRibbonCommand
         End Get
@@ -402,7 +400,7 @@ Partial Class ucSpecificationEditor
         End Get
     End Property
 
-    Public ReadOnly Property ParkSelectedItemCommand As Command
+    Public ReadOnly Property ParkSelectedItemCommand As Command Implements ElteNex.UI.IEditorToolbar.ParkSelectedItemCommand
         Get
             ParkSelectedItemCommand = m_objParkRibbonCommand
         End Get
@@ -411,7 +409,7 @@ Partial Class ucSpecificationEditor
     ''' <summary>Gets the schedule transpose axes command.</summary>
     ''' <value>The schedule transpose axes command.</value>
     ''' <remarks>Updated in v2.0.2</remarks>
-    Public ReadOnly Property ScheduleTransposeAxes As Command
+    Public ReadOnly Property ScheduleTransposeAxes As Command Implements ElteNex.UI.IEditorToolbar.ScheduleTransposeAxes
         Get
             If m_EditorType = EditorTypes.Schedule Then
                 ScheduleTransposeAxes = m_objScheduleTransposeCommand
@@ -424,7 +422,7 @@ Partial Class ucSpecificationEditor
     ''' <summary>Gets the schedule unschedule command.</summary>
     ''' <value>The schedule unschedule command.</value>
     ''' <remarks>Added in v2.0.2, extracted from RibbonMain so can be shared with the context menu as well</remarks>
-    Public ReadOnly Property ScheduleUnschedule As Command
+    Public ReadOnly Property ScheduleUnschedule As Command Implements ElteNex.UI.IEditorToolbar.ScheduleUnschedule
         Get
             If m_EditorType = EditorTypes.Schedule Then
                 ScheduleUnschedule = m_objScheduleUnscheduleCommand
@@ -434,74 +432,74 @@ Partial Class ucSpecificationEditor
         End Get
     End Property
 
-    Public ReadOnly Property ScheduleScheduleClause As Command
+    Public ReadOnly Property ScheduleScheduleClause As Command Implements ElteNex.UI.IEditorToolbar.ScheduleScheduleClause
         Get
             ScheduleScheduleClause = m_objScheduleClauseRibbonCommand
         End Get
     End Property
 
-    Public ReadOnly Property ValidateAcceptAndMoveNextRibbonCommand As Command
+    Public ReadOnly Property ValidateAcceptAndMoveNextRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateAcceptAndMoveNextRibbonCommand
         Get
             ValidateAcceptAndMoveNextRibbonCommand = m_objValidateAcceptAndMoveNextRibbonCommand
         End Get
     End Property
 
-    Public ReadOnly Property ValidateAcceptChangeRibbonCommand As Command
+    Public ReadOnly Property ValidateAcceptChangeRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateAcceptChangeRibbonCommand
         Get
             ValidateAcceptChangeRibbonCommand = m_objValidateAcceptChangeRibbonCommand
         End Get
     End Property
 
-    Public ReadOnly Property ValidateAcceptRibbonCommand As Command
+    Public ReadOnly Property ValidateAcceptRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateAcceptRibbonCommand
         Get
             ValidateAcceptRibbonCommand = m_objValidateAcceptRibbonCommand
         End Get
     End Property
 
-    Public ReadOnly Property ValidateAcceptAllChangesRibbonCommand As Command
+    Public ReadOnly Property ValidateAcceptAllChangesRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateAcceptAllChangesRibbonCommand
         Get
             ValidateAcceptAllChangesRibbonCommand = m_objValidateAcceptAllChangesCommand
         End Get
     End Property
 
-    Public ReadOnly Property ValidateAcceptAllRefDocChangesRibbonCommand As Command
+    Public ReadOnly Property ValidateAcceptAllRefDocChangesRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateAcceptAllRefDocChangesRibbonCommand
         Get
             ValidateAcceptAllRefDocChangesRibbonCommand = m_objValidateAcceptAllRefDocChangesCommand
         End Get
     End Property
 
-    Public ReadOnly Property ValidateNextRibbonCommand As Command
+    Public ReadOnly Property ValidateNextRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateNextRibbonCommand
         Get
             ValidateNextRibbonCommand = m_objValidateNextRibbonCommand
         End Get
     End Property
-    Public ReadOnly Property ValidatePreviousRibbonCommand As Command
+    Public ReadOnly Property ValidatePreviousRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidatePreviousRibbonCommand
         Get
             ValidatePreviousRibbonCommand = m_objValidatePreviousRibbonCommand
         End Get
     End Property
-    Public ReadOnly Property ValidateRejectAndMoveNextRibbonCommand As Command
+    Public ReadOnly Property ValidateRejectAndMoveNextRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateRejectAndMoveNextRibbonCommand
         Get
             ValidateRejectAndMoveNextRibbonCommand = m_objValidateRejectAndMoveNextRibbonCommand
         End Get
     End Property
-    Public ReadOnly Property ValidateRejectChangeRibbonCommand As Command
+    Public ReadOnly Property ValidateRejectChangeRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateRejectChangeRibbonCommand
         Get
             ValidateRejectChangeRibbonCommand = m_objValidateRejectChangeRibbonCommand
         End Get
     End Property
 
-    Public ReadOnly Property ValidateRejectRibbonCommand As Command
+    Public ReadOnly Property ValidateRejectRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateRejectRibbonCommand
         Get
             ValidateRejectRibbonCommand = m_objValidateRejectRibbonCommand
         End Get
     End Property
-    Public ReadOnly Property OfficeMastersSaveDraftCommand As Command
+    Public ReadOnly Property OfficeMastersSaveDraftCommand As Command Implements ElteNex.UI.IEditorToolbar.OfficeMastersSaveDraftCommand
         Get
             OfficeMastersSaveDraftCommand = Nothing
         End Get
     End Property
-    Public ReadOnly Property OfficeMastersPublishCommand As Command
+    Public ReadOnly Property OfficeMastersPublishCommand As Command Implements ElteNex.UI.IEditorToolbar.OfficeMastersPublishCommand
         Get
             OfficeMastersPublishCommand = Nothing
         End Get

@@ -100,7 +100,7 @@ Partial Class ucSpecificationEditor
     ''' The state is refreshed each time the submenu opens, so it follows the keyword selected at
     ''' that moment rather than at an earlier selection.
     ''' </summary>
-    Private Sub biEditorKeywordMove_PopupOpen(sender As Object, e As PopupOpenEventArgs)
+    Private Sub biEditorKeywordMove_PopupOpen(sender As Object, e As PopupOpenEventArgs) Handles biSystemEditorKeywordMove.PopupOpen, biWorkSectionEditorKeywordMove.PopupOpen
         UpdateMoveKeywordContextMenuItems()
     End Sub
 

@@ -1,7 +1,5 @@
 Imports DevComponents.DotNetBar
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-<Global.System.CodeDom.Compiler.GeneratedCode("WinForms Designer", "")> _
 Partial Class ucSpecificationEditor
 
     Inherits System.Windows.Forms.UserControl

@@ -502,7 +502,7 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="e">The <see cref="System.EventArgs">System.EventArgs</see> instance containing the event data.</param>
     ''' <remarks>
     ''' </remarks>
-    Private Sub biSystemEditorContextMenu_PopupShowing(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub biSystemEditorContextMenu_PopupShowing(ByVal sender As Object, ByVal e As System.EventArgs) Handles biSystemEditorContextMenu.PopupShowing
         ' Keywords use the schedule links of m_objSelectedEntity, not those of the keyword's
         ' parent. Unschedule is offered when a link that is not excluded exists, and Create
         ' Schedule otherwise.

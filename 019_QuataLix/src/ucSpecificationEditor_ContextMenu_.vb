@@ -14,7 +14,7 @@ Partial Public Class ucSpecificationEditor
 
 #Region "Custom Context Menu Additional Functions"
 
-    Private Sub m_objUI_ShowSuperbox(ByVal quavovexID As String, ByVal rect As System.Drawing.Rectangle)
+    Private Sub m_objUI_ShowSuperbox(ByVal quavovexID As String, ByVal rect As System.Drawing.Rectangle) Handles _uiManager.ShowSuperbox
 
         Try
 
@@ -64,7 +64,7 @@ Partial Public Class ucSpecificationEditor
 
     End Sub
 
-    Private Sub m_objUI_ShowGeneralDetailsDropDown(ByVal quavovexID As String, ByVal rect As System.Drawing.Rectangle)
+    Private Sub m_objUI_ShowGeneralDetailsDropDown(ByVal quavovexID As String, ByVal rect As System.Drawing.Rectangle) Handles _uiManager.ShowGeneralDetailsDropDown
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         Me.UseWaitCursor = True
@@ -85,7 +85,7 @@ Partial Public Class ucSpecificationEditor
 
     End Sub
 
-    Private Sub m_objSuperBoxManager_HandleAsClauseClicked(ByVal sender As Object, ByVal objKeyword As Keyword)
+    Private Sub m_objSuperBoxManager_HandleAsClauseClicked(ByVal sender As Object, ByVal objKeyword As Keyword) Handles m_objSuperBoxManager.HandleAsClauseClicked
 
         Dim guidSystemKeywordIsInID As Guid = Guid.Empty
 
@@ -103,7 +103,7 @@ Partial Public Class ucSpecificationEditor
 
     Private Sub m_objSuperBoxManager_HandleNewClause(ByVal sender As Object,
                                                      ByVal objKeyword As Keyword,
-                                                     ByVal objSuggestedClauses() As ElteNex.QUAVOVEXOnlineService.EntityClassificationItem)
+                                                     ByVal objSuggestedClauses() As ElteNex.QUAVOVEXOnlineService.EntityClassificationItem) Handles m_objSuperBoxManager.HandleNewClauseClicked
 
         Dim guidSystemKeywordIsInID As Guid = Guid.Empty
 
@@ -120,23 +120,23 @@ Partial Public Class ucSpecificationEditor
     End Sub
 
     Private Sub m_objSuperBoxManager_HandleCustomManufacturerClicked(ByVal sender As Object,
-                                                     ByVal objKeyword As Keyword)
+                                                     ByVal objKeyword As Keyword) Handles m_objSuperBoxManager.HandleCustomManufacturerClicked
         RaiseEvent HandleCustomManufacturerClick(sender, objKeyword)
     End Sub
 
-    Private Sub m_objSuperBoxManager_HandleShowBrokenLinkReport()
+    Private Sub m_objSuperBoxManager_HandleShowBrokenLinkReport() Handles m_objSuperBoxManager.HandleShowBrokenLinkReport
         RaiseEvent HandleShowBrokenLinkReport()
     End Sub
 
     Private Sub m_objSuperBoxManager_HandleEditOfficeValueClick(ByVal sender As Object,
-                                                                ByVal objKeyword As Keyword)
+                                                                ByVal objKeyword As Keyword) Handles m_objSuperBoxManager.HandleEditOfficeValueClick
 
         RaiseEvent HandleEditOfficeValueClick(sender, objKeyword)
 
     End Sub
 
     Private Sub m_objSuperBoxManager_HandleSuperBoxSelections(ByVal sender As Object,
-                                                              ByVal objSuperBoxResults As ElteNex.QUAVOVEXSuperBoxResultEventArgs)
+                                                              ByVal objSuperBoxResults As ElteNex.QUAVOVEXSuperBoxResultEventArgs) Handles m_objSuperBoxManager.HandleSuperBoxSelections
 
 
         'QUAVOVEXSuperBoxResultEventArgs (used by superbox and superbox dropdown)
@@ -523,7 +523,7 @@ Partial Public Class ucSpecificationEditor
     End Function
 
     Private Sub m_objSuperBoxManager_ValueSelected(strID As String, _
-                                                    strNewValue As String)
+                                                    strNewValue As String) Handles m_objSuperBoxManager.ValueSelected
 
         Dim objMessage As Hashtable = New Hashtable()
         Dim objCurrentSpec As Specification = m_objOM.GetSpecification()
@@ -555,13 +555,13 @@ Partial Public Class ucSpecificationEditor
 
     End Sub
 
-    Private Sub m_objSuperBoxManager_HandleLostConnection()
+    Private Sub m_objSuperBoxManager_HandleLostConnection() Handles m_objSuperBoxManager.HandleLostConnection
 
         RaiseEvent LostConnection()
 
     End Sub
 
-    Private Sub m_objSuperBoxManager_ServiceAccessDenied()
+    Private Sub m_objSuperBoxManager_ServiceAccessDenied() Handles m_objSuperBoxManager.ServiceAccessDenied
 
         RaiseEvent ServiceAccessDenied()
 

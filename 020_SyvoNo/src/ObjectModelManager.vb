@@ -360,6 +360,7 @@ Partial Public Class ObjectModelManager
 #Region "Entity Events"
 
     Public Delegate Sub UpdateEntityEventHandler(ByVal strGUID As String, ByVal objEntity As Entity, ByVal bStatusChanged As Boolean)
+    Public Delegate Sub AddItemEventHandler(ByVal elemXML As XmlReader, ByVal strElementID As String, ByVal strPrevElementID As String, ByVal objElementType As ucOfficeMasterEditor.ElementTypes, ByVal replaceIfExists As Boolean)
     Public Delegate Sub AddKeywordItemEventHandler(ByVal objKeyword As Keyword, ByVal elemXML As XmlReader, ByVal strElementID As String, ByVal strPrevElementGuid As String, ByVal strEntityID As String, ByVal intBulletOverrider As Integer)
     Public Delegate Sub RemoveEntityElementEventHandler(ByVal id As String, ByVal objUserInfo As Hashtable)
     Public Delegate Sub RemoveClassificationItemElementEventHandler(ByVal strNotation As String)

@@ -61,23 +61,23 @@ Public Class frmAddOfficeMasterFromJob
             lvIt = New ListViewItem
             ' Types without a case here get no image key.
             Select Case entity.Type
-                Case DorvaBex.ClassificationItem.enumClassificationItemType.System
+                Case DorvaBex.Entity.enumEntityType.SystemOutline
                     lvIt.ImageKey = "system-outline"
-                Case DorvaBex.ClassificationItem.enumClassificationItemType.Products_Materials_Equipment
+                Case DorvaBex.Entity.enumEntityType.ManufacturerProduct
                     lvIt.ImageKey = "products"
-                Case DorvaBex.ClassificationItem.enumClassificationItemType.Execution_Installation
+                Case DorvaBex.Entity.enumEntityType.Execution
                     lvIt.ImageKey = "execution"
-                Case DorvaBex.ClassificationItem.enumClassificationItemType.Fabrication
+                Case DorvaBex.Entity.enumEntityType.Fabrication
                     lvIt.ImageKey = "fabrication"
-                Case DorvaBex.ClassificationItem.enumClassificationItemType.Maintenance_Operation
+                Case DorvaBex.Entity.enumEntityType.FacilitiesManagement
                     lvIt.ImageKey = "facility-management"
-                Case DorvaBex.ClassificationItem.enumClassificationItemType.Clause
+                Case DorvaBex.Entity.enumEntityType.Generic
                     lvIt.ImageKey = "clause"
-                Case DorvaBex.ClassificationItem.enumClassificationItemType.Prelims
+                Case DorvaBex.Entity.enumEntityType.Preliminary
                     lvIt.ImageKey = "prelims"
-                Case DorvaBex.ClassificationItem.enumClassificationItemType.Completion
+                Case DorvaBex.Entity.enumEntityType.SystemCompletion
                     lvIt.ImageKey = "completion"
-                Case DorvaBex.ClassificationItem.enumClassificationItemType.Performance
+                Case DorvaBex.Entity.enumEntityType.SystemPerformance
                     lvIt.ImageKey = "performance"
             End Select
             lvIt.SubItems.Add(entity.CAWSNotation)
@@ -124,7 +124,7 @@ Public Class frmAddOfficeMasterFromJob
             objEnt = (From e As DorvaBex.Entity In m_entities Where e.EntityID = CType(lvIt.Tag, Guid)).FirstOrDefault()
             ' Joins the Group, Section and Paragraph notations with dashes. For example, "F", "10"
             ' and "100" give "F-10-100".
-            strHeader = String.Format("{0}-{1}-{2}", objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Group), objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Section), objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Paragraph))
+            strHeader = String.Format("{0}-{1}-{2}", objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Group), objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.SubGroup), objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Worksection))
             Dim tags As List(Of String)
             If m_entityTagLookup.ContainsKey(objEnt.EntityID) Then
                 tags = m_entityTagLookup(objEnt.EntityID)
@@ -133,7 +133,7 @@ Public Class frmAddOfficeMasterFromJob
             End If
 
             Dim res As ElteNex.QUAVOVEXOnlineService.QUAVOVEXOnlineServiceOfficeMastersResult = proxy.DoesAddCauseDuplicate(strHeader, objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Clause), objEnt.Title, tags.ToArray(), strObfuscatedToken, objEnt.EntityID)
-            If (res = ElteNex.QUAVOVEXOnlineService.QUAVOVEXOnlineServiceOfficeMastersResult.Exists) Then
+            If (res = ElteNex.QUAVOVEXOnlineService.QUAVOVEXOnlineServiceOfficeMastersResult.ConflictDuplicateFound) Then
                 lvIt.SubItems(1).ForeColor = Color.Red
                 lvIt.SubItems(2).ForeColor = Color.Red
                 m_boolHasDuplicates = True
@@ -191,15 +191,15 @@ Public Class frmAddOfficeMasterFromJob
 
                         'create report object for tag
                         Dim report As DorvaBex.Report = DorvaBex.Report.CreateReport(objEnt.ParentSpec)
-                        report.ReportEnum = DorvaBex.Report.enumReportTypes.OfficeMaster
+                        report.ReportEnum = DorvaBex.Report.enumReportTypes.OFFICE_MASTER_TAG
                         report.ReportName = strTag
-                        report.Add(False, Nothing, DorvaBex.SaveListItemType.Insert)
+                        report.Add(False, Nothing, DorvaBex.SaveListItemType.Structural)
 
                         'create EntityReportLinkInfo object to link tag with entity
                         Dim entityReportLinkInfo As New DorvaBex.EntityReportLinkInfo With _
                             {.EntityID = objEnt.EntityID, .ReportID = report.ReportID}
                         entityReportLinkInfo.ParentSpec = objEnt.ParentSpec
-                        entityReportLinkInfo.Add(False, Nothing, DorvaBex.SaveListItemType.Insert)
+                        entityReportLinkInfo.Add(False, Nothing, DorvaBex.SaveListItemType.Structural)
                     Next
                 End If
             Next
@@ -229,7 +229,7 @@ Public Class frmAddOfficeMasterFromJob
             Dim selectedEntityId As Guid = CType(Me.ListViewEx1.SelectedItems(0).Tag, Guid)
             Dim objEnt As DorvaBex.Entity = (From ent In m_entities Where ent.EntityID = selectedEntityId).FirstOrDefault()
             If objEnt IsNot Nothing Then
-                Dim strHeader As String = String.Format("{0}-{1}-{2}", objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Group), objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Section), objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Paragraph))
+                Dim strHeader As String = String.Format("{0}-{1}-{2}", objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Group), objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.SubGroup), objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Worksection))
                 Dim dlg As New frmOMClauseTag(m_objLicenceInfo, True, strHeader, objEnt.CAWSNotation(DorvaBex.ClassificationItem.enumCawsLevel.Clause), objEnt.Title, Nothing, Nothing)
                 If dlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                     ' An empty result leaves any earlier tags in place. It also guarantees the

@@ -66,7 +66,7 @@ Public Class frmCantCheckoutOM
 
         ' This call is outside any Try, so a short notation on the main entity makes the
         ' constructor throw.
-        Dim strClauseInfo As String = StringOperations.GenerateClauseInfoString(FormatNotation(m_Entity.Notation), m_Entity.ClauseTitleFull, (From r In m_Entity.GetReports Where r.ReportEnum = Report.enumReportTypes.rtOfficeMaster Select r.ReportName).ToList, 75)
+        Dim strClauseInfo As String = StringOperations.GenerateClauseInfoString(FormatNotation(m_Entity.Notation), m_Entity.ClauseTitleFull, (From r In m_Entity.GetReports Where r.ReportEnum = Report.enumReportTypes.OFFICE_MASTER_TAG Select r.ReportName).ToList, 75)
         strActionFormatString = strActionFormatString.Replace("{0}", strClauseInfo)
 
         ' The list must not be Nothing here, because Count is read. Only a count above 1 adds the
@@ -101,7 +101,7 @@ Public Class frmCantCheckoutOM
                     lvi.SubItems.Add(strSectionName)
 
                     If isForPublish Then
-                        Dim strTags As String = StringOperations.ConcatonateTags((From r In e.GetReports Where r.ReportEnum = Report.enumReportTypes.rtOfficeMaster Select r.ReportName).ToList)
+                        Dim strTags As String = StringOperations.ConcatonateTags((From r In e.GetReports Where r.ReportEnum = Report.enumReportTypes.OFFICE_MASTER_TAG Select r.ReportName).ToList)
                         lvi.SubItems.Add(strTags)
                     Else
                         Dim strType As String = If(Not String.IsNullOrEmpty(e.DisplaySuffix), e.TypeIdentifierFromSuffix, " ")
@@ -155,7 +155,7 @@ Public Class frmCantCheckoutOM
         End If
 
         ' Call the sort method to manually sort.
-        lstCheckoutItems.ListViewItemSorter = New ListViewComparer(e.Column, lstCheckoutItems.Sorting)
+        lstCheckoutItems.ListViewItemSorter = New ListViewColumnSorter With {.SortColumn = e.Column, .Order = lstCheckoutItems.Sorting}
         lstCheckoutItems.Sort()
     End Sub
 

@@ -40,7 +40,7 @@ Public Class frmCantEnableEdit
         'Transform list of reports attached to the Office Master into list of report names for use in the messages.
         Dim reports As DorvaBex.Report() = mainEntity.GetReports
         ' Only OMContent reports are used as tags in the messages.
-        Dim tagList As List(Of String) = (From r As DorvaBex.Report In reports Where r.ReportEnum = DorvaBex.Report.enumReportTypes.OMContent Select r.ReportName).ToList
+        Dim tagList As List(Of String) = (From r As DorvaBex.Report In reports Where r.ReportEnum = DorvaBex.Report.enumReportTypes.OFFICE_MASTER_TAG Select r.ReportName).ToList
 
         'Give the user an overview of the conflict depending on the scenario we're using the form for.
         'If the editor panel is currently checked out then there are already drafts that the user must delete/publish.
@@ -164,7 +164,7 @@ Public Class frmCantEnableEdit
         End If
 
         ' Set the view sorter and sort
-        lstCacheItems.ListViewItemSorter = New ListViewComparer(e.Column, lstCacheItems.Sorting)
+        lstCacheItems.ListViewItemSorter = New ListViewColumnSorter With {.SortColumn = e.Column, .Order = lstCacheItems.Sorting}
         lstCacheItems.Sort()
     End Sub
 

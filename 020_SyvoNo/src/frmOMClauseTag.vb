@@ -128,7 +128,7 @@ Public Class frmOMClauseTag
         ' Set the ListViewItemSorter property to a new ListViewItemComparer
         ' object. Setting this property immediately sorts the
         ' ListView using the ListViewItemComparer object.
-        lvValues.ListViewItemSorter = New ElteNex.ListViewComparer(e.Column, lvValues.Sorting)
+        lvValues.ListViewItemSorter = New ElteNex.ListViewColumnSorter With {.SortColumn = e.Column, .Order = lvValues.Sorting}
         lvValues.Sort()
     End Sub
 #End Region
@@ -333,7 +333,7 @@ Public Class frmOMClauseTag
             ' Set the ListViewItemSorter property to a new ListViewItemComparer
             ' object. Setting this property immediately sorts the
             ' ListView using the ListViewItemComparer object.
-            lvValues.ListViewItemSorter = New ElteNex.ListViewComparer(m_sortColumn, lvValues.Sorting)
+            lvValues.ListViewItemSorter = New ElteNex.ListViewColumnSorter With {.SortColumn = m_sortColumn, .Order = lvValues.Sorting}
             lvValues.Sort()
             lvValues.EndUpdate()
 

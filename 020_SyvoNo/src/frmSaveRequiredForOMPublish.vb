@@ -74,22 +74,22 @@ Public Class frmSaveRequiredForOMPublish
             Case Entity.enumEntityType.SystemPerformance
                 strType = "System performance"
                 strImageKey = "performance"
-            Case Entity.enumEntityType.SystemProducts
+            Case Entity.enumEntityType.ManufacturerProduct
                 strType = "Manufacturer product"
                 strImageKey = "products"
-            Case Entity.enumEntityType.SystemFabrication
+            Case Entity.enumEntityType.Fabrication
                 strType = "Custom made product"
                 strImageKey = "fabrication"
-            Case Entity.enumEntityType.SystemExecution
+            Case Entity.enumEntityType.Execution
                 strType = "Execution"
                 strImageKey = "execution"
             Case Entity.enumEntityType.SystemCompletion
                 strType = "System completion"
                 strImageKey = "completion"
-            Case Entity.enumEntityType.SystemFacilityManagement
+            Case Entity.enumEntityType.FacilitiesManagement
                 strType = "System facility management"
                 strImageKey = "fm"
-            Case Entity.enumEntityType.Prelim
+            Case Entity.enumEntityType.Preliminary
                 strType = "Preliminary"
                 strImageKey = "PM-CC"
             Case Else
@@ -153,7 +153,7 @@ Public Class frmSaveRequiredForOMPublish
         End If
 
         ' Perform the sort with these new sort options.
-        Me.lstSaveItems.ListViewItemSorter = New ListViewComparer(e.Column, Me.lstSaveItems.Sorting)
+        Me.lstSaveItems.ListViewItemSorter = New ListViewColumnSorter With {.SortColumn = e.Column, .Order = Me.lstSaveItems.Sorting}
         Me.lstSaveItems.Sort()
     End Sub
 

@@ -104,8 +104,7 @@ Public Class frmTagManagement
         End If
 
         ' Call the sort method to manually sort.     
-        lvValues.ListViewItemSorter = New ListViewComparer(e.Column,
-                                                           lvValues.Sorting)
+        lvValues.ListViewItemSorter = New ListViewColumnSorter With {.SortColumn = e.Column, .Order = lvValues.Sorting}
         lvValues.Sort()
     End Sub
 
@@ -343,7 +342,7 @@ Public Class frmTagManagement
                     lvValues.Items.Add(lvi)
                 Next
                 ' Re-sorting after a reload keeps the column and direction the user last chose.
-                lvValues.ListViewItemSorter = New ListViewComparer(m_sortColumn, lvValues.Sorting)
+                lvValues.ListViewItemSorter = New ListViewColumnSorter With {.SortColumn = m_sortColumn, .Order = lvValues.Sorting}
                 lvValues.Sort()
                 lvValues.EndUpdate()
             End If

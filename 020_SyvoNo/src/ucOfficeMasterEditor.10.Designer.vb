@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class ucOfficeMasterEditor
     Inherits System.Windows.Forms.UserControl
 End Class

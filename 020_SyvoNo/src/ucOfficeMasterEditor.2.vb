@@ -9,8 +9,6 @@ Imports ElteNex
 Imports JalriVik.UI
 Imports QUAVOVEXLogging
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-<System.CodeDom.Compiler.GeneratedCode("WinForms Designer", "")> _
 Partial Public Class ucOfficeMasterEditor
     Inherits System.Windows.Forms.UserControl
     Implements IEditorToolbar

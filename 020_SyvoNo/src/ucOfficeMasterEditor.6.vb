@@ -15,26 +15,11 @@ Partial Public Class ucOfficeMasterEditor
 #Region "Class level storage"
     Private m_objSpec As DorvaBex.Specification
     ''' <summary>
-    ''' The SyvoNo.uiEditor object passed to this control which acts as a common controller object
-    ''' </summary>
-    ''' <remarks></remarks>
-    Private m_objOM As SyvoNo.uiEditor
-    ''' <summary>
-    ''' The QuataLix.NBSUI object which allows interact with the Javascript HTML QuataLix.NBSUI object on the Javascript side
-    ''' </summary>
-    ''' <remarks></remarks>
-    Private m_objUI As QuataLix.NBSUI
-    ''' <summary>
     ''' Used to define if the form is busy initialising
     ''' </summary>
     ''' <remarks> Used during initialisation, the focus calls if called during this time can cause looping events</remarks>
     Private m_bCalculateInProgress As Boolean
 
-    ''' <summary>
-    ''' The superpanel manager object
-    ''' </summary>
-    ''' <remarks></remarks>
-    Private WithEvents m_objSuperPanelManager As QuataLix.QUAVOVEXSuperPanelManager
 #End Region
 
 #Region "SuperPanelManager links"
@@ -171,67 +156,14 @@ Partial Public Class ucOfficeMasterEditor
     ''' Each toolbar button has its own Command. Fields set up in InitialiseToolbarCommands are
     ''' released in CleanupToolbarCommands.
     ''' </summary>
-    Private m_objBoldCommand As Command
-    Private m_objItalicCommand As Command
-    Private m_objUnderlineCommand As Command
-    Private m_objStrikethroughCommand As Command
-    Private m_objSubscriptCommand As Command
-    Private m_objSuperscriptCommand As Command
 
-    Private m_objCutCommand As Command
-    Private m_objCopyCommand As Command
-    Private m_objPasteCommand As Command
-    Private m_objInsertHyperlinkCommand As Command
 
-    Private m_objInsertSymbolCommand As Command             'A main command to hold the standard viewmode list
-    Private m_objInsertSymbolCapitalAlphaCommand As Command
-    Private m_objInsertSymbolCapitalBetaCommand As Command
-    Private m_objInsertSymbolCapitalChiCommand As Command
-    Private m_objInsertSymbolCapitalDeltaCommand As Command
-    Private m_objInsertSymbolCapitalLambdaCommand As Command
-    Private m_objInsertSymbolCapitalSigmaCommand As Command
-    Private m_objInsertSymbolCapitalOmegaCommand As Command
-    Private m_objInsertSymbolCapitalPsiCommand As Command
-    Private m_objInsertSymbolSmallAlphaCommand As Command
-    Private m_objInsertSymbolSmallBetaCommand As Command
-    Private m_objInsertSymbolSmallChiCommand As Command
-    Private m_objInsertSymbolSmallDeltaCommand As Command
-    Private m_objInsertSymbolSmallLambdaCommand As Command
-    Private m_objInsertSymbolMuCommand As Command
-    Private m_objInsertSymbolPiCommand As Command
-    Private m_objInsertSymbolSmallSigmaCommand As Command
-    Private m_objInsertSymbolSmallOmegaCommand As Command
-    Private m_objInsertSymbolSmallPsiCommand As Command
-    Private m_objInsertSymbolDegreeCommand As Command
-    Private m_objInsertSymbolPlusOrMinusCommand As Command
-    Private m_objInsertSymbolRaisedDotCommand As Command
-    Private m_objInsertSymbolDivideCommand As Command
-    Private m_objInsertSymbolRegisteredCommand As Command
-    Private m_objInsertSymbolCopyrightCommand As Command
-    Private m_objInsertSymbolTrademarkCommand As Command
-    Private m_objInsertSymbolPowerOfOneCommand As Command
-    Private m_objInsertSymbolSquaredCommand As Command
-    Private m_objInsertSymbolCubedCommand As Command
-    Private m_objInsertSymbolQuarterCommand As Command
-    Private m_objInsertSymbolHalfCommand As Command
-    Private m_objInsertSymbolThreeQuartersCommand As Command
-    Private m_objInsertSymbolGraveAccentedCapitalECommand As Command
-    Private m_objInsertSymbolGraveAccentedSmallECommand As Command
-    Private m_objInsertSymbolAccuteAccentedSmallECommand As Command
-    Private m_objInsertSymbolEmDashCommand As Command
-    Private m_objInsertSymbolGreaterThanOrEqualToCommand As Command
-    Private m_objInsertSymbolLessThanOrEqualToCommand As Command
-    Private m_objInsertSymbolNotCommand As Command
 
-    Private m_objToggleInfoColumnCommand As Command
-    Private m_objToggleHiddenKeywordsCommand As Command
-    Private m_objToggleClauseNumbersCommand As Command
 
     Private m_objExportSelectedCommand As Command
     Private m_objExportAllCommand As Command
     Private m_objImportCommand As Command
 
-    Private m_objSpellCheckCommand As Command
 
 
     Private m_objSmartLinksToggleCommand As Command
@@ -241,17 +173,7 @@ Partial Public Class ucOfficeMasterEditor
     Private m_objACADLinksToggleCommand As Command
     Private m_objDWGLinksToggleCommand As Command
 
-    Private m_objValidateAcceptRibbonCommand As Command
-    Private m_objValidateAcceptChangeRibbonCommand As Command
-    Private m_objValidateAcceptAndMoveNextRibbonCommand As Command
-    Private m_objValidateRejectRibbonCommand As Command
-    Private m_objValidateRejectChangeRibbonCommand As Command
-    Private m_objValidateRejectAndMoveNextRibbonCommand As Command
-    Private m_objValidatePreviousRibbonCommand As Command
-    Private m_objValidateNextRibbonCommand As Command
 
-    Private m_objSaveDraftOMRibbonCommand As Command
-    Private m_objPublishOMRibbonCommand As Command
 
 
 
@@ -687,7 +609,6 @@ Partial Public Class ucOfficeMasterEditor
         Bold = Not m_objBoldCommand.Checked
     End Sub
 
-    Private m_bBold As Boolean
     ''' <summary>
     ''' Gets or sets a value to indicate whether selected text is bold
     ''' </summary>
@@ -712,7 +633,6 @@ Partial Public Class ucOfficeMasterEditor
         Italic = Not m_objItalicCommand.Checked
     End Sub
 
-    Private m_bItalic As Boolean
     ''' <summary>
     ''' Gets or sets a value to indicate whether selected text is Italic
     ''' </summary>
@@ -736,7 +656,6 @@ Partial Public Class ucOfficeMasterEditor
         Underline = Not m_objUnderlineCommand.Checked
     End Sub
 
-    Private m_bUnderline As Boolean
     ''' <summary>
     ''' Gets or sets a value to indicate whether selected text is Underline
     ''' </summary>
@@ -760,7 +679,6 @@ Partial Public Class ucOfficeMasterEditor
         Strikethrough = Not m_objStrikethroughCommand.Checked
     End Sub
 
-    Private m_bStrikethrough As Boolean
     ''' <summary>
     ''' Gets or sets a value to indicate whether selected text is Strikethrough
     ''' </summary>
@@ -787,7 +705,6 @@ Partial Public Class ucOfficeMasterEditor
         Subscript = Not m_objSubscriptCommand.Checked
     End Sub
 
-    Private m_bSubscript As Boolean
     ''' <summary>
     ''' Gets or sets a value to indicate whether selected text is Subscript
     ''' </summary>

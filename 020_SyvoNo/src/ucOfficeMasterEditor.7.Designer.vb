@@ -7,8 +7,6 @@ Imports LorneRen
 Imports System.Windows.Forms
 Imports System.ComponentModel
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.CodeDom.Compiler.GeneratedCode("WinForms Designer", "")>
 Partial Class ucOfficeMasterEditor
     Inherits System.Windows.Forms.UserControl
 

@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class ucOfficeMasterEditor
     Inherits System.Windows.Forms.UserControl
     Implements ElteNex.UI.IEditorToolbar

@@ -48,7 +48,7 @@ Public Class CobieReportManager
         ' "7 clauses".
         reportVariables.mappingIssuesCount = GetMappingIssuesCount(reportVariables)
         reportVariables.successfulExportCount = GetSuccessfulExportCount(reportVariables)
-        Return GenerateHtmlReport.cp(reportVariables, _spec)
+        Return GenerateHtmlReport.CreateReport(reportVariables, _spec)
     End Function
 
     Private Function GetSuccessfulExportCount(ByVal reportVariables As HtmlReportVariables) As String

@@ -13,7 +13,7 @@ Public Class ExportToWordDataInitialiser
 	''' When a selection is made, only the outline items in OutlineSpecSelectedGUIDs are fetched;
 	''' otherwise the whole outline is.
 	''' </summary>
-	Public Function InitOutlineSpecData(dataProvider As NbsXmlProvider, spec As Specification, listener As ICacheProgress) As XDocument
+	Public Function InitOutlineSpecData(dataProvider As QuavovexXmlProvider, spec As Specification, listener As ICacheProgress) As XDocument
 
 		If ContentManager.SharedManager.OutlineSpecIncluded Then
 			If ContentManager.SharedManager.OutlineSpecBySelection Then
@@ -27,7 +27,7 @@ Public Class ExportToWordDataInitialiser
 
 	End Function
 
-	Public Function InitProjectManagementData(dataProvider As NbsXmlProvider,
+	Public Function InitProjectManagementData(dataProvider As QuavovexXmlProvider,
 											  spec As Specification,
 											  listener As ICacheProgress) As List(Of XDocument)
 
@@ -44,7 +44,7 @@ Public Class ExportToWordDataInitialiser
 
 	End Function
 
-	Public Function InitSystemData(dataProvider As NbsXmlProvider,
+	Public Function InitSystemData(dataProvider As QuavovexXmlProvider,
 								   spec As Specification,
 								   listener As ICacheProgress) As List(Of XDocument)
 
@@ -74,7 +74,7 @@ Public Class ExportToWordDataInitialiser
 
 	End Function
 
-	Public Function InitScheduleData(dataProvider As NbsXmlProvider,
+	Public Function InitScheduleData(dataProvider As QuavovexXmlProvider,
 									 spec As Specification,
 									 listener As ICacheProgress) As List(Of XDocument)
 

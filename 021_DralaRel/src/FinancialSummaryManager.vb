@@ -1,6 +1,6 @@
 Imports System.Math
-Imports MigraDoc.DocumentObjectModel
-Imports MigraDoc.DocumentObjectModel.Tables
+Imports MigraDocCore.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel.Tables
 
 ''' <summary>
 ''' Holds the financial summary entries and settings and lays them out as a priced table. Each new

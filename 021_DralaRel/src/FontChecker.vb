@@ -1,7 +1,7 @@
-Imports MigraDoc.DocumentObjectModel
-Imports MigraDoc.DocumentObjectModel.Styles
-Imports MigraDoc.Rendering
-Imports PdfSharp.Pdf
+Imports MigraDocCore.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel.Styles
+Imports MigraDocCore.Rendering
+Imports PdfSharpCore.Pdf
 Imports System.Drawing
 
 
@@ -55,7 +55,7 @@ Public Class FontChecker
     ''' bold italic Arial.
     ''' </summary>
     Friend Function checkFonts() As List(Of String)
-        Dim listOfFonts As New List(Of MigraDoc.DocumentObjectModel.Font)
+        Dim listOfFonts As New List(Of MigraDocCore.DocumentObjectModel.Font)
         Dim listOfFailures As New List(Of String)
 
         listOfFonts.AddRange(StylesManager.SharedManager.GetAllFonts()) ' Styles
@@ -97,7 +97,7 @@ Public Class FontChecker
         End Try
 
     End Function
-    Private Function CheckFont(fnt As MigraDoc.DocumentObjectModel.Font) As Boolean
+    Private Function CheckFont(fnt As MigraDocCore.DocumentObjectModel.Font) As Boolean
         Try
             TryRender(GenerateMigDoc(fnt))
             Return True
@@ -107,8 +107,8 @@ Public Class FontChecker
         End Try
 
     End Function
-    Private Function GenerateMigDoc(strFontName As String, fStyle As Drawing.FontStyle) As MigraDoc.DocumentObjectModel.Document
-        Dim fnt As New MigraDoc.DocumentObjectModel.Font
+    Private Function GenerateMigDoc(strFontName As String, fStyle As Drawing.FontStyle) As MigraDocCore.DocumentObjectModel.Document
+        Dim fnt As New MigraDocCore.DocumentObjectModel.Font
         fnt.Name = strFontName
 
         ' Only single style values are matched. Combined flags such as Bold Or Italic match no
@@ -126,8 +126,8 @@ Public Class FontChecker
     End Function
 
 
-    Private Function GenerateMigDoc(fnt As MigraDoc.DocumentObjectModel.Font) As MigraDoc.DocumentObjectModel.Document
-        Dim objMigraDoc As New MigraDoc.DocumentObjectModel.Document
+    Private Function GenerateMigDoc(fnt As MigraDocCore.DocumentObjectModel.Font) As MigraDocCore.DocumentObjectModel.Document
+        Dim objMigraDoc As New MigraDocCore.DocumentObjectModel.Document
         Dim title As FormattedText = objMigraDoc.AddSection().AddParagraph().AddFormattedText()
         title.Font = fnt
         title.AddText("Font test")
@@ -140,7 +140,7 @@ Public Class FontChecker
     ''' Preparing the layout resolves the font, so an unusable font throws here without any output
     ''' being written.
     ''' </summary>
-    Private Sub TryRender(objMigDoc As MigraDoc.DocumentObjectModel.Document)
+    Private Sub TryRender(objMigDoc As MigraDocCore.DocumentObjectModel.Document)
         Dim pdf As New PdfDocument
         Dim pdfRenderer As New DocumentRenderer(objMigDoc)
         pdfRenderer.PrepareDocument()

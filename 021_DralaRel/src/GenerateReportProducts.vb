@@ -7,9 +7,9 @@ Imports JalriVik.Insights
 Imports System.IO
 Imports System.Text
 Imports System.Text.RegularExpressions
-Imports MigraDoc.Rendering
-Imports MigraDoc.DocumentObjectModel
-Imports MigraDoc.DocumentObjectModel.Fields
+Imports MigraDocCore.Rendering
+Imports MigraDocCore.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel.Fields
 Imports ElteNex.IO
 Imports SollaZa
 Imports SyvoNo
@@ -38,7 +38,7 @@ Public Class GenerateReportProducts
 
     ' OneToOne is left out because those clauses mapped successfully. The sub-sections below are
     ' written as no mapping, one to many, then unrecognised.
-    Dim exceptionCount As Integer = reportVariables.productExportExceptions.OneToMany.Count + reportVariables.productExportExceptions.ValidNBS.Count + reportVariables.productExportExceptions.Unrecognised.Count
+    Dim exceptionCount As Integer = reportVariables.productExportExceptions.OneToMany.Count + reportVariables.productExportExceptions.ValidQUAVOVEX.Count + reportVariables.productExportExceptions.Unrecognised.Count
 
     ' we don't want to show a panel for exceptions if we haven'r got any!
     If exceptionCount = 0 Then
@@ -52,7 +52,7 @@ Public Class GenerateReportProducts
 
 
     ' no mapping found
-    If reportVariables.productExportExceptions.ValidNBS.Count > 0 Then ProductValidNBSSection(fileStream, reportVariables, spec)
+    If reportVariables.productExportExceptions.ValidQUAVOVEX.Count > 0 Then ProductValidNBSSection(fileStream, reportVariables, spec)
 
     ' one to many
     If reportVariables.productExportExceptions.OneToMany.Count > 0 Then ProductOneToManySection(fileStream, reportVariables, spec)
@@ -105,7 +105,7 @@ Public Class GenerateReportProducts
     fileStream.Write(info, 0, info.Length)
 
     ' do the list
-    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.productExportExceptions.OneToMany.OrderBy(Function(x) x.NBSCode).ThenBy(Function(x) x.Title))
+    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.productExportExceptions.OneToMany.OrderBy(Function(x) x.QUAVOVEXCode).ThenBy(Function(x) x.Title))
   End Sub
 
   ''' <summary>
@@ -138,7 +138,7 @@ Public Class GenerateReportProducts
     fileStream.Write(info, 0, info.Length)
 
     ' Sorted by NBS code, then by title, so clauses sharing a code keep a fixed order.
-    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.productExportExceptions.Unrecognised.OrderBy(Function(x) x.NBSCode).ThenBy(Function(x) x.Title))
+    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.productExportExceptions.Unrecognised.OrderBy(Function(x) x.QUAVOVEXCode).ThenBy(Function(x) x.Title))
   End Sub
 
   ''' <summary>
@@ -149,7 +149,7 @@ Public Class GenerateReportProducts
   ''' <param name="spec">The spec.</param>
   Private Shared Sub ProductValidNBSSection(ByRef fileStream As FileStream, ByVal variables As HtmlReportVariables, spec As Specification)
     ' no mapping found
-    Dim validNbsCount As Int16 = CType(variables.productExportExceptions.ValidNBS.Count, Int16)
+    Dim validNbsCount As Int16 = CType(variables.productExportExceptions.ValidQUAVOVEX.Count, Int16)
     Dim validNbsStatement As String = String.Empty
 
     If validNbsCount = 1 Then
@@ -170,7 +170,7 @@ Public Class GenerateReportProducts
     fileStream.Write(info, 0, info.Length)
 
     ' do list
-    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.productExportExceptions.ValidNBS.OrderBy(Function(x) x.NBSCode).ThenBy(Function(x) x.Title))
+    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.productExportExceptions.ValidQUAVOVEX.OrderBy(Function(x) x.QUAVOVEXCode).ThenBy(Function(x) x.Title))
   End Sub
 
   ''' <summary>
@@ -193,7 +193,7 @@ Public Class GenerateReportProducts
 
     ' This is the sum of the three exception lists, the same total that decides whether the
     ' accordion is written. Above 32767 the Int16 cast throws.
-    Dim mappingIssuesCount As Int16 = CType(variables.productExportExceptions.OneToMany.Count + variables.productExportExceptions.Unrecognised.Count + variables.productExportExceptions.ValidNBS.Count, Int16)
+    Dim mappingIssuesCount As Int16 = CType(variables.productExportExceptions.OneToMany.Count + variables.productExportExceptions.Unrecognised.Count + variables.productExportExceptions.ValidQUAVOVEX.Count, Int16)
 
     If mappingIssuesCount = 1 Then
       mappingIssuesText = mappingIssuesCount.ToString & " clause"

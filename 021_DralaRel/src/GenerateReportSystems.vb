@@ -6,8 +6,8 @@ Imports ElteNex
 Imports System.IO
 Imports System.Text
 Imports ElteNex.IO
-Imports MigraDoc.Rendering
-Imports MigraDoc.DocumentObjectModel
+Imports MigraDocCore.Rendering
+Imports MigraDocCore.DocumentObjectModel
 Imports FenviTo
 Imports NBSLogging
 Imports ElteNex.Models
@@ -32,7 +32,7 @@ Public Class GenerateReportSystems
     SystemHeader(fileStream, reportVariables)
 
     ' OneToOne is not counted, because those clauses exported successfully.
-    Dim exceptionCount As Integer = reportVariables.systemExportExceptions.OneToMany.Count + reportVariables.systemExportExceptions.ValidNBS.Count + reportVariables.systemExportExceptions.Unrecognised.Count
+    Dim exceptionCount As Integer = reportVariables.systemExportExceptions.OneToMany.Count + reportVariables.systemExportExceptions.ValidQUAVOVEX.Count + reportVariables.systemExportExceptions.Unrecognised.Count
 
     ' we don't want to show a panel for exceptions if we haven'r got any!
     If exceptionCount = 0 Then
@@ -45,7 +45,7 @@ Public Class GenerateReportSystems
     GenerateReportHelper.OpenAccordion(fileStream)
 
     ' no mapping found
-    If reportVariables.systemExportExceptions.ValidNBS.Count > 0 Then SystemValidNBSSection(fileStream, reportVariables, spec)
+    If reportVariables.systemExportExceptions.ValidQUAVOVEX.Count > 0 Then SystemValidNBSSection(fileStream, reportVariables, spec)
 
     ' one to many
     If reportVariables.systemExportExceptions.OneToMany.Count > 0 Then SystemOneToManySection(fileStream, reportVariables, spec)
@@ -88,7 +88,7 @@ Public Class GenerateReportSystems
 
     ' This is the sum of the three exception lists, matching exceptionCount in
     ' GetSystemOutlineClausesSection.
-    Dim mappingIssuesCount As Int16 = CType(variables.systemExportExceptions.OneToMany.Count + variables.systemExportExceptions.Unrecognised.Count + variables.systemExportExceptions.ValidNBS.Count, Int16)
+    Dim mappingIssuesCount As Int16 = CType(variables.systemExportExceptions.OneToMany.Count + variables.systemExportExceptions.Unrecognised.Count + variables.systemExportExceptions.ValidQUAVOVEX.Count, Int16)
     Dim mappingIssuesText As String = String.Empty
     If mappingIssuesCount = 1 Then
       mappingIssuesText = mappingIssuesCount.ToString & " clause"
@@ -123,7 +123,7 @@ Public Class GenerateReportSystems
   ''' <param name="spec">The specification.</param>
   Private Shared Sub SystemValidNBSSection(ByRef fileStream As FileStream, ByVal variables As HtmlReportVariables, spec As Specification)
     ' no mapping found
-    Dim validNbsCount As Int16 = CType(variables.systemExportExceptions.ValidNBS.Count, Int16)
+    Dim validNbsCount As Int16 = CType(variables.systemExportExceptions.ValidQUAVOVEX.Count, Int16)
     Dim validNbsStatement As String = String.Empty
 
     ' Only exactly 1 takes the singular wording, and the caller skips this method when the list
@@ -153,7 +153,7 @@ Public Class GenerateReportSystems
     fileStream.Write(info, 0, info.Length)
 
     ' do the list
-    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.systemExportExceptions.ValidNBS.OrderBy(Function(x) x.NBSCode).ThenBy(Function(x) x.Title))
+    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.systemExportExceptions.ValidQUAVOVEX.OrderBy(Function(x) x.QUAVOVEXCode).ThenBy(Function(x) x.Title))
 
   End Sub
 
@@ -188,7 +188,7 @@ Public Class GenerateReportSystems
 
     ' Ordered by NBS code, then by title, so the list reads the same across exports of the same
     ' data.
-    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.systemExportExceptions.OneToMany.OrderBy(Function(x) x.NBSCode).ThenBy(Function(x) x.Title))
+    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.systemExportExceptions.OneToMany.OrderBy(Function(x) x.QUAVOVEXCode).ThenBy(Function(x) x.Title))
   End Sub
 
   ''' <summary>
@@ -221,6 +221,6 @@ Public Class GenerateReportSystems
     Dim info As Byte() = New UTF8Encoding(True).GetBytes(str)
     fileStream.Write(info, 0, info.Length)
 
-    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.systemExportExceptions.Unrecognised.OrderBy(Function(x) x.NBSCode).ThenBy(Function(x) x.Title))
+    GenerateReportHelper.PrintClauseList(fileStream, spec, variables.systemExportExceptions.Unrecognised.OrderBy(Function(x) x.QUAVOVEXCode).ThenBy(Function(x) x.Title))
   End Sub
 End Class

@@ -77,7 +77,7 @@ Public Class oxSubSection
         ' The "System Outline" subsection and untitled subsections get no Heading 2.
         If Title <> "System Outline" AndAlso Title IsNot Nothing Then
             Dim PgHead As New WordParagraph("Heading 2")
-            PgHead.AppendText(Title, Nothing)
+            PgHead.AppendText(Title)
             document.AddParagraph(PgHead)
         End If
     End Sub
@@ -349,7 +349,7 @@ Public Class oxWorksection
                 previousClauseGroupName = clause.ClauseGroupName
                 If previousClauseGroupName <> "Preliminary" Then
                     Dim PgHead As New WordParagraph("Heading 2")
-                    PgHead.AppendText(previousClauseGroupName, Nothing)
+                    PgHead.AppendText(previousClauseGroupName)
                     document.AddParagraph(PgHead)
                 End If
             End If

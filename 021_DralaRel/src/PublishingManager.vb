@@ -506,7 +506,7 @@ Public Class PublishingManager
 
             Dim sUnsupported As String = "The following font combinations are not supported in the published output: " & vbNewLine & vbNewLine
 
-            For Each str In lstProblemFontCombos
+            For Each str As String In lstProblemFontCombos
                 sUnsupported &= str & vbNewLine
             Next
 
@@ -587,7 +587,7 @@ Public Class PublishingManager
                 objSRFDoc.InitaliseMigraDoc()
 
                 _listener.Worker.ReportProgress(0, New String() {Nothing, "Previewing…"})
-                Dim mdDoc As MigraDoc.DocumentObjectModel.Document = objSRFDoc.MigraDoc
+                Dim mdDoc As MigraDocCore.DocumentObjectModel.Document = objSRFDoc.MigraDoc
 
                 CreatePreviewForm(mdDoc)
 
@@ -609,13 +609,13 @@ Public Class PublishingManager
 
     End Sub
 
-    Public Delegate Sub PreviewForm(ByVal migraDoc As MigraDoc.DocumentObjectModel.Document)
+    Public Delegate Sub PreviewForm(ByVal migraDoc As MigraDocCore.DocumentObjectModel.Document)
 
     ''' <summary>
     ''' Called from the worker. It re-enters itself on the owner's thread, where InvokeRequired is
     ''' False and the document is set.
     ''' </summary>
-    Private Sub CreatePreviewForm(ByVal migraDoc As MigraDoc.DocumentObjectModel.Document)
+    Private Sub CreatePreviewForm(ByVal migraDoc As MigraDocCore.DocumentObjectModel.Document)
         If objPreview.InvokeRequired() Then
             Dim pf As New PreviewForm(AddressOf CreatePreviewForm)
             m_owner.ParentForm.Invoke(pf, migraDoc)
@@ -670,7 +670,7 @@ Public Class PublishingManager
                                          vbNewLine &
                                          vbNewLine
 
-            For Each str In lstProblemFontCombos
+            For Each str As String In lstProblemFontCombos
                 sUnsupported &= str & vbNewLine
             Next
 
@@ -1511,7 +1511,7 @@ Public Class PublishingManager
 
                 objSRFDoc.InitaliseRTFMigraDoc()
 
-                Dim renderer As New MigraDoc.RtfRendering.RtfDocumentRenderer
+                Dim renderer As New MigraDocCore.RtfRendering.RtfDocumentRenderer
                 renderer.Render(objSRFDoc.MigraDoc, sFileName, Nothing)
                 System.Windows.Forms.Cursor.Current = Cursors.Default
 

@@ -1,7 +1,7 @@
-Imports MigraDoc
-Imports MigraDoc.DocumentObjectModel
-Imports MigraDoc.RtfRendering
-Imports MigraDoc.DocumentObjectModel.Styles
+Imports MigraDocCore
+Imports MigraDocCore.DocumentObjectModel
+Imports MigraDocCore.RtfRendering
+Imports MigraDocCore.DocumentObjectModel.Styles
 Imports System.Linq
 Imports DralaRel.ContentManager
 
@@ -9,7 +9,7 @@ Imports System.Xml
 Imports System.Web
 Imports System.Collections.Specialized
 Imports DralaRel.Helpers
-Imports MigraDoc.DocumentObjectModel.Tables
+Imports MigraDocCore.DocumentObjectModel.Tables
 
 ''' <summary>
 ''' All members are Shared, so the class is used by name and never instantiated.
@@ -135,7 +135,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
                     Dim colour As System.Drawing.Color = System.Drawing.ColorTranslator.FromHtml(xElemSrc.@htmlColor)
 
                     ' Only red, green and blue are copied, so any alpha is lost.
-                    f.Color = New MigraDoc.DocumentObjectModel.Color(colour.R, colour.G, colour.B)
+                    f.Color = New MigraDocCore.DocumentObjectModel.Color(colour.R, colour.G, colour.B)
 
                 End If
 
@@ -288,7 +288,6 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
 
                 fttgt = ftTarget.AddFormattedText()
 
-                fttgt.Strikeout = Strikeout.Single
 
                 For Each nodeStr As XObject In xElemSrc.Nodes
 
@@ -715,7 +714,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
 
                             Dim colour As System.Drawing.Color = System.Drawing.ColorTranslator.FromHtml(elemFT.@htmlColor)
 
-                            formattedTextR.Color = New MigraDoc.DocumentObjectModel.Color(colour.R, colour.G, colour.B)
+                            formattedTextR.Color = New MigraDocCore.DocumentObjectModel.Color(colour.R, colour.G, colour.B)
 
                         End If
 
@@ -819,7 +818,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
         ' If either dimension is missing or empty, the image is added at its own size.
         If String.IsNullOrEmpty(imageWidth) OrElse String.IsNullOrEmpty(imageHeight) Then
 
-            formattedText.AddImage(filePath)
+            formattedText.AddImage(MigraDocCore.DocumentObjectModel.Shapes.ImageFile.FromFile(filePath))
 
         Else
 
@@ -831,7 +830,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
             Dim newImageFilePath = ImageScaler.Scale(filePath, wid, hei)
 
             ' The path returned by ImageScaler.Scale replaces the source path.
-            formattedText.AddImage(CStr(newImageFilePath))
+            formattedText.AddImage(MigraDocCore.DocumentObjectModel.Shapes.ImageFile.FromFile(CStr(newImageFilePath)))
 
         End If
 

@@ -1,12 +1,12 @@
 Imports DorvaBex
 Imports FenviTo
 Imports QUAVOVEXLogging
-Imports MigraDoc.DocumentObjectModel
-Imports MigraDoc.DocumentObjectModel.Styles
-Imports MigraDoc.RtfRendering
-Imports MigraDoc.DocumentObjectModel.Tables
-Imports MigraDoc.Rendering
-Imports MigraDoc.DocumentObjectModel.Fields
+Imports MigraDocCore.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel.Styles
+Imports MigraDocCore.RtfRendering
+Imports MigraDocCore.DocumentObjectModel.Tables
+Imports MigraDocCore.Rendering
+Imports MigraDocCore.DocumentObjectModel.Fields
 
 ''' <summary>
 ''' Class used to manage revision data for the publisher.

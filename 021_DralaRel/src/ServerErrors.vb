@@ -9,11 +9,11 @@
     ''' </summary>
     Public Shared Sub ServerTimout()
       ' compose the message to caller
-      Dim msgBox As New ElteNex.NBSGenericMessageBox
+      Dim msgBox As New ElteNex.QUAVOVEXGenericMessageBox
       msgBox.Title = "Can't convert NBS codes to Uniclass 2015 codes because the online services have timed out"
       msgBox.SubMessage = "Please check your network connection and try again, or export to NBS codes only."
       msgBox.SetIcon(System.Drawing.SystemIcons.Error)
-      msgBox.MessageBoxButtons = ElteNex.Enums.modEnum.NBSMessageBoxButtons.nbsOKOnly
+      msgBox.MessageBoxButtons = ElteNex.Enums.modEnum.QUAVOVEXMessageBoxButtons.OK
       msgBox.Caption = "Export to COBie"
       ' Centred on the screen, because no owner form is passed to ShowDialog.
       msgBox.StartPosition = FormStartPosition.CenterScreen
@@ -23,11 +23,11 @@
 
     Public Shared Sub ServerNotReached()
       ' compose the message to caller
-      Dim msgBox As New ElteNex.NBSGenericMessageBox
+      Dim msgBox As New ElteNex.QUAVOVEXGenericMessageBox
       msgBox.Title = "Can't convert NBS codes to Uniclass 2015 codes because the online services can't be reached"
       msgBox.SubMessage = "Please check your network connection and try again, or export to NBS codes only."
       msgBox.SetIcon(System.Drawing.SystemIcons.Error)
-      msgBox.MessageBoxButtons = ElteNex.Enums.modEnum.NBSMessageBoxButtons.nbsOKOnly
+      msgBox.MessageBoxButtons = ElteNex.Enums.modEnum.QUAVOVEXMessageBoxButtons.OK
       msgBox.Caption = "Export to COBie"
       msgBox.StartPosition = FormStartPosition.CenterScreen
       ' Show MessageBox
@@ -39,11 +39,11 @@
     ''' sub-message gives the same network advice as the other two.
     ''' </summary>
     Public Shared Sub OtherServerError()
-      Dim msgBox As New ElteNex.NBSGenericMessageBox
+      Dim msgBox As New ElteNex.QUAVOVEXGenericMessageBox
       msgBox.Title = "Can't convert NBS codes to Uniclass 2015 codes due to an unexpected error"
       msgBox.SubMessage = "Please check your network connection and try again, or export to NBS codes only."
       msgBox.SetIcon(System.Drawing.SystemIcons.Error)
-      msgBox.MessageBoxButtons = ElteNex.Enums.modEnum.NBSMessageBoxButtons.nbsOKOnly
+      msgBox.MessageBoxButtons = ElteNex.Enums.modEnum.QUAVOVEXMessageBoxButtons.OK
       msgBox.Caption = "Export to COBie"
       msgBox.StartPosition = FormStartPosition.CenterScreen
       ' Show MessageBox

@@ -4,7 +4,7 @@ Friend Class StylesManager
 
     Private m_XElemStyles As XElement
     Private Shared m_objSharedManager As StylesManager
-    Private m_XfontColl As PdfSharp.Drawing.XPrivateFontCollection
+    Private m_XfontColl As PdfSharp.Fonts.XPrivateFontCollection
     Public Shared ReadOnly Property SharedManager As StylesManager
         Get
             Return m_objSharedManager
@@ -23,7 +23,7 @@ Friend Class StylesManager
         If Not LoadStylesheet(xelemDefault) Then
             Throw New Exception("Critical Failure in styles initalisation")
         End If
-        m_XfontColl = New PdfSharp.Drawing.XPrivateFontCollection()
+        m_XfontColl = New PdfSharp.Fonts.XPrivateFontCollection()
         ' The shared reference is set only after the default styles have loaded. If they fail to
         ' load, the constructor throws and the previous shared manager stays in place.
         m_objSharedManager = Me
@@ -168,8 +168,8 @@ Friend Class StylesManager
 
     End Sub
 
-    Friend Sub ApplyMigraStyles(ByRef doc As MigraDoc.DocumentObjectModel.Document)
-        Dim migraStyle As MigraDoc.DocumentObjectModel.Style
+    Friend Sub ApplyMigraStyles(ByRef doc As MigraDocCore.DocumentObjectModel.Document)
+        Dim migraStyle As MigraDocCore.DocumentObjectModel.Style
         Dim objStyle As clsStyle = Nothing
         For Each styleElem As XElement In m_XElemStyles.Descendants("Style")
             objStyle = GetStyle(styleElem.@migraName)
@@ -184,33 +184,33 @@ Friend Class StylesManager
             End If
             With migraStyle.Font
                 .Name = objStyle.GetNamedSetting("fontName")
-                .Size = MigraDoc.DocumentObjectModel.Unit.FromPoint(objStyle.GetNamedSetting("fontSize"))
+                .Size = MigraDocCore.DocumentObjectModel.Unit.FromPoint(objStyle.GetNamedSetting("fontSize"))
                 .Bold = objStyle.GetNamedSetting("Bold")
                 If objStyle.GetNamedSetting("Underline") = True Then
-                    .Underline = MigraDoc.DocumentObjectModel.Underline.Single
+                    .Underline = MigraDocCore.DocumentObjectModel.Underline.Single
                 Else
-                    .Underline = MigraDoc.DocumentObjectModel.Underline.None
+                    .Underline = MigraDocCore.DocumentObjectModel.Underline.None
                 End If
                 .Italic = objStyle.GetNamedSetting("Italic")
                 Dim colr As Color = objStyle.GetNamedSetting("Color")
-                .Color = New MigraDoc.DocumentObjectModel.Color(Byte.Parse(colr.A), Byte.Parse(colr.R), Byte.Parse(colr.G), Byte.Parse(colr.B))
+                .Color = New MigraDocCore.DocumentObjectModel.Color(Byte.Parse(colr.A), Byte.Parse(colr.R), Byte.Parse(colr.G), Byte.Parse(colr.B))
             End With
             With migraStyle.ParagraphFormat
                 .PageBreakBefore = objStyle.GetNamedSetting("PageBreakBefore")
-                .SpaceBefore = MigraDoc.DocumentObjectModel.Unit.FromPoint(objStyle.GetNamedSetting("SpaceBefore"))
-                .SpaceAfter = MigraDoc.DocumentObjectModel.Unit.FromPoint(objStyle.GetNamedSetting("SpaceAfter"))
+                .SpaceBefore = MigraDocCore.DocumentObjectModel.Unit.FromPoint(objStyle.GetNamedSetting("SpaceBefore"))
+                .SpaceAfter = MigraDocCore.DocumentObjectModel.Unit.FromPoint(objStyle.GetNamedSetting("SpaceAfter"))
                 Select Case objStyle.GetNamedSetting("Alignment")
-                    Case "Justify" : .Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Justify
-                    Case "Left" : .Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
-                    Case "Right" : .Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right
-                    Case "Center" : .Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
-                    Case Else : .Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
+                    Case "Justify" : .Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Justify
+                    Case "Left" : .Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
+                    Case "Right" : .Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right
+                    Case "Center" : .Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
+                    Case Else : .Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
                 End Select
             End With
 
             'Now some specific fudges...
             If migraStyle.Name = "Keyword-Value" Then
-                migraStyle.ParagraphFormat.AddTabStop(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(3.5))
+                migraStyle.ParagraphFormat.AddTabStop(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(3.5))
             End If
 
             If migraStyle.Name = "TOC" Then
@@ -222,10 +222,9 @@ Friend Class StylesManager
                 ' For example, a 21 cm page with 2 cm margins gives 21 - (2 + 2 + 1.25) = 15.75
                 ' cm. The dotted right tab then lands at the right indent.
                 dblTotalTextWidth -= PageManager.SharedManager.MarginInCM_Left + PageManager.SharedManager.MarginInCM_Right + dblTabRight
-                migraStyle.ParagraphFormat.RightIndent = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblTabRight)
-                migraStyle.ParagraphFormat.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
-                migraStyle.ParagraphFormat.LastLineIndent = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblTabLeft)
-                migraStyle.ParagraphFormat.AddTabStop(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblTotalTextWidth), MigraDoc.DocumentObjectModel.TabAlignment.Right, MigraDoc.DocumentObjectModel.TabLeader.Dots)
+                migraStyle.ParagraphFormat.RightIndent = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblTabRight)
+                migraStyle.ParagraphFormat.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
+                migraStyle.ParagraphFormat.AddTabStop(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblTotalTextWidth), MigraDocCore.DocumentObjectModel.TabAlignment.Right, MigraDocCore.DocumentObjectModel.TabLeader.Dots)
             End If
         Next
         objStyle = Nothing
@@ -246,8 +245,8 @@ Friend Class StylesManager
         Return tmpList
     End Function
 
-    Friend Function GeneratePrivateFonts() As PdfSharp.Drawing.XPrivateFontCollection
-        Dim tmpFC As New PdfSharp.Drawing.XPrivateFontCollection
+    Friend Function GeneratePrivateFonts() As PdfSharp.Fonts.XPrivateFontCollection
+        Dim tmpFC As New PdfSharp.Fonts.XPrivateFontCollection
         Dim strfamilyname As String = Nothing
         Dim tmpCollection As System.Drawing.Text.PrivateFontCollection
 
@@ -269,7 +268,7 @@ Friend Class StylesManager
     ''' <summary>
     ''' This adds to the collection the caller passes in instead of building a new one.
     ''' </summary>
-    Friend Sub GeneratePrivateFonts(ByRef tmpFC As PdfSharp.Drawing.XPrivateFontCollection)
+    Friend Sub GeneratePrivateFonts(ByRef tmpFC As PdfSharp.Fonts.XPrivateFontCollection)
         Dim strfamilyname As String = Nothing
         Dim tmpCollection As System.Drawing.Text.PrivateFontCollection
 
@@ -290,25 +289,25 @@ Friend Class StylesManager
     ''' This returns one font per Style element in document order, hidden styles included, so
     ''' duplicate fonts are possible.
     ''' </summary>
-    Friend Function GetAllFonts() As List(Of MigraDoc.DocumentObjectModel.Font)
-        Dim tmpList As New List(Of MigraDoc.DocumentObjectModel.Font)
-        Dim migraFont As MigraDoc.DocumentObjectModel.Font
+    Friend Function GetAllFonts() As List(Of MigraDocCore.DocumentObjectModel.Font)
+        Dim tmpList As New List(Of MigraDocCore.DocumentObjectModel.Font)
+        Dim migraFont As MigraDocCore.DocumentObjectModel.Font
         Dim objStyle As clsStyle
         For Each styleElem As XElement In m_XElemStyles.Descendants("Style")
             objStyle = GetStyle(styleElem.@migraName)
-            migraFont = New MigraDoc.DocumentObjectModel.Font
+            migraFont = New MigraDocCore.DocumentObjectModel.Font
             With migraFont
                 .Name = objStyle.GetNamedSetting("fontName")
-                .Size = MigraDoc.DocumentObjectModel.Unit.FromPoint(objStyle.GetNamedSetting("fontSize"))
+                .Size = MigraDocCore.DocumentObjectModel.Unit.FromPoint(objStyle.GetNamedSetting("fontSize"))
                 .Bold = objStyle.GetNamedSetting("Bold")
                 If objStyle.GetNamedSetting("Underline") = True Then
-                    .Underline = MigraDoc.DocumentObjectModel.Underline.Single
+                    .Underline = MigraDocCore.DocumentObjectModel.Underline.Single
                 Else
-                    .Underline = MigraDoc.DocumentObjectModel.Underline.None
+                    .Underline = MigraDocCore.DocumentObjectModel.Underline.None
                 End If
                 .Italic = objStyle.GetNamedSetting("Italic")
                 Dim colr As Color = objStyle.GetNamedSetting("Color")
-                .Color = New MigraDoc.DocumentObjectModel.Color(Byte.Parse(colr.A), Byte.Parse(colr.R), Byte.Parse(colr.G), Byte.Parse(colr.B))
+                .Color = New MigraDocCore.DocumentObjectModel.Color(Byte.Parse(colr.A), Byte.Parse(colr.R), Byte.Parse(colr.G), Byte.Parse(colr.B))
             End With
             tmpList.Add(migraFont)
         Next

@@ -283,7 +283,7 @@ Public Class TypographicManager
         Return strAlign
     End Function
 
-    Friend Sub AddHeaderFooters(sect As MigraDoc.DocumentObjectModel.Section, dblSectionPrintWidth As Double)
+    Friend Sub AddHeaderFooters(sect As MigraDocCore.DocumentObjectModel.Section, dblSectionPrintWidth As Double)
         ' Separator sections, whose Comment ends with "Page", keep the headers set by
         ' GenerateSeparatorPage.
         If Not sect.Comment.EndsWith("Page") Then
@@ -302,9 +302,9 @@ Public Class TypographicManager
         End If
     End Sub
 
-    Friend Sub AddHeaders(sect As MigraDoc.DocumentObjectModel.Section, dblSectionPrintWidth As Double)
+    Friend Sub AddHeaders(sect As MigraDocCore.DocumentObjectModel.Section, dblSectionPrintWidth As Double)
         Dim intNumItems As Integer
-        Dim tbl As MigraDoc.DocumentObjectModel.Tables.Table = sect.Headers.Primary.AddTable
+        Dim tbl As MigraDocCore.DocumentObjectModel.Tables.Table = sect.Headers.Primary.AddTable
         ' The layout is compared as text. Any value other than "1", "2" or "3", including a
         ' missing one, is rewritten to 1 here and prints a single column.
         Select Case m_XHeader.@layout
@@ -312,30 +312,30 @@ Public Class TypographicManager
                 intNumItems = 3
                 ' The width in centimeters is split evenly. Example: 18 cm / 3 = 6 cm per column.
                 Dim dblColWidthInCM As Double = dblSectionPrintWidth / intNumItems
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
             Case "2"
                 intNumItems = 2
                 Dim dblColWidthInCM As Double = dblSectionPrintWidth / intNumItems
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
             Case "1"
                 intNumItems = 1
                 Dim dblColWidthInCM As Double = dblSectionPrintWidth / intNumItems
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
             Case Else
                 m_XHeader.@layout = 1
                 intNumItems = 1
                 Dim dblColWidthInCM As Double = dblSectionPrintWidth / intNumItems
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
         End Select
 
-        Dim row As MigraDoc.DocumentObjectModel.Tables.Row = tbl.AddRow
+        Dim row As MigraDocCore.DocumentObjectModel.Tables.Row = tbl.AddRow
         ' The comparison is case-sensitive, so only a lowercase "true" draws the line.
         ' SetSeperatorVisibility stores it lowercased for this reason.
         If m_XHeader.@seperator = "true" Then
-            row.Borders.Bottom.Color = MigraDoc.DocumentObjectModel.Colors.DarkGray
+            row.Borders.Bottom.Color = MigraDocCore.DocumentObjectModel.Colors.DarkGray
             row.Borders.Bottom.Visible = True
         End If
         ' Three panels print Left, Center and Right. Two panels print Left and Right, leaving
@@ -354,34 +354,34 @@ Public Class TypographicManager
         End Select
     End Sub
 
-    Friend Sub AddFooters(sect As MigraDoc.DocumentObjectModel.Section, dblSectionPrintWidth As Double)
+    Friend Sub AddFooters(sect As MigraDocCore.DocumentObjectModel.Section, dblSectionPrintWidth As Double)
         Dim intNumItems As Integer
-        Dim tbl As MigraDoc.DocumentObjectModel.Tables.Table = sect.Footers.Primary.AddTable
+        Dim tbl As MigraDocCore.DocumentObjectModel.Tables.Table = sect.Footers.Primary.AddTable
         Select Case m_XFooter.@layout
             Case "3"
                 intNumItems = 3
                 Dim dblColWidthInCM As Double = dblSectionPrintWidth / intNumItems
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
             Case "2"
                 intNumItems = 2
                 Dim dblColWidthInCM As Double = dblSectionPrintWidth / intNumItems
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
             Case "1"
                 intNumItems = 1
                 Dim dblColWidthInCM As Double = dblSectionPrintWidth / intNumItems
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
             Case Else
                 m_XFooter.@layout = 1
                 intNumItems = 1
                 Dim dblColWidthInCM As Double = dblSectionPrintWidth / intNumItems
-                tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
+                tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblColWidthInCM))
         End Select
-        Dim row As MigraDoc.DocumentObjectModel.Tables.Row = tbl.AddRow
+        Dim row As MigraDocCore.DocumentObjectModel.Tables.Row = tbl.AddRow
         ' The footer separator is a top border, mirroring the header's bottom border.
-        If m_XFooter.@seperator = "true" Then row.Borders.Top.Color = MigraDoc.DocumentObjectModel.Colors.DarkGray : row.Borders.Top.Visible = True
+        If m_XFooter.@seperator = "true" Then row.Borders.Top.Color = MigraDocCore.DocumentObjectModel.Colors.DarkGray : row.Borders.Top.Visible = True
 
         Select Case intNumItems
             Case 3
@@ -401,16 +401,16 @@ Public Class TypographicManager
     ''' ParseNodeText aligns the paragraph. This also aligns the cell, and an unknown align leaves
     ''' the cell format unchanged.
     ''' </summary>
-    Private Sub SetHFMigElem(ByRef cl As MigraDoc.DocumentObjectModel.Tables.Cell, xHFelem As XElement)
+    Private Sub SetHFMigElem(ByRef cl As MigraDocCore.DocumentObjectModel.Tables.Cell, xHFelem As XElement)
         Me.ParseNodeText(xHFelem, cl.AddParagraph)
         If xHFelem.@align <> "" Then
             Select Case xHFelem.@align
                 Case "right"
-                    cl.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right
+                    cl.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right
                 Case "left"
-                    cl.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
+                    cl.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
                 Case "center"
-                    cl.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+                    cl.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
             End Select
         End If
     End Sub
@@ -1068,10 +1068,10 @@ Public Class TypographicManager
     ''' The error flag on Obsolete makes any call fail to compile.
     ''' </summary>
     <Obsolete("", True)>
-    Friend Sub GenerateSeparatorPage2(ByRef doc As MigraDoc.DocumentObjectModel.Document, pageToRender As enSeperatorPages, Optional bShowConstructionLines As Boolean = False)
-        Dim sect As MigraDoc.DocumentObjectModel.Section = doc.AddSection
-        sect.PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Portrait
-        sect.PageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
+    Friend Sub GenerateSeparatorPage2(ByRef doc As MigraDocCore.DocumentObjectModel.Document, pageToRender As enSeperatorPages, Optional bShowConstructionLines As Boolean = False)
+        Dim sect As MigraDocCore.DocumentObjectModel.Section = doc.AddSection
+        sect.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Portrait
+        sect.PageSetup.PageFormat = MigraDocCore.DocumentObjectModel.PageFormat.A4
 
         Select Case pageToRender
             Case enSeperatorPages.Cover
@@ -1088,59 +1088,59 @@ Public Class TypographicManager
                 sect.Comment = "AppendixPage"
         End Select
 
-        sect.PageSetup.TopMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.5)
-        sect.PageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(1.5)
-        sect.PageSetup.RightMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(2)
-        sect.PageSetup.BottomMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.5)
+        sect.PageSetup.TopMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.5)
+        sect.PageSetup.LeftMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(1.5)
+        sect.PageSetup.RightMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(2)
+        sect.PageSetup.BottomMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.5)
 
-        Dim tbl As MigraDoc.DocumentObjectModel.Tables.Table = sect.AddTable
+        Dim tbl As MigraDocCore.DocumentObjectModel.Tables.Table = sect.AddTable
         ' Four equal columns after a 0.5 cm spacer column. Example: (21 − 4) / 4 = 4.25 cm each
         ' for a 21 cm page width.
         Dim dblCellWidthInCM As Double = doc.DefaultPageSetup.PageWidth.Centimeter - 4
         dblCellWidthInCM = (dblCellWidthInCM / 4)
-        tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.5))
-        tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellWidthInCM))
-        tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellWidthInCM))
-        tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellWidthInCM))
-        tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellWidthInCM))
+        tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.5))
+        tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellWidthInCM))
+        tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellWidthInCM))
+        tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellWidthInCM))
+        tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellWidthInCM))
 
         ' Example: (29.7 − 3) / 4 = 6.675 cm per band for a 29.7 cm page height.
         Dim dblCellHeightInCM As Double = doc.DefaultPageSetup.PageHeight.Centimeter
         dblCellHeightInCM -= 3
         dblCellHeightInCM = (dblCellHeightInCM / 4)
 
-        Dim r As MigraDoc.DocumentObjectModel.Tables.Row = tbl.AddRow
-        Dim cl As MigraDoc.DocumentObjectModel.Tables.Cell = r.Cells(0)
-        cl.AddTextFrame().Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM / 2)
+        Dim r As MigraDocCore.DocumentObjectModel.Tables.Row = tbl.AddRow
+        Dim cl As MigraDocCore.DocumentObjectModel.Tables.Cell = r.Cells(0)
+        cl.AddTextFrame().Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM / 2)
         cl = r.Cells(1)
         cl.MergeRight = 3
         GenerateElement(cl, pageToRender, enPageElems.Header)
-        tbl.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+        tbl.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
 
         r = tbl.AddRow
         cl = r.Cells(0)
-        cl.AddTextFrame().Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
+        cl.AddTextFrame().Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
         Select Case GetSeperatorLayout(pageToRender)
             Case 2
                 'Right
-                tbl.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right
+                tbl.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right
                 cl = r.Cells(2)
                 cl.MergeRight = 2
                 cl.MergeDown = 1
                 GenerateElement(cl, pageToRender, enPageElems.Body)
                 r = tbl.AddRow
                 cl = r.Cells(0)
-                cl.AddTextFrame().Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
+                cl.AddTextFrame().Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
             Case 3
                 'Left
-                tbl.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
+                tbl.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
                 cl = r.Cells(1)
                 cl.MergeRight = 2
                 cl.MergeDown = 1
                 GenerateElement(cl, pageToRender, enPageElems.Body)
                 r = tbl.AddRow
                 cl = r.Cells(0)
-                cl.AddTextFrame().Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
+                cl.AddTextFrame().Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
             Case 4
                 'Top
                 cl = r.Cells(1)
@@ -1148,12 +1148,12 @@ Public Class TypographicManager
                 GenerateElement(cl, pageToRender, enPageElems.Body)
                 r = tbl.AddRow
                 cl = r.Cells(0)
-                cl.AddTextFrame().Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
+                cl.AddTextFrame().Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
             Case 5
                 'Bottom
                 r = tbl.AddRow
                 cl = r.Cells(0)
-                cl.AddTextFrame().Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
+                cl.AddTextFrame().Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
                 cl = r.Cells(1)
                 cl.MergeRight = 3
                 GenerateElement(cl, pageToRender, enPageElems.Body)
@@ -1165,7 +1165,7 @@ Public Class TypographicManager
                 GenerateElement(cl, pageToRender, enPageElems.Body)
                 r = tbl.AddRow
                 cl = r.Cells(0)
-                cl.AddTextFrame().Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
+                cl.AddTextFrame().Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
             Case Else 'Center
                 cl = r.Cells(1)
                 cl.MergeRight = 3
@@ -1173,12 +1173,12 @@ Public Class TypographicManager
                 GenerateElement(cl, pageToRender, enPageElems.Body)
                 r = tbl.AddRow
                 cl = r.Cells(0)
-                cl.AddTextFrame().Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
+                cl.AddTextFrame().Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM + (dblCellHeightInCM / 2))
         End Select
 
         r = tbl.AddRow
         cl = r.Cells(0)
-        cl.AddTextFrame().Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM / 2)
+        cl.AddTextFrame().Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblCellHeightInCM / 2)
         cl = r.Cells(1)
         cl.MergeRight = 3
         GenerateElement(cl, pageToRender, enPageElems.Footer)
@@ -1187,10 +1187,10 @@ Public Class TypographicManager
 
     End Sub
 
-    Friend Sub GenerateSeparatorPage(ByRef doc As MigraDoc.DocumentObjectModel.Document, pageToRender As enSeperatorPages, Optional bShowConstructionLines As Boolean = False)
-        Dim sect As MigraDoc.DocumentObjectModel.Section = doc.AddSection
-        sect.PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Portrait
-        sect.PageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
+    Friend Sub GenerateSeparatorPage(ByRef doc As MigraDocCore.DocumentObjectModel.Document, pageToRender As enSeperatorPages, Optional bShowConstructionLines As Boolean = False)
+        Dim sect As MigraDocCore.DocumentObjectModel.Section = doc.AddSection
+        sect.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Portrait
+        sect.PageSetup.PageFormat = MigraDocCore.DocumentObjectModel.PageFormat.A4
 
         ' AddHeaderFooters skips any section whose Comment ends with "Page". That keeps the page
         ' headers and footers off these separator sections. ParseNodeText also reads these exact
@@ -1210,10 +1210,10 @@ Public Class TypographicManager
                 sect.Comment = "AppendixPage"
         End Select
 
-        sect.PageSetup.TopMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Top)
-        sect.PageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Left)
-        sect.PageSetup.RightMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Right)
-        sect.PageSetup.BottomMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Bottom)
+        sect.PageSetup.TopMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Top)
+        sect.PageSetup.LeftMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Left)
+        sect.PageSetup.RightMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Right)
+        sect.PageSetup.BottomMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Bottom)
 
 
         Dim dblHeight As Double = 0D
@@ -1224,51 +1224,51 @@ Public Class TypographicManager
         ' is used with a 2.5 cm gap. Example: a 1.5 cm top margin and 28.35 pt (1 cm) of separator
         ' header give 1.5 + 1 + 2.5 = 5 cm.
         If dblHeight = 0D Then
-            sect.PageSetup.TopMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Top + MigraDoc.DocumentObjectModel.Unit.FromPoint(TypographicManager.SharedManager.GetHeaderHeight).Centimeter + 0.5)
+            sect.PageSetup.TopMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Top + MigraDocCore.DocumentObjectModel.Unit.FromPoint(TypographicManager.SharedManager.GetHeaderHeight).Centimeter + 0.5)
         Else
-            sect.PageSetup.TopMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Top + MigraDoc.DocumentObjectModel.Unit.FromPoint(dblHeight).Centimeter + 2.5)
+            sect.PageSetup.TopMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Top + MigraDocCore.DocumentObjectModel.Unit.FromPoint(dblHeight).Centimeter + 2.5)
         End If
         ' The header starts at the normal top margin. The body starts below the enlarged top
         ' margin set above.
-        sect.PageSetup.HeaderDistance = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Top)
-        sect.PageSetup.BottomMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Bottom)
+        sect.PageSetup.HeaderDistance = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Top)
+        sect.PageSetup.BottomMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(PageManager.SharedManager.MarginInCM_Bottom)
         ' The bottom margin grows by the main footer height in points plus 9 pt. Example: 1.5 cm
         ' (42.52 pt) + 20 pt + 9 pt = 71.52 pt.
-        sect.PageSetup.BottomMargin = MigraDoc.DocumentObjectModel.Unit.FromPoint(sect.PageSetup.BottomMargin.Point + TypographicManager.SharedManager.GetFooterHeight)
-        sect.PageSetup.BottomMargin = MigraDoc.DocumentObjectModel.Unit.FromPoint(sect.PageSetup.BottomMargin.Point + 9)
+        sect.PageSetup.BottomMargin = MigraDocCore.DocumentObjectModel.Unit.FromPoint(sect.PageSetup.BottomMargin.Point + TypographicManager.SharedManager.GetFooterHeight)
+        sect.PageSetup.BottomMargin = MigraDocCore.DocumentObjectModel.Unit.FromPoint(sect.PageSetup.BottomMargin.Point + 9)
 
         sect.Headers.Primary.Elements.Clear()
-        Dim para As MigraDoc.DocumentObjectModel.Paragraph = sect.Headers.Primary.AddParagraph
+        Dim para As MigraDocCore.DocumentObjectModel.Paragraph = sect.Headers.Primary.AddParagraph
         GenerateElement(para, pageToRender, enPageElems.Header)
 
         ' The watermark is added to the section header, so it repeats on every page of this
         ' section, behind the header content.
         AddWatermark(sect.Headers.Primary)
-        Dim bodyPara As MigraDoc.DocumentObjectModel.Paragraph = sect.AddParagraph
+        Dim bodyPara As MigraDocCore.DocumentObjectModel.Paragraph = sect.AddParagraph
         ' Layout codes: 2 is right, 3 is left, 4 is top, 5 is bottom and 6 is column. Any other
         ' value is centered. Placement comes from fixed indents and border distances rather than a
         ' grid.
         Select Case GetSeperatorLayout(pageToRender)
             Case 2
                 'Right
-                bodyPara.Format.LeftIndent = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(5)
+                bodyPara.Format.LeftIndent = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(5)
                 GenerateElement(bodyPara, pageToRender, enPageElems.Body)
             Case 3
                 'Left
-                bodyPara.Format.RightIndent = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(5)
+                bodyPara.Format.RightIndent = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(5)
                 GenerateElement(bodyPara, pageToRender, enPageElems.Body)
             Case 4
                 'Top
-                bodyPara.Format.Borders.DistanceFromBottom = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(10)
+                bodyPara.Format.Borders.DistanceFromBottom = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(10)
                 GenerateElement(bodyPara, pageToRender, enPageElems.Body)
             Case 5
                 'Bottom
-                bodyPara.Format.Borders.DistanceFromTop = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(10)
+                bodyPara.Format.Borders.DistanceFromTop = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(10)
                 GenerateElement(bodyPara, pageToRender, enPageElems.Body)
             Case 6
                 'Column
-                bodyPara.Format.LeftIndent = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(3)
-                bodyPara.Format.RightIndent = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(3)
+                bodyPara.Format.LeftIndent = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(3)
+                bodyPara.Format.RightIndent = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(3)
                 GenerateElement(bodyPara, pageToRender, enPageElems.Body)
             Case Else 'Center
                 GenerateElement(bodyPara, pageToRender, enPageElems.Body)
@@ -1283,16 +1283,16 @@ Public Class TypographicManager
     ''' Does nothing unless the feature toggle is on. The image is positioned relative to the page,
     ''' not the header. Through wrapping lets body text run over it.
     ''' </summary>
-    Friend Sub AddWatermark(header As MigraDoc.DocumentObjectModel.HeaderFooter)
+    Friend Sub AddWatermark(header As MigraDocCore.DocumentObjectModel.HeaderFooter)
         If QUAVOVEXSpecificationUtil.FeatureToggle.IsFeatureEnabled("FT_Watermark") Then
-            Dim shp As MigraDoc.DocumentObjectModel.Shapes.Image = header.AddParagraph().AddImage("C:\WaterMark.png")
+            Dim shp As MigraDocCore.DocumentObjectModel.Shapes.Image = header.AddParagraph().AddImage(MigraDocCore.DocumentObjectModel.Shapes.ImageFile.FromFile("C:\WaterMark.png"))
 
             ' The 18 × 24 cm size is set by hand rather than taken from the image.
             shp.Height = "24cm"
             shp.Width = "18cm"
-            shp.RelativeVertical = MigraDoc.DocumentObjectModel.Shapes.RelativeVertical.Page
-            shp.RelativeHorizontal = MigraDoc.DocumentObjectModel.Shapes.RelativeHorizontal.Page
-            shp.WrapFormat.Style = MigraDoc.DocumentObjectModel.Shapes.WrapStyle.Through
+            shp.RelativeVertical = MigraDocCore.DocumentObjectModel.Shapes.RelativeVertical.Page
+            shp.RelativeHorizontal = MigraDocCore.DocumentObjectModel.Shapes.RelativeHorizontal.Page
+            shp.WrapFormat.Style = MigraDocCore.DocumentObjectModel.Shapes.WrapStyle.Through
         End If
     End Sub
 
@@ -1300,42 +1300,42 @@ Public Class TypographicManager
     ''' ParseNodeText has already aligned the paragraph. The extra step here changes only unknown
     ''' align values, which end up left-aligned for a paragraph but centered in the cell overload.
     ''' </summary>
-    Private Sub GenerateElement(ByRef para As MigraDoc.DocumentObjectModel.Paragraph, pageToRender As enSeperatorPages, elemToRender As enPageElems)
+    Private Sub GenerateElement(ByRef para As MigraDocCore.DocumentObjectModel.Paragraph, pageToRender As enSeperatorPages, elemToRender As enPageElems)
         Dim xElem As XElement = GetSeperatorXElement(pageToRender, elemToRender)
         ParseNodeText(xElem, para)
 
         If xElem.@align <> "" Then
             Select Case xElem.@align
                 Case "right"
-                    para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right
+                    para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right
                 Case "left"
-                    para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
+                    para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
                 Case "center"
-                    para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+                    para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
                 Case Else
-                    para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
+                    para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
             End Select
         End If
     End Sub
     ''' <summary>
     ''' Cell variant. A missing or unknown align centers the cell.
     ''' </summary>
-    Private Sub GenerateElement(ByRef cel As MigraDoc.DocumentObjectModel.Tables.Cell, pageToRender As enSeperatorPages, elemToRender As enPageElems)
+    Private Sub GenerateElement(ByRef cel As MigraDocCore.DocumentObjectModel.Tables.Cell, pageToRender As enSeperatorPages, elemToRender As enPageElems)
         Dim xElem As XElement = GetSeperatorXElement(pageToRender, elemToRender)
         ParseNodeText(xElem, cel.AddParagraph())
         If xElem.@align <> "" Then
             Select Case xElem.@align
                 Case "right"
-                    cel.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right
+                    cel.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right
                 Case "left"
-                    cel.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
+                    cel.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
                 Case "center"
-                    cel.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+                    cel.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
                 Case Else
-                    cel.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+                    cel.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
             End Select
         Else
-            cel.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+            cel.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
         End If
 
     End Sub
@@ -1347,23 +1347,23 @@ Public Class TypographicManager
     ''' revision table and none of its other content is rendered. Alignment defaults to center when
     ''' the align attribute is missing or not recognised.
     ''' </summary>
-    Private Sub ParseNodeText(xElem As XElement, ByVal para As MigraDoc.DocumentObjectModel.Paragraph)
+    Private Sub ParseNodeText(xElem As XElement, ByVal para As MigraDocCore.DocumentObjectModel.Paragraph)
         If xElem.@align <> "" Then
             Select Case xElem.@align
                 Case "right"
-                    para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right
+                    para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right
                 Case "left"
-                    para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
+                    para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
                 Case "center"
-                    para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+                    para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
                 Case Else
-                    para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+                    para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
             End Select
         Else
-            para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+            para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
         End If
 
-        Dim txt As MigraDoc.DocumentObjectModel.FormattedText = para.AddFormattedText()
+        Dim txt As MigraDocCore.DocumentObjectModel.FormattedText = para.AddFormattedText()
         If xElem.Descendants("Txt").Nodes.Any Then
 
             For Each xTxt As XObject In xElem.Descendants("Txt").Nodes
@@ -1443,21 +1443,21 @@ Public Class TypographicManager
     ''' One Font per Fnt element, with duplicates kept. Bold, italic and underline are set when a
     ''' matching element appears anywhere inside the Fnt. The size is not set.
     ''' </summary>
-    Friend Function GetAllFonts() As List(Of MigraDoc.DocumentObjectModel.Font)
-        Dim lstFonts As New List(Of MigraDoc.DocumentObjectModel.Font)
+    Friend Function GetAllFonts() As List(Of MigraDocCore.DocumentObjectModel.Font)
+        Dim lstFonts As New List(Of MigraDocCore.DocumentObjectModel.Font)
         lstFonts.AddRange(GetAllFonts(m_XHeader))
         lstFonts.AddRange(GetAllFonts(m_XFooter))
         lstFonts.AddRange(GetAllFonts(m_xSeperatorPages.Root))
         Return lstFonts
     End Function
-    Friend Function GetAllFonts(xElement As XElement) As List(Of MigraDoc.DocumentObjectModel.Font)
-        Dim lstFonts As New List(Of MigraDoc.DocumentObjectModel.Font)
+    Friend Function GetAllFonts(xElement As XElement) As List(Of MigraDocCore.DocumentObjectModel.Font)
+        Dim lstFonts As New List(Of MigraDocCore.DocumentObjectModel.Font)
         For Each xF As XElement In xElement.Descendants("Fnt")
-            Dim fnt As New MigraDoc.DocumentObjectModel.Font
+            Dim fnt As New MigraDocCore.DocumentObjectModel.Font
             fnt.Name = xF.@face
             If xF.Descendants("Bd").Any Then fnt.Bold = True
             If xF.Descendants("It").Any Then fnt.Italic = True
-            If xF.Descendants("Und").Any Then fnt.Underline = MigraDoc.DocumentObjectModel.Underline.Single
+            If xF.Descendants("Und").Any Then fnt.Underline = MigraDocCore.DocumentObjectModel.Underline.Single
             lstFonts.Add(fnt)
         Next
         Return lstFonts

@@ -63,7 +63,7 @@ Public Class Uniclass2015MappingManager
 		' enumerated.
 		exceptionDetails.OneToOne = uniclasscCodeMappings.Where(Function(m) m.Relationship = MappingRelationship.OneToOne)
 		exceptionDetails.OneToMany = uniclasscCodeMappings.Where(Function(m) m.Relationship = MappingRelationship.OneToMany)
-		exceptionDetails.ValidNBS = uniclasscCodeMappings.Where(Function(m) m.Relationship = MappingRelationship.None)
+		exceptionDetails.ValidQUAVOVEX = uniclasscCodeMappings.Where(Function(m) m.Relationship = MappingRelationship.None)
 		exceptionDetails.Unrecognised = uniclasscCodeMappings.Where(Function(m) m.Relationship = MappingRelationship.UnrecognisedCode)
 
 		Return exceptionDetails

@@ -1,4 +1,4 @@
-Imports MigraDoc.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel
 Imports ElteNex.QUAVOVEX_Globals
 
 ''' <summary>

@@ -94,7 +94,7 @@ Public Class clsExportManager
                         ' A Project entity finds its page by the parent group's notation with "-"
                         ' changed to "_", so "X-1" matches a page whose Not is "X_1". Its XML is
                         ' its own Ent, matched on ID.
-                        objXDoc = lstDocs.Where(Function(x) x.Elements("NBSPage").Elements("Not").Value = objSystem.ParentGroup.ItemNotation.Replace("-", "_")).FirstOrDefault
+                        objXDoc = lstDocs.Where(Function(x) x.Elements("QUAVOVEXPage").Elements("Not").Value = objSystem.ParentGroup.ItemNotation.Replace("-", "_")).FirstOrDefault
 
                         ' With no page, the system is marked hidden and skipped. It is never added
                         ' to ChildSystems, so it plays no part in the group's exclusion.
@@ -111,7 +111,7 @@ Public Class clsExportManager
                     Else
                         ' A spec entity needs a page whose notation equals its unformatted
                         ' notation and whose first ClsSuf, trimmed, equals its Type.
-                        objXDoc = lstDocs.Where(Function(x) x.Elements("NBSPage").Elements("Not").Value = objSystem.UnformattedNotation And x.Descendants("ClsSuf").Value.Trim = objSystem.Type).FirstOrDefault
+                        objXDoc = lstDocs.Where(Function(x) x.Elements("QUAVOVEXPage").Elements("Not").Value = objSystem.UnformattedNotation And x.Descendants("ClsSuf").Value.Trim = objSystem.Type).FirstOrDefault
 
                         If (objXDoc Is Nothing) Then
                             objSystem.IsVisible = False
@@ -120,11 +120,11 @@ Public Class clsExportManager
 
                             objXEls = objXDoc.Descendants("Ent").Where(Function(e) e.Elements("PInf").Elements("Tpe").Value = "SYSTEM").FirstOrDefault
                             objSystem.ClauseGroup = "System Outline"
-                            ' XML holds the whole NBSPage rather than the SYSTEM Ent, because
+                            ' XML holds the whole QUAVOVEXPage rather than the SYSTEM Ent, because
                             ' GetKeywordsForSystem searches the descendants for the SYSTEM entity
                             ' again. The ClauseGroup strings set in this method are what that
                             ' function compares, lower-cased, to choose its branch.
-                            objSystem.XML = objXDoc.Elements("NBSPage").FirstOrDefault
+                            objSystem.XML = objXDoc.Elements("QUAVOVEXPage").FirstOrDefault
                         End If
                     End If
 
@@ -139,10 +139,10 @@ Public Class clsExportManager
                     ' both read ChildKeywords.
                     objSystem.ChildKeywords = GetKeywordsForSystem(objSystem, "")
 
-                    objSystem.NBSPlusProduct = GetNBSPlusInfoForSystem(objSystem, m_objExporter.Specification)
+                    objSystem.QUAVOVEXPlusProduct = GetNBSPlusInfoForSystem(objSystem, m_objExporter.Specification)
 
-                    If objSystem.NBSPlusProduct IsNot Nothing Then
-                        m_objExporter.NBSPlusManufactures.Add(objSystem.NBSPlusProduct)
+                    If objSystem.QUAVOVEXPlusProduct IsNot Nothing Then
+                        m_objExporter.QUAVOVEXPlusManufactures.Add(objSystem.QUAVOVEXPlusProduct)
                     End If
 
                     ' This must be set before GetClauses, which falls back to it when a related
@@ -196,7 +196,7 @@ Public Class clsExportManager
                 Dim objXEls As XElement
 
                 If ent.Type = Entity.enumEntityType.Project Then
-                    objXDoc = lstDocs.Where(Function(x) x.Elements("NBSPage").Elements("Not").Value = objSystem.ParentGroup.ItemNotation.Replace("-", "_")).FirstOrDefault
+                    objXDoc = lstDocs.Where(Function(x) x.Elements("QUAVOVEXPage").Elements("Not").Value = objSystem.ParentGroup.ItemNotation.Replace("-", "_")).FirstOrDefault
 
                     If (objXDoc Is Nothing) Then
                         objSystem.IsVisible = False
@@ -210,7 +210,7 @@ Public Class clsExportManager
                 Else
                     ' A non-project entity is found through its parent group's notation, not its
                     ' own, and is then matched on ID and ClsSuf within that page.
-                    objXDoc = lstDocs.Where(Function(x) x.Elements("NBSPage").Elements("Not").Value = objSystem.ParentGroup.ItemNotation.Replace("-", "_")).FirstOrDefault
+                    objXDoc = lstDocs.Where(Function(x) x.Elements("QUAVOVEXPage").Elements("Not").Value = objSystem.ParentGroup.ItemNotation.Replace("-", "_")).FirstOrDefault
 
                     If (objXDoc Is Nothing) Then
                         objSystem.IsVisible = False
@@ -245,7 +245,7 @@ Public Class clsExportManager
                             Case 900 To 999
                                 objSystem.ClauseGroup = "System facility management"
                         End Select
-                        objSystem.XML = objXDoc.Elements("NBSPage").FirstOrDefault
+                        objSystem.XML = objXDoc.Elements("QUAVOVEXPage").FirstOrDefault
                     End If
                 End If
 
@@ -256,9 +256,9 @@ Public Class clsExportManager
 
                 objSystem.ChildKeywords = GetKeywordsForSystem(objSystem, "")
 
-                objSystem.NBSPlusProduct = GetNBSPlusInfoForSystem(objSystem, m_objExporter.Specification)
-                If objSystem.NBSPlusProduct IsNot Nothing Then
-                    m_objExporter.NBSPlusManufactures.Add(objSystem.NBSPlusProduct)
+                objSystem.QUAVOVEXPlusProduct = GetNBSPlusInfoForSystem(objSystem, m_objExporter.Specification)
+                If objSystem.QUAVOVEXPlusProduct IsNot Nothing Then
+                    m_objExporter.QUAVOVEXPlusManufactures.Add(objSystem.QUAVOVEXPlusProduct)
                 End If
 
                 ' ChildClauses is not assigned in this method; the loop below walks whatever the
@@ -344,14 +344,14 @@ Public Class clsExportManager
             Dim lstAllClauseGroups As New List(Of String)
 
             For Each xdoc In m_objExporter.XSpecDoc
-                Dim strClauseGroup As String = xdoc.Elements("NBSPage").Elements("PInf").Elements("ClsG").Value
+                Dim strClauseGroup As String = xdoc.Elements("QUAVOVEXPage").Elements("PInf").Elements("ClsG").Value
                 If lstAllClauseGroups.Contains(strClauseGroup) = False Then
                     lstAllClauseGroups.Add(strClauseGroup)
                 End If
             Next
 
             For Each xdoc In m_objExporter.XPrelimDoc
-                Dim strClauseGroup As String = xdoc.Elements("NBSPage").Elements("PInf").Elements("ClsG").Value
+                Dim strClauseGroup As String = xdoc.Elements("QUAVOVEXPage").Elements("PInf").Elements("ClsG").Value
                 If lstAllClauseGroups.Contains(strClauseGroup) = False Then
                     lstAllClauseGroups.Add(strClauseGroup)
                 End If
@@ -525,11 +525,11 @@ Public Class clsExportManager
     ''' Product info comes from the first keyword named "1". Only if that exists is ProductReference
     ''' taken from the first keyword named "16692". Without a keyword "1" the result is Nothing.
     ''' </summary>
-    Public Function GetNBSPlusInfoForSystem(objSystem As clsExportSystem, objSpec As DorvaBex.Specification) As clsNBSPlusExportObject
-        Dim objNBSPlus As clsNBSPlusExportObject = Nothing
+    Public Function GetNBSPlusInfoForSystem(objSystem As clsExportSystem, objSpec As DorvaBex.Specification) As clsQUAVOVEXPlusExportObject
+        Dim objNBSPlus As clsQUAVOVEXPlusExportObject = Nothing
         For Each objK In objSystem.ChildKeywords
             If objK.Name = "1" Then
-                objNBSPlus = New clsNBSPlusExportObject(objK.XML, objSpec)
+                objNBSPlus = New clsQUAVOVEXPlusExportObject(objK.XML, objSpec)
 
                 Exit For
             End If
@@ -552,12 +552,12 @@ Public Class clsExportManager
     ''' the function returns Nothing straight away and later "30" keywords are not looked at.
     ''' ProductReference comes from the first keyword with ID "1191".
     ''' </summary>
-    Public Function GetNBSPlusInfoForClause(objClause As clsExportClause, objSpec As DorvaBex.Specification) As clsNBSPlusExportObject
-        Dim objNBSPlus As clsNBSPlusExportObject = Nothing
+    Public Function GetNBSPlusInfoForClause(objClause As clsExportClause, objSpec As DorvaBex.Specification) As clsQUAVOVEXPlusExportObject
+        Dim objNBSPlus As clsQUAVOVEXPlusExportObject = Nothing
         For Each objK In objClause.ChildKeywords
             If objK.KeywordID = "30" Then
 
-                objNBSPlus = New clsNBSPlusExportObject(objK.XML, objSpec)
+                objNBSPlus = New clsQUAVOVEXPlusExportObject(objK.XML, objSpec)
 
                 If objNBSPlus.ManufacturerTextName IsNot Nothing Then
                     Exit For
@@ -628,7 +628,7 @@ Public Class clsExportManager
                             ' notation. If no spec page has it, the clause is searched for in
                             ' m_objCurrentSystemXML, so that field must already hold the current
                             ' system's page.
-                            Dim objXDoc As XDocument = m_objExporter.XSpecDoc.Where(Function(x) x.Elements("NBSPage").Elements("Not").Value = objExportClause.UnformattedNotation).FirstOrDefault
+                            Dim objXDoc As XDocument = m_objExporter.XSpecDoc.Where(Function(x) x.Elements("QUAVOVEXPage").Elements("Not").Value = objExportClause.UnformattedNotation).FirstOrDefault
                             If objXDoc IsNot Nothing Then
                                 objXEls = objXDoc.Descendants("Ent").Where(Function(e) e.Elements("Not").Value = objExportClause.UnformattedNotation And e.Elements("PInf").Elements("ClsSuf").Value = objExportClause.Type).FirstOrDefault
                             Else
@@ -645,7 +645,7 @@ Public Class clsExportManager
                             ' "X_1". Only XSpecDoc is searched. If no page matches, FirstOrDefault
                             ' gives Nothing, the next call throws, and the catch drops this
                             ' relation.
-                            objXEls = m_objExporter.XSpecDoc.Where(Function(x) x.Elements("NBSPage").Elements("Not").Value = sItemNot).FirstOrDefault.Descendants("Ent").Where(Function(e) e.Elements("Not").Value = objExportClause.UnformattedNotation And e.Elements("PInf").Elements("ClsSuf").Value = objExportClause.Type).FirstOrDefault
+                            objXEls = m_objExporter.XSpecDoc.Where(Function(x) x.Elements("QUAVOVEXPage").Elements("Not").Value = sItemNot).FirstOrDefault.Descendants("Ent").Where(Function(e) e.Elements("Not").Value = objExportClause.UnformattedNotation And e.Elements("PInf").Elements("ClsSuf").Value = objExportClause.Type).FirstOrDefault
                         End If
                         Dim numberAsString As String = ""
                         If objXEls IsNot Nothing Then
@@ -696,10 +696,10 @@ Public Class clsExportManager
 
                         objExportClause.ChildKeywords = GetKeywordsForClause(objExportClause, "")
 
-                        objExportClause.NBSPlusProduct = GetNBSPlusInfoForClause(objExportClause, m_objExporter.Specification)
+                        objExportClause.QUAVOVEXPlusProduct = GetNBSPlusInfoForClause(objExportClause, m_objExporter.Specification)
 
-                        If objExportClause.NBSPlusProduct IsNot Nothing Then
-                            m_objExporter.NBSPlusManufactures.Add(objExportClause.NBSPlusProduct)
+                        If objExportClause.QUAVOVEXPlusProduct IsNot Nothing Then
+                            m_objExporter.QUAVOVEXPlusManufactures.Add(objExportClause.QUAVOVEXPlusProduct)
                         End If
 
                         ' Child clauses come from the keywords of the clause just built.
@@ -733,14 +733,14 @@ Public Class clsExportManager
             Dim lstAllClauseGroups As New List(Of String)
 
             For Each xdoc In m_objExporter.XSpecDoc
-                Dim strClauseGroup As String = xdoc.Elements("NBSPage").Elements("PInf").Elements("ClsG").Value
+                Dim strClauseGroup As String = xdoc.Elements("QUAVOVEXPage").Elements("PInf").Elements("ClsG").Value
                 If lstAllClauseGroups.Contains(strClauseGroup) = False Then
                     lstAllClauseGroups.Add(strClauseGroup)
                 End If
             Next
 
             For Each xdoc In m_objExporter.XPrelimDoc
-                Dim strClauseGroup As String = xdoc.Elements("NBSPage").Elements("PInf").Elements("ClsG").Value
+                Dim strClauseGroup As String = xdoc.Elements("QUAVOVEXPage").Elements("PInf").Elements("ClsG").Value
                 If lstAllClauseGroups.Contains(strClauseGroup) = False Then
                     lstAllClauseGroups.Add(strClauseGroup)
                 End If

@@ -36,7 +36,7 @@ Friend Class clsGeneralDescription
         End If
     End Sub
 
-    Friend Sub CreateTOCEntry(para As MigraDoc.DocumentObjectModel.Paragraph)
+    Friend Sub CreateTOCEntry(para As MigraDocCore.DocumentObjectModel.Paragraph)
 
         Dim hlink = para.AddHyperlink(m_bkmrkId)
         hlink.AddText(m_strSectionName & vbTab)
@@ -45,9 +45,9 @@ Friend Class clsGeneralDescription
 
     End Sub
 
-    Friend Sub BuildMigraDoc(ByRef sect As MigraDoc.DocumentObjectModel.Section, bShowBlankInserts As Boolean, strBlankInsertsText As String)
+    Friend Sub BuildMigraDoc(ByRef sect As MigraDocCore.DocumentObjectModel.Section, bShowBlankInserts As Boolean, strBlankInsertsText As String)
 
-        Dim oPara As MigraDoc.DocumentObjectModel.Paragraph
+        Dim oPara As MigraDocCore.DocumentObjectModel.Paragraph
         If m_strSectionName IsNot Nothing Then
             oPara = sect.AddParagraph
             oPara.Style = "GDTitle"
@@ -66,9 +66,9 @@ Friend Class clsGeneralDescription
         Next
     End Sub
 
-	Friend Sub GenerateRTFMigraDoc(sect As MigraDoc.DocumentObjectModel.Section, bEmptySubsectionsAreHidden As Boolean, bShowBlankInserts As Boolean, strBlankInsertsText As String)
+	Friend Sub GenerateRTFMigraDoc(sect As MigraDocCore.DocumentObjectModel.Section, bEmptySubsectionsAreHidden As Boolean, bShowBlankInserts As Boolean, strBlankInsertsText As String)
 
-		Dim oPara As MigraDoc.DocumentObjectModel.Paragraph
+		Dim oPara As MigraDocCore.DocumentObjectModel.Paragraph
 		If m_strSectionName IsNot Nothing Then
 			oPara = sect.AddParagraph
 			oPara.Style = "GDTitle"
@@ -169,7 +169,7 @@ Friend Class clsGeneralDescriptionSection
         Next
     End Sub
 
-    Friend Sub BuildMigraDoc(ByRef sect As MigraDoc.DocumentObjectModel.Section, bShowBlankInserts As Boolean, strBlankInsertsText As String)
+    Friend Sub BuildMigraDoc(ByRef sect As MigraDocCore.DocumentObjectModel.Section, bShowBlankInserts As Boolean, strBlankInsertsText As String)
 
         If Not Me.m_boolSkip Then
 
@@ -177,7 +177,7 @@ Friend Class clsGeneralDescriptionSection
             ' below. Levels 1 and 2 get a heading only when they have keywords.
             If Me.m_intLvl >= 3 Then
                 If Me.m_strName IsNot Nothing Then
-                    Dim oPara As MigraDoc.DocumentObjectModel.Paragraph
+                    Dim oPara As MigraDocCore.DocumentObjectModel.Paragraph
                     oPara = sect.AddParagraph
                     If Me.m_intLvl = 3 Then
                         oPara.Style = "GDGroupTitle"
@@ -246,13 +246,13 @@ Friend Class clsGeneralDescriptionSection
             Return bContains
         End If
     End Function
-	Friend Sub GenerateRTFMigraDoc(sect As MigraDoc.DocumentObjectModel.Section, bShowBlankInserts As Boolean, strBlankInsertsText As String)
+	Friend Sub GenerateRTFMigraDoc(sect As MigraDocCore.DocumentObjectModel.Section, bShowBlankInserts As Boolean, strBlankInsertsText As String)
 
 		If Not Me.m_boolSkip Then
 
 			If Me.m_intLvl >= 3 Then
 				If Me.m_strName IsNot Nothing Then
-					Dim oPara As MigraDoc.DocumentObjectModel.Paragraph
+					Dim oPara As MigraDocCore.DocumentObjectModel.Paragraph
 					oPara = sect.AddParagraph
 					If Me.m_intLvl = 3 Then
 						oPara.Style = "GDGroupTitle"

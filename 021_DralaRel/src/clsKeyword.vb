@@ -1,4 +1,4 @@
-Imports MigraDoc.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel
 
 ''' <summary>
 '''     Represents a 'Keyword' contained within the Content of a 'Clause'.

@@ -1,4 +1,4 @@
-Imports MigraDoc.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel
 
 Public Class clsPrintSchedule
 #Region "Scheduel Document Structure"
@@ -14,10 +14,10 @@ Public Class clsPrintSchedule
     Private m_intKeywordDepth As Integer
 
     Private m_bkmrkId As String
-    Private m_colLines As MigraDoc.DocumentObjectModel.Color
-    Private m_colHighlightText As MigraDoc.DocumentObjectModel.Color
-    Private m_colDark As MigraDoc.DocumentObjectModel.Color
-    Private m_colLight As MigraDoc.DocumentObjectModel.Color
+    Private m_colLines As MigraDocCore.DocumentObjectModel.Color
+    Private m_colHighlightText As MigraDocCore.DocumentObjectModel.Color
+    Private m_colDark As MigraDocCore.DocumentObjectModel.Color
+    Private m_colLight As MigraDocCore.DocumentObjectModel.Color
 
     Private m_boolAreAddingCandyPadding As Boolean
 
@@ -57,48 +57,48 @@ Public Class clsPrintSchedule
         '-- The Lines Color
         Dim cBackedGrey As System.Drawing.Color = System.Drawing.ColorTranslator.FromHtml("#a2a2a2")
 
-        m_colLines = New MigraDoc.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
-        m_colHighlightText = MigraDoc.DocumentObjectModel.Colors.Black
+        m_colLines = New MigraDocCore.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
+        m_colHighlightText = MigraDocCore.DocumentObjectModel.Colors.Black
 
         Select Case intColourScheme
             Case 1
                 '-- Grey Scheme
                 cBackedGrey = System.Drawing.ColorTranslator.FromHtml("#f2f2f2")
-                m_colDark = New MigraDoc.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
+                m_colDark = New MigraDocCore.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
 
                 cBackedGrey = System.Drawing.ColorTranslator.FromHtml("#fbfbfb")
-                m_colLight = New MigraDoc.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
+                m_colLight = New MigraDocCore.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
 
             Case 2
                 '-- Green Scheme
                 cBackedGrey = System.Drawing.ColorTranslator.FromHtml("#edf0df")
-                m_colDark = New MigraDoc.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
+                m_colDark = New MigraDocCore.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
 
                 cBackedGrey = System.Drawing.ColorTranslator.FromHtml("#fafaf5")
-                m_colLight = New MigraDoc.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
+                m_colLight = New MigraDocCore.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
 
             Case 3
                 '-- Orange Scheme
                 cBackedGrey = System.Drawing.ColorTranslator.FromHtml("#fdeadc")
-                m_colDark = New MigraDoc.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
+                m_colDark = New MigraDocCore.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
 
                 cBackedGrey = System.Drawing.ColorTranslator.FromHtml("#fef9f4")
-                m_colLight = New MigraDoc.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
+                m_colLight = New MigraDocCore.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
 
             Case Else
                 '-- Blue Scheme
                 cBackedGrey = System.Drawing.ColorTranslator.FromHtml("#dbe5f1")
-                m_colDark = New MigraDoc.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
+                m_colDark = New MigraDocCore.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
 
                 cBackedGrey = System.Drawing.ColorTranslator.FromHtml("#f4f7fb")
-                m_colLight = New MigraDoc.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
+                m_colLight = New MigraDocCore.DocumentObjectModel.Color(cBackedGrey.R, cBackedGrey.G, cBackedGrey.B)
 
         End Select
 
     End Sub
 
-    Friend Sub CreateTOCEntry(ByVal para As MigraDoc.DocumentObjectModel.Paragraph)
-        Dim hyperlink As MigraDoc.DocumentObjectModel.Hyperlink = para.AddHyperlink(m_bkmrkId)
+    Friend Sub CreateTOCEntry(ByVal para As MigraDocCore.DocumentObjectModel.Paragraph)
+        Dim hyperlink As MigraDocCore.DocumentObjectModel.Hyperlink = para.AddHyperlink(m_bkmrkId)
         ' The tab separates the title from the page number; the paragraph's tab stops decide where
         ' the number lands.
         hyperlink.AddText(Title & vbTab)
@@ -113,11 +113,11 @@ Public Class clsPrintSchedule
     ''' Exceptions are logged and swallowed, so the section can be left holding a partly filled
     ''' table.
     ''' </summary>
-    Friend Sub GenerateMigraDoc(ByRef sect As MigraDoc.DocumentObjectModel.Section)
+    Friend Sub GenerateMigraDoc(ByRef sect As MigraDocCore.DocumentObjectModel.Section)
         Try
-            sect.PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Landscape
+            sect.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Landscape
 
-            Dim para As MigraDoc.DocumentObjectModel.Paragraph
+            Dim para As MigraDocCore.DocumentObjectModel.Paragraph
             para = sect.AddParagraph(XMLHelper.Value(m_xElemSchedule.Descendants(XName.Get("Title", ""))), "SchedTitle")
             para.AddBookmark(m_bkmrkId)
 
@@ -136,8 +136,8 @@ Public Class clsPrintSchedule
 
     End Sub
 
-    Private Sub VerticalSchedule(ByRef sect As MigraDoc.DocumentObjectModel.Section)
-        Dim tbl As MigraDoc.DocumentObjectModel.Tables.Table
+    Private Sub VerticalSchedule(ByRef sect As MigraDocCore.DocumentObjectModel.Section)
+        Dim tbl As MigraDocCore.DocumentObjectModel.Tables.Table
 
 
         tbl = V_CreateTable(sect)
@@ -148,23 +148,23 @@ Public Class clsPrintSchedule
 
     End Sub
 
-    Private Function V_CreateTable(ByRef sect As MigraDoc.DocumentObjectModel.Section) As MigraDoc.DocumentObjectModel.Tables.Table
+    Private Function V_CreateTable(ByRef sect As MigraDocCore.DocumentObjectModel.Section) As MigraDocCore.DocumentObjectModel.Tables.Table
 
 
         '-- Create the table
-        Dim tbl As MigraDoc.DocumentObjectModel.Tables.Table
+        Dim tbl As MigraDocCore.DocumentObjectModel.Tables.Table
         tbl = sect.AddTable()
 
         '-- Set up the style
-        tbl.TopPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5)
-        tbl.LeftPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5)
-        tbl.RightPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5)
-        tbl.BottomPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5)
+        tbl.TopPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5)
+        tbl.LeftPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5)
+        tbl.RightPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5)
+        tbl.BottomPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5)
 
         tbl.Borders.Visible = True
         tbl.Borders.Color = m_colLines
-        tbl.Format.Font.Size = MigraDoc.DocumentObjectModel.Unit.FromPoint(8)
-        tbl.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
+        tbl.Format.Font.Size = MigraDocCore.DocumentObjectModel.Unit.FromPoint(8)
+        tbl.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
 
         tbl.Borders.Visible = True
 
@@ -175,13 +175,13 @@ Public Class clsPrintSchedule
         '-- Get the available table width
         Dim dblAvailableWidth As Double = 5
 
-        Dim u1 As MigraDoc.DocumentObjectModel.Unit
-        Dim u2 As MigraDoc.DocumentObjectModel.Unit
+        Dim u1 As MigraDocCore.DocumentObjectModel.Unit
+        Dim u2 As MigraDocCore.DocumentObjectModel.Unit
 
         ''-- get page size
-        MigraDoc.DocumentObjectModel.PageSetup.GetPageSize(sect.PageSetup.PageFormat, u1, u2)
+        MigraDocCore.DocumentObjectModel.PageSetup.GetPageSize(sect.PageSetup.PageFormat, u1, u2)
 
-        If sect.PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Portrait Then
+        If sect.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Portrait Then
             dblAvailableWidth = u1.Centimeter
 
         Else
@@ -211,11 +211,11 @@ Public Class clsPrintSchedule
         dblAvailableWidth = (dblAvailableWidth - dblKeyWordColumnWidth) / intColumnCount
 
         '-- Set up the columns
-        Dim col As MigraDoc.DocumentObjectModel.Tables.Column
+        Dim col As MigraDocCore.DocumentObjectModel.Tables.Column
 
         '-- Create a keyword Column
 
-        col = tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblKeyWordColumnWidth))
+        col = tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblKeyWordColumnWidth))
         col.Format.Font.Bold = True
         col.Format.Font.Color = m_colHighlightText
         col.Shading.Color = m_colDark
@@ -225,7 +225,7 @@ Public Class clsPrintSchedule
         ' The first value column is left unshaded and every second one after it gets the light
         ' colour.
         For i As Integer = 1 To intColumnCount
-            col = tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblAvailableWidth))
+            col = tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblAvailableWidth))
             If isColourLight = True Then
                 col.Shading.Color = m_colLight
             End If
@@ -268,11 +268,11 @@ Public Class clsPrintSchedule
         Return tbl
     End Function
 
-    Private Sub V_AddHeaders(ByRef tbl As MigraDoc.DocumentObjectModel.Tables.Table)
+    Private Sub V_AddHeaders(ByRef tbl As MigraDocCore.DocumentObjectModel.Tables.Table)
         tbl.Rows(0).Format.Font.Bold = True
 
-        Dim cll As MigraDoc.DocumentObjectModel.Tables.Cell
-        Dim fmt As MigraDoc.DocumentObjectModel.FormattedText
+        Dim cll As MigraDocCore.DocumentObjectModel.Tables.Cell
+        Dim fmt As MigraDocCore.DocumentObjectModel.FormattedText
         Dim intColNo As Integer = 1
 
         '-- Add the Entities
@@ -346,9 +346,9 @@ Public Class clsPrintSchedule
 
     End Sub
 
-    Private Sub V_AddFirstColumn(ByRef tbl As MigraDoc.DocumentObjectModel.Tables.Table)
-        Dim cll As MigraDoc.DocumentObjectModel.Tables.Cell
-        Dim fmt As MigraDoc.DocumentObjectModel.FormattedText
+    Private Sub V_AddFirstColumn(ByRef tbl As MigraDocCore.DocumentObjectModel.Tables.Table)
+        Dim cll As MigraDocCore.DocumentObjectModel.Tables.Cell
+        Dim fmt As MigraDocCore.DocumentObjectModel.FormattedText
         Dim intRowNo As Integer = 1
 
         ' Skips the revisions row when it exists, matching V_CreateTable.
@@ -431,9 +431,9 @@ Public Class clsPrintSchedule
 
     End Sub
 
-    Private Sub V_AddKeywordData(ByRef tbl As MigraDoc.DocumentObjectModel.Tables.Table)
+    Private Sub V_AddKeywordData(ByRef tbl As MigraDocCore.DocumentObjectModel.Tables.Table)
 
-        Dim cll As MigraDoc.DocumentObjectModel.Tables.Cell
+        Dim cll As MigraDocCore.DocumentObjectModel.Tables.Cell
         Dim intRowNo As Integer = 1
         Dim intColNo As Integer = 1
 
@@ -453,7 +453,7 @@ Public Class clsPrintSchedule
                         ' per column.
                         cll = tbl.Rows(intRowNo).Cells(intColNo)
                         If xelemValue.Elements(XName.Get("PrV", "")).Any Then
-                            Dim fmtTxt As MigraDoc.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
+                            Dim fmtTxt As MigraDocCore.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
                             QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(fmtTxt, xelemValue.Elements(XName.Get("PrV", "")).Elements(XName.Get("Txt", "")).FirstOrDefault)
                         End If
 
@@ -475,7 +475,7 @@ Public Class clsPrintSchedule
                             For Each xelemValue As XElement In xelemSchedKeywordChildKeywords.Elements(XName.Get("Values", "")).Elements
                                 cll = tbl.Rows(intRowNo).Cells(intColNo)
                                 If xelemValue.Elements(XName.Get("PrV", "")).Any Then
-                                    Dim fmtTxt As MigraDoc.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
+                                    Dim fmtTxt As MigraDocCore.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
                                     QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(fmtTxt, xelemValue.Elements(XName.Get("PrV", "")).Elements(XName.Get("Txt", "")).FirstOrDefault)
                                 End If
 
@@ -492,7 +492,7 @@ Public Class clsPrintSchedule
                                 For Each xelemValue As XElement In xelemSchedKeywordsChildKeywordChildKeywords.Elements(XName.Get("Values", "")).Elements
                                     cll = tbl.Rows(intRowNo).Cells(intColNo)
                                     If xelemValue.Elements(XName.Get("PrV", "")).Any Then
-                                        Dim fmtTxt As MigraDoc.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
+                                        Dim fmtTxt As MigraDocCore.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
                                         QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(fmtTxt, xelemValue.Elements(XName.Get("PrV", "")).Elements(XName.Get("Txt", "")).FirstOrDefault)
                                     End If
                                     intColNo += 1
@@ -521,30 +521,30 @@ Public Class clsPrintSchedule
     End Sub
 #Region "Horizontal Schedule Table Generation"
 
-    Private Sub HorizontalSchedule(ByRef sect As MigraDoc.DocumentObjectModel.Section)
-        Dim tbl As MigraDoc.DocumentObjectModel.Tables.Table
+    Private Sub HorizontalSchedule(ByRef sect As MigraDocCore.DocumentObjectModel.Section)
+        Dim tbl As MigraDocCore.DocumentObjectModel.Tables.Table
         tbl = H_CreateTable(sect)
         H_AddHeaders(tbl)
         H_AddFirstColumn(tbl)
         H_AddKeywordData(tbl)
     End Sub
 
-    Private Function H_CreateTable(ByRef sect As MigraDoc.DocumentObjectModel.Section) As MigraDoc.DocumentObjectModel.Tables.Table
+    Private Function H_CreateTable(ByRef sect As MigraDocCore.DocumentObjectModel.Section) As MigraDocCore.DocumentObjectModel.Tables.Table
 
         '-- Create the table
-        Dim tbl As MigraDoc.DocumentObjectModel.Tables.Table
+        Dim tbl As MigraDocCore.DocumentObjectModel.Tables.Table
         tbl = sect.AddTable()
 
         '-- Set up the style
-        tbl.TopPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5)
-        tbl.LeftPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5)
-        tbl.RightPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5)
-        tbl.BottomPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5)
+        tbl.TopPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5)
+        tbl.LeftPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5)
+        tbl.RightPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5)
+        tbl.BottomPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5)
 
         tbl.Borders.Visible = True
         tbl.Borders.Color = m_colLines
-        tbl.Format.Font.Size = MigraDoc.DocumentObjectModel.Unit.FromPoint(8)
-        tbl.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left
+        tbl.Format.Font.Size = MigraDocCore.DocumentObjectModel.Unit.FromPoint(8)
+        tbl.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left
 
         tbl.Borders.Visible = True
         '-- Get the number of columns
@@ -555,13 +555,13 @@ Public Class clsPrintSchedule
 
         Dim dblAvailableWidth As Double = 5
 
-        Dim u1 As MigraDoc.DocumentObjectModel.Unit
-        Dim u2 As MigraDoc.DocumentObjectModel.Unit
+        Dim u1 As MigraDocCore.DocumentObjectModel.Unit
+        Dim u2 As MigraDocCore.DocumentObjectModel.Unit
 
         ''-- get page size
-        MigraDoc.DocumentObjectModel.PageSetup.GetPageSize(sect.PageSetup.PageFormat, u1, u2)
+        MigraDocCore.DocumentObjectModel.PageSetup.GetPageSize(sect.PageSetup.PageFormat, u1, u2)
 
-        If sect.PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Portrait Then
+        If sect.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Portrait Then
             dblAvailableWidth = u1.Centimeter
 
         Else
@@ -599,20 +599,20 @@ Public Class clsPrintSchedule
         dblAvailableWidth = dblAvailableKeywordColWidth / intKeywordCount
 
         '-- Set up the columns
-        Dim col As MigraDoc.DocumentObjectModel.Tables.Column
+        Dim col As MigraDocCore.DocumentObjectModel.Tables.Column
 
         '-- Add key word col
-        col = tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblKeyWordColumnWidth))
+        col = tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblKeyWordColumnWidth))
         col.Format.Font.Bold = True
 
         If RevisonManager.SharedManager.RevisionsIncluded = True And HasRevisionsToShow() = True Then
-            tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblKeyWordColumnWidth / 2))
+            tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblKeyWordColumnWidth / 2))
         End If
 
 
         '-- Add Value Cols
         For i As Integer = 1 To intKeywordCount
-            col = tbl.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(dblAvailableWidth))
+            col = tbl.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(dblAvailableWidth))
         Next
 
         '-- Add Base Rows For Keywords
@@ -628,7 +628,7 @@ Public Class clsPrintSchedule
         ' Rows are m_intKeywordDepth header rows followed by one row per Ent element, so the Ent
         ' count sets the number of data rows here, not the number of columns.
         For j As Integer = 1 To intColumnCount + m_intKeywordDepth
-            Dim rw As MigraDoc.DocumentObjectModel.Tables.Row = tbl.AddRow()
+            Dim rw As MigraDocCore.DocumentObjectModel.Tables.Row = tbl.AddRow()
             If isFirstColourLight = True Then
                 rw.Shading.Color = m_colLight
             End If
@@ -640,12 +640,12 @@ Public Class clsPrintSchedule
 
     End Function
 
-    Private Sub H_AddHeaders(ByRef tbl As MigraDoc.DocumentObjectModel.Tables.Table)
+    Private Sub H_AddHeaders(ByRef tbl As MigraDocCore.DocumentObjectModel.Tables.Table)
 
         tbl.Rows(0).Format.Font.Bold = True
 
-        Dim cll As MigraDoc.DocumentObjectModel.Tables.Cell
-        Dim fmt As MigraDoc.DocumentObjectModel.FormattedText
+        Dim cll As MigraDocCore.DocumentObjectModel.Tables.Cell
+        Dim fmt As MigraDocCore.DocumentObjectModel.FormattedText
         Dim intColNo As Integer = 1
         '-- Set Header Depths
         For i As Integer = 0 To m_intKeywordDepth - 1
@@ -685,7 +685,7 @@ Public Class clsPrintSchedule
                     If XMLHelper.AttributeValue(xelemSch, XName.Get("isComponent", "")) = "true" Then
                         intColNo -= 1
 
-                        cll.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+                        cll.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
                         cll.MergeRight = xelemSch.Descendants(XName.Get("Keyword", "")).Count(Function(kw) XMLHelper.AttributeValue(kw, XName.Get("isComponent", "")) = "false") - 1
                         ''-- count columns heading - component heading
                     Else
@@ -714,7 +714,7 @@ Public Class clsPrintSchedule
                             If XMLHelper.AttributeValue(xelemSch2, XName.Get("isComponent", "")) = "true" Then
                                 intColNo -= 1
 
-                                cll.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+                                cll.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
                                 cll.MergeRight = xelemSch2.Descendants(XName.Get("Keyword", "")).Count - 1
                                 ''-- count columns heading - component heading
                             Else
@@ -754,10 +754,10 @@ Public Class clsPrintSchedule
 
     End Sub
 
-    Private Sub H_AddFirstColumn(ByRef tbl As MigraDoc.DocumentObjectModel.Tables.Table)
+    Private Sub H_AddFirstColumn(ByRef tbl As MigraDocCore.DocumentObjectModel.Tables.Table)
 
-        Dim cll As MigraDoc.DocumentObjectModel.Tables.Cell
-        Dim fmt As MigraDoc.DocumentObjectModel.FormattedText
+        Dim cll As MigraDocCore.DocumentObjectModel.Tables.Cell
+        Dim fmt As MigraDocCore.DocumentObjectModel.FormattedText
         Dim intRowNo As Integer = m_intKeywordDepth
 
         ' Entity names go in column 0 from the first row below the headings, one per row, in the
@@ -770,9 +770,9 @@ Public Class clsPrintSchedule
         Next
     End Sub
 
-    Private Sub H_AddKeywordData(ByRef tbl As MigraDoc.DocumentObjectModel.Tables.Table)
+    Private Sub H_AddKeywordData(ByRef tbl As MigraDocCore.DocumentObjectModel.Tables.Table)
 
-        Dim cll As MigraDoc.DocumentObjectModel.Tables.Cell
+        Dim cll As MigraDocCore.DocumentObjectModel.Tables.Cell
         Dim intRowNo As Integer = m_intKeywordDepth
         Dim intColNo As Integer = 1
 
@@ -792,7 +792,7 @@ Public Class clsPrintSchedule
 
 
                 If revisionAction <> RevisonManager.RevisionActions.Unchanged AndAlso revisionAction <> RevisonManager.RevisionActions.Unknown Then
-                    Dim fmt As MigraDoc.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText()
+                    Dim fmt As MigraDocCore.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText()
                     fmt.Color = Colors.Red
                     fmt.Italic = True
                     fmt.Font.Size = (Unit.FromPoint(7))
@@ -825,7 +825,7 @@ Public Class clsPrintSchedule
                     For Each xelemValue As XElement In xelemSchedKeywords.Elements(XName.Get("Values", "")).Elements
                         cll = tbl.Rows(intRowNo).Cells(intColNo)
                         If xelemValue.Elements(XName.Get("PrV", "")).Any Then
-                            Dim fmtTxt As MigraDoc.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
+                            Dim fmtTxt As MigraDocCore.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
                             QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(fmtTxt, xelemValue.Elements(XName.Get("PrV", "")).Elements(XName.Get("Txt", "")).FirstOrDefault)
                         End If
                         intRowNo += 1
@@ -847,7 +847,7 @@ Public Class clsPrintSchedule
                             For Each xelemValue As XElement In xelemSchedKeywordChildKeywords.Elements(XName.Get("Values", "")).Elements
                                 cll = tbl.Rows(intRowNo).Cells(intColNo)
                                 If xelemValue.Elements(XName.Get("PrV", "")).Any Then
-                                    Dim fmtTxt As MigraDoc.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
+                                    Dim fmtTxt As MigraDocCore.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
                                     QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(fmtTxt, xelemValue.Elements(XName.Get("PrV", "")).Elements(XName.Get("Txt", "")).FirstOrDefault)
                                 End If
                                 intRowNo += 1
@@ -863,7 +863,7 @@ Public Class clsPrintSchedule
                                 For Each xelemValue As XElement In xelemSchedKeywordsChildKeywordChildKeywords.Elements(XName.Get("Values", "")).Elements
                                     cll = tbl.Rows(intRowNo).Cells(intColNo)
                                     If xelemValue.Elements(XName.Get("PrV", "")).Any Then
-                                        Dim fmtTxt As MigraDoc.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
+                                        Dim fmtTxt As MigraDocCore.DocumentObjectModel.FormattedText = cll.AddParagraph.AddFormattedText("", "SchedVal")
                                         QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(fmtTxt, xelemValue.Elements(XName.Get("PrV", "")).Elements(XName.Get("Txt", "")).FirstOrDefault)
                                     End If
                                     intRowNo += 1
@@ -943,7 +943,7 @@ Public Class clsPrintSchedule
     Friend Function ToCSV(strFileName As String, Optional ByVal bAppend As Boolean = False) As Boolean
         Try
 
-            Dim tOut As IO.TextWriter
+            Dim tOut As System.IO.TextWriter
             ' bAppend adds to an existing file so that several schedules can share one CSV.
             tOut = My.Computer.FileSystem.OpenTextFileWriter(strFileName, bAppend)
             tOut.WriteLine(XMLHelper.Value(m_xElemSchedule.Descendants(XName.Get("Title", ""))))
@@ -967,7 +967,7 @@ Public Class clsPrintSchedule
 
     End Function
 
-    Private Sub ColumnHeaders(xelem As XElement, tOut As IO.TextWriter)
+    Private Sub ColumnHeaders(xelem As XElement, tOut As System.IO.TextWriter)
 
         ' One leading blank cell per keyword level, so headings line up above the value columns.
         ' Depths above 3 write no padding.
@@ -988,7 +988,7 @@ Public Class clsPrintSchedule
         tOut.WriteLine()
     End Sub
 
-    Private Sub WriteKeyword(xelem As XElement, tOut As IO.TextWriter, Optional intLevel As Integer = 1)
+    Private Sub WriteKeyword(xelem As XElement, tOut As System.IO.TextWriter, Optional intLevel As Integer = 1)
 
         '-- Skip if Parked or excluded
         If XMLHelper.AttributeValue(xelem, XName.Get("isParked", "")) <> "true" AndAlso XMLHelper.AttributeValue(xelem, XName.Get("isExcluded", "")) <> "true" Then

@@ -1,9 +1,9 @@
 Imports DorvaBex
-Imports MigraDoc.Rendering
-Imports MigraDoc.RtfRendering
-Imports MigraDoc.DocumentObjectModel
+Imports MigraDocCore.Rendering
+Imports MigraDocCore.RtfRendering
+Imports MigraDocCore.DocumentObjectModel
 Imports System.IO
-Imports MigraDoc.DocumentObjectModel.Tables
+Imports MigraDocCore.DocumentObjectModel.Tables
 
 Friend Class clsQUAVOVEXMigraDoc
 
@@ -315,7 +315,6 @@ Friend Class clsQUAVOVEXMigraDoc
                 page.Orientation = m_docRenderer.FormattedDocument.GetPageInfo(pageIndex).Orientation
                 Dim gfx As PdfSharp.Drawing.XGraphics = PdfSharp.Drawing.XGraphics.FromPdfPage(page)
                 gfx.MUH = PdfSharp.Pdf.PdfFontEncoding.Unicode
-                gfx.MFEH = PdfSharp.Pdf.PdfFontEmbedding.Default
                 m_docRenderer.RenderPage(gfx, pageIndex)
             Next
         End If
@@ -341,7 +340,7 @@ Friend Class clsQUAVOVEXMigraDoc
 
     Friend Sub PrintMigraDoc(ByVal pSets As System.Drawing.Printing.PrinterSettings)
         Try
-            Dim mdPrint As New MigraDoc.Rendering.Printing.MigraDocPrintDocument
+            Dim mdPrint As New MigraDocCore.Rendering.Printing.MigraDocPrintDocument
             mdPrint.PrinterSettings = pSets
             ' Renders pages into m_pdfDoc before printing; the printer itself draws from
             ' m_docRenderer.
@@ -361,7 +360,7 @@ Friend Class clsQUAVOVEXMigraDoc
     Friend Sub PrintMigraDoc(ByVal pSets As System.Drawing.Printing.PrinterSettings, rend As DocumentRenderer)
         QuadaTix.StatLogger.Log("PrintTo", "Paper", "Begin", False)
         Try
-            Dim mdPrint As New MigraDoc.Rendering.Printing.MigraDocPrintDocument
+            Dim mdPrint As New MigraDocCore.Rendering.Printing.MigraDocPrintDocument
             mdPrint.PrinterSettings = pSets
             mdPrint.Renderer = rend
             mdPrint.Print()
@@ -667,7 +666,7 @@ Friend Class clsQUAVOVEXMigraDoc
     End Function
 
     Private Sub DefineContentSection(ByVal document As Document, ByVal objQUAVOVEXSect As iSectionRootItem, Optional ByVal bSuppresCC As Boolean = False, Optional ByVal strComment As String = "")
-        Dim sect As MigraDoc.DocumentObjectModel.Section
+        Dim sect As MigraDocCore.DocumentObjectModel.Section
         If m_printSettingsManager.StartSectionsOnNewPage = False Then
             If document.LastSection IsNot Nothing Then
                 If objQUAVOVEXSect IsNot Nothing Then
@@ -887,7 +886,7 @@ Friend Class clsQUAVOVEXMigraDoc
             End If
         End If
 
-        Dim sect As MigraDoc.DocumentObjectModel.Section = document.AddSection()
+        Dim sect As MigraDocCore.DocumentObjectModel.Section = document.AddSection()
 
         sect.PageSetup.TopMargin = Unit.FromCentimeter(m_printSettingsManager.MarginInCM_Top)
         sect.PageSetup.LeftMargin = Unit.FromCentimeter(m_printSettingsManager.MarginInCM_Left)
@@ -980,7 +979,7 @@ Friend Class clsQUAVOVEXMigraDoc
 
     End Sub
 
-    Private Sub AddHeaderFooters(ByVal sect As MigraDoc.DocumentObjectModel.Section, ByVal objQUAVOVEXSect As iSectionRootItem)
+    Private Sub AddHeaderFooters(ByVal sect As MigraDocCore.DocumentObjectModel.Section, ByVal objQUAVOVEXSect As iSectionRootItem)
 
         ' Every branch sets each key, so an empty string replaces any title or revision value left
         ' from the previous section.
@@ -1030,7 +1029,7 @@ Friend Class clsQUAVOVEXMigraDoc
 
     End Sub
 
-    Private Sub AddCashColumns(ByVal header As MigraDoc.DocumentObjectModel.HeaderFooter)
+    Private Sub AddCashColumns(ByVal header As MigraDocCore.DocumentObjectModel.HeaderFooter)
 
         ' With zero cash columns no table is added at all.
         If m_printSettingsManager.NumberOfCashColumns = 0 Then Exit Sub
@@ -1050,7 +1049,7 @@ Friend Class clsQUAVOVEXMigraDoc
             headerParagraph.AddLineBreak()
         End If
 
-        Dim objMDTbl As MigraDoc.DocumentObjectModel.Tables.Table
+        Dim objMDTbl As MigraDocCore.DocumentObjectModel.Tables.Table
         objMDTbl = header.AddTable
 
         With objMDTbl

@@ -64,19 +64,19 @@ Friend Class clsSubSection
         Return oSubSect
     End Function
 
-    Friend Sub CreateTOCEntry(para As MigraDoc.DocumentObjectModel.Paragraph)
+    Friend Sub CreateTOCEntry(para As MigraDocCore.DocumentObjectModel.Paragraph)
         Dim hlink = para.AddHyperlink(m_bkmrkId)
         hlink.AddText(m_strSubSectionName & vbTab)
         hlink.AddPageRefField(m_bkmrkId)
     End Sub
 
-    Friend Sub GenerateMigraDoc(ByRef sect As MigraDoc.DocumentObjectModel.Section, bEmptySubsectionsAreHidden As Boolean, bShowBlankInserts As Boolean, strBlankInsertsText As String, ByRef compactSharedClauses As Boolean, compactedList As List(Of clsClause))
+    Friend Sub GenerateMigraDoc(ByRef sect As MigraDocCore.DocumentObjectModel.Section, bEmptySubsectionsAreHidden As Boolean, bShowBlankInserts As Boolean, strBlankInsertsText As String, ByRef compactSharedClauses As Boolean, compactedList As List(Of clsClause))
 
         ' When there are no clauses and empty subsections are not hidden, only the heading is
         ' written.
         If m_lstChildren.Any OrElse Not bEmptySubsectionsAreHidden Then
             m_CompactList = compactedList
-            Dim oPara As MigraDoc.DocumentObjectModel.Paragraph
+            Dim oPara As MigraDocCore.DocumentObjectModel.Paragraph
             ' "System Outline" gets no heading and no bookmark, so nothing in the output carries
             ' its m_bkmrkId.
             If m_strSubSectionName = "System Outline" Then
@@ -146,10 +146,10 @@ Friend Class clsSubSection
 
     End Sub
 
-    Friend Sub GenerateRTFMigraDoc(ByRef sect As MigraDoc.DocumentObjectModel.Section, bEmptySubsectionsAreHidden As Boolean, bShowBlankInserts As Boolean, strBlankInsertsText As String)
+    Friend Sub GenerateRTFMigraDoc(ByRef sect As MigraDocCore.DocumentObjectModel.Section, bEmptySubsectionsAreHidden As Boolean, bShowBlankInserts As Boolean, strBlankInsertsText As String)
 
         If m_lstChildren.Any OrElse Not bEmptySubsectionsAreHidden Then
-            Dim oPara As MigraDoc.DocumentObjectModel.Paragraph
+            Dim oPara As MigraDocCore.DocumentObjectModel.Paragraph
             If m_strSubSectionName = "System Outline" Then
                 '   Do not add it!
 

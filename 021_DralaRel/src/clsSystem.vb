@@ -158,25 +158,25 @@ Friend Class clsSystem
         End Get
     End Property
 
-    Friend ReadOnly Property SectionName() As String
+    Friend ReadOnly Property SectionName() As String Implements iSectionRootItem.SectionName
         Get
             Return m_strSectionName
         End Get
     End Property
 
-    Friend ReadOnly Property SectionCode() As String
+    Friend ReadOnly Property SectionCode() As String Implements iSectionRootItem.SectionCode
         Get
             Return m_strCode
         End Get
     End Property
 
-    Friend ReadOnly Property SectionType As String
+    Friend ReadOnly Property SectionType As String Implements iSectionRootItem.SectionType
         Get
             Return CStr(m_SectionType)
         End Get
     End Property
 
-    Friend ReadOnly Property SectionSuffix As String
+    Friend ReadOnly Property SectionSuffix As String Implements iSectionRootItem.SectionSuffix
         Get
             Return CStr(m_SectionSuffix)
         End Get
@@ -210,8 +210,8 @@ Friend Class clsSystem
     ''' places on the heading, so these must stay the same id. The tab separates the title from
     ''' the page number.
     ''' </summary>
-    Friend Sub CreateTOCEntry(ByVal para As MigraDoc.DocumentObjectModel.Paragraph)
-        Dim hyperlink As MigraDoc.DocumentObjectModel.Hyperlink = para.AddHyperlink(m_bkmrkId)
+    Friend Sub CreateTOCEntry(ByVal para As MigraDocCore.DocumentObjectModel.Paragraph)
+        Dim hyperlink As MigraDocCore.DocumentObjectModel.Hyperlink = para.AddHyperlink(m_bkmrkId)
         Dim strText As String = ""
         If ContentManager.SharedManager.ShowClauseNumbers Then
             strText = m_XelemClauseNumber.Value.Trim & " "
@@ -222,7 +222,7 @@ Friend Class clsSystem
         hyperlink.AddPageRefField(m_bkmrkId)
     End Sub
 
-    Private Sub iSectionRootItem_CreateTOCEntry(ByVal para As MigraDoc.DocumentObjectModel.Paragraph) Implements iSectionRootItem.CreateTOCEntry
+    Private Sub iSectionRootItem_CreateTOCEntry(ByVal para As MigraDocCore.DocumentObjectModel.Paragraph) Implements iSectionRootItem.CreateTOCEntry
         CreateTOCEntry(para)
     End Sub
 #End Region
@@ -233,7 +233,7 @@ Friend Class clsSystem
     ''' Hands the shared compact clause list to each sub-section and returns that same list
     ''' object.
     ''' </summary>
-    Friend Function GenerateMigraDoc(ByVal sect As MigraDoc.DocumentObjectModel.Section, ByVal bEmptySubsectionsAreHidden As Boolean, ByVal bShowBlankInserts As Boolean,
+    Friend Function GenerateMigraDoc(ByVal sect As MigraDocCore.DocumentObjectModel.Section, ByVal bEmptySubsectionsAreHidden As Boolean, ByVal bShowBlankInserts As Boolean,
                                       ByVal strBlankInsertsText As String, ByVal compactSharedClauses As Boolean, ByVal CompactList As List(Of clsClause))
 
         ' Revision info is produced before the heading is written.
@@ -242,10 +242,10 @@ Friend Class clsSystem
         End If
         m_CompactList = CompactList
 
-        Dim para As MigraDoc.DocumentObjectModel.Paragraph = sect.AddParagraph()
+        Dim para As MigraDocCore.DocumentObjectModel.Paragraph = sect.AddParagraph()
         para.Style = "Heading1"
         If ContentManager.SharedManager.ShowClauseNumbers Then
-            Dim migraPar As MigraDoc.DocumentObjectModel.FormattedText = para.AddFormattedText()
+            Dim migraPar As MigraDocCore.DocumentObjectModel.FormattedText = para.AddFormattedText()
             QUAVOVEX_MigraHelper.GenerateMigraContentFromString(migraPar, m_XelemClauseNumber.Value.ToString)
             para.AddSpace(1)
         End If
@@ -271,7 +271,7 @@ Friend Class clsSystem
             If sect.LastParagraph IsNot Nothing Then sect.LastParagraph.Format.KeepWithNext = True
             para = sect.AddParagraph()
             para.Style = "sysEnd"
-            Dim migraInitial As MigraDoc.DocumentObjectModel.FormattedText = para.AddFormattedText()
+            Dim migraInitial As MigraDocCore.DocumentObjectModel.FormattedText = para.AddFormattedText()
             QUAVOVEX_MigraHelper.GenerateMigraContentFromString(migraInitial, ContentManager.SharedManager.EndOfSystemText)
         End If
         Return CompactList
@@ -281,12 +281,12 @@ Friend Class clsSystem
     ''' The RTF layout adds only the contents bookmark and does not apply the keep-with-next
     ''' rules.
     ''' </summary>
-    Friend Sub GenerateRTFMigraDoc(ByVal sect As MigraDoc.DocumentObjectModel.Section, ByVal bEmptySubsectionsAreHidden As Boolean, ByVal bShowBlankInserts As Boolean, ByVal strBlankInsertsText As String)
+    Friend Sub GenerateRTFMigraDoc(ByVal sect As MigraDocCore.DocumentObjectModel.Section, ByVal bEmptySubsectionsAreHidden As Boolean, ByVal bShowBlankInserts As Boolean, ByVal strBlankInsertsText As String)
 
-        Dim para As MigraDoc.DocumentObjectModel.Paragraph = sect.AddParagraph()
+        Dim para As MigraDocCore.DocumentObjectModel.Paragraph = sect.AddParagraph()
         para.Style = "Heading1"
         If ContentManager.SharedManager.ShowClauseNumbers Then
-            Dim migraPar As MigraDoc.DocumentObjectModel.FormattedText = para.AddFormattedText()
+            Dim migraPar As MigraDocCore.DocumentObjectModel.FormattedText = para.AddFormattedText()
             QUAVOVEX_MigraHelper.GenerateMigraContentFromString(migraPar, m_XelemClauseNumber.Value.ToString)
             para.AddSpace(1)
         End If
@@ -302,7 +302,7 @@ Friend Class clsSystem
         If ContentManager.SharedManager.ShowEndOfSystem Then
             para = sect.AddParagraph()
             para.Style = "sysEnd"
-            Dim migraInitial As MigraDoc.DocumentObjectModel.FormattedText = para.AddFormattedText()
+            Dim migraInitial As MigraDocCore.DocumentObjectModel.FormattedText = para.AddFormattedText()
             QUAVOVEX_MigraHelper.GenerateMigraContentFromString(migraInitial, ContentManager.SharedManager.EndOfSystemText)
         End If
     End Sub

@@ -87,25 +87,25 @@ Public Class clsWorkSection
         End Get
     End Property
 
-    Friend ReadOnly Property SectionName() As String
+    Friend ReadOnly Property SectionName() As String Implements iSectionRootItem.SectionName
         Get
             Return m_strSectionName
         End Get
     End Property
 
-    Friend ReadOnly Property SectionCode() As String
+    Friend ReadOnly Property SectionCode() As String Implements iSectionRootItem.SectionCode
         Get
             Return m_strSectionCode
         End Get
     End Property
 
-    Friend ReadOnly Property SectionType As String
+    Friend ReadOnly Property SectionType As String Implements iSectionRootItem.SectionType
         Get
             Return CStr(m_SectionType)
         End Get
     End Property
 
-    Friend ReadOnly Property SectionSuffix As String
+    Friend ReadOnly Property SectionSuffix As String Implements iSectionRootItem.SectionSuffix
         Get
             Return CStr(m_SectionSuffix)
         End Get
@@ -136,8 +136,8 @@ Public Class clsWorkSection
 #End Region
 
 #Region " create TOC Entry "
-    Friend Sub CreateTOCEntry(ByVal para As MigraDoc.DocumentObjectModel.Paragraph)
-        Dim hyperlink As MigraDoc.DocumentObjectModel.Hyperlink = para.AddHyperlink(m_bkmrkId)
+    Friend Sub CreateTOCEntry(ByVal para As MigraDocCore.DocumentObjectModel.Paragraph)
+        Dim hyperlink As MigraDocCore.DocumentObjectModel.Hyperlink = para.AddHyperlink(m_bkmrkId)
         Dim strText As String = ""
         If ContentManager.SharedManager.ShowClauseNumbers Then
             strText = m_strSectionCode & " "
@@ -149,24 +149,24 @@ Public Class clsWorkSection
         hyperlink.AddPageRefField(m_bkmrkId)
     End Sub
 
-    Private Sub iSectionRootItem_CreateTOCEntry(ByVal para As MigraDoc.DocumentObjectModel.Paragraph) Implements iSectionRootItem.CreateTOCEntry
+    Private Sub iSectionRootItem_CreateTOCEntry(ByVal para As MigraDocCore.DocumentObjectModel.Paragraph) Implements iSectionRootItem.CreateTOCEntry
         CreateTOCEntry(para)
     End Sub
 #End Region
 
 #Region " generate "
-    Friend Sub GenerateMigraDoc(ByRef sect As MigraDoc.DocumentObjectModel.Section, ByVal bEmptySubsectionsAreHidden As Boolean, ByVal bShowBlankInserts As Boolean, ByVal strBlankInsertsText As String)
+    Friend Sub GenerateMigraDoc(ByRef sect As MigraDocCore.DocumentObjectModel.Section, ByVal bEmptySubsectionsAreHidden As Boolean, ByVal bShowBlankInserts As Boolean, ByVal strBlankInsertsText As String)
 
         If RevisonManager.SharedManager.RevisionsIncluded Then
             RevisonManager.SharedManager.GenerateRevisionInfoForSection(m_strGUID, "worksection")
         End If
 
 
-        Dim para As MigraDoc.DocumentObjectModel.Paragraph = sect.AddParagraph()
+        Dim para As MigraDocCore.DocumentObjectModel.Paragraph = sect.AddParagraph()
 
         para.Style = "Heading1"
         If ContentManager.SharedManager.ShowClauseNumbers Then
-            Dim migraPar As MigraDoc.DocumentObjectModel.FormattedText = para.AddFormattedText()
+            Dim migraPar As MigraDocCore.DocumentObjectModel.FormattedText = para.AddFormattedText()
             QUAVOVEX_MigraHelper.GenerateMigraContentFromString(migraPar, m_strSectionCode)
 
             para.AddSpace(1)
@@ -196,7 +196,7 @@ Public Class clsWorkSection
     ''' Marked obsolete as an error, so any call to it fails to compile.
     ''' </summary>
     <Obsolete("", True)>
-    Private Sub AddNewClauseGrouping(ByRef para As MigraDoc.DocumentObjectModel.Paragraph, strToAdd As String)
+    Private Sub AddNewClauseGrouping(ByRef para As MigraDocCore.DocumentObjectModel.Paragraph, strToAdd As String)
 
         If strToAdd = "Preliminary" Then Return
         para.Format.KeepWithNext = True
@@ -204,13 +204,13 @@ Public Class clsWorkSection
         QUAVOVEX_MigraHelper.GenerateMigraContentFromString(para.AddFormattedText(), strToAdd)
     End Sub
 
-    Friend Sub GenerateRTFMigraDoc(ByVal sect As MigraDoc.DocumentObjectModel.Section, ByVal bEmptySubsectionsAreHidden As Boolean, ByVal bShowBlankInserts As Boolean, ByVal strBlankInsertsText As String)
+    Friend Sub GenerateRTFMigraDoc(ByVal sect As MigraDocCore.DocumentObjectModel.Section, ByVal bEmptySubsectionsAreHidden As Boolean, ByVal bShowBlankInserts As Boolean, ByVal strBlankInsertsText As String)
 
         If RevisonManager.SharedManager.RevisionsIncluded Then
             RevisonManager.SharedManager.GenerateRevisionInfoForSection(m_strGUID, "worksection")
         End If
 
-        Dim para As MigraDoc.DocumentObjectModel.Paragraph = sect.AddParagraph()
+        Dim para As MigraDocCore.DocumentObjectModel.Paragraph = sect.AddParagraph()
 
         ' The RTF heading omits the section code. Grouping headings here include "Preliminary"
         ' and are not kept with the next paragraph.

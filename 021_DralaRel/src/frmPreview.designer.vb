@@ -23,7 +23,7 @@ Partial Class frmPreview
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.btnClose = New DevComponents.DotNetBar.ButtonX()
-        Me.docPreview = New MigraDoc.Rendering.Forms.DocumentPreview()
+        Me.docPreview = New MigraDocCore.Rendering.Forms.DocumentPreview()
         Me.btnFirst = New DevComponents.DotNetBar.ButtonX()
         Me.btnPrev = New DevComponents.DotNetBar.ButtonX()
         Me.lblPageCount = New DevComponents.DotNetBar.LabelX()
@@ -259,7 +259,7 @@ Partial Class frmPreview
 
     End Sub
     Friend WithEvents btnClose As DevComponents.DotNetBar.ButtonX
-    Friend WithEvents docPreview As MigraDoc.Rendering.Forms.DocumentPreview
+    Friend WithEvents docPreview As MigraDocCore.Rendering.Forms.DocumentPreview
     Friend WithEvents btnFirst As DevComponents.DotNetBar.ButtonX
     Friend WithEvents btnPrev As DevComponents.DotNetBar.ButtonX
     Friend WithEvents lblPageCount As DevComponents.DotNetBar.LabelX

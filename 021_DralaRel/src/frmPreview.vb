@@ -1,9 +1,9 @@
-Imports MigraDoc.Rendering.Forms
+Imports MigraDocCore.Rendering.Forms
 
 Public Class frmPreview
     Private m_strText As String
 
-    Public Sub New(ByVal doc As MigraDoc.DocumentObjectModel.Document)
+    Public Sub New(ByVal doc As MigraDocCore.DocumentObjectModel.Document)
         InitializeComponent()
         m_strText = "Page X of Y"
         Me.docPreview.Document = doc
@@ -18,7 +18,7 @@ Public Class frmPreview
     ''' Call this after the parameterless constructor. Until then m_strText is Nothing and the page
     ''' buttons would fail on Replace.
     ''' </summary>
-    Public Sub SetDocument(ByVal doc As MigraDoc.DocumentObjectModel.Document)
+    Public Sub SetDocument(ByVal doc As MigraDocCore.DocumentObjectModel.Document)
         m_strText = "Page X of Y"
         Me.docPreview.Document = doc
         m_strText = m_strText.Replace("Y", CStr(docPreview.PageCount))
@@ -107,7 +107,7 @@ Public Class frmPreview
     End Sub
 
     Private Sub btnPrint_Click(sender As Object, e As EventArgs) Handles btnPrint.Click
-        Dim docToPrint As New MigraDoc.Rendering.Printing.MigraDocPrintDocument
+        Dim docToPrint As New MigraDocCore.Rendering.Printing.MigraDocPrintDocument
         If (PrintDialog1.ShowDialog = DialogResult.OK) Then
             docToPrint.PrinterSettings = PrintDialog1.PrinterSettings
             ' Printing reuses the preview's renderer, so the printed pages follow the same layout.

@@ -4,5 +4,9 @@
 ''' </summary>
 Friend Interface iSectionRootItem
     ReadOnly Property SectionID As String
-    Sub CreateTOCEntry(para As MigraDoc.DocumentObjectModel.Paragraph)
+    ReadOnly Property SectionCode As String
+    ReadOnly Property SectionName As String
+    ReadOnly Property SectionType As String
+    ReadOnly Property SectionSuffix As String
+    Sub CreateTOCEntry(para As MigraDocCore.DocumentObjectModel.Paragraph)
 End Interface

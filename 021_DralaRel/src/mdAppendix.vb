@@ -1,5 +1,5 @@
-Imports MigraDoc.DocumentObjectModel
-Imports MigraDoc.DocumentObjectModel.Tables
+Imports MigraDocCore.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel.Tables
 Imports QUAVOVEXLogging
 
 Friend Class mdAppendix

@@ -267,7 +267,7 @@ Public Class oxClause
         ' A schedule clause prints "As" plus the schedule name, and Generate then skips its
         ' keywords.
         If _scheduleOverride Then
-            document.AddParagraph(New WordParagraph(Nothing).AppendText(String.Concat("As ", _scheduleName), Nothing))
+            document.AddParagraph(New WordParagraph(Nothing).AppendText(String.Concat("As ", _scheduleName)))
         End If
     End Sub
 
@@ -333,7 +333,7 @@ Public Class oxClause
         details.Append(" - ")
         details.Append(RevisonManager.SharedManager.GetRevisionDate())
 
-        paragraph.AppendText(details.ToString, Nothing)
+        paragraph.AppendText(details.ToString)
 
         Return paragraph
     End Function
@@ -362,7 +362,7 @@ Public Class oxClause
         If isDeletedItem Then
             heading.AppendText(headingText.ToString, "QUAVOVEX Deleted Clause")
         Else
-            heading.AppendText(headingText.ToString, Nothing)
+            heading.AppendText(headingText.ToString)
         End If
 
         heading.AddBookmark(QUAVOVEXOpenXmlHelper.dictClauseRefLookup(Me.Id).WordBookmark)
@@ -386,7 +386,7 @@ Public Class oxClause
         Dim xref As New WordParagraph(Nothing)
 
         ' "Shared by:" is used when more than one SharedByItem exists, otherwise "Used by:".
-        xref.AppendText(If(_xElemParentEnts...<SharedByItem>.Count > 1, "Shared by:", "Used by:"), Nothing)
+        xref.AppendText(If(_xElemParentEnts...<SharedByItem>.Count > 1, "Shared by:", "Used by:"))
         xref.AddSpace()
 
         For Each e As XElement In _xElemParentEnts.Elements("SharedByItem")
@@ -394,11 +394,11 @@ Public Class oxClause
 
             ' The separators for items A, B, C read "A; B; and C.".
             If e.NextNode IsNot Nothing AndAlso e.NextNode.NextNode IsNot Nothing Then
-                xref.AppendText("; ", Nothing) '<- If not the last but one append semicolon
+                xref.AppendText("; ") '<- If not the last but one append semicolon
             ElseIf e.NextNode IsNot Nothing Then
-                xref.AppendText("; and ", Nothing) '<- If the last but one append semicolon + and
+                xref.AppendText("; and ") '<- If the last but one append semicolon + and
             Else
-                xref.AppendText(".", Nothing) '<- If the last then just fullstop.
+                xref.AppendText(".") '<- If the last then just fullstop.
             End If
         Next
 

@@ -8,7 +8,7 @@ Public Class oxFinancialSummary
 
     Inherits oxBase(Of Object)
     Public Sub Generate(document As WordExporter)
-        document.AddParagraph(New WordParagraph("Heading 1").AppendText("Financial Summary", Nothing))
+        document.AddParagraph(New WordParagraph("Heading 1").AppendText("Financial Summary"))
 
         GenerateFinancialSummaryTable(document)
 
@@ -16,7 +16,7 @@ Public Class oxFinancialSummary
             'empty line
 
             document.AddEmptyLine()
-            document.AddParagraph(New WordParagraph(Nothing).AppendText(FinancialSummaryManager.SharedManager.FSNotes, Nothing))
+            document.AddParagraph(New WordParagraph(Nothing).AppendText(FinancialSummaryManager.SharedManager.FSNotes))
 
         End If
 
@@ -77,14 +77,14 @@ Public Class oxFinancialSummary
 
         For Each Field As String In fields
             document.AddTable(New WordTable("Unbordered table").AddRow(
-                        New WordTableRow().AddCell(New WordParagraph(Nothing).SetJustification(DocumentFormat.OpenXml.Wordprocessing.JustificationValues.Right).AppendText(Field, Nothing),
+                        New WordTableRow().AddCell(New WordParagraph(Nothing).SetJustification(DocumentFormat.OpenXml.Wordprocessing.JustificationValues.Right).AppendText(Field),
                         8000, 1, Nothing, Nothing) _
-                            .AddCell(New WordParagraph(Nothing).SetJustification(DocumentFormat.OpenXml.Wordprocessing.JustificationValues.Right).AppendText(String.Empty, Nothing),
+                            .AddCell(New WordParagraph(Nothing).SetJustification(DocumentFormat.OpenXml.Wordprocessing.JustificationValues.Right).AppendText(String.Empty),
                         3000, 1, Nothing, New WordTableCellBorder With {.Bottom = True})) _
                     .AddRow(
-                    New WordTableRow().AddCell(New WordParagraph(Nothing).SetJustification(DocumentFormat.OpenXml.Wordprocessing.JustificationValues.Right).AppendText(String.Empty, Nothing),
+                    New WordTableRow().AddCell(New WordParagraph(Nothing).SetJustification(DocumentFormat.OpenXml.Wordprocessing.JustificationValues.Right).AppendText(String.Empty),
                     8000, 1, Nothing, Nothing) _
-                        .AddCell(New WordParagraph(Nothing).SetJustification(DocumentFormat.OpenXml.Wordprocessing.JustificationValues.Right).AppendText(String.Empty, Nothing),
+                        .AddCell(New WordParagraph(Nothing).SetJustification(DocumentFormat.OpenXml.Wordprocessing.JustificationValues.Right).AppendText(String.Empty),
                     3000, 1, Nothing, Nothing)))
         Next
     End Sub

@@ -83,7 +83,7 @@ Public Class oxKeyword
             ' Bullet levels are zero-based: level 1 gives 0 and level 3 gives 2.
             para.MakeBulleted(_intLevel - 1)
             QUAVOVEXOpenXmlHelper.AddXElemToParagraph(document, para, _xElem, "QUAVOVEX Clause Item Title")
-            para.AppendText(":", Nothing)
+            para.AppendText(":")
             para.AddSpace()
         End If
     End Sub
@@ -96,7 +96,7 @@ Public Class oxKeyword
         ElseIf showBlankInserts AndAlso Not Me.SubItems.Any Then
             ' The placeholder is only for leaf keywords; a keyword with children shows just "name:
             ' ".
-            para.AppendText(ContentManager.SharedManager.BlankInsertsDisplayText, Nothing)
+            para.AppendText(ContentManager.SharedManager.BlankInsertsDisplayText)
         End If
     End Sub
 

@@ -31,7 +31,7 @@ Public Class oxOutlineSpecification
     Public Sub Generate(ByVal document As WordDoc)
 
         If Me.Title IsNot Nothing Then
-            document.AddParagraph(New WordParagraph("Heading 1").AppendText(Me.Title, Nothing))
+            document.AddParagraph(New WordParagraph("Heading 1").AppendText(Me.Title))
         End If
 
         Me.SubItems.ForEach(Sub(s) s.Generate(document))
@@ -126,7 +126,7 @@ Public Class oxOutlineSpecificationSection
                 End Select
 
                 Dim paraHead As New WordParagraph(styleName)
-                paraHead.AppendText(Me.Title, Nothing)
+                paraHead.AppendText(Me.Title)
                 document.AddParagraph(paraHead)
 
             End If
@@ -134,7 +134,7 @@ Public Class oxOutlineSpecificationSection
             ' Levels 1 and 2 print their title only when they have keywords, but their subsections
             ' are still generated.
             Dim para = New WordParagraph(Nothing)
-            para.AppendText(Me.Title, Nothing)
+            para.AppendText(Me.Title)
             document.AddParagraph(para)
         End If
 

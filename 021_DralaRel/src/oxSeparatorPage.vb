@@ -55,7 +55,7 @@ Public Class oxSeparatorPage
                 If child.NodeType = Xml.XmlNodeType.Text Then
                     Dim typedchild As XText = CType(child, XText)
                     If typedchild.Value.Trim() <> "" Then
-                        newParagraph.AppendText(typedchild.Value, Nothing)
+                        newParagraph.AppendText(typedchild.Value)
                     End If
                 Else
                     ' Value joins all descendant text, so the tag is found even when it is
@@ -118,7 +118,7 @@ Public Class oxSeparatorPage
             Next
         Else
             'Otherwise add all the text
-            newParagraph.AppendText(result.Value, Nothing)
+            newParagraph.AppendText(result.Value)
         End If
 
         ' An empty paragraph is never added.

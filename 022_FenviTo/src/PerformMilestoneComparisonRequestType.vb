@@ -3,6 +3,8 @@
 ''' </summary>
 Public Enum PerformMilestoneComparisonRequestType
     Job
+    ''' <summary>The whole job (the host's name for Job).</summary>
+    FullSpec = Job
     System
     Prelim
 End Enum

@@ -20,6 +20,14 @@ Partial Public MustInherit Class RevisionComparer
     Private Const CHANGE_EDITED_TITLE_TEXT As String = "editedtitle"
     Private Const CHANGE_UNCHANGED_TEXT As String = "unchanged"
     ''' <summary>
+    ''' The change marks of a keyword (property) and of its value; the same words as a clause's.
+    ''' </summary>
+    Private Const PROPERTY_CHANGE_ADDED_TEXT As String = CHANGE_ADDED_TEXT
+    Private Const PROPERTY_CHANGE_CHANGED_TEXT As String = CHANGE_CHANGED_TEXT
+    Private Const PROPERTY_CHANGE_DELETED_TEXT As String = CHANGE_REMOVED_TEXT
+    Private Const PROPERTY_CHANGE_PARKED_TEXT As String = CHANGE_PARKED_TEXT
+    Private Const PROPERTY_CHANGE_UNPARKED_TEXT As String = CHANGE_UNPARKED_TEXT
+    ''' <summary>
     ''' Label text used for the current state.
     ''' </summary>
     Private Const TODAY_LABEL_TEXT As String = "Today"

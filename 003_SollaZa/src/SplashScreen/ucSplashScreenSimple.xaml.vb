@@ -70,6 +70,14 @@ Namespace SplashScreen
             BeginStoryboard(m_objFadeOut, HandoffBehavior.Compose)
         End Sub
 
+        Private Sub btnClose_Click(sender As Object, e As System.Windows.RoutedEventArgs)
+            RaiseEvent CloseForm(Me, e)
+        End Sub
+
+        Private Sub btnMinimise_Click(sender As Object, e As System.Windows.RoutedEventArgs)
+            RaiseEvent MinimizeForm(Me, e)
+        End Sub
+
         Private Sub timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
 
             ' The queued lambda runs after this handler returns, so it reads counter after the

@@ -34,13 +34,13 @@ Namespace Builders
             Return Me
         End Function
 
-        ''' <summary>Each clause item is indexed by its name and the text of its value.</summary>
+        ''' <summary>Each clause item is indexed by its name and the text of its value, links left out.</summary>
         Public Function AddClauseItems(clauseItems As IEnumerable(Of Keyword)) As ClauseDocumentBuilder
             For Each item As Keyword In clauseItems
                 _document.ClauseItems.Add(New ClauseItemDocument() With {
                     .Id = item.KeywordID,
                     .Name = item.KeywordName,
-                    .Value = item.KeywordValueInnerText})
+                    .Value = item.ClauseItemValueForIndexing})
             Next
             Return Me
         End Function

@@ -1,5 +1,4 @@
 Imports DorvaBex
-Imports JalriVik.Search.Controllers
 
 ''' <summary>The reports, the job stage, backups, checkouts and the search index of a job.</summary>
 <Collection("DorvaBex job files")>
@@ -77,18 +76,40 @@ Public Class JobActionTests
     End Sub
 
     <Fact>
+    Public Sub AJobSavedUnderAnotherNameKeepsItsCheckoutsBesideTheNewFile()
+        Dim spec = NewJob()
+        Dim clause As Entity = AddSystemWithClause(spec)
+        clause.GuidanceID = "A_B_C_10_usr"
+        spec.SaveListManager.SaveAll(Nothing)
+        ' As Save As does: the file is copied and the job takes the new path.
+        Dim newPath = Path.Combine(_folder, "renamed.spex")
+        File.Copy(spec.URL, newPath)
+        spec.URL = newPath
+        Entity.CheckoutEntities(New List(Of Entity) From {clause}, spec)
+
+        Dim otherUser = SelmeLia.MultiplayerFactory.CreateBinaryManager()
+        otherUser.OpenSpecification(newPath, "someone.else@example.org")
+        Assert.Equal({clause.EntityID}, otherUser.GetAllCheckoutsForOtherUsers({clause.EntityID}).Select(Function(c) c.ID))
+        otherUser.CloseSpecification()
+        spec.Close()
+    End Sub
+
+    <Fact>
     Public Sub SavingAClauseIndexesItAndRemovingItDropsItFromTheIndex()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
         Dim title = "Roof performance " & Guid.NewGuid().ToString("N")
         clause.Title = title
         spec.SaveListManager.SaveAll(Nothing)
-        Assert.Contains(clause.EntityID, New SearchController().SearchByTerm(title).Select(Function(d) d.Id))
+        ' The navigator's search: titles and notations, under the headings shown.
+        Dim headings As New List(Of String) From {"System outline", "System performance"}
+        Assert.Contains(clause.EntityID, spec.FindMatches(title, False, True, False, False, True, headings).Keys)
+        Assert.Empty(spec.FindMatches(title, False, True, False, False, True, New List(Of String) From {"Products"}))
 
         Dim system As SystemEntity = spec.GetSystems().Single()
         spec.CacheAccessor.LoadEntityIntoCache(CType(system, Entity))
         system.Remove()
-        Assert.DoesNotContain(clause.EntityID, New SearchController().SearchByTerm(title).Select(Function(d) d.Id))
+        Assert.DoesNotContain(clause.EntityID, spec.FindMatches(title, False, True, False, False, True, headings).Keys)
         spec.Close()
     End Sub
 

@@ -56,6 +56,7 @@ Public Class ValidateTests
 
         Dim reopened = Reopen(spec)
         Assert.Equal(ValidateAction.ValidateActionStatus.Accepted, CType(reopened.CacheAccessor.Read(Of ValidateAction)().Single().ActionStatus, ValidateAction.ValidateActionStatus))
+        Assert.False(reopened.GetEntityByID(clause.EntityID).HasOutstandingValidateActions())
         reopened.Close()
     End Sub
 

@@ -28,7 +28,7 @@ Public Class DocumentsAndDrawingsProvider
                     arrDrawings.Add(objDocument)
                 Case DrawingAndDocument.enumDrawingAndDocumentTypes.Document
                     arrDocuments.Add(objDocument)
-                Case DrawingAndDocument.enumDrawingAndDocumentTypes.BillOfQuantities
+                Case DrawingAndDocument.enumDrawingAndDocumentTypes.BILL_OF_QUANTITIES
                     arrBillsOfQuantities.Add(objDocument)
             End Select
         Next

@@ -54,8 +54,8 @@ Namespace Reporting.ViewModels
                 Task.Factory.StartNew(Sub()
                                           ' A thread's Name can be set only once, and pool threads
                                           ' are reused, so it is set only while still unnamed.
-                                          If Threading.Thread.CurrentThread.Name Is Nothing Then
-                                              Threading.Thread.CurrentThread.Name = "EmptyValues"
+                                          If System.Threading.Thread.CurrentThread.Name Is Nothing Then
+                                              System.Threading.Thread.CurrentThread.Name = "EmptyValues"
                                           End If
                                           ' A report type not listed here leaves m_objProvider
                                           ' unchanged.
