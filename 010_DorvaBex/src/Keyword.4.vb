@@ -44,14 +44,14 @@ Partial Public Class Keyword
 
     ''' <summary>
     ''' Review actions are matched by the string form of ValidatePollingID, leaving out those of the current
-    ''' incomplete poll, and by item ID.
+    ''' incomplete poll, and by item ID; accepted and rejected ones are done.
     ''' </summary>
     Public Function HasOutstandingValidateActions() As Boolean
         Try
             Dim strPollingID As String = Me.ParentSpec.GetIncompleteValidatePollingIDOrEmpty.ToString
             Dim lstGuidance = Me.ParentSpec.CacheAccessor.Read(Of ValidateAction)().Where(
                 Function(vg)
-                    Return Not vg.ValidatePollingID.ToString.Equals(strPollingID) AndAlso vg.ItemID.Equals(Me.KeywordID)
+                    Return Not vg.ValidatePollingID.ToString.Equals(strPollingID) AndAlso vg.ItemID.Equals(Me.KeywordID) AndAlso vg.State = ValidateAction.OutStandingStatus
                 End Function)
             Return lstGuidance.Any
         Catch ex As Exception

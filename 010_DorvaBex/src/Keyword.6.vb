@@ -246,9 +246,10 @@ Partial Public Class Keyword
             kli.SortOrder = kl.SortOrder
             kli.Add(False, editorIds, saveListType)
 
-            ' Library entities get no parent-system links.
+            ' Library entities get no parent-system links. The linked clause joins the systems of
+            ' the copy that it is not under yet.
             If retKW.ParentEntity.Type <> Entity.enumEntityType.Preliminary Then
-                For Each parentSystemID In (retKW.ParentEntity.GetParentSystemIDs.Distinct(kl.ChildEntity.GetParentSystemIDs.ToList).ToList())
+                For Each parentSystemID In (retKW.ParentEntity.GetParentSystemIDs.Except(kl.ChildEntity.GetParentSystemIDs.ToList).ToList())
                     Dim currentSystem = DirectCast(ParentSpec.GetEntityByID(parentSystemID), SystemEntity)
                     If currentSystem IsNot Nothing Then
                         EntityParentSystemLinkInfo.CreateEntityParentSystemLinkInfo(kli.ChildEntity, currentSystem).Add(False, editorIds, saveListType)

@@ -95,6 +95,23 @@ Public Class JobActionTests
     End Sub
 
     <Fact>
+    Public Sub ADuplicatedSystemTakesItsOwnSuffixAndSharesTheClauses()
+        Dim spec = NewJob()
+        Dim clause As Entity = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim system As SystemEntity = spec.GetSystems().Single()
+
+        Dim copy = system.CloneEntity()
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Dim reopened = Reopen(spec)
+        Assert.Equal(2, reopened.GetSystems().Count())
+        Assert.NotEqual(reopened.GetEntityByID(system.EntityID).Suffix, reopened.GetEntityByID(copy.EntityID).Suffix)
+        Assert.Contains(copy.EntityID, reopened.GetEntityByID(clause.EntityID).GetParentSystemIDs())
+        reopened.Close()
+    End Sub
+
+    <Fact>
     Public Sub SavingAClauseIndexesItAndRemovingItDropsItFromTheIndex()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
