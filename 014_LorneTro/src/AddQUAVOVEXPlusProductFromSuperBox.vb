@@ -1,4 +1,5 @@
 Imports System.Xml
+Imports QUAVOVEXLogging
 Imports ElteNex
 Imports DorvaBex
 Imports QuataLix

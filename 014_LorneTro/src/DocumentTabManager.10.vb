@@ -187,7 +187,7 @@ Partial Class DocumentTabManager
 
         ' A failed status check returns before any tab lookup, so nothing is opened or
         ' selected.
-        If QUAVOVEXFatController.SharedController.CheckEntityStatus(objSystem) = False Then
+        If QUAVOVEXFatController.SharedController.CheckEntityStatus(objSystem, ElteNex.Enums.modEnum.PostRemoveAction.OpenSystem) = False Then
             Return
         End If
 

@@ -192,7 +192,7 @@ Partial Class DocumentTabManager
         ' whether an existing one was reused.
         Dim bIsExisting As Boolean = (objSchedule IsNot Nothing)
         If Not bIsExisting Then
-            objSchedule = Schedule.CreateSchedule(objEntity.ParentSpec, scheduleType)
+            objSchedule = DorvaBex.Schedule.CreateSchedule(objEntity.ParentSpec, scheduleType)
 
             ' For an entity titled "Brickwork" the title is "Brickwork schedule".
             objSchedule.Title = objEntity.Title & " schedule"

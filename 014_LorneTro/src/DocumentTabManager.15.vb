@@ -94,7 +94,7 @@ Partial Public Class DocumentTabManager
     ''' <param name="objParentObject">Parent object (Clause/work section) of the user note</param>
     ''' <param name="objUserGuidance">UserGuidance to be deleted</param>
     ''' <remarks></remarks>
-    Public Delegate Sub DeleteUserGuidanceNoteEventHandler(ByVal sender As Object, ByVal objParentObject As QUAVOVEXSpecObject, ByVal objUserGuidance As UserGuidance)
+    Public Delegate Sub DeleteUserGuidanceNoteEventHandler(ByVal sender As Object, ByVal objParentObject As QUAVOVEXSpecObject, ByVal objUserGuidance As DorvaBex.UserGuidance)
 
     ''' <summary>
     ''' Handles Edit User Note click event.
@@ -103,7 +103,7 @@ Partial Public Class DocumentTabManager
     ''' <param name="objParentObject">Parent object (clause/work section) of note</param>
     ''' <param name="objUserGuidance"></param>
     ''' <remarks></remarks>
-    Public Delegate Sub EditUserGuidanceNoteEventHandler(ByVal sender As Object, ByVal objParentObject As QUAVOVEXSpecObject, ByVal objUserGuidance As UserGuidance)
+    Public Delegate Sub EditUserGuidanceNoteEventHandler(ByVal sender As Object, ByVal objParentObject As QUAVOVEXSpecObject, ByVal objUserGuidance As DorvaBex.UserGuidance)
 
     Public Delegate Sub AddNewClauseWorkSectionEventHandler(ByVal sender As Object, ByVal objWorkSection As ClassificationItem, ByVal objSelectedEntity As Entity)
 

@@ -101,7 +101,7 @@ Partial Public Class DocumentTabManager
     End Sub
 
     Private Sub CloseSummaryReport(dockContainerItem As DevComponents.DotNetBar.DockContainerItem)
-        Dim objEditor As ucSummaryReport = DirectCast(dockContainerItem.Control, ucSummaryReport)
+        Dim objEditor As FenviTo.ucSummaryReport = DirectCast(dockContainerItem.Control, FenviTo.ucSummaryReport)
 
         ' All three report events are detached before Dispose.
         RemoveHandler objEditor.RefreshReport, AddressOf SummaryComparison_RefreshReport

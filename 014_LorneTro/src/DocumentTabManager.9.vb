@@ -345,7 +345,7 @@ Partial Public Class DocumentTabManager
                 dockTabs.AddRange(tabs)
 
                 ' Distinct keeps a tab listed more than once from being updated twice.
-                For Each tab In dockTabs.Distinct()
+                For Each tab As DockContainerItem In dockTabs.Distinct()
                     If tab IsNot Nothing AndAlso
                        (Not tab.Name.StartsWith("OM_")) AndAlso (Not tab.Name.StartsWith("Contract_")) AndAlso
                        (Not tab.Name.StartsWith("Spaces_")) AndAlso (Not tab.Name.StartsWith("Documents_")) Then
@@ -363,7 +363,7 @@ Partial Public Class DocumentTabManager
 
     Public Sub Editor_IsDirtyChanged(specObject As QUAVOVEXSpecObject)
         Dim dockTabs = GetRelatedDockTabs(specObject)
-        For Each tab In dockTabs.Distinct()
+        For Each tab As DockContainerItem In dockTabs.Distinct()
             If tab IsNot Nothing AndAlso
                (Not tab.Name.StartsWith("OM_")) AndAlso (Not tab.Name.StartsWith("Contract_")) AndAlso
                (Not tab.Name.StartsWith("Spaces_")) AndAlso (Not tab.Name.StartsWith("Documents_")) Then

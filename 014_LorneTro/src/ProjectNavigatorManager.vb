@@ -303,7 +303,7 @@ Public Class ProjectNavigatorManager
             Dim parents = entity.GetParentEntities()
             Dim parentSystems = parents.Where(Function(f) TypeOf f Is SystemEntity).ToList()
             If parentSystems.Any Then
-                For Each system In parentSystems
+                For Each system As Entity In parentSystems
                     If Not parentSystemsToUpdate.Contains(system.EntityID) Then
                         parentSystemsToUpdate.Add(system.EntityID)
                     End If
@@ -1291,7 +1291,7 @@ Public Class ProjectNavigatorManager
                     For Each child In objSuperBoxResults.ClausesToLinkTo.ToList()
                         Dim descendents As EntityParentSystemLinkInfo() = child.GetParentSystemLinks()
                         Dim systems As List(Of Entity) = descendents.Select(Function(e) e.SystemLink).ToList()
-                        For Each system In systems
+                        For Each system As Entity In systems
                             If Not objListOfParentEntitiesToUpdate.Contains(system) Then
                                 objListOfParentEntitiesToUpdate.Add(system)
                                 Dim objCI As ICheckoutItem = m_objSpecification.MultiplayerManager.GetItem(system.EntityID)

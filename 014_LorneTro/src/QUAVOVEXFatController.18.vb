@@ -528,4 +528,73 @@ Partial Public Class QUAVOVEXFatController
 
 #End Region
 
+#Region "Updates: accept and reject one change"
+
+    ''' <summary>
+    ''' Accepts the outstanding change of a clause item, or of a clause when no clause item is
+    ''' given: a removal goes through the deletion step, anything else through the change step,
+    ''' with the item's minimised actions.
+    ''' </summary>
+    Private Sub ValidateAccept(objSelectedEntity As Entity, objSelectedKeyword As Keyword, objCurrentEditor As Object, Optional editorIds As List(Of Guid) = Nothing)
+        If objSelectedKeyword IsNot Nothing Then
+            Dim xActions As XElement = ValidateActionMinimiser.MinimiseActions(objSelectedKeyword.GetOutstandingValidateActions())
+            If xActions Is Nothing Then Exit Sub
+            If HasMinimisedAction(xActions, 8, 29) Then
+                ValidateAcceptKeywordDeletion(objSelectedKeyword, objSelectedEntity, objCurrentEditor)
+            Else
+                ValidateAcceptKeywordChange(objSelectedKeyword, objSelectedEntity, xActions, objCurrentEditor, m_objOwner)
+            End If
+        ElseIf objSelectedEntity IsNot Nothing Then
+            Dim xActions As XElement = ValidateActionMinimiser.MinimiseActions(objSelectedEntity.GetOutstandingValidateActions(False))
+            If xActions Is Nothing Then Exit Sub
+            If HasMinimisedAction(xActions, 4) Then
+                ValidateAcceptClauseDeletion(objSelectedEntity, objCurrentEditor, m_objOwner)
+            Else
+                ValidateAcceptClauseChange(objSelectedEntity, xActions, objCurrentEditor)
+            End If
+        End If
+        ValidateActionHelper.CurrentActionHelper.Reset()
+    End Sub
+
+    ''' <summary>
+    ''' Rejects the outstanding change of a clause item, or of a clause when no clause item is
+    ''' given. A rejected rename, addition, move or new default value keeps the job's own; any
+    ''' other rejected change leaves the item as the user's own, detached from its source.
+    ''' </summary>
+    Private Sub ValidateReject(objSelectedEntity As Entity, objSelectedKeyword As Keyword, objCurrentEditor As Object, Optional editorIds As List(Of Guid) = Nothing)
+        If objSelectedKeyword IsNot Nothing Then
+            Dim xActions As XElement = ValidateActionMinimiser.MinimiseActions(objSelectedKeyword.GetOutstandingValidateActions())
+            If xActions Is Nothing Then Exit Sub
+            ValidateActionHelper.CurrentActionHelper.Init(CType(objSelectedKeyword, QUAVOVEXSpecObject).ParentSpec, objSelectedKeyword.KeywordID, GetParentSystemOrPrelimIDs(objSelectedEntity), False, True, False)
+            If HasMinimisedAction(xActions, 10) Then
+                objSelectedKeyword.RejectKeywordAdded()
+            ElseIf HasMinimisedAction(xActions, 12) Then
+                objSelectedKeyword.RejectKeywordMove()
+            ElseIf HasMinimisedAction(xActions, 13, 14, 15) Then
+                objSelectedKeyword.RejectDefaultValue()
+            Else
+                objSelectedKeyword.RejectAndSwitchToUserCreated()
+            End If
+            CType(objSelectedKeyword, QUAVOVEXSpecObject).ParentSpec.SaveListManager.SaveStructure()
+        ElseIf objSelectedEntity IsNot Nothing Then
+            Dim xActions As XElement = ValidateActionMinimiser.MinimiseActions(objSelectedEntity.GetOutstandingValidateActions(False))
+            If xActions Is Nothing Then Exit Sub
+            Dim pSpec As Specification = CType(objSelectedEntity, QUAVOVEXSpecObject).ParentSpec
+            ValidateActionHelper.CurrentActionHelper.Init(pSpec, objSelectedEntity.EntityID, GetParentSystemOrPrelimIDs(objSelectedEntity), False, True, False)
+            If HasMinimisedAction(xActions, 5) Then
+                objSelectedEntity.RejectClauseRename()
+            Else
+                objSelectedEntity.SwitchToUserCreated(If(editorIds, GetParentSystemOrPrelimIDs(objSelectedEntity).ToList()))
+            End If
+            pSpec.SaveListManager.SaveStructure()
+        End If
+        ValidateActionHelper.CurrentActionHelper.Reset()
+    End Sub
+
+    Private Shared Function HasMinimisedAction(xActions As XElement, ParamArray intTypes() As Integer) As Boolean
+        Return xActions.Descendants("Action").Any(Function(x) intTypes.Contains(CInt(x.@type)))
+    End Function
+
+#End Region
+
 End Class

@@ -712,13 +712,12 @@ Partial Public Class QUAVOVEXFatController
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the path with a .spex extension. Example: C:\Jobs\A1.tmp gives C:\Jobs\A1.spex,
-    ''' and a .spex path gives itself back.
+    ''' The multi-user file beside the job: C:\Jobs\A1.spex gives C:\Jobs\A1.binary.
     ''' </summary>
     Private Function GetBinaryName(specPath As String) As String
         Dim specFileName As String = IO.Path.GetFileNameWithoutExtension(specPath)
         Dim strDirectory As String = IO.Path.GetDirectoryName(specPath)
-        Dim strBakFile As String = $"{strDirectory}\{specFileName}.spex"
+        Dim strBakFile As String = $"{strDirectory}\{specFileName}.binary"
 
         Return strBakFile
     End Function

@@ -100,7 +100,7 @@ Public Class QUAVOVEXPlusHelper
 
     Public Sub UpdateSystemManufacturerKeyword(systemManufacturerKeyword As Keyword, objManufacturer As Manufacturer, Optional isStructural As Boolean = False, Optional isQUAVOVEXPlus As Boolean = True)
         Dim affectedEditorIDs = EditorIdHelper.GetEditorIdsForUpdate(systemManufacturerKeyword)
-        Dim saveListItemType = If(isStructural, SaveListItemType.AddDeleteSpecElements, SaveListItemType.AddUpdateContentElements)
+        Dim saveListItemType As SaveListItemType = If(isStructural, SaveListItemType.AddDeleteSpecElements, SaveListItemType.AddUpdateContentElements)
         systemManufacturerKeyword.KeywordValue = GetManufacturerKeywordValue(objManufacturer, isQUAVOVEXPlus)
 
         If systemManufacturerKeyword.GetManufacturers().Count > 0 Then

@@ -703,7 +703,7 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
                 Me.m_objListView.LargeImageList = objImgLstLarge
 
                 'Sort alphabetically on Initial letter of title
-                m_objListView.ListViewItemSorter = New ListViewComparer(1, SortOrder.Ascending)
+                m_objListView.ListViewItemSorter = New ListViewColumnSorter With {.SortColumn = 1, .Order = SortOrder.Ascending}
                 m_objListView.Sort()
                 Dim intGroupIndex As Integer
                 Dim strManufacturer As String = String.Empty
@@ -861,7 +861,7 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
             End If
         End If
 
-        Me.m_objListView.ListViewItemSorter = New ListViewComparer(e.Column, objSortDirection)
+        Me.m_objListView.ListViewItemSorter = New ListViewColumnSorter With {.SortColumn = e.Column, .Order = objSortDirection}
 
         Me.m_objListView.Sort()
         ' Remove all the groupings

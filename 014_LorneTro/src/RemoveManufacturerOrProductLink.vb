@@ -1,6 +1,7 @@
 Imports System.Xml.Linq
 Imports DorvaBex
 Imports QuataLix
+Imports ElteNex
 
 ''' <summary>
 ''' Takes a QUAVOVEX Plus manufacturer or product out of a clause item: the clause items that the

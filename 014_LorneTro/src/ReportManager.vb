@@ -295,28 +295,28 @@ Partial Public Class ReportManager
         ' Toggle the commands selection state
         Select Case objReportType
 
-            Case ReportTypes.ContractorDesignReport
+            Case ReportTypes.ContractorChoice
                 Me.ContractorsReportCommand.Checked = bIsOn
 
-            Case ReportTypes.ExternalReferencesReport
+            Case ReportTypes.ExternalReferences
                 Me.ExternalReferencesReportCommand.Checked = bIsOn
 
-            Case ReportTypes.UserNotesReport
+            Case ReportTypes.UserGuidance
                 Me.UserNotesReportCommand.Checked = bIsOn
 
-            Case ReportTypes.DocumentsAndDrawingReport
+            Case ReportTypes.DocumentsAndDrawings
                 Me.DocAndDrawReportCommand.Checked = bIsOn
 
-            Case ReportTypes.ManufacturerReport
+            Case ReportTypes.Manufacturers
                 Me.ManufacturersReportCommand.Checked = bIsOn
 
-            Case ReportTypes.OtherSpecialValuesReport
+            Case ReportTypes.OtherSpecialValues
                 Me.OtherSpecialValuesReportCommand.Checked = bIsOn
 
-            Case ReportTypes.EmptyValuesReport
+            Case ReportTypes.EmptyValues
                 Me.EmptyValuesReportCommand.Checked = bIsOn
 
-            Case ReportTypes.MissingClausesReport
+            Case ReportTypes.MissingClauseLink
                 Me.BrokenLinksReportCommand.Checked = bIsOn
 
         End Select
@@ -445,14 +445,14 @@ Partial Public Class ReportManager
     ''' </summary>
     Public Sub CloseAllReports()
 
-        CloseReport(ReportTypes.ContractorDesignReport, "ContractorDesign", "ContractorDesignReport", "Contractor Decision")
-        CloseReport(ReportTypes.ManufacturerReport, "Manufacturers", "ManufacturerReport", "Manufacturers")
-        CloseReport(ReportTypes.ExternalReferencesReport, "ExternalReference", "ExternalReferenceReport", "External References")
-        CloseReport(ReportTypes.UserNotesReport, "UserGuidance", "UserGuidanceReport", "User Notes")
-        CloseReport(ReportTypes.DocumentsAndDrawingReport, "DocumentsAndDrawing", "DocumentsAndDrawingReport", "Documents report")
-        CloseReport(ReportTypes.OtherSpecialValuesReport, "OtherSpecialValues", "OtherSpecialValuesReport", "Special values report")
-        CloseReport(ReportTypes.EmptyValuesReport, "EmptyValues", "EmptyValuesReport", "Empty values report")
-        CloseReport(ReportTypes.MissingClausesReport, "MissingClauses", "MissingClausesReport", "Broken clause links report")
+        CloseReport(ReportTypes.ContractorChoice, "ContractorDesign", "ContractorDesignReport", "Contractor Decision")
+        CloseReport(ReportTypes.Manufacturers, "Manufacturers", "ManufacturerReport", "Manufacturers")
+        CloseReport(ReportTypes.ExternalReferences, "ExternalReference", "ExternalReferenceReport", "External References")
+        CloseReport(ReportTypes.UserGuidance, "UserGuidance", "UserGuidanceReport", "User Notes")
+        CloseReport(ReportTypes.DocumentsAndDrawings, "DocumentsAndDrawing", "DocumentsAndDrawingReport", "Documents report")
+        CloseReport(ReportTypes.OtherSpecialValues, "OtherSpecialValues", "OtherSpecialValuesReport", "Special values report")
+        CloseReport(ReportTypes.EmptyValues, "EmptyValues", "EmptyValuesReport", "Empty values report")
+        CloseReport(ReportTypes.MissingClauseLink, "MissingClauses", "MissingClausesReport", "Broken clause links report")
 
     End Sub
 
@@ -492,28 +492,28 @@ Partial Public Class ReportManager
         ' Toggle the commands selection state
         Select Case objReportType
 
-            Case ReportTypes.ContractorDesignReport
+            Case ReportTypes.ContractorChoice
                 Me.ContractorsReportCommand.Checked = False
 
-            Case ReportTypes.ExternalReferencesReport
+            Case ReportTypes.ExternalReferences
                 Me.ExternalReferencesReportCommand.Checked = False
 
-            Case ReportTypes.UserNotesReport
+            Case ReportTypes.UserGuidance
                 Me.UserNotesReportCommand.Checked = False
 
-            Case ReportTypes.DocumentsAndDrawingReport
+            Case ReportTypes.DocumentsAndDrawings
                 Me.DocAndDrawReportCommand.Checked = False
 
-            Case ReportTypes.ManufacturerReport
+            Case ReportTypes.Manufacturers
                 Me.ManufacturersReportCommand.Checked = False
 
-            Case ReportTypes.OtherSpecialValuesReport
+            Case ReportTypes.OtherSpecialValues
                 Me.OtherSpecialValuesReportCommand.Checked = False
 
-            Case ReportTypes.EmptyValuesReport
+            Case ReportTypes.EmptyValues
                 Me.EmptyValuesReportCommand.Checked = False
 
-            Case ReportTypes.MissingClausesReport
+            Case ReportTypes.MissingClauseLink
                 Me.BrokenLinksReportCommand.Checked = False
 
         End Select
@@ -525,79 +525,86 @@ Partial Public Class ReportManager
 
     Public Sub ShowContractorsReport(sender As System.Object, e As System.EventArgs)
 
-        ToggleReport(ReportTypes.ContractorDesignReport, "ContractorDesign", "ContractorDesignReport", "Contractor Decision")
+        ToggleReport(ReportTypes.ContractorChoice, "ContractorDesign", "ContractorDesignReport", "Contractor Decision")
 
     End Sub
 
     Public Sub RefreshContractorsReport()
 
-        RefreshReport(ReportTypes.ContractorDesignReport, "ContractorDesignReport")
+        RefreshReport(ReportTypes.ContractorChoice, "ContractorDesignReport")
 
     End Sub
 
     Public Sub ShowManufacturersReport(sender As System.Object, e As System.EventArgs)
 
-        ToggleReport(ReportTypes.ManufacturerReport, "Manufacturers", "ManufacturerReport", "Manufacturers")
+        ToggleReport(ReportTypes.Manufacturers, "Manufacturers", "ManufacturerReport", "Manufacturers")
 
     End Sub
 
     Public Sub RefreshManufacturersReport()
 
-        RefreshReport(ReportTypes.ManufacturerReport, "ManufacturerReport")
+        RefreshReport(ReportTypes.Manufacturers, "ManufacturerReport")
 
     End Sub
 
     Private Sub ShowExternalReferencesReport(sender As Object, e As EventArgs)
 
-        ToggleReport(ReportTypes.ExternalReferencesReport, "ExternalReference", "ExternalReferenceReport", "External References")
+        ToggleReport(ReportTypes.ExternalReferences, "ExternalReference", "ExternalReferenceReport", "External References")
 
     End Sub
 
     Public Sub RefreshExternalReferencesReport()
 
-        RefreshReport(ReportTypes.ExternalReferencesReport, "ExternalReferenceReport")
+        RefreshReport(ReportTypes.ExternalReferences, "ExternalReferenceReport")
 
     End Sub
 
     Private Sub ShowUserNotesReport(sender As Object, e As EventArgs)
-        ToggleReport(ReportTypes.UserNotesReport, "UserGuidance", "UserGuidanceReport", "Notes Report")
+        ToggleReport(ReportTypes.UserGuidance, "UserGuidance", "UserGuidanceReport", "Notes Report")
     End Sub
 
     Public Sub RefreshUserNotesReport()
 
-        RefreshReport(ReportTypes.UserNotesReport, "UserGuidanceReport")
+        RefreshReport(ReportTypes.UserGuidance, "UserGuidanceReport")
 
     End Sub
 
     Public Sub ShowDocumentsAndDrawingsReport(sender As Object, e As EventArgs)
-        ToggleReport(ReportTypes.DocumentsAndDrawingReport, "DocumentsAndDrawing", "DocumentsAndDrawingReport", "Documents report")
+        ToggleReport(ReportTypes.DocumentsAndDrawings, "DocumentsAndDrawing", "DocumentsAndDrawingReport", "Documents report")
     End Sub
 
     Public Sub RefreshDocumentsAndDrawingReport()
 
-        RefreshReport(ReportTypes.DocumentsAndDrawingReport, "DocumentsAndDrawingReport")
+        RefreshReport(ReportTypes.DocumentsAndDrawings, "DocumentsAndDrawingReport")
 
     End Sub
 
     Public Sub ShowOtherSpecialValuesReport(sender As Object, e As EventArgs)
-        ToggleReport(ReportTypes.OtherSpecialValuesReport, "OtherSpecialValues", "OtherSpecialValuesReport", "Special values report")
+        ToggleReport(ReportTypes.OtherSpecialValues, "OtherSpecialValues", "OtherSpecialValuesReport", "Special values report")
     End Sub
 
     Public Sub RefreshOtherSpecialValuesReport()
 
-        RefreshReport(ReportTypes.OtherSpecialValuesReport, "OtherSpecialValuesReport")
+        RefreshReport(ReportTypes.OtherSpecialValues, "OtherSpecialValuesReport")
 
     End Sub
 
 
     Public Sub ShowEmptyValuesReport(sender As Object, e As EventArgs)
-        ToggleReport(ReportTypes.EmptyValuesReport, "EmptyValues", "EmptyValuesReport", "Empty values report")
+        ToggleReport(ReportTypes.EmptyValues, "EmptyValues", "EmptyValuesReport", "Empty values report")
     End Sub
 
     Public Sub RefreshEmptyValuesReport()
 
-        RefreshReport(ReportTypes.EmptyValuesReport, "EmptyValuesReport")
+        RefreshReport(ReportTypes.EmptyValues, "EmptyValuesReport")
 
+    End Sub
+
+    ''' <summary>
+    ''' The flags reports are the Flags button's own items (H&amp;S and user flags): the button opens them.
+    ''' </summary>
+    Private Sub ShowFlagsReport(sender As Object, e As EventArgs)
+        m_objOwnerForm.biReviewReportsFlags.Expanded = True
     End Sub
 
     ''' <summary>
@@ -615,7 +622,7 @@ Partial Public Class ReportManager
 
         If objPanel Is Nothing Then
 
-            ToggleReport(ReportTypes.MissingClausesReport, "MissingClauses", "MissingClausesReport", "Broken clause links report")
+            ToggleReport(ReportTypes.MissingClauseLink, "MissingClauses", "MissingClausesReport", "Broken clause links report")
 
 
         Else
@@ -638,13 +645,13 @@ Partial Public Class ReportManager
 
     Public Sub ShowMissingClausesReport(sender As Object, e As EventArgs)
 
-        ToggleReport(ReportTypes.MissingClausesReport, "MissingClauses", "MissingClausesReport", "Broken clause links report")
+        ToggleReport(ReportTypes.MissingClauseLink, "MissingClauses", "MissingClausesReport", "Broken clause links report")
 
     End Sub
 
     Public Sub RefreshMissingClausesReport()
 
-        RefreshReport(ReportTypes.MissingClausesReport, "MissingClausesReport")
+        RefreshReport(ReportTypes.MissingClauseLink, "MissingClausesReport")
 
     End Sub
 
@@ -788,28 +795,28 @@ Partial Public Class ReportManager
             ' Handle the report type
             Select Case reportType
 
-                Case ReportTypes.ContractorDesignReport
+                Case ReportTypes.ContractorChoice
                     ContractorsReportCommand.Checked = False
 
-                Case ReportTypes.ExternalReferencesReport
+                Case ReportTypes.ExternalReferences
                     ExternalReferencesReportCommand.Checked = False
 
-                Case ReportTypes.UserNotesReport
+                Case ReportTypes.UserGuidance
                     UserNotesReportCommand.Checked = False
 
-                Case ReportTypes.DocumentsAndDrawingReport
+                Case ReportTypes.DocumentsAndDrawings
                     DocAndDrawReportCommand.Checked = False
 
-                Case ReportTypes.ManufacturerReport
+                Case ReportTypes.Manufacturers
                     ManufacturersReportCommand.Checked = False
 
-                Case ReportTypes.OtherSpecialValuesReport
+                Case ReportTypes.OtherSpecialValues
                     OtherSpecialValuesReportCommand.Checked = False
 
-                Case ReportTypes.EmptyValuesReport
+                Case ReportTypes.EmptyValues
                     EmptyValuesReportCommand.Checked = False
 
-                Case ReportTypes.MissingClausesReport
+                Case ReportTypes.MissingClauseLink
                     BrokenLinksReportCommand.Checked = False
 
             End Select

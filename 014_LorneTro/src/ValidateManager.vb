@@ -394,8 +394,8 @@ Public Class ValidateManager
                             If TypeOf objQUAVOVEXSpecObject Is ValidateAction Then
                                 objValActions.Add(CType(objQUAVOVEXSpecObject, ValidateAction), objTrans, Nothing)
                             End If
-                            If TypeOf objQUAVOVEXSpecObject Is ValidateGuidance Then
-                                objValGuidanceRepo.Add(CType(objQUAVOVEXSpecObject, ValidateGuidance), objTrans, Nothing)
+                            If TypeOf objQUAVOVEXSpecObject Is DorvaBex.ValidateGuidance Then
+                                objValGuidanceRepo.Add(CType(objQUAVOVEXSpecObject, DorvaBex.ValidateGuidance), objTrans, Nothing)
                             End If
                             ' Keywords may already exist, so they are updated when persisted
                             ' and added otherwise; actions and guidance are always added.

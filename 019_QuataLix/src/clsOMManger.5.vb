@@ -327,7 +327,7 @@ Partial Public Class clsOMManger
             If objEntity.Title <> strData Then
                 Dim arlEditorIdsToChange As List(Of Guid) = EditorIdHelper.GetEditorIdsForUpdate(objEntity, Nothing, False)
                 ' The entity is queued on the save list before its title changes.
-                m_objSpec.SaveListManager.AddToSaveList(objEntity, SaveListManager.ActionTypes.Update, arlEditorIdsToChange)
+                m_objSpec.SaveListManager.AddToSaveList(objEntity, SaveListManager.ActionTypes.Update, arlEditorIdsToChange, SaveListItemType.Editor)
                 objEntity.Title = strData
                 objEntity.Update(New Guid() {Guid.Parse(objData("EditorID"))}.ToList)
             End If
@@ -399,7 +399,7 @@ Partial Public Class clsOMManger
             Dim arlItemsToSave As List(Of Guid) = EditorIdHelper.GetEditorIdsForUpdate(objEntity, Nothing)
             ' A Deleted status is queued as a Delete action, and every other status as an Update.
             Dim objAction As SaveListManager.ActionTypes = If(objStatus = Entity.EntityStatus.Deleted, SaveListManager.ActionTypes.Delete, SaveListManager.ActionTypes.Update)
-            m_objSpec.SaveListManager.AddToSaveList(objEntity, objAction, arlItemsToSave)
+            m_objSpec.SaveListManager.AddToSaveList(objEntity, objAction, arlItemsToSave, SaveListItemType.Editor)
 
             objEntity.Status = objStatus
             objEntity.Update(arlItemsToSave)

@@ -597,7 +597,7 @@ Public Partial Class ucSpecificationEditor
                 ' status not listed leaves them as they were.
                 Select Case m_objSelectedClassificationItem.DescriptionStatus
 
-                    Case DorvaBex.ClassificationItemDescription.DescriptionStatuses.Parked
+                    Case DorvaBex.Keyword.KeywordStatuses.Parked
 
                         m_objParkKeywordCommand.Enabled = False
                         m_objParkKeywordCommand.Visible = False
@@ -607,7 +607,7 @@ Public Partial Class ucSpecificationEditor
                         m_objDeleteKeywordCommand.Visible = True
                         m_objDeleteKeywordRibbonCommand.Enabled = True
 
-                    Case DorvaBex.ClassificationItemDescription.DescriptionStatuses.DeletedSuppressed
+                    Case DorvaBex.Keyword.KeywordStatuses.DeletedSuppressed
 
                         m_objParkKeywordCommand.Enabled = False
                         m_objParkKeywordCommand.Visible = True
@@ -617,7 +617,7 @@ Public Partial Class ucSpecificationEditor
                         m_objDeleteKeywordCommand.Visible = True
                         m_objDeleteKeywordRibbonCommand.Enabled = False
 
-                    Case DorvaBex.ClassificationItemDescription.DescriptionStatuses.NoStatus
+                    Case DorvaBex.Keyword.KeywordStatuses.NoStatus
 
                         m_objParkKeywordCommand.Enabled = True
                         m_objParkKeywordCommand.Visible = True

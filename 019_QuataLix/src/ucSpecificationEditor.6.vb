@@ -173,7 +173,8 @@ Partial Public Class ucSpecificationEditor
 #Region "Linky-changey"
     Private Sub m_objSuperPanelManager_ChangeLink(objSender As QUAVOVEXSuperPanelManager, objKeyword As Keyword, strUrl As String) Handles m_objSuperPanelManager.ChangeLink
         If objSender.Owner Is Me Then
-            Throw New NotImplementedException("Not implemented yet!")
+            ' The link is changed by picking another value for its clause item in the super box.
+            m_objSuperBoxManager.DisplaySuperBox(Me, Cursor.Position, objKeyword, wbEditor.Width \ 2, m_EditorType)
         End If
     End Sub
 

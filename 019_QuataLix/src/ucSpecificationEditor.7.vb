@@ -374,15 +374,10 @@ Partial Class ucSpecificationEditor
         m_objValidateAcceptAndMoveNextRibbonCommand.Dispose()
         m_objValidateAcceptAndMoveNextRibbonCommand = Nothing
 
-        ' This uses a field named with Command rather than RibbonCommand, and the RefDoc field
-        ' below. Neither is one of the fields assigned in InitialiseToolbarCommands.
-        RemoveHandler m_objValidateAcceptAllChangesCommand.Executed, AddressOf ValidateAcceptAllChanges
-        m_objValidateAcceptAllChangesCommand.Dispose()
-        m_objValidateAcceptAllChangesCommand = Nothing
-
-        RemoveHandler m_objValidateAcceptAllRefDocChangesCommand.Executed, AddressOf ValidateAcceptAllRefDocChanges
-        m_objValidateAcceptAllRefDocChangesCommand.Dispose()
-        m_objValidateAcceptAllRefDocChangesCommand = Nothing
+        ' The RefDoc command is the validate menu's, cleaned up with that menu.
+        RemoveHandler m_objValidateAcceptAllChangesRibbonCommand.Executed, AddressOf ValidateAcceptAllChanges
+        m_objValidateAcceptAllChangesRibbonCommand.Dispose()
+        m_objValidateAcceptAllChangesRibbonCommand = Nothing
 
         ' As with Accept, two reject commands detach the same ValidateRejectAndMoveNext handler.
         RemoveHandler m_objValidateRejectRibbonCommand.Executed, AddressOf ValidateRejectAndMoveNext

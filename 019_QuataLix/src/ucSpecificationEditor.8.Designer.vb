@@ -458,7 +458,7 @@ Partial Class ucSpecificationEditor
 
     Public ReadOnly Property ValidateAcceptAllChangesRibbonCommand As Command Implements ElteNex.UI.IEditorToolbar.ValidateAcceptAllChangesRibbonCommand
         Get
-            ValidateAcceptAllChangesRibbonCommand = m_objValidateAcceptAllChangesCommand
+            ValidateAcceptAllChangesRibbonCommand = m_objValidateAcceptAllChangesRibbonCommand
         End Get
     End Property
 

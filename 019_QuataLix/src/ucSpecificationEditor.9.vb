@@ -257,7 +257,7 @@ Partial Public Class ucSpecificationEditor
             If m_objSelectedEntity.Type <> DorvaBex.Entity.enumEntityType.Group Then
 
                 Select Case m_objSelectedEntity.Status
-                    Case DorvaBex.Entity.enumEntityStatus.Parked
+                    Case DorvaBex.Entity.EntityStatus.Parked
                         m_objParkClauseCommand.Visible = False
                         m_objParkClauseCommand.Enabled = False
                         m_objUnParkClauseCommand.Visible = True
@@ -265,7 +265,7 @@ Partial Public Class ucSpecificationEditor
                         m_objDeleteClauseCommand.Visible = True
                         m_objDeleteClauseCommand.Enabled = True 'QUAVOVEX-227
                         m_objDeleteClauseRibbonCommand.Enabled = True
-                    Case DorvaBex.Entity.enumEntityStatus.Deleted
+                    Case DorvaBex.Entity.EntityStatus.Deleted
                         m_objParkClauseCommand.Visible = True
                         m_objParkClauseCommand.Enabled = False
                         m_objUnParkClauseCommand.Visible = False
@@ -273,7 +273,7 @@ Partial Public Class ucSpecificationEditor
                         m_objDeleteClauseCommand.Visible = True
                         m_objDeleteClauseCommand.Enabled = False 'QUAVOVEX-398
                         m_objDeleteClauseRibbonCommand.Enabled = False
-                    Case DorvaBex.Entity.enumEntityStatus.Activated
+                    Case DorvaBex.Entity.EntityStatus.Active
                         m_objParkClauseCommand.Visible = True
                         m_objParkClauseCommand.Enabled = True
                         m_objUnParkClauseCommand.Visible = False

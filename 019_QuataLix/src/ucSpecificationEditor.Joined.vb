@@ -294,8 +294,8 @@ Partial Public Class ucSpecificationEditor
 
 #Region "The control's own events"
     Private Sub ucSpecificationEditor_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
-        ' The commands are cleaned up while the managers are still there.
-        If m_EditorInit Then
+        ' The commands (made by InitalizeEditor) are cleaned up while the managers are still there.
+        If m_objBoldCommand IsNot Nothing Then
             CleanupToolbarCommands()
             CleanUpContextMenuCommands()
         End If
@@ -315,11 +315,13 @@ Partial Public Class ucSpecificationEditor
 
     Private Sub ucSpecificationEditor_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Enter
         ' The ribbon's validate items follow the item selected in this editor again.
+        If m_objBoldCommand Is Nothing Then Exit Sub ' not opened on an item yet
         UpdateValidateRibbonItems(m_enmValidateActionType)
     End Sub
 
     Private Sub ucSpecificationEditor_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Leave
         ' Formatting, clipboard and validate commands do not act on an editor without focus.
+        If m_objBoldCommand Is Nothing Then Exit Sub ' not opened on an item yet
         UpdateFormattingItems(False)
         UpdateCutCopyPaste(False)
         UpdateValidateRibbonItems(ValidateActionAcceptType.None)

@@ -208,7 +208,7 @@ Partial Public Class ucSpecificationEditor
                 ' removed, so an empty pick removes all of them.
                 Dim drawingRelationshipsToDelete = From link In .GetDrawingsAndDocumentsLinks()
                                                    Where Not (Aggregate spaceLink In objSuperBoxResults.DrawingsAndDocuments
-                                                              Into Any(link.Link.Equals(spaceLink))
+                                                              Into Any(link.DrawingAndDocument.Equals(spaceLink))
                                                               )
 
                 For Each drawingRelationship In drawingRelationshipsToDelete
@@ -225,7 +225,7 @@ Partial Public Class ucSpecificationEditor
                 ' keyword's pick changes the space links of the whole entity.
                 Dim spaceRelationshipsToDelete = From link In .ParentEntity.GetSpaces()
                                                     Where Not (Aggregate spaceLink In objSuperBoxResults.Spaces
-                                                               Into Any(link.Link.Equals(spaceLink))
+                                                               Into Any(link.Space.Equals(spaceLink))
                                                                )
 
 

@@ -85,7 +85,7 @@ Public Class OMSystemEditorItemSorter
         Select Case objEntity.Type
             Case Entity.enumEntityType.SystemPerformance
                 objList = m_objSystemPerformance
-            Case Entity.enumEntityType.ManufacturerProduct
+            Case Entity.enumEntityType.Products
                 objList = m_objProducts
             Case Entity.enumEntityType.Fabrication
                 objList = m_objFabrication
@@ -93,7 +93,7 @@ Public Class OMSystemEditorItemSorter
                 objList = m_objExecution
             Case Entity.enumEntityType.SystemCompletion
                 objList = m_objSystemCompletion
-            Case Entity.enumEntityType.FacilitiesManagement
+            Case Entity.enumEntityType.FM
                 objList = m_objFM
             Case Else
                 Return -1
@@ -140,7 +140,7 @@ Public Class OMSystemEditorItemSorter
             Select Case enmType
                 Case Entity.enumEntityType.SystemPerformance
                     objList = m_objSystemPerformance
-                Case Entity.enumEntityType.ManufacturerProduct
+                Case Entity.enumEntityType.Products
                     objList = m_objProducts
                 Case Entity.enumEntityType.Fabrication
                     objList = m_objFabrication
@@ -148,7 +148,7 @@ Public Class OMSystemEditorItemSorter
                     objList = m_objExecution
                 Case Entity.enumEntityType.SystemCompletion
                     objList = m_objSystemCompletion
-                Case Entity.enumEntityType.FacilitiesManagement
+                Case Entity.enumEntityType.FM
                     objList = m_objFM
                 Case Else
                     Return False
@@ -177,7 +177,7 @@ Public Class OMSystemEditorItemSorter
             Select Case enmType
                 Case Entity.enumEntityType.SystemPerformance
                     objList = m_objSystemPerformance
-                Case Entity.enumEntityType.ManufacturerProduct
+                Case Entity.enumEntityType.Products
                     objList = m_objProducts
                 Case Entity.enumEntityType.Fabrication
                     objList = m_objFabrication
@@ -185,7 +185,7 @@ Public Class OMSystemEditorItemSorter
                     objList = m_objExecution
                 Case Entity.enumEntityType.SystemCompletion
                     objList = m_objSystemCompletion
-                Case Entity.enumEntityType.FacilitiesManagement
+                Case Entity.enumEntityType.FM
                     objList = m_objFM
                 Case Else
                     Return
@@ -228,7 +228,7 @@ Public Class OMSystemEditorItemSorter
             Select Case enmType
                 Case Entity.enumEntityType.SystemPerformance
                     objList = m_objSystemPerformance
-                Case Entity.enumEntityType.ManufacturerProduct
+                Case Entity.enumEntityType.Products
                     objList = m_objProducts
                 Case Entity.enumEntityType.Fabrication
                     objList = m_objFabrication
@@ -236,7 +236,7 @@ Public Class OMSystemEditorItemSorter
                     objList = m_objExecution
                 Case Entity.enumEntityType.SystemCompletion
                     objList = m_objSystemCompletion
-                Case Entity.enumEntityType.FacilitiesManagement
+                Case Entity.enumEntityType.FM
                     objList = m_objFM
                 Case Else
                     Return

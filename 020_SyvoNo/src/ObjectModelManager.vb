@@ -20,6 +20,7 @@ Partial Public Class ObjectModelManager
     Dim m_objInvokeRef As Control
     Dim m_objSorter As ItemSorter
     Dim m_objLicenceInfo As NorleZo.LicenceInfo
+    Dim m_objEditorType As ucOfficeMasterEditor.EditorTypes
     Private disposedValue As Boolean
 
     ''' <summary>
@@ -1149,7 +1150,7 @@ Partial Public Class ObjectModelManager
                     'Update the parking status of the children
                     objKeyword.UpdateStatusOfChildren(objNewStatus)
                 Else
-                    objKeyword.UpdateStatusOfParent(objNewStatus)
+                    objKeyword.UpdateStatusOfParent(objNewStatus, Nothing)
                 End If
 
                 Return True

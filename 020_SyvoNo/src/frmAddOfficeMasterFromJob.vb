@@ -191,7 +191,7 @@ Public Class frmAddOfficeMasterFromJob
 
                         'create report object for tag
                         Dim report As DorvaBex.Report = DorvaBex.Report.CreateReport(objEnt.ParentSpec)
-                        report.ReportEnum = DorvaBex.Report.enumReportTypes.OFFICE_MASTER_TAG
+                        report.ReportEnum = DorvaBex.Report.enumReportTypes.OfficeMaster
                         report.ReportName = strTag
                         report.Add(False, Nothing, DorvaBex.SaveListItemType.Structural)
 

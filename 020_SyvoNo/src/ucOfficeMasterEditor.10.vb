@@ -334,7 +334,7 @@ Partial Public Class ucOfficeMasterEditor
 
     End Sub
 
-    Public Sub UpdateKeywordName(objKeywordID As Guid, strKeywordName As String)
+    Public Sub UpdateKeywordName(objKeywordID As Guid, strKeywordName As String) Implements ElteNex.UI.IEditorToolbar.UpdateKeywordName
         m_objUI.UpdateKeywordName(objKeywordID, strKeywordName)
     End Sub
 
@@ -491,7 +491,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub tooltipDisplayDelay_Tick(sender As Object,
-                                             e As EventArgs)
+                                             e As EventArgs) Handles tooltipDisplayDelay.Tick
         ' The timer is stopped first so the tooltip is shown once per start rather than on every
         ' tick.
         tooltipDisplayDelay.Stop()
@@ -501,7 +501,7 @@ Partial Public Class ucOfficeMasterEditor
 
 
 #Region "Publish and Save office master"
-    Private Sub btnSaveDraft_Click(sender As Object, e As EventArgs)
+    Private Sub btnSaveDraft_Click(sender As Object, e As EventArgs) Handles btnSaveDraft.Click
         ' m_isActionClicked stops a second click from starting another save while one is running.
         ' SaveDraftOfficeMaster clears it again when done.
         If m_isActionClicked = False Then
@@ -549,7 +549,7 @@ Partial Public Class ucOfficeMasterEditor
         m_isActionClicked = False
     End Sub
 
-    Private Sub btnPublish_Click(sender As Object, e As EventArgs)
+    Private Sub btnPublish_Click(sender As Object, e As EventArgs) Handles btnPublish.Click
         If m_isActionClicked = False Then
             m_isActionClicked = True
             'Disabled the button while save operation is perfoming
@@ -650,7 +650,7 @@ Partial Public Class ucOfficeMasterEditor
 #End Region
 
 #Region "Enable Editing (unlock office master)"
-    Private Sub btnOMUnlock_Click(sender As Object, e As EventArgs)
+    Private Sub btnOMUnlock_Click(sender As Object, e As EventArgs) Handles btnOMUnlock.Click
 
         ' The same re-entrancy guard as Save Draft and Publish. All three buttons share one flag
         ' and one enable state.

@@ -7,7 +7,7 @@ Partial Public Class ucOfficeMasterEditor
     Implements ElteNex.UI.IEditorToolbar
 
 #Region "Event Handlers - These handle events raised by an Office Master"
-    Private Sub m_objOM_ValidateChanged(bIsParkStatusChange As Boolean)
+    Private Sub m_objOM_ValidateChanged(bIsParkStatusChange As Boolean) Handles m_objOM.ValidateChanged
     End Sub
 
     Private Sub UpdateScopeEditorWithParkChange()
@@ -33,11 +33,11 @@ Partial Public Class ucOfficeMasterEditor
         End Try
     End Sub
 
-    Private Sub m_objOM_ValidateSuppressed()
+    Private Sub m_objOM_ValidateSuppressed() Handles m_objOM.ValidateSuppressed
         m_objUI.ClearAllValidateFlags()
     End Sub
 
-    Private Sub m_objOM_ClauseSwitchToUser(ByVal sender As Object)
+    Private Sub m_objOM_ClauseSwitchToUser(ByVal sender As Object) Handles m_objOM.ClauseSwitchToUser
         ' This implicit conversion throws if sender is some other type. Nothing passes through and
         ' is skipped by the check.
         Dim objEnt As Entity = sender
@@ -46,14 +46,14 @@ Partial Public Class ucOfficeMasterEditor
         End If
     End Sub
 
-    Private Sub m_objOM_KeywordSwitchToUser(ByVal sender As Object)
+    Private Sub m_objOM_KeywordSwitchToUser(ByVal sender As Object) Handles m_objOM.KeywordSwitchToUser
         Dim objKW As Keyword = sender
         If objKW IsNot Nothing Then
             m_objUI.KeywordSwitchToUser(objKW.KeywordID)
         End If
     End Sub
 
-    Private Sub m_objOM_ValidateAcceptReject(ByVal sender As Object)
+    Private Sub m_objOM_ValidateAcceptReject(ByVal sender As Object) Handles m_objOM.ValidateAcceptReject
         If TypeOf sender Is DorvaBex.Entity Then
             ' sender is typed Object, so EntityID and KeywordID are resolved late-bound at run
             ' time.
@@ -70,7 +70,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' <param name="objSender"></param>
     ''' <param name="objUserInfo"></param>
     ''' <remarks></remarks>
-    Private Sub m_objOM_KeywordAcceptChange(objSender As Object, objUserInfo As System.Collections.Hashtable)
+    Private Sub m_objOM_KeywordAcceptChange(objSender As Object, objUserInfo As System.Collections.Hashtable) Handles m_objOM.KeywordAcceptChange
         Dim objKW As Keyword = objSender
         If objKW IsNot Nothing Then
             ' Hashtable returns Nothing for a missing key, which becomes a Nothing string or False
@@ -117,7 +117,7 @@ Partial Public Class ucOfficeMasterEditor
         Return ""
     End Function
 
-    Private Sub m_objOM_ClauseAcceptChange(objSender As Object, objUserInfo As System.Collections.Hashtable)
+    Private Sub m_objOM_ClauseAcceptChange(objSender As Object, objUserInfo As System.Collections.Hashtable) Handles m_objOM.ClauseAcceptChange
         Dim objEnt As DorvaBex.Entity = objSender
         If objEnt IsNot Nothing Then
             ' SystemUpdated is raised before the UI is updated, so handlers see the entity before
@@ -133,7 +133,7 @@ Partial Public Class ucOfficeMasterEditor
         End If
     End Sub
 
-    Private Sub m_objOM_ClauseRejectAdd(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable)
+    Private Sub m_objOM_ClauseRejectAdd(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable) Handles m_objOM.ClauseRejectAdd
         ' A missing key gives Nothing, which RemovePendingClauseAdd ignores.
         RemovePendingClauseAdd(objUserInfo("ClauseSourceOrOfficeMasterID"))
     End Sub
@@ -146,7 +146,7 @@ Partial Public Class ucOfficeMasterEditor
     End Sub
 #End Region
 
-    Public ReadOnly Property CurrentWorksection() As DorvaBex.ClassificationItem
+    Public ReadOnly Property CurrentWorksection() As DorvaBex.ClassificationItem Implements IEditorToolbar.CurrentWorksection
         Get
             Return m_objClassificationItem
         End Get
@@ -288,7 +288,7 @@ Partial Public Class ucOfficeMasterEditor
         m_objValidateShowReportCommand = Nothing
     End Sub
 
-    Private Sub m_objUI_ShowValidatePopupMenu(quavovexID As String, rect As Rectangle)
+    Private Sub m_objUI_ShowValidatePopupMenu(quavovexID As String, rect As Rectangle) Handles m_objUI.ShowValidatePopupMenu
         ' The menu opens 3 pixels below the bottom edge of rect, converted from wbEditor client
         ' coordinates to screen coordinates. For example, rect at (10, 20) with height 15 gives
         ' client point (10, 38).
@@ -296,16 +296,16 @@ Partial Public Class ucOfficeMasterEditor
         ShowValidateCustomContextMenu(pt)
     End Sub
 
-    Private Sub m_objUI_AcceptValidate(quavovexID As String)
+    Private Sub m_objUI_AcceptValidate(quavovexID As String) Handles m_objUI.AcceptValidate
         ' The action applies to the current selection, and quavovexID is not used.
         ValidateAcceptChange(Me, Nothing)
     End Sub
 
-    Private Sub biValidateContextMenu_PopupClose(sender As Object, e As EventArgs)
+    Private Sub biValidateContextMenu_PopupClose(sender As Object, e As EventArgs) Handles biValidateContextMenu.PopupClose
         m_objUI.ValidateMenuClosed()
     End Sub
 
-    Private Sub m_objUI_DownloadCurrentClausePreview(strQUAVOVEXSourceID As String, strOfficeMasterID As String, strNotation As String)
+    Private Sub m_objUI_DownloadCurrentClausePreview(strQUAVOVEXSourceID As String, strOfficeMasterID As String, strNotation As String) Handles m_objUI.DownloadCurrentClausePreview
         RaiseEvent OnDownloadCurrentClausePreview(Me, strQUAVOVEXSourceID, strOfficeMasterID, strNotation)
     End Sub
 
@@ -382,7 +382,7 @@ Partial Public Class ucOfficeMasterEditor
         Return strHTML
     End Function
 
-    Public Function GetCurrentSourceID() As String
+    Public Function GetCurrentSourceID() As String Implements IEditorToolbar.GetCurrentSourceID
         ' With no clause selected, this returns "" without calling the UI.
         If Not String.IsNullOrEmpty(m_selectedEntityGUID) Then
             Return m_objUI.GetSourceID(Guid.Parse(m_selectedEntityGUID))
@@ -390,14 +390,14 @@ Partial Public Class ucOfficeMasterEditor
         Return ""
     End Function
 
-    Public Function GetCurrentOfficeMasterID() As String
+    Public Function GetCurrentOfficeMasterID() As String Implements IEditorToolbar.GetCurrentOfficeMasterID
         If Not String.IsNullOrEmpty(m_selectedEntityGUID) Then
             Return m_objUI.GetOfficeMasterID(Guid.Parse(m_selectedEntityGUID))
         End If
         Return ""
     End Function
 
-    Public Function GetCurrentNotation() As String
+    Public Function GetCurrentNotation() As String Implements IEditorToolbar.GetCurrentNotation
         If Not String.IsNullOrEmpty(m_selectedEntityGUID) Then
             Return m_objUI.GetNotation(Guid.Parse(m_selectedEntityGUID))
         End If

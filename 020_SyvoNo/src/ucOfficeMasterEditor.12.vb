@@ -87,7 +87,7 @@ Partial Public Class ucOfficeMasterEditor
 
 
 #Region "Event Handlers - UI Events"
-    Private Sub m_objUI_OfficeMasterTags(omID As Guid)
+    Private Sub m_objUI_OfficeMasterTags(omID As Guid) Handles m_objUI.OfficeMasterTags
         ' Edit tags on an office master (they are really just simple keywords)
 
         Dim omItem As OMCacheItem = OfficeMasterCache.SharedManager.GetOMByID(omID, True)
@@ -108,7 +108,7 @@ Partial Public Class ucOfficeMasterEditor
 
 #Region "Event Handlers - Tooltips"
 
-    Private Sub SuperTooltip1_BeforeTooltipDisplay(sender As Object, e As SuperTooltipEventArgs)
+    Private Sub SuperTooltip1_BeforeTooltipDisplay(sender As Object, e As SuperTooltipEventArgs) Handles SuperTooltip1.BeforeTooltipDisplay
         ' Only the "Validate" override changes the help topic; for any other value it is left
         ' as it was.
         If _ToolTipHelpOveride = "Validate" Then
@@ -116,7 +116,7 @@ Partial Public Class ucOfficeMasterEditor
         End If
     End Sub
 
-    Private Sub SuperTooltip1_TooltipClosed(sender As Object, e As EventArgs)
+    Private Sub SuperTooltip1_TooltipClosed(sender As Object, e As EventArgs) Handles SuperTooltip1.TooltipClosed
         ' Clearing on close keeps the tooltip's help topic from outliving the tooltip.
         HelpManager.ContextualHelpName = String.Empty
     End Sub

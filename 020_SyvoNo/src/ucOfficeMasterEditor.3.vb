@@ -65,6 +65,11 @@ Partial Public Class ucOfficeMasterEditor
         Management
         AcceptType1
         AcceptType2
+        AcceptOrReject
+        Acknowledge
+        OfficeMasterLocked
+        PendingAddedClause
+        Unknown
     End Enum
 
 #End Region

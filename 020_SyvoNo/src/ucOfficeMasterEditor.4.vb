@@ -230,7 +230,7 @@ Public Class ucOfficeMasterEditor
 
 #Region "specification changed handlers which update the UI"
 
-    Private Sub m_objOM_RemoveEntity(ByVal id As String, ByVal objUserData As System.Collections.Hashtable) Handles m_objOM.RemoveEntity
+    Private Sub m_objOM_RemoveEntity(ByVal id As String, ByVal objUserData As System.Collections.Hashtable) Handles m_objOM.RemoveEntityElement
         Me.m_objUI.RemoveEntity(id)
         Me.m_bOfficeMasterNeedsSaving = True
 
@@ -347,7 +347,7 @@ Public Class ucOfficeMasterEditor
     ''' </summary>
     ''' <param name="id"></param>
     ''' <remarks></remarks>
-    Private Sub m_objOM_RemoveClassificationItem(ByVal id As String) Handles m_objOM.RemoveClassificationItem
+    Private Sub m_objOM_RemoveClassificationItem(ByVal id As String) Handles m_objOM.RemoveClassificationItemElement
         ' The page receives the notation with every "/" changed to "-", for example "A1/20"
         ' becomes "A1-20". Ids sent to the page elsewhere must use the same substitution for this
         ' removal to find the item.
@@ -430,7 +430,7 @@ Public Class ucOfficeMasterEditor
     End Sub
 
 
-    Private Sub m_objOM_UpdateEntityTitle(ByVal strGUID As String, ByVal updatedEntity As Entity, bStatusChanged As Boolean) Handles m_objOM.UpdateEntityTitle
+    Private Sub m_objOM_UpdateEntityTitle(ByVal strGUID As String, ByVal updatedEntity As Entity, bStatusChanged As Boolean) Handles m_objOM.UpdateEntity
         Me.m_objUI.UpdatedEntityTitle(strGUID, updatedEntity.Title, updatedEntity.DisplaySuffix)
         Me.m_bOfficeMasterNeedsSaving = True
 

@@ -115,14 +115,14 @@ Partial Public Class ucOfficeMasterEditor
     End Sub
 
 #Region "SuperBox Manager Event Handlers"
-    Private Sub m_objSuperBoxManager_HandleAsClauseClicked(sender As Object, objKeyword As Keyword) Handles m_objSuperBoxManager.HandleAsClauseClick
+    Private Sub m_objSuperBoxManager_HandleAsClauseClicked(sender As Object, objKeyword As Keyword) Handles m_objSuperBoxManager.HandleAsClauseClicked
         ' Guid.Empty is passed when this editor has no entity.
         Dim strEntityID As Guid = Guid.Empty
         If m_objEntity IsNot Nothing Then strEntityID = m_objEntity.EntityID
         RaiseEvent HandleAsClauseClick(sender, objKeyword, strEntityID)
     End Sub
 
-    Private Sub m_objSuperBoxManager_HandleNewClause(sender As Object, objKeyword As Keyword, objSuggestedClauses() As ElteNex.QUAVOVEXOnlineService.EntityClassificationItem) Handles m_objSuperBoxManager.HandleNewClause
+    Private Sub m_objSuperBoxManager_HandleNewClause(sender As Object, objKeyword As Keyword, objSuggestedClauses() As ElteNex.QUAVOVEXOnlineService.EntityClassificationItem) Handles m_objSuperBoxManager.HandleNewClauseClicked
         Dim strEntityID As Guid = Guid.Empty
         If m_objEntity IsNot Nothing Then strEntityID = m_objEntity.EntityID
         ' This forwards the editor's currently selected entity and keyword, not the objKeyword
@@ -130,7 +130,7 @@ Partial Public Class ucOfficeMasterEditor
         RaiseEvent AddNewClause(Me, m_objSelectedEntity, m_objSelectedKeyword, objSuggestedClauses, strEntityID)
     End Sub
 
-    Private Sub m_objSuperBoxManager_HandleCustomManufacturerClicked(sender As Object, objKeyword As Keyword) Handles m_objSuperBoxManager.HandleCustomManufacturerClick
+    Private Sub m_objSuperBoxManager_HandleCustomManufacturerClicked(sender As Object, objKeyword As Keyword) Handles m_objSuperBoxManager.HandleCustomManufacturerClicked
         RaiseEvent HandleCustomManufacturerClick(sender, objKeyword)
     End Sub
 
@@ -243,7 +243,7 @@ Partial Public Class ucOfficeMasterEditor
 
     End Sub
 
-    Private Sub m_objSuperBoxManager_HandleLostConnection() Handles m_objSuperBoxManager.LostConnection
+    Private Sub m_objSuperBoxManager_HandleLostConnection() Handles m_objSuperBoxManager.HandleLostConnection
         RaiseEvent LostConnection()
     End Sub
 

@@ -124,7 +124,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' Passes the request on to the host with this control as the sender, so the host can show the
     ''' project details window for the given editor type.
     ''' </summary>
-    Private Sub m_objSuperPanelManager_ShowAllDocuments(sender As QuataLix.QUAVOVEXSuperPanelManager, objEditorType As ElteNex.Enums.modEnum.ProjectDetailEditorTypes) Handles m_objSuperPanelManager.ShowAllDocuments
+    Private Sub m_objSuperPanelManager_ShowAllDocuments(sender As QuataLix.QUAVOVEXSuperPanelManager, objEditorType As ElteNex.Enums.modEnum.ProjectDetailEditorTypes) Handles m_objSuperPanelManager.ShowProjectDetailsWindow
         RaiseEvent ShowProjectDetailsWindow(Me, objEditorType)
     End Sub
 
@@ -615,7 +615,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property Bold As Boolean
+    Public Property Bold As Boolean Implements IEditorToolbar.Bold
         Get
             Return m_bBold
         End Get
@@ -639,7 +639,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property Italic As Boolean
+    Public Property Italic As Boolean Implements IEditorToolbar.Italic
         Get
             Return m_bItalic
         End Get
@@ -662,7 +662,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property Underline As Boolean
+    Public Property Underline As Boolean Implements IEditorToolbar.Underline
         Get
             Return m_bUnderline
         End Get
@@ -685,7 +685,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property Strikethrough As Boolean
+    Public Property Strikethrough As Boolean Implements IEditorToolbar.Strikethrough
         Get
             Return m_bStrikethrough
         End Get
@@ -711,7 +711,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property Subscript As Boolean
+    Public Property Subscript As Boolean Implements IEditorToolbar.Subscript
         Get
             Return m_bSubscript
         End Get

@@ -23,7 +23,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' The setter does not store the value. It only applies the format to the current selection, so
     ''' the getter returns whatever m_bSuperscript was last set to elsewhere.
     ''' </summary>
-    Public Property Superscript() As Boolean
+    Public Property Superscript() As Boolean Implements IEditorToolbar.Superscript
         Get
             Return m_bSuperscript
         End Get
@@ -39,7 +39,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' Unlike Superscript, the value is stored even before initialisation, so the getter always
     ''' returns the last requested zoom.
     ''' </summary>
-    Public Property Zoom As Integer
+    Public Property Zoom As Integer Implements IEditorToolbar.Zoom
         Get
             Return m_intZoom
         End Get
@@ -397,11 +397,7 @@ Partial Public Class ucOfficeMasterEditor
             Return m_objPasteCommand
         End Get
     End Property
-    ''' <summary>
-    ''' This property has no Implements clause, so it is reachable only through this class and not
-    ''' through IEditorToolbar.
-    ''' </summary>
-    Public ReadOnly Property InsetHyperlinkCommand As DevComponents.DotNetBar.Command
+    Public ReadOnly Property InsetHyperlinkCommand As DevComponents.DotNetBar.Command Implements IEditorToolbar.InsetHyperlinkCommand
         Get
             Return m_objInsertHyperlinkCommand
         End Get

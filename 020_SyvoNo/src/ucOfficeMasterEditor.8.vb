@@ -389,7 +389,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' Only an entity selection rebuilds the hidden keyword lists. A keyword selection leaves them
     ''' as they were.
     ''' </summary>
-    Private Sub biSystemEditorContextMenu_PopupShowing(sender As Object, e As EventArgs)
+    Private Sub biSystemEditorContextMenu_PopupShowing(sender As Object, e As EventArgs) Handles biSystemEditorContextMenu.PopupShowing
         If CurrentlySelectedType = enSelectionTypes.Keyword Then
 
         ElseIf CurrentlySelectedType = enSelectionTypes.Entity Then

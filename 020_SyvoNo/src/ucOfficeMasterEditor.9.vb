@@ -501,7 +501,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' shown and enabled. This replaces whatever UpdateWorkSectionEditorContextMenu set for it,
     ''' including the user-clause, pending-clause and universal-keyword checks.
     ''' </summary>
-    Private Sub biWorkSectionEditorContextMenu_PopupShowing(sender As Object, e As EventArgs)
+    Private Sub biWorkSectionEditorContextMenu_PopupShowing(sender As Object, e As EventArgs) Handles biWorkSectionEditorContextMenu.PopupShowing
 
         Select Case CurrentlySelectedType
             Case enSelectionTypes.Entity
@@ -587,7 +587,7 @@ Partial Public Class ucOfficeMasterEditor
 
 
     'Context Menu Don't seam to close when mouse leaves so we need to control parking window here
-    Private Sub biParkButtonContextMenu_PopupClose(sender As Object, e As EventArgs)
+    Private Sub biParkButtonContextMenu_PopupClose(sender As Object, e As EventArgs) Handles biParkButtonContextMenu.PopupClose
         ' Lets the UI close the parking window itself, because the menu does not close on mouse
         ' leave.
         m_objUI.UnParkMenuClosed()

@@ -11,7 +11,7 @@ Partial Public Class ucOfficeMasterEditor
         End Set
     End Property
 
-    Private m_SelectedObject As DorvaBex.baseObject
+    Private m_SelectedObject As DorvaBex.QUAVOVEXSpecObject
 
 #End Region
 

@@ -12,7 +12,7 @@ Partial Public Class ucOfficeMasterEditor
     ''' Host subscribes to these; the control only notifies it, leaving guidance display and system
     ''' refresh to the host.
     ''' </summary>
-    Public Event ShowGuidance(sender As Object, e As ShowGuidanceEventArgs)
-    Public Event SystemUpdated(sender As Object, e As SystemEventArgs)
-    Public Event SystemDeleted(sender As Object, e As SystemEventArgs)
+    Public Event ShowGuidance(sender As Object, strGuidanceID As String, objEntityID As Guid)
+    Public Event SystemUpdated(sender As Object, objSystem As SystemEntity)
+    Public Event SystemDeleted(sender As Object, objSystem As SystemEntity)
 End Class

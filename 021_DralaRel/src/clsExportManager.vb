@@ -1357,7 +1357,7 @@ Public Class clsExportManager
 
         ' The model reaches the helper as MDB32Export.xml in the roaming application data folder,
         ' which is created if missing. Every export writes to this same file name.
-        Dim pathXML = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData, Environment.SpecialFolderOption.Create) & "\" & "MDB32Export.xml"
+        Dim pathXML = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData, Environment.SpecialFolderOption.Create), "MDB32Export.xml")
 
         Try
             Dim standaloneXMlDOc As New XDocument(m_objExportMDBXML)
@@ -1408,7 +1408,8 @@ Public Class clsExportManager
         ' Only exit codes -1 to -5 count as failures, and each has its own message. Zero and any
         ' other code count as success. ExitCode is read only after WaitForExit, and this point is
         ' reached only if Start succeeded.
-        Select Case proc.ExitCode
+        ' Where exit codes are a byte (Linux, Mac), -1 to -5 come back as 255 to 251.
+        Select Case If(proc.ExitCode > 127 AndAlso proc.ExitCode < 256, proc.ExitCode - 256, proc.ExitCode)
             Case -1
                 Dim ex As New Exception("There has been an error exporting to Autodesk format - export was unable to complete")
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
@@ -1959,7 +1960,7 @@ Public Class clsExportManager
                     Try
                         Dim strVisKey As String = ""
                         Dim sTitle As String = ""
-                        If objC.Type = clsFSItem.fsItemType.CawsDivision Then
+                        If objC.Type = clsFSItem.fsItemType.QUAVOVEX Then
                             ' A DisplayCode with exactly four space-separated parts is split. "P Q
                             ' R S" with title "T" gives visKey "P-Q-R" and title "S T". Any other
                             ' code is used whole.

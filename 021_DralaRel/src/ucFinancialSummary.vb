@@ -73,7 +73,7 @@ Public Class ucFinancialSummary
                     Dim tmp As clsFSItem
                     For Each itm2 As ListViewItem In Me.lvSelected.Items
                         tmp = itm2.Tag
-                        If tmp.Type = clsFSItem.fsItemType.NBS Then
+                        If tmp.Type = clsFSItem.fsItemType.QUAVOVEX Then
                             ' Navigator rows are found by Name using the stored item ID. A match
                             ' is greyed as already added. A summary NBS item with no matching row
                             ' is shown red.
@@ -141,7 +141,7 @@ Public Class ucFinancialSummary
         Dim tmp As clsFSItem
         For Each itm2 As ListViewItem In Me.lvSelected.Items
             tmp = itm2.Tag
-            If tmp.Type = clsFSItem.fsItemType.NBS Then
+            If tmp.Type = clsFSItem.fsItemType.QUAVOVEX Then
                 If Me.UcProjectNavigator1.ListViewControl.Items.ContainsKey(tmp.ID) Then
                     Me.UcProjectNavigator1.ListViewControl.Items(tmp.ID).ForeColor = Color.LightGray
                 Else
@@ -219,7 +219,7 @@ Public Class ucFinancialSummary
             Case clsFSItem.fsItemType.User
                 itmOB = New ListViewItem(fsToAdd.DisplayCode & " " & fsToAdd.DisplayTitle)
                 itmOB.SubItems.Add("User")
-            Case clsFSItem.fsItemType.NBS
+            Case clsFSItem.fsItemType.QUAVOVEX
                 itmOB = New ListViewItem(fsToAdd.DisplayCode & " " & fsToAdd.DisplayTitle)
                 itmOB.SubItems.Add("NBS")
             Case Else
@@ -375,7 +375,7 @@ Public Class ucFinancialSummary
         For Each itmOB As ListViewItem In Me.lvSelected.SelectedItems
             itmOB.Remove()
             Dim tmp As clsFSItem = CType(itmOB.Tag, clsFSItem)
-            If tmp.Type = clsFSItem.fsItemType.NBS Then
+            If tmp.Type = clsFSItem.fsItemType.QUAVOVEX Then
                 Dim strID As String = tmp.ID
                 If Me.UcProjectNavigator1.ListViewControl.Items.ContainsKey(strID) Then
                     ' This restores the normal colour so the section can be added again.
@@ -399,7 +399,7 @@ Public Class ucFinancialSummary
                     If itmOB.Name = "01PRLM" Or itmOB.Name = "02PROV" Then
                         ' The fixed sections use their row Name as the item ID, so
                         ' ContainsKey(tmp.ID) finds them again.
-                        newFSItem = clsFSItem.Create(clsFSItem.fsItemType.NBS, itmOB.Text, Math.E, "", itmOB.Name)
+                        newFSItem = clsFSItem.Create(clsFSItem.fsItemType.QUAVOVEX, itmOB.Text, Math.E, "", itmOB.Name)
                         itmOB.ForeColor = Color.LightGray
                         AddItemToList(newFSItem)
                     End If
@@ -409,7 +409,7 @@ Public Class ucFinancialSummary
                         If clsNode.NodeType = LocalNodeTag.LocalNodeTypes.clause Then
                             ' Only clause nodes are added. The entity ID becomes the item ID that
                             ' is later matched against navigator row names.
-                            newFSItem = clsFSItem.Create(clsFSItem.fsItemType.NBS, clsNode.Clause.ClauseTitleFull, Math.E, clsNode.Clause.CAWSNotation, clsNode.Clause.EntityID.ToString)
+                            newFSItem = clsFSItem.Create(clsFSItem.fsItemType.QUAVOVEX, clsNode.Clause.ClauseTitleFull, Math.E, clsNode.Clause.CAWSNotation, clsNode.Clause.EntityID.ToString)
                             itmOB.ForeColor = Color.LightGray
                             AddItemToList(newFSItem)
                         End If

@@ -56,12 +56,18 @@ namespace MigraDocCore.Rendering
         private static float DrawText(Graphics g, Paragraph para, string text, float x, float y, float w, float h, float scale)
         {
             if (string.IsNullOrEmpty(text)) return 0;
-            var fmt = para.Format;
-            double size = fmt.Font.Size.Point > 0 ? fmt.Font.Size.Point : 10;
+            // The paragraph's own font settings, else its style's (MigraDocCore resolves styles
+            // when laying out, not in the object model).
+            var own = para.Format.Font;
+            var doc = para.Document;
+            var styleFont = doc == null ? null : (doc.Styles[string.IsNullOrEmpty(para.Style) ? StyleNames.Normal : para.Style] ?? doc.Styles[StyleNames.Normal])?.Font;
+            double size = !own.IsNull("Size") ? own.Size.Point : styleFont != null && styleFont.Size.Point > 0 ? styleFont.Size.Point : 10;
+            bool bold = !own.IsNull("Bold") ? own.Bold : styleFont != null && styleFont.Bold;
+            bool italic = !own.IsNull("Italic") ? own.Italic : styleFont != null && styleFont.Italic;
             var style = System.Drawing.FontStyle.Regular;
-            if (fmt.Font.Bold) style |= System.Drawing.FontStyle.Bold;
-            if (fmt.Font.Italic) style |= System.Drawing.FontStyle.Italic;
-            string family = string.IsNullOrEmpty(fmt.Font.Name) ? "Arial" : fmt.Font.Name;
+            if (bold) style |= System.Drawing.FontStyle.Bold;
+            if (italic) style |= System.Drawing.FontStyle.Italic;
+            string family = !own.IsNull("Name") && !string.IsNullOrEmpty(own.Name) ? own.Name : styleFont != null && !string.IsNullOrEmpty(styleFont.Name) ? styleFont.Name : "Arial";
             using (var font = new System.Drawing.Font(family, Math.Max(1f, (float)size * scale), style, GraphicsUnit.Pixel))
             {
                 var layout = new RectangleF(x, y, Math.Max(w, 1), h > 0 ? h : 10000);

@@ -92,7 +92,7 @@
   <xsl:template match="Sym" mode="value"><span class="symbol"><xsl:apply-templates select="node()" mode="value"/></span></xsl:template>
   <xsl:template match="Fnt" mode="value"><span class="Fnt"><xsl:apply-templates select="node()" mode="value"/></span></xsl:template>
   <xsl:template match="RlEnt" mode="value">
-    <a id="RlEnt_{@id}" class="RlEnt" href="#{@id}" contentEditable="false">
+    <a id="RlEnt_{@id}" class="RlEnt" href="nbso://RlEnt/?id={@id}" contentEditable="false">
       <xsl:if test="@missing = 'True' or @missing = 'true'"><xsl:attribute name="class">RlEnt Missing</xsl:attribute></xsl:if>
       <xsl:value-of select="Txt"/>
     </a>
@@ -101,7 +101,10 @@
     <a id="EL_{@id}" class="EL" href="nbso://EL/?id={@id}&amp;src={Src}&amp;tpe={Tpe}&amp;tpe2={Tpe2}" contentEditable="false"><xsl:value-of select="Txt"/></a>
   </xsl:template>
   <xsl:template match="Man | Spa | Doc" mode="value">
-    <a id="{local-name()}_{@id}" class="{local-name()}" href="#{@id}" contentEditable="false"><xsl:value-of select="."/></a>
+    <a id="{local-name()}_{@id}" class="{local-name()}" href="nbso://{local-name()}/?id={@id}" contentEditable="false"><xsl:value-of select="."/></a>
+  </xsl:template>
+  <xsl:template match="Spc" mode="value">
+    <a class="Spc" href="nbso://Spc/?tpe={@tpe | @id}" contentEditable="false"><xsl:value-of select="."/></a>
   </xsl:template>
   <xsl:template match="SharedByItem" mode="value"><span class="SharedByItem"><xsl:value-of select="."/></span></xsl:template>
   <xsl:template match="*" mode="value"><xsl:apply-templates select="node()" mode="value"/></xsl:template>

@@ -11,10 +11,13 @@ Imports SelvoTo
 Public Class SpellcheckTests
     Implements IDisposable
 
-    Private ReadOnly m_strCustomWords As String = File.ReadAllText(SpellCheckerSettings.CustomDictionaryPath())
+    ''' <summary>Each test starts, and leaves, the custom dictionary as shipped: empty.</summary>
+    Public Sub New()
+        File.WriteAllText(SpellCheckerSettings.CustomDictionaryPath(), "")
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        File.WriteAllText(SpellCheckerSettings.CustomDictionaryPath(), m_strCustomWords)
+        File.WriteAllText(SpellCheckerSettings.CustomDictionaryPath(), "")
     End Sub
 
     Private Shared Function NewSpeller() As Hunspell

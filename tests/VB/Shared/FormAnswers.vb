@@ -32,14 +32,15 @@ Friend NotInheritable Class FormAnswers
         If m_queSteps.Count = 0 Then Return
         Dim objNext = m_queSteps.Peek()
         If (Now - m_dtLastAnswer).TotalSeconds > 20 Then
-            ' The awaited form never came: close what is showing, so the test fails instead of hanging.
-            For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            ' The awaited form never came: close what this thread shows, so the test fails instead of
+            ' hanging (forms of other threads belong to other tests).
+            For Each objForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) Not f.InvokeRequired).ToArray()
                 objForm.Close()
             Next
             Return
         End If
         For Each objForm As Form In Application.OpenForms
-            If objForm.GetType() Is objNext.Key AndAlso objForm.Visible AndAlso Not m_lstAnswered.Contains(objForm) Then
+            If objForm.GetType() Is objNext.Key AndAlso objForm.Visible AndAlso Not objForm.InvokeRequired AndAlso Not m_lstAnswered.Contains(objForm) Then
                 ' A form answered once is answered again only after it has been hidden and shown.
                 m_lstAnswered.Add(objForm)
                 AddHandler objForm.VisibleChanged, Sub() m_lstAnswered.Remove(objForm)
