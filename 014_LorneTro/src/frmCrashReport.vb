@@ -45,7 +45,12 @@ Public Class frmCrashReport
         ' appended to.
         My.Computer.FileSystem.WriteAllText(m_strReportOnDisk, m_strErrorReport, True)
         My.Computer.FileSystem.WriteAllText(m_strReportOnDisk, vbCrLf & vbCrLf & GetProductInformation.ToString, True)
-        My.Computer.FileSystem.WriteAllText(m_strReportOnDisk, vbCrLf & vbCrLf & GetComputerInformation.ToString, True)
+        ' Where WMI is missing (Mono) the report goes without the computer's details.
+        Try
+            My.Computer.FileSystem.WriteAllText(m_strReportOnDisk, vbCrLf & vbCrLf & GetComputerInformation.ToString, True)
+        Catch ex As NotImplementedException
+            Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, "No computer details in the error report: " & ex.Message)
+        End Try
 
     End Sub
 
