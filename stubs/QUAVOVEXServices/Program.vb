@@ -94,6 +94,8 @@ Namespace Global.QUAVOVEXServices
 
         Public Sub Reply(ctx As HttpListenerContext, status As Integer, contentType As String, body As Byte())
             ctx.Response.StatusCode = status
+            ' Mono's client sometimes loses a request sent on a reused connection: one request a connection.
+            ctx.Response.KeepAlive = False
             ctx.Response.ContentType = contentType
             ctx.Response.ContentLength64 = body.Length
             ctx.Response.OutputStream.Write(body, 0, body.Length)
