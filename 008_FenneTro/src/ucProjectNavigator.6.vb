@@ -404,7 +404,7 @@ Partial Public Class ucProjectNavigator
     Public Sub DoRefreshNavigatorNodeTitles(entities As List(Of Entity))
         For Each clauseEntity As Entity In entities
             UpdateEntity(clauseEntity)
-            If clauseEntity.Type = DorvaBex.ClauseTypes.System Then
+            If clauseEntity.Type = Entity.enumEntityType.System Then
                 UpdateSystemItemInListView(CType(clauseEntity, SystemEntity))
 
             End If
@@ -720,7 +720,7 @@ Partial Public Class ucProjectNavigator
     ''' </summary>
     Private Function GetParentSystemTag(node As Node) As LocalNodeTag
         Dim nodeTag = TryCast(node.Tag, LocalNodeTag)
-        If nodeTag.Clause.Type = ClauseTypes.System Then
+        If nodeTag.Clause.Type = Entity.enumEntityType.System Then
             Return nodeTag
         End If
         Return GetParentSystemTag(node.Parent)

@@ -160,11 +160,11 @@ Partial Public Class ucProjectNavigator
                 End If
 
                 ' Picks the last system in the work section list that either has a greater
-                ' CAWSNotationCircadian, or has the same one and a lower Identifier. The new node
+                ' clause-level CAWS notation, or has the same one and a lower Identifier. The new node
                 ' goes directly after that system's node when that node is already in the tree.
                 Dim strSystemNodeNameAbove As String = systemsOfWorkSection.Where(Function(f As SystemEntity)
-                                                                                      Dim circa = f.CAWSNotationCircadian > objSystem.CAWSNotationCircadian
-                                                                                      Dim incomplete = (f.CAWSNotationCircadian = objSystem.CAWSNotationCircadian) AndAlso (f.Identifier < objSystem.Identifier)
+                                                                                      Dim circa = f.CAWSNotation(ClassificationItem.enumCawsLevel.Clause) > objSystem.CAWSNotation(ClassificationItem.enumCawsLevel.Clause)
+                                                                                      Dim incomplete = (f.CAWSNotation(ClassificationItem.enumCawsLevel.Clause) = objSystem.CAWSNotation(ClassificationItem.enumCawsLevel.Clause)) AndAlso (f.IdentifierTextValue < objSystem.IdentifierTextValue)
                                                                                       Return circa OrElse incomplete
                                                                                   End Function).Select(Function(f) f.EntityID.ToString()).LastOrDefault()
 

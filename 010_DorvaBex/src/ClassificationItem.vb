@@ -1024,7 +1024,7 @@ Partial Public Class ClassificationItem
         ' those items pass this check too.
         If Me.CAWSNumberingLevel = enumCawsLevel.Group Then
             Dim classificationItems As IEnumerable(Of ClassificationItem) = Me.ParentSpec.CacheAccessor.Read(Of ClassificationItem) _
-                                                                                .Where(Function(ci As ClassificationItem) ci.ParentClassificationItemID = Me.ClassificationItemID)
+                                                                                .Where(Function(ci As ClassificationItem) ci.ParentClassificationItemID.Equals(Me.ClassificationItemID))
             Dim sorted As ClassificationItem() = classificationItems.OrderBy(Function(ci) ci.Notation).ToArray()
 
             If filterExcluded = True Then
@@ -1052,7 +1052,7 @@ Partial Public Class ClassificationItem
     Public Function GetWorkSections(Optional ByVal filterExcluded = True) As ClassificationItem()
         If Me.CAWSNumberingLevel = enumCawsLevel.SubGroup Then
             Dim classificationItems As IEnumerable(Of ClassificationItem) = Me.ParentSpec.CacheAccessor.Read(Of ClassificationItem) _
-                                                                                .Where(Function(ci As ClassificationItem) ci.ParentClassificationItemID = Me.ClassificationItemID)
+                                                                                .Where(Function(ci As ClassificationItem) ci.ParentClassificationItemID.Equals(Me.ClassificationItemID))
             Dim sorted As ClassificationItem() = classificationItems.OrderBy(Function(ci) ci.Notation).ToArray()
 
             If filterExcluded = True Then

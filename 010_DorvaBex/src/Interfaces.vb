@@ -86,6 +86,8 @@ Public Interface ICacheProgress
     Sub ErrorHandler(ex As Exception)
     Function FilePicker(defaultDirectory As String, defaultFileName As String, extension As String, filter As String) As FilePickerResult
     Function FolderPicker(defaultDirectory As String) As FolderPickerResult
+    ''' <summary>Hides the progress dialog, e.g. before a message is shown over it.</summary>
+    Sub MakeHidden()
 End Interface
 
 ''' <summary>Reminds the user to save a job with unsaved changes.</summary>
@@ -155,6 +157,10 @@ Public Class ValidateOMGuidanceWrapper
     Public Property Notation As String
     Public Property Title As String
     Public Property EntityType As Integer
+    ''' <summary>The Office Master's status, "Draft" or "Published".</summary>
+    Public Property State As String
+    ''' <summary>The Office Master's content index tags.</summary>
+    Public Property Tag As String
 End Class
 
 ''' <summary>Marks a property that holds stored data only and takes no part in the editor.</summary>

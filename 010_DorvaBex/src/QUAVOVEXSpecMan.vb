@@ -85,7 +85,11 @@ Public Class QUAVOVEXSpecMan
             Return Nothing
         End Try
 
-        Return OpenSpecification(strPath)
+        Dim objSpecification As Specification = OpenSpecification(strPath)
+        ' A new job holds the CAWS classification that its classification items belong to.
+        Classification.CreateCAWSClassification(objSpecification).Add(True, Nothing, SaveListItemType.Structural)
+        objSpecification.SaveListManager.SaveStructure()
+        Return objSpecification
     End Function
 
     ''' <summary>

@@ -244,7 +244,7 @@ Public Class SaveListManager
   ''' </summary>
   ''' <param name="listener">Listener implementing the ICacheProgress interface</param>
   ''' <remarks>Reads and executes the save queue</remarks>
-  Sub SaveAll(ByVal listener As ICacheProgress)
+  Sub SaveAll(Optional ByVal listener As ICacheProgress = Nothing)
     Dim editorIds As List(Of Guid) = {Guid.Empty}.ToList()
 
     m_ProcessedItems.Clear()

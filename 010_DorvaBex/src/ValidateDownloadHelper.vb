@@ -154,7 +154,7 @@ Public Class ValidateDownloadHelper
                 ' The worksection's direct children are checked with it, so a child added later
                 ' without its own guidance falls back to the worksection's date. An item with no
                 ' guidance and no created date gets Date.MinValue and is always included.
-                lstClassificationItemsToLookAt = m_lstClassficationItems.Where(Function(ci) ci.ParentClassificationItemID = objClassificationItem.ClassificationItemID).Select(Function(ci) ci).ToList
+                lstClassificationItemsToLookAt = m_lstClassficationItems.Where(Function(ci) ci.ParentClassificationItemID.Equals(objClassificationItem.ClassificationItemID)).Select(Function(ci) ci).ToList
                 lstClassificationItemsToLookAt.Add(objClassificationItem)
 
                 dtePreviousValidateGuidance = GetLastValidateGuidanceDate(lstClassificationItemsToLookAt)

@@ -410,7 +410,7 @@ Partial Public Class DocumentTabManager
         Dim editor As ucOfficeMasterEditor = CType(dockContainerItem.Control, ucOfficeMasterEditor)
 
         ' Only a full licence offers to save an office master editor before closing.
-        If m_objLicenceInfo.State = NorleZo.LicenceInfo.LicenceState.FullVersion Then
+        If m_objLicenceInfo.State = NorleZo.LicenceInfo.LicenceState.Ok Then
             editor.FocusOffOnSave()
             If SaveOfficeMasterEditor(dockContainerItem) = True Then
                 ' A True result stops the close. Setting Cancel makes CloseDockTabs return False

@@ -296,7 +296,7 @@ Partial Public Class QUAVOVEXFatController
 
         ' The Cancel button is disabled whenever the licence state is anything other than
         ' Licenced.
-        If m_objLicenceInfo.State <> NorleZo.LicenceInfo.LicenceState.Licenced Then
+        If m_objLicenceInfo.State <> NorleZo.LicenceInfo.LicenceState.Ok Then
             frmSave.DisableCancelButton()
         End If
 
@@ -339,7 +339,7 @@ Partial Public Class QUAVOVEXFatController
                                                                ElteNex.frmSaveAll.
                                                                    SaveAllType.AllOpen,
                                                                Nothing)
-        If m_objLicenceInfo.State <> NorleZo.LicenceInfo.LicenceState.Licenced Then
+        If m_objLicenceInfo.State <> NorleZo.LicenceInfo.LicenceState.Ok Then
             saveAllDlg.DisableCancelButton()
         End If
 

@@ -556,15 +556,15 @@ Imports QuadaTix
                             ' Library types outside these four still add to the counts but get no
                             ' tooltip line.
                             Select Case [lib].Name
-                                Case QUAVOVEXSpecLicensingWebService.LibraryType.ARCH
+                                Case QUAVOVEXSpecLicensingWebService.LibraryType.CreateArchitectureFull
                                     ' For example, 1 total and 0 taken gives "Architecture, 1
                                     ' seat, 0 in use"; 3 total gives "3 seats".
                                     sbLibraryInfo.AppendLine(String.Format("Architecture, {0} seat{1}, {2} in use", [lib].NumSeatsTotal, If([lib].NumSeatsTotal = 1, "", "s"), [lib].NumSeatsTaken))
-                                Case QUAVOVEXSpecLicensingWebService.LibraryType.CIVL
+                                Case QUAVOVEXSpecLicensingWebService.LibraryType.CreateLandscape
                                     sbLibraryInfo.AppendLine(String.Format("Landscape, {0} seat{1}, {2} in use", [lib].NumSeatsTotal, If([lib].NumSeatsTotal = 1, "", "s"), [lib].NumSeatsTaken))
-                                Case QUAVOVEXSpecLicensingWebService.LibraryType.MEPH
+                                Case QUAVOVEXSpecLicensingWebService.LibraryType.CreateServices
                                     sbLibraryInfo.AppendLine(String.Format("Services, {0} seat{1}, {2} in use", [lib].NumSeatsTotal, If([lib].NumSeatsTotal = 1, "", "s"), [lib].NumSeatsTaken))
-                                Case QUAVOVEXSpecLicensingWebService.LibraryType.STRL
+                                Case QUAVOVEXSpecLicensingWebService.LibraryType.CreateStructure
                                     sbLibraryInfo.AppendLine(String.Format("Structure, {0} seat{1}, {2} in use", [lib].NumSeatsTotal, If([lib].NumSeatsTotal = 1, "", "s"), [lib].NumSeatsTaken))
                             End Select
                         End If

@@ -9,6 +9,15 @@ Public MustInherit Class frmAbstractSaveDelete
     Public Enum ItemType
         System
         Section
+        Document
+        Other
+        NoItem
+        ' The names other parts use: clauses (a system's child clauses among them) read as
+        ' System, work sections and preliminaries sections as Section.
+        Clause = System
+        dlgDeleteChild = System
+        WorkSection = Section
+        Preliminaries = Section
     End Enum
 
 #Region "Properties"

@@ -289,6 +289,14 @@ Public Class frmOtherUsersEditingJob
         Comparison
         EditSpace
         EditDocument
+        ' The names other parts use for the same warnings.
+        PDF = CreatePDF
+        CreateMilestone = Milestone
+        PerformComparison = Comparison
+        WorkSectionRemove = Delete
+        DocumentOrSpace = DeleteDocument
+        Space = DeleteSpace
+        Drawing_Document = EditDocument
     End Enum
 
 End Class

@@ -20,6 +20,11 @@ Public Class frmSaveAll
         SaveReminder
         Milestone
         CompareMilestone
+        ' The names other parts use: closing a job with all its editors open, comparing
+        ' milestones, and creating a milestone (a revision label).
+        AllOpen = Standard
+        PerformDatedComparison = CompareMilestone
+        LabelJobs = Milestone
     End Enum
 
     Private _saveDialogResult As SaveDialogResult

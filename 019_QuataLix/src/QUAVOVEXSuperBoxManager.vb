@@ -2274,14 +2274,14 @@ Public Class QUAVOVEXSuperBoxManager
             Case "Submit proposals"
                 objSpecialItem = QUAVOVEXSpecialItemTag.CreateItemTag(ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.SubmitProposals, strItemName)
             Case "Contractor's choice"
-                objSpecialItem = QUAVOVEXSpecialItemTag.CreateItemTag(ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorDesign, strItemName)
+                objSpecialItem = QUAVOVEXSpecialItemTag.CreateItemTag(ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorsChoice, strItemName)
                 ' Contractor's choice needs a parent, and on a clause entity it is offered only
                 ' when AuthEnvID is "1".
                 If objParentEntity Is Nothing OrElse (objParentEntity.Type = DorvaBex.Entity.enumEntityType.ClauseEntity AndAlso objKeyword.AuthEnvID <> "1") Then
                     Return Nothing
                 End If
             Case "Contractor's design"
-                objSpecialItem = QUAVOVEXSpecialItemTag.CreateItemTag(ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorNominatedProduct, strItemName)
+                objSpecialItem = QUAVOVEXSpecialItemTag.CreateItemTag(ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorsDesign, strItemName)
                 ' Contractor's design is offered only on clause entities and never when AuthEnvID
                 ' is "1", the opposite of Contractor's choice.
                 If objParentEntity Is Nothing OrElse objParentEntity.Type <> DorvaBex.Entity.enumEntityType.ClauseEntity OrElse objKeyword.AuthEnvID = "1" Then

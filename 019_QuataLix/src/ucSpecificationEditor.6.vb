@@ -162,9 +162,9 @@ Partial Public Class ucSpecificationEditor
         If objSender.Owner Is Me Then
             Select Case enumReportType
                 ' Only these tag types map to a report; any other type does nothing.
-                Case QUAVOVEXSpecialTagTypes.ContractorsChoice1, QUAVOVEXSpecialTagTypes.ContractorsChoice2, QUAVOVEXSpecialTagTypes.TariffSurchargeCaveat
+                Case QUAVOVEXSpecialTagTypes.SubmitProposals, QUAVOVEXSpecialTagTypes.ContractorsChoice, QUAVOVEXSpecialTagTypes.ContractorsDesign
                     RaiseEvent ShowContractorsChoiceReport(Me, Nothing)
-                Case QUAVOVEXSpecialTagTypes.Override, QUAVOVEXSpecialTagTypes.SpecialValue
+                Case QUAVOVEXSpecialTagTypes.AsExisting, QUAVOVEXSpecialTagTypes.ManufacturersStandard
                     RaiseEvent ShowSpecialValueReport(Me, Nothing)
             End Select
         End If

@@ -441,7 +441,7 @@ Public Class OfficeMasterCache
 
             ' Adds the display-settings value once for each entity type that has at least one
             ' entry under the prefix.
-            For Each versionCategory As Entity.enumEntityType In [Enum].GetValues(GetType(Entity.enumEntityType))
+            For Each versionCategory As Entity.enumEntityType In [Enum].GetValues(GetType(Entity.enumEntityType)).Cast(Of Entity.enumEntityType)().Distinct()
 
                 If m_OfficeMasterItems.Any(Function(om) om.Classification.StartsWith(strNotation) And om.Entity_Type = CType(versionCategory, Integer)) Then
 

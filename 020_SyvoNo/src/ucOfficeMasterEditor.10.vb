@@ -593,7 +593,7 @@ Partial Public Class ucOfficeMasterEditor
 
                 'If the user doesn't have a current/valid operational licence
                 'then the office masters are published in read only mode
-                If m_objLicenceInfo.State = LicenceInfo.LicenceState.Unlicensed Then
+                If m_objLicenceInfo.State = LicenceInfo.LicenceState.Booted Then
                     m_bReadOnly = True
 
                     pnlPublished.Visible = True

@@ -24,4 +24,17 @@ Public Class IsMilestoneDeleted
         Return True
     End Function
 
+    ''' <summary>
+    ''' True (after telling the user) when the milestone whose revisions a publication includes is
+    ''' no longer in the job.
+    ''' </summary>
+    Public Function CheckWithPrintMessage(label As Label) As Boolean
+        If label Is Nothing Then Return False
+        If _specification.GetLabelByID(label.LabelID) IsNot Nothing Then Return False
+
+        MessageBox.Show($"The milestone '{label.Label}' whose revisions this publication includes has been deleted by another user of this job.",
+                        "Milestone deleted", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Return True
+    End Function
+
 End Class

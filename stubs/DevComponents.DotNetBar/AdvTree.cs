@@ -129,6 +129,8 @@ namespace DevComponents.AdvTree
         public int Add(Node node) { return _inner.Add(node); }
         public void AddRange(Node[] nodes) { _inner.AddRange(nodes); }
         public void Insert(int index, Node node) { _inner.Insert(index, node); }
+        public int Add(Node node, eTreeAction action) { return Add(node); }
+        public void Insert(int index, Node node, eTreeAction action) { Insert(index, node); }
         public void Remove(Node node) { _inner.Remove(node); }
         public void RemoveAt(int index) { _inner.RemoveAt(index); }
         public void Clear() { _inner.Clear(); }
@@ -153,7 +155,7 @@ namespace DevComponents.AdvTree
             _inner.AddRange(list.ToArray());
         }
         public void CopyTo(Node[] array, int index) { _inner.CopyTo(array, index); }
-        public IEnumerator<Node> GetEnumerator() { foreach (TreeNode n in _inner) yield return (Node)n; }
+        public IEnumerator<Node> GetEnumerator() { foreach (TreeNode n in _inner) if (n is Node node) yield return node; }
         IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }
         bool ICollection<Node>.IsReadOnly => false;
         void ICollection<Node>.Add(Node item) { Add(item); }
@@ -228,6 +230,18 @@ namespace DevComponents.AdvTree
             set { _image = value; TreeControl?.ShowImage(this); }
         }
         public void Remove(eTreeAction action) { Remove(); }
+        public void Expand(eTreeAction action) { Expand(); }
+        /// <summary>Expands the node; a node with no children yet raises the tree's BeforeExpand too, so its handler can load them.</summary>
+        public new void Expand()
+        {
+            AdvTree tree = TreeControl;
+            if (tree == null || base.Nodes.Count > 0) { base.Expand(); return; }
+            var e = new TreeViewCancelEventArgs(this, false, TreeViewAction.Expand);
+            tree.RaiseBeforeExpand(e);
+            if (e.Cancel || base.Nodes.Count == 0) return;
+            tree.ExpandingLoaded = this;
+            try { base.Expand(); } finally { tree.ExpandingLoaded = null; }
+        }
         /// <summary>Starts editing the node's text, also where the tree does not edit on a click.</summary>
         public new void BeginEdit()
         {
@@ -328,6 +342,21 @@ namespace DevComponents.AdvTree
         }
         public Node FindNodeByName(string name) { Node[] f = Nodes.Find(name, true); return f.Length > 0 ? f[0] : null; }
         public Node FindNodeByText(string text) { return FindText(Nodes, text); }
+        /// <summary>The next node after startFromNode (top to bottom, children first) whose text matches; Nothing starts at the top.</summary>
+        public Node FindNodeByText(string text, Node startFromNode, bool ignoreCase)
+        {
+            bool passed = startFromNode == null;
+            var pending = new Stack<Node>();
+            for (int i = Nodes.Count - 1; i >= 0; i--) pending.Push(Nodes[i]);
+            while (pending.Count > 0)
+            {
+                Node n = pending.Pop();
+                if (passed && string.Equals(n.Text, text, ignoreCase ? StringComparison.CurrentCultureIgnoreCase : StringComparison.CurrentCulture)) return n;
+                if (n == startFromNode) passed = true;
+                for (int i = n.Nodes.Count - 1; i >= 0; i--) pending.Push(n.Nodes[i]);
+            }
+            return null;
+        }
         private static Node FindText(NodeCollection nodes, string text)
         {
             foreach (Node n in nodes)
@@ -354,8 +383,13 @@ namespace DevComponents.AdvTree
             return a == TreeViewAction.ByMouse ? eTreeAction.Mouse : a == TreeViewAction.ByKeyboard ? eTreeAction.Keyboard : eTreeAction.Code;
         }
 
+        /// <summary>The node whose children its BeforeExpand has just loaded: the expand that follows raises no second BeforeExpand.</summary>
+        internal Node ExpandingLoaded;
+        internal void RaiseBeforeExpand(TreeViewCancelEventArgs e) { OnBeforeExpand(e); }
+
         protected override void OnBeforeExpand(TreeViewCancelEventArgs e)
         {
+            if (e.Node == ExpandingLoaded) return;
             (e.Node as Node)?.RemovePlaceholder();
             var a = new AdvTreeNodeCancelEventArgs(Act(e.Action), e.Node as Node);
             BeforeExpand?.Invoke(this, a);

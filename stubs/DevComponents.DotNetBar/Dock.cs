@@ -117,21 +117,33 @@ namespace DevComponents.DotNetBar
         public void RecalcLayout() { ArrangeBars(); PerformLayout(); }
         private static bool Shown(Control c) { return c is Bar b ? b.OwnVisible : c.Visible; }
 
-        /// <summary>Stacks the visible bars: across a side site, or filling the document site.</summary>
+        /// <summary>
+        /// Stacks the visible bars side by side, each in its own share of the site: along a top or
+        /// bottom site, one above the other in a left, right or document site.
+        /// </summary>
         private void ArrangeBars()
         {
-            int shown = 0;
-            foreach (Control c in Controls) if (Shown(c)) shown++;
-            bool horizontal = Dock == DockStyle.Top || Dock == DockStyle.Bottom;
-            int i = 0;
-            foreach (Control c in Controls)
+            var shown = new System.Collections.Generic.List<Control>();
+            foreach (Control c in Controls) if (Shown(c)) shown.Add(c);
+            if (Dock != DockStyle.Fill) Visible = shown.Count > 0;
+            bool across = Dock == DockStyle.Top || Dock == DockStyle.Bottom;
+            Rectangle area = DisplayRectangle;
+            int n = shown.Count;
+            for (int i = 0; i < n; i++)
             {
-                if (!Shown(c)) continue;
-                if (Dock == DockStyle.Fill || shown == 1 || ++i == shown) { c.Dock = DockStyle.Fill; continue; }
-                c.Dock = horizontal ? DockStyle.Left : DockStyle.Top;
-                if (horizontal) c.Width = Math.Max(1, Width / shown); else c.Height = Math.Max(1, Height / shown);
+                Control c = shown[i];
+                c.Dock = DockStyle.None;
+                if (across)
+                {
+                    int w = area.Width / n;
+                    c.Bounds = new Rectangle(area.X + i * w, area.Y, i == n - 1 ? area.Width - i * w : w, area.Height);
+                }
+                else
+                {
+                    int h = area.Height / n;
+                    c.Bounds = new Rectangle(area.X, area.Y + i * h, area.Width, i == n - 1 ? area.Height - i * h : h);
+                }
             }
-            if (Dock != DockStyle.Fill) Visible = shown > 0;
         }
     }
 

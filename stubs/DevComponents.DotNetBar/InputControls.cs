@@ -78,7 +78,26 @@ namespace DevComponents.DotNetBar.Controls
             }
         }
         public bool ThemeAware { get; set; }
+        /// <summary>RadioButton: checking the box unchecks the other radio boxes beside it.</summary>
+        public eCheckBoxStyle CheckBoxStyle { get; set; }
+        protected override void OnCheckedChanged(EventArgs e)
+        {
+            if (CheckBoxStyle == eCheckBoxStyle.RadioButton && Checked && Parent != null)
+                foreach (Control c in Parent.Controls)
+                    if (c != this && c is CheckBoxX x && x.CheckBoxStyle == eCheckBoxStyle.RadioButton) x.Checked = false;
+            base.OnCheckedChanged(e);
+        }
+        protected override void OnClick(EventArgs e)
+        {
+            // A checked radio box stays checked when clicked again.
+            bool keep = CheckBoxStyle == eCheckBoxStyle.RadioButton && Checked && AutoCheck;
+            if (keep) AutoCheck = false;
+            base.OnClick(e);
+            if (keep) AutoCheck = true;
+        }
     }
+
+    public enum eCheckBoxStyle { CheckBox, RadioButton }
 
     public class ComboBoxEx : ComboBox
     {

@@ -116,6 +116,8 @@ namespace DevComponents.DotNetBar
         public void RemoveRange(BaseItem[] items) { foreach (BaseItem i in items) Remove(i); }
         public void Add(BaseItem item, int index) { Insert(index < 0 || index > Count ? Count : index, item); }
         public bool Contains(string name) { return this[name] != null; }
+        /// <summary>An item, or an item's name, as the late-bound callers pass either.</summary>
+        public bool Contains(object item) { return item is string name ? Contains(name) : item is BaseItem b && base.Contains(b); }
         public int IndexOf(string name) { var i = this[name]; return i == null ? -1 : IndexOf(i); }
         public void Remove(string name) { var i = this[name]; if (i != null) Remove(i); }
         protected override void InsertItem(int index, BaseItem item)
@@ -584,6 +586,7 @@ namespace DevComponents.DotNetBar
         private Control _control;
         private ToolStripControlHost _host;
         public ControlContainerItem() { }
+        public ControlContainerItem(string name) : base(name) { }
         public ControlContainerItem(string name, string text) : base(name, text) { }
         public bool AllowItemResize { get; set; }
         public eMenuVisibility MenuVisibility { get; set; }

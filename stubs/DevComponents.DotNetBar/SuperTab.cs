@@ -79,7 +79,7 @@ namespace DevComponents.DotNetBar
         public bool AutoSelectAttachedControl { get; set; } = true;
         public bool CloseButtonOnTabsVisible { get; set; }
         public bool ReorderTabsEnabled { get; set; }
-        public bool FixedTabSize { get; set; }
+        public Size FixedTabSize { get; set; }
         public bool TabCloseButtonHot { get; set; }
         public Font SelectedTabFont { get; set; }
         public Font TabFont { get; set; }

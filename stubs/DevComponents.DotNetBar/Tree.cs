@@ -147,7 +147,7 @@ namespace DevComponents.Tree
         protected override void OnBeforeExpand(TreeViewCancelEventArgs e)
         {
             var n = e.Node as Node;
-            if (n == null) return;
+            if (n == null || n == ExpandingLoaded) return;
             n.RemovePlaceholder();
             var a = new TreeGXNodeCancelEventArgs(n);
             BeforeExpand?.Invoke(this, a);

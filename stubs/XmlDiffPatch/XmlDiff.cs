@@ -1,6 +1,6 @@
 // Stand-in for Microsoft.XmlDiffPatch (the library is not served): XmlDiff compares two XML
 // trees and writes the differences as an xmldiff diffgram (xd:node, xd:add, xd:change, xd:remove).
-// Only the members that 010_DorvaBex calls are here.
+// Only the members that 010_DorvaBex, 019_QuataLix and 020_SyvoNo call are here.
 using System;
 using System.Linq;
 using System.Xml;
@@ -53,6 +53,14 @@ namespace Microsoft.XmlDiffPatch
             }
             root.WriteTo(diffgramWriter);
             return identical;
+        }
+
+        /// <summary>
+        /// Compares two nodes (documents, fragments or elements) as the reader overload compares documents.
+        /// </summary>
+        public bool Compare(XmlNode sourceNode, XmlNode changedNode, XmlWriter diffgramWriter)
+        {
+            return Compare(new XmlNodeReader(sourceNode), new XmlNodeReader(changedNode), diffgramWriter);
         }
 
         /// <summary>Records in <paramref name="diff"/> how <paramref name="changed"/> differs from <paramref name="source"/>.</summary>

@@ -102,6 +102,10 @@ Namespace ControlForms
             Return objResult
         End Function
 
+        Public Sub MakeHidden() Implements ICacheProgress.MakeHidden
+            OnUIThread(Sub() Hide())
+        End Sub
+
 #End Region
 
         ''' <summary>The outcome the work left in its DoWork result.</summary>

@@ -73,6 +73,7 @@ Public Module modEnum
         NotDefined = None
         ResultUndefined = None
         Unspecified = None
+        [Nothing] = None
         DiscardOnlySpecific = 6
         SaveSelected = 7
     End Enum
@@ -109,6 +110,12 @@ Public Module modEnum
         Abbreviations
         Glossary
         LookupTable
+        ' 019's project-details editor: the history views, and the contract editor under another name.
+        More
+        PublicationDateHistory
+        VersionHistory
+        WorkflowStatusHistory
+        ContractInfo = Contract
     End Enum
 
     ''' <summary>
@@ -137,6 +144,12 @@ Public Module modEnum
         ExistingPermanentService = AsExisting
         ManufacturerStandardSelections = ManufacturersStandard
         ContractorNominatedProduct = 32
+        ' 020's editor names the five special tags so (all five open the Contractor's Choice report).
+        ContractorChoice = ContractorsChoice
+        Manufacturers = ManufacturersStandard
+        TemplateInformation = SubmitProposals
+        Clauses = ContractorsDesign
+        ComparableClauses = AsExisting
     End Enum
 
     ''' <summary>

@@ -56,6 +56,13 @@ Namespace Global.JalriVik.UI.UserControls
             m_lblIcon.Text = If(enmIcon = IconTypes.None, String.Empty, "[" & enmIcon.ToString() & "]")
         End Sub
 
+        ''' <summary>The code, the title and the icon at once (020's office-master editor).</summary>
+        Public Sub SetTopBar(ByVal strCode As String, ByVal strTitle As String, ByVal enmIcon As IconTypes)
+            ChangeCodeText(strCode)
+            ChangeTitleText(strTitle)
+            ChangeTopBarIcon(enmIcon)
+        End Sub
+
     End Class
 
 End Namespace

@@ -19,6 +19,13 @@ Public Class JobFileTests
     Public Sub ASystemClauseAndItemsAreSavedTogetherAndReadBackOnReopening()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
+        Dim group = ClassificationItem.CreateCAWSGroup(spec, "A", "Group A")
+        group.ClassificationID = Classification.GetCAWSClassification(spec).ClassificationID
+        group.Add(False, Nothing, SaveListItemType.Structural)
+        Dim subGroup = ClassificationItem.CreateCAWSSubGroup(spec, "A", "B", "Sub group B")
+        subGroup.ParentClassificationItemID = group.ClassificationItemID
+        subGroup.ClassificationID = group.ClassificationID
+        subGroup.Add(False, Nothing, SaveListItemType.Structural)
         spec.SaveListManager.SaveAll(Nothing)
         Assert.False(spec.SaveListManager.HasSaveItems())
         Dim path = spec.URL
@@ -33,6 +40,9 @@ Public Class JobFileTests
         Assert.Equal(Entity.enumEntityType.SystemPerformance, readBack.Type)
         Assert.Equal({"Item 1", "Item 2"}, readBack.GetKeywords().Where(Function(k) k.KeywordType = Keyword.KeywordTypes.UserAuthored).OrderBy(Function(k) k.SortOrder).Select(Function(k) k.KeywordName))
         Assert.Equal(system.EntityID, readBack.GetParentSystemIDs().Single())
+        ' The group's sub groups are found among items that have no parent (the work section).
+        Dim readGroup = reopened.CacheAccessor.Read(Of ClassificationItem)().Single(Function(ci) ci.Notation = "A")
+        Assert.Equal({subGroup.ClassificationItemID}, readGroup.GetSubGroups().Select(Function(ci) ci.ClassificationItemID))
         reopened.Close()
     End Sub
 

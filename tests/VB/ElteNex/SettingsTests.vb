@@ -16,7 +16,7 @@ Namespace ElteNexTests
 
         Public Sub Dispose() Implements IDisposable.Dispose
             BasicSettings.MaximumRecentDocuments = _intMaxRecent
-            For Each strKey In {"File MRU", "Place MRU", "Proxy", "Storage", "SilentLogin"}
+            For Each strKey In {"File MRU", "Place MRU", "Proxy", "Storage", "SilentLogin", "Display"}
                 Registry.CurrentUser.DeleteSubKeyTree(ROOT & "\" & strKey, False)
             Next
         End Sub
@@ -60,6 +60,21 @@ Namespace ElteNexTests
 
             ProxySettings.DoNotUseProxy = True
             Assert.Null(ProxySettings.GetProxyServerFromSettings())
+        End Sub
+
+        <Fact>
+        Public Sub DisplaySettingsPickTheClauseTypesShown()
+            Registry.CurrentUser.DeleteSubKeyTree(ROOT & "\Display", False)
+            Assert.Equal(254, DisplaySettings.GetEntityTypeBitwise)
+            DisplaySettings.ShowResourcesSystemOutline = False
+            DisplaySettings.ShowResourcesExecution = False
+            DisplaySettings.ShowResourcesCustom = False
+            DisplaySettings.ShowResourcesCompletion = False
+            DisplaySettings.ShowResourcesFacilityManagement = False
+            DisplaySettings.ShowResourcesContractCommon = False
+
+            Assert.Equal({DorvaBex.Entity.enumEntityType.ManufacturerProduct, DorvaBex.Entity.enumEntityType.SystemPerformance, DorvaBex.Entity.enumEntityType.ContractSpecifics}.Select(Function(t) CInt(t)), DisplaySettings.GetActiveFilters.Select(Function(t) CInt(t)))
+            Assert.Equal(DisplaySettings.enumEntityTypeBitwise.ManufacturerProduct Or DisplaySettings.enumEntityTypeBitwise.SystemPerformance, CType(DisplaySettings.GetEntityTypeBitwise, DisplaySettings.enumEntityTypeBitwise))
         End Sub
 
         <Fact>

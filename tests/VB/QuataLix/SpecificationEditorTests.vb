@@ -190,11 +190,9 @@ Namespace QuataLixTests
                 editor.InitializeSystemEditor(system, False)
                 SelectItem(editor, item)
 
-                ' The page asks for the super box of the item's value cell.
                 Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-                GetType(ucSpecificationEditor).GetMethod("m_objUI_ShowSuperbox", flags).Invoke(editor, New Object() {item.KeywordID.ToString(), New Drawing.Rectangle(10, 10, 200, 14)})
-                Dim manager = CType(GetType(ucSpecificationEditor).GetField("_m_objSuperBoxManager", flags).GetValue(editor), QUAVOVEXSuperBoxManager)
-                Dim box = CType(GetType(QUAVOVEXSuperBoxManager).GetField("_m_objSuperBox", flags).GetValue(manager), DevComponents.DotNetBar.ButtonItem)
+                Dim manager As QUAVOVEXSuperBoxManager = Nothing
+                Dim box = OpenSuperBox(editor, item, manager)
                 Dim slate = box.SubItems.OfType(Of DevComponents.DotNetBar.ButtonItem)().Single(Function(b) b.Text = "Slate")
 
                 slate.RaiseClick()
@@ -207,6 +205,34 @@ Namespace QuataLixTests
             End Using
             spec.Close()
         End Sub
+
+        <Fact>
+        Public Sub TheSuperBoxTicksTheContractorsChoiceThatTheItemHolds()
+            Dim spec = NewJob()
+            Dim clause = AddSystemWithClause(spec)
+            Dim system = LoadedSystem(spec)
+            Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
+            item.KeywordType = Keyword.KeywordTypes.VisibleOptionFixedNoDefinedAnswer
+            item.SelectionMode = ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorsChoice
+            Using editor As New ucSpecificationEditor(_licence)
+                editor.InitializeSystemEditor(system, False)
+                SelectItem(editor, item)
+                Dim box = OpenSuperBox(editor, item, Nothing)
+                Dim choice = box.SubItems.OfType(Of DevComponents.DotNetBar.ButtonItem)().Single(Function(b) b.Text = "Contractor's choice")
+                Assert.True(choice.Checked)
+                Assert.Equal("2", CType(choice.Tag, QUAVOVEXSpecialItemTag).QUAVOVEXPageXML.<Spc>.@type)
+                editor.Closing(spec)
+            End Using
+            spec.Close()
+        End Sub
+
+        ''' <summary>Opens the super box of an item's value cell as the page asks for it.</summary>
+        Private Shared Function OpenSuperBox(editor As ucSpecificationEditor, item As Keyword, ByRef manager As QUAVOVEXSuperBoxManager) As DevComponents.DotNetBar.ButtonItem
+            Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            GetType(ucSpecificationEditor).GetMethod("m_objUI_ShowSuperbox", flags).Invoke(editor, New Object() {item.KeywordID.ToString(), New Drawing.Rectangle(10, 10, 200, 14)})
+            manager = CType(GetType(ucSpecificationEditor).GetField("_m_objSuperBoxManager", flags).GetValue(editor), QUAVOVEXSuperBoxManager)
+            Return CType(GetType(QUAVOVEXSuperBoxManager).GetField("_m_objSuperBox", flags).GetValue(manager), DevComponents.DotNetBar.ButtonItem)
+        End Function
 
     End Class
 

@@ -1,0 +1,35 @@
+Imports ElteNex.QUAVOVEXOnlineService
+Imports NorleZo
+Imports SyvoNo
+
+''' <summary>020's office-master cache, filled from the office-master store of the servers' stand-in.</summary>
+Public Class OfficeMasterCacheTests
+    Implements IClassFixture(Of StandInServer)
+
+    Public Sub New(objServer As StandInServer)
+    End Sub
+
+    <Fact>
+    Public Sub TheCacheListsThePublishedOfficeMastersForALicensedUserOnly()
+        Dim client As New OfficeMastersClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
+        Dim strClassification = "C-1-" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim publishedID = Guid.NewGuid(), draftID = Guid.NewGuid()
+        client.PublishOfficeMaster2({New OfficeMasterInfoCompressed With {._OfficeMaster_ID = publishedID, ._Classification = strClassification,
+                                     ._Clause_Number = "10", ._Title = "Published clause"}}, "")
+        client.SaveToDraft2({New OfficeMasterInfoCompressed With {._OfficeMaster_ID = draftID, ._Classification = strClassification,
+                             ._Clause_Number = "20", ._Title = "Draft clause"}}, "", False)
+        ' The permissions the program runs on without sign-in: no office-master actions, so no drafts.
+        PermissionsManager.SharedManager.SetDefaultPermissions()
+
+        ' On the read-only licence the program runs on without a licence, the cache is not refreshed.
+        OfficeMasterCache.SharedManager.Init(LicenceInfo.GetReadOnlyLicence())
+        OfficeMasterCache.SharedManager.UpdateCache(True, True)
+        Assert.Null(OfficeMasterCache.SharedManager.GetOMByID(publishedID))
+
+        OfficeMasterCache.SharedManager.UpdateLicence(New LicenceInfo With {.ReadOnlyMode = False, .CurrentUser = New SeatInfo With {.EmailAddress = "user@example.com"}})
+        OfficeMasterCache.SharedManager.UpdateCache(True, True)
+        Assert.Equal("Published clause", OfficeMasterCache.SharedManager.GetOMByID(publishedID).Title)
+        Assert.Equal({publishedID}, OfficeMasterCache.SharedManager.GetOMByClassification(strClassification).Select(Function(o) o.OfficeMaster_ID).ToArray())
+    End Sub
+
+End Class
