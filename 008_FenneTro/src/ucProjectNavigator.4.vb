@@ -214,7 +214,7 @@ Partial Public Class ucProjectNavigator
         ' Headings are never listed, and addenda only with an addendum licence. Excluded
         ' clauses are dropped only when filterExcluded is True, so search results still show
         ' them.
-        Return clauses.Where(Function(clause) (filterExcluded = False OrElse clause.Status <> Entity.EntityStatus.Excluded) AndAlso clause.IsHeading = False _
+        Return clauses.Where(Function(clause) (filterExcluded = False OrElse clause.Status <> Entity.EntityStatus.Excluded) AndAlso Not clause.IsHeading.GetValueOrDefault() _
                                 AndAlso (Not clause.IsAddendum OrElse EntitlementValidation.HasAddendumLicence(m_objLicenceInfo))) _
                                 .Select(Function(clause) CreateClauseListViewItem(isValidateSurpressed, entCheckouts, clause)) _
                                 .ToList()

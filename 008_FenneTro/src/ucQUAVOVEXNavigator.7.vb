@@ -40,8 +40,8 @@ Partial Public Class ucQUAVOVEXNavigator
     Private Function GetSpecListViewItems(searchTerm As String) As List(Of ListViewItem)
         Dim lviItems As New List(Of ListViewItem)
         If _specification Is Nothing Then Return lviItems
-        ' Matching is by case-sensitive prefix on the title, clause title or doc code notation.
-        Dim lItems = (From ent In _specification.GetAllEntities() Where ent.Title.StartsWith(searchTerm) OrElse ent.ClauseTitle.StartsWith(searchTerm) OrElse ent.DocCodeNotation.StartsWith(searchTerm) Select ent).ToArray
+        ' Matching is by case-sensitive prefix on the title, full clause title or CAWS notation.
+        Dim lItems = (From ent In _specification.GetAllEntities() Where ent.Title.StartsWith(searchTerm) OrElse ent.ClauseTitleFull.StartsWith(searchTerm) OrElse ent.CAWSNotation.StartsWith(searchTerm) Select ent).ToArray
         ' The group is added before any items because items look it up by key. It is added even
         ' when nothing matches, so the no-results item has a group. The title shows the count, for
         ' example "In job (3)".

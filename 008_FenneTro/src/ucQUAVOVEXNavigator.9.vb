@@ -120,7 +120,7 @@ Partial Public Class ucQUAVOVEXNavigator
 
                     ' Preliminaries is always part of the mask, so preliminary clauses pass
                     ' regardless of the clause-type filters.
-                    Dim intClauseType = ElteNex.Settings.DisplaySettings.GetClauseTypeWithinClassificationItemBitwise Or DorvaBex.Clause.ClauseSubType.Preliminaries
+                    Dim intClauseType = ElteNex.Settings.DisplaySettings.GetClauseTypeWithinClassificationItemBitwise Or ElteNex.Enums.ClauseTypesWithinClassificationItem.Prelim
 
                     ' No overlap between the node's clause types and the mask means none of its
                     ' own clauses are visible. It can then only show through office master

@@ -211,7 +211,7 @@ Partial Public MustInherit Class Entity
         If Not bSuppressNotification Then
             Dim data As New Hashtable
             data.Add("Specification", Me.ParentSpec)
-            data.Add("ParentSystems", objEditorIDs.ToArray)
+            data.Add("ParentSystems", If(objEditorIDs, New List(Of Guid)).ToArray)
             NotificationCentre.DefaultCentre.PostNotification("EntityDataMapper.Add", Me, data)
         End If
     End Sub

@@ -135,6 +135,7 @@ Public Enum SaveListItemType
     AddToJob = Editor : Entity = Editor
     [Structure] = Structural : Update = Structural : AddDeleteSpecElements = Structural : Group = Structural
     InitialImport = Structural : Save = Structural : Add = Structural : Added = Structural
+    AddClonePrelimClause = Structural
 End Enum
 
 ''' <summary>The content-update results of one item, as the online service returns them.</summary>

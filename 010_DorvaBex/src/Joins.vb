@@ -137,6 +137,11 @@ Partial Public Class Specification
         RaiseTitleOrSuffixChanged(specObject)
     End Sub
 
+    ''' <summary>Tells the editors that an object of the job became dirty or clean.</summary>
+    Friend Sub OnIsDirtyChanged(ByVal specObject As QUAVOVEXSpecObject)
+        RaiseIsDirtyChanged(specObject)
+    End Sub
+
 End Class
 
 Partial Public Class CacheAccessor

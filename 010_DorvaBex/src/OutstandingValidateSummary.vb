@@ -7,6 +7,11 @@ Public Class OutstandingValidateSummary
         [NotSet] = 0
         [QUAVOVEX] = 1
         [OfficeMaster] = 2
+        ' 014's names: every source (the type is not checked), and the repository's own changes.
+        [None] = NotSet
+        [All] = NotSet
+        [Validate] = NotSet
+        [Repository] = QUAVOVEX
     End Enum
 
     Public Property OutOfDateUpdateIDs As New List(Of Guid)

@@ -45,8 +45,27 @@ Public MustInherit Class QUAVOVEXSpecObject
     ''' <summary>True once the object has a row in the specification file.</summary>
     Public Property IsPersisted As Boolean
 
+    ''' <summary>Raised by a specification when one of its objects becomes dirty or clean (014's tab titles).</summary>
+    Public Event IsDirtyChanged(ByVal specObject As QUAVOVEXSpecObject)
+
+    Protected Sub RaiseIsDirtyChanged(ByVal specObject As QUAVOVEXSpecObject)
+        RaiseEvent IsDirtyChanged(specObject)
+    End Sub
+
+    Private m_bIsDirty As Boolean
+
     ''' <summary>True while the object holds changes that are not saved.</summary>
     Public Property IsDirty As Boolean
+        Get
+            Return m_bIsDirty
+        End Get
+        Set(value As Boolean)
+            If value = m_bIsDirty Then Return
+            m_bIsDirty = value
+            Dim objSpec As Specification = ParentSpec
+            If objSpec IsNot Nothing Then objSpec.OnIsDirtyChanged(Me)
+        End Set
+    End Property
 
     ''' <summary>
     ''' While True, property setters record no change. Setting it False ends such a stretch: what

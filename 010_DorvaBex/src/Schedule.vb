@@ -1075,6 +1075,11 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
     ''' Links with no loaded entity are dropped. Excluded links are kept, so callers filter on
     ''' exclusion themselves. Results are ordered by entity SortOrder.
     ''' </summary>
+    ''' <summary>True when the schedule has a link to the given entity.</summary>
+    Public Function HasEntityLink(ByVal entityID As Guid) As Boolean
+        Return GetScheduleLinks().Any(Function(link) link.EntityID = entityID)
+    End Function
+
     Public Overridable Function GetScheduleLinks() As ScheduleLinkInfo()
 
         Return (From s In Me.ParentSpec.CacheAccessor.Read(Of ScheduleLinkInfo)()

@@ -77,7 +77,7 @@ Public Class CompareMilestones
     End Function
 
     Private Function AreThereChanges(request As PerformMilestoneComparisonRequest) As Boolean
-        Dim activeEditors = ActiveEditors.GetInstance.ActiveEditorIDs.ToArray
+        Dim activeEditors = QuataLix.ActiveEditors.GetInstance.ActiveEditorIDs.ToArray
         ' Quick jobs and sessions with no active editors count as having no unsaved changes, so
         ' the save dialog is skipped.
         If _specification.IsQuickJob OrElse Not activeEditors.Any Then Return False
@@ -101,7 +101,7 @@ Public Class CompareMilestones
     End Function
 
     Private Function GetListOfLocalEdits(request As PerformMilestoneComparisonRequest) As List(Of SaveDeleteDlgItems)
-        Dim activeEditors = ActiveEditors.GetInstance.ActiveEditorIDs.ToArray
+        Dim activeEditors = QuataLix.ActiveEditors.GetInstance.ActiveEditorIDs.ToArray
         Dim saveDeleteDTO As New SaveDeleteDlgDTO(activeEditors, _specification)
         Dim saveItems As List(Of SaveDeleteDlgItems) = saveDeleteDTO.GetAllSaveItems
         Return FilterSaveItems(saveItems, request)

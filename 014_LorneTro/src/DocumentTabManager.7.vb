@@ -57,7 +57,7 @@ Partial Public Class DocumentTabManager
 
                     ' Most schedule changes are saved immediately but not these
                     If Not DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).IsPersisted OrElse (DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).Changes _
-                            .Contains("Excluded") And DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).Changes("Excluded") = True) Then
+                            .ContainsKey("Excluded") And DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).Changes("Excluded") = True) Then
 
                         ' The field is switched to DiscardOnlySpecific only while UnscheduleAll
                         ' runs, then put back. Code after this still sees the caller's dialog
@@ -90,7 +90,7 @@ Partial Public Class DocumentTabManager
                             Dim dictUoSTitles As Dictionary(Of Guid, Tuple(Of String, String)) = Entity.GetEntityTitles(m_objSpecification, lstValidData)
 
                             For Each uosGuid In dictUoSTitles
-                                Dim currentEntity = lstValidData.Find(Function(e) e.ID = uosGuid.Key)
+                                Dim currentEntity = lstValidData.Find(Function(e) e.EntityID = uosGuid.Key)
                                 If currentEntity.Changes.ContainsKey("Suffix") Then
                                     Dim suffix As String = uosGuid.Value.Item2
                                     If suffix.StartsWith("type ") Then
@@ -199,7 +199,7 @@ Partial Public Class DocumentTabManager
                     If editorValidateActions.Any Then
                         For Each action In editorValidateActions
                             Dim itm As Entity = (From ent As Entity In m_objSpecification.CacheAccessor.Read(Of Entity)()
-                                                 Where ent.ID = action.AttachedGuid).FirstOrDefault
+                                                 Where ent.EntityID = action.ItemID).FirstOrDefault
                             m_objSpecification.SaveListManager.Discard(itm.GetEntityKey)
                             If Not lstDelItems.Contains(itm) Then
                                 'since we aren't getting the full number of changes with the template here, we need to

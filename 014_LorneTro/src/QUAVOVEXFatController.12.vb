@@ -73,6 +73,14 @@ Partial Public Class QUAVOVEXFatController
 
     End Sub
 
+    ' The work of frmCacheProgress.AddOfficeMasterFromResources: the library clause is copied into
+    ' the office master specification, as the other clause downloads are made.
+    Public Sub AddOfficeMasterFromResources_Worker(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+        Dim objImporter As New clsClauseImporter(OfficeMastersManager.GetOfficeSpec, e.Argument(0), m_objLicenceInfo)
+        objImporter.DownloadSystemClauseSync(e.Argument(1), True, 0, True)
+        OfficeMastersManager.GetOfficeSpec.SaveListManager.SaveStructure()
+    End Sub
+
 #End Region
 
 #Region " Code for OM Publish "

@@ -93,7 +93,7 @@ Partial Public Class QUAVOVEXFatController
                     ' A group whose Type is null also yields 0, so the new group's type is 0 in
                     ' both cases.
                     Dim result As Integer = (From g In groups
-                                                Where g.folder.ClassificationItemID = objGroup.GetFolderID()
+                                                Where g.GroupClassificationItemID = objGroup.ClassificationItemID
                                                 Select g.Type.GetValueOrDefault()).FirstOrDefault
 
                     objGroup.Type = result
@@ -445,7 +445,7 @@ Partial Public Class QUAVOVEXFatController
                 Dim objOfficeMasterInfo As OfficeMasterInfoCompressed = objOfficeMastersClient.GetOfficeMasterByID2(Guid.Parse(strOfficeMasterID), strObfuscatedToken)
 
                 If objOfficeMasterInfo IsNot Nothing Then
-                    Dim objClauseImporter As New FenneTro.clsClauseImporter(AddressOf OfficeMastersManager.GetOfficeSpec, Nothing, m_objLicenceInfo)
+                    Dim objClauseImporter As New FenneTro.clsClauseImporter(OfficeMastersManager.GetOfficeSpec, Nothing, m_objLicenceInfo)
                     ' The importer is used here only to map the compressed office master record
                     ' into the same shape the clause service returns.
                     objEntityInfo = objClauseImporter.MapOfficeMasterInfoCompressedToEntityInfo(objOfficeMasterInfo)

@@ -395,7 +395,7 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
                 ' guidance ID. The exclusion check below only applies when at least one of
                 ' them is already in the job.
                 Dim affectedEntities As List(Of Entity) = m_objSpec.CacheAccessor.Read(Of Entity).
-                    Where(Function(entities) entities.ClauseGuidanceId = objClauseNodeInfo(0).ClauseGuidanceID).Select(Function(entities) entities).ToList()
+                    Where(Function(entities) entities.GuidanceID = objClauseNodeInfo(0).ClauseGuidanceID).Select(Function(entities) entities).ToList()
                 Dim affectedEntityIds As List(Of System.Guid) = affectedEntities.Select(Function(ent) ent.EntityID).ToList()
                 Dim beforeExcludedFlags = m_objSpec.CacheAccessor.RefreshEntityExcludedFlags(affectedEntities)
                 If affectedEntities.Any Then

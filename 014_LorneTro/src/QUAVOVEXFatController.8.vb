@@ -228,7 +228,7 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
                 Else
                     If result IsNot Nothing And result.Count > 0 Then
                         For Each navigatorTag As FenneTro.QUAVOVEXNavigatorNodeTag In objClassificationItemNodeInfo
-                            Dim workSectionSource As ElteNex.QUAVOVEXOnlineService.WorkSectionClassificationItem = result.FirstOrDefault(Function(r) r.GuidanceID = navigatorTag.WorkSectionClassificationItemID)
+                            Dim workSectionSource As ElteNex.QUAVOVEXOnlineService.WorkSectionClassificationItem = result.FirstOrDefault(Function(r) r.GuidanceID = navigatorTag.WorkSectionGuidanceID)
 
                             ' Tags with no match in the contract keep their current service level.
                             If workSectionSource IsNot Nothing Then

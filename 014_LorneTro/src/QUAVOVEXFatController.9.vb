@@ -119,7 +119,7 @@ Partial Public Class QUAVOVEXFatController
 
         ' Editors are matched by reference to this entity instance, so the removed system leaves
         ' no editor registered.
-        Dim removeEditor As ucSpecificationEditor = ActiveEditors.GetInstance().SpecificationEditors.FirstOrDefault(Function(f) f.Entity Is systemEntity)
+        Dim removeEditor As ucSpecificationEditor = ActiveEditors.GetInstance().SpecificationEditors.FirstOrDefault(Function(f) f.SystemEntity Is systemEntity)
         If removeEditor Is Nothing = False Then ActiveEditors.GetInstance().SpecificationEditors.Remove(removeEditor)
 
     End Sub

@@ -12,6 +12,7 @@ Public Class CacheProgressDialogType
         CacheSchedule
         CreateNewSpecification
         DeleteClassificationItemWithClauses
+        DeleteClause
         DeleteNodeProgress
         DownloadNewClause
         DownloadSystem

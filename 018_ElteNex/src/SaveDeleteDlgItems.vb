@@ -332,6 +332,8 @@ Public Class SaveDeleteDlgItems
         Preliminary
         Generic
         OfficeMaster
+        ' A note on a system (014's milestone comparison looks for it).
+        Note
     End Enum
 
 End Class

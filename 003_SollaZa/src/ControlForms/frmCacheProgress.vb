@@ -212,6 +212,54 @@ Namespace ControlForms
             RunCallerWork(objManager, "DoAddQUAVOVEXPlusToSpec", {objProductKeyword, strProductXML, strProductTitle, strClauseTitleOverride, Me, bSuppressEndProgress, bFromAddToJob})
         End Sub
 
+        ''' <summary>Adds a library system (with its clauses) to the job; the importer is 008's clsClauseImporter.</summary>
+        Public Sub AddSystem(objSpecification As Specification, objLicenceInfo As Object, objClauseNodeInfo As Object)
+            RunCallerWork(ClauseImporter(objSpecification, objLicenceInfo), "DownloadSystemClause_Worker", {objClauseNodeInfo})
+        End Sub
+
+        ''' <summary>Adds several library systems to the job.</summary>
+        Public Sub AddSystems(objSpecification As Specification, objLicenceInfo As Object, arrClauseNodeInfo As Object)
+            Dim objImporter As Object = ClauseImporter(objSpecification, objLicenceInfo)
+            RunWork(Sub(sender, e) CallByName(objImporter, "DownloadSystemClauses_Worker", CallType.Method, sender, e), arrClauseNodeInfo)
+        End Sub
+
+        ''' <summary>Adds library work sections to the job (bIsNewSpec: the new-job import).</summary>
+        Public Sub AddSection(objSpecification As Specification, objLicenceInfo As Object, arrSectionNodeInfo As Object, bIsNewSpec As Boolean, bSuppress As Boolean)
+            RunCallerWork(ClauseImporter(objSpecification, objLicenceInfo), "DownloadWorkSection_Worker", {arrSectionNodeInfo, bIsNewSpec})
+        End Sub
+
+        ''' <summary>Loads an office master clause into the office master specification for editing.</summary>
+        Public Sub OpenOfficeMasterForEdit(objSpecification As Specification, objLicenceInfo As Object, objClauseNodeInfo As Object)
+            Dim objImporter As Object = ClauseImporter(objSpecification, objLicenceInfo)
+            RunWork(Sub(sender, e) CallByName(objImporter, "DownloadOfficeMasterForEdit_Worker", CallType.Method, sender, e), objClauseNodeInfo)
+        End Sub
+
+        ''' <summary>Copies a library clause into the office master specification, by the caller's work.</summary>
+        Public Sub AddOfficeMasterFromResources(objManager As Object, objClauseNodeInfo As Object)
+            RunCallerWork(objManager, "AddOfficeMasterFromResources_Worker", {Me, objClauseNodeInfo})
+        End Sub
+
+        ''' <summary>Loads a system and what hangs from it into the cache before it is removed.</summary>
+        Public Sub PrimeSystemForDeletion(objSpecification As Specification, objSystem As Entity)
+            RunWork(AddressOf objSpecification.CacheAccessor.PrimeSystemForDeletion, {Me, objSystem})
+        End Sub
+
+        ''' <summary>Removes a system and its clauses from the job.</summary>
+        Public Sub RemoveSystem(objSpecification As Specification, objSystem As Entity)
+            RunWork(Sub(sender, e) CType(objSystem, SystemEntity).RemoveAsync(CType(sender, BackgroundWorker), e), Nothing)
+        End Sub
+
+        ''' <summary>Reads an SMO export into a new job by the importer's Import; returns its report.</summary>
+        Public Function ImportSMO(objImporter As Object, strFileName As String, objLicenceInfo As Object) As Object
+            RunWork(Sub(sender, e) e.Result = CallByName(objImporter, "Import", CallType.Method, strFileName, objLicenceInfo), Nothing)
+            Return Result
+        End Function
+
+        ''' <summary>008's clause importer for the job, reporting to this dialog.</summary>
+        Private Function ClauseImporter(objSpecification As Specification, objLicenceInfo As Object) As Object
+            Return Activator.CreateInstance(Type.GetType("FenneTro.clsClauseImporter, FenneTro", True), objSpecification, Me, objLicenceInfo)
+        End Function
+
         Private Sub RunCallerWork(objManager As Object, strHandler As String, arrArguments As Object())
             RunWork(Sub(sender, e) CallByName(objManager, strHandler, CallType.Method, sender, e), arrArguments)
         End Sub

@@ -76,6 +76,11 @@ Public Module modEnum
         [Nothing] = None
         DiscardOnlySpecific = 6
         SaveSelected = 7
+        ' 014's document tabs: a close that skips the save prompt, one that only warns, and the names of the answers.
+        DoNoSave = 8
+        ThrowWarning = 9
+        Discard = DontSave
+        Saved = Save
     End Enum
 
     Public Enum SMOErrorHandler
@@ -116,6 +121,12 @@ Public Module modEnum
         VersionHistory
         WorkflowStatusHistory
         ContractInfo = Contract
+        ' 014's names for the same editors.
+        Job = General
+        Details = General
+        DocumentRegister = Documents
+        Contracts = Contract
+        ProjectBriefing = Contract
     End Enum
 
     ''' <summary>

@@ -302,5 +302,9 @@ Namespace QUAVOVEXOnlineService
         
         <System.Runtime.Serialization.EnumMemberAttribute()>  _
         OkDuplicateFound = 5
+        
+        ' 014's names for the same answers of DoesAddCauseDuplicate.
+        AlreadyExistsAsOfficeMaster = ConflictDuplicateFound
+        InvalidClassificationOrClauseNumber = Fail
     End Enum
 End Namespace
