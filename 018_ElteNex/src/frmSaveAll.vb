@@ -25,6 +25,7 @@ Public Class frmSaveAll
         AllOpen = Standard
         PerformDatedComparison = CompareMilestone
         LabelJobs = Milestone
+        PDF = CreatePDF
     End Enum
 
     Private _saveDialogResult As SaveDialogResult

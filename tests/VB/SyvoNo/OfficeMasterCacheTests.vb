@@ -11,6 +11,12 @@ Public Class OfficeMasterCacheTests
 
     <Fact>
     Public Sub TheCacheListsThePublishedOfficeMastersForALicensedUserOnly()
+        ' Under Mono, System.Web's encoder (other parts' tests use it) swaps the process's configuration
+        ' for a web one, after which the service clients find no endpoints: this runs in a domain of its own.
+        Assert.True(ElteNexTests.ConfiguredDomain.Run(File.ReadAllText(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile), AddressOf ListPublishedOfficeMasters))
+    End Sub
+
+    Private Shared Function ListPublishedOfficeMasters() As Boolean
         Dim client As New OfficeMastersClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
         Dim strClassification = "C-1-" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim publishedID = Guid.NewGuid(), draftID = Guid.NewGuid()
@@ -30,6 +36,7 @@ Public Class OfficeMasterCacheTests
         OfficeMasterCache.SharedManager.UpdateCache(True, True)
         Assert.Equal("Published clause", OfficeMasterCache.SharedManager.GetOMByID(publishedID).Title)
         Assert.Equal({publishedID}, OfficeMasterCache.SharedManager.GetOMByClassification(strClassification).Select(Function(o) o.OfficeMaster_ID).ToArray())
-    End Sub
+        Return True
+    End Function
 
 End Class
