@@ -18,8 +18,8 @@ Public Class OfficeMasterDialogTests
     Private ReadOnly m_objLicence As LicenceInfo = LicenceInfo.GetReadOnlyLicence()
 
     Public Sub New(objServer As StandInServer)
-        ' The service clients' completions come back through the message loop, as in the program.
-        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        ' The service calls wait on their replies on this thread: no message loop to post them to.
+        SynchronizationContext.SetSynchronizationContext(Nothing)
     End Sub
 
     Private Shared Function Client() As OfficeMastersClient
