@@ -224,6 +224,8 @@ Public Class frmSelectContract
     Public Enum SelectContractDialogType
         SectionsOnly = 0
         ContractAndSections = 1
+        ' 014's names: a contract already chosen (wizard, editor) leaves the sections to pick; an existing job picks both.
+        SelectClause = SectionsOnly : AddPreliminCacheProgress = SectionsOnly : ExistingSpecification = ContractAndSections
     End Enum
 #End Region
 

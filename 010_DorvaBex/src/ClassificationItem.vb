@@ -52,7 +52,7 @@ Partial Public Class ClassificationItem
         LinkableWS = 10 : WSLinkableWS = 11 : NonLinkableWS = 12 : ContractNotLinked = 13 : ArchitectsSpecs = 14
         ExistingProject = 15 : ClassificationItemTypeSection = 16 : Schedule = 17 : ProjectManagementScope = 18
         ClauseSubGroup = 19 : ClassificationItemGroup = 20 : Preliminaries = 21 : LeadIn = 22 : UserDefined = 23
-        SpecialItems = 24
+        SpecialItems = 24 : Clause = 25
     End Enum
 
     ''' <summary>

@@ -23,6 +23,18 @@ Partial Public MustInherit Class Entity
 
 #Region "Types Enum"
     ''' <summary>
+    ''' The bits of a classification item's ClauseTypes that the library navigator reads for its
+    ''' folder icons (1 for systems, 4 and 8 for products, as its group nodes test them).
+    ''' </summary>
+    <Flags>
+    Public Enum enumClauseTypes
+        Specwrite = &H1
+        Folder = &H2
+        Contract = &H4
+        Products = &H8
+    End Enum
+
+    ''' <summary>
     ''' The values are explicit and not contiguous (7 is unassigned), so don't treat them as a
     ''' zero-based index.
     ''' </summary>

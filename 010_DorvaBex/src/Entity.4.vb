@@ -306,4 +306,18 @@ Partial Public MustInherit Class Entity
     End Function
 
 
+    ''' <summary>The job stage the item's Status is read at (Status01 at Performance, Status02 at Full); 014 collects the items of a stage by it.</summary>
+    Public ReadOnly Property Stage As Specification.enumStages
+        Get
+            Return ParentSpec.Stage
+        End Get
+    End Property
+
+    ''' <summary>Whether the entity holds clause items (keyword links that are not excluded).</summary>
+    Public ReadOnly Property HasKeywords As Boolean
+        Get
+            Return GetKeywordLinks().Any()
+        End Get
+    End Property
+
 End Class

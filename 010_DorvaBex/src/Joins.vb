@@ -103,6 +103,7 @@ Partial Public Class Keyword
                 <id><%= Me.KeywordID %></id>
                 <quavovexKeywordID><%= Me.QUAVOVEXKeywordID %></quavovexKeywordID>
                 <sourceKeywordID><%= Me.SourceKeywordID.GetValueOrDefault() %></sourceKeywordID>
+                <isIdentifier><%= Me.IsIdentifier %></isIdentifier>
                 <constraint><%= Me.Constraint %></constraint>
                 <isEditableByDefault><%= Me.IsEditableByDefault %></isEditableByDefault>
                 <isExcluded><%= Me.IsExcluded %></isExcluded>

@@ -576,4 +576,11 @@ Partial Public Class Keyword
     End Property
 
 #End Region
+    ''' <summary>The job stage the item's status is read at (Status01 at Performance, Status02 at Full).</summary>
+    Public ReadOnly Property Stage As Specification.enumStages
+        Get
+            Return ParentSpec.Stage
+        End Get
+    End Property
+
 End Class

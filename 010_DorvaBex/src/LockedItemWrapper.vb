@@ -14,6 +14,8 @@ Public Class LockedItemWrapper
         Entity
         PrelimWorksection
         Schedule
+        ' 014's name for type 2 (frmOptions shows its notation without a clause part).
+        ClauseTextNote = Schedule
     End Enum
     Public Class ListItemTypes
         ''' <summary>

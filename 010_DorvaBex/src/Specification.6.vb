@@ -361,4 +361,12 @@ Partial Public Class Specification
         Return CacheAccessor.Read(Of ValidateGuidance)().FirstOrDefault(Function(vg) vg.SourceItemID = clauseId)?.ValidateGuidanceID
     End Function
 
+    ''' <summary>
+    ''' After an editor has reloaded a system, a refreshed copy with changes is queued for saving
+    ''' so that the next save of the job writes it too.
+    ''' </summary>
+    Public Sub UpdateDirtyCheck(objSystem As Entity)
+        If objSystem.IsDirty AndAlso Not SaveListManager.IsInSaveList(objSystem) Then objSystem.Update()
+    End Sub
+
 End Class

@@ -1,3 +1,8 @@
+''' <summary>Flag types of validate actions that no content change sets: a TOC bullet toggled in a user note (014).</summary>
+Public Enum ValidateFlagType
+    TOCBullet = 45
+End Enum
+
 Public NotInheritable Class ValidateUtil
 
     ''' <summary>
@@ -146,6 +151,7 @@ Public Class ValidateItemWrapper
         Entity = 4
         PrelimEntity = 5
         Keyword = 6
+        Written = 7
     End Enum
 
     Public Enum SourceType

@@ -104,7 +104,7 @@ Public Class OfficeValuesManager : Implements INBSUIManager, IDisposable
             Dim dicUpdatedValues As New Dictionary(Of QUAVOVEXOnlineService.clsOfficeValue, Integer)
             For Each objValue As clsValueWrapper In lstUpdatedValues
                 Select Case objValue.ValueStatus
-                    Case clsValueWrapper.Status.NewItem
+                    Case clsValueWrapper.Status.Added
                         With objValue.ValueObject
                             ._AddedBy = strEmailAddress
                             ._AddedByDID = strDID
@@ -121,7 +121,7 @@ Public Class OfficeValuesManager : Implements INBSUIManager, IDisposable
 
                     ' Only the update fields are changed. The fields set when the value was added
                     ' stay as loaded.
-                    Case clsValueWrapper.Status.UpdatedItem
+                    Case clsValueWrapper.Status.Edited
                         With objValue.ValueObject
                             ._DateUpdated = dtmNow
                             ._UpdatedBy = strEmailAddress
@@ -129,11 +129,11 @@ Public Class OfficeValuesManager : Implements INBSUIManager, IDisposable
                         End With
                         dicUpdatedValues.Add(objValue.ValueObject, 2)
 
-                    Case clsValueWrapper.Status.MarkedForDelete
+                    Case clsValueWrapper.Status.Deleted
                         dicUpdatedValues.Add(objValue.ValueObject, 3)
 
                     ' Unchanged values are still sent, with code 0.
-                    Case clsValueWrapper.Status.LoadedItem
+                    Case clsValueWrapper.Status.Unchanged
                         dicUpdatedValues.Add(objValue.ValueObject, 0)
                 End Select
             Next

@@ -1192,6 +1192,7 @@ Partial Class frmMain
         Me.cmbStyle.Name = "cmbStyle"
         Me.cmbStyle.Dock = System.Windows.Forms.DockStyle.Top
         Me.cmbStyle.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbStyle.Items.AddRange(New Object() {"Extra large icons", "Large icons", "Medium icons", "Small icons", "List", "Details", "Tiles", "Content"})
         Me.lstQUAVOVEXPlus.Name = "lstQUAVOVEXPlus"
         Me.lstQUAVOVEXPlus.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Panel1.Name = "Panel1"

@@ -281,5 +281,7 @@ Public Class frmCantEnableEdit
     Public Enum CantEnableEditTypes
         ExistingDrafts = 0
         RefreshRequired = 1
+        ' 014's names: drafts block editing; published changes must be downloaded first.
+        Draft = ExistingDrafts : PublishedChangesAvailable = RefreshRequired
     End Enum
 End Class

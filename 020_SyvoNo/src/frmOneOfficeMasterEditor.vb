@@ -3,7 +3,8 @@ Public Class frmOneOfficeMasterEditor
     Public Enum MessageType
         Add = 0
         Open
-
+        ' 014's names: a new office master is added, an existing one opened.
+        AddedSourceOfficeMaster = Add : ExistingOfficeMaster = Open
     End Enum
 
     Private m_messageType As MessageType

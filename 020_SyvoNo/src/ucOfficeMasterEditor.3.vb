@@ -17,7 +17,7 @@ Partial Public Class ucOfficeMasterEditor
     Implements ElteNex.UI.IEditorToolbar
 
 #Region " Events "
-    Public Event ShowQUAVOVEXPlus(ByVal ntsFilePath As String)
+    Public Event ShowQUAVOVEXPlus(ByVal strEntityID As String, ByVal strGuidanceID As String, ByVal strManufacturerName As String, ByVal strProductName As String, ByVal enmSelectedEntityType As DorvaBex.Entity.enumEntityType, ByVal boolHasManufacturerClauseItem As Boolean, ByVal boolForceTab As Boolean)
     Public Event ShowQUAVOVEXPlusManufacturerPage(ByVal DefaultManufacturerID As String) 'Ticket #26702  - check for default manufacturer
     Public Event RefreshSystemEditor(ByVal objSystem As DorvaBex.SystemEntity)
     Public Event RefreshClauseEditor(ByVal objClause As DorvaBex.Entity)

@@ -502,7 +502,7 @@ Partial Public Class ucOfficeMasterEditor
 
 
     Private Sub m_objSuperPanelManager_ShowQUAVOVEXPlusManufacturer(sender As QuataLix.QUAVOVEXSuperPanelManager, strUid As String) Handles m_objSuperPanelManager.ShowQUAVOVEXPlusManufacturer
-
+        RaiseEvent ShowQUAVOVEXPlusManufacturerPage(strUid)
     End Sub
 
 #End Region

@@ -147,6 +147,7 @@ Partial Public Class ucOfficeMasterEditor
 
     Private Sub m_objSuperPanelManager_ShowQUAVOVEXPlusProduct(sender As QuataLix.QUAVOVEXSuperPanelManager, strUid As String) Handles m_objSuperPanelManager.ShowQUAVOVEXPlusProduct
         Dim strSplit() As String = strUid.Split("|"c)
+        RaiseEvent ShowQUAVOVEXPlus(strUid, String.Empty, strSplit(0), strSplit(2), DorvaBex.Entity.enumEntityType.Product, True, True)
     End Sub
 #End Region
 

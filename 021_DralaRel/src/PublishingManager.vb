@@ -1676,7 +1676,7 @@ Public Class PublishingManager
                 lstSchedules.Add(objSchedule)
             Next
 
-            Dim sSuggFile As String = result.SelectedPath & "\" & objExporter.FileNameSuggest
+            Dim sSuggFile As String = IO.Path.Combine(result.SelectedPath, objExporter.FileNameSuggest)
 
             For Each objSchedCsv As clsPrintSchedule In lstSchedules  ' export all schedules associated with project
                 ' File name is the chosen folder, the suggested base name and the title with

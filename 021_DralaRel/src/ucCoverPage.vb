@@ -734,8 +734,8 @@ Public Class ucCoverPage
 
     Private Sub SetDocumentCaret()
         ' VisibleChanged also fires while the control is being torn down, so a disposed browser is
-        ' skipped.
-        If Not wbCanvas.IsDisposed AndAlso Not wbCanvas.Disposing Then
+        ' skipped, and so is a browser with no page yet (Mono raises VisibleChanged while the form is built).
+        If Not wbCanvas.IsDisposed AndAlso Not wbCanvas.Disposing AndAlso wbCanvas.Document IsNot Nothing Then
             wbCanvas.Document.Focus()
             wbCanvas.Document.InvokeScript("SetCaret")
         End If

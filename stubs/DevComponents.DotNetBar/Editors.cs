@@ -29,8 +29,13 @@ namespace DevComponents.Editors
     }
 
     /// <summary>A number box with up/down buttons.</summary>
-    public class DoubleInput : NumericUpDown
+    public class DoubleInput : NumericUpDown, System.ComponentModel.ISupportInitialize
     {
+        // While the designer sets it up (BeginInit to EndInit) a change of range raises no ValueChanged.
+        private bool m_initializing;
+        void System.ComponentModel.ISupportInitialize.BeginInit() { m_initializing = true; BeginInit(); }
+        void System.ComponentModel.ISupportInitialize.EndInit() { EndInit(); m_initializing = false; }
+        protected override void OnValueChanged(EventArgs e) { if (!m_initializing) base.OnValueChanged(e); }
         public DoubleInput() { DecimalPlaces = 2; Minimum = decimal.MinValue; Maximum = decimal.MaxValue; }
         public ElementStyle BackgroundStyle { get; } = new ElementStyle();
         public InputButtonSettings ButtonFreeText { get; } = new InputButtonSettings();

@@ -289,6 +289,9 @@ Namespace QUAVOVEXOnlineService
             
             <System.Runtime.Serialization.EnumMemberAttribute()>  _
             Keyword = 6
+            
+            <System.Runtime.Serialization.EnumMemberAttribute()>  _
+            ExplicitSource = 7
         End Enum
     End Class
     

@@ -170,6 +170,13 @@ Namespace QUAVOVEXOnlineService
                 End If
             End Set
         End Property
+
+        ''' <summary>The clause type the navigator filters on: _Entity_Type under the name its callers use (issue 12).</summary>
+        Public ReadOnly Property Type() As System.Nullable(Of Integer)
+            Get
+                Return Me._Entity_TypeField
+            End Get
+        End Property
         
         <System.Runtime.Serialization.DataMemberAttribute(IsRequired:=true)>  _
         Public Property _HasChildren() As Integer

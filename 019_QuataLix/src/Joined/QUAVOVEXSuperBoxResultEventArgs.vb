@@ -59,6 +59,8 @@ Namespace Global.ElteNex
         Public Property IsFromSuperboxDropdown As Boolean
         Public Property ForOfficeMasterEditor As Boolean
         Public Property AddingClauseToSchedule As Boolean
+        ''' <summary>The page XML's single child is added under the keyword's value instead of replacing it.</summary>
+        Public Property AppendToKeywordValue As Boolean
         ''' <summary>The progress dialog the host shows while it carries the result out.</summary>
         Public Property ProgressBarType As CacheProgressDialogType.Type
 

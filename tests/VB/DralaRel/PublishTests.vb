@@ -1,110 +1,310 @@
 Imports System.ComponentModel
+Imports System.Reflection
+Imports System.Text
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports DorvaBex
 Imports DralaRel
 Imports OfficeOpenXml
 
-''' <summary>Publishing and exporting a job through the part's own exporters.</summary>
-<Collection("DorvaBex job files")>
-Public Class PublishTests
-    Inherits JobTestBase
-    Implements IClassFixture(Of StandInServer)
+Namespace DralaRelTests
 
-    ''' <summary>
-    ''' COBie: the clauses become rows of the template that the server hands out, their codes are
-    ''' mapped to Uniclass through the mapping service, and the HTML report lands beside the workbook.
-    ''' </summary>
-    <Fact>
-    Public Sub CobieExportWritesTheWorkbookAndItsReport()
-        Dim spec = NewJob()
-        Dim clause = AddSystemWithClause(spec)
-        spec.SaveListManager.SaveAll(Nothing)
-        Dim target As String = Path.Combine(_folder, "cobie.xlsx")
+    ''' <summary>Publishing and exporting a job through the part's own exporters.</summary>
+    <Collection("DorvaBex job files")>
+    Public Class PublishTests
+        Inherits JobTestBase
+        Implements IClassFixture(Of StandInServer)
 
-        Dim exporter As New ExportToCobie(spec, spec.URL, New ContentManager(), New TestListener(target),
-                                          spec.GetClauseNotationsForCobieExport(), "token", spec.GetUserCreatedClauses().ToList())
-        Dim serverError As String = Nothing
-        Dim failure As Exception
-        Using answers As New FormAnswers()
-            answers.Answer(Of ExportToCobieForm)(Sub(form)
-                                                     form.CreatedByTxt.Text = "Tester"
-                                                     form.OkBtn.PerformClick()
-                                                 End Sub)
-            ' A failed mapping call shows the server error box: close it, so the test fails instead of waiting on it.
-            answers.Answer(Of ElteNex.QUAVOVEXGenericMessageBox)(Sub(box)
-                                                                   serverError = box.Title
-                                                                   box.Close()
-                                                               End Sub)
-            failure = Record.Exception(Sub() RunExport(AddressOf exporter.Export))
-        End Using
-        Assert.True(serverError Is Nothing, serverError)
-        Assert.Null(failure)
+        ''' <summary>
+        ''' COBie: the clauses become rows of the template that the server hands out, their codes are
+        ''' mapped to Uniclass through the mapping service, and the HTML report lands beside the workbook.
+        ''' </summary>
+        <Fact>
+        Public Sub CobieExportWritesTheWorkbookAndItsReport()
+            Dim spec = NewJob()
+            Dim clause = AddSystemWithClause(spec)
+            spec.SaveListManager.SaveAll(Nothing)
+            Dim target As String = Path.Combine(_folder, "cobie.xlsx")
 
-        Using package As New ExcelPackage(New FileInfo(target))
-            Dim typeSheet = package.Workbook.Worksheets("Type")
-            Dim cells = typeSheet.Cells(typeSheet.Dimension.Address).Select(Function(c) CStr(c.Value)).ToList()
-            Assert.Contains(cells, Function(v) v IsNot Nothing AndAlso v.Contains(clause.Title))
-        End Using
-        Dim report = File.ReadAllText(Path.Combine(_folder, "cobie_Report.html"))
-        Assert.Contains("Tester", report)
-        spec.Close()
-    End Sub
+            Dim exporter As New ExportToCobie(spec, spec.URL, New ContentManager(), New TestListener(target),
+                                              spec.GetClauseNotationsForCobieExport(), "token", spec.GetUserCreatedClauses().ToList())
+            Dim serverError As String = Nothing
+            Dim failure As Exception
+            Using answers As New FormAnswers()
+                answers.Answer(Of ExportToCobieForm)(Sub(form)
+                                                         form.CreatedByTxt.Text = "Tester"
+                                                         form.OkBtn.PerformClick()
+                                                     End Sub)
+                ' A failed mapping call shows the server error box: close it, so the test fails instead of waiting on it.
+                answers.Answer(Of ElteNex.QUAVOVEXGenericMessageBox)(Sub(box)
+                                                                       serverError = box.Title
+                                                                       box.Close()
+                                                                   End Sub)
+                failure = Record.Exception(Sub() RunExport(AddressOf exporter.Export))
+            End Using
+            Assert.True(serverError Is Nothing, serverError)
+            Assert.Null(failure)
 
-    ''' <summary>
-    ''' Runs an export as the progress dialog's worker thread does, with no synchronization context
-    ''' for the services' replies to wait on. Opening the written files in the desktop's programs
-    ''' (the last step) finds no such program here.
-    ''' </summary>
-    Private Shared Sub RunExport(work As Action)
-        Dim context = Threading.SynchronizationContext.Current
-        Dim autoInstall = WindowsFormsSynchronizationContext.AutoInstall
-        WindowsFormsSynchronizationContext.AutoInstall = False
-        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
-        Try
-            work()
-        Catch ex As Win32Exception
-        Finally
-            WindowsFormsSynchronizationContext.AutoInstall = autoInstall
-            Threading.SynchronizationContext.SetSynchronizationContext(context)
-        End Try
-    End Sub
-
-    ''' <summary>The progress dialog's part: picks the given file and counts the progress reports.</summary>
-    Private NotInheritable Class TestListener
-        Implements ICacheProgress
-
-        Private ReadOnly _fileName As String
-        Private ReadOnly _worker As New BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
-
-        Public Sub New(fileName As String)
-            _fileName = fileName
+            Using package As New ExcelPackage(New FileInfo(target))
+                Dim typeSheet = package.Workbook.Worksheets("Type")
+                Dim cells = typeSheet.Cells(typeSheet.Dimension.Address).Select(Function(c) CStr(c.Value)).ToList()
+                Assert.Contains(cells, Function(v) v IsNot Nothing AndAlso v.Contains(clause.Title))
+            End Using
+            Dim report = File.ReadAllText(Path.Combine(_folder, "cobie_Report.html"))
+            Assert.Contains("Tester", report)
+            spec.Close()
         End Sub
 
-        Public ReadOnly Property Worker As BackgroundWorker Implements ICacheProgress.Worker
-            Get
-                Return _worker
-            End Get
-        End Property
-        Public Property Cancel As Boolean Implements ICacheProgress.Cancel
-        Public ReadOnly Property IsMarquee As Boolean Implements ICacheProgress.IsMarquee
-        Public Sub ReportProgress(percentProgress As Integer, userState As Object) Implements ICacheProgress.ReportProgress
+        ''' <summary>PDF: the worker of "Create PDF" writes a PDF whose text holds the job's clauses.</summary>
+        <Fact>
+        Public Sub PdfHoldsTheJobsClauses()
+            ' The PDF route reports to the telemetry, which takes its key from the program's configuration.
+            Dim config = XDocument.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
+            config.Root.Element("appSettings").Add(<add key="InstrumentationKey" value=<%= ElteNexTests.ConfiguredDomain.TELEMETRY_KEY %>/>)
+            ' The search index's library starts in this domain first (see ClauseImportTests), indexing content.
+            Dim first = NewJob("first.spex")
+            AddSectionWithClause(first)
+            first.Close()
+            Dim text = ElteNexTests.ConfiguredDomain.Run(Of String)(config.ToString(), AddressOf PublishPdf)
+            Assert.Contains("Roof performance", text)
+            Assert.Contains("Item 2 : Value 2", text)
         End Sub
-        Public Sub SetCancelEnabled(enabled As Boolean) Implements ICacheProgress.SetCancelEnabled
-        End Sub
-        Public Sub SetMarquee() Implements ICacheProgress.SetMarquee
-        End Sub
-        Public Sub SetBlock() Implements ICacheProgress.SetBlock
-        End Sub
-        Public Sub MakeHidden() Implements ICacheProgress.MakeHidden
-        End Sub
-        Public Sub ErrorHandler(ex As Exception) Implements ICacheProgress.ErrorHandler
-            Throw ex
-        End Sub
-        Public Function FilePicker(defaultDirectory As String, defaultFileName As String, extension As String, filter As String) As FilePickerResult Implements ICacheProgress.FilePicker
-            Return New FilePickerResult With {.FileName = _fileName, .Result = DialogResult.OK}
+
+        Private Shared Function PublishPdf() As String
+            Using test As New PublishTests()
+                Dim spec = test.NewJob()
+                AddSectionWithClause(spec)
+                Dim target As String = Path.Combine(test._folder, "job.pdf")
+                Dim boxes = test.Publish(spec, Sub(m, l) m.CreatePDF(l.Worker, New DoWorkEventArgs(New Object() {l, target})), target)
+                spec.Close()
+                Return String.Join(vbLf, boxes) & PdfText(target)
+            End Using
         End Function
-        Public Function FolderPicker(defaultDirectory As String) As FolderPickerResult Implements ICacheProgress.FolderPicker
-            Return New FolderPickerResult With {.ShowDialog = DialogResult.OK, .SelectedPath = Path.GetDirectoryName(_fileName)}
+
+        ''' <summary>The words the PDF's pages show, read through each font's map from glyphs to characters.</summary>
+        Private Shared Function PdfText(file As String) As String
+            Dim text As New Text.StringBuilder
+            Using pdf = PdfSharpCore.Pdf.IO.PdfReader.Open(file, PdfSharpCore.Pdf.IO.PdfDocumentOpenMode.ReadOnly)
+                For Each page In pdf.Pages
+                    Dim fonts = page.Resources.Elements.GetDictionary("/Font")
+                    Dim glyphs As Dictionary(Of String, Char) = Nothing
+                    Dim content = Encoding.ASCII.GetString(page.Contents.CreateSingleContent().Stream.UnfilteredValue)
+                    For Each op As Match In Regex.Matches(content, "(/\w+) [\d.]+ Tf|<(\w+)> Tj")
+                        If op.Groups(1).Success Then
+                            Dim cmap = Encoding.ASCII.GetString(fonts.Elements.GetDictionary(op.Groups(1).Value).Elements.GetDictionary("/ToUnicode").Stream.UnfilteredValue)
+                            glyphs = Regex.Matches(cmap, "<(\w{4})><\w{4}><(\w{4})>").Cast(Of Match).ToDictionary(Function(m) m.Groups(1).Value, Function(m) ChrW(Convert.ToInt32(m.Groups(2).Value, 16)))
+                        Else
+                            For i = 0 To op.Groups(2).Length - 4 Step 4
+                                text.Append(glyphs(op.Groups(2).Value.Substring(i, 4)))
+                            Next
+                            text.Append(" "c)
+                        End If
+                    Next
+                Next
+            End Using
+            Return text.ToString()
         End Function
+
+        ''' <summary>RTF and the text formats: each writes the job's sections and clauses in its own layout.</summary>
+        <Theory>
+        <InlineData(modCommon.ExportType.RTF, "job.rtf", "{ 310 } { Roof performance }")>
+        <InlineData(modCommon.ExportType.CSV, "job.csv", """A-B-C/310/"",""A-B-C/310"","""",""Item 2"",""Value 2""")>
+        <InlineData(modCommon.ExportType.AutoDeskRevit, "job.txt", "A-B-C/310" & vbTab & "Roof performance" & vbTab & "A-B-C")>
+        <InlineData(modCommon.ExportType.Bentley, "job.spc", "A-B-C/310*Roof performance")>
+        <InlineData(modCommon.ExportType.Nemetschek, "job.txt", vbTab & "A-B-C Roofs" & vbTab & "A-B-C/310 Roof performance")>
+        <InlineData(modCommon.ExportType.CostTracking, "job.sdlx", "visKey=""A-B-C"" title=""310 Roof performance""")>
+        Public Sub ExportWritesTheJobInItsFormat(type As modCommon.ExportType, name As String, expected As String)
+            Dim spec = NewJob()
+            AddSectionWithClause(spec)
+            Dim target As String = Path.Combine(_folder, name)
+            Dim boxes = Export(spec, type, target)
+            Assert.All(boxes, Sub(b) Assert.StartsWith("Specification succesfully exported", b))
+            Assert.Contains(expected, File.ReadAllText(target))
+        End Sub
+
+        ''' <summary>Schedules: each of the job's schedules becomes a CSV file in the chosen folder.</summary>
+        <Fact>
+        Public Sub ScheduleExportWritesEachScheduleAsCsv()
+            Dim spec = NewJob()
+            Dim clause = AddSystemWithClause(spec)
+            ' A schedule's columns are its clauses' items by their content ids.
+            For Each kw In clause.GetKeywords().Where(Function(k) k.QUAVOVEXKeywordID Is Nothing) : kw.QUAVOVEXKeywordID = "KW_" & kw.KeywordName : Next
+            Dim schedule = DorvaBex.Schedule.CreateSchedule(spec, DorvaBex.Schedule.ScheduleTypes.Product)
+            schedule.Title = "Roof schedule"
+            schedule.Add(False, Nothing, SaveListItemType.Structural)
+            ScheduleLinkInfo.CreateScheduleLinkInfo(clause, schedule).Add(False, Nothing, SaveListItemType.Structural)
+            spec.SaveListManager.SaveAll(Nothing)
+            ' The folder is then opened in the desktop's file manager, which is not found here (a box says so).
+            Export(spec, modCommon.ExportType.ScheduleCSV, Path.Combine(_folder, "x"))
+            Assert.Contains("Item 2,Value 2", File.ReadAllText(Path.Combine(_folder, "jobRoof_schedule.csv")))
+        End Sub
+
+        ''' <summary>Word: the export writes a .docx that Open XML reads back, holding the job's clauses.</summary>
+        <Fact>
+        Public Sub WordExportWritesADocumentOpenXmlReadsBack()
+            Dim spec = NewJob()
+            AddSectionWithClause(spec)
+            Dim target As String = Path.Combine(_folder, "job.docx")
+            Assert.Empty(Export(spec, modCommon.ExportType.Docx, target))
+            Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(target, False)
+                Dim text = doc.MainDocumentPart.Document.InnerText
+                Assert.Contains("310 Roof performance", text)
+                Assert.Contains("Item 2: Value 2", text)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Print: the worker lays the job's pages out in the hidden preview and hands its renderer to
+        ''' the printer. No printer is installed here, so the print system refuses, as the box says;
+        ''' where one is, the pages go to the file.
+        ''' </summary>
+        <Fact>
+        Public Sub PrintLaysOutTheJobsPagesAndSendsThemToThePrinter()
+            Dim spec = NewJob()
+            AddSectionWithClause(spec)
+            Dim target As String = Path.Combine(_folder, "job.prn")
+            Dim settings As New System.Drawing.Printing.PrinterSettings With {.PrintToFile = True, .PrintFileName = target}
+            Dim boxes = Publish(spec, Sub(m, l) m.CreatePrintedVersion(l.Worker, New DoWorkEventArgs(New Object() {l, settings})))
+            spec.Close()
+            Dim preview = Application.OpenForms.OfType(Of frmPreview).Single()
+            preview.Close()
+            Assert.Equal(2, preview.docPreview.PageCount)
+            Assert.True(File.Exists(target) OrElse boxes.Single().Contains("No printers are installed"), String.Join(vbLf, boxes))
+        End Sub
+
+        ''' <summary>
+        ''' The publish settings: the backstage puts them in the job as it opens or closes, the job's save
+        ''' writes them, and they are read back when the job opens again.
+        ''' </summary>
+        <Fact>
+        Public Sub PublishSettingsAreSavedWithTheJobAndReadBack()
+            Dim spec = NewJob()
+            Dim manager As New PublishingManager()
+            manager.InitialiseWithSpec(spec)
+            PageManager.SharedManager.MarginInCM_Left = 3.5
+            ContentManager.SharedManager.BlankInsertsDisplayText = "[to be confirmed]"
+            ContentManager.SharedManager.SpecificationOrderedBySystem = False
+            PublishingManager.PersistPrintSettings()
+            spec.SaveListManager.SaveAll(Nothing)
+            manager.SpecFileClosing(True)
+            spec = Reopen(spec)
+            manager.InitialiseWithSpec(spec)
+            Assert.Equal(3.5, PageManager.SharedManager.MarginInCM_Left)
+            Assert.Equal("[to be confirmed]", ContentManager.SharedManager.BlankInsertsDisplayText)
+            Assert.False(ContentManager.SharedManager.SpecificationOrderedBySystem)
+            manager.SpecFileClosing(True)
+            spec.Close()
+        End Sub
+
+        ''' <summary>The export menu's route: the worker of "Export" with the export's model and type.</summary>
+        Private Function Export(spec As DorvaBex.Specification, type As modCommon.ExportType, target As String) As List(Of String)
+            Dim model As New clsExportObject With {.FilePathSuggest = _folder, .FileNameSuggest = "job", .Specification = spec}
+            Dim boxes = Publish(spec, Sub(m, l) m.DoExport(l.Worker, New DoWorkEventArgs(New Object() {l, model, type})), target)
+            spec.Close()
+            Return boxes
+        End Function
+
+        ''' <summary>
+        ''' A job whose work section stands under its group and subgroup in the job's CAWS
+        ''' classification, as the clause importer puts it, with the system and clause in it; saved.
+        ''' </summary>
+        Private Shared Sub AddSectionWithClause(spec As DorvaBex.Specification)
+            AddSystemWithClause(spec)
+            Dim group = ClassificationItem.CreateCAWSGroup(spec, "A", "Walls")
+            Dim subGroup = ClassificationItem.CreateCAWSSubGroup(spec, "A", "B", "External walls")
+            subGroup.ParentClassificationItemID = group.ClassificationItemID
+            spec.GetClassificationItemByNotation("A_B_C").ParentClassificationItemID = subGroup.ClassificationItemID
+            spec.GetClassificationItemByNotation("A_B_C_10").Notation = "A_B_C_310" ' a product clause, which the keynote formats list
+            group.Add(False, Nothing, SaveListItemType.Structural)
+            subGroup.Add(False, Nothing, SaveListItemType.Structural)
+            Dim caws = Classification.GetCAWSClassification(spec)
+            For Each ci In spec.CacheAccessor.Read(Of ClassificationItem)() : ci.ClassificationID = caws.ClassificationID : Next
+            spec.SaveListManager.SaveAll(Nothing)
+        End Sub
+
+        ''' <summary>
+        ''' Opens the publishing manager on the job as the program does when the job opens, takes the
+        ''' publish's copy of the job (the job itself, as it is not shared), structures the
+        ''' specification by section, and runs one worker step of a publish on this thread. The message
+        ''' boxes it shows are closed and their texts returned.
+        ''' </summary>
+        Private Function Publish(spec As DorvaBex.Specification, work As Action(Of PublishingManager, TestListener), Optional target As String = Nothing) As List(Of String)
+            Dim manager As New PublishingManager()
+            manager.InitialiseWithSpec(spec)
+            GetType(PublishingManager).GetMethod("InitialiseLocalSpec", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(manager, Nothing)
+            ContentManager.SharedManager.SpecificationOrderedBySystem = False
+            Dim texts As New List(Of String)
+            Using timer As New Timer With {.Interval = 100}
+                AddHandler timer.Tick, Sub()
+                                           For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToArray()
+                                               texts.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
+                                               box.Close()
+                                           Next
+                                       End Sub
+                timer.Start()
+                RunExport(Sub() work(manager, New TestListener(If(target, Path.Combine(_folder, "out")))))
+            End Using
+            manager.SpecFileClosing(True)
+            Return texts
+        End Function
+
+        ''' <summary>
+        ''' Runs an export as the progress dialog's worker thread does, with no synchronization context
+        ''' for the services' replies to wait on. Opening the written files in the desktop's programs
+        ''' (the last step) finds no such program here.
+        ''' </summary>
+        Private Shared Sub RunExport(work As Action)
+            Dim context = Threading.SynchronizationContext.Current
+            Dim autoInstall = WindowsFormsSynchronizationContext.AutoInstall
+            WindowsFormsSynchronizationContext.AutoInstall = False
+            Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+            Try
+                work()
+            Catch ex As Win32Exception
+            Finally
+                WindowsFormsSynchronizationContext.AutoInstall = autoInstall
+                Threading.SynchronizationContext.SetSynchronizationContext(context)
+            End Try
+        End Sub
+
+        ''' <summary>The progress dialog's part: picks the given file and counts the progress reports.</summary>
+        Private NotInheritable Class TestListener
+            Implements ICacheProgress
+
+            Private ReadOnly _fileName As String
+            Private ReadOnly _worker As New BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
+
+            Public Sub New(fileName As String)
+                _fileName = fileName
+            End Sub
+
+            Public ReadOnly Property Worker As BackgroundWorker Implements ICacheProgress.Worker
+                Get
+                    Return _worker
+                End Get
+            End Property
+            Public Property Cancel As Boolean Implements ICacheProgress.Cancel
+            Public ReadOnly Property IsMarquee As Boolean Implements ICacheProgress.IsMarquee
+            Public Sub ReportProgress(percentProgress As Integer, userState As Object) Implements ICacheProgress.ReportProgress
+            End Sub
+            Public Sub SetCancelEnabled(enabled As Boolean) Implements ICacheProgress.SetCancelEnabled
+            End Sub
+            Public Sub SetMarquee() Implements ICacheProgress.SetMarquee
+            End Sub
+            Public Sub SetBlock() Implements ICacheProgress.SetBlock
+            End Sub
+            Public Sub MakeHidden() Implements ICacheProgress.MakeHidden
+            End Sub
+            Public Sub ErrorHandler(ex As Exception) Implements ICacheProgress.ErrorHandler
+                Throw ex
+            End Sub
+            Public Function FilePicker(defaultDirectory As String, defaultFileName As String, extension As String, filter As String) As FilePickerResult Implements ICacheProgress.FilePicker
+                Return New FilePickerResult With {.FileName = _fileName, .Result = DialogResult.OK}
+            End Function
+            Public Function FolderPicker(defaultDirectory As String) As FolderPickerResult Implements ICacheProgress.FolderPicker
+                Return New FolderPickerResult With {.ShowDialog = DialogResult.OK, .SelectedPath = Path.GetDirectoryName(_fileName)}
+            End Function
+        End Class
     End Class
-End Class
+
+End Namespace
