@@ -110,9 +110,9 @@ Partial Public Class CacheAccessor
         Dim objType As Type = GetType(T)
         If _objCache.ContainsKey(objType) Then
             ' When the save list holds items of this type, only the items matching the predicate
-            ' are removed; otherwise the whole type table is dropped and the predicate is ignored.
+            ' (with none, those not waiting to be saved) are removed; otherwise the whole type table is dropped and the predicate is ignored.
             If _objSpec.SaveListManager.HasSaveItemsOfType(objType) Then
-                Clear(predicate)
+                Clear(If(predicate, Function(x As T) Not x.IsInSaveQueue))
             Else
                 _objCache.Remove(objType)
             End If

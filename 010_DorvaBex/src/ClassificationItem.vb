@@ -48,8 +48,10 @@ Partial Public Class ClassificationItem
         ContractSpecific = PrelimContractSpecific : ChangeSummary = PrelimContractSpecific
         CLAUSE_SECTION = PrelimContractSpecific : PRELIM_SECTION = PrelimContractSpecific
         ContractCommon = PrelimContractCommon : Standard = PrelimContractCommon : CLAUSE_CLASSIFICATION = PrelimContractCommon
-        ' Kinds the callers test for that no stored type names; numbered on from 10.
-        LinkableWS = 10 : WSLinkableWS = 11 : NonLinkableWS = 12 : ContractNotLinked = 13 : ArchitectsSpecs = 14
+        ' The library's work section kinds (008 maps ContractPT to LinkableWS, WorksectionWSPT to WSLinkableWS).
+        LinkableWS = PrelimContractSpecific : NonLinkableWS = PrelimContractCommon : WSLinkableWS = WorkSection
+        ' Kinds the callers test for that no stored type names; numbered on from 13.
+        ContractNotLinked = 13 : ArchitectsSpecs = 14
         ExistingProject = 15 : ClassificationItemTypeSection = 16 : Schedule = 17 : ProjectManagementScope = 18
         ClauseSubGroup = 19 : ClassificationItemGroup = 20 : Preliminaries = 21 : LeadIn = 22 : UserDefined = 23
         SpecialItems = 24 : Clause = 25

@@ -341,7 +341,7 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
     End Sub
 
     Public Sub DisableQUAVOVEXPlusAddButton()
-        If m_objWebBrowser.Url.ToString.Contains("QUAVOVEXPlusProduct") Then
+        If m_objWebBrowser.Url IsNot Nothing AndAlso m_objWebBrowser.Url.ToString.Contains("QUAVOVEXPlusProduct") Then
             m_objWebBrowser.Document.InvokeScript("disableAddButton")
         End If
         m_objOwningForm.biQUAVOVEXPlusSync.Enabled = False
@@ -1351,7 +1351,7 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
     End Sub
 
     Public Sub CloseSpecification(ByRef bCancel As Boolean, Optional ByVal isErrorState As Boolean = False) Implements INBSUIManager.CloseSpecification
-        m_objWebBrowser.Document.InvokeScript("disableAddToJobButton")
+        If m_objWebBrowser.Document IsNot Nothing Then m_objWebBrowser.Document.InvokeScript("disableAddToJobButton")
         isSpecOpen = False
     End Sub
 

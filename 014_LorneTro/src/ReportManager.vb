@@ -679,8 +679,13 @@ Partial Public Class ReportManager
         Me.EmptyValuesReportCommand.Enabled = False
         Me.BrokenLinksReportCommand.Enabled = False
 
-        ' Close all reports down
-        CloseAllReports()
+        ' Close all reports down. The reports are WPF in WindowsFormsIntegration hosts; where that
+        ' assembly is missing (Mono) no report can have opened, so there is none to close.
+        Try
+            CloseAllReports()
+        Catch ex As IO.FileNotFoundException
+            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Warning, ex.Message)
+        End Try
 
     End Sub
 

@@ -182,7 +182,8 @@ Namespace Global.QUAVOVEXServices
         Public Function ToContract(k As XElement) As SuggestedContract
             Dim c As New SuggestedContract With {.Code = Attr(k, "Code"), .ContractName = Attr(k, "ContractName"), .Publisher = Attr(k, "Publisher"),
                 .PublisherFullName = Attr(k, "PublisherFullName"), .Role = Attr(k, "Role"), .ContractType = Attr(k, "ContractType"),
-                .WorkType = Attr(k, "WorkType"), .Country = Attr(k, "Country"), .Client = Attr(k, "Client"), .SourceDocuments = {}}
+                .WorkType = Attr(k, "WorkType"), .Country = Attr(k, "Country"), .Client = Attr(k, "Client"),
+                .SourceDocuments = {New SourceDocumentInfo With {.SourceID = IdOf("source"), .Title = Attr(Caws, "Source"), .ServiceLevel = ServiceLevelsOf(k)}}}
             For Each flag In {"BillOfQuantities", "Building", "ContractorDesignPortion", "Engineering", "Landscape", "NominatedSubContracts", "Scheduer", "Sections"}
                 GetType(SuggestedContract).GetProperty(flag).SetValue(c, CType(Attr(k, flag, "false") = "true", Boolean?))
             Next

@@ -15,7 +15,7 @@ Namespace ControlForms
     ''' </summary>
     Public Class frmCacheProgress
         Inherits Form
-        Implements ICacheProgress
+        Implements ICacheProgress, FenviTo.IMilestoneCacheProgress
 
         Private ReadOnly m_objOwner As IWin32Window
         Private ReadOnly m_objDialogType As CacheProgressDialogType
@@ -178,6 +178,20 @@ Namespace ControlForms
         ''' <summary>Adds a downloaded clause under a clause item, by the caller's work.</summary>
         Public Sub AddChildClauseToKeywordInSpec(objClassificationItem As Object, objRelatedEntityID As Guid, strKeywordID As String, objWork As DoWorkEventHandler)
             RunWork(objWork, {Me, objClassificationItem, objRelatedEntityID, strKeywordID})
+        End Sub
+
+#End Region
+
+#Region "Milestones (022)"
+
+        ''' <summary>Creates a milestone of the job; the worker's result is the CreateNewMilestoneResult.</summary>
+        Public Sub CreateMilestone(viewModel As FenviTo.CreateNewMilestoneViewModel, performCreate As FenviTo.IPerformCreateMilestone) Implements FenviTo.IMilestoneCacheProgress.CreateMilestone
+            RunWork(Sub(sender, e) e.Result = performCreate.Create(viewModel, New FenviTo.CreateMilestoneProgress(Me)), Nothing)
+        End Sub
+
+        ''' <summary>Compares milestones (or one with today); the worker's result is the ComparisonResult.</summary>
+        Public Sub CompareMilestones(request As FenviTo.PerformMilestoneComparisonRequest, performComparison As FenviTo.IPerformMilestoneComparison) Implements FenviTo.IMilestoneCacheProgress.CompareMilestones
+            RunWork(Sub(sender, e) e.Result = performComparison.Compare(request, New FenviTo.CompareMilestoneProgress(Me)), Nothing)
         End Sub
 
 #End Region

@@ -10,12 +10,26 @@ Namespace My
         ''' splash screen.
         ''' </summary>
         Private Sub MyApplication_Startup(sender As Object, e As StartupEventArgs) Handles Me.Startup
+            PrepareServiceClients()
             QUAVOVEXFatController.ParseCommandLineArgumentsOnStartup()
             If IsWpfAvailable() Then
                 SplashScreenManager.DisplaySplashScreen()
             Else
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, "WPF is not available: starting without the splash screen.")
             End If
+        End Sub
+
+        ''' <summary>
+        ''' Mono finds a service endpoint's contract by reading the types of every loaded assembly, and
+        ''' the first client made after an assembly that uses WPF (003) has loaded fails once: it is
+        ''' loaded and one client made here, so that the program's own clients find their contracts.
+        ''' </summary>
+        Private Shared Sub PrepareServiceClients()
+            Reflection.Assembly.Load("SollaZa")
+            Try
+                Dim objClient As New ElteNex.QUAVOVEXOnlineService.CAWSServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
+            Catch ex As Reflection.ReflectionTypeLoadException
+            End Try
         End Sub
 
         ''' <summary>

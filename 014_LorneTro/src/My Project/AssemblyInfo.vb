@@ -3,3 +3,4 @@
 <Assembly: System.Reflection.AssemblyProduct("QUAVOVEX Create")>
 <Assembly: System.Reflection.AssemblyTitle("QUAVOVEX Create")>
 <Assembly: System.Reflection.AssemblyVersion("1.0.0.0")>
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Enterprise.Tests.VB")>

@@ -36,7 +36,16 @@ Namespace FenneTroTests
             Dim strFolder = Path.Combine(Path.GetTempPath(), "FenneTroTests", Guid.NewGuid().ToString("N"))
             Directory.CreateDirectory(strFolder)
             Dim spec = New QUAVOVEXSpecMan("tester@example.org", "tester", "licence", 7, Nothing).CreateNewSpecificationFile(Path.Combine(strFolder, "job.spex"), "J-001", "Test job")
-            Dim client As New QUAVOVEXOnlineService.CAWSServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
+            ' Mono finds an endpoint's contract by scanning the loaded assemblies and fails once for each whose types
+            ' can't load (WPF, once another test has loaded it); it remembers each, so trying again gets past them.
+            Dim client As QUAVOVEXOnlineService.CAWSServiceClient = Nothing
+            For Each objAssembly In AppDomain.CurrentDomain.GetAssemblies()
+                Try
+                    client = New QUAVOVEXOnlineService.CAWSServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
+                    Exit For
+                Catch ex As Reflection.ReflectionTypeLoadException
+                End Try
+            Next
             Dim ws = client.GetWorkSections("F", "1").Single(Function(w) w.Title = "Brick and block walling")
             Dim tag = QUAVOVEXNavigatorNodeTag.CreateWorkSectionTag(ws)
 

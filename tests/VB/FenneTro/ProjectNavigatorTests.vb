@@ -63,6 +63,40 @@ Namespace FenneTroTests
             spec.Close()
         End Sub
 
+        Private Shared Sub Raise(objControl As Control, strMethod As String, e As EventArgs)
+            GetType(Control).GetMethod(strMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objControl, {e})
+        End Sub
+
+        <Fact>
+        Public Sub EnterInTheSearchBoxListsMatchingClausesAndADroppedLibraryClauseGoesToTheHost()
+            NorleZo.PermissionsManager.SharedManager.SetDefaultPermissions()
+            Dim spec = NewJob()
+            AddSystemWithClause(spec)
+            spec.SaveListManager.SaveAll(Nothing)
+            Using nav As New ucProjectNavigator()
+                nav.CreateControl()
+                nav.OpenSpecification(spec, New NorleZo.LicenceInfo())
+                Dim search As Control = Find(Of Control)(nav, "txtSearch")
+                search.Text = "performance"
+                Raise(search, "OnPreviewKeyDown", New PreviewKeyDownEventArgs(Keys.Enter))
+                Dim results As ListView = Find(Of ListView)(nav, "lvSearchResults")
+                LibraryNavigatorTests.PumpUntil(Function() results.Items.Count > 0)
+                Assert.Equal({"Roof performance"}, results.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+
+                ' A clause dragged from the library asks the host to add it (with a system of the job).
+                Dim dropped As Boolean
+                AddHandler nav.ClauseDropped, Sub() dropped = True
+                Dim data As New DataObject(New QUAVOVEXNavigatorNodeTag With {.NodeType = QUAVOVEXNavigatorNodeTag.NodeTypes.Clause})
+                Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+                Dim tree As AdvTree = Find(Of AdvTree)(nav, "tvSpec")
+                Raise(tree, "OnDragOver", e)
+                Assert.Equal(DragDropEffects.Copy, e.Effect)
+                Raise(tree, "OnDragDrop", e)
+                Assert.True(dropped)
+            End Using
+            spec.Close()
+        End Sub
+
     End Class
 
 End Namespace

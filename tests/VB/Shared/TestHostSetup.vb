@@ -17,6 +17,23 @@ Public Class TestHostSetup
         MyBase.New(messageSink)
         System.Web.Util.HttpEncoder.Current = New System.Web.Util.HttpEncoder()
         Threading.ThreadPool.SetMinThreads(64, 64)
+        ' Mono's System.Web sets a configuration system of its own when the first SOAP proxy is made in
+        ' a domain that is not the process's own, and that one reads none of the tests' appSettings: it
+        ' is set once here, and the tests' own put back.
+        Dim fldSystem = GetType(Configuration.ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim objOwnSystem = fldSystem.GetValue(Nothing)
+        Try
+            Dim objProxy As New ElteNex.OnlineUpdateWebReference.Service()
+        Catch ex As Exception
+        End Try
+        fldSystem.SetValue(Nothing, objOwnSystem)
+        ' Mono's service clients read the types of every loaded assembly, and the first one made after an
+        ' assembly that uses WPF (003) has loaded fails once: as the program does, it is loaded and one made here.
+        Reflection.Assembly.Load("SollaZa")
+        Try
+            Dim objClient As New ElteNex.QUAVOVEXOnlineService.CAWSServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
+        Catch ex As Reflection.ReflectionTypeLoadException
+        End Try
     End Sub
 
 End Class

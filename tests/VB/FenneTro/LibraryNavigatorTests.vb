@@ -1,0 +1,75 @@
+Imports System.Threading
+Imports System.Windows.Forms
+Imports DevComponents.AdvTree
+Imports FenneTro
+
+Namespace FenneTroTests
+
+    ''' <summary>The library navigator browses the content stand-in and hands what the user adds to the job on.</summary>
+    Public Class LibraryNavigatorTests
+        Implements IClassFixture(Of StandInServer)
+
+        Friend Shared Sub PumpUntil(condition As Func(Of Boolean))
+            Dim dtEnd = Now.AddSeconds(20)
+            Do Until condition() OrElse Now > dtEnd
+                Application.DoEvents()
+                Thread.Sleep(20)
+            Loop
+            Assert.True(condition())
+        End Sub
+
+        Friend Shared Function Licence() As NorleZo.LicenceInfo
+            Return New NorleZo.LicenceInfo With {.TechnicalContent = 1, .CurrentUser = New NorleZo.SeatInfo With {.EmailAddress = "tester@example.org"}}
+        End Function
+
+        ''' <summary>Expands the node and waits for the service's children in place of "Loading...".</summary>
+        Private Shared Function Open(node As Node, strChild As String) As Node
+            node.Expand()
+            PumpUntil(Function() node.Nodes.Cast(Of Node).Any(Function(n) n.Text.Contains(strChild)))
+            Return node.Nodes.Cast(Of Node).First(Function(n) n.Text.Contains(strChild))
+        End Function
+
+        <Fact>
+        Public Sub ListsGroupsAndWorkSectionsAndAddsAWorkSectionASystemOrAClauseToTheJob()
+            ' The navigator stands on the main window, as in the program.
+            Using frm As New Form(), nav As New ucQUAVOVEXNavigator()
+                frm.Controls.Add(nav)
+                frm.Show()
+                Dim sections As QUAVOVEXNavigatorNodeTag() = Nothing
+                Dim systems As QUAVOVEXNavigatorNodeTag() = Nothing
+                AddHandler nav.AddSectionToSpec, Sub(s, tags) sections = tags
+                AddHandler nav.AddSystemToSpec, Sub(s, tags) systems = tags
+                ' As the program does at log-in (permissions, then QUAVOVEXNavigatorManager) and when a job opens.
+                NorleZo.PermissionsManager.SharedManager.SetDefaultPermissions()
+                nav.InitialiseControl(Licence())
+                nav.SpecOpen = True
+                Dim tree = DirectCast(nav.Controls.Find("tvQUAVOVEX", True).Single(), AdvTree)
+                PumpUntil(Function() tree.Nodes.Cast(Of Node).Any(Function(n) n.Text.Contains("Masonry")))
+                Assert.Contains(tree.Nodes.Cast(Of Node), Function(n) n.Text.Contains("Preliminaries and general conditions"))
+
+                Dim masonry = tree.Nodes.Cast(Of Node).Single(Function(n) n.Text.Contains("Masonry"))
+                Dim ws = Open(Open(masonry, "Brick, block and stone"), "Brick and block walling")
+                tree.SelectedNode = ws
+                Assert.True(nav.RibbonAddSectionToSpecCommand.Enabled)
+                nav.RibbonAddSectionToSpecCommand.Execute()
+                Assert.Equal("Brick and block walling", sections.Single().WorkSectionName)
+
+                Dim system = Open(ws, "Clay facing brickwork")
+                tree.SelectedNode = system
+                Assert.True(nav.RibbonAddToSpecCommand.Enabled)
+                nav.RibbonAddToSpecCommand.Execute()
+                Assert.Equal("Clay facing brickwork", systems.Single().ClauseName)
+
+                ' A clause that belongs in a system goes to the job with one (the host asks which).
+                Dim withSystem As QUAVOVEXNavigatorNodeTag = Nothing
+                AddHandler nav.SelectAddToJobWithSystems, Sub(tag, strNotation) withSystem = tag
+                tree.SelectedNode = ws.Nodes.Cast(Of Node).Single(Function(n) n.Text.Contains("Mortar"))
+                Assert.True(nav.RibbonAddToJobWithCommand.Enabled)
+                nav.RibbonAddToJobWithCommand.Execute()
+                Assert.Equal("Mortar", withSystem.ClauseName)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
