@@ -322,7 +322,8 @@ namespace DevComponents.AdvTree
 
         public new Node SelectedNode
         {
-            get { return base.SelectedNode as Node; }
+            // A node taken out of the tree (Nodes.Clear, Remove) is no longer the selection.
+            get { var n = base.SelectedNode as Node; return n != null && n.TreeView == this ? n : null; }
             set { base.SelectedNode = value; if (value == null) SetSelection(null, false); }
         }
         public new Node GetNodeAt(Point p) { return base.GetNodeAt(p) as Node; }
