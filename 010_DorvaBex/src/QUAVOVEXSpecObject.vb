@@ -62,8 +62,10 @@ Public MustInherit Class QUAVOVEXSpecObject
         Set(value As Boolean)
             If value = m_bIsDirty Then Return
             m_bIsDirty = value
+            ' The job reports the change of the objects that an editor tab shows (014 marks the tab).
             Dim objSpec As Specification = ParentSpec
-            If objSpec IsNot Nothing Then objSpec.OnIsDirtyChanged(Me)
+            If objSpec IsNot Nothing AndAlso (TypeOf Me Is Entity OrElse TypeOf Me Is Schedule OrElse TypeOf Me Is ClassificationItem OrElse TypeOf Me Is JobDetails OrElse
+                TypeOf Me Is DrawingAndDocumentViewModel OrElse TypeOf Me Is SpaceViewModel OrElse TypeOf Me Is OutlineSpecViewModel) Then objSpec.OnIsDirtyChanged(Me)
         End Set
     End Property
 

@@ -451,6 +451,11 @@ Partial Public Class QUAVOVEXFatController
         ' From here on the licence is dereferenced without a check, so callers must never pass
         ' Nothing.
         If m_objLicenceInfo.ReadOnlyMode Then m_objOwner.biReadOnly.Visible = True
+        ' New jobs (made disabled in InitialiseCommands) are for a licence that may write.
+        NewProjectCommand.Enabled = Not m_objLicenceInfo.ReadOnlyMode
+        NewProjectWithWizardCommand.Enabled = Not m_objLicenceInfo.ReadOnlyMode
+        ' The View tab's library and clause-type filters (made disabled) work from sign-in on.
+        RefreshViewResourceButtonsStates(True)
 
         m_objOfficeMastersManager.LoginComplete(objLicenceInfo)
         m_objProjectNavigatorManager.LoginComplete(objLicenceInfo)

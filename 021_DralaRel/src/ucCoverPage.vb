@@ -68,6 +68,8 @@ Public Class ucCoverPage
         ' the loaded values back.
         _isInit = True
         _selectedPage = TypographicManager.enSeperatorPages.Cover
+        ' A browser with no page (Mono's has no engine) has no canvas to fill.
+        If wbCanvas.Document Is Nothing Then Return
         Dim canvasElement As HtmlElement
         canvasElement = wbCanvas.Document.GetElementById("canvas")
         ' The ">" is matched as well, so the id lands inside the tag that holds the placeholder.
@@ -121,6 +123,8 @@ Public Class ucCoverPage
                 newLayout = wbCanvas.Document.GetElementById("Layout1")
                 _covPageManager.SetSeperatorLayout(_selectedPage, 1)
         End Select
+        ' A browser with no page (Mono's has no engine) has no canvas to fill.
+        If wbCanvas.Document Is Nothing Then Return
         Dim canvasElement As HtmlElement
         canvasElement = wbCanvas.Document.GetElementById("canvas")
         ' The canvas becomes a fresh copy of the chosen layout template. That template must hold
@@ -619,6 +623,8 @@ Public Class ucCoverPage
             Case Else
                 newLayout = wbCanvas.Document.GetElementById("Layout1")
         End Select
+        ' A browser with no page (Mono's has no engine) has no canvas to fill.
+        If wbCanvas.Document Is Nothing Then Return
         Dim canvasElement As HtmlElement
         canvasElement = wbCanvas.Document.GetElementById("canvas")
         canvasElement.InnerHtml = newLayout.InnerHtml

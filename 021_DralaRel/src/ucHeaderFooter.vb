@@ -121,6 +121,8 @@ Imports DevComponents.DotNetBar
         ' Setup runs once. Pass True to reload every control from the typographic manager.
         If bSetupOverride OrElse Not _isSetup Then
 
+            ' Browsers with no page (Mono's have no engine) have nothing to set up.
+            If wbHeader.Document Is Nothing OrElse wbFooter.Document Is Nothing Then Return
             _typographicManager = TypographicManager.SharedManager
 
             ' Setting the pickers, combos and check boxes below raises their change events. While

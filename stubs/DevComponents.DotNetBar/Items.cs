@@ -54,7 +54,7 @@ namespace DevComponents.DotNetBar
             if (_sources.Contains(source)) return;
             _sources.Add(source);
             var i = new BoundSource(source);
-            if (!_enabled) i.Enabled = false;
+            i.Enabled = _enabled;
             if (!_visible) i.Visible = false;
             if (_checked) i.Checked = true;
             if (_text != null) i.Text = _text;

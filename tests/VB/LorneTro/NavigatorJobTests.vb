@@ -1,0 +1,255 @@
+Imports System.Windows.Forms
+Imports DevComponents.DotNetBar
+Imports DorvaBex
+Imports LorneTro
+
+''' <summary>
+''' The main window's jobs on an open job: the program's window (My.Forms.frmMain) starts read only
+''' against the server stand-in, the test signs in with a licence it makes itself, hands the
+''' controller a job it made, and runs the job as the ribbon and the navigators do.
+''' </summary>
+<Collection("DorvaBex job files")>
+Public Class NavigatorJobTests
+    Inherits JobTestBase
+    Implements IClassFixture(Of StandInServer)
+
+    ''' <summary>Runs the job in the running window; its text comes back ("ok" or what went wrong).</summary>
+    Private Shared Function InMainWindow(spec As Specification, job As Func(Of frmMain, QUAVOVEXFatController, FormAnswers, String)) As String
+        ProgramSettings()
+        Try
+            Using answers As New FormAnswers()
+                answers.Answer(Of ServiceMessages.frmServiceMessageDialog)(Sub(f) FormAnswers.Click(f, "btnClose"))
+                answers.Answer(Of NorleZo.frmQUAVOVEXAccSignIn)(Sub(f) FormAnswers.Click(f, "btnReadOnly"))
+                Dim frm As frmMain = MainWindowTests.ProgramMainWindow()
+                Dim strResult As String = Nothing
+                Dim bJobDone As Boolean
+                Dim strMet As String = ""
+                Dim dtEnd As Date = Now.AddSeconds(30)
+                Dim objCheck As New Timer With {.Interval = 200}
+                AddHandler objCheck.Tick, Sub()
+                                              If answers.AllAnswered AndAlso frm.biReadOnly.Visible Then
+                                                  objCheck.Stop()
+                                                  Dim controller = QUAVOVEXFatController.SharedController
+                                                  Try
+                                                      controller.LoginComplete(FenneTroTests.LibraryNavigatorTests.Licence())
+                                                      DirectCast(controller, INBSUIManager).OpenSpecification(spec)
+                                                      strResult = job(frm, controller, answers)
+                                                  Catch ex As Exception
+                                                      strResult = ex.ToString()
+                                                  End Try
+                                              ElseIf Now > dtEnd Then
+                                                  objCheck.Stop()
+                                                  strResult = "the window did not open read only"
+                                              Else
+                                                  Return
+                                              End If
+                                              bJobDone = True
+                                              Try
+                                                  spec.SaveListManager.SaveAll(Nothing) ' (no prompt to save on closing)
+                                              Catch ex As Exception
+                                              End Try
+                                              frm.Close()
+                                          End Sub
+                ' A crash report ends the test with its text, instead of waiting for a user.
+                Dim objCrash As New Timer With {.Interval = 500}
+                AddHandler objCrash.Tick, Sub()
+                                              ' (Closing the job is the close job's, not these tests'.)
+                                              ' A message the job meets ends it with its text too (Mono's message box is a form of its own).
+                                              Dim tBox = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
+                                              For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.GetType() Is tBox AndAlso Not bJobDone).ToArray()
+                                                  strMet &= " message: " & CStr(tBox.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f))
+                                                  f.Close()
+                                              Next
+                                              For Each f In Application.OpenForms.OfType(Of frmCrashReport).ToArray()
+                                                  If Not bJobDone Then strMet &= " crash: " & String.Join(" ", f.Controls.Find("lblInfo", True).Select(Function(c) c.Text))
+                                                  f.Close()
+                                              Next
+                                          End Sub
+                objCrash.Start()
+                objCheck.Start()
+                Application.Run(frm)
+                objCrash.Dispose()
+                Return strResult & strMet
+            End Using
+        Catch ex As Exception
+            Return ex.ToString()
+        End Try
+    End Function
+
+    ''' <summary>The telemetry key of the program's app.config (the test host's has none); it sends to 127.0.0.1.</summary>
+    Private Shared Sub ProgramSettings()
+        Dim fldKey = GetType(JalriVik.Insights.Client.Telemetry).GetField("Key", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        If fldKey.GetValue(Nothing) IsNot Nothing Then Return
+        Dim strConfig = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LorneTro.exe.config")
+        fldKey.SetValue(Nothing, XDocument.Load(strConfig).Descendants("add").Single(Function(x) x.@key = "InstrumentationKey").@value)
+    End Sub
+
+    Private Shared Function Tabs(controller As QUAVOVEXFatController) As String()
+        Return controller.GetAllDockTabs().Select(Function(t) t.Text).ToArray()
+    End Function
+
+    <Fact(Skip:="Does not finish under Mono in the test host once a job is open in the main window (issue 14).")>
+    Public Sub TheScopeSystemScheduleAndWorkSectionEditorsAndTheVisualisationOpenAsTabs()
+        Dim spec = NewJob()
+        AddSystemWithClause(spec)
+        Dim system = spec.CacheAccessor.Read(Of SystemEntity)().Single()
+        Dim ws = spec.GetClassificationItemByNotation("A_B_C")
+        ' A schedule of the system's clauses, as the editor's Create Schedule makes it.
+        Dim schedule = DorvaBex.Schedule.CreateSchedule(spec, DorvaBex.Schedule.ScheduleTypes.Product)
+        schedule.Title = "Roof schedule"
+        DirectCast(schedule, QUAVOVEXSpecObject).Add(False, New List(Of Guid) From {schedule.ScheduleID}, SaveListItemType.None)
+        schedule.LinkWithAllEntities(ws, False)
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Dim strResult = InMainWindow(spec,
+            Function(frm, controller, answers)
+                controller.ShowScopeEditor(Nothing, EventArgs.Empty)
+                Dim before = Tabs(controller).Length
+                ' The ribbon's buttons carry the system, schedule or work section as their parameter.
+                controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = system}, EventArgs.Empty)
+                controller.ShowWorkSectionEditor(New ButtonItem() With {.CommandParameter = ws}, EventArgs.Empty)
+                controller.ShowScheduleEditor(New ButtonItem() With {.CommandParameter = schedule}, EventArgs.Empty)
+                controller.ShowSystemVisualisation(New ButtonItem() With {.CommandParameter = system}, EventArgs.Empty)
+                Return String.Join("|", Tabs(controller)) & " / " & before
+            End Function)
+        Assert.True(strResult = "Outline specification|Roof system|Roofs|Roof schedule|Visualization of Roof system / 1", strResult)
+    End Sub
+
+    ''' <summary>A user can press only what is enabled.</summary>
+    Private Shared Sub Press(item As ButtonItem)
+        If Not item.Enabled Then Throw New InvalidOperationException(item.Name & " is disabled")
+        item.RaiseClick()
+    End Sub
+
+    <Fact(Skip:="Does not finish under Mono in the test host once a job is open in the main window (issue 14).")>
+    Public Sub HiddenLibrariesAndClauseTypesAndPanelsComeBackWithTheDefaultLayout()
+        Dim strResult = InMainWindow(NewJob(),
+            Function(frm, controller, answers)
+                Dim state = Function() String.Join(",", ElteNex.Settings.DisplaySettings.ShowArchitecture, frm.biViewLibArchitecture.Checked,
+                                                   ElteNex.Settings.DisplaySettings.ShowResourcesPerformance, frm.biViewCTPerformance.Checked,
+                                                   frm.DockContainerItemResources.Visible)
+                Dim strShown = state()
+                Press(frm.biViewLibArchitecture)
+                Press(frm.biViewCTPerformance)
+                Press(frm.biHomeViewWindowsQUAVOVEXResources)
+                Dim strHidden = state()
+                Press(frm.biViewLayoutLayout)
+                Return String.Join(" / ", strShown, strHidden, state())
+            End Function)
+        Assert.True(strResult = "True,True,True,True,True / False,False,False,False,False / True,True,True,True,True", strResult)
+    End Sub
+
+    ''' <summary>Expands the library navigator's node and waits for the child that the service gives.</summary>
+    Private Shared Function Open(node As DevComponents.AdvTree.Node, strChild As String) As DevComponents.AdvTree.Node
+        node.Expand()
+        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() node.Nodes.Cast(Of DevComponents.AdvTree.Node).Any(Function(n) n.Text.Contains(strChild)))
+        Return node.Nodes.Cast(Of DevComponents.AdvTree.Node).First(Function(n) n.Text.Contains(strChild))
+    End Function
+
+    ''' <summary>
+    ''' The ribbon's Add to Job runs the command the selection gave it. (The button itself is pressed through
+    ''' its command: the DotNetBar stand-in does not enable a button when an enabled command is bound to it.)
+    ''' </summary>
+    Private Shared Sub AddToJob(frm As frmMain)
+        RunCommand(frm.biSystemsAddToJob)
+    End Sub
+
+    Private Shared Sub RunCommand(item As ButtonItem)
+        Dim cmd = DirectCast(item.Command, Command)
+        If cmd Is Nothing OrElse Not cmd.Enabled Then Throw New InvalidOperationException(item.Name & " has no enabled command")
+        cmd.Execute(item)
+    End Sub
+
+    <Fact(Skip:="Does not finish under Mono in the test host once a job is open in the main window (issue 14).")>
+    Public Sub AWorkSectionAndASystemChosenInTheLibraryNavigatorComeIntoTheJobTheFirstWithTheChosenContract()
+        Dim spec = NewJob()
+        Dim strResult = InMainWindow(spec,
+            Function(frm, controller, answers)
+                ' The job's first work section asks for the job's contract and brings its sections.
+                answers.Answer(Of FenneTro.frmSelectContract)(
+                    Sub(f)
+                        Dim cbo = FormAnswers.Find(Of ComboBox)(f, "cboContractList")
+                        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() cbo.Items.Count = 2)
+                        cbo.SelectedIndex = 1
+                        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() FormAnswers.Find(Of CheckedListBox)(f, "clbSections").Items.Count > 0 AndAlso FormAnswers.Find(Of Button)(f, "btnOK").Enabled)
+                        FormAnswers.Click(f, "btnOK")
+                    End Sub)
+                Dim tree = DirectCast(frm.UcQUAVOVEXNavigator1.Controls.Find("tvQUAVOVEX", True).Single(), DevComponents.AdvTree.AdvTree)
+                FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Any(Function(n) n.Text.Contains("Masonry")))
+                Dim ws = Open(Open(tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Single(Function(n) n.Text.Contains("Masonry")), "Brick, block and stone"), "Brick and block walling")
+                tree.SelectedNode = ws
+                AddToJob(frm)
+                tree.SelectedNode = Open(ws, "Clay facing brickwork")
+                AddToJob(frm)
+                Return String.Join("|", spec.ContractNumber, answers.AllAnswered,
+                                   String.Join(",", spec.CacheAccessor.Read(Of ClassificationItem)().Select(Function(c) c.Title).OrderBy(Function(t) t)),
+                                   String.Join(",", spec.CacheAccessor.Read(Of SystemEntity)().Select(Function(e) e.Title)))
+            End Function)
+        Assert.True(strResult = "MIN-WK|True|,,Brick and block walling,Brick, block and stone,Masonry,Preliminaries and general conditions,The contract,The project generally|Clay facing brickwork", strResult)
+    End Sub
+
+    <Fact(Skip:="Does not finish under Mono in the test host once a job is open in the main window (issue 14).")>
+    Public Sub ANewSystemWrittenByTheUserComesIntoTheSelectedWorkSection()
+        Dim spec = JobWithRoofSection()
+        Dim strResult = InMainWindow(spec,
+            Function(frm, controller, answers)
+                answers.Answer(Of FenneTro.frmNewOMPMClause)(
+                    Sub(f)
+                        FormAnswers.Find(Of TextBox)(f, "txtClauseTitle").Text = "Green roof system"
+                        FormAnswers.Find(Of NumericUpDown)(f, "nudClauseNumber").Value = 120
+                        Dim finish = FormAnswers.Find(Of Button)(f, "btnStep1Finish")
+                        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() finish.Enabled)
+                        finish.PerformClick()
+                    End Sub)
+                SelectInJob(frm, "Roofs")
+                RunCommand(frm.biInsertUserCreatedContentNewSystem)
+                Return String.Join("|", answers.AllAnswered, String.Join(",", spec.CacheAccessor.Read(Of SystemEntity)().Select(Function(e) e.Title & " " & e.CAWSNotation).OrderBy(Function(t) t)))
+            End Function)
+        Assert.True(strResult = "True|Green roof system A_B_C_120,Roof system A_B_C_05", strResult)
+    End Sub
+
+    <Fact(Skip:="Does not finish under Mono in the test host once a job is open in the main window (issue 14).")>
+    Public Sub ASystemRemovedFromTheJobNavigatorLeavesTheJob()
+        Dim spec = JobWithRoofSection()
+        Dim strResult = InMainWindow(spec,
+            Function(frm, controller, answers)
+                answers.Answer(Of ElteNex.frmDelete)(Sub(f) FormAnswers.Click(f, "Button2"))
+                SelectInJob(frm, "Roof system")
+                RunCommand(frm.biHomeDeleteSystem)
+                Return String.Join("|", answers.AllAnswered, spec.CacheAccessor.Read(Of SystemEntity)().Count(Function(e) Not e.IsExcluded))
+            End Function)
+        Assert.True(strResult = "True|0", strResult)
+    End Sub
+
+    ''' <summary>A job whose work section stands under its group and subgroup in the job's CAWS classification.</summary>
+    Private Function JobWithRoofSection() As Specification
+        NorleZo.PermissionsManager.SharedManager.SetDefaultPermissions()
+        Dim spec = NewJob()
+        AddSystemWithClause(spec)
+        Dim ws = spec.GetClassificationItemByNotation("A_B_C")
+        Dim group = ClassificationItem.CreateCAWSGroup(spec, "A", "Walls")
+        Dim subGroup = ClassificationItem.CreateCAWSSubGroup(spec, "A", "B", "External walls")
+        subGroup.ParentClassificationItemID = group.ClassificationItemID
+        ws.ParentClassificationItemID = subGroup.ClassificationItemID
+        group.Add(False, Nothing, SaveListItemType.Structural)
+        subGroup.Add(False, Nothing, SaveListItemType.Structural)
+        Dim caws = Classification.GetCAWSClassification(spec)
+        For Each ci In spec.CacheAccessor.Read(Of ClassificationItem)() : ci.ClassificationID = caws.ClassificationID : Next
+        spec.SaveListManager.SaveAll(Nothing)
+        Return spec
+    End Function
+
+    ''' <summary>Selects the job navigator's node, as the user clicks it.</summary>
+    Private Shared Sub SelectInJob(frm As frmMain, strText As String)
+        Dim tree = DirectCast(frm.UcProjectNavigator1.Controls.Find("tvSpec", True).Single(), DevComponents.AdvTree.AdvTree)
+        For i = 1 To 3
+            For Each n In AllNodes(tree.Nodes).ToList() : n.Expand() : Next
+        Next
+        tree.SelectedNode = AllNodes(tree.Nodes).First(Function(n) n.Text.Contains(strText))
+    End Sub
+
+    Private Shared Function AllNodes(nodes As DevComponents.AdvTree.NodeCollection) As IEnumerable(Of DevComponents.AdvTree.Node)
+        Return nodes.Cast(Of DevComponents.AdvTree.Node).SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
+End Class
