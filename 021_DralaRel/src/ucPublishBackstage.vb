@@ -45,6 +45,11 @@ Partial Public Class ucPublishBackstage
 
     End Sub
 
+    ''' <summary>A disposed tab no longer hears the shared publishing manager (a later window's job).</summary>
+    Private Sub ucPublishBackstage_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        _publishManager = Nothing
+    End Sub
+
     Private Sub PublishManagerSpecClosing() Handles _publishManager.SpecClosing
         ' Clear system filters
         ucBSFS.ClearAll()
