@@ -66,7 +66,7 @@ Namespace FenneTroTests
                 tree.SelectedNode = ws.Nodes.Cast(Of Node).Single(Function(n) n.Text.Contains("Mortar"))
                 Assert.True(nav.RibbonAddToJobWithCommand.Enabled)
                 nav.RibbonAddToJobWithCommand.Execute()
-                Assert.Equal("Mortar", withSystem.ClauseName)
+                Assert.True("Mortar" = withSystem.ClauseName, $"{withSystem.NodeType} {withSystem.ClauseNumber} [{tree.SelectedNode.Text}] {withSystem.ClauseObject?.GetType()}")
             End Using
         End Sub
 

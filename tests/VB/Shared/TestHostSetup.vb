@@ -27,13 +27,19 @@ Public Class TestHostSetup
         Catch ex As Exception
         End Try
         fldSystem.SetValue(Nothing, objOwnSystem)
-        ' Mono's service clients read the types of every loaded assembly, and the first one made after an
-        ' assembly that uses WPF (003) has loaded fails once: as the program does, it is loaded and one made here.
+        ' Mono's service clients look their contracts up in the types of each loaded assembly, reading
+        ' each assembly once, and that read fails once for an assembly that uses WPF (003): as the program
+        ' loads it at its start, it is loaded here and a name that no assembly holds is looked up until
+        ' every assembly has been read.
         Reflection.Assembly.Load("SollaZa")
-        Try
-            Dim objClient As New ElteNex.QUAVOVEXOnlineService.CAWSServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
-        Catch ex As Reflection.ReflectionTypeLoadException
-        End Try
+        Dim objLookUp = GetType(ServiceModel.ChannelFactory).Assembly.GetType("System.ServiceModel.Configuration.ConfigUtil").GetMethod("GetTypeFromConfigString", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        For intTry As Integer = 1 To 3
+            Try
+                objLookUp.Invoke(Nothing, {"-", [Enum].ToObject(objLookUp.GetParameters()(1).ParameterType, 1)})
+                Exit For
+            Catch ex As Reflection.TargetInvocationException
+            End Try
+        Next
     End Sub
 
 End Class
