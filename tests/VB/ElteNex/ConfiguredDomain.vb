@@ -31,6 +31,7 @@ Namespace ElteNexTests
         End Function
 
         Public Function Invoke(ByVal work As [Delegate]) As Object
+            TestHostSetup.ReadEveryAssemblysContracts()
             Return work.DynamicInvoke()
         End Function
     End Class

@@ -27,10 +27,16 @@ Public Class TestHostSetup
         Catch ex As Exception
         End Try
         fldSystem.SetValue(Nothing, objOwnSystem)
-        ' Mono's service clients look their contracts up in the types of each loaded assembly, reading
-        ' each assembly once, and that read fails once for an assembly that uses WPF (003): as the program
-        ' loads it at its start, it is loaded here and a name that no assembly holds is looked up until
-        ' every assembly has been read.
+        ReadEveryAssemblysContracts()
+    End Sub
+
+    ''' <summary>
+    ''' Mono's service clients look their contracts up in the types of each loaded assembly of their domain,
+    ''' reading each assembly once, and that read fails once for an assembly that uses WPF (003): as the
+    ''' program loads it at its start, it is loaded here and a name that no assembly holds is looked up
+    ''' until every assembly has been read.
+    ''' </summary>
+    Friend Shared Sub ReadEveryAssemblysContracts()
         Reflection.Assembly.Load("SollaZa")
         Dim objLookUp = GetType(ServiceModel.ChannelFactory).Assembly.GetType("System.ServiceModel.Configuration.ConfigUtil").GetMethod("GetTypeFromConfigString", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
         For intTry As Integer = 1 To 3
