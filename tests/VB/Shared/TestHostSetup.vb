@@ -38,7 +38,7 @@ Public Class TestHostSetup
     ''' </summary>
     Friend Shared Sub ReadEveryAssemblysContracts()
         Reflection.Assembly.Load("SollaZa")
-        Dim objLookUp = GetType(ServiceModel.ChannelFactory).Assembly.GetType("System.ServiceModel.Configuration.ConfigUtil").GetMethod("GetTypeFromConfigString", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim objLookUp = GetType(ServiceModel.ChannelFactory).Assembly.GetType("System.ServiceModel.Configuration.ConfigUtil").GetMethod("GetTypeFromConfigString")
         For intTry As Integer = 1 To 3
             Try
                 objLookUp.Invoke(Nothing, {"-", [Enum].ToObject(objLookUp.GetParameters()(1).ParameterType, 1)})
