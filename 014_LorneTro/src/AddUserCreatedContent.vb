@@ -74,7 +74,7 @@ Public Class AddUserCreatedContent
             .Type = CInt(objNewClause.ClauseType),
             .Notation = objNodeTag.ClauseGuidanceID,
             .IsClassificationVisible = True,
-            .Keywords = objNewClause.Keywords,
+            .Keywords = objNewClause.Keywords.Concat(objNewClause.UniversalKeywords.Select(Function(k) k.ToKeywordInfo())).ToArray(),
             .BodyXml = strContractXml}
 
         _createNewClause.WithExistingProgressBar(objListener, objEntityInfo, objNodeTag, Nothing, objParentKeyword, Nothing,

@@ -84,7 +84,8 @@ namespace DevComponents.DotNetBar
             _dirty = true;
             if (!_painting || _queued || !IsHandleCreated) return;
             _queued = true;
-            BeginInvoke((MethodInvoker)(() => { _queued = false; if (_dirty) RebuildNow(); }));
+            // (Mono still runs the call once the control is disposed, as its window closes.)
+            BeginInvoke((MethodInvoker)(() => { _queued = false; if (_dirty && !IsDisposed) RebuildNow(); }));
         }
 
         protected override void OnHandleCreated(EventArgs e)

@@ -49,8 +49,6 @@ Namespace FenviToTests
             Dim strBackup = Path.Combine(_folder, "before tender")
 
             Dim label = CreateMilestone(spec, "A", strBackup)
-            ' The milestone waits in the save list for the user's next save.
-            spec.SaveListManager.SaveAll(Nothing)
             Assert.Equal({"A"}, spec.GetAllRevisionLabels().Select(Function(l) l.Prefix))
             Assert.Equal(strBackup & ".bak", label.SnapshotLocation)
             Assert.True(New FileInfo(label.SnapshotLocation).Length > 0)
@@ -67,7 +65,7 @@ Namespace FenviToTests
             Dim system = spec.GetSystems().Single()
             Dim first = CreateMilestone(spec, "A")
             ChangeClause(spec, clause)
-            ' Compared straight away, with the new milestone still in the save list.
+            ' Compared straight away.
             Dim second = CreateMilestone(spec, "B")
 
             Dim result = Compare(spec, PerformMilestoneComparisonRequest.ForJob(first, second))

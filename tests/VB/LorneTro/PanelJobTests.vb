@@ -79,7 +79,7 @@ Public Class PanelJobTests
             End Sub)
     End Sub
 
-    <Fact(Skip:="Does not finish under Mono in the test host once a job is open in the main window (issue 14).")>
+    <Fact>
     Public Sub ANewMilestoneFromTheRibbonIsKeptWithTheJob()
         Dim strJob = SavedJob()
         Dim strResult = RunJob(strJob,
