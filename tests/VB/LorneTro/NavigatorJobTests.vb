@@ -14,7 +14,7 @@ Public Class NavigatorJobTests
     Implements IClassFixture(Of StandInServer)
 
     ''' <summary>Runs the job in the running window; its text comes back ("ok" or what went wrong).</summary>
-    Private Shared Function InMainWindow(spec As Specification, job As Func(Of frmMain, QUAVOVEXFatController, FormAnswers, String)) As String
+    Friend Shared Function InMainWindow(spec As Specification, job As Func(Of frmMain, QUAVOVEXFatController, FormAnswers, String)) As String
         ProgramSettings()
         Try
             Using answers As New FormAnswers()
@@ -116,7 +116,7 @@ Public Class NavigatorJobTests
     End Sub
 
     ''' <summary>A user can press only what is enabled.</summary>
-    Private Shared Sub Press(item As ButtonItem)
+    Friend Shared Sub Press(item As ButtonItem)
         If Not item.Enabled Then Throw New InvalidOperationException(item.Name & " is disabled")
         item.RaiseClick()
     End Sub
