@@ -307,7 +307,7 @@ namespace DevComponents.AdvTree
         internal void EditOnce() { if (!LabelEdit) { _editOnce = true; LabelEdit = true; } }
         public eExpandButtonType ExpandButtonType { get; set; }
         public eDotNetBarStyle Style { get; set; }
-        public IList<Node> SelectedNodes => _selected.AsReadOnly();
+        public IList<Node> SelectedNodes => _selected;
 
         public void BeginInit() { }
         public void EndInit() { }

@@ -83,11 +83,11 @@ Namespace Global.QUAVOVEXServices
                 {"ReturnClauseXMLForManufactuerAndProductID", Function(a)
                                                                   Dim p = Content.Products.Descendants("product").FirstOrDefault(Function(x) Content.Attr(x, "ID") = Arg(a, "strProductID") AndAlso Content.Attr(x.Parent, "Folder") = Arg(a, "strManufacturerFolderName"))
                                                                   If p Is Nothing Then Return <Error>No such product</Error>
-                                                                  Return <product folderName=<%= Content.Attr(p.Parent, "Folder") %> companyName=<%= Content.Attr(p.Parent, "Name") %> ris=<%= p.Parent.ElementsBeforeSelf("manufacturer").Count() + 1 %>>
+                                                                  Return <product folderName=<%= Content.Attr(p.Parent, "Folder") %> productID=<%= Content.Attr(p, "ID") %> companyName=<%= Content.Attr(p.Parent, "Name") %> ris=<%= p.Parent.ElementsBeforeSelf("manufacturer").Count() + 1 %>>
                                                                              <title><%= Content.Attr(p, "Title") %></title>
                                                                              <productref><%= Content.Attr(p.Parent, "Folder") & "_" & Content.Attr(p, "ID") %></productref>
                                                                              <Address><addressline><%= Content.Attr(p.Parent, "Name") %></addressline><website><%= Content.Attr(p.Parent, "Web") %></website></Address>
-                                                                             <%= p.Elements("item").Select(Function(i) <item name=<%= Content.Attr(i, "Name") %>><%= i.Value %></item>) %>
+                                                                             <%= p.Elements("item").Select(Function(i) <property><simple><name><%= Content.Attr(i, "Name") %></name><position>Normal</position><valueitem default="true"><value><%= i.Value %></value></valueitem></simple></property>) %>
                                                                          </product>
                                                               End Function},
                 {"ReturnClauseTitle", Function(a) New XText(Content.Attr(Content.FindClause(Arg(a, "notation")), "Title", "") &

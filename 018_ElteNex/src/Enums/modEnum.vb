@@ -137,8 +137,8 @@ Public Module modEnum
         ProductReference = 2
         Manufacturer = ManufacturerName
         PRODUCT_REF = ProductReference
-        ManufacturerNodeClause = 3
-        ProductRefereneceNodeClause = 4
+        ManufacturerNodeClause = ManufacturerName
+        ProductRefereneceNodeClause = ProductReference
     End Enum
 
     ''' <summary>
