@@ -68,7 +68,7 @@ Public Class RemoveManufacturerOrProductLink
                 ' Backwards, so each removal leaves the links still to visit where they were.
                 Dim arrManufacturers As ManufacturerLinkInfo() = objKeyword.GetManufacturers()
                 For i As Integer = arrManufacturers.Length - 1 To 0 Step -1
-                    arrManufacturers(i).Remove(editorIds, False, True, False)
+                    arrManufacturers(i).Remove(editorIds, False, True, True)
                 Next
             End If
 
