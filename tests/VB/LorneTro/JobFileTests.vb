@@ -19,7 +19,7 @@ Namespace LorneTroTests
             Directory.CreateDirectory(_folder)
         End Sub
 
-        <Fact(Skip:="Does not finish under Mono in the test host once a job is open in the main window (issue 14).")>
+        <Fact>
         Public Sub ANewQuickJobTakesTheContractSectionsIsSavedAsAFileAndClosed()
             Dim strTarget = Path.Combine(_folder, "Saved job.spex")
             Dim strResult = RunSignedIn(
@@ -45,7 +45,7 @@ Namespace LorneTroTests
             job.Close()
         End Sub
 
-        <Fact(Skip:="Does not finish under Mono in the test host once a job is open in the main window (issue 14).")>
+        <Fact>
         Public Sub AJobOpensFromTheOpenDialogAndTheRecentListItsStageIsSetToFullAndTheProgramExits()
             Dim strJob = Path.Combine(_folder, "Tower.spex")
             Dim objSpecMan = New DorvaBex.QUAVOVEXSpecMan("tester@example.org", "tester", "licence", 7, Nothing)
@@ -62,6 +62,7 @@ Namespace LorneTroTests
                     If ctl.SpecURL <> strJob Then Return "not opened: " & ctl.SpecURL
                     Press(frm.biHomeStageFull)
                     Press(frm.biBackstageClose)
+                    Press(frm.Office2007StartButton1) ' the backstage shows the recent jobs
                     Dim objRecent = frm.ipRecentDocuments.Items.OfType(Of ButtonItem)().FirstOrDefault(Function(i) CStr(i.CommandParameter) = strJob)
                     If objRecent Is Nothing Then Return "not in the recent list"
                     Press(objRecent)
@@ -77,7 +78,7 @@ Namespace LorneTroTests
             job.Close()
         End Sub
 
-        <Fact(Skip:="Does not finish under Mono in the test host once a job is open in the main window (issue 14).")>
+        <Fact>
         Public Sub TheWizardMakesTheJobInTheChosenFolderWithTheContractSectionsAndItRefreshes()
             Dim strResult = RunSignedIn(
                 Sub(answers)
@@ -93,6 +94,7 @@ Namespace LorneTroTests
                     If ctl.SpecURL <> Path.Combine(_folder, "001 BlankSpec.spex") Then Return "made: " & ctl.SpecURL
                     Press(frm.biHomeRefreshJob)
                     Dim strStage = If(ctl.PerformanceStageCommand.Checked, "Performance", "not Performance")
+                    Press(frm.biSaveAll) ' the sections wait in the save list
                     Press(frm.biBackstageClose)
                     Return strStage
                 End Function)
