@@ -155,7 +155,7 @@ Partial Public Class clsClauseImporter
 
                 If m_objListener.Worker.CancellationPending = False Then
                     Select Case objNewEnt.Type
-                        Case DorvaBex.Entity.enumEntityType.Clause
+                        Case DorvaBex.Entity.enumEntityType.Clause, DorvaBex.Entity.enumEntityType.SystemPerformance To DorvaBex.Entity.enumEntityType.FacilitiesManagement
                             ' Each built clause adds 9, so three clauses report 9, 18 and 27.
                             _overallProgress += 9
                             If _progressEntitiesCount = 1 Then
@@ -188,7 +188,7 @@ Partial Public Class clsClauseImporter
                                     End If
                                 End If
                             End If
-                        Case DorvaBex.Entity.enumEntityType.Section
+                        Case DorvaBex.Entity.enumEntityType.Section, DorvaBex.Entity.enumEntityType.Preliminary
                             _overallProgress += 9
                             ' Sections add 9 like clauses do, but always report a fixed 95 rather
                             ' than the running total.

@@ -75,7 +75,7 @@ Partial Public MustInherit Class Entity
         ProjectManagementClause = Preliminary
         Clause = Generic : ClauseEntity = Generic : clsCAWSClause = Generic : ksClause = Generic : QUAVOVEXClauseData = Generic
         ClauseOrBlank = Generic
-        WorkSectionHeading = Worksection
+        WorkSectionHeading = Preliminary
         ' Kinds the callers test for that no stored type names; numbered on from 10 (the orphan
         ' query reads 1 to 7 as system kinds).
         ContractCommons = 10 : OutputSentence = 11 : ReferenceClause = 12 : Table = 13 : IssueSheet = 14

@@ -1,0 +1,162 @@
+Imports System.Windows.Forms
+Imports DevComponents.DotNetBar
+Imports DorvaBex
+Imports LorneTro
+Imports QuataLix
+
+''' <summary>
+''' The main window's jobs in an open editor tab: the clause the super box of a system's clause item
+''' adds to the job, a new clause written from it, and a new and a duplicated clause of a
+''' preliminaries work section.
+''' </summary>
+<Collection("DorvaBex job files")>
+Public Class SuperBoxJobTests
+    Inherits JobTestBase
+    Implements IClassFixture(Of StandInServer)
+
+    Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>A system whose clause holds the library's Mortar item (F10-110-2), as a downloaded clause holds it.</summary>
+    Private Function JobWithMortarItem(ByRef item As Keyword) As Specification
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim mortar = New ElteNex.QUAVOVEXOnlineService.ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService).
+            GetClause("F_1_10_110", "").Keywords.Single(Function(k) k.KeywordName = "Mortar")
+        item = Keyword.CreateKeyword(spec)
+        item.ParentEntityID = clause.EntityID
+        item.KeywordName = mortar.KeywordName
+        item.QUAVOVEXKeywordID = mortar.QUAVOVEXKeywordID
+        item.SourceKeywordID = mortar.KeywordID
+        item.GuidanceID = clause.GuidanceID & "_R_Fab"
+        item.KeywordValue = "<Txt></Txt>"
+        item.KeywordType = Keyword.KeywordTypes.VisibleOptionToSystemAddClause
+        item.SortOrder = 3
+        item.Add(False, Nothing, SaveListItemType.Structural)
+        spec.SaveListManager.SaveAll(Nothing)
+        Return spec
+    End Function
+
+    ''' <summary>Opens the system's editor tab and the super box of the item, as the user clicks its value.</summary>
+    Private Shared Function OpenSuperBox(controller As QUAVOVEXFatController, spec As Specification, item As Keyword, ByRef manager As QUAVOVEXSuperBoxManager) As ButtonItem
+        controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = spec.CacheAccessor.Read(Of SystemEntity)().Single()}, EventArgs.Empty)
+        Dim editor = ActiveEditors.GetInstance().SpecificationEditors.Last()
+        GetType(ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Flags).
+            Invoke(editor, New Object() {item.ParentEntityID.Value.ToString(), item.KeywordID.ToString(), "", ucSpecificationEditor.ValidateActionAcceptType.None, False})
+        GetType(ucSpecificationEditor).GetMethod("m_objUI_ShowSuperbox", Flags).Invoke(editor, New Object() {item.KeywordID.ToString(), New Drawing.Rectangle(10, 10, 200, 14)})
+        manager = CType(GetType(ucSpecificationEditor).GetField("_m_objSuperBoxManager", Flags).GetValue(editor), QUAVOVEXSuperBoxManager)
+        Return CType(GetType(QUAVOVEXSuperBoxManager).GetField("_m_objSuperBox", Flags).GetValue(manager), ButtonItem)
+    End Function
+
+    ''' <summary>What the job file keeps: the clause at the notation, the item's clause links, and the clauses its value names.</summary>
+    Private Function Kept(spec As Specification, item As Keyword, strNotation As String) As String
+        Dim reopened = Reopen(spec)
+        Try
+            reopened.CacheAccessor.LoadEntityIntoCache(CType(reopened.GetSystems().Single(), Entity))
+            Dim clause = reopened.GetEntitiesByCawsNotation(strNotation).Single()
+            Dim kw = reopened.GetKeywordByID(item.KeywordID)
+            Return String.Join("|", clause.Title, String.Join(",", kw.GetChildEntityLinks().Select(Function(l) l.LinkTitle)),
+                               String.Join(",", XElement.Parse(kw.KeywordValue).<RlEnt>.Select(Function(r) reopened.GetEntityByID(New Guid(r.@id)).Title)))
+        Finally
+            reopened.Close()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub AClauseTickedInTheSuperBoxComesIntoTheJobUnderTheItem()
+        Dim item As Keyword = Nothing
+        Dim spec = JobWithMortarItem(item)
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                Dim manager As QUAVOVEXSuperBoxManager = Nothing
+                Dim box = OpenSuperBox(controller, spec, item, manager)
+                Dim results As ElteNex.QUAVOVEXSuperBoxResultEventArgs = Nothing
+                AddHandler ActiveEditors.GetInstance().SpecificationEditors.Last().HandleSuperBoxSelections, Sub(s, e) results = e
+                box.SubItems.OfType(Of ButtonItem)().Single(Function(b) TypeOf b.Tag Is SuggestedClauseItemTag).RaiseClick()
+                CType(GetType(QUAVOVEXSuperBoxManager).GetField("_m_objBottomPanel", Flags).GetValue(manager), ucSuperBoxBottomPanel).btnOK.PerformClick()
+                ' The navigator's HandleSuperBoxSelections pings the licence first, which the stand-in's licence
+                ' server refuses; past it, the results go to the navigator's worker as it hands them on.
+                Dim navigator = GetType(QUAVOVEXFatController).GetProperty("m_objProjectNavigatorManager", Flags).GetValue(controller)
+                Dim progress As New SollaZa.ControlForms.frmCacheProgress(frm, New ElteNex.CacheProgressDialogType(results.ProgressBarType))
+                progress.DoSuperBoxSelectionWork(navigator, results, SaveListItemType.Normal, False)
+                Return results.ClausesToDownload.Single().Title
+            End Function)
+        strResult &= "|" & Kept(spec, item, "F-1-10/210")
+        Assert.True(strResult = "Mortar|Mortar|Mortar|Mortar", strResult)
+    End Sub
+
+    <Fact>
+    Public Sub ANewClauseWrittenFromTheSuperBoxComesIntoTheJobUnderTheItem()
+        Dim item As Keyword = Nothing
+        Dim spec = JobWithMortarItem(item)
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                answers.Answer(Of FenneTro.frmNewOMPMClause)(
+                    Sub(f)
+                        FormAnswers.Find(Of TextBox)(f, "txtClauseTitle").Text = "Lime mortar"
+                        FormAnswers.Find(Of NumericUpDown)(f, "nudClauseNumber").Value = 320
+                        Dim finish = FormAnswers.Find(Of Button)(f, "btnStep1Finish")
+                        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() finish.Enabled)
+                        finish.PerformClick()
+                    End Sub)
+                Dim box = OpenSuperBox(controller, spec, item, Nothing)
+                box.SubItems.OfType(Of ButtonItem)().Single(Function(b) b.Text = "New clause...").RaiseClick()
+                Return answers.AllAnswered.ToString()
+            End Function)
+        strResult &= "|" & String.Join("|", Kept(spec, item, "F-1-10/320").Split("|"c).Take(2))
+        Assert.True(strResult = "True|Lime mortar|Lime mortar", strResult)
+    End Sub
+
+    <Fact>
+    Public Sub APreliminariesClauseDuplicatedAndANewOneFromTheWorkSectionEditorComeIntoTheSection()
+        Dim spec = NewJob()
+        ' The section stands under its group and subgroup in the job's CAWS classification.
+        Dim group = ClassificationItem.CreateCAWSGroup(spec, "A", "Preliminaries")
+        group.Add(False, Nothing, SaveListItemType.Structural)
+        Dim subGroup = ClassificationItem.CreateCAWSSubGroup(spec, "A", "1", "The project generally")
+        subGroup.ParentClassificationItemID = group.ClassificationItemID
+        subGroup.Add(False, Nothing, SaveListItemType.Structural)
+        Dim ws = ClassificationItem.CreateCAWSWorkSection(spec, "A", "1", "10", "Project particulars")
+        ws.ParentClassificationItemID = subGroup.ClassificationItemID
+        ws.Add(False, Nothing, SaveListItemType.Structural)
+        Dim clauseCI = ClassificationItem.CreateCAWSClause(spec, "A", "1", "10", "110")
+        clauseCI.ParentClassificationItemID = ws.ClassificationItemID
+        clauseCI.Add(False, Nothing, SaveListItemType.Structural)
+        Dim clause = PreliminaryEntity.CreateNewEntity(spec)
+        clause.Title = "The project"
+        clause.GuidanceID = "A_1_10_110"
+        clause.PrimaryClassificationItemID = clauseCI.ClassificationItemID
+        clause.Add(True, Nothing, SaveListItemType.Structural)
+        AddTypeKeyword(spec, clause)
+        Dim caws = Classification.GetCAWSClassification(spec)
+        For Each ci In spec.CacheAccessor.Read(Of ClassificationItem)() : ci.ClassificationID = caws.ClassificationID : Next
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                For Each strAnswer In {"120 Project team", "130 Site"}
+                    answers.Answer(Of FenneTro.frmNewClauseWorkSection)(
+                        Sub(f)
+                            FormAnswers.Find(Of TextBox)(f, "txtNumber").Text = strAnswer.Split(" "c)(0)
+                            FormAnswers.Find(Of TextBox)(f, "txtTitle").Text = strAnswer.Substring(4)
+                            FormAnswers.Click(f, "btnOK")
+                        End Sub)
+                Next
+                controller.ShowWorkSectionEditor(New ButtonItem() With {.CommandParameter = ws}, EventArgs.Empty)
+                Dim editor = ActiveEditors.GetInstance().SpecificationEditors.Last()
+                GetType(ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Flags).
+                    Invoke(editor, New Object() {clause.EntityID.ToString(), "", "", ucSpecificationEditor.ValidateActionAcceptType.None, False})
+                Dim cmd = DirectCast(editor.biWorkSectionEditorDuplicateClause.Command, Command)
+                If cmd Is Nothing OrElse Not cmd.Enabled Then Return "Duplicate clause is not enabled"
+                cmd.Execute(editor.biWorkSectionEditorDuplicateClause)
+                ' A new clause of the section, from the same menu.
+                Dim cmdNew = DirectCast(editor.biWorkSectionEditorNewClause.Command, Command)
+                If Not cmdNew.Enabled Then Return "New clause is not enabled"
+                cmdNew.Execute(editor.biWorkSectionEditorNewClause)
+                Return answers.AllAnswered.ToString()
+            End Function)
+        Dim kept = Reopen(spec)
+        strResult &= "|" & String.Join(",", {"A-1-10/110", "A-1-10/120", "A-1-10/130"}.SelectMany(Function(n) kept.GetEntitiesByCawsNotation(n)).Select(Function(e) e.CAWSNotation & " " & e.Title))
+        kept.Close()
+        Assert.True(strResult = "True|A-1-10/110 The project,A-1-10/120 Project team,A-1-10/130 Site", strResult)
+    End Sub
+
+End Class
