@@ -443,12 +443,12 @@ Partial Public Class Specification
 
         'If enumSourceType set set to not set, ignore type when checking.
         If enmSourceType = OutstandingValidateSummary.SourceType.NotSet Then
-            Return CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ValidatePollingID <> strIncomplete).Any
+            Return CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ActionStatus = ValidateAction.OutStandingStatus AndAlso va.ValidatePollingID <> strIncomplete).Any
 
         Else
             'Otherwise include or exclude based on the source type
             Dim intSourceType As Integer = Convert.ToInt32(enmSourceType)
-            Return CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ValidatePollingID <> strIncomplete AndAlso va.SourceType = intSourceType).Any
+            Return CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ActionStatus = ValidateAction.OutStandingStatus AndAlso va.ValidatePollingID <> strIncomplete AndAlso va.SourceType = intSourceType).Any
 
         End If
 

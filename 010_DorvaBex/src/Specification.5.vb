@@ -280,9 +280,9 @@ Partial Public Class Specification
         Try
             Dim validatePollingID As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
-            ' Pending means the action has no flag for the current incomplete poll. With no such
-            ' poll the ID is Guid.Empty.
-            Dim lstAllPendingAdds = (From va In Me.CacheAccessor.Read(Of ValidateAction)() Where va.GetValidateFlag(validatePollingID) Is Nothing).ToArray()
+            ' An added clause is an action on no item yet; pending means it has no flag for the current
+            ' incomplete poll. With no such poll the ID is Guid.Empty.
+            Dim lstAllPendingAdds = (From va In Me.CacheAccessor.Read(Of ValidateAction)() Where va.ItemID = Nothing AndAlso va.GetValidateFlag(validatePollingID) Is Nothing).ToArray()
             Dim lstAddAdditionalInfoElements As New List(Of XElement)
 
             For Each va In lstAllPendingAdds

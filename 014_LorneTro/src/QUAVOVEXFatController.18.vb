@@ -550,6 +550,10 @@ Partial Public Class QUAVOVEXFatController
             If HasMinimisedAction(xActions, 4) Then
                 ValidateAcceptClauseDeletion(objSelectedEntity, objCurrentEditor, m_objOwner)
             Else
+                ' The change step reads a rename's new title under the editor's name for it.
+                For Each xRename In xActions.Descendants("Action").Where(Function(x) x.@type = "5").ToList()
+                    xRename.AddAfterSelf(<Action type="SetClassificationTitle" title=<%= xRename.@title %>/>)
+                Next
                 ValidateAcceptClauseChange(objSelectedEntity, xActions, objCurrentEditor)
             End If
         End If

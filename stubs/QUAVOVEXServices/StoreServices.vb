@@ -484,6 +484,15 @@ Namespace Global.QUAVOVEXServices
             Return modified.HasValue AndAlso (Not item.LastValidatedDate.HasValue OrElse modified.Value > item.LastValidatedDate.Value)
         End Function
 
+        ''' <summary>The item as it stands now (the stand-in keeps no history of its content): a clause item under its name, a clause or office master under its title.</summary>
+        Private Shared Function ChangeOf(item As ValidateSourceItem) As Tuple(Of Integer, String)
+            Dim k = Content.Keywords.FirstOrDefault(Function(x) Content.IdOf(Content.Attr(x, "QUAVOVEXKeywordID")) = item.ItemID)
+            If k IsNot Nothing Then Return Tuple.Create(30, New XElement("Info", New XElement("Rename", Content.Attr(k, "Name"))).ToString())
+            Dim title = If(item.ItemSourceType = ValidateSourceItem.SourceType.OfficeMaster, New OfficeMastersImpl().GetOfficeMasterByID2(item.ItemID, Nothing)?._Title,
+                           Content.Attr(Content.Clauses.FirstOrDefault(Function(c) Content.IdOf(Content.NotationOf(c)) = item.ItemID), "Title"))
+            Return Tuple.Create(5, New XElement("Info", New XElement("Rename", title)).ToString())
+        End Function
+
         Public Function IsSourceItemsChanged(objSourceItems As ValidateSourceItem(), strToken As String) As Boolean
             Return objSourceItems IsNot Nothing AndAlso objSourceItems.Any(AddressOf Changed)
         End Function
@@ -492,9 +501,10 @@ Namespace Global.QUAVOVEXServices
         Public Function GetValidateGuidance(objQUAVOVEXSourceItems As ValidateSourceItem(), objOfficeMasterSourceItems As ValidateSourceItem(), bGetGuidanceXML As String, strToken As String) As ValidateResult()
             Return If(objQUAVOVEXSourceItems, {}).Concat(If(objOfficeMasterSourceItems, {})).Select(Function(i)
                     Dim hasChanged = Changed(i)
+                    Dim change = If(hasChanged, ChangeOf(i), Nothing)
                     Return New ValidateResult With {.ItemID = i.ItemID, .ItemSourceType = i.ItemSourceType, .ItemType = i.ItemType, .HasChanged = hasChanged,
-                        .ValidateGuidanceHistory = If(hasChanged, {New ValidateGuidance With {.ItemID = i.ItemID, .ValidateGuidanceID = Content.IdOf(i.ItemID.ToString() & ModifiedOf(i).Value.ToString("o")),
-                            .LastModifiedDate = ModifiedOf(i), .Title = "Changed since " & If(i.LastValidatedDate?.ToString("yyyy-MM-dd"), "it was added"),
+                        .ValidateGuidanceHistory = If(hasChanged, {New ValidateGuidance With {.ItemID = i.ItemID, .DocumentItemID = i.ItemID, .ValidateGuidanceID = Content.IdOf(i.ItemID.ToString() & ModifiedOf(i).Value.ToString("o")),
+                            .LastModifiedDate = ModifiedOf(i), .ValidateFlagType = change?.Item1, .AdditionalInfo = change?.Item2, .Title = "Changed since " & If(i.LastValidatedDate?.ToString("yyyy-MM-dd"), "it was added"),
                             .GuidanceXML = If(String.Equals(bGetGuidanceXML, "true", StringComparison.OrdinalIgnoreCase), "<guidance>The source of this item changed on " & ModifiedOf(i).Value.ToString("yyyy-MM-dd") & ".</guidance>", Nothing),
                             .UpdateID = CurrentUpdate().UpdateID}}, {})}
                 End Function).ToArray()
