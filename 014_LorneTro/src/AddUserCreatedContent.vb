@@ -37,13 +37,13 @@ Public Class AddUserCreatedContent
     End Sub
 
     ''' <summary>
-    ''' The new-clause dialog for the type, placed in the work section when one is given; Nothing
-    ''' when the user cancels.
+    ''' The new-clause dialog for the type, placed in the work section when one is given (with neither
+    ''' a work section nor a clause, the user chooses the place in it); Nothing when the user cancels.
     ''' </summary>
     Public Function ShowNewClausePopup(ByVal enmEntityType As Entity.enumEntityType, ByVal objSelectedEntity As Entity,
                                        ByVal objWorkSection As ClassificationItem, ByVal objSuggestedClauses() As EntityClassificationItem) As INewClause
         Dim frmNewClause As frmNewOMPMClause
-        If objWorkSection IsNot Nothing Then
+        If objWorkSection IsNot Nothing OrElse objSelectedEntity Is Nothing Then
             frmNewClause = New frmNewOMPMClause(_specification, enmEntityType, objWorkSection, _licenceInfo)
         Else
             frmNewClause = New frmNewOMPMClause(_specification, enmEntityType, objSelectedEntity, objSuggestedClauses, _licenceInfo)
@@ -73,6 +73,7 @@ Public Class AddUserCreatedContent
             .Title = objNewClause.ClauseTitle,
             .Type = CInt(objNewClause.ClauseType),
             .Notation = objNodeTag.ClauseGuidanceID,
+            .GuidanceID = objNodeTag.ClauseGuidanceID,
             .IsClassificationVisible = True,
             .Keywords = objNewClause.Keywords.Concat(objNewClause.UniversalKeywords.Select(Function(k) k.ToKeywordInfo())).ToArray(),
             .BodyXml = strContractXml}

@@ -1367,7 +1367,7 @@ Public Class clsUIManager
         If String.IsNullOrEmpty(strKeywordID) Then strKeywordID = m_strSelectedId
 
         Dim strID As String = "KWVal_" + returnGUIDfromHTMLID(strKeywordID)
-        Dim objElement As HtmlElement = m_htmlDoc.GetElementById(strID)
+        Dim objElement As HtmlElement = m_htmlDoc?.GetElementById(strID) ' (no page where the browser has no engine: Mono)
         If objElement IsNot Nothing AndAlso objElement.DomElement IsNot Nothing Then
             Dim strNewValue As String = ""
 
