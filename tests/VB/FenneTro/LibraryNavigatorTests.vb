@@ -29,6 +29,21 @@ Namespace FenneTroTests
             Return node.Nodes.Cast(Of Node).First(Function(n) n.Text.Contains(strChild))
         End Function
 
+        ''' <summary>
+        ''' The node on the path as the tree holds it now, once what the window has queued has run: the
+        ''' navigator fills a work section again when the office masters come in, as a user would see.
+        ''' </summary>
+        Private Shared Function Current(tree As AdvTree, ParamArray arrPath As String()) As Node
+            Application.DoEvents()
+            Dim colNodes As NodeCollection = tree.Nodes
+            Dim objNode As Node = Nothing
+            For Each strText In arrPath
+                objNode = colNodes.Cast(Of Node).Single(Function(n) n.Text.Contains(strText))
+                colNodes = objNode.Nodes
+            Next
+            Return objNode
+        End Function
+
         <Fact>
         Public Sub ListsGroupsAndWorkSectionsAndAddsAWorkSectionASystemOrAClauseToTheJob()
             ' The navigator stands on the main window, as in the program.
@@ -49,13 +64,13 @@ Namespace FenneTroTests
 
                 Dim masonry = tree.Nodes.Cast(Of Node).Single(Function(n) n.Text.Contains("Masonry"))
                 Dim ws = Open(Open(masonry, "Brick, block and stone"), "Brick and block walling")
-                tree.SelectedNode = ws
+                tree.SelectedNode = Current(tree, "Masonry", "Brick, block and stone", "Brick and block walling")
                 Assert.True(nav.RibbonAddSectionToSpecCommand.Enabled)
                 nav.RibbonAddSectionToSpecCommand.Execute()
                 Assert.Equal("Brick and block walling", sections.Single().WorkSectionName)
 
                 Dim system = Open(ws, "Clay facing brickwork")
-                tree.SelectedNode = system
+                tree.SelectedNode = Current(tree, "Masonry", "Brick, block and stone", "Brick and block walling", "Clay facing brickwork")
                 Assert.True(nav.RibbonAddToSpecCommand.Enabled)
                 nav.RibbonAddToSpecCommand.Execute()
                 Assert.Equal("Clay facing brickwork", systems.Single().ClauseName)
@@ -63,7 +78,7 @@ Namespace FenneTroTests
                 ' A clause that belongs in a system goes to the job with one (the host asks which).
                 Dim withSystem As QUAVOVEXNavigatorNodeTag = Nothing
                 AddHandler nav.SelectAddToJobWithSystems, Sub(tag, strNotation) withSystem = tag
-                tree.SelectedNode = ws.Nodes.Cast(Of Node).Single(Function(n) n.Text.Contains("Mortar"))
+                tree.SelectedNode = Current(tree, "Masonry", "Brick, block and stone", "Brick and block walling", "Mortar")
                 Assert.True(nav.RibbonAddToJobWithCommand.Enabled)
                 nav.RibbonAddToJobWithCommand.Execute()
                 Assert.True("Mortar" = withSystem.ClauseName, $"{withSystem.NodeType} {withSystem.ClauseNumber} [{tree.SelectedNode.Text}] {withSystem.ClauseObject?.GetType()}")
