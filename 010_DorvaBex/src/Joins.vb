@@ -17,10 +17,10 @@ Partial Public Class Entity
         End Get
     End Property
 
-    ''' <summary>The clause's type text, "type " and its suffix, as in "type d".</summary>
+    ''' <summary>The clause's type text, as its suffix holds it ("type d").</summary>
     Public ReadOnly Property AttributeText As String
         Get
-            Return If(String.IsNullOrEmpty(Suffix), String.Empty, "type " & Suffix)
+            Return If(Suffix, String.Empty)
         End Get
     End Property
 

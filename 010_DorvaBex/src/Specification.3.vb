@@ -300,8 +300,8 @@ Implements ICheckOutable
                                e.AttributeText = strAttributeText Order By e.PrimaryClassificationItem.Notation).FirstOrDefault
                 Else
                     Ent = (From e In Me.ParentSpec.CacheAccessor.Read(Of Entity)()
-                           Where e.EntityText = arrString.Take(3).Aggregate(Function(str As String, s As String) str & "_" & s) And
-                               e.AttributeText = strCawsNotation.Substring(strCawsNotation.Length - 1) Order By e.PrimaryClassificationItem.Notation).FirstOrDefault
+                           Where e.EntityText = arrString.Take(4).Aggregate(Function(str As String, s As String) str & "_" & s)
+                           Order By e.PrimaryClassificationItem.Notation).FirstOrDefault
 
                 End If
 

@@ -400,6 +400,7 @@ Public Class QUAVOVEXGuidanceManager
     Private Sub AddNote(ByVal sender As Object, ByVal e As EventArgs)
         'get the notation from the page
         Dim strNotation As String = m_objGuidanceBrowser.GetNotation
+        If m_objGuidanceBrowser.Document Is Nothing Then strNotation = gLastBrowsedNotation ' (no page where the browser has no engine: Mono; the page last loaded)
 
         If Not String.IsNullOrEmpty(strNotation) Then OnAddCommentClick(strNotation)
 

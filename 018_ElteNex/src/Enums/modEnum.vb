@@ -231,9 +231,9 @@ Public Module modEnum
         AllProjects
         Cloud
         Project
-        CustomJob
-        CustomCompany
-        UserGuidance
+        CustomJob = Project ' (the note dialog's "This job only": a note kept in the job)
+        CustomCompany = Cloud ' (the note dialog's "All jobs": a note kept on the server)
+        UserGuidance = 7
     End Enum
 
 End Module

@@ -1,0 +1,149 @@
+Imports System.Windows.Forms
+Imports DevComponents.DotNetBar
+Imports DorvaBex
+Imports LorneTro
+
+''' <summary>
+''' The main window's guidance panel and user notes on an open job: a clause selected in the job
+''' navigator is shown in the panel, and a note is added to it, edited and deleted, kept in the job.
+''' (Mono's browser loads no page: the test does what the page does, calling the manager, the
+''' browser's scripting object, as the page's script and its note links do.)
+''' </summary>
+<Collection("DorvaBex job files")>
+Public Class GuidanceJobTests
+    Inherits JobTestBase
+    Implements IClassFixture(Of StandInServer)
+
+    Private Const FLAGS = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>A job whose roof clause (A_B_C_10) stands under its work section, group and subgroup.</summary>
+    Private Function JobWithRoofClause() As Specification
+        NorleZo.PermissionsManager.SharedManager.SetDefaultPermissions()
+        Dim spec = NewJob()
+        AddSystemWithClause(spec)
+        Dim ws = spec.GetClassificationItemByNotation("A_B_C")
+        Dim group = ClassificationItem.CreateCAWSGroup(spec, "A", "Walls")
+        Dim subGroup = ClassificationItem.CreateCAWSSubGroup(spec, "A", "B", "External walls")
+        subGroup.ParentClassificationItemID = group.ClassificationItemID
+        ws.ParentClassificationItemID = subGroup.ClassificationItemID
+        group.Add(False, Nothing, SaveListItemType.Structural)
+        subGroup.Add(False, Nothing, SaveListItemType.Structural)
+        Dim caws = Classification.GetCAWSClassification(spec)
+        For Each ci In spec.CacheAccessor.Read(Of ClassificationItem)() : ci.ClassificationID = caws.ClassificationID : Next
+        spec.SaveListManager.SaveAll(Nothing)
+        Return spec
+    End Function
+
+    ''' <summary>Selects the job navigator's node, as the user clicks it.</summary>
+    Private Shared Sub SelectInJob(frm As frmMain, strText As String)
+        Dim tree = DirectCast(frm.UcProjectNavigator1.Controls.Find("tvSpec", True).Single(), DevComponents.AdvTree.AdvTree)
+        For i = 1 To 3
+            For Each n In AllNodes(tree.Nodes).ToList() : n.Expand() : Next
+        Next
+        tree.SelectedNode = AllNodes(tree.Nodes).First(Function(n) n.Text.Contains(strText))
+    End Sub
+
+    Private Shared Function AllNodes(nodes As DevComponents.AdvTree.NodeCollection) As IEnumerable(Of DevComponents.AdvTree.Node)
+        Return nodes.Cast(Of DevComponents.AdvTree.Node).SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
+    ''' <summary>
+    ''' The user selects the clause; the guidance page it asks for calls back on loading with the notation
+    ''' that the manager handed the browser.
+    ''' </summary>
+    Private Shared Function ShowClauseGuidance(frm As frmMain, controller As QUAVOVEXFatController) As String
+        SelectInJob(frm, "Roof performance")
+        Dim manager = GetType(QUAVOVEXFatController).GetField("_m_objQUAVOVEXGuidanceManager", FLAGS).GetValue(controller)
+        Dim strNotation = CStr(GetType(QUAVOVEXGuidanceManager).GetField("m_strLastNotation", FLAGS).GetValue(manager))
+        CallByName(frm.ucQuavovexGuidanceBrowser.ObjectForScripting, "OnGuidancePageLoad", CallType.Method, strNotation, QUAVOVEXGuidanceManager.UserGuidanceType.Entity, False)
+        Return strNotation
+    End Function
+
+    ''' <summary>The note dialog's answer: the title, where it shows and the text (Mono's editor page gives none).</summary>
+    Private Shared Sub WriteNote(f As frmAddGuidanceComment, strTitle As String, strBodyXML As String, Optional strShowIn As String = Nothing)
+        FormAnswers.Find(Of TextBox)(f, "txtTitle").Text = strTitle
+        If strShowIn IsNot Nothing Then
+            Dim cbo = FormAnswers.Find(Of ComboBox)(f, "cboShowIn")
+            cbo.SelectedIndex = cbo.Items.Cast(Of Object).ToList().FindIndex(Function(o) o.ToString() = strShowIn)
+        End If
+        f.CommentBodyXML = strBodyXML
+        FormAnswers.Click(f, "btnOK")
+    End Sub
+
+    ''' <summary>The clause's notes as the job keeps them, after reopening it.</summary>
+    Private Function KeptNotes(spec As Specification) As String
+        Dim kept = _specMan.OpenSpecification(spec.URL)
+        Dim clause = kept.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Roof performance")
+        Dim strNotes = String.Join(",", kept.GetUserGuidance().Where(Function(g) g.EntityID = clause.EntityID).Select(Function(g) g.Title & ":" & XElement.Parse(g.BodyXml).Value & ":" & g.Notation))
+        kept.Close()
+        Return strNotes
+    End Function
+
+    <Fact>
+    Public Sub AClauseSelectedInTheJobNavigatorIsShownInTheGuidancePanelReadyForNotes()
+        Dim strResult = NavigatorJobTests.InMainWindow(JobWithRoofClause(),
+            Function(frm, controller, answers)
+                Dim strBefore = frm.biGuidanceAddNote.Command.Enabled.ToString()
+                Dim strNotation = ShowClauseGuidance(frm, controller)
+                Return String.Join("|", strBefore, strNotation, frm.biGuidanceAddNote.Command.Enabled, frm.biInsertGuidanceAddUserNote.Command.Enabled)
+            End Function)
+        Assert.True(strResult = "False|A_B_C_10|True|True", strResult)
+    End Sub
+
+    <Fact>
+    Public Sub ANoteAddedFromTheRibbonAndEditedFromThePanelIsKeptInTheJob()
+        Dim spec = JobWithRoofClause()
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                ShowClauseGuidance(frm, controller)
+                answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, "Falls", "<Body>Check the falls</Body>", "This job only"))
+                DirectCast(frm.biInsertGuidanceAddUserNote.Command, Command).Execute(frm.biInsertGuidanceAddUserNote)
+                Dim note = spec.GetUserGuidance().Single()
+                ' The note's Edit link on the page.
+                answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, FormAnswers.Find(Of TextBox)(f, "txtTitle").Text & " and outlets", "<Body>Check the falls and outlets</Body>"))
+                CallByName(frm.ucQuavovexGuidanceBrowser.ObjectForScripting, "OnEditProjectCommentClick", CallType.Method, note.UserGuidanceID.ToString(), note.EntityID.ToString(), "ENTITY")
+                Return answers.AllAnswered.ToString()
+            End Function)
+        strResult &= " / " & KeptNotes(spec)
+        Assert.True(strResult = "True / Falls and outlets:Check the falls and outlets:A_B_C_10", strResult)
+    End Sub
+
+    ''' <summary>Presses the button of the message box that the code shows next (Mono's message box is a form of its own).</summary>
+    Private Shared Sub AnswerMessageBox(strButton As String)
+        Dim tBox = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
+        Dim onIdle As EventHandler = Nothing
+        onIdle = Sub()
+                     Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType() Is tBox AndAlso f.Visible)
+                     If box Is Nothing Then Return
+                     RemoveHandler Application.Idle, onIdle
+                     box.Controls.OfType(Of Button).Single(Function(b) b.Text.Replace("&", "") = strButton).PerformClick()
+                 End Sub
+        AddHandler Application.Idle, onIdle
+    End Sub
+
+    <Fact>
+    Public Sub ANoteDeletedFromThePanelLeavesTheJob()
+        Dim spec = JobWithRoofClause()
+        Dim clause = spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Roof performance")
+        Dim note = UserGuidance.CreateUserGuidance(spec)
+        note.Title = "Falls"
+        note.BodyXml = "<Body>Check the falls</Body>"
+        note.AddedBy = "tester@example.org"
+        note.DateAdded = Date.Now
+        note.SetParent(clause, clause.GuidanceID)
+        note.Add()
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim strBefore = String.Join(",", clause.GetUserGuidance().Select(Function(g) g.Title))
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                ShowClauseGuidance(frm, controller)
+                ' The note's Delete link on the page, and Yes to the question.
+                AnswerMessageBox("Yes")
+                CallByName(frm.ucQuavovexGuidanceBrowser.ObjectForScripting, "OnDeleteProjectCommentClick", CallType.Method, note.UserGuidanceID.ToString(), clause.EntityID.ToString(), "ENTITY", note.Title)
+                Return "ok"
+            End Function)
+        strResult = String.Join(" / ", strBefore, strResult, KeptNotes(spec))
+        Assert.True(strResult = "Falls / ok / ", strResult)
+    End Sub
+
+End Class
