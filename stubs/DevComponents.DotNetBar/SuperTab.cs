@@ -65,6 +65,8 @@ namespace DevComponents.DotNetBar
     {
         public SuperTabItem TabItem { get; set; }
         public ElementStyle Style { get; } = new ElementStyle();
+        // Mono's scroll bars throw on an auto-scrolling panel narrower than a scroll bar (as a tab's panel is while its control opens).
+        protected override void OnLayout(LayoutEventArgs e) { if (!AutoScroll || Width >= SystemInformation.VerticalScrollBarWidth) base.OnLayout(e); }
     }
 
     /// <summary>A strip of tabs.</summary>

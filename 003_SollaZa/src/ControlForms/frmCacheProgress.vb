@@ -286,6 +286,8 @@ Namespace ControlForms
             Result = Nothing
             AddHandler m_objWorker.DoWork, objWork
             Try
+                ' The work's dialogs (OnUIThread) open on this thread only once the window exists.
+                If Not IsHandleCreated Then CreateHandle()
                 m_objWorker.RunWorkerAsync(objArgument)
                 ShowDialog(m_objOwner)
             Finally
