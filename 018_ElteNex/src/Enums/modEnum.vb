@@ -233,7 +233,7 @@ Public Module modEnum
         Project
         CustomJob = Project ' (the note dialog's "This job only": a note kept in the job)
         CustomCompany = Cloud ' (the note dialog's "All jobs": a note kept on the server)
-        UserGuidance = 7
+        UserGuidance = Project ' (a note kept in the job, edited from the specification editor)
     End Enum
 
 End Module

@@ -102,10 +102,13 @@ Public Class GuidanceJobTests
                 ' The note's Edit link on the page.
                 answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, FormAnswers.Find(Of TextBox)(f, "txtTitle").Text & " and outlets", "<Body>Check the falls and outlets</Body>"))
                 CallByName(frm.ucQuavovexGuidanceBrowser.ObjectForScripting, "OnEditProjectCommentClick", CallType.Method, note.UserGuidanceID.ToString(), note.EntityID.ToString(), "ENTITY")
+                ' And from the specification editor, whose tab manager hands the note to the controller.
+                answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, FormAnswers.Find(Of TextBox)(f, "txtTitle").Text & ", gutters", "<Body>Check the falls, outlets and gutters</Body>"))
+                GetType(QUAVOVEXFatController).GetMethod("m_objDocumentTabManager_EditUserGuidanceNote", FLAGS).Invoke(controller, {Nothing, spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Roof performance"), note})
                 Return answers.AllAnswered.ToString()
             End Function)
         strResult &= " / " & KeptNotes(spec)
-        Assert.True(strResult = "True / Falls and outlets:Check the falls and outlets:A_B_C_10", strResult)
+        Assert.True(strResult = "True / Falls and outlets, gutters:Check the falls, outlets and gutters:A_B_C_10", strResult)
     End Sub
 
     ''' <summary>Presses the button of the message box that the code shows next (Mono's message box is a form of its own).</summary>
