@@ -424,10 +424,10 @@ namespace DevComponents.AdvTree
 
         private void SetSelection(Node n, bool add)
         {
-            foreach (Node s in _selected) if (s.TreeView == this) s.BackColor = Color.Empty;
+            foreach (Node s in _selected.ToArray()) if (s.TreeView == this) s.BackColor = Color.Empty;
             if (!add) _selected.Clear();
             if (n != null && !_selected.Contains(n)) _selected.Add(n);
-            if (_selected.Count > 1) foreach (Node s in _selected) s.BackColor = SystemColors.GradientInactiveCaption;
+            if (_selected.Count > 1) foreach (Node s in _selected.ToArray()) s.BackColor = SystemColors.GradientInactiveCaption;
         }
 
         protected override void OnBeforeLabelEdit(NodeLabelEditEventArgs e)
