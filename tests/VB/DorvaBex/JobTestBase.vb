@@ -91,8 +91,10 @@ Public MustInherit Class JobTestBase
 End Class
 
 ''' <summary>
-''' The job files share one search index (in the temp folder), so their tests run one at a time.
+''' The job files share one search index (in the temp folder), so their tests run one at a time. The
+''' editors, panels and publishing read the program's Resources folder: the install location is here.
 ''' </summary>
 <CollectionDefinition("DorvaBex job files", DisableParallelization:=True)>
 Public Class DorvaBexJobFilesCollection
+    Implements ICollectionFixture(Of InstallHere)
 End Class

@@ -6,7 +6,7 @@ Imports LorneTro
 ''' server stand-in: the licence stand-in refuses every sign-in, so the user opens it read only.
 ''' </summary>
 Public Class MainWindowTests
-    Implements IClassFixture(Of StandInServer)
+    Implements IClassFixture(Of StandInServer), IClassFixture(Of InstallHere)
 
     <Fact>
     Public Sub SignInRefusedOpensTheMainWindowReadOnly()

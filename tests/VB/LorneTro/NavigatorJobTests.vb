@@ -33,6 +33,10 @@ Public Class NavigatorJobTests
                                                   Try
                                                       controller.LoginComplete(FenneTroTests.LibraryNavigatorTests.Licence())
                                                       DirectCast(controller, INBSUIManager).OpenSpecification(spec)
+                                                      ' As a user waits for the status bar's empty values count: it fills the job's cache on a thread of its own.
+                                                      Dim objCount = CType(GetType(QUAVOVEXFatController).GetField("m_objEmptyValueTask", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(controller), Threading.Tasks.Task)
+                                                      Do Until objCount Is Nothing OrElse objCount.IsCompleted : Application.DoEvents() : Threading.Thread.Sleep(20) : Loop
+                                                      Application.DoEvents()
                                                       strResult = job(frm, controller, answers)
                                                   Catch ex As Exception
                                                       strResult = ex.ToString()
@@ -52,11 +56,12 @@ Public Class NavigatorJobTests
                                           End Sub
                 ' A crash report ends the test with its text, instead of waiting for a user.
                 Dim objCrash As New Timer With {.Interval = 500}
+                Dim objSeenBoxes As New HashSet(Of Form) ' (a box the job answers itself gets a tick's time)
                 AddHandler objCrash.Tick, Sub()
                                               ' (Closing the job is the close job's, not these tests'.)
                                               ' A message the job meets ends it with its text too (Mono's message box is a form of its own).
                                               Dim tBox = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
-                                              For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.GetType() Is tBox AndAlso Not bJobDone).ToArray()
+                                              For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.GetType() Is tBox AndAlso Not bJobDone AndAlso Not objSeenBoxes.Add(o)).ToArray()
                                                   strMet &= " message: " & CStr(tBox.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f))
                                                   f.Close()
                                               Next
