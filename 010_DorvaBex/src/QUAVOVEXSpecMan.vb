@@ -179,6 +179,8 @@ Public Class QUAVOVEXSpecMan
                 If objUpdater.Update(strUpdateInfo, New Version(DATABASE_VERSION)) = IxroTec.clsSpecificationUpdater.UpdateResult.FAILED Then
                     Throw New DorvaBexException($"The job file {strPath} could not be brought up to date: {strUpdateInfo}")
                 End If
+                ' The updater runs the steps only; the file takes the version it was brought up to.
+                objUpdater.FileVersion = DATABASE_VERSION
             End If
         Finally
             objUpdater.DisconnectFromSpec()

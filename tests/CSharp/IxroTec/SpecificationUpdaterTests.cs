@@ -73,9 +73,16 @@ namespace Enterprise.Tests.CSharp.IxroTec
         }
 
         [Fact]
-        public void EmbeddedUpdateActionsLoad()
+        public void EmbeddedUpdateActionsBringAnOlderJobUpToTheSchema()
         {
-            Assert.True(new clsSpecificationUpdater().LoadUpdateXmlFile());
+            var updater = new clsSpecificationUpdater();
+            Assert.True(updater.LoadUpdateXmlFile());
+            Assert.True(updater.LoadSpecFile(_job));
+            string info = null;
+            Assert.Equal(clsSpecificationUpdater.UpdateResult.SUCCEEDED, updater.Update(ref info, new Version("1.5.0.0")));
+            Assert.Equal("Old", updater.SpecTitle);
+            updater.DisconnectFromSpec();
+            Execute("INSERT INTO ValidatePolling (Complete) VALUES (1); INSERT INTO Entity (Title) VALUES ('Roof');");
         }
     }
 }

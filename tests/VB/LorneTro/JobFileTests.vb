@@ -46,10 +46,17 @@ Namespace LorneTroTests
         End Sub
 
         <Fact>
-        Public Sub AJobOpensFromTheOpenDialogAndTheRecentListItsStageIsSetToFullAndTheProgramExits()
+        Public Sub AnOlderJobOpensFromTheOpenDialogAndTheRecentListItsStageIsSetToFullAndTheProgramExits()
             Dim strJob = Path.Combine(_folder, "Tower.spex")
             Dim objSpecMan = New DorvaBex.QUAVOVEXSpecMan("tester@example.org", "tester", "licence", 7, Nothing)
             objSpecMan.CreateNewSpecificationFile(strJob, "T-1", "Tower").Close()
+            ' A job of the schema before this one: it is brought up to date as it opens.
+            Using conn = DorvaBex.Factories.ConnectionFactory.GetIDBConnection(strJob), cmd = conn.CreateCommand()
+                conn.Open()
+                cmd.CommandText = "UPDATE Document SET DatabaseVersion = @version"
+                cmd.Parameters.Add(DorvaBex.Factories.ConnectionFactory.GetIDBParameter(strJob, "@version", "1.4.0.0"))
+                cmd.ExecuteNonQuery()
+            End Using
             Dim bExited As Boolean
             Dim strResult = RunSignedIn(
                 Sub(answers)
@@ -75,6 +82,7 @@ Namespace LorneTroTests
             Assert.True(bExited)
             Dim job = objSpecMan.OpenSpecification(strJob)
             Assert.Equal(DorvaBex.Specification.enumStages.Full, job.Stage)
+            Assert.Equal(("Tower", "1.5.0.0"), (job.Title, job.DatabaseVersion))
             job.Close()
         End Sub
 
