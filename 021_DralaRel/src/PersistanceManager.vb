@@ -589,7 +589,7 @@ Friend Class PersistanceManager
                 ' Update and SaveStructure have their own catch, so a storage failure is
                 ' logged after PrintSettings has already been changed in memory.
                 Try
-                    _loadedSpec.Update(Nothing)
+                    _loadedSpec.Update(Nothing, SaveListItemType.Update)
                     _loadedSpec.SaveListManager.SaveStructure()
                 Catch ex As Exception
                     Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, ex.Message)

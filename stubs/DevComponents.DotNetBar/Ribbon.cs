@@ -130,7 +130,19 @@ namespace DevComponents.DotNetBar
         public Office2007StartButton() { AutoExpandOnClick = true; }
         public Office2007StartButton(string name, string text) : base(name, text) { AutoExpandOnClick = true; }
         public event EventHandler ExpandChange;
-        public SuperTabControl BackstageTab { get; set; }
+        private SuperTabControl _backstage;
+        public SuperTabControl BackstageTab
+        {
+            get { return _backstage; }
+            set
+            {
+                if (_backstage != null) _backstage.ItemClick -= BackstageItemClick;
+                _backstage = value;
+                if (value != null) value.ItemClick += BackstageItemClick;
+            }
+        }
+        // A command of the backstage (not one of its tabs) returns to the job: the backstage closes, then the command runs.
+        private void BackstageItemClick(object sender, EventArgs e) { if (!(sender is SuperTabItem)) Expanded = false; }
         public bool BackstageTabEnabled { get; set; } = true;
 
         public override bool Expanded
@@ -151,6 +163,9 @@ namespace DevComponents.DotNetBar
                 ExpandChange?.Invoke(this, EventArgs.Empty);
             }
         }
+
+        /// <summary>Closes the backstage, as the program asks before it opens a job or a dialog.</summary>
+        public new void ClosePopup() { if (BackstageTab != null) Expanded = false; else base.ClosePopup(); }
 
         protected override void OnClick(EventArgs e)
         {

@@ -173,25 +173,49 @@ Namespace DralaRelTests
         End Sub
 
         ''' <summary>
-        ''' The publish settings: the backstage puts them in the job as it opens or closes, the job's save
-        ''' writes them, and they are read back when the job opens again.
+        ''' The publish settings: set on the publish tab of the running program, they are in the job file
+        ''' once the backstage's Save has run, and are read back when the job opens again.
         ''' </summary>
         <Fact>
         Public Sub PublishSettingsAreSavedWithTheJobAndReadBack()
             Dim spec = NewJob()
+            Dim strSaved As String = Nothing
+            Dim strResult = NavigatorJobTests.InMainWindow(spec,
+                Function(frm, controller, answers)
+                    frm.Office2007StartButton1.RaiseClick() ' File > Publish
+                    frm.Backstage.SelectedTab = frm.stiBackstagePublish
+                    With frm.UcPublishBackstage1
+                        .UcMargin1.nudLeft.Value = 4.2
+                        .UcMargin1.nudTop.Value = 3.3
+                        .rbBlankInsertsShowOther.Checked = True
+                        .tbBlankInsertsShowOther.Text = "[zephyr tbc]"
+                        .cbIncCC.Checked = True
+                        .tbCCt1.Text = "Zephyr cost"
+                        .cbBFAppendFinanceSum.Checked = True
+                        .tcPublish.SelectedTab = .tiFinancialSummary
+                        .ucBSFS.tbTitle.Text = "Zephyr canopy"
+                        .ucBSFS.tbCost.Text = "1234.50"
+                        .ucBSFS.btnAddUser.PerformClick()
+                    End With
+                    frm.biBackstageSave.RaiseClick()
+                    Using conn = Factories.ConnectionFactory.GetIDBConnection(spec.URL), cmd = conn.CreateCommand()
+                        conn.Open()
+                        cmd.CommandText = "SELECT PrintSettings FROM Document"
+                        strSaved = Convert.ToString(cmd.ExecuteScalar())
+                    End Using
+                    Return "ok"
+                End Function)
+            Assert.True(strResult = "ok", strResult)
+            For Each strSetting In {"<Left>4.2</Left>", "<Top>3.3</Top>", "[zephyr tbc]", "Zephyr cost", "<FinancialSummary checked=""true""", "Zephyr canopy"}
+                Assert.Contains(strSetting, strSaved)
+            Next
+            spec = _specMan.OpenSpecification(spec.URL)
             Dim manager As New PublishingManager()
             manager.InitialiseWithSpec(spec)
-            PageManager.SharedManager.MarginInCM_Left = 3.5
-            ContentManager.SharedManager.BlankInsertsDisplayText = "[to be confirmed]"
-            ContentManager.SharedManager.SpecificationOrderedBySystem = False
-            PublishingManager.PersistPrintSettings()
-            spec.SaveListManager.SaveAll(Nothing)
-            manager.SpecFileClosing(True)
-            spec = Reopen(spec)
-            manager.InitialiseWithSpec(spec)
-            Assert.Equal(3.5, PageManager.SharedManager.MarginInCM_Left)
-            Assert.Equal("[to be confirmed]", ContentManager.SharedManager.BlankInsertsDisplayText)
-            Assert.False(ContentManager.SharedManager.SpecificationOrderedBySystem)
+            Assert.Equal((4.2, 3.3, "[zephyr tbc]", "Zephyr cost"), (PageManager.SharedManager.MarginInCM_Left, PageManager.SharedManager.MarginInCM_Top,
+                                                                   ContentManager.SharedManager.BlankInsertsDisplayText, PageManager.SharedManager.GetCashColumnTitle(0)))
+            Assert.True(FinancialSummaryManager.SharedManager.IncludeFinancialSummary)
+            Assert.Equal(1234.5, FinancialSummaryManager.SharedManager.FSItems.Single(Function(i) i.DisplayTitle = "Zephyr canopy").Cost)
             manager.SpecFileClosing(True)
             spec.Close()
         End Sub
@@ -225,8 +249,8 @@ Namespace DralaRelTests
         ''' <summary>
         ''' Opens the publishing manager on the job as the program does when the job opens, takes the
         ''' publish's copy of the job (the job itself, as it is not shared), structures the
-        ''' specification by section, and runs one worker step of a publish on this thread. The message
-        ''' boxes it shows are closed and their texts returned.
+        ''' specification by section, runs one worker step of a publish on this thread and lets the copy
+        ''' go as the publish does. The message boxes it shows are closed and their texts returned.
         ''' </summary>
         Private Function Publish(spec As DorvaBex.Specification, work As Action(Of PublishingManager, TestListener), Optional target As String = Nothing) As List(Of String)
             Dim manager As New PublishingManager()
@@ -244,6 +268,7 @@ Namespace DralaRelTests
                 timer.Start()
                 RunExport(Sub() work(manager, New TestListener(If(target, Path.Combine(_folder, "out")))))
             End Using
+            GetType(PublishingManager).GetMethod("DisposeLocalSpec", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(manager, Nothing)
             manager.SpecFileClosing(True)
             Return texts
         End Function
