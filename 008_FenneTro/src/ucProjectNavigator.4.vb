@@ -114,6 +114,8 @@ Partial Public Class ucProjectNavigator
 
         UpdateListViewWithSearchResults(clauses)
         UpdateNavigatorMode(ProjectNavigatorModes.SearchResults)
+        txtSearch.ButtonCustom.Visible = False
+        txtSearch.ButtonCustom2.Visible = True
     End Function
 
     Private Sub UpdateListViewWithSearchResults(matchingClauses As List(Of Entity))

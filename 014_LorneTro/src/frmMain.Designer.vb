@@ -409,8 +409,10 @@ Partial Class frmMain
         Me.RibbonBarHomeStage.Text = "Stage"
         Me.biHomeStagePerformance.Name = "biHomeStagePerformance"
         Me.biHomeStagePerformance.Text = "Performance"
+        Me.biHomeStagePerformance.OptionGroup = "Stage"
         Me.biHomeStageFull.Name = "biHomeStageFull"
         Me.biHomeStageFull.Text = "Full"
+        Me.biHomeStageFull.OptionGroup = "Stage"
         Me.RibbonBarHomeStage.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.biHomeStagePerformance, Me.biHomeStageFull})
         Me.RibbonBarHomeStage.Width = 104
         Me.RibbonBarHomeSystems.Name = "RibbonBarHomeSystems"
@@ -1220,7 +1222,6 @@ Partial Class frmMain
         Me.PanelDockContainerStartPage.Controls.Add(Me.UcStartPage1)
         Me.dciStartPage.Control = Me.PanelDockContainerStartPage
         Me.BarDocuments.Name = "BarDocuments"
-        Me.BarDocuments.Text = "Documents"
         Me.BarDocuments.LayoutType = DevComponents.DotNetBar.eLayoutType.DockContainer
         Me.BarDocuments.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.dciStartPage})
         Me.BarDocuments.Owner = Me.DotNetBarManager1

@@ -260,7 +260,7 @@ namespace DevComponents.DotNetBar
                 c.Visible = d == _selected;
                 if (d == _selected) c.BringToFront();
             }
-            if (_selected != null) Text = _selected.Text;
+            if (_selected != null && AutoSyncBarCaption) Text = _selected.Text;
         }
     }
 

@@ -12,7 +12,9 @@ namespace DevComponents.DotNetBar.Controls
     public class InputButtonSettings
     {
         internal readonly Button Button = new Button { Dock = DockStyle.Right, Width = 20, Visible = false, Text = "…", TabStop = false, Cursor = Cursors.Default };
-        public bool Visible { get { return Button.Visible; } set { Button.Visible = value; } }
+        private bool _visible;
+        /// <summary>The button's own setting, whether or not its text box is shown yet.</summary>
+        public bool Visible { get { return _visible; } set { _visible = value; Button.Visible = value; } }
         public string Text { get { return Button.Text; } set { Button.Text = value; } }
         public Image Image { get { return Button.Image; } set { Button.Image = value; } }
         public bool Enabled { get { return Button.Enabled; } set { Button.Enabled = value; } }

@@ -187,6 +187,8 @@ namespace DevComponents.DotNetBar
         public Size Size { get; set; }
         public eDotNetBarStyle Style { get; set; }
         public bool Displayed => Visible && Views.Count > 0;
+        /// <summary>Whether the mouse button is down on one of the item's views (a click runs while it is).</summary>
+        public bool IsMouseDown => Views.Exists(v => v.Pressed);
         public SubItemsCollection SubItems { get; }
         public BaseItem Parent { get; internal set; }
         public virtual bool Expanded { get; set; }
@@ -394,14 +396,18 @@ namespace DevComponents.DotNetBar
             set
             {
                 if (_checked == value) return;
-                if (value && !string.IsNullOrEmpty(OptionGroup) && Parent != null)
+                // The group is the item's siblings: the sub-items of its parent, or the items of its host.
+                IEnumerable<BaseItem> siblings = Parent != null ? Parent.SubItems : (IEnumerable<BaseItem>)Host?.Items;
+                if (value && !string.IsNullOrEmpty(OptionGroup) && siblings != null)
                 {
                     ButtonItem old = null;
-                    foreach (BaseItem s in Parent.SubItems) if (s != this && s is ButtonItem b && b.OptionGroup == OptionGroup && b.Checked) old = b;
+                    foreach (BaseItem s in siblings) if (s != this && s is ButtonItem b && b.OptionGroup == OptionGroup && b.Checked) old = b;
                     var e = new OptionGroupChangingEventArgs(old, this);
                     OptionGroupChanging?.Invoke(this, e);
                     if (e.Cancel) return;
-                    if (old != null) old.Checked = false;
+                    // An item bound to a command is unchecked through it, so the command (and its other items) follow.
+                    if (old?.Command != null) old.Command.Checked = false;
+                    else if (old != null) old.Checked = false;
                 }
                 _checked = value;
                 UpdateViews();

@@ -115,6 +115,8 @@ namespace DevComponents.DotNetBar
         public RibbonBar()
         {
             Strip.Dock = DockStyle.Fill;
+            // Its items stand in rows within its width, so that none is left out of sight (and reach).
+            Strip.LayoutStyle = ToolStripLayoutStyle.Flow;
             Controls.Add(_caption);
             _caption.SendToBack();
         }

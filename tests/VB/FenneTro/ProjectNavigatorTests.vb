@@ -83,6 +83,14 @@ Namespace FenneTroTests
                 LibraryNavigatorTests.PumpUntil(Function() results.Items.Count > 0)
                 Assert.Equal({"Roof performance"}, results.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
 
+                ' The results offer the box's cancel button (its second), which takes the job's list back.
+                Dim box = DirectCast(search, DevComponents.DotNetBar.Controls.TextBoxX)
+                Dim intView = ElteNex.Settings.DisplaySettings.DefaultViewType ' (the list it goes back to is kept for the next start)
+                Assert.True(box.ButtonCustom2.Visible And Not box.ButtonCustom.Visible)
+                box.Controls.OfType(Of Button)().ElementAt(1).PerformClick()
+                Assert.Equal("False,True,", String.Join(",", results.Visible, box.ButtonCustom.Visible, box.Text))
+                ElteNex.Settings.DisplaySettings.DefaultViewType = intView
+
                 ' A clause dragged from the library asks the host to add it (with a system of the job).
                 Dim dropped As Boolean
                 AddHandler nav.ClauseDropped, Sub() dropped = True

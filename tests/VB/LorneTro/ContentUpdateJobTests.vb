@@ -58,19 +58,20 @@ Public Class ContentUpdateJobTests
         Assert.True(strResult = "True| Out of date with QUAVOVEX|1|Update report: Test job", strResult)
     End Sub
 
-    ''' <summary>Accepts or rejects the clause's update as its system editor's update bar does, once the poll has found it.</summary>
+    ''' <summary>
+    ''' Accepts or rejects the clause's update with the ribbon's Accept change / Reject change, once the poll
+    ''' has found it and the clause is selected in its system editor (as the editor's page reports it).
+    ''' </summary>
     Private Shared Function Answer(frm As frmMain, controller As QUAVOVEXFatController, spec As Specification, clause As Entity, bAccept As Boolean) As String
         WaitFor(OutOfDate(frm))
         Dim system = spec.CacheAccessor.Read(Of SystemEntity)().Single()
         controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = system}, EventArgs.Empty)
         Dim editor = controller.GetAllDockTabs().Last().Control
-        Dim tabs = DirectCast(GetType(QUAVOVEXFatController).GetProperty("m_objDocumentTabManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(controller), DocumentTabManager)
-        If bAccept Then
-            tabs.Editor_ValidateAcceptChange(editor, spec, clause.EntityID, Guid.Empty)
-        Else
-            tabs.Editor_ValidateRejectChange(editor, spec, clause.EntityID, Guid.Empty)
-        End If
-        Return String.Join("|", spec.GetEntityByID(clause.EntityID).Title, spec.GetEntityByID(clause.EntityID).HasOutstandingValidateActions(), frm.biValidateStatus.Text)
+        Dim tAccept = GetType(QuataLix.ucSpecificationEditor).GetNestedType("ValidateActionAcceptType", Reflection.BindingFlags.NonPublic)
+        GetType(QuataLix.ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(editor, {clause.EntityID.ToString(), "", "", [Enum].Parse(tAccept, "AcceptOrReject"), False})
+        Dim strClicked = Click(If(bAccept, frm.biUpdatesAcceptChange, frm.biUpdatesRejectChange))
+        Return strClicked & String.Join("|", spec.GetEntityByID(clause.EntityID).Title, spec.GetEntityByID(clause.EntityID).HasOutstandingValidateActions(), frm.biValidateStatus.Text)
     End Function
 
     <Fact>

@@ -68,6 +68,7 @@ Namespace LorneTroTests
                     Press(frm.biBackstageOpen)
                     If ctl.SpecURL <> strJob Then Return "not opened: " & ctl.SpecURL
                     Press(frm.biHomeStageFull)
+                    If ctl.PerformanceStageCommand.Checked Then Return "Performance still checked"
                     Press(frm.biBackstageClose)
                     Press(frm.Office2007StartButton1) ' the backstage shows the recent jobs
                     Dim objRecent = frm.ipRecentDocuments.Items.OfType(Of ButtonItem)().FirstOrDefault(Function(i) CStr(i.CommandParameter) = strJob)

@@ -112,12 +112,30 @@ Public Class NavigatorJobTests
                 Dim before = Tabs(controller).Length
                 ' The ribbon's buttons carry the system, schedule or work section as their parameter.
                 controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = system}, EventArgs.Empty)
+                ' The editor stands in the document bar, and the ribbon works on it.
+                Dim strEditor = DirectCast(controller.GetAllDockTabs().Last().ContainerControl, Bar).Name & " " & (frm.biReviewProofingSpelling.Command IsNot Nothing)
                 controller.ShowWorkSectionEditor(New ButtonItem() With {.CommandParameter = ws}, EventArgs.Empty)
                 controller.ShowScheduleEditor(New ButtonItem() With {.CommandParameter = schedule}, EventArgs.Empty)
                 controller.ShowSystemVisualisation(New ButtonItem() With {.CommandParameter = system}, EventArgs.Empty)
-                Return String.Join("|", Tabs(controller)) & " / " & before
+                Return String.Join("|", Tabs(controller)) & " / " & before & " / " & strEditor
             End Function)
-        Assert.True(strResult = "Outline specification|Roof system|Roofs|Roof schedule|Visualization of Roof system / 1", strResult)
+        Assert.True(strResult = "Outline specification|Roof system|Roofs|Roof schedule|Visualization of Roof system / 1 / BarDocuments True", strResult)
+    End Sub
+
+    <Fact>
+    Public Sub TheRibbonsListViewButtonShowsTheJobAsAList()
+        Dim spec = NewJob()
+        AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim intView = ElteNex.Settings.DisplaySettings.DefaultViewType ' (the chosen view is kept for the next start)
+        Dim strResult = InMainWindow(spec,
+            Function(frm, controller, answers)
+                Press(frm.biHomeProjectViewListView)
+                Dim shown = Function(strName As String) frm.UcProjectNavigator1.Controls.Find(strName, True).Single().Visible
+                Return String.Join(",", shown("lvwSystems"), shown("tvSpec"))
+            End Function)
+        ElteNex.Settings.DisplaySettings.DefaultViewType = intView
+        Assert.True(strResult = "True,False", strResult)
     End Sub
 
     ''' <summary>A user can press only what is enabled.</summary>

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The README's start command on this display: the program comes up with the stand-in servers and
-''' shows its main window with the start page, and no crash report.
+''' shows its main window, and no crash report. (The document bar that holds the start page has no
+''' title of its own, so no window is named after it.)
 ''' </summary>
 Public Class StartTests
 
@@ -17,7 +18,6 @@ Public Class StartTests
         Dim objStart As Process = Process.Start(objInfo)
         Try
             Assert.True(WaitForWindow("^QUAVOVEX Create$"))
-            Assert.True(WaitForWindow("^Start Page$"))
             Threading.Thread.Sleep(5000)
             Assert.False(objStart.HasExited)
             Assert.False(WaitForWindow("has stopped working", 0))
