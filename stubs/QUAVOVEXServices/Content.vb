@@ -36,16 +36,15 @@ Namespace Global.QUAVOVEXServices
             Return If(v Is Nothing, fallback, Integer.Parse(v))
         End Function
 
-        ''' <summary>The last part of an underscore notation ("F_1_10" gives "10").</summary>
+        ''' <summary>The last part of an underscore notation ("25_10_30" gives "30").</summary>
         Public Function ShortOf(notation As String) As String
             Return notation.Substring(notation.LastIndexOf("_"c) + 1)
         End Function
 
-        ''' <summary>The notation the program shows ("F_1_10_110" gives "F10/110").</summary>
+        ''' <summary>The notation the program shows ("25_10_30_110" gives "25-10-30/110").</summary>
         Public Function FriendlyOf(notation As String) As String
-            Dim p = notation.Split("_"c)
-            Dim s = p(0) & If(p.Length > 2, p(2), If(p.Length > 1, p(1), ""))
-            Return If(p.Length > 3, s & "/" & String.Join("", p.Skip(3)), s)
+            Dim s = notation.Replace("_"c, "-"c)
+            Return If(s.Length > 8, s.Substring(0, 8) & "/" & s.Substring(9), s)
         End Function
 
         Public ReadOnly Property Groups As IEnumerable(Of XElement)

@@ -86,6 +86,7 @@ Namespace Global.QUAVOVEXServices
             For Each om In oms
                 list.RemoveAll(Function(o) o._OfficeMaster_ID = om._OfficeMaster_ID)
                 om._OM_State = state
+                If om.ValResult Is Nothing Then om.ValResult = {} ' (read back as a service answers: an empty list where nothing is to validate)
                 om._LastModifiedDate = Date.Now
                 If om._CreatedDate = Date.MinValue Then om._CreatedDate = Date.Now
                 If Not keepCheckout Then om._CheckedOutBy = Nothing : om._CheckedOutDate = Nothing
@@ -219,7 +220,7 @@ Namespace Global.QUAVOVEXServices
 
         Public Function GetSourceDocumentsForOfficeMaster(objOfficeMasterID As Guid, strToken As String) As SourceDocumentInfo()
             Dim om = GetOfficeMasterByID2(objOfficeMasterID, strToken)
-            Dim ws = Content.WorkSections.FirstOrDefault(Function(w) om IsNot Nothing AndAlso Content.Attr(w, "Notation") = om._Classification)
+            Dim ws = Content.WorkSections.FirstOrDefault(Function(w) om IsNot Nothing AndAlso (Content.Attr(w, "Notation") = om._Classification OrElse Content.FriendlyOf(Content.Attr(w, "Notation")) = om._Classification))
             Return If(ws Is Nothing, {}, Content.ToWorkSection(ws).SourceDocuments)
         End Function
 

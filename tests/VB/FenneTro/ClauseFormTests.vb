@@ -16,7 +16,7 @@ Namespace FenneTroTests
         <Fact>
         Public Sub NewPMClauseRefusesANumberInUseInItsSectionAndTakesAFreeOne()
             Dim ws = New CAWSServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService).
-                GetWorkSections("A", "1").Single(Function(w) w.Title = "Project particulars")
+                GetWorkSections("00", "10").Single(Function(w) w.Title = "Project particulars")
             ' As the library navigator opens it for a clause added to an office master in a preliminaries section.
             Using dlg As New frmNewOMPMClause(Nothing, Entity.enumEntityType.ProjectManagement, QUAVOVEXNavigatorNodeTag.CreateWorkSectionTag(ws), LibraryNavigatorTests.Licence(), False),
                   answers As New FormAnswers()

@@ -46,17 +46,17 @@ Namespace FenneTroTests
                 Catch ex As Reflection.ReflectionTypeLoadException
                 End Try
             Next
-            Dim ws = client.GetWorkSections("F", "1").Single(Function(w) w.Title = "Brick and block walling")
+            Dim ws = client.GetWorkSections("25", "10").Single(Function(w) w.Title = "Brick and block walling")
             Dim tag = QUAVOVEXNavigatorNodeTag.CreateWorkSectionTag(ws)
 
             Dim licence As New NorleZo.LicenceInfo With {.CurrentUser = New NorleZo.SeatInfo With {.EmailAddress = "tester@example.org"}}
             Dim importer As New clsClauseImporter(spec, New Listener(), licence)
             importer.DownloadWorkSection_Worker(Nothing, New DoWorkEventArgs(New Object() {New QUAVOVEXNavigatorNodeTag() {tag}, False}))
 
-            Dim imported = spec.GetClassificationItemByNotation("F_1_10")
+            Dim imported = spec.GetClassificationItemByNotation("25_10_30")
             Assert.NotNull(imported)
             Assert.Equal("Brick and block walling", imported.Title)
-            Assert.NotEmpty(spec.CacheAccessor.Read(Of Entity)().Where(Function(e) e.CAWSNotation.StartsWith("F")))
+            Assert.NotEmpty(spec.CacheAccessor.Read(Of Entity)().Where(Function(e) e.CAWSNotation.StartsWith("25")))
             spec.Close()
             Return "ok"
         End Function

@@ -12,11 +12,11 @@ Public Class RestructureTests
     <Fact>
     Public Sub AClauseItemMovesToItsNewPlaceAndIsSaved()
         Dim spec = NewJob()
-        Dim ws = ClassificationItem.CreateCAWSWorkSection(spec, "F", "1", "0", "Brick walling")
+        Dim ws = ClassificationItem.CreateCAWSWorkSection(spec, "25", "10", "30", "Brick walling")
         ws.Add(False, Nothing, SaveListItemType.Structural)
         Dim clause = SystemPerformanceEntity.CreateNewEntity(spec)
         clause.Title = "Facing brickwork"
-        clause.GuidanceID = "F_1_0_10"
+        clause.GuidanceID = "25_10_30_10"
         clause.PrimaryClassificationItemID = ws.ClassificationItemID
         clause.Add(True, Nothing, SaveListItemType.Structural)
         Dim ids As New List(Of Guid)
@@ -27,7 +27,7 @@ Public Class RestructureTests
             kw.KeywordName = name
             kw.KeywordValue = "<Txt>" & name & " value</Txt>"
             kw.SourceKeywordID = Guid.NewGuid()
-            kw.QUAVOVEXKeywordID = "F_1_0_10_" & ids.Count
+            kw.QUAVOVEXKeywordID = "25_10_30_10_" & ids.Count
             kw.KeywordType = Keyword.KeywordTypes.QUAVOVEXAuthored
             kw.SortOrder = ids.Count
             kw.Add(False, Nothing, SaveListItemType.Structural)

@@ -12,12 +12,12 @@ Public Class ContentUpdateJobTests
     Inherits JobTestBase
     Implements IClassFixture(Of StandInServer)
 
-    ''' <summary>A job of 2025 whose clause came from the library's "A_1_10_110" (its ID as the library gives it).</summary>
+    ''' <summary>A job of 2025 whose clause came from the library's "00_10_10_110" (its ID as the library gives it).</summary>
     Private Function OldJob(ByRef clause As Entity, Optional name As String = "job.spex") As Specification
         Dim spec = NewJob(name)
         clause = AddSystemWithClause(spec)
         Using md5 = Security.Cryptography.MD5.Create()
-            clause.SourceEntityID = New Guid(md5.ComputeHash(Text.Encoding.UTF8.GetBytes("A_1_10_110")))
+            clause.SourceEntityID = New Guid(md5.ComputeHash(Text.Encoding.UTF8.GetBytes("00_10_10_110")))
         End Using
         clause.CreatedDate = #2025-06-01#
         clause.Update(True, Nothing, SaveListItemType.Structural)

@@ -41,7 +41,7 @@ Namespace LorneTroTests
             Assert.True(strResult = "No file open", strResult)
             Dim job = New DorvaBex.QUAVOVEXSpecMan("tester@example.org", "tester", "licence", 7, Nothing).OpenSpecification(strTarget)
             Assert.Equal("BlankSpec", job.Title)
-            Assert.Equal("Project particulars", job.GetClassificationItemByNotation("A_1_10")?.Title)
+            Assert.Equal("Project particulars", job.GetClassificationItemByNotation("00_10_10")?.Title)
             job.Close()
         End Sub
 
@@ -109,7 +109,7 @@ Namespace LorneTroTests
                 End Function)
             Assert.True(strResult = "Performance", strResult)
             Dim job = New DorvaBex.QUAVOVEXSpecMan("tester@example.org", "tester", "licence", 7, Nothing).OpenSpecification(Path.Combine(_folder, "001 BlankSpec.spex"))
-            Assert.Equal("Project particulars", job.GetClassificationItemByNotation("A_1_10")?.Title)
+            Assert.Equal("Project particulars", job.GetClassificationItemByNotation("00_10_10")?.Title)
             job.Close()
         End Sub
 

@@ -169,6 +169,22 @@ Public Class NavigatorJobTests
         Return node.Nodes.Cast(Of DevComponents.AdvTree.Node).First(Function(n) n.Text.Contains(strChild))
     End Function
 
+    ''' <summary>The library navigator's node on the path, opened as the user opens each node on it.</summary>
+    Friend Shared Function InLibrary(frm As frmMain, ParamArray arrPath As String()) As DevComponents.AdvTree.Node
+        Dim tree = DirectCast(frm.UcQUAVOVEXNavigator1.Controls.Find("tvQUAVOVEX", True).Single(), DevComponents.AdvTree.AdvTree)
+        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Any(Function(n) n.Text.Contains(arrPath(0))))
+        Dim node = tree.Nodes.Cast(Of DevComponents.AdvTree.Node).First(Function(n) n.Text.Contains(arrPath(0)))
+        For Each strChild In arrPath.Skip(1) : node = Open(node, strChild) : Next
+        Return node
+    End Function
+
+    ''' <summary>The library's masonry system, added to the open job from the library navigator.</summary>
+    Friend Shared Sub AddMasonrySystem(frm As frmMain)
+        Dim node = InLibrary(frm, "Masonry", "Brick, block and stone", "Brick and block walling", "Clay facing brickwork")
+        node.TreeControl.SelectedNode = node
+        AddToJob(frm)
+    End Sub
+
     ''' <summary>
     ''' The ribbon's Add to Job runs the command the selection gave it. (The button itself is pressed through
     ''' its command: the DotNetBar stand-in does not enable a button when an enabled command is bound to it.)
@@ -197,13 +213,10 @@ Public Class NavigatorJobTests
                         FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() FormAnswers.Find(Of CheckedListBox)(f, "clbSections").Items.Count > 0 AndAlso FormAnswers.Find(Of Button)(f, "btnOK").Enabled)
                         FormAnswers.Click(f, "btnOK")
                     End Sub)
-                Dim tree = DirectCast(frm.UcQUAVOVEXNavigator1.Controls.Find("tvQUAVOVEX", True).Single(), DevComponents.AdvTree.AdvTree)
-                FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Any(Function(n) n.Text.Contains("Masonry")))
-                Dim ws = Open(Open(tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Single(Function(n) n.Text.Contains("Masonry")), "Brick, block and stone"), "Brick and block walling")
-                tree.SelectedNode = ws
+                Dim ws = InLibrary(frm, "Masonry", "Brick, block and stone", "Brick and block walling")
+                ws.TreeControl.SelectedNode = ws
                 AddToJob(frm)
-                tree.SelectedNode = Open(ws, "Clay facing brickwork")
-                AddToJob(frm)
+                AddMasonrySystem(frm)
                 Return String.Join("|", spec.ContractNumber, answers.AllAnswered,
                                    String.Join(",", spec.CacheAccessor.Read(Of ClassificationItem)().Select(Function(c) c.Title).OrderBy(Function(t) t)),
                                    String.Join(",", spec.CacheAccessor.Read(Of SystemEntity)().Select(Function(e) e.Title)))

@@ -101,29 +101,39 @@ Public Class OfficeMasterJobTests
     End Function
 
     <Fact>
-    Public Sub AClauseOfTheJobAddedToOfficeMastersIsPublishedAndMarkedInTheJob()
-        Dim clause As Entity = Nothing
-        Dim spec = JobWithRoofSection(clause)
-        ClearStore("A-B-C", "10")
+    Public Sub ALibraryClauseOfTheJobAddedToOfficeMastersIsPublishedMarkedInTheJobListedInTheLibraryAndOpensFromIt()
+        Dim spec = NewJob()
+        ClearStore("25-10-30", "110")
         Dim strResult = NavigatorJobTests.InMainWindow(spec,
             Function(frm, controller, answers)
                 SignInWithOfficeMasters(controller)
+                NavigatorJobTests.AddMasonrySystem(frm)
                 answers.Answer(Of SyvoNo.frmAddOfficeMasterFromJob)(Sub(f) FormAnswers.Click(f, "btnOK"))
-                SelectInJob(frm, "Roof performance")
+                SelectInJob(frm, "Clay facing brickwork")
                 RunItem(frm.UcProjectNavigator1, "btnAddToOfficeMaster")
-                Return String.Join("|", answers.AllAnswered, Stored("A-B-C", "10"))
+                ' The library navigator lists the office master in its work section, and it opens from there.
+                Dim isOM = Function(n As DevComponents.AdvTree.Node) n.Text.StartsWith("Clay facing brickwork") AndAlso If(TryCast(n.Tag, FenneTro.QUAVOVEXNavigatorNodeTag)?.IsOfficeMaster, False)
+                Dim inSection = Function() NavigatorJobTests.InLibrary(frm, "Masonry", "Brick, block and stone", "Brick and block walling").Nodes.Cast(Of DevComponents.AdvTree.Node)
+                FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() inSection().Any(isOM))
+                Dim om = inSection().Single(isOM)
+                om.TreeControl.SelectedNode = om
+                RunItem(frm.UcQUAVOVEXNavigator1, "biQUAVOVEXNavigatorOpenOfficeMaster")
+                Dim strOpened = OfficeMastersManager.IsOfficeMasterEditorOpen & " " & controller.GetAllDockTabs().Last().Text
+                controller.CloseOfficeMasterEditor()
+                Return String.Join("|", answers.AllAnswered, Stored("25-10-30", "110"), om.Text, strOpened)
             End Function)
+        ClearStore("25-10-30", "110") ' (the library lists the office masters the store holds)
         ' The job keeps its clause as the office master's copy.
         Dim kept = Reopen(spec)
-        strResult &= "|" & (kept.GetEntityByID(clause.EntityID).OfficeMasterID IsNot Nothing)
+        strResult &= "|" & (kept.GetSystems().Single().OfficeMasterID IsNot Nothing)
         kept.Close()
-        Assert.True(strResult = "True|Roof performance published|True", strResult)
+        Assert.True(strResult = "True|Clay facing brickwork published|Clay facing brickwork (25-10-30/110)|True Clay facing brickwork|True", strResult)
     End Sub
 
     <Fact>
     Public Sub ANewOfficeMasterSystemOpensInItsEditorAndIsPublishedFromIt()
         Dim strTitle = "Office roof " & Guid.NewGuid().ToString("N").Substring(0, 6)
-        ClearStore("F-1-10", "150")
+        ClearStore("25-10-30", "150")
         Dim strResult = NavigatorJobTests.InMainWindow(NewJob(),
             Function(frm, controller, answers)
                 SignInWithOfficeMasters(controller)
@@ -158,13 +168,14 @@ Public Class OfficeMasterJobTests
                         End Try
                     End Sub)
                 Press(frm.biOMUserSystemOutline)
-                Dim strDraft = Stored("F-1-10", "150")
+                Dim strDraft = Stored("25-10-30", "150")
                 Dim editor = AllControls(frm).OfType(Of SyvoNo.ucOfficeMasterEditor).Single()
                 DirectCast(editor.Controls.Find("btnPublish", True).Single(), Button).PerformClick()
-                Dim strPublished = Stored("F-1-10", "150")
+                Dim strPublished = Stored("25-10-30", "150")
                 controller.CloseOfficeMasterEditor()
                 Return String.Join("|", answers.AllAnswered, strDraft, strPublished, OfficeMastersManager.IsOfficeMasterEditorOpen)
             End Function)
+        ClearStore("25-10-30", "150")
         Assert.True(strResult = $"True|{strTitle} draft|{strTitle} published|False", strResult)
     End Sub
 

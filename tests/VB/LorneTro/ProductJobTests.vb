@@ -19,16 +19,16 @@ Public Class ProductJobTests
 
     Private _clauseID As Guid
 
-    ''' <summary>A job with a wall system and its mortar clause (F10/210), whose first item names the manufacturer.</summary>
+    ''' <summary>A job with a wall system and its mortar clause (25-10-30/210), whose first item names the manufacturer.</summary>
     Private Function JobWithMortarClause() As Specification
         NorleZo.PermissionsManager.SharedManager.SetDefaultPermissions()
         Dim spec = NewJob()
-        Dim group = ClassificationItem.CreateCAWSGroup(spec, "F", "Masonry")
-        Dim subGroup = ClassificationItem.CreateCAWSSubGroup(spec, "F", "1", "Brick, block and stone")
-        Dim ws = ClassificationItem.CreateCAWSWorkSection(spec, "F", "1", "10", "Brick and block walling")
+        Dim group = ClassificationItem.CreateCAWSGroup(spec, "25", "Masonry")
+        Dim subGroup = ClassificationItem.CreateCAWSSubGroup(spec, "25", "10", "Brick, block and stone")
+        Dim ws = ClassificationItem.CreateCAWSWorkSection(spec, "25", "10", "30", "Brick and block walling")
         subGroup.ParentClassificationItemID = group.ClassificationItemID
         ws.ParentClassificationItemID = subGroup.ClassificationItemID
-        Dim clauseCI = ClassificationItem.CreateCAWSClause(spec, "F", "1", "10", "210")
+        Dim clauseCI = ClassificationItem.CreateCAWSClause(spec, "25", "10", "30", "210")
         clauseCI.ParentClassificationItemID = ws.ClassificationItemID
         Dim caws = Classification.GetCAWSClassification(spec)
         For Each ci In {group, subGroup, ws, clauseCI}
@@ -38,14 +38,14 @@ Public Class ProductJobTests
 
         Dim system = SystemEntity.CreateNewEntity(spec)
         system.Title = "Brick wall system"
-        system.GuidanceID = "F_1_10_05"
+        system.GuidanceID = "25_10_30_05"
         system.PrimaryClassificationItemID = ws.ClassificationItemID
         system.Add(True, Nothing, SaveListItemType.Structural)
         AddTypeKeyword(spec, system)
 
         Dim clause = SystemPerformanceEntity.CreateNewEntity(spec)
         clause.Title = "Mortar"
-        clause.GuidanceID = "F_1_10_210"
+        clause.GuidanceID = "25_10_30_210"
         clause.PrimaryClassificationItemID = clauseCI.ClassificationItemID
         clause.Add(True, Nothing, SaveListItemType.Structural)
         _clauseID = clause.EntityID
@@ -61,7 +61,7 @@ Public Class ProductJobTests
         KeywordLinkInfo.CreateKeywordLinkInfo(systemItem, clause, clause.Title).Add(False, Nothing, SaveListItemType.Structural)
         Entity.SyncLinkEntityToParentSystem(spec, {CType(clause, Entity)}.ToList(), Nothing, True)
 
-        For Each kwItem In {("Manufacturer", "F10-210-1", Keyword.MANUFACTURER_KEYWORD_ID), ("Mix", "F10-210-2", Nothing)}
+        For Each kwItem In {("Manufacturer", "25_10_30_210_1", Keyword.MANUFACTURER_KEYWORD_ID), ("Mix", "25_10_30_210_2", Nothing)}
             Dim kw = Keyword.CreateKeyword(spec)
             kw.ParentEntityID = clause.EntityID
             kw.KeywordName = kwItem.Item1
@@ -166,14 +166,14 @@ Public Class ProductJobTests
                         FormAnswers.Click(f, "btnOK")
                     End Sub)
                 controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = system}, EventArgs.Empty)
-                Dim item = spec.CacheAccessor.Read(Of Keyword)().Single(Function(k) k.QUAVOVEXKeywordID = "F10-210-1")
+                Dim item = spec.CacheAccessor.Read(Of Keyword)().Single(Function(k) k.QUAVOVEXKeywordID = "25_10_30_210_1")
                 Dim manager = OpenSuperBox(frm, item)
                 Box(manager).SubItems.OfType(Of ButtonItem)().Single(Function(b) b.Text = "Custom manufacturer...").RaiseClick()
                 Return answers.AllAnswered.ToString()
             End Function)
         Dim kept = _specMan.OpenSpecification(spec.URL)
         kept.CacheAccessor.LoadEntityIntoCache(kept.GetEntityByID(_clauseID))
-        Dim mfr = kept.GetEntityByID(_clauseID).GetFirstLevelKeywords().Single(Function(k) k.QUAVOVEXKeywordID = "F10-210-1")
+        Dim mfr = kept.GetEntityByID(_clauseID).GetFirstLevelKeywords().Single(Function(k) k.QUAVOVEXKeywordID = "25_10_30_210_1")
         strResult = String.Join(" / ", strResult, Items(kept, _clauseID), String.Join(",", mfr.GetManufacturers().Select(Function(m) kept.GetManufacturerByID(m.ManufacturerID, True).ManufacturerName)))
         kept.Close()
         Assert.True(strResult = "True / Manufacturer=Brick & Co|Product reference=BC-10 / Brick & Co", strResult)

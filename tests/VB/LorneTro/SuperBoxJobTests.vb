@@ -16,12 +16,12 @@ Public Class SuperBoxJobTests
 
     Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
-    ''' <summary>A system whose clause holds the library's Mortar item (F10-110-2), as a downloaded clause holds it.</summary>
+    ''' <summary>A system whose clause holds the library's Mortar item (25_10_30_110_2), as a downloaded clause holds it.</summary>
     Private Function JobWithMortarItem(ByRef item As Keyword) As Specification
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
         Dim mortar = New ElteNex.QUAVOVEXOnlineService.ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService).
-            GetClause("F_1_10_110", "").Keywords.Single(Function(k) k.KeywordName = "Mortar")
+            GetClause("25_10_30_110", "").Keywords.Single(Function(k) k.KeywordName = "Mortar")
         item = Keyword.CreateKeyword(spec)
         item.ParentEntityID = clause.EntityID
         item.KeywordName = mortar.KeywordName
@@ -80,7 +80,7 @@ Public Class SuperBoxJobTests
                 progress.DoSuperBoxSelectionWork(navigator, results, SaveListItemType.Normal, False)
                 Return results.ClausesToDownload.Single().Title
             End Function)
-        strResult &= "|" & Kept(spec, item, "F-1-10/210")
+        strResult &= "|" & Kept(spec, item, "25-10-30/210")
         Assert.True(strResult = "Mortar|Mortar|Mortar|Mortar", strResult)
     End Sub
 
@@ -102,7 +102,7 @@ Public Class SuperBoxJobTests
                 box.SubItems.OfType(Of ButtonItem)().Single(Function(b) b.Text = "New clause...").RaiseClick()
                 Return answers.AllAnswered.ToString()
             End Function)
-        strResult &= "|" & String.Join("|", Kept(spec, item, "F-1-10/320").Split("|"c).Take(2))
+        strResult &= "|" & String.Join("|", Kept(spec, item, "25-10-30/320").Split("|"c).Take(2))
         Assert.True(strResult = "True|Lime mortar|Lime mortar", strResult)
     End Sub
 
@@ -110,20 +110,20 @@ Public Class SuperBoxJobTests
     Public Sub APreliminariesClauseDuplicatedAndANewOneFromTheWorkSectionEditorComeIntoTheSection()
         Dim spec = NewJob()
         ' The section stands under its group and subgroup in the job's CAWS classification.
-        Dim group = ClassificationItem.CreateCAWSGroup(spec, "A", "Preliminaries")
+        Dim group = ClassificationItem.CreateCAWSGroup(spec, "00", "Preliminaries")
         group.Add(False, Nothing, SaveListItemType.Structural)
-        Dim subGroup = ClassificationItem.CreateCAWSSubGroup(spec, "A", "1", "The project generally")
+        Dim subGroup = ClassificationItem.CreateCAWSSubGroup(spec, "00", "10", "The project generally")
         subGroup.ParentClassificationItemID = group.ClassificationItemID
         subGroup.Add(False, Nothing, SaveListItemType.Structural)
-        Dim ws = ClassificationItem.CreateCAWSWorkSection(spec, "A", "1", "10", "Project particulars")
+        Dim ws = ClassificationItem.CreateCAWSWorkSection(spec, "00", "10", "10", "Project particulars")
         ws.ParentClassificationItemID = subGroup.ClassificationItemID
         ws.Add(False, Nothing, SaveListItemType.Structural)
-        Dim clauseCI = ClassificationItem.CreateCAWSClause(spec, "A", "1", "10", "110")
+        Dim clauseCI = ClassificationItem.CreateCAWSClause(spec, "00", "10", "10", "110")
         clauseCI.ParentClassificationItemID = ws.ClassificationItemID
         clauseCI.Add(False, Nothing, SaveListItemType.Structural)
         Dim clause = PreliminaryEntity.CreateNewEntity(spec)
         clause.Title = "The project"
-        clause.GuidanceID = "A_1_10_110"
+        clause.GuidanceID = "00_10_10_110"
         clause.PrimaryClassificationItemID = clauseCI.ClassificationItemID
         clause.Add(True, Nothing, SaveListItemType.Structural)
         AddTypeKeyword(spec, clause)
@@ -154,9 +154,9 @@ Public Class SuperBoxJobTests
                 Return answers.AllAnswered.ToString()
             End Function)
         Dim kept = Reopen(spec)
-        strResult &= "|" & String.Join(",", {"A-1-10/110", "A-1-10/120", "A-1-10/130"}.SelectMany(Function(n) kept.GetEntitiesByCawsNotation(n)).Select(Function(e) e.CAWSNotation & " " & e.Title))
+        strResult &= "|" & String.Join(",", {"00-10-10/110", "00-10-10/120", "00-10-10/130"}.SelectMany(Function(n) kept.GetEntitiesByCawsNotation(n)).Select(Function(e) e.CAWSNotation & " " & e.Title))
         kept.Close()
-        Assert.True(strResult = "True|A-1-10/110 The project,A-1-10/120 Project team,A-1-10/130 Site", strResult)
+        Assert.True(strResult = "True|00-10-10/110 The project,00-10-10/120 Project team,00-10-10/130 Site", strResult)
     End Sub
 
 End Class

@@ -20,17 +20,17 @@ Public Class ReportProviderTests
         Dim specMan As New QUAVOVEXSpecMan("tester@example.org", "tester", "licence", 7, Nothing)
         _spec = specMan.CreateNewSpecificationFile(Path.Combine(_folder, "job.spex"), "J-001", "Test job")
 
-        Dim ws = ClassificationItem.CreateCAWSWorkSection(_spec, "F", "1", "0", "Brick walling")
+        Dim ws = ClassificationItem.CreateCAWSWorkSection(_spec, "25", "10", "30", "Brick walling")
         ws.Add(False, Nothing, SaveListItemType.Structural)
         _clause = SystemPerformanceEntity.CreateNewEntity(_spec)
         _clause.Title = "Facing brickwork"
-        _clause.GuidanceID = "F_1_0_10"
+        _clause.GuidanceID = "25_10_30_10"
         _clause.PrimaryClassificationItemID = ws.ClassificationItemID
         _clause.Add(True, Nothing, SaveListItemType.Structural)
-        AddItem("Colour", "<Txt />", "F_1_0_10_5", 1)
-        AddItem("Manufacturer", "<Txt>Acme Bricks Ltd</Txt>", "F_1_0_10_30", 2)
-        AddItem("Bond", "<Txt>Stretcher</Txt>", "F_1_0_10_7", 3)
-        AddItem("Brick", "<Txt>Contractor's choice</Txt>", "F_1_0_10_8", 4).SelectionMode = Keyword.enumSelectionMode.ContractorChoice
+        AddItem("Colour", "<Txt />", "25_10_30_10_5", 1)
+        AddItem("Manufacturer", "<Txt>Acme Bricks Ltd</Txt>", "25_10_30_10_30", 2)
+        AddItem("Bond", "<Txt>Stretcher</Txt>", "25_10_30_10_7", 3)
+        AddItem("Brick", "<Txt>Contractor's choice</Txt>", "25_10_30_10_8", 4).SelectionMode = Keyword.enumSelectionMode.ContractorChoice
 
         Dim note = UserGuidance.CreateUserGuidance(_spec)
         note.AddedBy = "tester@example.org"
