@@ -107,7 +107,7 @@ Namespace Global.QUAVOVEXServices
         Public Function ToGroup(g As XElement) As GroupClassificationItem
             Dim n = Attr(g, "Notation")
             Return New GroupClassificationItem With {.Group = n, .Notation = n, .FriendlyNotation = n, .FriendlyNotationShort = n,
-                .GroupClassificationItemID = IdOf(n), .GuidanceID = "G-" & n, .Title = Attr(g, "Title"), .Type = 0,
+                .GroupClassificationItemID = IdOf(n), .GuidanceID = n, .Title = Attr(g, "Title"), .Type = 0,
                 .ServiceLevels = ServiceLevelsOf(g), .ClauseTypes = ClauseTypesOf(g)}
         End Function
 
@@ -115,17 +115,17 @@ Namespace Global.QUAVOVEXServices
             Dim n = Attr(s, "Notation")
             Return New SubGroupClassificationItem With {.Group = Attr(s.Parent, "Notation"), .SubGroup = ShortOf(n), .Notation = n,
                 .FriendlyNotation = FriendlyOf(n), .FriendlyNotationShort = ShortOf(n), .SubGroupClassificationItemID = IdOf(n),
-                .GuidanceID = "G-" & n, .Title = Attr(s, "Title"), .Type = 0, .ServiceLevels = ServiceLevelsOf(s), .ClauseTypes = ClauseTypesOf(s)}
+                .GuidanceID = n, .Title = Attr(s, "Title"), .Type = 0, .ServiceLevels = ServiceLevelsOf(s), .ClauseTypes = ClauseTypesOf(s)}
         End Function
 
         Public Function ToWorkSection(w As XElement) As WorkSectionClassificationItem
             Dim n = Attr(w, "Notation")
             Dim sg = w.Parent, g = w.Parent.Parent
             Return New WorkSectionClassificationItem With {.Group = Attr(g, "Notation"), .GroupName = Attr(g, "Title"),
-                .GroupClassificationItemID = IdOf(Attr(g, "Notation")), .GroupGuidanceID = "G-" & Attr(g, "Notation"),
+                .GroupClassificationItemID = IdOf(Attr(g, "Notation")), .GroupGuidanceID = Attr(g, "Notation"),
                 .SubGroup = ShortOf(Attr(sg, "Notation")), .SubGroupName = Attr(sg, "Title"), .SubGroupClassificationItemID = IdOf(Attr(sg, "Notation")),
-                .SubGroupGuidanceID = "G-" & Attr(sg, "Notation"), .WorkSection = ShortOf(n), .Notation = n, .FriendlyNotation = FriendlyOf(n),
-                .FriendlyNotationShort = ShortOf(n), .WorkSectionClassificationItemID = IdOf(n), .GuidanceID = "G-" & n, .Title = Attr(w, "Title"),
+                .SubGroupGuidanceID = Attr(sg, "Notation"), .WorkSection = ShortOf(n), .Notation = n, .FriendlyNotation = FriendlyOf(n),
+                .FriendlyNotationShort = ShortOf(n), .WorkSectionClassificationItemID = IdOf(n), .GuidanceID = n, .Title = Attr(w, "Title"),
                 .Type = IntAttr(w, "Type", 3), .ServiceLevels = ServiceLevelsOf(w), .ClauseTypes = ClauseTypesOf(w),
                 .SourceDocuments = {New SourceDocumentInfo With {.SourceID = IdOf("source"), .Title = Attr(Caws, "Source"), .ServiceLevel = ServiceLevelsOf(w)}}}
         End Function
@@ -139,7 +139,7 @@ Namespace Global.QUAVOVEXServices
                 .SubGroupGuidanceID = w.SubGroupGuidanceID, .WorkSection = w.WorkSection, .WorkSectionName = w.Title,
                 .WorkSectionClassificationItemID = w.WorkSectionClassificationItemID, .WorkSectionGuidanceID = w.GuidanceID,
                 .Notation = n, .FriendlyNotation = FriendlyOf(n), .FriendlyNotationShort = Attr(c, "Number"), .Title = Attr(c, "Title"),
-                .GuidanceID = "G-" & n, .Type = IntAttr(c, "Type"), .IsHeading = Attr(c, "IsHeading") = "true", .IsSchedule = False,
+                .GuidanceID = n, .Type = IntAttr(c, "Type"), .IsHeading = Attr(c, "IsHeading") = "true", .IsSchedule = False,
                 .IsClassificationVisible = True, .IsOfficeMaster = False, .EntitySortOrder = c.ElementsBeforeSelf("clause").Count(),
                 .QUAVOVEXPlusID = Attr(c, "QUAVOVEXPlusID"), .SourceID = 1, .LastModifiedDate = Date.Parse(Attr(Caws, "Published")),
                 .SourceDocuments = w.SourceDocuments}
@@ -164,7 +164,7 @@ Namespace Global.QUAVOVEXServices
             Return New KeywordInfo With {.KeywordID = IdOf(id), .QUAVOVEXKeywordID = id, .KeywordName = Attr(k, "Name"),
                 .KeywordValue = Attr(k, "Value", ""), .KeywordType = CShort(IntAttr(k, "KeywordType")), .SortOrder = k.ElementsBeforeSelf("keyword").Count(),
                 .ParentEntityNotation = NotationOf(k.Parent), .HasSVals = k.Elements("value").Any(), .IsEditableByDefault = True,
-                .IsComponent = False, .IsAppearsWith = False, .Status = 0, .GuidanceID = "G-" & id, .CurrentServerTime = Date.Now,
+                .IsComponent = False, .IsAppearsWith = False, .Status = 0, .GuidanceID = id, .CurrentServerTime = Date.Now,
                 .LastModifiedDate = Date.Parse(Attr(Caws, "Published")),
                 .AppearsWithEntities = Clauses.Where(Function(c) Attr(c, "SuggestedFor") = id).Select(Function(c) ToEntity(c, False)).ToArray()}
         End Function

@@ -51,8 +51,8 @@ Public Class GuidanceJobTests
     ''' The user selects the clause; the guidance page it asks for calls back on loading with the notation
     ''' that the manager handed the browser.
     ''' </summary>
-    Private Shared Function ShowClauseGuidance(frm As frmMain, controller As QUAVOVEXFatController) As String
-        SelectInJob(frm, "Roof performance")
+    Private Shared Function ShowClauseGuidance(frm As frmMain, controller As QUAVOVEXFatController, Optional strTitle As String = "Roof performance") As String
+        SelectInJob(frm, strTitle)
         Dim manager = GetType(QUAVOVEXFatController).GetField("_m_objQUAVOVEXGuidanceManager", FLAGS).GetValue(controller)
         Dim strNotation = CStr(GetType(QUAVOVEXGuidanceManager).GetField("m_strLastNotation", FLAGS).GetValue(manager))
         CallByName(frm.ucQuavovexGuidanceBrowser.ObjectForScripting, "OnGuidancePageLoad", CallType.Method, strNotation, QUAVOVEXGuidanceManager.UserGuidanceType.Entity, False)
@@ -71,9 +71,9 @@ Public Class GuidanceJobTests
     End Sub
 
     ''' <summary>The clause's notes as the job keeps them, after reopening it.</summary>
-    Private Function KeptNotes(spec As Specification) As String
+    Private Function KeptNotes(spec As Specification, Optional strTitle As String = "Roof performance") As String
         Dim kept = _specMan.OpenSpecification(spec.URL)
-        Dim clause = kept.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Roof performance")
+        Dim clause = kept.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = strTitle)
         Dim strNotes = String.Join(",", kept.GetUserGuidance().Where(Function(g) g.EntityID = clause.EntityID).Select(Function(g) g.Title & ":" & XElement.Parse(g.BodyXml).Value & ":" & g.Notation))
         kept.Close()
         Return strNotes
@@ -91,24 +91,26 @@ Public Class GuidanceJobTests
     End Sub
 
     <Fact>
-    Public Sub ANoteAddedFromTheRibbonAndEditedFromThePanelIsKeptInTheJob()
-        Dim spec = JobWithRoofClause()
+    Public Sub ANoteAddedFromTheRibbonOnALibraryClauseAndEditedFromThePanelIsKeptInTheJob()
+        NorleZo.PermissionsManager.SharedManager.SetDefaultPermissions()
+        Dim spec = NewJob()
         Dim strResult = NavigatorJobTests.InMainWindow(spec,
             Function(frm, controller, answers)
-                ShowClauseGuidance(frm, controller)
-                answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, "Falls", "<Body>Check the falls</Body>", "This job only"))
+                NavigatorJobTests.AddMasonrySystem(frm)
+                ShowClauseGuidance(frm, controller, "Clay facing brickwork")
+                answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, "Samples", "<Body>Check brick samples</Body>", "This job only"))
                 DirectCast(frm.biInsertGuidanceAddUserNote.Command, Command).Execute(frm.biInsertGuidanceAddUserNote)
                 Dim note = spec.GetUserGuidance().Single()
                 ' The note's Edit link on the page.
-                answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, FormAnswers.Find(Of TextBox)(f, "txtTitle").Text & " and outlets", "<Body>Check the falls and outlets</Body>"))
+                answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, FormAnswers.Find(Of TextBox)(f, "txtTitle").Text & " and panels", "<Body>Check brick samples and panels</Body>"))
                 CallByName(frm.ucQuavovexGuidanceBrowser.ObjectForScripting, "OnEditProjectCommentClick", CallType.Method, note.UserGuidanceID.ToString(), note.EntityID.ToString(), "ENTITY")
                 ' And from the specification editor, whose tab manager hands the note to the controller.
-                answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, FormAnswers.Find(Of TextBox)(f, "txtTitle").Text & ", gutters", "<Body>Check the falls, outlets and gutters</Body>"))
-                GetType(QUAVOVEXFatController).GetMethod("m_objDocumentTabManager_EditUserGuidanceNote", FLAGS).Invoke(controller, {Nothing, spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Roof performance"), note})
+                answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, FormAnswers.Find(Of TextBox)(f, "txtTitle").Text & ", mortar", "<Body>Check brick samples, panels and mortar</Body>"))
+                GetType(QUAVOVEXFatController).GetMethod("m_objDocumentTabManager_EditUserGuidanceNote", FLAGS).Invoke(controller, {Nothing, spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Clay facing brickwork"), note})
                 Return answers.AllAnswered.ToString()
             End Function)
-        strResult &= " / " & KeptNotes(spec)
-        Assert.True(strResult = "True / Falls and outlets, gutters:Check the falls, outlets and gutters:A_B_C_10", strResult)
+        strResult &= " / " & KeptNotes(spec, "Clay facing brickwork")
+        Assert.True(strResult = "True / Samples and panels, mortar:Check brick samples, panels and mortar:25_10_30_110", strResult)
     End Sub
 
     ''' <summary>Presses the button of the message box that the code shows next (Mono's message box is a form of its own).</summary>
