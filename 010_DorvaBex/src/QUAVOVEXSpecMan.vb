@@ -15,6 +15,15 @@ Public Class QUAVOVEXSpecMan
     ''' <summary>The version of the schema that <see cref="SCHEMA_RESOURCE"/> creates.</summary>
     Public Const DATABASE_VERSION As String = "1.5.0.0"
 
+    ''' <summary>
+    ''' The contract details of a new job, one property each, which choosing a contract fills in
+    ''' (the controller's SetContractDetailsFromObject finds them by ID).
+    ''' </summary>
+    Private Shared ReadOnly NEW_CONTRACT_INFO As New XElement("Contract",
+        From p In {"CNS12 Contract", "CNS2 Country", "CNS5 Publisher", "PAR7 Client", "PAR8 Client role", "PAR9 Contract type", "PAR10 Work type",
+                   "PAR11 Sections", "PAR12 Nominated subcontractors", "PAR13 Bill of quantities", "PAR14 Contractor's design portion"}
+        Select <Pr ID=<%= p.Split(" "c)(0) %>><PrN><Txt><%= p.Substring(p.IndexOf(" "c) + 1) %></Txt></PrN><PrV><Txt/></PrV></Pr>)
+
     Private Shared m_objLoggedInUser As User
     Private ReadOnly m_objSaveReminderManager As ISaveReminderManager
     Private ReadOnly m_objOpenSpecifications As New Dictionary(Of String, Specification)(StringComparer.OrdinalIgnoreCase)
@@ -67,13 +76,14 @@ Public Class QUAVOVEXSpecMan
                         cmd.CommandText = ReadSchemaScript()
                         cmd.ExecuteNonQuery()
 
-                        cmd.CommandText = "INSERT INTO Document (ID, DatabaseVersion, Stage, Title, ProjectNumber, DateCreated, CreatedUserID) VALUES (1, @version, @stage, @title, @reference, @created, @user)"
+                        cmd.CommandText = "INSERT INTO Document (ID, DatabaseVersion, Stage, Title, ProjectNumber, DateCreated, CreatedUserID, ContractInfo) VALUES (1, @version, @stage, @title, @reference, @created, @user, @contract)"
                         cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@version", DATABASE_VERSION))
                         cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@stage", CInt(enmStage)))
                         cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@title", strTitle))
                         cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@reference", strReference))
                         cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@created", DateTime.Now))
                         cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@user", UserUtility.LoggedInUserID))
+                        cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(strPath, "@contract", NEW_CONTRACT_INFO.ToString()))
                         cmd.ExecuteNonQuery()
                     End Using
                     trans.Commit()

@@ -126,7 +126,7 @@ Namespace Global.QUAVOVEXServices
                 .SubGroup = ShortOf(Attr(sg, "Notation")), .SubGroupName = Attr(sg, "Title"), .SubGroupClassificationItemID = IdOf(Attr(sg, "Notation")),
                 .SubGroupGuidanceID = Attr(sg, "Notation"), .WorkSection = ShortOf(n), .Notation = n, .FriendlyNotation = FriendlyOf(n),
                 .FriendlyNotationShort = ShortOf(n), .WorkSectionClassificationItemID = IdOf(n), .GuidanceID = n, .Title = Attr(w, "Title"),
-                .Type = IntAttr(w, "Type", 3), .ServiceLevels = ServiceLevelsOf(w), .ClauseTypes = ClauseTypesOf(w),
+                .Type = IntAttr(w, "Type"), .ServiceLevels = ServiceLevelsOf(w), .ClauseTypes = ClauseTypesOf(w),
                 .SourceDocuments = {New SourceDocumentInfo With {.SourceID = IdOf("source"), .Title = Attr(Caws, "Source"), .ServiceLevel = ServiceLevelsOf(w)}}}
         End Function
 

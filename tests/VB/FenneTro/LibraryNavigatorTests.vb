@@ -62,12 +62,14 @@ Namespace FenneTroTests
                 PumpUntil(Function() tree.Nodes.Cast(Of Node).Any(Function(n) n.Text.Contains("Masonry")))
                 Assert.Contains(tree.Nodes.Cast(Of Node), Function(n) n.Text.Contains("Preliminaries and general conditions"))
 
-                Dim masonry = tree.Nodes.Cast(Of Node).Single(Function(n) n.Text.Contains("Masonry"))
-                Dim ws = Open(Open(masonry, "Brick, block and stone"), "Brick and block walling")
-                tree.SelectedNode = Current(tree, "Masonry", "Brick, block and stone", "Brick and block walling")
+                Open(Open(tree.Nodes.Cast(Of Node).Single(Function(n) n.Text.Contains("Preliminaries")), "The project generally"), "Project particulars")
+                tree.SelectedNode = Current(tree, "Preliminaries", "The project generally", "Project particulars")
                 Assert.True(nav.RibbonAddSectionToSpecCommand.Enabled)
                 nav.RibbonAddSectionToSpecCommand.Execute()
-                Assert.Equal("Brick and block walling", sections.Single().WorkSectionName)
+                Assert.Equal("Project particulars", sections.Single().WorkSectionName)
+
+                Dim masonry = tree.Nodes.Cast(Of Node).Single(Function(n) n.Text.Contains("Masonry"))
+                Dim ws = Open(Open(masonry, "Brick, block and stone"), "Brick and block walling")
 
                 Dim system = Open(ws, "Clay facing brickwork")
                 tree.SelectedNode = Current(tree, "Masonry", "Brick, block and stone", "Brick and block walling", "Clay facing brickwork")

@@ -95,8 +95,14 @@ Namespace LorneTroTests
                                                   WaitFor(Function() f.lvSections.Items.Count > 0 AndAlso f.cbAddContract.Items.Count > 2)
                                                   f.txtFileLocation.Text = _folder
                                                   f.cbCurrentStage.SelectedIndex = 0
+                                                  f.cbAddContract.SelectedIndex = f.cbAddContract.Items.Count - 1
                                                   FormAnswers.Click(f, "btnOK")
                                               End Sub)
+                    ' The contract's own sections are offered next.
+                    answers.Answer(Of FenneTro.frmSelectContract)(Sub(f)
+                                                                      WaitFor(Function() FormAnswers.Find(Of CheckedListBox)(f, "clbSections").Items.Count > 0 AndAlso FormAnswers.Find(Of Button)(f, "btnOK").Enabled)
+                                                                      FormAnswers.Click(f, "btnOK")
+                                                                  End Sub)
                 End Sub,
                 Function(frm, ctl)
                     Press(frm.biHomeNewJobWizard)
@@ -110,6 +116,8 @@ Namespace LorneTroTests
             Assert.True(strResult = "Performance", strResult)
             Dim job = New DorvaBex.QUAVOVEXSpecMan("tester@example.org", "tester", "licence", 7, Nothing).OpenSpecification(Path.Combine(_folder, "001 BlankSpec.spex"))
             Assert.Equal("Project particulars", job.GetClassificationItemByNotation("00_10_10")?.Title)
+            ' The chosen contract's details are written into the job.
+            Assert.Equal("Minor works contract", XElement.Parse(job.ContractInfo).Elements("Pr").Single(Function(p) p.@ID = "CNS12").<PrV>.<Txt>.Value)
             job.Close()
         End Sub
 

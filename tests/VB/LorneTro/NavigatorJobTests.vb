@@ -200,28 +200,28 @@ Public Class NavigatorJobTests
     End Sub
 
     <Fact>
-    Public Sub AWorkSectionAndASystemChosenInTheLibraryNavigatorComeIntoTheJobTheFirstWithTheChosenContract()
+    Public Sub AnOrdinaryWorkSectionComesWithItsSystemAndALibrarySectionKeepsItsKindAndOpensFromTheJobNavigator()
         Dim spec = NewJob()
         Dim strResult = InMainWindow(spec,
             Function(frm, controller, answers)
-                ' The job's first work section asks for the job's contract and brings its sections.
-                answers.Answer(Of FenneTro.frmSelectContract)(
-                    Sub(f)
-                        Dim cbo = FormAnswers.Find(Of ComboBox)(f, "cboContractList")
-                        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() cbo.Items.Count = 2)
-                        cbo.SelectedIndex = 1
-                        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() FormAnswers.Find(Of CheckedListBox)(f, "clbSections").Items.Count > 0 AndAlso FormAnswers.Find(Of Button)(f, "btnOK").Enabled)
-                        FormAnswers.Click(f, "btnOK")
-                    End Sub)
+                ' An ordinary work section holds systems: it is added with them, and the contract is left alone.
                 Dim ws = InLibrary(frm, "Masonry", "Brick, block and stone", "Brick and block walling")
                 ws.TreeControl.SelectedNode = ws
-                AddToJob(frm)
+                Dim bSectionAddable = frm.biSystemsAddToJob.Command IsNot Nothing AndAlso DirectCast(frm.biSystemsAddToJob.Command, Command).Enabled
                 AddMasonrySystem(frm)
-                Return String.Join("|", spec.ContractNumber, answers.AllAnswered,
-                                   String.Join(",", spec.CacheAccessor.Read(Of ClassificationItem)().Select(Function(c) c.Title).OrderBy(Function(t) t)),
-                                   String.Join(",", spec.CacheAccessor.Read(Of SystemEntity)().Select(Function(e) e.Title)))
+                Dim pm = InLibrary(frm, "Preliminaries", "The project generally", "Project particulars")
+                pm.TreeControl.SelectedNode = pm
+                AddToJob(frm)
+                ' The job keeps the kinds the library gave; the editable section opens from the job navigator.
+                SelectInJob(frm, "Project particulars")
+                Dim strBefore = String.Join(",", Tabs(controller))
+                Dim tvSpec = DirectCast(frm.UcProjectNavigator1.Controls.Find("tvSpec", True).Single(), Control)
+                GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tvSpec, {EventArgs.Empty})
+                Return String.Join("|", bSectionAddable, spec.ContractNumber,
+                                   String.Join(",", {"25_10_30", "00_10_10"}.Select(Function(n) n & " " & CInt(spec.GetClassificationItemByNotation(n).Type))),
+                                   String.Join(",", spec.CacheAccessor.Read(Of SystemEntity)().Select(Function(e) e.Title)), strBefore & " / " & String.Join(",", Tabs(controller)))
             End Function)
-        Assert.True(strResult = "MIN-WK|True|,,,Brick and block walling,Brick, block and stone,Masonry,Preliminaries and general conditions,The contract,The project generally|Clay facing brickwork", strResult)
+        Assert.True(strResult = "False||25_10_30 0,00_10_10 2|Clay facing brickwork| / Project particulars *", strResult)
     End Sub
 
     <Fact>
