@@ -24,9 +24,11 @@ Partial Public Class Keyword
         NoteToSpecifier = 9 : BulletedList = 10 : InternalKeyword = 11 : Identifier = 12
         ClauseIdentifier = 13 : TypicalCaption = 14 : DefaultSpecialVariable = 15 : Text = 16
         ScopeLevel = 17 : Substitutions = 18 : Hidden = 19 : Component = 20 : LicenceManagement = 21
-        AppearsWith = 22 : Print = 23 : Clause = 24 : Heading = 25 : Tpe = 26 : MustIncludeClause = 27
-        OptionToDeleteClause = 28 : OptionToSystemAddClause = 29 : VisibleOptionToSystemAddClause = 30
-        VisibleOptionFixedNoDefinedAnswer = 31
+        AppearsWith = 22 : Print = 23 : Clause = 24 : Heading = 25 : Tpe = 26
+        ' The super box's names for the five stored types (issue 25): the location item (U_Loc), which
+        ' the repository and the clause importer store as type 1, is its VisibleOptionToSystemAddClause.
+        VisibleOptionToSystemAddClause = Universal : OptionToSystemAddClause = QUAVOVEXAuthored
+        MustIncludeClause = Relational : OptionToDeleteClause = QUAVOVEXPlus : VisibleOptionFixedNoDefinedAnswer = UserAuthored
     End Enum
 
 

@@ -1563,7 +1563,7 @@ Public Class ProjectNavigatorManager
             End If
 
             ' The selection mode is assigned only when it differs from the current one.
-            If objSuperBoxResults.KeywordSelectionMode <> objKeyword.SelectionMode Then
+            If objSuperBoxResults.KeywordSelectionMode <> objKeyword.SelectionMode.GetValueOrDefault() Then
                 objKeyword.SelectionMode = objSuperBoxResults.KeywordSelectionMode
             End If
 

@@ -175,7 +175,13 @@ Namespace Global.QUAVOVEXServices
             Dim p = n.Split("_"c)
             Return New SuggestedValue With {.QUAVOVEXKeywordId = Attr(k, "QUAVOVEXKeywordID"), .Notation = n, .FriendlyNotation = FriendlyOf(n),
                 .Group = p(0), .SubGroup = If(p.Length > 1, p(1), Nothing), .WorkSection = If(p.Length > 2, p(2), Nothing), .Clause = If(p.Length > 3, p(3), Nothing),
-                .Values = k.Elements("value").Select(Function(v, i) New SuggestedValueResult With {.Value = v.Value, .FriendlyValue = v.Value, .ItemPosition = i}).ToArray()}
+                .Values = k.Elements("value").Select(AddressOf ToValueResult).ToArray()}
+        End Function
+
+        ''' <summary>A suggested value as the program reads it: its text in a Txt element (Vls, as a job keeps its values).</summary>
+        Public Function ToValueResult(v As XElement, i As Integer) As SuggestedValueResult
+            Return New SuggestedValueResult With {.Value = New XElement("Vls", New XElement("Txt", v.Value)).ToString(SaveOptions.DisableFormatting),
+                .FriendlyValue = v.Value, .ItemPosition = i}
         End Function
 
         Public Function ToContract(k As XElement) As SuggestedContract

@@ -245,7 +245,7 @@ Namespace Global.QUAVOVEXServices
             Dim d = Content.Caws.Elements("projectdetail").FirstOrDefault(Function(p) String.Equals(Content.Attr(p, "Name"), strKeywordName, StringComparison.OrdinalIgnoreCase))
             If d Is Nothing Then Return Nothing
             Return New SuggestedValue With {.QUAVOVEXKeywordId = Content.Attr(d, "Name"),
-                .Values = d.Elements("value").Select(Function(v, i) New SuggestedValueResult With {.Value = v.Value, .FriendlyValue = v.Value, .ItemPosition = i}).ToArray()}
+                .Values = d.Elements("value").Select(AddressOf Content.ToValueResult).ToArray()}
         End Function
 
         ''' <summary>The contracts that fit every criterion given (an empty criterion fits all).</summary>

@@ -163,7 +163,7 @@ Public Class NavigatorJobTests
     End Sub
 
     ''' <summary>Expands the library navigator's node and waits for the child that the service gives.</summary>
-    Private Shared Function Open(node As DevComponents.AdvTree.Node, strChild As String) As DevComponents.AdvTree.Node
+    Friend Shared Function Open(node As DevComponents.AdvTree.Node, strChild As String) As DevComponents.AdvTree.Node
         node.Expand()
         FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() node.Nodes.Cast(Of DevComponents.AdvTree.Node).Any(Function(n) n.Text.Contains(strChild)))
         Return node.Nodes.Cast(Of DevComponents.AdvTree.Node).First(Function(n) n.Text.Contains(strChild))
@@ -189,7 +189,7 @@ Public Class NavigatorJobTests
     ''' The ribbon's Add to Job runs the command the selection gave it. (The button itself is pressed through
     ''' its command: the DotNetBar stand-in does not enable a button when an enabled command is bound to it.)
     ''' </summary>
-    Private Shared Sub AddToJob(frm As frmMain)
+    Friend Shared Sub AddToJob(frm As frmMain)
         RunCommand(frm.biSystemsAddToJob)
     End Sub
 

@@ -183,11 +183,8 @@ Public Class OfficeMasterJobTests
     Public Sub AnOfficeValueOfAClauseItemIsOfferedInItsSuperBoxAndKeptInTheJob()
         Dim clause As Entity = Nothing
         Dim spec = JobWithRoofSection(clause)
-        ' The item takes a value of the user's choosing; the practice has stored one for it.
+        ' The user's item takes a value of the user's choosing; the practice has stored one for it.
         Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
-        item.KeywordType = Keyword.KeywordTypes.VisibleOptionFixedNoDefinedAnswer
-        item.Update(Nothing, SaveListItemType.Structural)
-        spec.SaveListManager.SaveAll(Nothing)
         Dim values As New OfficeValuesClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeValues)
         values.InsertOfficeValue(New clsOfficeValue With {._KeywordID = item.KeywordID, ._ValueXML = "<Txt>Red &amp; white</Txt>"}, "")
         Dim strResult = NavigatorJobTests.InMainWindow(spec,

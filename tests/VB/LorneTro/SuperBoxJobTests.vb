@@ -16,7 +16,20 @@ Public Class SuperBoxJobTests
 
     Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
-    ''' <summary>A system whose clause holds the library's Mortar item (25_10_30_110_2), as a downloaded clause holds it.</summary>
+    ''' <summary>
+    ''' Adds the library's system Clay facing brickwork (25-10-30/110: Bricks, Mortar, Bond) to the job from the
+    ''' library navigator, as the user adds it, and gives its item of that name as the library gave it.
+    ''' </summary>
+    Private Shared Function ItemFromLibrary(frm As frmMain, spec As Specification, strName As String) As Keyword
+        Dim tree = DirectCast(frm.UcQUAVOVEXNavigator1.Controls.Find("tvQUAVOVEX", True).Single(), DevComponents.AdvTree.AdvTree)
+        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Any(Function(n) n.Text.Contains("Masonry")))
+        Dim ws = NavigatorJobTests.Open(NavigatorJobTests.Open(tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Single(Function(n) n.Text.Contains("Masonry")), "Brick, block and stone"), "Brick and block walling")
+        tree.SelectedNode = NavigatorJobTests.Open(ws, "Clay facing brickwork")
+        NavigatorJobTests.AddToJob(frm)
+        Return spec.CacheAccessor.Read(Of Keyword)().Single(Function(k) k.KeywordName = strName)
+    End Function
+
+    ''' <summary>A system whose clause holds the library's Mortar item (25_10_30_110_2), of the type the library gives it.</summary>
     Private Function JobWithMortarItem(ByRef item As Keyword) As Specification
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
@@ -29,7 +42,7 @@ Public Class SuperBoxJobTests
         item.SourceKeywordID = mortar.KeywordID
         item.GuidanceID = clause.GuidanceID & "_R_Fab"
         item.KeywordValue = "<Txt></Txt>"
-        item.KeywordType = Keyword.KeywordTypes.VisibleOptionToSystemAddClause
+        item.KeywordType = CType(mortar.KeywordType.Value, Keyword.KeywordTypes)
         item.SortOrder = 3
         item.Add(False, Nothing, SaveListItemType.Structural)
         spec.SaveListManager.SaveAll(Nothing)
@@ -61,27 +74,84 @@ Public Class SuperBoxJobTests
         End Try
     End Function
 
+    ''' <summary>Clicks OK in the super box's bottom panel.</summary>
+    Private Shared Sub ClickOK(manager As QUAVOVEXSuperBoxManager)
+        CType(GetType(QUAVOVEXSuperBoxManager).GetField("_m_objBottomPanel", Flags).GetValue(manager), ucSuperBoxBottomPanel).btnOK.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' The navigator's HandleSuperBoxSelections pings the licence first, which the stand-in's licence server
+    ''' refuses; past it, the results go to the navigator's worker as it hands them on.
+    ''' </summary>
+    Private Shared Sub PastTheLicencePing(frm As frmMain, controller As QUAVOVEXFatController, results As ElteNex.QUAVOVEXSuperBoxResultEventArgs)
+        Dim navigator = GetType(QUAVOVEXFatController).GetProperty("m_objProjectNavigatorManager", Flags).GetValue(controller)
+        Dim progress As New SollaZa.ControlForms.frmCacheProgress(frm, New ElteNex.CacheProgressDialogType(results.ProgressBarType))
+        progress.DoSuperBoxSelectionWork(navigator, results, SaveListItemType.Normal, False)
+    End Sub
+
     <Fact>
     Public Sub AClauseTickedInTheSuperBoxComesIntoTheJobUnderTheItem()
         Dim item As Keyword = Nothing
-        Dim spec = JobWithMortarItem(item)
+        Dim spec = NewJob()
         Dim strResult = NavigatorJobTests.InMainWindow(spec,
             Function(frm, controller, answers)
+                item = ItemFromLibrary(frm, spec, "Mortar")
                 Dim manager As QUAVOVEXSuperBoxManager = Nothing
                 Dim box = OpenSuperBox(controller, spec, item, manager)
                 Dim results As ElteNex.QUAVOVEXSuperBoxResultEventArgs = Nothing
                 AddHandler ActiveEditors.GetInstance().SpecificationEditors.Last().HandleSuperBoxSelections, Sub(s, e) results = e
                 box.SubItems.OfType(Of ButtonItem)().Single(Function(b) TypeOf b.Tag Is SuggestedClauseItemTag).RaiseClick()
-                CType(GetType(QUAVOVEXSuperBoxManager).GetField("_m_objBottomPanel", Flags).GetValue(manager), ucSuperBoxBottomPanel).btnOK.PerformClick()
-                ' The navigator's HandleSuperBoxSelections pings the licence first, which the stand-in's licence
-                ' server refuses; past it, the results go to the navigator's worker as it hands them on.
-                Dim navigator = GetType(QUAVOVEXFatController).GetProperty("m_objProjectNavigatorManager", Flags).GetValue(controller)
-                Dim progress As New SollaZa.ControlForms.frmCacheProgress(frm, New ElteNex.CacheProgressDialogType(results.ProgressBarType))
-                progress.DoSuperBoxSelectionWork(navigator, results, SaveListItemType.Normal, False)
+                ClickOK(manager)
+                PastTheLicencePing(frm, controller, results)
                 Return results.ClausesToDownload.Single().Title
             End Function)
         strResult &= "|" & Kept(spec, item, "25-10-30/210")
         Assert.True(strResult = "Mortar|Mortar|Mortar|Mortar", strResult)
+    End Sub
+
+    <Fact>
+    Public Sub ASuggestedValuePickedInTheSuperBoxIsWrittenToTheItemAndKept()
+        Dim item As Keyword = Nothing
+        Dim spec = NewJob()
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                item = ItemFromLibrary(frm, spec, "Mortar")
+                Dim manager As QUAVOVEXSuperBoxManager = Nothing
+                Dim box = OpenSuperBox(controller, spec, item, manager)
+                box.SubItems.OfType(Of ButtonItem)().Single(Function(b) b.Text = "Designation (iii)").RaiseClick()
+                ClickOK(manager)
+                Return XElement.Parse(spec.GetKeywordByID(item.KeywordID).KeywordValue).Value
+            End Function)
+        Dim kept = Reopen(spec)
+        kept.CacheAccessor.LoadEntityIntoCache(CType(kept.GetSystems().Single(), Entity))
+        strResult &= "|" & XElement.Parse(kept.GetKeywordByID(item.KeywordID).KeywordValue).Value
+        kept.Close()
+        Assert.True(strResult = "Designation (iii).|Designation (iii).", strResult)
+    End Sub
+
+    <Fact>
+    Public Sub ContractorsChoiceTickedInTheSuperBoxIsKeptAsTheItemsSelectionMode()
+        Dim item As Keyword = Nothing
+        Dim spec = NewJob()
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                item = ItemFromLibrary(frm, spec, "Bond")
+                Dim manager As QUAVOVEXSuperBoxManager = Nothing
+                Dim box = OpenSuperBox(controller, spec, item, manager)
+                Dim results As ElteNex.QUAVOVEXSuperBoxResultEventArgs = Nothing
+                AddHandler ActiveEditors.GetInstance().SpecificationEditors.Last().HandleSuperBoxSelections, Sub(s, e) results = e
+                Dim choice = Function() box.SubItems.OfType(Of ButtonItem)().Single(Function(b) b.Text = "Contractor's choice")
+                choice().RaiseClick()
+                ClickOK(manager)
+                PastTheLicencePing(frm, controller, results)
+                box = OpenSuperBox(controller, spec, item, manager)
+                Return spec.GetKeywordByID(item.KeywordID).SelectionMode & "|" & choice().Checked
+            End Function)
+        Dim kept = Reopen(spec)
+        kept.CacheAccessor.LoadEntityIntoCache(CType(kept.GetSystems().Single(), Entity))
+        strResult &= "|" & kept.GetKeywordByID(item.KeywordID).SelectionMode
+        kept.Close()
+        Assert.True(strResult = "2|True|2", strResult)
     End Sub
 
     <Fact>

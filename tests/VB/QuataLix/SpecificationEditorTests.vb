@@ -182,8 +182,7 @@ Namespace QuataLixTests
             Dim clause = AddSystemWithClause(spec)
             Dim system = LoadedSystem(spec)
             Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
-            ' The item takes one of the job's own values.
-            item.KeywordType = Keyword.KeywordTypes.VisibleOptionFixedNoDefinedAnswer
+            ' The user's item takes one of the job's own values.
             LocalSuggestedValue.CreateSuggestedValue(spec, item.KeywordID, LocalSuggestedValue.LocalSuggestedValueTypes.FromQUAVOVEXPlus,
                 <SVs><Vls><Txt>Clay tiles</Txt></Vls><Vls><Txt>Slate</Txt></Vls></SVs>).Add(False, Nothing, SaveListItemType.Structural)
             Using editor As New ucSpecificationEditor(_licence)
@@ -212,7 +211,6 @@ Namespace QuataLixTests
             Dim clause = AddSystemWithClause(spec)
             Dim system = LoadedSystem(spec)
             Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
-            item.KeywordType = Keyword.KeywordTypes.VisibleOptionFixedNoDefinedAnswer
             item.SelectionMode = ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorsChoice
             Using editor As New ucSpecificationEditor(_licence)
                 editor.InitializeSystemEditor(system, False)
