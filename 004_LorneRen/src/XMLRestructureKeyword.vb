@@ -28,8 +28,9 @@ Public Class XMLRestructureKeyword
 
         _QUAVOVEXKeywordID = keyword.@id
 
-        ' A keyword still without an ID gets a fresh one only when its id contains "_USR".
-        If _keywordID = Guid.Empty AndAlso _QUAVOVEXKeywordID.Contains("_USR") Then
+        ' A keyword still without an ID (the user's own, or one the job made, as its universal items)
+        ' gets a fresh one, as a model keyword does: Guid.Empty is the top level's parent.
+        If _keywordID = Guid.Empty Then
             _keywordID = Guid.NewGuid
         End If
 

@@ -550,9 +550,13 @@ Partial Public Class QUAVOVEXFatController
             If HasMinimisedAction(xActions, 4) Then
                 ValidateAcceptClauseDeletion(objSelectedEntity, objCurrentEditor, m_objOwner)
             Else
-                ' The change step reads a rename's new title under the editor's name for it.
+                ' The change step reads a rename's new title, and a restructure's items in their new order,
+                ' under the editor's names for them.
                 For Each xRename In xActions.Descendants("Action").Where(Function(x) x.@type = "5").ToList()
                     xRename.AddAfterSelf(<Action type="SetClassificationTitle" title=<%= xRename.@title %>/>)
+                Next
+                For Each xRestructure In xActions.Descendants("Action").Where(Function(x) x.@type = "27").ToList()
+                    xRestructure.AddAfterSelf(<Action type="Paragraph"><%= xRestructure.Elements("Info") %></Action>)
                 Next
                 ValidateAcceptClauseChange(objSelectedEntity, xActions, objCurrentEditor)
             End If

@@ -485,12 +485,21 @@ Namespace Global.QUAVOVEXServices
             Return modified.HasValue AndAlso (Not item.LastValidatedDate.HasValue OrElse modified.Value > item.LastValidatedDate.Value)
         End Function
 
-        ''' <summary>The item as it stands now (the stand-in keeps no history of its content): a clause item under its name, a clause or office master under its title.</summary>
+        ''' <summary>The item as it stands now (the stand-in keeps no history of its content): a clause item under its name; a clause whose
+        ''' items changed (its ItemsChanged date) since the item was last validated under its items in their order; any other clause or office
+        ''' master under its title.</summary>
         Private Shared Function ChangeOf(item As ValidateSourceItem) As Tuple(Of Integer, String)
             Dim k = Content.Keywords.FirstOrDefault(Function(x) Content.IdOf(Content.Attr(x, "QUAVOVEXKeywordID")) = item.ItemID)
             If k IsNot Nothing Then Return Tuple.Create(30, New XElement("Info", New XElement("Rename", Content.Attr(k, "Name"))).ToString())
+            Dim c = Content.Clauses.FirstOrDefault(Function(x) Content.IdOf(Content.NotationOf(x)) = item.ItemID)
+            Dim itemsChanged = Content.Attr(c, "ItemsChanged")
+            If itemsChanged IsNot Nothing AndAlso (Not item.LastValidatedDate.HasValue OrElse Date.Parse(itemsChanged) > item.LastValidatedDate.Value) Then
+                Return Tuple.Create(27, New XElement("Info", c.Elements("keyword").Select(Function(x) Content.ToKeyword(x)).Select(Function(kw) New XElement("KW",
+                    New XAttribute("id", kw.KeywordID), New XAttribute("QUAVOVEXKeywordID", kw.QUAVOVEXKeywordID), New XAttribute("GuidanceID", kw.GuidanceID),
+                    New XAttribute("KeywordName", kw.KeywordName), New XAttribute("QUAVOVEXSortOrder", kw.SortOrder)))).ToString())
+            End If
             Dim title = If(item.ItemSourceType = ValidateSourceItem.SourceType.OfficeMaster, New OfficeMastersImpl().GetOfficeMasterByID2(item.ItemID, Nothing)?._Title,
-                           Content.Attr(Content.Clauses.FirstOrDefault(Function(c) Content.IdOf(Content.NotationOf(c)) = item.ItemID), "Title"))
+                           Content.Attr(c, "Title"))
             Return Tuple.Create(5, New XElement("Info", New XElement("Rename", title)).ToString())
         End Function
 

@@ -12,13 +12,18 @@ Public Class ContentUpdateJobTests
     Inherits JobTestBase
     Implements IClassFixture(Of StandInServer)
 
-    ''' <summary>A job of 2025 whose clause came from the library's "00_10_10_110" (its ID as the library gives it).</summary>
-    Private Function OldJob(ByRef clause As Entity, Optional name As String = "job.spex") As Specification
+    ''' <summary>A library item's ID as the library gives it.</summary>
+    Private Shared Function IdOf(strKey As String) As Guid
+        Using md5 = Security.Cryptography.MD5.Create()
+            Return New Guid(md5.ComputeHash(Text.Encoding.UTF8.GetBytes(strKey)))
+        End Using
+    End Function
+
+    ''' <summary>A job of 2025 whose clause came from the library's "00_10_10_110", or the one given.</summary>
+    Private Function OldJob(ByRef clause As Entity, Optional name As String = "job.spex", Optional strLibraryClause As String = "00_10_10_110") As Specification
         Dim spec = NewJob(name)
         clause = AddSystemWithClause(spec)
-        Using md5 = Security.Cryptography.MD5.Create()
-            clause.SourceEntityID = New Guid(md5.ComputeHash(Text.Encoding.UTF8.GetBytes("00_10_10_110")))
-        End Using
+        clause.SourceEntityID = IdOf(strLibraryClause)
         clause.CreatedDate = #2025-06-01#
         clause.Update(True, Nothing, SaveListItemType.Structural)
         spec.SaveListManager.SaveAll(Nothing)
@@ -86,6 +91,40 @@ Public Class ContentUpdateJobTests
         Dim strRejected = NavigatorJobTests.InMainWindow(spec, Function(frm, controller, answers) Answer(frm, controller, spec, clause, False))
         Dim strResult = String.Join(" / ", strAccepted, strKept, strRejected)
         Assert.True(strResult = "The project|False| Up to date / The project / Roof performance|False| Up to date", strResult)
+    End Sub
+
+    ''' <summary>
+    ''' The library's "00_10_10_120" changed its items (now Name, Address) since the job took them in the order Address, Name: its
+    ''' update's preview shows the clause in the library's order (the job's own Type item kept as it is), and accepted it brings
+    ''' that order into the job, which Save All keeps.
+    ''' </summary>
+    <Fact>
+    Public Sub AnAcceptedRestructureIsPreviewedAndBringsTheLibrarysOrderOfTheItemsIntoTheJob()
+        Dim clause As Entity = Nothing
+        Dim spec = OldJob(clause, strLibraryClause:="00_10_10_120")
+        Dim items = clause.GetAllKeywords().Where(Function(k) k.KeywordName.StartsWith("Item")).ToArray()
+        For Each kw In items
+            kw.QUAVOVEXKeywordID = If(kw.KeywordName = "Item 1", "00_10_10_120_2", "00_10_10_120_1")
+            kw.SourceKeywordID = IdOf(kw.QUAVOVEXKeywordID)
+            kw.Update(Nothing, SaveListItemType.Structural)
+        Next
+        Dim strPreviewed As String = Nothing
+        Dim strAccepted = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                answers.Answer(Of LorneRen.frmPreviewClauseChanges)(Sub(f)
+                                                                        ' The clause as the change leaves it, which the preview's page shows.
+                                                                        Dim fiAfter = f.GetType().GetField("_futureClauseHtmlString", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                                                        WaitFor(Function() fiAfter.GetValue(f) IsNot Nothing)
+                                                                        strPreviewed = Text.RegularExpressions.Regex.Replace(Text.RegularExpressions.Regex.Replace(CStr(fiAfter.GetValue(f)), "<[^>]*>", " "), "\s+", " ").Trim()
+                                                                        FormAnswers.Click(f, "btnAccept")
+                                                                    End Sub)
+                Return Answer(frm, controller, spec, clause, True)
+            End Function)
+        Dim kept = Reopen(spec)
+        Dim strOrder = String.Join(", ", kept.GetKeywordsById(items.Select(Function(k) k.KeywordID).ToArray()).OrderBy(Function(k) k.SortOrder).Select(Function(k) k.KeywordName))
+        kept.Close()
+        Dim strResult = String.Join(" / ", strPreviewed, strAccepted, strOrder)
+        Assert.True(strResult = "A-B-C/10 Roof performance Item 2 Value 2 Moved. Item 1 Value 1 Type A / Roof performance|False| Up to date / Item 2, Item 1", strResult)
     End Sub
 
     ''' <summary>Runs the ribbon item's command, as the user clicks it (the DotNetBar stand-in does not enable the item itself).</summary>
