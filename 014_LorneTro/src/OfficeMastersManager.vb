@@ -95,6 +95,7 @@ Public Class OfficeMastersManager
                 ' Dispose managed resources. 
                 Try
                     DisposeCommands()
+                    NotificationCentre.DefaultCentre.RemoveObserver(Me)
                     ' The spec and the cache are shared, so disposing any instance closes them
                     ' for all instances.
                     If OfficeMasterSpecification IsNot Nothing Then

@@ -92,7 +92,7 @@ Public Class clsUIManager
     Friend Function LoadEditor(xmlToLoad As System.Xml.XmlReader, bIsReadOnly As Boolean) As Boolean
         Try
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-            Dim elem As HtmlElement = m_htmlDoc.GetElementById("mainDiv")
+            Dim elem As HtmlElement = m_htmlDoc?.GetElementById("mainDiv") ' (no page where the browser has no engine: Mono)
             If elem IsNot Nothing AndAlso elem.DomElement IsNot Nothing Then
                 ' The whole page body is replaced. The bullet override -1 is also used by AddItem
                 ' and UpdatedKeyword.
@@ -134,9 +134,9 @@ Public Class clsUIManager
 
     Friend Sub SetReadOnlyStatus(bIsReadOnly As Boolean)
         If bIsReadOnly Then
-            m_htmlDoc.InvokeScript("SetReadOnly")
+            m_htmlDoc?.InvokeScript("SetReadOnly") ' (no page where the browser has no engine: Mono)
         Else
-            m_htmlDoc.InvokeScript("SetNotReadOnly")
+            m_htmlDoc?.InvokeScript("SetNotReadOnly")
         End If
     End Sub
 

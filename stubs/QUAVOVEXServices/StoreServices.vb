@@ -95,14 +95,22 @@ Namespace Global.QUAVOVEXServices
             Return 1
         End Function
 
+        ''' <summary>The office masters sent, their tags (sent by name, from the job) made the store's tags of those names.</summary>
+        Private Shared Function Tagged(s As StoreData, oms As OfficeMasterInfoCompressed()) As OfficeMasterInfoCompressed()
+            For Each om In oms.Where(Function(o) o._Tags IsNot Nothing)
+                om._Tags = om._Tags.Select(Function(t) TagOf(s, t._Tag)).Distinct().ToArray()
+            Next
+            Return oms
+        End Function
+
         Public Function SaveToDraft2(objArrOfficeMaster As OfficeMasterInfoCompressed(), strToken As String, bKeepCheckout As Boolean) As Integer
-            Return Store.Change(Function(s) Put(s.Drafts, objArrOfficeMaster, OMState.Draft, bKeepCheckout))
+            Return Store.Change(Function(s) Put(s.Drafts, Tagged(s, objArrOfficeMaster), OMState.Draft, bKeepCheckout))
         End Function
 
         Public Function PublishOfficeMaster2(objArrOfficeMaster As OfficeMasterInfoCompressed(), strToken As String) As Integer
             Return Store.Change(Function(s)
                                     s.Drafts.RemoveAll(Function(d) objArrOfficeMaster.Any(Function(o) o._OfficeMaster_ID = d._OfficeMaster_ID))
-                                    Return Put(s.Published, objArrOfficeMaster, OMState.Published, False)
+                                    Return Put(s.Published, Tagged(s, objArrOfficeMaster), OMState.Published, False)
                                 End Function)
         End Function
 
@@ -249,7 +257,6 @@ Namespace Global.QUAVOVEXServices
         Private Shared Sub Retag(s As StoreData, change As Func(Of OfficeMasterTagInfo, OfficeMasterTagInfo))
             For Each om In s.Published.Concat(s.Drafts).Where(Function(o) o._Tags IsNot Nothing)
                 om._Tags = om._Tags.Select(change).Where(Function(t) t IsNot Nothing).GroupBy(Function(t) t._Tag_ID).Select(Function(g) g.First()).ToArray()
-                om._QuickTags = String.Join(",", om._Tags.Select(Function(t) t._Tag))
             Next
         End Sub
 
@@ -280,12 +287,16 @@ Namespace Global.QUAVOVEXServices
                                 End Function)
         End Function
 
+        ''' <summary>
+        ''' The tags the editor's tag dialog holds become the office master's tags (all of them: the dialog removes a tag
+        ''' by leaving it out). The editor asks with bIsDraft for its draft where there is one, else for the published one.
+        ''' </summary>
         Public Function AddTagsToOM(objOMID As Guid, objTags As String(), strToken As String, bIsDraft As Boolean) As Integer
             Return Store.Change(Function(s)
-                                    Dim om = If(bIsDraft, s.Drafts, s.Published).FirstOrDefault(Function(o) o._OfficeMaster_ID = objOMID)
+                                    Dim om = If(bIsDraft, s.Drafts.FirstOrDefault(Function(o) o._OfficeMaster_ID = objOMID), Nothing)
+                                    If om Is Nothing Then om = s.Published.FirstOrDefault(Function(o) o._OfficeMaster_ID = objOMID)
                                     If om Is Nothing Then Return -1
-                                    om._Tags = If(om._Tags, {}).Concat(objTags.Select(Function(t) TagOf(s, t))).GroupBy(Function(t) t._Tag_ID).Select(Function(g) g.First()).ToArray()
-                                    om._QuickTags = String.Join(",", om._Tags.Select(Function(t) t._Tag))
+                                    om._Tags = objTags.Select(Function(t) TagOf(s, t)).Distinct().ToArray()
                                     Return 1
                                 End Function)
         End Function

@@ -100,6 +100,22 @@ Public Class OfficeMasterJobTests
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
 
+    ''' <summary>
+    ''' The tag dialog answered as the user does once it lists the practice's tags: the tags it shows checked and the
+    ''' new ones are in its text (Mono's list view raises no ItemChecked for items added checked, so they are typed).
+    ''' </summary>
+    Private Shared Sub AnswerTags(f As SyvoNo.frmOMClauseTag, strNew As String, lstSeen As List(Of String))
+        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() Not FormAnswers.Find(Of Control)(f, "CircularProgress1").Visible)
+        Dim checked = FormAnswers.Find(Of ListView)(f, "lvValues").Items.Cast(Of ListViewItem).Where(Function(i) i.Checked).Select(Function(i) i.Text).ToList()
+        lstSeen.Add(String.Join(";", checked))
+        FormAnswers.Find(Of Control)(f, "tbTag").Text = String.Join("; ", checked.Concat({strNew}))
+        FormAnswers.Click(f, "btnOK")
+    End Sub
+
+    Private Shared Function StoredTags(strClassification As String, strNumber As String) As String
+        Return String.Join(";", Client().GetDuplicateOMLites(strClassification, strNumber, "").Single()._Tags.Select(Function(t) t._Tag).OrderBy(Function(t) t))
+    End Function
+
     <Fact>
     Public Sub ALibraryClauseOfTheJobAddedToOfficeMastersIsPublishedMarkedInTheJobListedInTheLibraryAndOpensFromIt()
         Dim spec = NewJob()
@@ -108,7 +124,15 @@ Public Class OfficeMasterJobTests
             Function(frm, controller, answers)
                 SignInWithOfficeMasters(controller)
                 NavigatorJobTests.AddMasonrySystem(frm)
-                answers.Answer(Of SyvoNo.frmAddOfficeMasterFromJob)(Sub(f) FormAnswers.Click(f, "btnOK"))
+                Dim lstSeen As New List(Of String)
+                ' The clause is tagged in the add dialog (its tag dialog is answered from the dialog's own loop: answers are not nested).
+                answers.Answer(Of SyvoNo.frmAddOfficeMasterFromJob)(
+                    Sub(f) f.BeginInvoke(Sub()
+                                             FormAnswers.Find(Of ListView)(f, "ListViewEx1").Items(0).Selected = True
+                                             FormAnswers.Click(f, "btnAddTags")
+                                             FormAnswers.Click(f, "btnOK")
+                                         End Sub))
+                answers.Answer(Of SyvoNo.frmOMClauseTag)(Sub(f) AnswerTags(f, "i-quay; i-brick", lstSeen))
                 SelectInJob(frm, "Clay facing brickwork")
                 RunItem(frm.UcProjectNavigator1, "btnAddToOfficeMaster")
                 ' The library navigator lists the office master in its work section, and it opens from there.
@@ -119,15 +143,24 @@ Public Class OfficeMasterJobTests
                 om.TreeControl.SelectedNode = om
                 RunItem(frm.UcQUAVOVEXNavigator1, "biQUAVOVEXNavigatorOpenOfficeMaster")
                 Dim strOpened = OfficeMastersManager.IsOfficeMasterEditorOpen & " " & controller.GetAllDockTabs().Last().Text
+                ' Tagged from its editor (the page's tag link, which Mono's browser, loading no page, does not show), then unlocked.
+                Dim editor = AllControls(frm).OfType(Of SyvoNo.ucOfficeMasterEditor).Single()
+                answers.Answer(Of SyvoNo.frmOMClauseTag)(Sub(f) AnswerTags(f, "i-harbour", lstSeen))
+                DirectCast(GetType(SyvoNo.ucOfficeMasterEditor).GetField("_m_objUI", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(editor), SyvoNo.clsUIManager).
+                    WB_OMTagEdit("Tag_" & DirectCast(om.Tag, FenneTro.QUAVOVEXNavigatorNodeTag).ClauseID.ToString())
+                Dim strTagged = Stored("25-10-30", "110") & " " & StoredTags("25-10-30", "110")
+                DirectCast(editor.Controls.Find("btnOMUnlock", True).Single(), Button).PerformClick()
+                Dim strUnlocked = Stored("25-10-30", "110") & " " & StoredTags("25-10-30", "110") & " " & editor.IsPublished()
                 controller.CloseOfficeMasterEditor()
-                Return String.Join("|", answers.AllAnswered, Stored("25-10-30", "110"), om.Text, strOpened)
+                Return String.Join("|", answers.AllAnswered, om.Text, strOpened, String.Join(",", lstSeen), strTagged, strUnlocked)
             End Function)
         ClearStore("25-10-30", "110") ' (the library lists the office masters the store holds)
         ' The job keeps its clause as the office master's copy.
         Dim kept = Reopen(spec)
         strResult &= "|" & (kept.GetSystems().Single().OfficeMasterID IsNot Nothing)
         kept.Close()
-        Assert.True(strResult = "True|Clay facing brickwork published|Clay facing brickwork (25-10-30/110)|True Clay facing brickwork|True", strResult)
+        Assert.True(strResult = "True|Clay facing brickwork (25-10-30/110)<b> - i-brick; i-quay;</b>|True Clay facing brickwork|,i-brick;i-quay|" &
+                    "Clay facing brickwork published i-brick;i-harbour;i-quay|Clay facing brickwork draft i-brick;i-harbour;i-quay False|True", strResult)
     End Sub
 
     <Fact>
