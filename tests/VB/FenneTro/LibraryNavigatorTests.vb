@@ -31,10 +31,20 @@ Namespace FenneTroTests
 
         ''' <summary>
         ''' The node on the path as the tree holds it now, once what the window has queued has run: the
-        ''' navigator fills a work section again when the office masters come in, as a user would see.
+        ''' navigator fills a work section again when the office masters come in, as a user would see:
+        ''' the user clicks once the tree has stopped changing (half a second).
         ''' </summary>
-        Private Shared Function Current(tree As AdvTree, ParamArray arrPath As String()) As Node
-            Application.DoEvents()
+        Friend Shared Function Current(tree As AdvTree, ParamArray arrPath As String()) As Node
+            Dim strShape = Function() String.Join("|", AllNodes(tree.Nodes).Select(Function(n) n.GetHashCode() & n.Text))
+            Dim strLast As String = Nothing
+            Dim intSame = 0
+            Do Until intSame = 10
+                Application.DoEvents()
+                Thread.Sleep(50)
+                Dim strNow = strShape()
+                intSame = If(strNow = strLast, intSame + 1, 0)
+                strLast = strNow
+            Loop
             Dim colNodes As NodeCollection = tree.Nodes
             Dim objNode As Node = Nothing
             For Each strText In arrPath
@@ -42,6 +52,10 @@ Namespace FenneTroTests
                 colNodes = objNode.Nodes
             Next
             Return objNode
+        End Function
+
+        Private Shared Function AllNodes(nodes As NodeCollection) As IEnumerable(Of Node)
+            Return nodes.Cast(Of Node).SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
         End Function
 
         <Fact>
