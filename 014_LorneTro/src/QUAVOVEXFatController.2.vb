@@ -71,6 +71,7 @@ Partial Public Class QUAVOVEXFatController
 
         'Initialize the Analytics Tracking
         QuadaTix.StatLogger.Initialize(My.Application.Info.ProductName, My.Application.Info.Version.ToString, True)
+        JalriVik.Insights.Client.Telemetry.Initialize(My.Application.Info.Version.ToString, My.Application.Info.ProductName)
 
         'Create SmoImporter instances
         m_objSmoImporter = New SmoImporter()

@@ -150,7 +150,7 @@ Public Class QUAVOVEXNavigatorManager
 
                 If bSystemsInJob Then
                     ' The pick is a system of the job: the clause goes into it.
-                    RaiseEvent AddChildClause(objChildClause, objPicked.QUAVOVEXSystemID, objPicked.KeywordID.ToString())
+                    RaiseEvent AddChildClause(objChildClause, objPicked.QUAVOVEXSystemID, JobKeywordID(objSpec, objPicked.QUAVOVEXSystemID, objPicked.KeywordID))
                 Else
                     ' The pick is a system of the resources: it is added to the job, then the clause
                     ' into the new system (the download sets the tag's LocalSpecEntityID).
@@ -159,7 +159,7 @@ Public Class QUAVOVEXNavigatorManager
                     Dim objSystemTag As QUAVOVEXNavigatorNodeTag = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(objSystem)
                     RaiseEvent DownloadSystemClause(New QUAVOVEXNavigatorNodeTag() {objSystemTag})
                     If objSystemTag.LocalSpecEntityID <> Guid.Empty Then
-                        RaiseEvent AddChildClause(objChildClause, objSystemTag.LocalSpecEntityID, objPicked.KeywordID.ToString())
+                        RaiseEvent AddChildClause(objChildClause, objSystemTag.LocalSpecEntityID, JobKeywordID(objSpec, objSystemTag.LocalSpecEntityID, objPicked.KeywordID))
                     End If
                 End If
             End Using
@@ -169,6 +169,14 @@ Public Class QUAVOVEXNavigatorManager
             RaiseEvent LostConnection()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The QUAVOVEX ID of the system's clause item that the resources' clause item (the pick's
+    ''' KeywordID) became in the job.
+    ''' </summary>
+    Private Shared Function JobKeywordID(ByVal objSpec As Specification, ByVal objSystemID As Guid, ByVal objKeywordID As Guid) As String
+        Return objSpec.GetEntityByID(objSystemID).GetAllKeywords().FirstOrDefault(Function(k) k.SourceKeywordID.Equals(objKeywordID))?.QUAVOVEXKeywordID
+    End Function
 
     ''' <summary>
     ''' The clause to add, looked up in the resources when only its notation is known: it is one

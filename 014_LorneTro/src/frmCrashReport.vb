@@ -249,7 +249,11 @@ Public Class frmCrashReport
         errorReportDocument.ErrorToReport = m_strErrorReport
         ' Computer and product details are queried again at send time rather than read back from
         ' the saved copy.
-        errorReportDocument.ComputerInfo = GetComputerInformation()
+        Try
+            errorReportDocument.ComputerInfo = GetComputerInformation()
+        Catch ex As NotImplementedException
+            Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, "No computer details in the error report: " & ex.Message)
+        End Try
         errorReportDocument.ProductInfo = GetProductInformation()
         service.SubmitErrorReport(errorReportDocument)
 

@@ -273,15 +273,20 @@ Imports QuadaTix
 
     Public Sub LogOutComplete()
 
-        RefreshNewOpenDocsList(True)
+        ' As at login, the page is filled in only once it has loaded.
+        If wbStartPage.ReadyState = WebBrowserReadyState.Complete Then
 
-        ' Passing Nothing shows the read-only defaults but keeps m_objLicensingInfo, so a later
-        ' DocumentCompleted will not reset the licence area again.
-        RefreshLicenceInfo()
+            RefreshNewOpenDocsList(True)
 
-        RefreshTechnicalContentFeed()
+            ' Passing Nothing shows the read-only defaults but keeps m_objLicensingInfo, so a later
+            ' DocumentCompleted will not reset the licence area again.
+            RefreshLicenceInfo()
 
-        UpdateLicenceLinks()
+            RefreshTechnicalContentFeed()
+
+            UpdateLicenceLinks()
+
+        End If
 
         ' Clicks stay enabled after logout. Both create items carry the "blankNewOpen" id from the
         ' read-only layout.

@@ -265,7 +265,7 @@ Namespace ControlForms
 
         ''' <summary>Reads an SMO export into a new job by the importer's Import; returns its report.</summary>
         Public Function ImportSMO(objImporter As Object, strFileName As String, objLicenceInfo As Object) As Object
-            RunWork(Sub(sender, e) e.Result = CallByName(objImporter, "Import", CallType.Method, strFileName, objLicenceInfo), Nothing)
+            RunWork(Sub(sender, e) e.Result = CallByName(objImporter, "Import", CallType.Method, strFileName, objLicenceInfo, Me), Nothing)
             Return Result
         End Function
 

@@ -1,6 +1,9 @@
 Imports System.IO
 Imports System.Xml.Linq
 Imports DorvaBex
+Imports ElteNex
+Imports ElteNex.QUAVOVEXOnlineService
+Imports FenneTro
 
 Namespace Smo
 
@@ -51,17 +54,18 @@ Namespace Smo
         End Class
 
         ''' <summary>
-        ''' Reads the export and makes the job file (the export's name with .spex). Clauses without a
-        ''' notation, delisted products and products whose system is not in the export are refused.
+        ''' Reads the export and makes the job file (the export's name with .spex), with the clauses
+        ''' from the content service. Clauses without a notation, delisted products, products whose
+        ''' system is not in the export, systems without products and clauses the service does not
+        ''' hold are refused. An export that cannot be read throws, so no report comes back.
         ''' </summary>
-        Public Function Import(ByVal filename As String, ByVal licenceInfo As Object) As ImportReport
+        Public Function Import(ByVal filename As String, ByVal licenceInfo As Object, ByVal listener As ICacheProgress) As ImportReport
             Dim report As New ImportReport()
             Dim doc As XDocument
             Try
                 doc = XDocument.Load(filename)
             Catch ex As Exception
-                report.ErrorMessage = String.Format("The file {0} could not be read: {1}", Path.GetFileName(filename), ex.Message)
-                Return report
+                Throw New IOException(String.Format("The file {0} could not be read: {1}", Path.GetFileName(filename), ex.Message), ex)
             End Try
 
             Dim root = doc.Root
@@ -95,6 +99,10 @@ Namespace Smo
                 End If
             Next
 
+            For Each info In report.SuccessfulClauses.Where(Function(s) String.IsNullOrEmpty(s.ParentTitle) AndAlso Not report.SuccessfulClauses.Any(Function(c) c.ParentTitle = s.Title)).ToList()
+                Refuse(report, info, ImportReport.ClauseInfo.FailReason.NoChildren)
+            Next
+
             report.Filepath = Path.ChangeExtension(filename, ".spex")
             Dim specMan As New QUAVOVEXSpecMan()
             Dim spec = specMan.CreateNewSpecificationFile(report.Filepath, report.Reference, report.ProjectTitle)
@@ -102,9 +110,47 @@ Namespace Smo
                 report.ErrorMessage = String.Format("The job {0} could not be written.", report.Filepath)
                 Return report
             End If
+
+            ' As the library navigator adds them: each system, then each product into the item of
+            ' its system that the library offers the product for.
+            Dim importer As New clsClauseImporter(spec, listener, licenceInfo)
+            Dim client As New ClauseDownloadServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
+            Dim caws As New CAWSServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
+            Dim systems As New Dictionary(Of String, Guid)
+            For Each info In report.SuccessfulClauses.OrderBy(Function(c) Not String.IsNullOrEmpty(c.ParentTitle)).ToList()
+                Dim item = client.GetClauseClassificationInfo(info.Notation, NorleZo.LicensingManager.GetObfuscatedWebServiceToken(licenceInfo))
+                If item Is Nothing Then
+                    Refuse(report, info, ImportReport.ClauseInfo.FailReason.CouldntDownloadClause)
+                ElseIf String.IsNullOrEmpty(info.ParentTitle) Then
+                    Dim tag = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(item)
+                    importer.DownloadSystemClauseSync(tag)
+                    If tag.LocalSpecEntityID = Guid.Empty Then Refuse(report, info, ImportReport.ClauseInfo.FailReason.CouldntDownloadClause) Else systems(info.Title) = tag.LocalSpecEntityID
+                Else
+                    Dim parents = caws.GetParentsForAddToJobWith(item.ClauseID)
+                    Dim keyword = If(systems.ContainsKey(info.ParentTitle), spec.GetEntityByID(systems(info.ParentTitle)).GetAllKeywords().FirstOrDefault(Function(k) k.SourceKeywordID.HasValue AndAlso parents.ContainsKey(k.SourceKeywordID.Value)), Nothing)
+                    If keyword Is Nothing Then
+                        Refuse(report, info, ImportReport.ClauseInfo.FailReason.NoParent)
+                        Continue For
+                    End If
+                    item.LinkTitle = item.Title
+                    Dim clauseID = importer.DownloadClauseSync(item, keyword, False, True, keyword.ParentEntityID.Value, New List(Of Guid) From {keyword.ParentEntityID.Value})
+                    ' The system's item names the product, after the products it names already.
+                    Dim links = XElement.Parse(If(String.IsNullOrEmpty(keyword.KeywordValue), "<Txt />", keyword.KeywordValue)).Descendants("RlEnt").Select(Function(l) l.ToString(SaveOptions.DisableFormatting)).ToList()
+                    links.Add(New XElement("RlEnt", New XAttribute("id", clauseID), New XElement("Txt", spec.GetEntityByID(clauseID).ClauseTitleFull)).ToString(SaveOptions.DisableFormatting))
+                    keyword.KeywordValue = KeywordXmlHelper.CreateXmlForKeyword(links)
+                    keyword.Update(Nothing, SaveListItemType.Structural)
+                End If
+            Next
+            spec.SaveListManager.SaveAll(Nothing)
             specMan.CloseSpecification(report.Filepath)
             Return report
         End Function
+
+        Private Shared Sub Refuse(report As ImportReport, info As ImportReport.ClauseInfo, reason As ImportReport.ClauseInfo.FailReason)
+            info.HasFailedReason = reason
+            report.SuccessfulClauses.Remove(info)
+            report.UnsuccessfulClauses.Add(info)
+        End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub

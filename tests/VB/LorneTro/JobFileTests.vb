@@ -152,6 +152,18 @@ Namespace LorneTroTests
             Assert.True(strResult = "True; Test connection succeeded; cis-user; True; True 15", strResult)
         End Sub
 
+        <Fact>
+        Public Sub SigningOutLeavesTheProgramReadOnlyAndOffersSignInAgain()
+            Dim strResult = RunSignedIn(
+                Sub(answers)
+                End Sub,
+                Function(frm, ctl)
+                    frm.biSignOut.RaiseClick()
+                    Return $"{ctl.LicenseInfo.ReadOnlyMode} {frm.biReadOnly.Visible} {ctl.LoginCommand.Enabled} {ctl.LogoutCommand.Enabled}"
+                End Function)
+            Assert.True(strResult = "True True True False", strResult)
+        End Sub
+
         ''' <summary>
         ''' Starts the main window, lets it open read only, gives the controller the test's licence and
         ''' runs the job on the window's own thread; the dialogs it opens are answered as set up.

@@ -9,7 +9,7 @@ Public Class MainWindowTests
     Implements IClassFixture(Of StandInServer), IClassFixture(Of InstallHere)
 
     <Fact>
-    Public Sub SignInRefusedOpensTheMainWindowReadOnly()
+    Public Sub SignInRefusedOpensTheMainWindowReadOnlyWithTheProgramNamedInItsTelemetry()
         Dim strResult As String = StartReadOnly()
         Assert.True(strResult = "read only", strResult)
     End Sub
@@ -27,7 +27,7 @@ Public Class MainWindowTests
                 Dim objCheck As New Timer With {.Interval = 200}
                 AddHandler objCheck.Tick, Sub()
                                               If answers.AllAnswered AndAlso frm.biReadOnly.Visible Then
-                                                  strResult = If(frm.biSave.Enabled, "save enabled", "read only")
+                                                  strResult = If(frm.biSave.Enabled, "save enabled", "read only") & TelemetryProduct()
                                               ElseIf Now > dtEnd Then
                                                   strResult = $"sign-in answered: {answers.AllAnswered}, read only shown: {frm.biReadOnly.Visible}, forms: " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().FullName & ":" & f.Visible & ":" & f.Text))
                                               Else
@@ -43,6 +43,13 @@ Public Class MainWindowTests
         Catch ex As Exception
             Return ex.ToString()
         End Try
+    End Function
+
+    ''' <summary>Empty when the telemetry knows the program's name and version, as it puts them on every item.</summary>
+    Private Shared Function TelemetryProduct() As String
+        Dim strName = GetType(JalriVik.Insights.Client.Telemetry).GetProperty("ProductName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim strVersion = GetType(JalriVik.Insights.Client.Telemetry).GetProperty("ProductVersion", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Return If(String.IsNullOrEmpty(strName) OrElse String.IsNullOrEmpty(strVersion), $", telemetry has '{strName}' '{strVersion}'", "")
     End Function
 
     ''' <summary>The window the program's code reaches as frmMain (My.Forms.frmMain).</summary>

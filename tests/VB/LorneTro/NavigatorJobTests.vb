@@ -200,7 +200,7 @@ Public Class NavigatorJobTests
     End Sub
 
     <Fact>
-    Public Sub AnOrdinaryWorkSectionComesWithItsSystemAndALibrarySectionKeepsItsKindAndOpensFromTheJobNavigator()
+    Public Sub AnOrdinaryWorkSectionComesWithItsSystemAndItsProductAndALibrarySectionKeepsItsKindAndOpensFromTheJobNavigator()
         Dim spec = NewJob()
         Dim strResult = InMainWindow(spec,
             Function(frm, controller, answers)
@@ -209,6 +209,17 @@ Public Class NavigatorJobTests
                 ws.TreeControl.SelectedNode = ws
                 Dim bSectionAddable = frm.biSystemsAddToJob.Command IsNot Nothing AndAlso DirectCast(frm.biSystemsAddToJob.Command, Command).Enabled
                 AddMasonrySystem(frm)
+                ' Then a product of the system, into the system already in the job.
+                answers.Answer(Of FenneTro.frmAddtoJobWith)(
+                    Sub(f)
+                        Dim lv = FormAnswers.Find(Of ListView)(f, "lstViewParents")
+                        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() lv.Items.Count > 0)
+                        lv.Items(0).Selected = True
+                        FormAnswers.Click(f, "btnOK")
+                    End Sub)
+                Dim mortar = Open(ws, "Mortar")
+                mortar.TreeControl.SelectedNode = mortar
+                AddToJob(frm)
                 Dim pm = InLibrary(frm, "Preliminaries", "The project generally", "Project particulars")
                 pm.TreeControl.SelectedNode = pm
                 AddToJob(frm)
@@ -219,9 +230,10 @@ Public Class NavigatorJobTests
                 GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tvSpec, {EventArgs.Empty})
                 Return String.Join("|", bSectionAddable, spec.ContractNumber,
                                    String.Join(",", {"25_10_30", "00_10_10"}.Select(Function(n) n & " " & CInt(spec.GetClassificationItemByNotation(n).Type))),
-                                   String.Join(",", spec.CacheAccessor.Read(Of SystemEntity)().Select(Function(e) e.Title)), strBefore & " / " & String.Join(",", Tabs(controller)))
+                                   String.Join(",", spec.CacheAccessor.Read(Of SystemEntity)().Select(Function(e) e.Title)),
+                                   String.Join(",", spec.CacheAccessor.Read(Of KeywordLinkInfo)().Select(Function(l) l.ParentKeyword.KeywordName & ">" & l.ChildEntity.Title)), strBefore & " / " & String.Join(",", Tabs(controller)))
             End Function)
-        Assert.True(strResult = "False||25_10_30 0,00_10_10 2|Clay facing brickwork| / Project particulars *", strResult)
+        Assert.True(strResult = "False||25_10_30 0,00_10_10 2|Clay facing brickwork|Mortar>Mortar| / Project particulars *", strResult)
     End Sub
 
     <Fact>

@@ -1,36 +1,58 @@
+Imports DorvaBex
+Imports LorneTro
 Imports LorneTro.Smo
 
-''' <summary>The SpecMaster import: an export becomes a job, and the report says which clauses came and why others did not.</summary>
+''' <summary>
+''' The SpecMaster import: an export becomes a job with its systems and products from the content
+''' service, and the report says which clauses came and why others did not; an unreadable export
+''' opens nothing.
+''' </summary>
 <Collection("DorvaBex job files")>
 Public Class SmoImportTests
     Inherits JobTestBase
+    Implements IClassFixture(Of StandInServer)
 
     <Fact>
-    Public Sub AnExportBecomesAJobAndTheReportGivesEachRefusedClauseItsReason()
-        Dim export = Path.Combine(_folder, "tower.smimp")
+    Public Sub AnExportBecomesAJobWithItsSystemsAndProductsAndTheReportGivesEachRefusedClauseItsReason()
+        Dim export = Path.Combine(_folder, "harbour.smimp")
         File.WriteAllText(export,
-            "<smo title=""Tower &amp; podium"" reference=""TP-7"">" &
-            "<clause title=""Curtain walling"" notation=""Ss_25_10"" uniclassTitle=""Curtain walling systems"" />" &
-            "<clause title=""Glass panel"" notation=""Pr_20_85"" parentTitle=""Curtain walling"" />" &
-            "<clause title=""Old panel"" notation=""Pr_20_86"" parentTitle=""Curtain walling"" delisted=""true"" />" &
-            "<clause title=""Loose sealant"" notation=""Pr_35_31"" parentTitle=""Roofing"" />" &
+            "<smo title=""Harbour &amp; kiosk"" reference=""HB-42"">" &
+            "<clause title=""Clay facing brickwork"" notation=""25_10_30_110"" />" &
+            "<clause title=""Mortar"" notation=""25_10_30_210"" parentTitle=""Clay facing brickwork"" />" &
+            "<clause title=""Old mortar"" notation=""25_10_30_211"" parentTitle=""Clay facing brickwork"" delisted=""true"" />" &
+            "<clause title=""Unknown product"" notation=""25_10_30_999"" parentTitle=""Clay facing brickwork"" />" &
+            "<clause title=""Loose ties"" notation=""25_10_50_110"" parentTitle=""Cavity walls"" />" &
+            "<clause title=""Laying generally"" notation=""25_10_30_610"" />" &
             "<clause title=""No number"" />" &
             "</smo>")
+        Dim broken = Path.Combine(_folder, "broken.smimp")
+        File.WriteAllText(broken, "no export")
+        Dim job = NewJob()
 
-        Dim report As SmoImporter.ImportReport
-        Using importer As New SmoImporter()
-            report = importer.Import(export, Nothing)
-        End Using
+        Dim report As SmoImporter.ImportReport = Nothing
+        Dim strResult = NavigatorJobTests.InMainWindow(job,
+            Function(frm, controller, answers)
+                ' As the program's Open imports an export (OpenSMOExport), with its report kept.
+                report = New SollaZa.ControlForms.frmCacheProgress(frm, New ElteNex.CacheProgressDialogType(ElteNex.CacheProgressDialogType.Type.ImportSmo)).
+                    ImportSMO(New SmoImporter(), export, controller.LicenseInfo)
+                controller.OpenSMOExport(broken)
+                Return controller.SpecURL
+            End Function)
+        Assert.True(strResult = job.URL & " message: The file broken.smimp could not be read: Data at the root level is invalid. Line 1, position 1.", strResult)
 
-        Assert.Equal({"Curtain walling", "Glass panel"}, report.SuccessfulClauses.Select(Function(c) c.Title))
-        Assert.Equal({"Delisted", "NoParent", "NoUniclassNotationProvided"},
-                     report.UnsuccessfulClauses.Select(Function(c) c.HasFailedReason.ToString()))
-        Assert.True(report.HasError)
+        Assert.Equal({"Clay facing brickwork", "Mortar"}, report.SuccessfulClauses.Select(Function(c) c.Title))
+        Assert.Equal({"Old mortar Delisted", "Loose ties NoParent", "No number NoUniclassNotationProvided", "Laying generally NoChildren", "Unknown product CouldntDownloadClause"},
+                     report.UnsuccessfulClauses.Select(Function(c) c.Title & " " & c.HasFailedReason.ToString()))
 
-        Dim job = _specMan.OpenSpecification(report.Filepath)
-        Assert.Equal("Tower & podium", job.Title)
-        Assert.Equal("TP-7", job.ProjectNumber)
-        job.Close()
+        Dim imported = _specMan.OpenSpecification(report.Filepath)
+        Assert.Equal("Harbour & kiosk", imported.Title)
+        Assert.Equal("HB-42", imported.ProjectNumber)
+        ' The system's item names its product, as adding it to the system from the library does.
+        Assert.Equal({"Clay facing brickwork", "Mortar"}, imported.CacheAccessor.Read(Of Entity)().Select(Function(e) e.Title).OrderBy(Function(t) t))
+        Dim mortar = imported.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Mortar")
+        Dim system = imported.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Clay facing brickwork")
+        Assert.Contains(mortar.EntityID.ToString(), imported.GetKeywordByQUAVOVEXKeywordID("25_10_30_110_2", system.EntityID).KeywordValue)
+        imported.Close()
     End Sub
 
 End Class
