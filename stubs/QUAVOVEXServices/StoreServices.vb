@@ -152,6 +152,12 @@ Namespace Global.QUAVOVEXServices
                                   o._Entity_Type = 8 AndAlso (String.IsNullOrEmpty(strContractCode) OrElse o._PMContract Is Nothing OrElse o._PMContract.ToString().Contains(strContractCode))).ToArray())
         End Function
 
+        ''' <summary>The same, as the new preliminaries clause form lists them (the numbers and titles in use).</summary>
+        Public Function GetOfficeMastersPMClausesforWorkSection(strWorkectionNotation As String, strContractCode As String, strToken As String, boolIncludeDrafts As Boolean) As OfficeMasterInfo()
+            Return GetOfficeMastersPMClausesforWorkSection2(strWorkectionNotation, strContractCode, strToken, boolIncludeDrafts).Select(Function(o) New OfficeMasterInfo With {
+                ._OfficeMaster_ID = o._OfficeMaster_ID, ._Classification = o._Classification, ._Clause_Number = o._Clause_Number, ._Title = o._Title, ._Entity_Type = o._Entity_Type}).ToArray()
+        End Function
+
         Public Function CreateDraftFromPublished(objOfficeMasterID As Guid, strToken As String) As Integer
             Return Store.Change(Function(s)
                                     Dim om = s.Published.FirstOrDefault(Function(o) o._OfficeMaster_ID = objOfficeMasterID)

@@ -312,7 +312,8 @@ Namespace ControlForms
             Else
                 Result = e.Result
             End If
-            If Visible Then Close()
+            ' (With no window message loop behind the caller the work ends on a thread of its own, maybe before the dialog shows.)
+            OnUIThread(Sub() If Visible Then Close())
         End Sub
 
         Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click

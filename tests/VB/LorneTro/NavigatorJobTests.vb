@@ -57,7 +57,15 @@ Public Class NavigatorJobTests
                 ' A crash report ends the test with its text, instead of waiting for a user.
                 Dim objCrash As New Timer With {.Interval = 500}
                 Dim objSeenBoxes As New HashSet(Of Form) ' (a box the job answers itself gets a tick's time)
+                Dim iTicksClosing As Integer
                 AddHandler objCrash.Tick, Sub()
+                                              ' Under Mono the window can outlive the job: a DoEvents after it has gone takes the
+                                              ' message that ends Run, or a dialog that went wrong left it disabled, which no close reaches.
+                                              If bJobDone Then iTicksClosing += 1
+                                              If iTicksClosing > 4 Then
+                                                  If Not frm.IsDisposed Then strMet &= " (the window did not close)" : frm.Dispose()
+                                                  Application.ExitThread()
+                                              End If
                                               ' (Closing the job is the close job's, not these tests'.)
                                               ' A message the job meets ends it with its text too (Mono's message box is a form of its own).
                                               Dim tBox = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
@@ -169,13 +177,13 @@ Public Class NavigatorJobTests
         Return node.Nodes.Cast(Of DevComponents.AdvTree.Node).First(Function(n) n.Text.Contains(strChild))
     End Function
 
-    ''' <summary>The library navigator's node on the path, opened as the user opens each node on it.</summary>
+    ''' <summary>The library navigator's node on the path, opened as the user opens each node on it, once the tree has settled.</summary>
     Friend Shared Function InLibrary(frm As frmMain, ParamArray arrPath As String()) As DevComponents.AdvTree.Node
         Dim tree = DirectCast(frm.UcQUAVOVEXNavigator1.Controls.Find("tvQUAVOVEX", True).Single(), DevComponents.AdvTree.AdvTree)
         FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Any(Function(n) n.Text.Contains(arrPath(0))))
         Dim node = tree.Nodes.Cast(Of DevComponents.AdvTree.Node).First(Function(n) n.Text.Contains(arrPath(0)))
         For Each strChild In arrPath.Skip(1) : node = Open(node, strChild) : Next
-        Return node
+        Return FenneTroTests.LibraryNavigatorTests.Current(tree, arrPath)
     End Function
 
     ''' <summary>The library's masonry system, added to the open job from the library navigator.</summary>

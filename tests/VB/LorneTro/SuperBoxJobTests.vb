@@ -21,11 +21,7 @@ Public Class SuperBoxJobTests
     ''' library navigator, as the user adds it, and gives its item of that name as the library gave it.
     ''' </summary>
     Private Shared Function ItemFromLibrary(frm As frmMain, spec As Specification, strName As String) As Keyword
-        Dim tree = DirectCast(frm.UcQUAVOVEXNavigator1.Controls.Find("tvQUAVOVEX", True).Single(), DevComponents.AdvTree.AdvTree)
-        FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Any(Function(n) n.Text.Contains("Masonry")))
-        Dim ws = NavigatorJobTests.Open(NavigatorJobTests.Open(tree.Nodes.Cast(Of DevComponents.AdvTree.Node).Single(Function(n) n.Text.Contains("Masonry")), "Brick, block and stone"), "Brick and block walling")
-        tree.SelectedNode = NavigatorJobTests.Open(ws, "Clay facing brickwork")
-        NavigatorJobTests.AddToJob(frm)
+        NavigatorJobTests.AddMasonrySystem(frm)
         Return spec.CacheAccessor.Read(Of Keyword)().Single(Function(k) k.KeywordName = strName)
     End Function
 
