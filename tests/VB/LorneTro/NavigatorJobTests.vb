@@ -68,12 +68,18 @@ Public Class NavigatorJobTests
                                               End If
                                               ' (Closing the job is the close job's, not these tests'.)
                                               ' A message the job meets ends it with its text too (Mono's message box is a form of its own).
+                                              Dim arrOpen As Form()
+                                              Try
+                                                  arrOpen = Application.OpenForms.Cast(Of Form).ToArray()
+                                              Catch ex As InvalidOperationException
+                                                  Return ' (see FormAnswers)
+                                              End Try
                                               Dim tBox = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
-                                              For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.GetType() Is tBox AndAlso Not bJobDone AndAlso Not objSeenBoxes.Add(o)).ToArray()
+                                              For Each f In arrOpen.Where(Function(o) o.GetType() Is tBox AndAlso Not bJobDone AndAlso Not objSeenBoxes.Add(o)).ToArray()
                                                   strMet &= " message: " & CStr(tBox.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f))
                                                   f.Close()
                                               Next
-                                              For Each f In Application.OpenForms.OfType(Of frmCrashReport).ToArray()
+                                              For Each f In arrOpen.OfType(Of frmCrashReport)()
                                                   If Not bJobDone Then strMet &= " crash: " & String.Join(" ", f.Controls.Find("lblInfo", True).Select(Function(c) c.Text))
                                                   f.Close()
                                               Next

@@ -31,15 +31,22 @@ Friend NotInheritable Class FormAnswers
     Private Sub Tick(sender As Object, e As EventArgs)
         If m_queSteps.Count = 0 Then Return
         Dim objNext = m_queSteps.Peek()
+        Dim arrForms As Form()
+        Try
+            arrForms = Application.OpenForms.Cast(Of Form).ToArray()
+        Catch ex As InvalidOperationException
+            ' (A form of another thread opened or closed meanwhile. Under Mono a tick that throws is never run again.)
+            Return
+        End Try
         If (Now - m_dtLastAnswer).TotalSeconds > 20 Then
             ' The awaited form never came: close what this thread shows, so the test fails instead of
             ' hanging (forms of other threads belong to other tests).
-            For Each objForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) Not f.InvokeRequired).ToArray()
+            For Each objForm As Form In arrForms.Where(Function(f) Not f.InvokeRequired)
                 objForm.Close()
             Next
             Return
         End If
-        For Each objForm As Form In Application.OpenForms
+        For Each objForm As Form In arrForms
             If objForm.GetType() Is objNext.Key AndAlso objForm.Visible AndAlso Not objForm.InvokeRequired AndAlso Not m_lstAnswered.Contains(objForm) Then
                 ' A form answered once is answered again only after it has been hidden and shown.
                 m_lstAnswered.Add(objForm)

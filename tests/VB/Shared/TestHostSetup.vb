@@ -17,6 +17,7 @@ Public Class TestHostSetup
         MyBase.New(messageSink)
         System.Web.Util.HttpEncoder.Current = New System.Web.Util.HttpEncoder()
         Threading.ThreadPool.SetMinThreads(64, 64)
+        Net.ServicePointManager.DefaultConnectionLimit = 64 ' (and a reply left unread by a test that ended keeps no other call waiting)
         ' Mono's System.Web sets a configuration system of its own when the first SOAP proxy is made in
         ' a domain that is not the process's own, and that one reads none of the tests' appSettings: it
         ' is set once here, and the tests' own put back.
