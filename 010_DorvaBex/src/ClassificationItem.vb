@@ -43,7 +43,7 @@ Partial Public Class ClassificationItem
         PrelimContractSpecific = 1
         PrelimContractCommon = 2
         WorkSection = 3
-        ' Other parts' names for the stored types (issue 6).
+        ' Other parts' names for the stored types.
         QUAVOVEX = Normal : Classification = Normal
         ContractSpecific = PrelimContractSpecific : ChangeSummary = PrelimContractSpecific
         CLAUSE_SECTION = PrelimContractSpecific : PRELIM_SECTION = PrelimContractSpecific
@@ -68,7 +68,7 @@ Partial Public Class ClassificationItem
         Clause = 3
         NoClauseNumber = 4
         ClauseDisplayForPrelims = 5
-        ' Other parts' names for these levels (issue 6).
+        ' Other parts' names for these levels.
         GroupingLevel = Group : Work = SubGroup : Workresult = Worksection : FullWorkSection = NoClauseNumber
         LVL3 = Worksection : LevelThree = Worksection : LVL5 = NoClauseNumber
     End Enum

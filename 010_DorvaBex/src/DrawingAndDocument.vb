@@ -6,7 +6,7 @@ Public Class DrawingAndDocument
         DRAWING
         DOCUMENT
         BILL_OF_QUANTITIES
-        ' 003's and 019's name (issue 6).
+        ' 003's and 019's name.
         BillOfQuantities = BILL_OF_QUANTITIES
     End Enum
     Public Enum enumDrawingAndDocumentPurposes

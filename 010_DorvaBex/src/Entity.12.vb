@@ -11,7 +11,7 @@ Partial Public MustInherit Class Entity
         Excluded = -1
         Visible = 0
         Parked = 1
-        ' Other parts' names for these statuses (issue 6).
+        ' Other parts' names for these statuses.
         Active = Visible : Current = Visible : Available = Visible : Normal = Visible : None = Visible
         [Default] = Visible : eUnparked = Visible
         eParked = Parked : NotCurrent = Parked
@@ -49,7 +49,7 @@ Partial Public MustInherit Class Entity
         FacilitiesManagement = 6
         Preliminary = 8
         Worksection = 9
-        ' Other parts' names for the stored types (issue 6).
+        ' Other parts' names for the stored types.
         System = SystemOutline : SystemEntity = SystemOutline : SYSTEM_ENTITY = SystemOutline
         cawsSystem = SystemOutline : clsCAWSSystem = SystemOutline : SystemSpanOutline = SystemOutline : SystemData = SystemOutline
         SystemClause = SystemOutline : SystemParagraph = SystemOutline : ClassificationHeading = SystemOutline : Section = SystemOutline

@@ -128,7 +128,7 @@ End Interface
 Public Enum SaveListItemType
     Editor = 0
     Structural = 1
-    ' Other parts' names (issue 6): what is saved with an editor, and what SaveStructure saves.
+    ' Other parts' names: what is saved with an editor, and what SaveStructure saves.
     None = Editor : NonStructural = Editor : Undefined = Editor : Edit = Editor : Content = Editor
     Updated = Editor : UpdateKeywordValue = Editor : AddUpdateContentElements = Editor : SavableEntity = Editor
     UpdateEntityTitle = Editor : updateList = Editor : Clause = Editor : B = Editor : eScheduleHeader = Editor

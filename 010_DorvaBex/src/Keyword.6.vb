@@ -13,7 +13,7 @@ Partial Public Class Keyword
         Relational = 3
         QUAVOVEXPlus = 4
         UserAuthored = 5
-        ' Other parts' names for the five stored types (issue 6).
+        ' Other parts' names for the five stored types.
         UniversalKeyword = Universal : NamedUniversal = Universal
         Normal = QUAVOVEXAuthored : Standard = QUAVOVEXAuthored : ManualKeyword = QUAVOVEXAuthored
         ForeignReference = Relational : LocalReference = Relational
@@ -25,7 +25,7 @@ Partial Public Class Keyword
         ClauseIdentifier = 13 : TypicalCaption = 14 : DefaultSpecialVariable = 15 : Text = 16
         ScopeLevel = 17 : Substitutions = 18 : Hidden = 19 : Component = 20 : LicenceManagement = 21
         AppearsWith = 22 : Print = 23 : Clause = 24 : Heading = 25 : Tpe = 26
-        ' The super box's names for the five stored types (issue 25): the location item (U_Loc), which
+        ' The super box's names for the five stored types: the location item (U_Loc), which
         ' the repository and the clause importer store as type 1, is its VisibleOptionToSystemAddClause.
         VisibleOptionToSystemAddClause = Universal : OptionToSystemAddClause = QUAVOVEXAuthored
         MustIncludeClause = Relational : OptionToDeleteClause = QUAVOVEXPlus : VisibleOptionFixedNoDefinedAnswer = UserAuthored
@@ -49,7 +49,7 @@ Partial Public Class Keyword
         Visible = 0
         Parked = 1
         OverridenByQUAVOVEXPlus = 2
-        ' Other parts' names for the stored statuses (issue 6).
+        ' Other parts' names for the stored statuses.
         Active = Visible : Activated = Visible : None = Visible : Normal = Visible : NoStatus = Visible
         Unspecified = Visible : Unknown = Visible : Accepted = Visible : eApplied = Visible : KeywordExists = Visible
         Potential = Parked : Added = Parked

@@ -17,7 +17,7 @@ Public Class LocalSuggestedValue
         ''' </summary>
         User = 0
         QUAVOVEXPlus = 1
-        ' Other parts' names (issue 6).
+        ' Other parts' names.
         svPlain = User : FromQUAVOVEXPlus = QUAVOVEXPlus
     End Enum
 

@@ -35,7 +35,7 @@ Public Class Report
         CONTRACTURAL_ARRANGEMENTS
         PRELIM_CONTRACT_CODE
         OFFICE_MASTER_TAG
-        ' Other parts' names for the office master tag (issue 6).
+        ' Other parts' names for the office master tag.
         OfficeMaster = OFFICE_MASTER_TAG : OfficeMasterTag = OFFICE_MASTER_TAG : OfficemasterTagReport = OFFICE_MASTER_TAG
         eTags = OFFICE_MASTER_TAG : AutoInsertCommentsPrint = OFFICE_MASTER_TAG
     End Enum

@@ -31,7 +31,7 @@ Public Class SaveListManager
     Update
     SoftDelete
     Delete
-    ' Other parts' names (issue 6): a plain remove is a soft delete; removing all parent links deletes them.
+    ' Other parts' names: a plain remove is a soft delete; removing all parent links deletes them.
     Modify = Update : Removed = SoftDelete : Removed_AllParentSystemLinks = Delete
   End Enum
 

@@ -498,7 +498,7 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
     Public Enum ScheduleTypes
         SystemOutline
         Product
-        ' Other parts' names for the two kinds (issue 6).
+        ' Other parts' names for the two kinds.
         System = SystemOutline : SystemScehdule = SystemOutline : AttributeSchedule = SystemOutline
         Clause = Product : Entity = Product : TechnicalDataSchedule = Product : QuantitySchedule = Product
     End Enum

@@ -35,7 +35,7 @@ Partial Public Class Specification
 		Full = 2
 		Compliance = 3
 		FM = 4
-		' Other parts' names (issue 6). The office masters' content file (Content) keeps its statuses
+		' Other parts' names. The office masters' content file (Content) keeps its statuses
 		' as a new job does, under Performance; Master and PartX are stages of their own.
 		StagePerformance = Performance : StageFull = Full : Content = Performance
 		Master = 5 : PartX = 6

@@ -7,7 +7,7 @@ Partial Public Class ValidateAction
     ' Statuses that mark an action as still to be decided. Pending is the one this version stores;
     ' the other three are kept apart so that callers that tell them from Pending still can.
     Public Const OutStandingStatus As Integer = ValidateActionStatus.Pending
-    ''' <summary>004's name for the status of an action still to be resolved (issue 6).</summary>
+    ''' <summary>004's name for the status of an action still to be resolved.</summary>
     Enum ActionStatuses
         Active = ValidateActionStatus.Pending
     End Enum

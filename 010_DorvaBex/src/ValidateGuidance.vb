@@ -5,7 +5,7 @@
 Public Class ValidateGuidance
     Inherits QUAVOVEXSpecObject
 
-    ''' <summary>004's names for the flag types a restructure raises and reads (issue 6), as stored in ValidateFlagType.</summary>
+    ''' <summary>004's names for the flag types a restructure raises and reads, as stored in ValidateFlagType.</summary>
     Enum ValidateGuidanceFlagType
         KeywordTextChanged = ValidateUtil.ActionType.UPDATE_CI_RENAMED_QUAVOVEX
         KeywordValueChanged = ValidateUtil.ActionType.UPDATE_DVAL_UPDATED
@@ -15,7 +15,7 @@ Public Class ValidateGuidance
         CreateNewItemRestructure = ValidateUtil.ActionType.UPDATE_CI_TEMP_DELETED
     End Enum
 
-    ''' <summary>004's name for a change that is not technical (issue 6), as stored in TechnicalChangeType.</summary>
+    ''' <summary>004's name for a change that is not technical, as stored in TechnicalChangeType.</summary>
     Enum TechnicalChangeTypes
         NotTechnical = ValidateUtil.TechnicalChangeType.Presentation
     End Enum

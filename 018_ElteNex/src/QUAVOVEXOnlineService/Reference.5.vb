@@ -171,7 +171,7 @@ Namespace QUAVOVEXOnlineService
             End Set
         End Property
 
-        ''' <summary>The clause type the navigator filters on: _Entity_Type under the name its callers use (issue 12).</summary>
+        ''' <summary>The clause type the navigator filters on: _Entity_Type under the name its callers use.</summary>
         Public ReadOnly Property Type() As System.Nullable(Of Integer)
             Get
                 Return Me._Entity_TypeField
