@@ -53,7 +53,7 @@ Partial Public MustInherit Class Entity
         System = SystemOutline : SystemEntity = SystemOutline : SYSTEM_ENTITY = SystemOutline
         cawsSystem = SystemOutline : clsCAWSSystem = SystemOutline : SystemSpanOutline = SystemOutline : SystemData = SystemOutline
         SystemClause = SystemOutline : SystemParagraph = SystemOutline : ClassificationHeading = SystemOutline : Section = SystemOutline
-        RootLevel = SystemOutline
+        RootLevel = SystemOutline : Specification = SystemOutline
         Performance = SystemPerformance : cawsPerformance = SystemPerformance : SystemSpanPerformance = SystemPerformance
         PERFORMANCE_REQUIREMENT = SystemPerformance : PerformanceEntity = SystemPerformance : PerformanceClause = SystemPerformance
         SystemPerformanceData = SystemPerformance : DetailParagraph = SystemPerformance
@@ -72,7 +72,7 @@ Partial Public MustInherit Class Entity
         FacilityManagementClause = FacilitiesManagement : FacilitiesManagementData = FacilitiesManagement : FMGuidance = FacilitiesManagement
         PRELIM_CLAUSE = Preliminary : PrelimClause = Preliminary : PreliminaryClause = Preliminary : PreliminariesData = Preliminary
         ContractSpecifics = Preliminary : PrelimStandardProject = Preliminary : ProjectManagement = Preliminary
-        ProjectManagementClause = Preliminary
+        ProjectManagementClause = Preliminary : Project = Preliminary
         Clause = Generic : ClauseEntity = Generic : clsCAWSClause = Generic : ksClause = Generic : QUAVOVEXClauseData = Generic
         ClauseOrBlank = Generic
         WorkSectionHeading = Preliminary
@@ -83,7 +83,7 @@ Partial Public MustInherit Class Entity
         All = 22 : Generated = 23 : UserParagraph = 24 : UserDefined = 25 : Ign = 26 : SectionText = 27
         VirtualEntity = 28 : Keyword = 29 : NotUsed = 30 : Item = 31 : Group = 32 : SuperSystem = 33
         CategoryEntity = 34 : AssociatedEntity = 35 : RelatedEntity = 36 : Parent = 37 : ENT_SECTION = 38
-        enumGroupEntity = 39 : Resource = 40 : Project = 41 : Specification = 42
+        enumGroupEntity = 39 : Resource = 40
         QUAVOVEX_Systems_Information = 43 : Workshop = 44 : ContractPT = 45 : WorksectionWSPT = 46
         Heading = 47 : ProjectSection = 48 : SubClause = 49 : XsectionProduct = 50
     End Enum

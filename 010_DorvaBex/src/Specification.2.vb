@@ -136,9 +136,9 @@ Partial Public Class Specification
 
         CacheAccessor.PrimeCacheForSpecialValuesAndContractorsChoiceReport(intMasks)
 
-        ' Only keywords whose SelectionModeMask is in intMasks are returned, whatever else is
-        ' already in the cache.
-        Return CacheAccessor.Read(Of Keyword).Where(Function(k) intMasks.Contains(k.SelectionMode)).ToArray()
+        ' Only keywords whose SelectionMode is in intMasks are returned, whatever else is
+        ' already in the cache; a keyword with no selection mode is never one of them.
+        Return CacheAccessor.Read(Of Keyword).Where(Function(k) k.SelectionMode.HasValue AndAlso intMasks.Contains(k.SelectionMode.Value)).ToArray()
 
     End Function
 

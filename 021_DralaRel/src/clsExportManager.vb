@@ -442,9 +442,9 @@ Public Class clsExportManager
 
     ''' <summary>
     ''' The ClauseGroup picks where the Pr elements come from. "system outline" reads the first EBdy
-    ''' of the page's SYSTEM Ent, and "prelim clause" reads the system XML's own EBdy. Any other
-    ''' group reads the first CLAUSE Ent. A missing Ent or EBdy throws, is logged, and Nothing is
-    ''' returned.
+    ''' of the page's SYSTEM Ent of the system's ID, and "prelim clause" reads the system XML's own
+    ''' EBdy. Any other group reads the CLAUSE Ent of its ID. A missing Ent or EBdy throws, is logged,
+    ''' and Nothing is returned.
     ''' </summary>
     Public Function GetKeywordsForSystem(ByVal objParentSystem As clsExportSystem, ByVal strKeywordTree As String) As List(Of clsExportKeyword)
         Dim retList As New List(Of clsExportKeyword)
@@ -452,11 +452,11 @@ Public Class clsExportManager
         Try
 
             If objParentSystem.ClauseGroup.ToLower = "system outline" Then
-                xPrOnlyEls = objParentSystem.XML.Descendants("Ent").Where(Function(e) e.Elements("PInf").Elements("Tpe").Value = "SYSTEM").FirstOrDefault.Elements("EBdy").FirstOrDefault.Elements("Pr").ToArray
+                xPrOnlyEls = objParentSystem.XML.Descendants("Ent").Where(Function(e) e.Elements("PInf").Elements("Tpe").Value = "SYSTEM" And e.Elements("ID").Value = objParentSystem.ID).FirstOrDefault.Elements("EBdy").FirstOrDefault.Elements("Pr").ToArray
             ElseIf objParentSystem.ClauseGroup.ToLower = "prelim clause" Then
                 xPrOnlyEls = objParentSystem.XML.Elements("EBdy").Elements("Pr").ToArray
             Else
-                xPrOnlyEls = objParentSystem.XML.Descendants("Ent").Where(Function(e) e.Elements("PInf").Elements("Tpe").Value = "CLAUSE").FirstOrDefault.Elements("EBdy").FirstOrDefault.Elements("Pr").ToArray
+                xPrOnlyEls = objParentSystem.XML.Descendants("Ent").Where(Function(e) e.Elements("PInf").Elements("Tpe").Value = "CLAUSE" And e.Elements("ID").Value = objParentSystem.ID).FirstOrDefault.Elements("EBdy").FirstOrDefault.Elements("Pr").ToArray
             End If
 
         Catch ex As Exception

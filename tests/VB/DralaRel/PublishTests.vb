@@ -220,10 +220,45 @@ Namespace DralaRelTests
             spec.Close()
         End Sub
 
+        ''' <summary>
+        ''' CSV by system and by work section: the library's system, duplicated from the job navigator, each copy
+        ''' given its own Bricks in its editor, is written with its own values.
+        ''' </summary>
+        <Fact>
+        Public Sub CsvHoldsEachSystemWithItsOwnValues()
+            Dim spec = NewJob()
+            Dim strResult = NavigatorJobTests.InMainWindow(spec,
+                Function(frm, controller, answers)
+                    NavigatorJobTests.AddMasonrySystem(frm)
+                    NavigatorJobTests.SelectInJob(frm, "Clay facing brickwork")
+                    NavigatorJobTests.RunCommand(frm.biInsertUserCreatedContentDuplicate)
+                    Dim systems = spec.CacheAccessor.Read(Of SystemEntity)().OrderBy(Function(e) e.DisplaySuffix).ToList()
+                    For i = 0 To 1
+                        controller.ShowSystemEditor(New DevComponents.DotNetBar.ButtonItem() With {.CommandParameter = systems(i)}, EventArgs.Empty)
+                        Dim bricks = systems(i).GetKeywords().Single(Function(k) k.KeywordName = "Bricks")
+                        Dim data = New Xml.XmlDocument().CreateDocumentFragment()
+                        data.InnerXml = "<Txt>" & {"Otter red stock", "Heron buff wirecut"}(i) & "</Txt>"
+                        ' What the page hands on when the item's value is typed.
+                        GetType(QuataLix.ucSpecificationEditor).GetMethod("m_objUI_EditorItemUpdated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(QuataLix.ActiveEditors.GetInstance().SpecificationEditors.Last(),
+                            {"KeywordValue", New Hashtable From {{"GUID", bricks.KeywordID.ToString()}, {"EntID", systems(i).EntityID.ToString()}, {"data", data}, {"innerText", data.InnerText}}})
+                    Next
+                    frm.biBackstageSave.RaiseClick()
+                    Return "ok"
+                End Function)
+            Assert.True(strResult = "ok", strResult)
+            For Each bBySystem In {True, False}
+                Dim target = Path.Combine(_folder, bBySystem & ".csv")
+                Export(_specMan.OpenSpecification(spec.URL), modCommon.ExportType.CSV, target, bBySystem)
+                Dim csv = File.ReadAllText(target)
+                Assert.Contains("""25-10-30/110/1A"",""25-10-30/110A"",""type A"",""Bricks"",""Otter red stock""", csv)
+                Assert.Contains("""25-10-30/110/1B"",""25-10-30/110B"",""type B"",""Bricks"",""Heron buff wirecut""", csv)
+            Next
+        End Sub
+
         ''' <summary>The export menu's route: the worker of "Export" with the export's model and type.</summary>
-        Private Function Export(spec As DorvaBex.Specification, type As modCommon.ExportType, target As String) As List(Of String)
+        Private Function Export(spec As DorvaBex.Specification, type As modCommon.ExportType, target As String, Optional bBySystem As Boolean = False) As List(Of String)
             Dim model As New clsExportObject With {.FilePathSuggest = _folder, .FileNameSuggest = "job", .Specification = spec}
-            Dim boxes = Publish(spec, Sub(m, l) m.DoExport(l.Worker, New DoWorkEventArgs(New Object() {l, model, type})), target)
+            Dim boxes = Publish(spec, Sub(m, l) m.DoExport(l.Worker, New DoWorkEventArgs(New Object() {l, model, type})), target, bBySystem)
             spec.Close()
             Return boxes
         End Function
@@ -249,14 +284,14 @@ Namespace DralaRelTests
         ''' <summary>
         ''' Opens the publishing manager on the job as the program does when the job opens, takes the
         ''' publish's copy of the job (the job itself, as it is not shared), structures the
-        ''' specification by section, runs one worker step of a publish on this thread and lets the copy
+        ''' specification by section (or by system), runs one worker step of a publish on this thread and lets the copy
         ''' go as the publish does. The message boxes it shows are closed and their texts returned.
         ''' </summary>
-        Private Function Publish(spec As DorvaBex.Specification, work As Action(Of PublishingManager, TestListener), Optional target As String = Nothing) As List(Of String)
+        Private Function Publish(spec As DorvaBex.Specification, work As Action(Of PublishingManager, TestListener), Optional target As String = Nothing, Optional bBySystem As Boolean = False) As List(Of String)
             Dim manager As New PublishingManager()
             manager.InitialiseWithSpec(spec)
             GetType(PublishingManager).GetMethod("InitialiseLocalSpec", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(manager, Nothing)
-            ContentManager.SharedManager.SpecificationOrderedBySystem = False
+            ContentManager.SharedManager.SpecificationOrderedBySystem = bBySystem
             Dim texts As New List(Of String)
             Using timer As New Timer With {.Interval = 100}
                 AddHandler timer.Tick, Sub()

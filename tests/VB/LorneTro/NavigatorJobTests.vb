@@ -207,7 +207,7 @@ Public Class NavigatorJobTests
         RunCommand(frm.biSystemsAddToJob)
     End Sub
 
-    Private Shared Sub RunCommand(item As ButtonItem)
+    Friend Shared Sub RunCommand(item As ButtonItem)
         Dim cmd = DirectCast(item.Command, Command)
         If cmd Is Nothing OrElse Not cmd.Enabled Then Throw New InvalidOperationException(item.Name & " has no enabled command")
         cmd.Execute(item)
@@ -302,7 +302,7 @@ Public Class NavigatorJobTests
     End Function
 
     ''' <summary>Selects the job navigator's node, as the user clicks it.</summary>
-    Private Shared Sub SelectInJob(frm As frmMain, strText As String)
+    Friend Shared Sub SelectInJob(frm As frmMain, strText As String)
         Dim tree = DirectCast(frm.UcProjectNavigator1.Controls.Find("tvSpec", True).Single(), DevComponents.AdvTree.AdvTree)
         For i = 1 To 3
             For Each n In AllNodes(tree.Nodes).ToList() : n.Expand() : Next

@@ -146,8 +146,13 @@ Public Class SuperBoxJobTests
         Dim kept = Reopen(spec)
         kept.CacheAccessor.LoadEntityIntoCache(CType(kept.GetSystems().Single(), Entity))
         strResult &= "|" & kept.GetKeywordByID(item.KeywordID).SelectionMode
+        ' The reports of contractor's choices and of other special values list it, and the items with none are left out.
+        Dim content As New SollaZa.ReportContent With {.AllContent = True}
+        For Each report As SollaZa.Reporting.DataProviders.IReportDataProvider In {New SollaZa.Reporting.DataProviders.ContractorsChoiceProvider(), New SollaZa.Reporting.DataProviders.OtherSpecialValuesProvider()}
+            strResult &= "|" & String.Join(",", report.GetFirstLevelItems(kept, content).SelectMany(Function(f) f.SecondLevelItems.Select(Function(i) f.Title & ": " & i.Title & " " & String.Join(" ", i.Descriptions.Select(Function(d) d.DisplayName)))))
+        Next
         kept.Close()
-        Assert.True(strResult = "2|True|2", strResult)
+        Assert.True(strResult = "2|True|2|Contractor's choice: Clay facing brickwork Bond|", strResult)
     End Sub
 
     <Fact>
