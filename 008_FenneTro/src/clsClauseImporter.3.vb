@@ -541,7 +541,7 @@ Partial Public Class clsClauseImporter
 
                 'Union_kwd fields that the entity already holds are not added again when importing from masters.
                 If objNewEntity.IsOfficeMaster Then
-                    If objNewEntity.GetAllKeywords.Where(Function(k) k.QUAVOVEXKeywordID = universalKeyword.QUAVOVEXKeywordID).Any Then
+                    If objNewEntity.GetAllKeywords.Where(Function(k) k.GuidanceID = universalKeyword.QUAVOVEXKeywordID).Any Then
                         Continue For
                     End If
 
@@ -564,8 +564,8 @@ Partial Public Class clsClauseImporter
                     .KeywordValue = universalKeyword.KeywordValue
                     .SortOrder = universalKeyword.SortOrder
                     ' The notation prefix ties the ID to this clause, e.g. "X10" and "U_Tpe" give
-                    ' "X10_U_Tpe". GuidanceID keeps the bare ID so that the U_Tpe check below
-                    ' matches.
+                    ' "X10_U_Tpe". GuidanceID keeps the bare ID, which the office master check
+                    ' above and the U_Tpe check below match.
                     .QUAVOVEXKeywordID = tmpNotation & "_" & universalKeyword.QUAVOVEXKeywordID
                     .KeywordType = Keyword.KeywordTypes.NamedUniversal
                     .NumericValue = universalKeyword.NumericValue

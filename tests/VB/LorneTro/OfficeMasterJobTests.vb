@@ -163,6 +163,61 @@ Public Class OfficeMasterJobTests
                     "Clay facing brickwork published i-brick;i-harbour;i-quay|Clay facing brickwork draft i-brick;i-harbour;i-quay False|True", strResult)
     End Sub
 
+    ''' <summary>The job's clause made an office master, edited in its editor and published, comes into the job with its items once.</summary>
+    <Fact>
+    Public Sub AnEditedOfficeMasterOfAJobClauseIsAddedToAJobWithItsItemsOnce()
+        Dim spec = NewJob()
+        ClearStore("25-10-30", "110")
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                SignInWithOfficeMasters(controller)
+                NavigatorJobTests.AddMasonrySystem(frm)
+                answers.Answer(Of SyvoNo.frmAddOfficeMasterFromJob)(
+                    Sub(f) f.BeginInvoke(Sub()
+                                             FormAnswers.Find(Of ListView)(f, "ListViewEx1").Items(0).Selected = True
+                                             FormAnswers.Click(f, "btnOK")
+                                         End Sub))
+                SelectInJob(frm, "Clay facing brickwork")
+                RunItem(frm.UcProjectNavigator1, "btnAddToOfficeMaster")
+                Dim isOM = Function(n As DevComponents.AdvTree.Node) If(TryCast(n.Tag, FenneTro.QUAVOVEXNavigatorNodeTag)?.IsOfficeMaster, False)
+                Dim inSection = Function() NavigatorJobTests.InLibrary(frm, "Masonry", "Brick, block and stone", "Brick and block walling").Nodes.Cast(Of DevComponents.AdvTree.Node)
+                FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() inSection().Any(isOM))
+                Dim om = inSection().Single(isOM)
+                om.TreeControl.SelectedNode = om
+                RunItem(frm.UcQUAVOVEXNavigator1, "biQUAVOVEXNavigatorOpenOfficeMaster")
+                ' Unlocked, its title and bricks edited (where the page hands its edits on), saved and published.
+                Dim editor = AllControls(frm).OfType(Of SyvoNo.ucOfficeMasterEditor).Single()
+                DirectCast(editor.Controls.Find("btnOMUnlock", True).Single(), Button).PerformClick()
+                Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                Dim clause = DirectCast(GetType(SyvoNo.ucOfficeMasterEditor).GetField("m_objEntity", flags).GetValue(editor), Entity)
+                Dim bricks = clause.GetKeywords().Single(Function(k) k.KeywordName = "Bricks")
+                Dim data = New Xml.XmlDocument().CreateDocumentFragment()
+                data.InnerXml = "<Txt>V4 red multi stock</Txt>"
+                Dim edit = GetType(SyvoNo.ucOfficeMasterEditor).GetMethod("m_objUI_EditorItemUpdated", flags)
+                edit.Invoke(editor, {"EntityTitle", New Hashtable From {{"GUID", clause.EntityID.ToString()}, {"data", "Clay facing brickwork - V4 wharf"}}})
+                edit.Invoke(editor, {"KeywordValue", New Hashtable From {{"GUID", bricks.KeywordID.ToString()}, {"EntID", clause.EntityID.ToString()}, {"data", data}, {"innerText", "V4 red multi stock"}}})
+                DirectCast(editor.Controls.Find("btnSaveDraft", True).Single(), Button).PerformClick()
+                DirectCast(editor.Controls.Find("btnPublish", True).Single(), Button).PerformClick()
+                controller.CloseOfficeMasterEditor()
+                ' Then added to the job from the library.
+                FenneTroTests.LibraryNavigatorTests.PumpUntil(Function() inSection().Any(Function(n) isOM(n) AndAlso n.Text.Contains("V4 wharf")))
+                om = inSection().Single(Function(n) isOM(n) AndAlso n.Text.Contains("V4 wharf"))
+                om.TreeControl.SelectedNode = om
+                NavigatorJobTests.AddToJob(frm)
+                Return answers.AllAnswered.ToString()
+            End Function)
+        ClearStore("25-10-30", "110")
+        Dim kept = Reopen(spec)
+        Dim added = kept.GetSystems().Cast(Of Entity).Single(Function(s) s.Title = "Clay facing brickwork - V4 wharf")
+        kept.CacheAccessor.LoadEntityIntoCache(added)
+        Dim items = added.GetAllKeywords()
+        strResult &= "|" & String.Join(",", items.GroupBy(Function(k) k.KeywordName).Where(Function(g) g.Count() > 1).Select(Function(g) g.Key)) &
+                     "|" & String.Join(",", items.Where(Function(k) k.GuidanceID?.StartsWith("U_")).Select(Function(k) k.GuidanceID).OrderBy(Function(g) g)) &
+                     "|" & String.Join(",", items.Where(Function(k) k.KeywordName = "Bricks").Select(Function(k) XElement.Parse(k.KeywordValue).Value))
+        kept.Close()
+        Assert.True(strResult = "True||U_Des,U_EC,U_Fun,U_Loc,U_Tpe|V4 red multi stock", strResult)
+    End Sub
+
     <Fact>
     Public Sub ANewOfficeMasterSystemOpensInItsEditorAndIsPublishedFromIt()
         Dim strTitle = "Office roof " & Guid.NewGuid().ToString("N").Substring(0, 6)
