@@ -135,9 +135,9 @@ Namespace ControlForms
             RunWork(AddressOf objSpecification.SaveListManager.SaveEditorAsync, {Me, objEditorID, strEditorName})
         End Sub
 
-        ''' <summary>Reloads the job's navigator contents from the file, keeping the given checkouts.</summary>
-        Public Sub RefreshProjectNavigator(objSpecification As Specification, objCheckedOutItems As Object)
-            RunWork(AddressOf objSpecification.CacheAccessor.PrimeCacheForProjectNavigatorRefresh, {Me, objCheckedOutItems})
+        ''' <summary>Reloads the job's navigator contents from the file, keeping the current user's checkouts (their IDs).</summary>
+        Public Sub RefreshProjectNavigator(objSpecification As Specification, lstCheckedOutIDs As List(Of Guid))
+            RunWork(AddressOf objSpecification.CacheAccessor.PrimeCacheForProjectNavigatorRefresh, {Me, New ProjectNavigatorRefreshCheckouts(lstCheckedOutIDs)})
         End Sub
 
         ''' <summary>Makes copies of a system with its clauses; Result is the list of copies.</summary>

@@ -283,6 +283,46 @@ Public Class NavigatorJobTests
         Assert.True(strResult = "True|0", strResult)
     End Sub
 
+    <Fact>
+    Public Sub RefreshJobTakesWhatAnotherUserSavedAndKeepsTheSystemTheUserHasCheckedOut()
+        Dim spec = JobWithRoofSection()
+        Dim roof = spec.CacheAccessor.Read(Of SystemEntity)().Single()
+        Dim clause = spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Roof performance")
+        Dim wall = SystemEntity.CreateNewEntity(spec)
+        wall.Title = "Wall system"
+        wall.GuidanceID = "A_B_C_06_usr"
+        wall.PrimaryClassificationItemID = spec.GetClassificationItemByNotation("A_B_C").ClassificationItemID
+        wall.Add(True, Nothing, SaveListItemType.Structural)
+        AddTypeKeyword(spec, wall)
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim strResult = InMainWindow(spec,
+            Function(frm, controller, answers)
+                ' The user opens her system, which checks it out to her, and renames it without saving.
+                controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = wall}, EventArgs.Empty)
+                Dim alices = spec.CacheAccessor.Read(Of SystemEntity)().Single(Function(e) e.EntityID = wall.EntityID)
+                alices.Title = "Alice's wall system"
+                alices.Update()
+                ' Another user checks out the roof system in his copy of the job, renames its clause and saves.
+                Dim bob = SelmeLia.MultiplayerFactory.CreateBinaryManager()
+                bob.OpenSpecification(spec.URL, "bob@example.org")
+                Dim other = New QUAVOVEXSpecMan().OpenSpecification(spec.URL)
+                Dim bobs = other.CacheAccessor.Read(Of Entity)().Single(Function(e) e.EntityID = clause.EntityID)
+                bob.DoCheckout({bob.CreateCheckoutItem(roof.EntityID, roof.Notation), bob.CreateCheckoutItem(bobs.EntityID, bobs.Notation)}).ToList()
+                bobs.Title = "Bob's roof performance"
+                bobs.Update(Nothing, SaveListItemType.Structural)
+                other.SaveListManager.SaveAll(Nothing)
+                Press(frm.biHomeRefreshJob)
+                bob.CloseSpecification()
+                Dim tree = DirectCast(frm.UcProjectNavigator1.Controls.Find("tvSpec", True).Single(), DevComponents.AdvTree.AdvTree)
+                For i = 1 To 3
+                    For Each n In AllNodes(tree.Nodes).ToList() : n.Expand() : Next
+                Next
+                Return String.Join(",", spec.CacheAccessor.Read(Of Entity)().Select(Function(e) e.Title).OrderBy(Function(t) t)) & " / " &
+                    String.Join(",", AllNodes(tree.Nodes).Select(Function(n) n.Text).Where(Function(t) t.Contains("'s ")))
+            End Function)
+        Assert.True(strResult = "Alice's wall system,Bob's roof performance,Roof system / Bob's roof performance,Alice's wall system", strResult)
+    End Sub
+
     ''' <summary>A job whose work section stands under its group and subgroup in the job's CAWS classification.</summary>
     Private Function JobWithRoofSection() As Specification
         NorleZo.PermissionsManager.SharedManager.SetDefaultPermissions()
