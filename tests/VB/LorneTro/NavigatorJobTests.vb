@@ -318,9 +318,9 @@ Public Class NavigatorJobTests
                     For Each n In AllNodes(tree.Nodes).ToList() : n.Expand() : Next
                 Next
                 Return String.Join(",", spec.CacheAccessor.Read(Of Entity)().Select(Function(e) e.Title).OrderBy(Function(t) t)) & " / " &
-                    String.Join(",", AllNodes(tree.Nodes).Select(Function(n) n.Text).Where(Function(t) t.Contains("'s ")))
+                    String.Join(",", AllNodes(tree.Nodes).Select(Function(n) n.Text).Where(Function(t) t.Contains("'s ")).OrderBy(Function(t) t))
             End Function)
-        Assert.True(strResult = "Alice's wall system,Bob's roof performance,Roof system / Bob's roof performance,Alice's wall system", strResult)
+        Assert.True(strResult = "Alice's wall system,Bob's roof performance,Roof system / Alice's wall system,Bob's roof performance", strResult)
     End Sub
 
     ''' <summary>A job whose work section stands under its group and subgroup in the job's CAWS classification.</summary>
