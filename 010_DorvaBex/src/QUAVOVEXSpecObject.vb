@@ -53,6 +53,7 @@ Public MustInherit Class QUAVOVEXSpecObject
     End Sub
 
     Private m_bIsDirty As Boolean
+    Private m_bIsRemoved As Boolean
 
     ''' <summary>True while the object holds changes that are not saved.</summary>
     Public Property IsDirty As Boolean
@@ -62,9 +63,10 @@ Public MustInherit Class QUAVOVEXSpecObject
         Set(value As Boolean)
             If value = m_bIsDirty Then Return
             m_bIsDirty = value
-            ' The job reports the change of the objects that an editor tab shows (014 marks the tab).
+            ' The job reports the change of the objects that an editor tab shows (014 marks the tab); an
+            ' object whose removal from the file is queued leaves the job, so its clean after that save is not.
             Dim objSpec As Specification = ParentSpec
-            If objSpec IsNot Nothing AndAlso (TypeOf Me Is Entity OrElse TypeOf Me Is Schedule OrElse TypeOf Me Is ClassificationItem OrElse TypeOf Me Is JobDetails OrElse
+            If objSpec IsNot Nothing AndAlso Not m_bIsRemoved AndAlso (TypeOf Me Is Entity OrElse TypeOf Me Is Schedule OrElse TypeOf Me Is ClassificationItem OrElse TypeOf Me Is JobDetails OrElse
                 TypeOf Me Is DrawingAndDocumentViewModel OrElse TypeOf Me Is SpaceViewModel OrElse TypeOf Me Is OutlineSpecViewModel) Then objSpec.OnIsDirtyChanged(Me)
         End Set
     End Property
@@ -216,17 +218,22 @@ Public MustInherit Class QUAVOVEXSpecObject
         Return If(isStructural, SaveListItemType.Structural, SaveListItemType.Editor)
     End Function
 
+    ''' <summary>A user note belongs to no editor: its manager writes it at once, with the structure.</summary>
+    Private Function SaveTypeFor(ByVal saveQueueItemType As SaveListItemType) As SaveListItemType
+        Return If(TypeOf Me Is UserGuidance, SaveListItemType.Structural, saveQueueItemType)
+    End Function
+
     ''' <summary>Puts a new object in the cache and queues its INSERT.</summary>
     Public Overridable Sub Add(Optional ByVal suppressNotification As Boolean = False, Optional ByVal objEditorIDs As List(Of Guid) = Nothing, Optional ByVal saveQueueItemType As SaveListItemType = SaveListItemType.Editor)
         IsDirty = True
         ParentSpec.CacheAccessor.Add(EntityType, EntityKey, Me, True)
-        ParentSpec.SaveListManager.AddToSaveList(Me, SaveListManager.ActionTypes.Create, If(objEditorIDs, New List(Of Guid)), saveQueueItemType)
+        ParentSpec.SaveListManager.AddToSaveList(Me, SaveListManager.ActionTypes.Create, If(objEditorIDs, New List(Of Guid)), SaveTypeFor(saveQueueItemType))
     End Sub
 
     ''' <summary>Queues the UPDATE of the changed properties.</summary>
     Public Overridable Sub Update(Optional ByVal objEditorIDs As List(Of Guid) = Nothing, Optional ByVal saveQueueItemType As SaveListItemType = SaveListItemType.Editor)
         IsDirty = True
-        ParentSpec.SaveListManager.AddToSaveList(Me, SaveListManager.ActionTypes.Update, If(objEditorIDs, New List(Of Guid)), saveQueueItemType)
+        ParentSpec.SaveListManager.AddToSaveList(Me, SaveListManager.ActionTypes.Update, If(objEditorIDs, New List(Of Guid)), SaveTypeFor(saveQueueItemType))
     End Sub
 
     ''' <summary>
@@ -241,6 +248,7 @@ Public MustInherit Class QUAVOVEXSpecObject
             ParentSpec.SaveListManager.AddToSaveList(Me, SaveListManager.ActionTypes.SoftDelete, lstEditorIDs, SaveTypeFor(isStructural))
         End If
         IsDirty = True
+        m_bIsRemoved = hardRemove
         If removeFromCache Then ParentSpec.CacheAccessor.Remove(EntityType, EntityKey)
     End Sub
 

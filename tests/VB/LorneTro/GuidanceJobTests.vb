@@ -107,9 +107,9 @@ Public Class GuidanceJobTests
                 ' And from the specification editor, whose tab manager hands the note to the controller.
                 answers.Answer(Of frmAddGuidanceComment)(Sub(f) WriteNote(f, FormAnswers.Find(Of TextBox)(f, "txtTitle").Text & ", mortar", "<Body>Check brick samples, panels and mortar</Body>"))
                 GetType(QUAVOVEXFatController).GetMethod("m_objDocumentTabManager_EditUserGuidanceNote", FLAGS).Invoke(controller, {Nothing, spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Clay facing brickwork"), note})
-                Return answers.AllAnswered.ToString()
+                ' The manager writes the note at once: the file has it before any save.
+                Return answers.AllAnswered.ToString() & " / " & KeptNotes(spec, "Clay facing brickwork")
             End Function)
-        strResult &= " / " & KeptNotes(spec, "Clay facing brickwork")
         Assert.True(strResult = "True / Samples and panels, mortar:Check brick samples, panels and mortar:25_10_30_110", strResult)
     End Sub
 

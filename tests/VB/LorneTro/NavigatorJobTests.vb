@@ -251,6 +251,25 @@ Public Class NavigatorJobTests
     End Sub
 
     <Fact>
+    Public Sub APreliminariesSectionAddedAgainAndReplacedComesBackFromTheLibraryAndIsSaved()
+        Dim spec = NewJob()
+        Dim strResult = InMainWindow(spec,
+            Function(frm, controller, answers)
+                Dim pm = InLibrary(frm, "Preliminaries", "The project generally", "Project particulars")
+                pm.TreeControl.SelectedNode = pm
+                AddToJob(frm)
+                answers.Answer(Of ElteNex.QUAVOVEXGenericMessageBox)(Sub(box) FormAnswers.Click(box, "btnYes")) ' Replace
+                AddToJob(frm)
+                Press(frm.biSaveAll)
+                Return answers.AllAnswered.ToString()
+            End Function)
+        Dim kept = _specMan.OpenSpecification(spec.URL)
+        strResult &= " / " & String.Join(",", kept.CacheAccessor.Read(Of Entity)().OfType(Of PreliminaryEntity)().Where(Function(e) Not e.IsExcluded).Select(Function(e) e.GuidanceID).OrderBy(Function(s) s))
+        kept.Close()
+        Assert.True(strResult = "True / 00_10_10_110,00_10_10_120", strResult)
+    End Sub
+
+    <Fact>
     Public Sub ANewSystemWrittenByTheUserComesIntoTheSelectedWorkSection()
         Dim spec = JobWithRoofSection()
         Dim strResult = InMainWindow(spec,
