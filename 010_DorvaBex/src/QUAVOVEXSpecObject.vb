@@ -63,8 +63,8 @@ Public MustInherit Class QUAVOVEXSpecObject
         Set(value As Boolean)
             If value = m_bIsDirty Then Return
             m_bIsDirty = value
-            ' The job reports the change of the objects that an editor tab shows (014 marks the tab); an
-            ' object whose removal from the file is queued leaves the job, so its clean after that save is not.
+            ' The job reports the change of the objects that an editor tab shows (014 marks the tab), but
+            ' not of one queued for deletion from the file: once saved, it and what it stood under are gone.
             Dim objSpec As Specification = ParentSpec
             If objSpec IsNot Nothing AndAlso Not m_bIsRemoved AndAlso (TypeOf Me Is Entity OrElse TypeOf Me Is Schedule OrElse TypeOf Me Is ClassificationItem OrElse TypeOf Me Is JobDetails OrElse
                 TypeOf Me Is DrawingAndDocumentViewModel OrElse TypeOf Me Is SpaceViewModel OrElse TypeOf Me Is OutlineSpecViewModel) Then objSpec.OnIsDirtyChanged(Me)
