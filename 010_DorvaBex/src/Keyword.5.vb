@@ -565,12 +565,8 @@ Partial Public Class Keyword
     ''' <param name="editorIds">List of the current editor ids.</param>
     ''' <param name="isStructural">If the keyword being copied is a structural keyword we need to copy it's component keywords as well.</param>
     Public Function InsertKeywordCopyAfter(keywordToCopy As Keyword, editorIds As List(Of Guid), Optional isStructural As Boolean = False) As Object
-        ' InsertKeywordAfter supplies the parent keyword, and the copy is made under it with the
-        ' editor IDs and structural flag passed through.
-        Return InsertKeywordAfter(Function(parentKeyword)
-                                      Return keywordToCopy.Clone(parentKeyword.ParentEntityID.GetValueOrDefault, parentKeyword.ParentKeywordID.GetValueOrDefault, editorIds, True, True)
-                                  End Function,
-                                  editorIds,
-                                  isStructural)
+        ' The keyword goes into the job as its caller made it, under its own ID: the caller's suggested
+        ' values and child items name that ID, and the caller goes on with the same keyword.
+        Return InsertKeywordAfter(Function(parentKeyword) keywordToCopy, editorIds, isStructural)
     End Function
 End Class

@@ -1197,6 +1197,7 @@ Partial Class frmMain
         Me.cmbStyle.Items.AddRange(New Object() {"Extra large icons", "Large icons", "Medium icons", "Small icons", "List", "Details", "Tiles", "Content"})
         Me.lstQUAVOVEXPlus.Name = "lstQUAVOVEXPlus"
         Me.lstQUAVOVEXPlus.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lstQUAVOVEXPlus.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {New System.Windows.Forms.ColumnHeader With {.Text = "Product Reference"}, New System.Windows.Forms.ColumnHeader With {.Text = "By"}, New System.Windows.Forms.ColumnHeader With {.Text = "Range"}, New System.Windows.Forms.ColumnHeader With {.Text = "Date Modified"}, New System.Windows.Forms.ColumnHeader With {.Text = "Approvals"}})
         Me.Panel1.Name = "Panel1"
         Me.Panel1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.lstQUAVOVEXPlus, Me.cmbStyle, Me.lblInfo, Me.lblTitle})

@@ -93,7 +93,7 @@
     <a id="EL_{@id}" class="EL" href="nbso://EL/?id={@id}&amp;src={Src}&amp;tpe={Tpe}&amp;tpe2={Tpe2}" contentEditable="false"><xsl:value-of select="Txt"/></a>
   </xsl:template>
   <xsl:template match="Man | Spa | Doc" mode="value">
-    <a id="{local-name()}_{@id}" class="{local-name()}" href="nbso://{local-name()}/?id={@id}" contentEditable="false"><xsl:value-of select="."/></a>
+    <a id="{local-name()}_{@id}" class="{local-name()}" href="nbso://{local-name()}/?id={@id}&amp;type={@type}" contentEditable="false"><xsl:value-of select="."/></a>
   </xsl:template>
   <xsl:template match="Spc" mode="value">
     <a class="Spc" href="nbso://Spc/?tpe={@tpe | @id}" contentEditable="false"><xsl:value-of select="."/></a>

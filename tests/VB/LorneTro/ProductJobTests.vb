@@ -126,32 +126,45 @@ Public Class ProductJobTests
     End Function
 
     ''' <summary>
-    ''' With the QUAVOVEX Plus tab in front, the user selects the clause in the job navigator and adds the
-    ''' product from the panel. (The panel's page calls the manager, its browser's scripting object;
-    ''' Mono's browser shows no page.)
+    ''' With the QUAVOVEX Plus tab in front, the user selects the clause in the job navigator, double-clicks
+    ''' the product in the panel's list of the clause's products, and adds it from the product's page. (The
+    ''' page calls the manager, its browser's scripting object, with the product's manufacturer and ID;
+    ''' Mono's browser shows no page.) Gives the list as it was shown.
     ''' </summary>
-    Private Shared Sub AddProductFromPanel(frm As frmMain, spec As Specification, clauseID As Guid, strManufacturer As String, strProduct As String)
+    Private Shared Function AddProductFromPanel(frm As frmMain, spec As Specification, clauseID As Guid, strProduct As String) As String
         frm.QUAVOVEXGuidanceBar.SelectedDockContainerItem = frm.DockContainerItemQUAVOVEXPlus
         SelectInJob(frm, "Mortar")
+        Dim list = frm.lstQUAVOVEXPlus
+        Pump(Function() list.Items.Count > 0)
+        Dim strList = String.Join(",", list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " by " & i.SubItems(1).Text))
+        Dim item = list.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = strProduct)
+        item.Selected = True
+        GetType(Control).GetMethod("OnMouseDoubleClick", FLAGS).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
         Dim browser = Descendants(frm).OfType(Of QUAVOVEXPlusBrowser)().Single()
-        CallByName(browser.WebBrowser.ObjectForScripting, "WB_AddProductToSpec", CallType.Method, strManufacturer, strProduct)
+        If list.Visible OrElse Not browser.WebBrowser.Visible Then Return strList & " (the product's page was not shown)"
+        Dim arrIDs = CStr(item.Tag).Split({"_"c}, 2)
+        CallByName(browser.WebBrowser.ObjectForScripting, "WB_AddProductToSpec", CallType.Method, arrIDs(0), arrIDs(1))
         Pump(Function() Items(spec, clauseID).Contains("Product reference"))
-    End Sub
+        Return strList
+    End Function
 
     <Fact>
     Public Sub AProductAddedFromThePlusPanelFillsTheSelectedClauseAndIsKept()
         Dim spec = JobWithMortarClause()
         Dim strResult = NavigatorJobTests.InMainWindow(spec,
             Function(frm, controller, answers)
-                AddProductFromPanel(frm, spec, _clauseID, "standin-mortars", "SM-101")
+                Dim strList = AddProductFromPanel(frm, spec, _clauseID, "General purpose mortar")
                 Dim tree = DirectCast(frm.UcProjectNavigator1.Controls.Find("tvSpec", True).Single(), DevComponents.AdvTree.AdvTree)
-                Return AllNodes(tree.Nodes).Single(Function(n) n.Text.StartsWith("Mortar")).Text
+                Return strList & " / " & AllNodes(tree.Nodes).Single(Function(n) n.Text.StartsWith("Mortar")).Text
             End Function)
         Dim kept = _specMan.OpenSpecification(spec.URL)
         kept.CacheAccessor.LoadEntityIntoCache(kept.GetEntityByID(_clauseID))
-        strResult &= " / " & kept.GetEntityByID(_clauseID).Title & " / " & Items(kept, _clauseID) & " / " & String.Join(",", kept.GetManufacturers().Select(Function(m) m.ManufacturerName))
+        ' The product's values, offered for the items it brought.
+        Dim offered = kept.CacheAccessor.Read(Of LocalSuggestedValue)().Select(Function(v) kept.GetKeywordByID(v.KeywordID)?.KeywordName & ":" & v.SuggestedValuesXML.Value).OrderBy(Function(x) x)
+        strResult &= " / " & kept.GetEntityByID(_clauseID).Title & " / " & Items(kept, _clauseID) & " / " & String.Join(",", kept.GetManufacturers().Select(Function(m) m.ManufacturerName)) & " / " & String.Join(" ", offered)
         kept.Close()
-        Assert.True(strResult = "Mortar - Stand-in Mortars Ltd / Mortar - Stand-in Mortars Ltd / Manufacturer=Stand-in Mortars Ltd|Product reference=General purpose mortar|Mix|Colour / Stand-in Mortars Ltd", strResult)
+        Assert.True(strResult = "General purpose mortar by Stand-in Mortars Ltd,Coloured mortar by Stand-in Mortars Ltd / Mortar - Stand-in Mortars Ltd / Mortar - Stand-in Mortars Ltd / " &
+                    "Manufacturer=Stand-in Mortars Ltd|Product reference=General purpose mortar|Mix|Colour / Stand-in Mortars Ltd / Colour:Natural Mix:1:1:6", strResult)
     End Sub
 
     <Fact>
@@ -160,7 +173,7 @@ Public Class ProductJobTests
         Dim system = spec.GetSystems().Single()
         Dim strResult = NavigatorJobTests.InMainWindow(spec,
             Function(frm, controller, answers)
-                AddProductFromPanel(frm, spec, _clauseID, "standin-mortars", "SM-101")
+                AddProductFromPanel(frm, spec, _clauseID, "General purpose mortar")
                 answers.Answer(Of FenneTro.frmManageManufacturer)(
                     Sub(f)
                         FormAnswers.Find(Of ComboBox)(f, "cboManufacturers").Text = "Brick & Co"
@@ -172,14 +185,28 @@ Public Class ProductJobTests
                 Dim item = spec.CacheAccessor.Read(Of Keyword)().Single(Function(k) k.QUAVOVEXKeywordID = "25_10_30_210_1")
                 Dim manager = OpenSuperBox(frm, item)
                 Box(manager).SubItems.OfType(Of ButtonItem)().Single(Function(b) b.Text = "Custom manufacturer...").RaiseClick()
-                Return answers.AllAnswered.ToString()
+                ' The item's manufacturer link, as the editor's stylesheet writes it into the page, opens the super panel, whose Edit edits the manufacturer.
+                Dim editor = Descendants(frm).OfType(Of ucSpecificationEditor)().Single(Function(e) e.Visible)
+                Dim strHtml = CStr(GetType(ucSpecificationEditor).GetMethod("TransformDefaultValue", FLAGS).Invoke(editor, {XElement.Parse(spec.GetKeywordByID(item.KeywordID).KeywordValue)}))
+                Dim link = Text.RegularExpressions.Regex.Match(strHtml, "<a id=""([^""]*)"" class=""Man"" href=""([^""]*)""")
+                GetType(ucSpecificationEditor).GetMethod("m_objUI_ShowSuperPanel", FLAGS).Invoke(editor, New Object() {link.Groups(1).Value, item.KeywordID.ToString(),
+                    Net.WebUtility.HtmlDecode(link.Groups(2).Value), "Brick & Co", New Drawing.Rectangle(10, 10, 50, 12), False, False})
+                Dim panel = Application.OpenForms.OfType(Of frmSuperPanel)().SingleOrDefault(Function(f) f.Visible)
+                If panel Is Nothing Then Return "no super panel for " & link.Value
+                answers.Answer(Of FenneTro.frmManageManufacturer)(Sub(f)
+                                                                     FormAnswers.Find(Of TextBox)(f, "txtAddress1").Text = "2 Low Street"
+                                                                     FormAnswers.Click(f, "btnOK")
+                                                                 End Sub)
+                GetType(frmSuperPanel).GetMethod("PanelEx1_MarkupLinkClick", FLAGS).Invoke(panel, {panel,
+                    New MarkupLinkClickEventArgs("CustomManEdit", Text.RegularExpressions.Regex.Match(panel.LabelText, "href=""([^""]*)"" name=""CustomManEdit""").Groups(1).Value)})
+                Return answers.AllAnswered & " / " & Text.RegularExpressions.Regex.Replace(panel.LabelText, "(\s*<[^>]*>\s*)+", " ")
             End Function)
         Dim kept = _specMan.OpenSpecification(spec.URL)
         kept.CacheAccessor.LoadEntityIntoCache(kept.GetEntityByID(_clauseID))
         Dim mfr = kept.GetEntityByID(_clauseID).GetFirstLevelKeywords().Single(Function(k) k.QUAVOVEXKeywordID = "25_10_30_210_1")
-        strResult = String.Join(" / ", strResult, Items(kept, _clauseID), String.Join(",", mfr.GetManufacturers().Select(Function(m) kept.GetManufacturerByID(m.ManufacturerID, True).ManufacturerName)))
+        strResult = String.Join(" / ", strResult, Items(kept, _clauseID), String.Join(",", mfr.GetManufacturers().Select(Function(m) kept.GetManufacturerByID(m.ManufacturerID, True)).Select(Function(m) m.ManufacturerName & ", " & m.AddressLine01)))
         kept.Close()
-        Assert.True(strResult = "True / Manufacturer=Brick & Co|Product reference=BC-10 / Brick & Co", strResult)
+        Assert.True(strResult = "True / Brick &amp; Co - Edit 1 High Street / Manufacturer=Brick & Co|Product reference=BC-10 / Brick & Co, 2 Low Street", strResult)
     End Sub
 
 End Class
