@@ -18,7 +18,7 @@ Public Class LocalSuggestedValue
         User = 0
         QUAVOVEXPlus = 1
         ' Other parts' names (issue 6).
-        svPlain = User : FromQUAVOVEXPlus = QUAVOVEXPlus
+        svPlain = QUAVOVEXPlus : FromQUAVOVEXPlus = QUAVOVEXPlus
     End Enum
 
     Private m_objKeywordID As Guid

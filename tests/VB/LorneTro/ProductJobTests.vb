@@ -160,7 +160,8 @@ Public Class ProductJobTests
         Dim kept = _specMan.OpenSpecification(spec.URL)
         kept.CacheAccessor.LoadEntityIntoCache(kept.GetEntityByID(_clauseID))
         ' The product's values, offered for the items it brought.
-        Dim offered = kept.CacheAccessor.Read(Of LocalSuggestedValue)().Select(Function(v) kept.GetKeywordByID(v.KeywordID)?.KeywordName & ":" & v.SuggestedValuesXML.Value).OrderBy(Function(x) x)
+        Dim offered = kept.CacheAccessor.Read(Of LocalSuggestedValue)().Select(Function(v) kept.GetKeywordByID(v.KeywordID)).
+            Select(Function(k) k.KeywordName & ":" & k.GetLocalSuggestedValues(LocalSuggestedValue.LocalSuggestedValueTypes.FromQUAVOVEXPlus)?.SuggestedValuesXML.Value).OrderBy(Function(x) x)
         strResult &= " / " & kept.GetEntityByID(_clauseID).Title & " / " & Items(kept, _clauseID) & " / " & String.Join(",", kept.GetManufacturers().Select(Function(m) m.ManufacturerName)) & " / " & String.Join(" ", offered)
         kept.Close()
         Assert.True(strResult = "General purpose mortar by Stand-in Mortars Ltd,Coloured mortar by Stand-in Mortars Ltd / Mortar - Stand-in Mortars Ltd / Mortar - Stand-in Mortars Ltd / " &
