@@ -162,7 +162,8 @@ Namespace Global.QUAVOVEXServices
         Public Function ToKeyword(k As XElement) As KeywordInfo
             Dim id = Attr(k, "QUAVOVEXKeywordID")
             Return New KeywordInfo With {.KeywordID = IdOf(id), .QUAVOVEXKeywordID = id, .KeywordName = Attr(k, "Name"),
-                .KeywordValue = Attr(k, "Value", ""), .KeywordType = CShort(IntAttr(k, "KeywordType")), .SortOrder = k.ElementsBeforeSelf("keyword").Count(),
+                .KeywordValue = If(k.Attribute("Value") Is Nothing, "", New XElement("Txt", Attr(k, "Value")).ToString(SaveOptions.DisableFormatting)),
+                .AuthEnvID = Attr(k, "AuthEnvID"), .KeywordType = CShort(IntAttr(k, "KeywordType")), .SortOrder = k.ElementsBeforeSelf("keyword").Count(),
                 .ParentEntityNotation = NotationOf(k.Parent), .HasSVals = k.Elements("value").Any(), .IsEditableByDefault = True,
                 .IsComponent = False, .IsAppearsWith = False, .Status = 0, .GuidanceID = id, .CurrentServerTime = Date.Now,
                 .LastModifiedDate = Date.Parse(Attr(Caws, "Published")),
