@@ -504,20 +504,21 @@ Namespace Global.QUAVOVEXServices
 
         ''' <summary>The item as it stands now (the stand-in keeps no history of its content): a clause item under its name; a clause whose
         ''' items changed (its ItemsChanged date) since the item was last validated under its items in their order; any other clause or office
-        ''' master under its title.</summary>
-        Private Shared Function ChangeOf(item As ValidateSourceItem) As Tuple(Of Integer, String)
+        ''' master under its title. A change to a clause or an office master is technical (1), one to a clause item presentation (0),
+        ''' as the program marks the changes it records itself.</summary>
+        Private Shared Function ChangeOf(item As ValidateSourceItem) As Tuple(Of Integer, String, Integer)
             Dim k = Content.Keywords.FirstOrDefault(Function(x) Content.IdOf(Content.Attr(x, "QUAVOVEXKeywordID")) = item.ItemID)
-            If k IsNot Nothing Then Return Tuple.Create(30, New XElement("Info", New XElement("Rename", Content.Attr(k, "Name"))).ToString())
+            If k IsNot Nothing Then Return Tuple.Create(30, New XElement("Info", New XElement("Rename", Content.Attr(k, "Name"))).ToString(), 0)
             Dim c = Content.Clauses.FirstOrDefault(Function(x) Content.IdOf(Content.NotationOf(x)) = item.ItemID)
             Dim itemsChanged = Content.Attr(c, "ItemsChanged")
             If itemsChanged IsNot Nothing AndAlso (Not item.LastValidatedDate.HasValue OrElse Date.Parse(itemsChanged) > item.LastValidatedDate.Value) Then
                 Return Tuple.Create(27, New XElement("Info", c.Elements("keyword").Select(Function(x) Content.ToKeyword(x)).Select(Function(kw) New XElement("KW",
                     New XAttribute("id", kw.KeywordID), New XAttribute("QUAVOVEXKeywordID", kw.QUAVOVEXKeywordID), New XAttribute("GuidanceID", kw.GuidanceID),
-                    New XAttribute("KeywordName", kw.KeywordName), New XAttribute("QUAVOVEXSortOrder", kw.SortOrder)))).ToString())
+                    New XAttribute("KeywordName", kw.KeywordName), New XAttribute("QUAVOVEXSortOrder", kw.SortOrder)))).ToString(), 1)
             End If
             Dim title = If(item.ItemSourceType = ValidateSourceItem.SourceType.OfficeMaster, New OfficeMastersImpl().GetOfficeMasterByID2(item.ItemID, Nothing)?._Title,
                            Content.Attr(c, "Title"))
-            Return Tuple.Create(5, New XElement("Info", New XElement("Rename", title)).ToString())
+            Return Tuple.Create(5, New XElement("Info", New XElement("Rename", title)).ToString(), 1)
         End Function
 
         Public Function IsSourceItemsChanged(objSourceItems As ValidateSourceItem(), strToken As String) As Boolean
@@ -531,7 +532,7 @@ Namespace Global.QUAVOVEXServices
                     Dim change = If(hasChanged, ChangeOf(i), Nothing)
                     Return New ValidateResult With {.ItemID = i.ItemID, .ItemSourceType = i.ItemSourceType, .ItemType = i.ItemType, .HasChanged = hasChanged,
                         .ValidateGuidanceHistory = If(hasChanged, {New ValidateGuidance With {.ItemID = i.ItemID, .DocumentItemID = i.ItemID, .ValidateGuidanceID = Content.IdOf(i.ItemID.ToString() & ModifiedOf(i).Value.ToString("o")),
-                            .LastModifiedDate = ModifiedOf(i), .ValidateFlagType = change?.Item1, .AdditionalInfo = change?.Item2, .Title = "Changed since " & If(i.LastValidatedDate?.ToString("yyyy-MM-dd"), "it was added"),
+                            .LastModifiedDate = ModifiedOf(i), .ValidateFlagType = change?.Item1, .TechnicalChangeType = change?.Item3, .AdditionalInfo = change?.Item2, .Title = "Changed since " & If(i.LastValidatedDate?.ToString("yyyy-MM-dd"), "it was added"),
                             .GuidanceXML = If(String.Equals(bGetGuidanceXML, "true", StringComparison.OrdinalIgnoreCase), "<guidance>The source of this item changed on " & ModifiedOf(i).Value.ToString("yyyy-MM-dd") & ".</guidance>", Nothing),
                             .UpdateID = CurrentUpdate().UpdateID}}, {})}
                 End Function).ToArray()

@@ -127,6 +127,49 @@ Public Class ContentUpdateJobTests
         Assert.True(strResult = "A-B-C/10 Roof performance Item 2 Value 2 Moved. Item 1 Value 1 Type A / Roof performance|False| Up to date / Item 2, Item 1", strResult)
     End Sub
 
+    ''' <summary>
+    ''' The library's preliminaries section "Project particulars", taken into a job from the library navigator in 2025, has changed
+    ''' since: its clauses (110 renamed, 120 its items restructured) and their items (renamed). With 110's change accepted, the updates
+    ''' report still counts 120's changes, under Changes as its own change is technical and under New changes as its items' are
+    ''' presentation, and the job stays out of date.
+    ''' </summary>
+    <Fact>
+    Public Sub AChangeAcceptedWhileOthersAreOpenLeavesThemCountedInTheReportAndTheJobOutOfDate()
+        Dim spec = NewJob()
+        NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                Dim pm = NavigatorJobTests.InLibrary(frm, "Preliminaries", "The project generally", "Project particulars")
+                pm.TreeControl.SelectedNode = pm
+                NavigatorJobTests.AddToJob(frm)
+                Return ""
+            End Function)
+        ' As if the section had been taken, and the job last checked for updates, before the library's content was published.
+        spec = Reopen(spec)
+        For Each e In spec.CacheAccessor.Read(Of Entity)().ToList() : spec.CacheAccessor.LoadEntityIntoCache(e) : Next
+        For Each obj In spec.CacheAccessor.Read(Of Entity)().Cast(Of QUAVOVEXSpecObject).Concat(spec.CacheAccessor.Read(Of Keyword)())
+            CallByName(obj, "CreatedDate", CallType.Let, #2025-06-01#)
+            obj.Update(Nothing, SaveListItemType.Structural)
+        Next
+        spec.SaveListManager.SaveAll(Nothing)
+        Using conn = DorvaBex.Factories.ConnectionFactory.GetIDBConnection(spec.URL), repo As New ValidatePollRepository(spec, conn)
+            conn.Open()
+            For Each poll In repo.GetAll() : poll.StartDate = #2025-06-01# : repo.Update(poll, Nothing) : Next
+        End Using
+        Dim clause = spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.GuidanceID = "00_10_10_110")
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                WaitFor(OutOfDate(frm))
+                Dim strAccepted = Click(frm.biUpdatesReport)
+                Dim report = controller.GetAllDockTabs().Last().Control
+                controller.ShowWorkSectionEditor(New ButtonItem() With {.CommandParameter = spec.GetClassificationItemByNotation("00_10_10")}, EventArgs.Empty)
+                GetType(QuataLix.ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                    Invoke(controller.GetAllDockTabs().Last().Control, {clause.EntityID.ToString(), "", "", QuataLix.ucSpecificationEditor.ValidateActionAcceptType.AcceptOrReject, False})
+                strAccepted &= Click(frm.biUpdatesAcceptChange) & frm.biValidateStatus.Text
+                Return strAccepted & " / " & String.Join(", ", report.Controls.OfType(Of ListView)().Single().Items.Cast(Of ListViewItem)().Select(Function(i) i.Group.Header & " " & i.Text & " " & i.SubItems(2).Text))
+            End Function)
+        Assert.True(strResult = " Out of date with QUAVOVEX / Changes (3) 00-10-10/120 3, New changes (3) 00-10-10/120 3", strResult)
+    End Sub
+
     ''' <summary>Runs the ribbon item's command, as the user clicks it (the DotNetBar stand-in does not enable the item itself).</summary>
     Private Shared Function Click(item As ButtonItem) As String
         Dim cmd = DirectCast(item.Command, Command)
