@@ -55,4 +55,24 @@ Public Class SmoImportTests
         imported.Close()
     End Sub
 
+    ''' <summary>A library clause whose item has a default value (25-10-30/610, Joint thickness 10 mm) comes into the job with it.</summary>
+    <Fact>
+    Public Sub AClauseWhoseItemHasADefaultValueComesIntoTheJobWithIt()
+        Dim export = Path.Combine(_folder, "laying.smimp")
+        File.WriteAllText(export, "<smo title=""Laying"" reference=""L-1""><clause title=""Laying generally"" notation=""25_10_30_610"" />" &
+                                  "<clause title=""Mortar"" notation=""25_10_30_210"" parentTitle=""Laying generally"" /></smo>")
+        Dim report As SmoImporter.ImportReport = Nothing
+        Dim strResult = NavigatorJobTests.InMainWindow(NewJob(),
+            Function(frm, controller, answers)
+                report = New SollaZa.ControlForms.frmCacheProgress(frm, New ElteNex.CacheProgressDialogType(ElteNex.CacheProgressDialogType.Type.ImportSmo)).
+                    ImportSMO(New SmoImporter(), export, controller.LicenseInfo)
+                Return String.Join(",", report.SuccessfulClauses.Select(Function(c) c.Title))
+            End Function)
+        Dim imported = _specMan.OpenSpecification(report.Filepath)
+        Dim laying = imported.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Laying generally")
+        strResult &= "|" & XElement.Parse(imported.GetKeywordByQUAVOVEXKeywordID("25_10_30_610_1", laying.EntityID).KeywordValue).Value
+        imported.Close()
+        Assert.True(strResult = "Laying generally|10 mm", strResult)
+    End Sub
+
 End Class
