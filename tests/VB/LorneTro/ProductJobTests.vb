@@ -61,18 +61,17 @@ Public Class ProductJobTests
         KeywordLinkInfo.CreateKeywordLinkInfo(systemItem, clause, clause.Title).Add(False, Nothing, SaveListItemType.Structural)
         Entity.SyncLinkEntityToParentSystem(spec, {CType(clause, Entity)}.ToList(), Nothing, True)
 
-        ' The clause's items are of the types the library gives them.
-        Dim library = New ElteNex.QUAVOVEXOnlineService.ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService).
+        ' The clause's items (Manufacturer, Mix) as the library gives them, of their kinds and types.
+        For Each item In New ElteNex.QUAVOVEXOnlineService.ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService).
             GetClause("25_10_30_210", "").Keywords
-        For Each kwItem In {("Manufacturer", "25_10_30_210_1", Keyword.MANUFACTURER_KEYWORD_ID), ("Mix", "25_10_30_210_2", Nothing)}
             Dim kw = Keyword.CreateKeyword(spec)
             kw.ParentEntityID = clause.EntityID
-            kw.KeywordName = kwItem.Item1
-            kw.QUAVOVEXKeywordID = kwItem.Item2
-            kw.AuthEnvID = kwItem.Item3
+            kw.KeywordName = item.KeywordName
+            kw.QUAVOVEXKeywordID = item.QUAVOVEXKeywordID
+            kw.AuthEnvID = item.AuthEnvID
             kw.KeywordValue = ""
-            kw.KeywordType = CType(library.Single(Function(k) k.QUAVOVEXKeywordID = kwItem.Item2).KeywordType.Value, Keyword.KeywordTypes)
-            kw.SortOrder = If(kwItem.Item3 Is Nothing, 2, 1)
+            kw.KeywordType = CType(item.KeywordType.Value, Keyword.KeywordTypes)
+            kw.SortOrder = item.SortOrder + 1
             kw.Add(False, Nothing, SaveListItemType.Structural)
         Next
         spec.SaveListManager.SaveAll(Nothing)
