@@ -46,9 +46,11 @@ Partial Public Class ValidateAction
         End Get
     End Property
 
+    ''' <summary>The entities the action counts under: its own item, the clause that holds it, and its system or work section.</summary>
     Public ReadOnly Property CurrentParentSystemIDs As List(Of Guid)
         Get
-            Dim lst As New List(Of Guid)
+            Dim lst As New List(Of Guid) From {ItemID}
+            If ParentEntityID.HasValue Then lst.Add(ParentEntityID.Value)
             If ParentSystemOrPrelimID.HasValue Then lst.Add(ParentSystemOrPrelimID.Value)
             Return lst
         End Get

@@ -131,7 +131,7 @@ Public Class ContentUpdateJobTests
     ''' The library's preliminaries section "Project particulars", taken into a job from the library navigator in 2025, has changed
     ''' since: its clauses (110 renamed, 120 its items restructured) and their items (renamed). With 110's change accepted, the updates
     ''' report still counts 120's changes, under Changes as its own change is technical and under New changes as its items' are
-    ''' presentation, and the job stays out of date.
+    ''' presentation, 110 stays while its items' changes are open, and the job stays out of date.
     ''' </summary>
     <Fact>
     Public Sub AChangeAcceptedWhileOthersAreOpenLeavesThemCountedInTheReportAndTheJobOutOfDate()
@@ -167,7 +167,7 @@ Public Class ContentUpdateJobTests
                 strAccepted &= Click(frm.biUpdatesAcceptChange) & frm.biValidateStatus.Text
                 Return strAccepted & " / " & String.Join(", ", report.Controls.OfType(Of ListView)().Single().Items.Cast(Of ListViewItem)().Select(Function(i) i.Group.Header & " " & i.Text & " " & i.SubItems(2).Text))
             End Function)
-        Assert.True(strResult = " Out of date with QUAVOVEX / Changes (3) 00-10-10/120 3, New changes (3) 00-10-10/120 3", strResult)
+        Assert.True(strResult = " Out of date with QUAVOVEX / Changes (4) 00-10-10/110 1, Changes (4) 00-10-10/120 3, New changes (3) 00-10-10/120 3", strResult)
     End Sub
 
     ''' <summary>Runs the ribbon item's command, as the user clicks it (the DotNetBar stand-in does not enable the item itself).</summary>
