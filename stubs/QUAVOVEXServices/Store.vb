@@ -1,5 +1,5 @@
 ' Stand-in for the program's servers (not the maker's service): what the clients send (office masters and their drafts,
-' tags, office values, user notes, error reports, locks), kept so that later requests read it back. With --store DIR
+' tags, office values, user notes, error reports, manufacturer and product stats, locks), kept so that later requests read it back. With --store DIR
 ' it is written to DIR/store.xml after each change and read again at start; otherwise it lives as long as the process.
 Imports System.Runtime.Serialization
 Imports ElteNex.QUAVOVEXOnlineService
@@ -16,7 +16,17 @@ Namespace Global.QUAVOVEXServices
         <DataMember> Public OfficeValuesInUse As New Dictionary(Of String, String)
         <DataMember> Public UserNotes As New List(Of clsUserGuidanceComment)
         <DataMember> Public ErrorReports As New List(Of ErrorReportDoc)
+        <DataMember> Public ManufacturerStats As New List(Of ManufacturerStat)
         <DataMember> Public LastChange As Date = Date.Now
+    End Class
+
+    ''' <summary>A stat the QUAVOVEX Plus client sends (LogManufacturerStat), as it is sent.</summary>
+    <DataContract([Namespace]:="urn:quavovex-services-stand-in")>
+    Public Class ManufacturerStat
+        <DataMember> Public UniqueIdentifier As String
+        <DataMember> Public Ris As Integer
+        <DataMember> Public PageType As String
+        <DataMember> Public Token As String
     End Class
 
     Public Module Store

@@ -1,11 +1,11 @@
 ' Stand-in for the program's servers (not the maker's services): the services that are not WCF contracts.
-'   QUAVOVEXPlus/NextGenQUAVOVEXPlusService.asmx  SOAP (document/literal, http://tempuri.org/): manufacturers and products.
+'   QUAVOVEXPlus/NextGenQUAVOVEXPlusService.asmx  SOAP (document/literal, http://tempuri.org/): manufacturers and products,
+'                                                 and the stats the client sends (LogManufacturerStat), kept in the store.
 '   OnlineUpdates/Service.asmx                    SOAP: GetAllVersions, the software versions the update check compares.
 '   MappingAPI/Uniclass2015/Get                   REST (013): the Uniclass 2015 mappings of QUAVOVEX codes, as JSON.
 '   Guidance/*.aspx                               the guidance pages (011): HTML made from the guidance in the data.
 '   COBie/template.xlsx, COBie/ReportResources/*  the COBie template (021), its sheets and headings from the data.
 '   ServiceMessages?version=V                     the service messages (007) for a client version, as XML.
-' Statistics calls (LogManufacturerStat) are not served: nothing leaves the machine.
 Imports System.Net
 Imports System.Web
 Imports System.Web.Script.Serialization
@@ -93,6 +93,11 @@ Namespace Global.QUAVOVEXServices
                 {"ReturnClauseTitle", Function(a) New XText(Content.Attr(Content.FindClause(Arg(a, "notation")), "Title", "") &
                                                            If(Arg(a, "folderName") = "", "", " - " & Content.Attr(Content.Products.Elements("manufacturer").FirstOrDefault(Function(m) Content.Attr(m, "Folder") = Arg(a, "folderName")), "Name", "")))},
                 {"ReturnImagesForClauseAndSize_NewCAWS", Function(a) Nothing},
+                {"LogManufacturerStat", Function(a) Store.Change(Function(s)
+                                                                     s.ManufacturerStats.Add(New ManufacturerStat With {.UniqueIdentifier = Arg(a, "uniqueIdentifier"), .Ris = CInt(Arg(a, "ris")),
+                                                                                             .PageType = Arg(a, "pageType"), .Token = Arg(a, "token")})
+                                                                     Return CObj(Nothing)
+                                                                 End Function)},
                 {"ReturnProductReferencesForProduct", Function(a) <Products><%= Content.Products.Descendants("product").Where(Function(p) Content.Attr(p, "ID") = Arg(a, "strProductID")).Select(AddressOf ProductInfo) %></Products>}
             }
         End Function

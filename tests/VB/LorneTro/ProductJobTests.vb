@@ -147,9 +147,17 @@ Public Class ProductJobTests
         Return strList
     End Function
 
+    ''' <summary>The stats the stand-in has kept, as "identifier ris page".</summary>
+    Private Shared Function KeptStats() As List(Of String)
+        Dim ns As XNamespace = "urn:quavovex-services-stand-in"
+        If Not File.Exists(StandInServer.StoreFile) Then Return New List(Of String)
+        Return XDocument.Load(StandInServer.StoreFile).Descendants(ns + "ManufacturerStat").Select(Function(s) String.Join(" ", {"UniqueIdentifier", "Ris", "PageType"}.Select(Function(n) s.Element(ns + n).Value))).ToList()
+    End Function
+
     <Fact>
     Public Sub AProductAddedFromThePlusPanelFillsTheSelectedClauseAndIsKept()
         Dim spec = JobWithMortarClause()
+        Dim intStats = KeptStats().Count
         Dim strResult = NavigatorJobTests.InMainWindow(spec,
             Function(frm, controller, answers)
                 Dim strList = AddProductFromPanel(frm, spec, _clauseID, "General purpose mortar")
@@ -161,10 +169,11 @@ Public Class ProductJobTests
         ' The product's values, offered for the items it brought.
         Dim offered = kept.CacheAccessor.Read(Of LocalSuggestedValue)().Select(Function(v) kept.GetKeywordByID(v.KeywordID)).
             Select(Function(k) k.KeywordName & ":" & k.GetLocalSuggestedValues(LocalSuggestedValue.LocalSuggestedValueTypes.FromQUAVOVEXPlus)?.SuggestedValuesXML.Value).OrderBy(Function(x) x)
-        strResult &= " / " & kept.GetEntityByID(_clauseID).Title & " / " & Items(kept, _clauseID) & " / " & String.Join(",", kept.GetManufacturers().Select(Function(m) m.ManufacturerName)) & " / " & String.Join(" ", offered)
+        strResult &= " / " & kept.GetEntityByID(_clauseID).Title & " / " & Items(kept, _clauseID) & " / " & String.Join(",", kept.GetManufacturers().Select(Function(m) m.ManufacturerName)) & " / " & String.Join(" ", offered) &
+            " / " & String.Join(",", KeptStats().Skip(intStats))
         kept.Close()
         Assert.True(strResult = "General purpose mortar by Stand-in Mortars Ltd,Coloured mortar by Stand-in Mortars Ltd / Mortar - Stand-in Mortars Ltd / Mortar - Stand-in Mortars Ltd / " &
-                    "Manufacturer=Stand-in Mortars Ltd|Product reference=General purpose mortar|Mix|Colour / Stand-in Mortars Ltd / Colour:Natural Mix:1:1:6", strResult)
+                    "Manufacturer=Stand-in Mortars Ltd|Product reference=General purpose mortar|Mix|Colour / Stand-in Mortars Ltd / Colour:Natural Mix:1:1:6 / SM-101_Add 1 ProductAdd", strResult)
     End Sub
 
     <Fact>
