@@ -209,7 +209,7 @@ Public Class QUAVOVEXSuperBoxManager
                                 ' so a later keyword does not pick up this keyword's result.
                                 m_objSuperboxServiceResult = Nothing
                             End If
-                        Case Keyword.KeywordTypes.VisibleOptionFixedNoDefinedAnswer
+                        Case Keyword.KeywordTypes.VisibleOptionFixedNoDefinedAnswer, Keyword.KeywordTypes.kwParent
                             ' Fixed keywords get only the local QUAVOVEX Plus values and the
                             ' office values.
                             Dim arrLocalSuggestedValues As DevComponents.DotNetBar.BaseItem() = GetLocalSuggestedValues(objKeyword, LocalSuggestedValue.LocalSuggestedValueTypes.FromQUAVOVEXPlus)

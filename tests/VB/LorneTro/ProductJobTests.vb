@@ -7,8 +7,8 @@ Imports QuataLix
 ''' <summary>
 ''' The main window's product jobs on an open job, against the server stand-in's manufacturers and
 ''' products (stubs/QUAVOVEXServices/Data/products.xml): a product added to a clause from the
-''' QUAVOVEX Plus panel, and its manufacturer taken off the clause item for a custom one chosen in
-''' the editor's super box.
+''' QUAVOVEX Plus panel, its value picked in the super box of the item it brought, and its
+''' manufacturer taken off the clause item for a custom one chosen in the editor's super box.
 ''' </summary>
 <Collection("DorvaBex job files")>
 Public Class ProductJobTests
@@ -207,6 +207,23 @@ Public Class ProductJobTests
         strResult = String.Join(" / ", strResult, Items(kept, _clauseID), String.Join(",", mfr.GetManufacturers().Select(Function(m) kept.GetManufacturerByID(m.ManufacturerID, True)).Select(Function(m) m.ManufacturerName & ", " & m.AddressLine01)))
         kept.Close()
         Assert.True(strResult = "True / Brick &amp; Co - Edit 1 High Street / Manufacturer=Brick & Co|Product reference=BC-10 / Brick & Co, 2 Low Street", strResult)
+    End Sub
+
+    <Fact>
+    Public Sub AProductsValuePickedInTheSuperBoxOfItsItemIsWrittenToTheItem()
+        Dim spec = JobWithMortarClause()
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                AddProductFromPanel(frm, spec, _clauseID, "General purpose mortar")
+                controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = spec.GetSystems().Single()}, EventArgs.Empty)
+                Dim mix = spec.GetEntityByID(_clauseID).GetFirstLevelKeywords().Single(Function(k) k.KeywordName = "Mix" AndAlso k.KeywordStatus = Keyword.KeywordStatuses.Visible)
+                Dim manager = OpenSuperBox(frm, mix)
+                Dim strOffered = String.Join(",", Box(manager).SubItems.Cast(Of BaseItem)().Take(2).Select(Function(b) b.Text))
+                Box(manager).SubItems.OfType(Of ButtonItem)().Single(Function(b) b.Text = "1:1:6").RaiseClick()
+                SuperBoxJobTests.ClickOK(manager)
+                Return strOffered & " / " & Items(spec, _clauseID)
+            End Function)
+        Assert.True(strResult = "<b>From QUAVOVEX Plus</b>,1:1:6 / Manufacturer=Stand-in Mortars Ltd|Product reference=General purpose mortar|Mix=1:1:6.|Colour", strResult)
     End Sub
 
 End Class

@@ -71,7 +71,7 @@ Public Class SuperBoxJobTests
     End Function
 
     ''' <summary>Clicks OK in the super box's bottom panel.</summary>
-    Private Shared Sub ClickOK(manager As QUAVOVEXSuperBoxManager)
+    Friend Shared Sub ClickOK(manager As QUAVOVEXSuperBoxManager)
         CType(GetType(QUAVOVEXSuperBoxManager).GetField("_m_objBottomPanel", Flags).GetValue(manager), ucSuperBoxBottomPanel).btnOK.PerformClick()
     End Sub
 
