@@ -7,6 +7,7 @@ Namespace QuataLixTests
     <Collection("DorvaBex job files")>
     Public Class SpecificationEditorTests
         Inherits EditorTestBase
+        Implements IClassFixture(Of StandInServer)
 
         <Fact>
         Public Sub EachEditorModeOpensOnTheJobWithItsCommandsAndClosesAgain()
