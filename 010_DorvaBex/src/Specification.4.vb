@@ -571,7 +571,7 @@ Partial Public Class Specification
         Dim strIncomplete As Guid = GetIncompleteValidatePollingIDOrEmpty()
 
         ' Retrieve active validate actions
-        Dim validateActionList As List(Of ValidateAction) = CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ValidatePollingID <> strIncomplete).ToList
+        Dim validateActionList As List(Of ValidateAction) = CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ActionStatus = ValidateAction.OutStandingStatus AndAlso va.ValidatePollingID <> strIncomplete).ToList
 
         'filter by services level if specified 
         If intFilterByServiceLevel <> -1 Then

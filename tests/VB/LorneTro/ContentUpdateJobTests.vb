@@ -135,6 +135,60 @@ Public Class ContentUpdateJobTests
     ''' </summary>
     <Fact>
     Public Sub AChangeAcceptedWhileOthersAreOpenLeavesThemCountedInTheReportAndTheJobOutOfDate()
+        Dim spec = OldParticulars()
+        Dim clause = spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.GuidanceID = "00_10_10_110")
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                WaitFor(OutOfDate(frm))
+                Dim strAccepted = Click(frm.biUpdatesReport)
+                Dim report = controller.GetAllDockTabs().Last().Control
+                strAccepted &= AcceptInSection(frm, controller, spec, clause) & frm.biValidateStatus.Text
+                Return strAccepted & " / " & ReportLines(report)
+            End Function)
+        Assert.True(strResult = " Out of date with QUAVOVEX / Changes (4) 00-10-10/110 1, Changes (4) 00-10-10/120 3, New changes (3) 00-10-10/120 3", strResult)
+    End Sub
+
+    ''' <summary>
+    ''' With 110's change accepted and the job saved, the updates report lists only the changes still open, also when the job
+    ''' is opened again: the accepted change is counted no more.
+    ''' </summary>
+    <Fact>
+    Public Sub AChangeAcceptedAndSavedStaysOutOfTheReportAlsoWhenTheJobIsOpenedAgain()
+        Dim spec = OldParticulars()
+        Dim clause = spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.GuidanceID = "00_10_10_110")
+        Dim strSaved = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                WaitFor(OutOfDate(frm))
+                Return AcceptInSection(frm, controller, spec, clause) & Click(frm.biSaveAll) & Click(frm.biUpdatesReport) & ReportLines(controller.GetAllDockTabs().Last().Control)
+            End Function)
+        spec = Reopen(spec)
+        Dim strReopened = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                WaitFor(OutOfDate(frm))
+                Return Click(frm.biUpdatesReport) & ReportLines(controller.GetAllDockTabs().Last().Control)
+            End Function)
+        Dim strOpen = "Changes (3) 00-10-10/120 3, New changes (5) 00-10-10/110 2, New changes (5) 00-10-10/120 3"
+        Assert.True(strSaved & " / " & strReopened = strOpen & " / " & strOpen, strSaved & " / " & strReopened)
+    End Sub
+
+    ''' <summary>Accepts the clause's change with the ribbon's Accept change, the clause selected in its work section's editor.</summary>
+    Private Shared Function AcceptInSection(frm As frmMain, controller As QUAVOVEXFatController, spec As Specification, clause As Entity) As String
+        controller.ShowWorkSectionEditor(New ButtonItem() With {.CommandParameter = spec.GetClassificationItemByNotation("00_10_10")}, EventArgs.Empty)
+        GetType(QuataLix.ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(controller.GetAllDockTabs().Last().Control, {clause.EntityID.ToString(), "", "", QuataLix.ucSpecificationEditor.ValidateActionAcceptType.AcceptOrReject, False})
+        Return Click(frm.biUpdatesAcceptChange)
+    End Function
+
+    ''' <summary>The updates report's lines: group, notation and count.</summary>
+    Private Shared Function ReportLines(report As Control) As String
+        Return String.Join(", ", report.Controls.OfType(Of ListView)().Single().Items.Cast(Of ListViewItem)().Select(Function(i) i.Group.Header & " " & i.Text & " " & i.SubItems(2).Text))
+    End Function
+
+    ''' <summary>
+    ''' A job with the library's preliminaries section "Project particulars" taken from the library navigator, as if taken, and the
+    ''' job last checked for updates, in 2025, before the library's content was published.
+    ''' </summary>
+    Private Function OldParticulars() As Specification
         Dim spec = NewJob()
         NavigatorJobTests.InMainWindow(spec,
             Function(frm, controller, answers)
@@ -155,20 +209,8 @@ Public Class ContentUpdateJobTests
             conn.Open()
             For Each poll In repo.GetAll() : poll.StartDate = #2025-06-01# : repo.Update(poll, Nothing) : Next
         End Using
-        Dim clause = spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.GuidanceID = "00_10_10_110")
-        Dim strResult = NavigatorJobTests.InMainWindow(spec,
-            Function(frm, controller, answers)
-                WaitFor(OutOfDate(frm))
-                Dim strAccepted = Click(frm.biUpdatesReport)
-                Dim report = controller.GetAllDockTabs().Last().Control
-                controller.ShowWorkSectionEditor(New ButtonItem() With {.CommandParameter = spec.GetClassificationItemByNotation("00_10_10")}, EventArgs.Empty)
-                GetType(QuataLix.ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                    Invoke(controller.GetAllDockTabs().Last().Control, {clause.EntityID.ToString(), "", "", QuataLix.ucSpecificationEditor.ValidateActionAcceptType.AcceptOrReject, False})
-                strAccepted &= Click(frm.biUpdatesAcceptChange) & frm.biValidateStatus.Text
-                Return strAccepted & " / " & String.Join(", ", report.Controls.OfType(Of ListView)().Single().Items.Cast(Of ListViewItem)().Select(Function(i) i.Group.Header & " " & i.Text & " " & i.SubItems(2).Text))
-            End Function)
-        Assert.True(strResult = " Out of date with QUAVOVEX / Changes (4) 00-10-10/110 1, Changes (4) 00-10-10/120 3, New changes (3) 00-10-10/120 3", strResult)
-    End Sub
+        Return spec
+    End Function
 
     ''' <summary>Runs the ribbon item's command, as the user clicks it (the DotNetBar stand-in does not enable the item itself).</summary>
     Private Shared Function Click(item As ButtonItem) As String
