@@ -129,12 +129,12 @@ Public Enum SaveListItemType
     Editor = 0
     Structural = 1
     ' Other parts' names: what is saved with an editor, and what SaveStructure saves.
-    None = Editor : NonStructural = Editor : Undefined = Editor : Edit = Editor : Content = Editor
-    Updated = Editor : UpdateKeywordValue = Editor : AddUpdateContentElements = Editor : SavableEntity = Editor
+    None = Editor : Normal = Editor : NonStructural = Editor : Undefined = Editor : Edit = Editor : Content = Editor
+    Updated = Editor : AddUpdateContentElements = Editor : SavableEntity = Editor
     UpdateEntityTitle = Editor : updateList = Editor : Clause = Editor : B = Editor : eScheduleHeader = Editor
     AddToJob = Editor : Entity = Editor
     [Structure] = Structural : Update = Structural : AddDeleteSpecElements = Structural : Group = Structural
-    InitialImport = Structural : Save = Structural : Add = Structural : Added = Structural : Normal = Structural
+    InitialImport = Structural : Save = Structural : Add = Structural : Added = Structural : UpdateKeywordValue = Structural
     AddClonePrelimClause = Structural
 End Enum
 

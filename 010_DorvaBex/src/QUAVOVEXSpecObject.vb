@@ -218,9 +218,9 @@ Public MustInherit Class QUAVOVEXSpecObject
         Return If(isStructural, SaveListItemType.Structural, SaveListItemType.Editor)
     End Function
 
-    ''' <summary>A user note belongs to no editor: its manager writes it at once, with the structure.</summary>
+    ''' <summary>A user note or a milestone belongs to no editor: its manager writes it at once, with the structure.</summary>
     Private Function SaveTypeFor(ByVal saveQueueItemType As SaveListItemType) As SaveListItemType
-        Return If(TypeOf Me Is UserGuidance, SaveListItemType.Structural, saveQueueItemType)
+        Return If(TypeOf Me Is UserGuidance OrElse TypeOf Me Is Label OrElse TypeOf Me Is LabelLinkInfo, SaveListItemType.Structural, saveQueueItemType)
     End Function
 
     ''' <summary>Puts a new object in the cache and queues its INSERT.</summary>

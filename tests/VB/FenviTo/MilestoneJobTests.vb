@@ -54,7 +54,10 @@ Namespace FenviToTests
             Assert.True(New FileInfo(label.SnapshotLocation).Length > 0)
             spec.CacheAccessor.PrimeCacheForLabel(label)
             Assert.NotEmpty(label.Entities())
-            spec.Close()
+            ' The file has it as soon as it is made.
+            Dim kept = Reopen(spec)
+            Assert.Equal({"A"}, kept.GetAllRevisionLabels().Select(Function(l) l.Prefix))
+            kept.Close()
         End Sub
 
         <Fact>

@@ -156,6 +156,32 @@ Public Class SuperBoxJobTests
     End Sub
 
     <Fact>
+    Public Sub TheRibbonsSaveWithTheSystemEditorSelectedWritesTheSelectionModeTheSuperBoxSet()
+        Dim item As Keyword = Nothing
+        Dim spec = NewJob()
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                item = ItemFromLibrary(frm, spec, "Bond")
+                Dim manager As QUAVOVEXSuperBoxManager = Nothing
+                Dim box = OpenSuperBox(controller, spec, item, manager)
+                Dim results As ElteNex.QUAVOVEXSuperBoxResultEventArgs = Nothing
+                AddHandler ActiveEditors.GetInstance().SpecificationEditors.Last().HandleSuperBoxSelections, Sub(s, e) results = e
+                box.SubItems.OfType(Of ButtonItem)().Single(Function(b) b.Text = "Contractor's choice").RaiseClick()
+                ClickOK(manager)
+                PastTheLicencePing(frm, controller, results)
+                NavigatorJobTests.RunCommand(frm.biSave)
+                ' What the Save left unwritten goes, as when the close's question is answered No.
+                spec.SaveListManager.DiscardAll()
+                Return ""
+            End Function)
+        Dim kept = Reopen(spec)
+        kept.CacheAccessor.LoadEntityIntoCache(CType(kept.GetSystems().Single(), Entity))
+        strResult &= kept.GetKeywordByID(item.KeywordID).SelectionMode
+        kept.Close()
+        Assert.True(strResult = "2", strResult)
+    End Sub
+
+    <Fact>
     Public Sub ANewClauseWrittenFromTheSuperBoxComesIntoTheJobUnderTheItem()
         Dim item As Keyword = Nothing
         Dim spec = JobWithMortarItem(item)
