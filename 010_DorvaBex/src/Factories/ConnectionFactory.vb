@@ -117,8 +117,10 @@ Namespace Factories
                 End If
 
                 ' FailIfMissing makes opening fail when the file is absent instead of creating an
-                ' empty database.
-                Return String.Format("Data Source=""{0}"";" & "FailIfMissing=True;Pooling=True;", New [Object]() {strUrl})
+                ' empty database. BusyTimeout (ms) makes a command wait, as long as the commands'
+                ' default timeout, for a lock that another connection holds on the file (the validate
+                ' poll and the empty values check use it on threads of their own) rather than fail.
+                Return String.Format("Data Source=""{0}"";" & "FailIfMissing=True;Pooling=True;BusyTimeout=30000;", New [Object]() {strUrl})
 
             End If
         End Function

@@ -126,6 +126,44 @@ Public Class GuidanceJobTests
         AddHandler Application.Idle, onIdle
     End Sub
 
+    ''' <summary>
+    ''' A job reopened while another connection holds its file, as the validate poll's commit does while
+    ''' the empty values check reads it at the open: its notes are read at once, not found missing.
+    ''' </summary>
+    <Fact>
+    Public Sub TheNotesOfAJobReopenedWhileItsFileIsHeldAreReadAtOnce()
+        Dim spec = JobWithRoofClause()
+        Dim clause = spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.Title = "Roof performance")
+        For Each strTitle In {"Falls", "Outlets"}
+            Dim note = UserGuidance.CreateUserGuidance(spec)
+            note.Title = strTitle
+            note.BodyXml = "<Body>Check the " & strTitle & "</Body>"
+            note.AddedBy = "tester@example.org"
+            note.SetParent(clause, clause.GuidanceID)
+            note.Add()
+        Next
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim kept = Reopen(spec)
+        Dim held As New Threading.ManualResetEventSlim()
+        Dim writer = Threading.Tasks.Task.Run(
+            Sub()
+                Using conn = Factories.ConnectionFactory.GetIDBConnection(kept.URL), cmd = conn.CreateCommand()
+                    conn.Open()
+                    cmd.CommandText = "BEGIN EXCLUSIVE"
+                    cmd.ExecuteNonQuery()
+                    held.Set()
+                    Threading.Thread.Sleep(1500)
+                    cmd.CommandText = "COMMIT"
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Sub)
+        held.Wait()
+        Dim strNotes = String.Join(",", kept.GetUserGuidance().Select(Function(g) g.Title).OrderBy(Function(t) t))
+        writer.Wait()
+        kept.Close()
+        Assert.Equal("Falls,Outlets", strNotes)
+    End Sub
+
     <Fact>
     Public Sub ANoteDeletedFromThePanelLeavesTheJob()
         Dim spec = JobWithRoofClause()
