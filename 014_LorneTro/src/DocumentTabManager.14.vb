@@ -49,7 +49,8 @@ Partial Public Class DocumentTabManager
             Dim changedClausesCount = 0
             Dim addedClausesCount = 0
 
-            Dim outstandingActions = objEntity.GetOutstandingValidateActions(True)
+            ' The clause's pending actions, its own and its items', as the updates report takes them.
+            Dim outstandingActions = m_objSpecification.GetOutstandingValidateActions(-1).Where(Function(a) a.ItemID = objEntity.EntityID OrElse a.ParentEntityID.GetValueOrDefault() = objEntity.EntityID).ToList()
 
             ' Actions are grouped by parent system or preliminary ID, and an action with no ID
             ' falls in the group for the type's default value. Only the first group in lookup
@@ -59,10 +60,11 @@ Partial Public Class DocumentTabManager
 
             If entityGroup IsNot Nothing Then
                 ' An item with several outstanding actions counts once, because item IDs are
-                ' made distinct. For example, type-1 actions on items A, A and B give a
-                ' changed count of 2.
-                changedClausesCount = entityGroup.Where(Function(a) a.ValidateGuidanceLink.TechnicalChangeType = 1).Select(Function(a) a.ItemID).Distinct().Count()
-                addedClausesCount = entityGroup.Where(Function(a) a.ValidateGuidanceLink.TechnicalChangeType = 0).Select(Function(a) a.ItemID).Distinct().Count()
+                ' made distinct. The clause stays under Changes while a technical (type-1) change
+                ' is pending and under New changes while a type-0 one is, with all its changes.
+                Dim intChanges = entityGroup.Select(Function(a) a.ItemID).Distinct().Count()
+                changedClausesCount = If(outstandingActions.Any(Function(a) a.ValidateGuidanceLink.TechnicalChangeType = 1), intChanges, 0)
+                addedClausesCount = If(outstandingActions.Any(Function(a) a.ValidateGuidanceLink.TechnicalChangeType.GetValueOrDefault() = 0), intChanges, 0)
             End If
 
             objSummaryReportControl.UpdateChangeCount(objEntity.EntityID, changedClausesCount, addedClausesCount)

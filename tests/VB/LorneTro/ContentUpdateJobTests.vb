@@ -131,7 +131,8 @@ Public Class ContentUpdateJobTests
     ''' The library's preliminaries section "Project particulars", taken into a job from the library navigator in 2025, has changed
     ''' since: its clauses (110 renamed, 120 its items restructured) and their items (renamed). With 110's change accepted, the updates
     ''' report still counts 120's changes, under Changes as its own change is technical and under New changes as its items' are
-    ''' presentation, 110 stays while its items' changes are open, and the job stays out of date.
+    ''' presentation, 110 stays under New changes with its items' changes while they are open, as a new report lists them, and the
+    ''' job stays out of date.
     ''' </summary>
     <Fact>
     Public Sub AChangeAcceptedWhileOthersAreOpenLeavesThemCountedInTheReportAndTheJobOutOfDate()
@@ -145,7 +146,7 @@ Public Class ContentUpdateJobTests
                 strAccepted &= AcceptInSection(frm, controller, spec, clause) & frm.biValidateStatus.Text
                 Return strAccepted & " / " & ReportLines(report)
             End Function)
-        Assert.True(strResult = " Out of date with QUAVOVEX / Changes (4) 00-10-10/110 1, Changes (4) 00-10-10/120 3, New changes (3) 00-10-10/120 3", strResult)
+        Assert.True(strResult = " Out of date with QUAVOVEX / Changes (3) 00-10-10/120 3, New changes (5) 00-10-10/110 2, New changes (5) 00-10-10/120 3", strResult)
     End Sub
 
     ''' <summary>
@@ -171,11 +172,37 @@ Public Class ContentUpdateJobTests
         Assert.True(strSaved & " / " & strReopened = strOpen & " / " & strOpen, strSaved & " / " & strReopened)
     End Sub
 
-    ''' <summary>Accepts the clause's change with the ribbon's Accept change, the clause selected in its work section's editor.</summary>
-    Private Shared Function AcceptInSection(frm As frmMain, controller As QUAVOVEXFatController, spec As Specification, clause As Entity) As String
+    ''' <summary>
+    ''' Opened again with 110's own change accepted and saved, the job's report lists 110 under New changes for its items' changes;
+    ''' with its Name's change accepted, the open report still lists 110 with the change left (its Nature's), as a new report would,
+    ''' and stays open.
+    ''' </summary>
+    <Fact>
+    Public Sub AnItemsChangeAcceptedLeavesItsClauseInTheOpenReportWhileItsOtherItemsChangeIsOpen()
+        Dim spec = OldParticulars()
+        Dim clause = spec.CacheAccessor.Read(Of Entity)().Single(Function(e) e.GuidanceID = "00_10_10_110")
+        Dim strSaved = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                WaitFor(OutOfDate(frm))
+                Return AcceptInSection(frm, controller, spec, clause) & Click(frm.biSaveAll)
+            End Function)
+        spec = Reopen(spec)
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                WaitFor(OutOfDate(frm))
+                Dim strOpened = Click(frm.biUpdatesReport)
+                Dim report = controller.GetAllDockTabs().Last().Control
+                Dim name = spec.GetEntityByID(clause.EntityID).GetAllKeywords().Single(Function(k) k.QUAVOVEXKeywordID = "00_10_10_110_1")
+                Return strOpened & AcceptInSection(frm, controller, spec, clause, name) & ReportLines(report) & "|" & controller.GetAllDockTabs().Any(Function(t) t.Control Is report)
+            End Function)
+        Assert.True(strSaved & strResult = "Changes (3) 00-10-10/120 3, New changes (4) 00-10-10/110 1, New changes (4) 00-10-10/120 3|True", strSaved & strResult)
+    End Sub
+
+    ''' <summary>Accepts the change of the clause, or of its item when one is given, with the ribbon's Accept change, selected in the work section's editor.</summary>
+    Private Shared Function AcceptInSection(frm As frmMain, controller As QUAVOVEXFatController, spec As Specification, clause As Entity, Optional item As Keyword = Nothing) As String
         controller.ShowWorkSectionEditor(New ButtonItem() With {.CommandParameter = spec.GetClassificationItemByNotation("00_10_10")}, EventArgs.Empty)
         GetType(QuataLix.ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-            Invoke(controller.GetAllDockTabs().Last().Control, {clause.EntityID.ToString(), "", "", QuataLix.ucSpecificationEditor.ValidateActionAcceptType.AcceptOrReject, False})
+            Invoke(controller.GetAllDockTabs().Last().Control, {clause.EntityID.ToString(), If(item Is Nothing, "", item.KeywordID.ToString()), "", QuataLix.ucSpecificationEditor.ValidateActionAcceptType.AcceptOrReject, False})
         Return Click(frm.biUpdatesAcceptChange)
     End Function
 
