@@ -107,7 +107,7 @@ Public Class BaseRepository(Of T As Class)
 
             Using objCmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, objQueryObj.SqlStatement, m_objConnection)
 
-                Dim adrSpecObjNodes As IDataReader = objCmd.ExecuteReader
+                Using adrSpecObjNodes As IDataReader = objCmd.ExecuteReader
 
                 While adrSpecObjNodes.Read
                     Dim objTmp As QUAVOVEXSpecObject = m_bizObjMapperFactory.MapBusinessObject(adrSpecObjNodes)
@@ -117,6 +117,7 @@ Public Class BaseRepository(Of T As Class)
                     ' predicate will receive it.
                     lstItemsGot.Add(objItem)
                 End While
+                End Using
 
                 ' An empty result skips the predicate entirely.
                 If lstItemsGot.Count > 0 Then

@@ -437,13 +437,14 @@ Public Class KeywordRepository
     Dim objObjects As List(Of Keyword) = New List(Of Keyword)
 
     Using objCmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, objQueryObject.SqlStatement, m_objConnection)
-      Dim objReader As IDataReader = objCmd.ExecuteReader()
+      Using objReader As IDataReader = objCmd.ExecuteReader()
       While objReader.Read()
         Dim o As Keyword = TryCast(m_bizObjMapperFactory.MapBusinessObject(objReader), Keyword)
         o.ParentSpec = m_objSpec
         o.IsPersisted = True
         objObjects.Add(o)
       End While
+      End Using
 
       ' The predicate runs in memory after the whole table has been read. A Nothing predicate
       ' returns every keyword.

@@ -75,4 +75,57 @@ Public Class ValidateTests
         reopened.Close()
     End Sub
 
+    ''' <summary>
+    ''' A poll aborted by a Close while it reads the job's items (its thread held at an item value it reads):
+    ''' the Close's save of the structure then finds the file free and ends.
+    ''' </summary>
+    <Fact>
+    Public Sub APollAbortedWhileItReadsTheItemsLeavesTheFileToTheSaveOfTheClose()
+        Dim spec = NewJob()
+        Dim clause As Entity = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        spec = Reopen(spec)
+        ' The poll's connection holds its thread at the first item value that it reads, so the abort lands there.
+        Dim pollThread As Threading.Thread = Nothing
+        Dim reading As New Threading.ManualResetEventSlim()
+        Dim onRead As SQLite.SQLiteReadValueCallback =
+            Sub(convert As SQLite.SQLiteConvert, reader As SQLite.SQLiteDataReader, flags As SQLite.SQLiteConnectionFlags, args As SQLite.SQLiteReadEventArgs, typeName As String, index As Integer, data As Object, ByRef complete As Boolean)
+                If reader.GetName(index) = "KeywordValue" Then reading.Set() : Threading.Thread.Sleep(Threading.Timeout.Infinite)
+            End Sub
+        Dim onChanged As SQLite.SQLiteConnectionEventHandler =
+            Sub(sender, e)
+                If e.EventType = SQLite.SQLiteConnectionEventType.Opened AndAlso Threading.Thread.CurrentThread Is pollThread Then
+                    Dim conn = CType(sender, SQLite.SQLiteConnection)
+                    conn.Flags = conn.Flags Or SQLite.SQLiteConnectionFlags.UseConnectionReadValueCallbacks
+                    conn.SetTypeCallbacks("TEXT", SQLite.SQLiteTypeCallbacks.Create(Nothing, onRead, Nothing, Nothing))
+                End If
+            End Sub
+        ' The poll's work as the validate manager starts it on opening a job, on a thread of its own.
+        pollThread = New Threading.Thread(Sub()
+                                              Try
+                                                  Dim helper As New ValidateDownloadHelper(spec)
+                                              Catch ex As Exception
+                                              End Try
+                                          End Sub)
+        AddHandler SQLite.SQLiteConnection.Changed, onChanged
+        Try
+            pollThread.Start()
+            Assert.True(reading.Wait(TimeSpan.FromMinutes(1)))
+            ' As the Close aborts the busy poll (AbortableBackgroundWorker.Abort).
+            pollThread.Abort()
+            pollThread.Join()
+        Finally
+            RemoveHandler SQLite.SQLiteConnection.Changed, onChanged
+        End Try
+
+        clause = spec.GetEntityByID(clause.EntityID)
+        clause.Title = "Roof performance, renamed"
+        clause.Update(True, Nothing, SaveListItemType.Structural)
+        Dim save = Threading.Tasks.Task.Run(Sub() spec.SaveListManager.SaveStructure())
+        Assert.True(save.Wait(TimeSpan.FromSeconds(20)), "the save waited for the aborted poll's read")
+        Dim reopened = Reopen(spec)
+        Assert.Equal("Roof performance, renamed", reopened.GetEntityByID(clause.EntityID).Title)
+        reopened.Close()
+    End Sub
+
 End Class
