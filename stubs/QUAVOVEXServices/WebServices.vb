@@ -52,6 +52,7 @@ Namespace Global.QUAVOVEXServices
                        <ProductID><%= Content.Attr(p, "ID") %></ProductID>
                        <ManufacturerID><%= Content.Attr(m, "Folder") %></ManufacturerID>
                        <ManufacturerName><%= Content.Attr(m, "Name") %></ManufacturerName>
+                       <Filename><%= Content.Attr(m, "Folder") & "-" & Content.Attr(p, "ID") & ".xml" %></Filename>
                        <RangeText><%= Content.Attr(p, "Reference") %></RangeText>
                        <DateModified><%= Content.Attr(Content.Caws, "Published") %></DateModified>
                    </ProductInfo>
@@ -68,7 +69,7 @@ Namespace Global.QUAVOVEXServices
             Return New Dictionary(Of String, Func(Of Dictionary(Of String, String), Object)) From {
                 {"AreQUAVOVEXPlusProductsForNotation", Function(a) New XText(If(ProductsFor(Arg(a, "strNotation")).Any(), "true", "false"))},
                 {"ReturnProductsByClauseNotation", Function(a)
-                                                       Dim ps = ProductsFor(Arg(a, "notation")).Where(Function(p) Arg(a, "manufacturerName") = "" OrElse Content.Attr(p.Parent, "Name") = Arg(a, "manufacturerName")).ToList()
+                                                       Dim ps = ProductsFor(Arg(a, "notation")).Where(Function(p) Arg(a, "manufacturerName") = "" OrElse Content.Attr(p.Parent, "Folder") = Arg(a, "manufacturerName")).ToList()
                                                        If ps.Count = 0 Then Return <Error>No products for this clause</Error>
                                                        Return <Products Title=<%= Content.Attr(Content.FindClause(Arg(a, "notation")), "Title", "") %>><%= ps.Select(AddressOf ProductInfo) %></Products>
                                                    End Function},

@@ -7,8 +7,9 @@ Imports QuataLix
 ''' <summary>
 ''' The main window's product jobs on an open job, against the server stand-in's manufacturers and
 ''' products (stubs/QUAVOVEXServices/Data/products.xml): a product added to a clause from the
-''' QUAVOVEX Plus panel, its value picked in the super box of the item it brought, and its
-''' manufacturer taken off the clause item for a custom one chosen in the editor's super box.
+''' QUAVOVEX Plus panel or from the super box of its Product reference item, its value picked in
+''' the super box of the item it brought, and its manufacturer taken off the clause item for a
+''' custom one chosen in the editor's super box.
 ''' </summary>
 <Collection("DorvaBex job files")>
 Public Class ProductJobTests
@@ -174,6 +175,42 @@ Public Class ProductJobTests
         kept.Close()
         Assert.True(strResult = "General purpose mortar by Stand-in Mortars Ltd,Coloured mortar by Stand-in Mortars Ltd / Mortar - Stand-in Mortars Ltd / Mortar - Stand-in Mortars Ltd / " &
                     "Manufacturer=Stand-in Mortars Ltd|Product reference=General purpose mortar|Mix|Colour / Stand-in Mortars Ltd / Colour:Natural Mix:1:1:6 / SM-101_Add 1 ProductAdd", strResult)
+    End Sub
+
+    ''' <summary>Ticks the super box's button of that text and clicks OK; the results go past the licence ping to the job.</summary>
+    Private Shared Sub PickInSuperBox(frm As frmMain, controller As QUAVOVEXFatController, manager As QUAVOVEXSuperBoxManager, strText As String)
+        Dim results As ElteNex.QUAVOVEXSuperBoxResultEventArgs = Nothing
+        AddHandler ActiveEditors.GetInstance().SpecificationEditors.Last().HandleSuperBoxSelections, Sub(s, e) results = e
+        Box(manager).SubItems.OfType(Of ButtonItem)().Single(Function(b) b.Text = strText).RaiseClick()
+        SuperBoxJobTests.ClickOK(manager)
+        SuperBoxJobTests.PastTheLicencePing(frm, controller, results)
+    End Sub
+
+    <Fact>
+    Public Sub AProductPickedInTheSuperBoxOfTheProductReferenceItemFillsTheClauseAndItsStatIsKept()
+        Dim spec = JobWithMortarClause()
+        Dim intStats = KeptStats().Count
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = spec.GetSystems().Single()}, EventArgs.Empty)
+                Dim mfr = spec.GetEntityByID(_clauseID).GetFirstLevelKeywords().Single(Function(k) k.QUAVOVEXKeywordID = "25_10_30_210_1")
+                PickInSuperBox(frm, controller, OpenSuperBox(frm, mfr), "Stand-in Mortars Ltd")
+                Dim prodRef = spec.GetEntityByID(_clauseID).GetFirstLevelKeywords().Single(Function(k) k.KeywordName = "Product reference")
+                Dim manager = OpenSuperBox(frm, prodRef)
+                Dim strOffered = String.Join(",", Box(manager).SubItems.OfType(Of ButtonItem)().Where(Function(b) TypeOf b.Tag Is QUAVOVEXPlusProducRefItemTag).Select(Function(b) b.Text))
+                PickInSuperBox(frm, controller, manager, "Coloured mortar")
+                Return strOffered
+            End Function)
+        ' (Mono's browser gives the open editor no page, so each item the job adds meets a box as the editor adds its row.)
+        strResult = Text.RegularExpressions.Regex.Replace(strResult, " message: System\.NullReferenceException[^\n]*\n\s*at QuataLix\.clsUIManager\.AddKeywordItem [^\n]*?:0 ?", "")
+        Dim kept = _specMan.OpenSpecification(spec.URL)
+        kept.CacheAccessor.LoadEntityIntoCache(kept.GetEntityByID(_clauseID))
+        Dim offered = kept.CacheAccessor.Read(Of LocalSuggestedValue)().Select(Function(v) kept.GetKeywordByID(v.KeywordID)).
+            Select(Function(k) k.KeywordName & ":" & k.GetLocalSuggestedValues(LocalSuggestedValue.LocalSuggestedValueTypes.FromQUAVOVEXPlus)?.SuggestedValuesXML.Value).OrderBy(Function(x) x)
+        strResult &= " / " & Items(kept, _clauseID) & " / " & String.Join(" ", offered) & " / " & String.Join(",", KeptStats().Skip(intStats))
+        kept.Close()
+        Assert.True(strResult = "General purpose mortar,Coloured mortar / Manufacturer=Stand-in Mortars Ltd|Product reference=Coloured mortar|Mix|Colour / Colour:Buff Mix:1:½:4½ / " &
+                    "standin-mortars_ManuAdd 1 ManAddDDL,sm-204 1 ProductAddDDL", strResult)
     End Sub
 
     <Fact>

@@ -79,7 +79,7 @@ Public Class SuperBoxJobTests
     ''' The navigator's HandleSuperBoxSelections pings the licence first, which the stand-in's licence server
     ''' refuses; past it, the results go to the navigator's worker as it hands them on.
     ''' </summary>
-    Private Shared Sub PastTheLicencePing(frm As frmMain, controller As QUAVOVEXFatController, results As ElteNex.QUAVOVEXSuperBoxResultEventArgs)
+    Friend Shared Sub PastTheLicencePing(frm As frmMain, controller As QUAVOVEXFatController, results As ElteNex.QUAVOVEXSuperBoxResultEventArgs)
         Dim navigator = GetType(QUAVOVEXFatController).GetProperty("m_objProjectNavigatorManager", Flags).GetValue(controller)
         Dim progress As New SollaZa.ControlForms.frmCacheProgress(frm, New ElteNex.CacheProgressDialogType(results.ProgressBarType))
         progress.DoSuperBoxSelectionWork(navigator, results, SaveListItemType.Normal, False)
