@@ -9,7 +9,7 @@ Imports System.Threading
 ''' The behaviour the service endpoints take in the program's app.config: a call that waits for its reply does not
 ''' leave its steps to the calling thread's synchronization context. Under Mono the web request posts steps of its own
 ''' to that context; on the window's thread, which waits for the reply, they waited until the call's timeout. The
-''' context comes back with the reply; after a call that got none, Windows Forms puts one back with the thread's next control.
+''' context comes back as soon as the thread waits for the reply, so also where the call then ends without one.
 ''' </summary>
 Public NotInheritable Class ReplyWithoutWindowContext
     Inherits BehaviorExtensionElement
@@ -41,12 +41,33 @@ Public NotInheritable Class ReplyWithoutWindowContext
     Public Function BeforeSendRequest(ByRef request As Message, channel As IClientChannel) As Object Implements IClientMessageInspector.BeforeSendRequest
         Dim objContext = SynchronizationContext.Current
         If objContext Is Nothing Then Return Nothing
-        SynchronizationContext.SetSynchronizationContext(Nothing)
+        SynchronizationContext.SetSynchronizationContext(New WaitingCallContext(objContext))
         Return objContext
     End Function
 
     Public Sub AfterReceiveReply(ByRef reply As Message, correlationState As Object) Implements IClientMessageInspector.AfterReceiveReply
         If correlationState IsNot Nothing Then SynchronizationContext.SetSynchronizationContext(DirectCast(correlationState, SynchronizationContext))
     End Sub
+
+    ''' <summary>
+    ''' The calling thread's context while the call sends: what the request posts goes to the pool, as with none. When the
+    ''' thread comes to wait for the reply, it gets its own context back: under Mono a call that ends in an exception (no
+    ''' server, a fault, the timeout) reaches no inspector.
+    ''' </summary>
+    Private NotInheritable Class WaitingCallContext
+        Inherits SynchronizationContext
+
+        Private ReadOnly m_objContext As SynchronizationContext
+
+        Public Sub New(objContext As SynchronizationContext)
+            m_objContext = objContext
+            SetWaitNotificationRequired()
+        End Sub
+
+        Public Overrides Function Wait(waitHandles As IntPtr(), waitAll As Boolean, millisecondsTimeout As Integer) As Integer
+            SetSynchronizationContext(m_objContext)
+            Return WaitHelper(waitHandles, waitAll, millisecondsTimeout)
+        End Function
+    End Class
 
 End Class

@@ -1,3 +1,5 @@
+Imports System.Threading
+Imports System.Windows.Forms
 Imports ElteNex.QUAVOVEXOnlineService
 Imports NorleZo
 Imports SyvoNo
@@ -37,6 +39,24 @@ Public Class OfficeMasterCacheTests
         Assert.Equal("Published clause", OfficeMasterCache.SharedManager.GetOMByID(publishedID).Title)
         Assert.Equal({publishedID}, OfficeMasterCache.SharedManager.GetOMByClassification(strClassification).Select(Function(o) o.OfficeMaster_ID).ToArray())
         Return True
+    End Function
+
+    <Fact>
+    Public Sub ACheckThatReachesNoServerLeavesTheWindowsThreadItsContext()
+        ' The tests' configuration, with the office masters' service where nothing listens.
+        Dim strConfig = File.ReadAllText(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile).Replace("127.0.0.1:8741/OfficeMasters.svc", "127.0.0.1:9/OfficeMasters.svc")
+        Assert.True(ElteNexTests.ConfiguredDomain.Run(strConfig, AddressOf CheckWithNoServer))
+    End Sub
+
+    Private Shared Function CheckWithNoServer() As Boolean
+        Using objWindow As New Form()
+            objWindow.CreateControl()
+            Dim objContext = SynchronizationContext.Current
+            OfficeMasterCache.SharedManager.Init(New LicenceInfo With {.ReadOnlyMode = False, .CurrentUser = New SeatInfo With {.EmailAddress = "user@example.com"}})
+            ' The two-minute check: its call on the window's thread fails, and the check logs it.
+            OfficeMasterCache.SharedManager.UpdateCacheAsync(False, True)
+            Return TypeOf objContext Is WindowsFormsSynchronizationContext AndAlso SynchronizationContext.Current Is objContext
+        End Using
     End Function
 
 End Class
