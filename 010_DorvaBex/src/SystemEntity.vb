@@ -204,7 +204,7 @@ Public Class SystemEntity
         End Using
 
         ' This is applied to the source once, before any clone is built.
-        If ShowSuffix = False Then Entity.MakeSuffixVisible(Me) 'MU-1433
+        If ShowSuffix = False Then Entity.MakeSuffixVisible(Me, SaveListItemType.Structural) 'MU-1433
 
         For i As Integer = 1 To intNumOfTimesToClone
             Dim objCloneEntity = CloneEntity()
@@ -301,7 +301,9 @@ Public Class SystemEntity
             ' the one computed above.
             strNewSuffix = (From f In objNewSystem.AddToBinary(Guid.Empty, True, strNewSuffix) Where f.ActionType = SelmeLia.CheckoutAction.Add).FirstOrDefault.TypeIdentifier
 
-            objNewSystem.Add(True)
+            ' The copy, its links and suffixes belong to no editor: like its items, they are written by the
+            ' structure's save that Clone makes.
+            objNewSystem.Add(True, Nothing, SaveListItemType.Structural)
 
             'create new keywords and copy
             Dim objKeywords As List(Of Keyword) = GetAllKeywords().ToList
@@ -315,23 +317,23 @@ Public Class SystemEntity
 
             'Set the suffix on the new entity object and associated keywords
             If Not String.IsNullOrEmpty(strNewSuffix) AndAlso objHighestSuffixEntity IsNot Nothing Then
-                objNewSystem.SetSuffix(objHighestSuffixEntity, strNewSuffix, True)
+                objNewSystem.SetSuffix(objHighestSuffixEntity, strNewSuffix, True, SaveListItemType.Structural)
             End If
             ' This runs even when no suffix was set above.
-            MakeSuffixVisible(objNewSystem)
+            MakeSuffixVisible(objNewSystem, SaveListItemType.Structural)
 
             'Get Source Document Links for Orginal section
             objSourceDocumentLinks = GetSourceDocumentLinks()
 
             'Get Source Document Links for new section
             For Each l In objSourceDocumentLinks
-                SourceDocumentEntityLinkInfo.CreateSourceDocumentEntityLinkInfo(objNewSystem, l.SourceDocumentLink).Add()
+                SourceDocumentEntityLinkInfo.CreateSourceDocumentEntityLinkInfo(objNewSystem, l.SourceDocumentLink).Add(False, Nothing, SaveListItemType.Structural)
             Next
 
 
             For Each l In GetChildEntitiesViaLinkTable()
                 ' Children are linked to the copy, not duplicated, so both systems share them.
-                EntityParentSystemLinkInfo.CreateEntityParentSystemLinkInfo(l, objNewSystem).Add()
+                EntityParentSystemLinkInfo.CreateEntityParentSystemLinkInfo(l, objNewSystem).Add(False, Nothing, SaveListItemType.Structural)
             Next
 
             'Get Schedules for orginal section
@@ -339,7 +341,7 @@ Public Class SystemEntity
 
             'Create Schedule Links for new section
             For Each l In objScheduleLinks
-                ScheduleLinkInfo.CreateScheduleLinkInfo(objNewSystem, l.ScheduleLink).Add()
+                ScheduleLinkInfo.CreateScheduleLinkInfo(objNewSystem, l.ScheduleLink).Add(False, Nothing, SaveListItemType.Structural)
             Next
 
             ' Return the new section

@@ -303,6 +303,23 @@ Public Class NavigatorJobTests
     End Sub
 
     <Fact>
+    Public Sub ADuplicatedSystemIsKeptWithItsItemsWhenTheJobIsClosed()
+        Dim spec = NewJob()
+        Dim strResult = InMainWindow(spec,
+            Function(frm, controller, answers)
+                AddMasonrySystem(frm)
+                SelectInJob(frm, "Clay facing brickwork")
+                RunCommand(frm.biInsertUserCreatedContentDuplicate)
+                Press(frm.biBackstageClose)
+                Dim kept = _specMan.OpenSpecification(spec.URL)
+                Dim strKept = String.Join(",", kept.CacheAccessor.Read(Of SystemEntity)().Select(Function(e) e.ClauseTitleFull & " " & e.GetAllKeywords().Count()).OrderBy(Function(t) t))
+                kept.Close()
+                Return strKept
+            End Function)
+        Assert.True(strResult = "Clay facing brickwork type A 5,Clay facing brickwork type B 5", strResult)
+    End Sub
+
+    <Fact>
     Public Sub RefreshJobTakesWhatAnotherUserSavedAndKeepsTheSystemTheUserHasCheckedOut()
         Dim spec = JobWithRoofSection()
         Dim roof = spec.CacheAccessor.Read(Of SystemEntity)().Single()
