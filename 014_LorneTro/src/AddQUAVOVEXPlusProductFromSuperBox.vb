@@ -103,6 +103,9 @@ Public Class AddQUAVOVEXPlusProductFromSuperBox
             End If
 
             Dim objManufacturer As Manufacturer = m_objSpecification.GetManufacturerByID(New Guid(strManufacturerID), True)
+            ' The lookup primes the cache afresh from the file for items not in the save list, so
+            ' the item is taken again from the cache.
+            prodRefKeyword = GetProductReferenceKeyword(objSelectedKeyword, strQUAVOVEXKeywordID)
 
             m_QUAVOVEXPlusHelper.UpdateCurrentProductReferenceKeyword(prodRefKeyword, strSelectedProductRef, objManufacturer, GetXmlNode(objSuperBoxResults.QUAVOVEXPlusProductReferenceXML))
 

@@ -195,11 +195,13 @@ Public Class ProductJobTests
                 controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = spec.GetSystems().Single()}, EventArgs.Empty)
                 Dim mfr = spec.GetEntityByID(_clauseID).GetFirstLevelKeywords().Single(Function(k) k.QUAVOVEXKeywordID = "25_10_30_210_1")
                 PickInSuperBox(frm, controller, OpenSuperBox(frm, mfr), "Stand-in Mortars Ltd")
+                NavigatorJobTests.Press(frm.biSaveAll)
                 Dim prodRef = spec.GetEntityByID(_clauseID).GetFirstLevelKeywords().Single(Function(k) k.KeywordName = "Product reference")
                 Dim manager = OpenSuperBox(frm, prodRef)
                 Dim strOffered = String.Join(",", Box(manager).SubItems.OfType(Of ButtonItem)().Where(Function(b) TypeOf b.Tag Is QUAVOVEXPlusProducRefItemTag).Select(Function(b) b.Text))
                 PickInSuperBox(frm, controller, manager, "Coloured mortar")
-                Return strOffered
+                ' The open job shows the product picked after the Save.
+                Return strOffered & " / " & Items(spec, _clauseID)
             End Function)
         ' (Mono's browser gives the open editor no page, so each item the job adds meets a box as the editor adds its row.)
         strResult = Text.RegularExpressions.Regex.Replace(strResult, " message: System\.NullReferenceException[^\n]*\n\s*at QuataLix\.clsUIManager\.AddKeywordItem [^\n]*?:0 ?", "")
@@ -209,7 +211,7 @@ Public Class ProductJobTests
             Select(Function(k) k.KeywordName & ":" & k.GetLocalSuggestedValues(LocalSuggestedValue.LocalSuggestedValueTypes.FromQUAVOVEXPlus)?.SuggestedValuesXML.Value).OrderBy(Function(x) x)
         strResult &= " / " & Items(kept, _clauseID) & " / " & String.Join(" ", offered) & " / " & String.Join(",", KeptStats().Skip(intStats))
         kept.Close()
-        Assert.True(strResult = "General purpose mortar,Coloured mortar / Manufacturer=Stand-in Mortars Ltd|Product reference=Coloured mortar|Mix|Colour / Colour:Buff Mix:1:½:4½ / " &
+        Assert.True(strResult = "General purpose mortar,Coloured mortar / Manufacturer=Stand-in Mortars Ltd|Product reference=Coloured mortar|Mix|Colour / Manufacturer=Stand-in Mortars Ltd|Product reference=Coloured mortar|Mix|Colour / Colour:Buff Mix:1:½:4½ / " &
                     "standin-mortars_ManuAdd 1 ManAddDDL,sm-204 1 ProductAddDDL", strResult)
     End Sub
 
