@@ -480,30 +480,24 @@ Partial Public Class QUAVOVEXFatController
 #Region "Empty values"
 
     ''' <summary>
-    ''' Counts the job's empty values (as the empty values report lists them) off the UI thread,
-    ''' then shows the count on the status bar's empty values button. Counts run one at a time.
+    ''' Counts the job's empty values (as the empty values report lists them) on the window's thread,
+    ''' the thread that changes the job's cache and save list, then shows the count on the status
+    ''' bar's empty values button.
     ''' </summary>
     Private Sub CountEmptyValuesForStatusBar()
         Dim objSpec As Specification = m_objSpec
         If objSpec Is Nothing OrElse m_objOwner Is Nothing Then Return
 
-        m_objEmptyValueTask = Task.Run(
-            Sub()
-                Dim intCount As Integer
-                SyncLock m_emptyCountLock
-                    Try
-                        intCount = objSpec.GetEmptyKeywordValues().Count(Function(objKeyword) objKeyword.KeywordStatus = 0)
-                    Catch ex As Exception
-                        Logging.WriteLogEntry(ex)
-                        intCount = -1
-                    End Try
-                End SyncLock
-                ' A job closed or replaced meanwhile keeps its own status.
-                Dim objOwner As frmMain = m_objOwner
-                If objOwner IsNot Nothing AndAlso objSpec Is m_objSpec AndAlso Not objOwner.IsDisposed Then
-                    objOwner.BeginInvoke(New MethodInvoker(Sub() UpdateStatusBarCheckedForEmptyValues(intCount)))
-                End If
-            End Sub)
+        Dim intCount As Integer
+        SyncLock m_emptyCountLock
+            Try
+                intCount = objSpec.GetEmptyKeywordValues().Count(Function(objKeyword) objKeyword.KeywordStatus = 0)
+            Catch ex As Exception
+                Logging.WriteLogEntry(ex)
+                intCount = -1
+            End Try
+        End SyncLock
+        UpdateStatusBarCheckedForEmptyValues(intCount)
     End Sub
 
     Private Sub m_objProjectNavigatorManager_UpdateEmptyValueCount() Handles m_objProjectNavigatorManager.UpdateEmptyValueCount

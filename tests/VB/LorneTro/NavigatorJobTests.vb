@@ -33,9 +33,6 @@ Public Class NavigatorJobTests
                                                   Try
                                                       controller.LoginComplete(FenneTroTests.LibraryNavigatorTests.Licence())
                                                       DirectCast(controller, INBSUIManager).OpenSpecification(spec)
-                                                      ' As a user waits for the status bar's empty values count: it fills the job's cache on a thread of its own.
-                                                      Dim objCount = CType(GetType(QUAVOVEXFatController).GetField("m_objEmptyValueTask", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(controller), Threading.Tasks.Task)
-                                                      Do Until objCount Is Nothing OrElse objCount.IsCompleted : Application.DoEvents() : Threading.Thread.Sleep(20) : Loop
                                                       Application.DoEvents()
                                                       strResult = job(frm, controller, answers)
                                                   Catch ex As Exception

@@ -64,6 +64,21 @@ Public Class PanelJobTests
         Return strPath
     End Function
 
+    <Fact>
+    Public Sub TheStatusBarShowsTheEmptyValuesOfTheJobOnceItIsOpen()
+        Dim spec = NewJob()
+        Dim emptyItem = AddSystemWithClause(spec).GetKeywords().First(Function(k) k.KeywordName = "Item 2")
+        emptyItem.KeywordValue = "<Txt />"
+        emptyItem.Update()
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim strPath = spec.URL
+        spec.Close()
+        ' Read as the open ends, before the window's thread takes another message.
+        Dim strShown As String = Nothing
+        Dim strResult = RunJob(strPath, Sub(frm, answers) strShown = frm.sttValidateTooltip.GetSuperTooltip(frm.biEmptyValuesStatus)?.BodyText)
+        Assert.True(strResult = "ok" AndAlso strShown = "1 empty value was found in the job. Click to view it.", strResult & " / " & strShown)
+    End Sub
+
     ''' <summary>The framework's own dialogs (Mono), whose form types are not public.</summary>
     Private Shared Sub AnswerFrameworkForm(answers As FormAnswers, strType As String, objStep As Action(Of Form))
         GetType(FormAnswers).GetMethod("Answer").MakeGenericMethod(GetType(Form).Assembly.GetType(strType)).Invoke(answers, {objStep})
