@@ -12,6 +12,7 @@ Imports SyvoNo
 <Collection("DorvaBex job files")>
 Public Class OfficeMasterEditorTests
     Inherits JobTestBase
+    Implements IDisposable
 
     Private ReadOnly m_lstPosted As New List(Of Tuple(Of String, Object, Hashtable))
     Private ReadOnly m_frmHost As New Form
@@ -19,6 +20,13 @@ Public Class OfficeMasterEditorTests
     Public Sub New()
         PermissionsManager.SharedManager.UpdateUserPermissions(PermissionsManager.Actions.OfficeMaster Or PermissionsManager.Actions.UpdateOfficeMasters)
         NotificationCentre.DefaultCentre.AddObserver(Me, Sub(strName, objSender, objInfo) m_lstPosted.Add(Tuple.Create(strName, objSender, objInfo)))
+    End Sub
+
+    ''' <summary>The host window and its editors go with the test, so that no later test's notifications reach them.</summary>
+    Public Shadows Sub Dispose() Implements IDisposable.Dispose
+        NotificationCentre.DefaultCentre.RemoveObserver(Me)
+        m_frmHost.Dispose()
+        MyBase.Dispose()
     End Sub
 
     Private Function OpenEditor(objClause As Entity, bReadOnly As Boolean, Optional enmState As LicenceInfo.LicenceState = LicenceInfo.LicenceState.Ok) As ucOfficeMasterEditor
