@@ -66,4 +66,27 @@ Public Class JobFileTests
         reopened.Close()
     End Sub
 
+    <Fact>
+    Public Sub ALargeJobIsSavedWholeAndTheSearchFindsItsClauses()
+        ' Some 300 clauses and more split the search index's clause Ids into blocks of their own.
+        Dim spec = NewJob()
+        Dim ws = ClassificationItem.CreateCAWSWorkSection(spec, "A", "B", "C", "Roofs")
+        ws.Add(False, Nothing, SaveListItemType.Structural)
+        Dim ids As New List(Of Guid)
+        For i = 1 To 400
+            Dim clause = SystemPerformanceEntity.CreateNewEntity(spec)
+            clause.Title = "Slate roofing " & i
+            clause.GuidanceID = "A_B_C_" & i
+            clause.PrimaryClassificationItemID = ws.ClassificationItemID
+            clause.Add(True, Nothing, SaveListItemType.Structural)
+            AddTypeKeyword(spec, clause)
+            ids.Add(clause.EntityID)
+        Next
+        spec.SaveListManager.SaveAll(Nothing)
+        Assert.False(spec.SaveListManager.HasSaveItems())
+        Dim found = New JalriVik.Search.Controllers.SearchController().SearchByTerm("slate").Select(Function(d) d.Id)
+        Assert.Empty(ids.Except(found))
+        spec.Close()
+    End Sub
+
 End Class
