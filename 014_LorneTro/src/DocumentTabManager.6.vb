@@ -309,7 +309,7 @@ Partial Public Class DocumentTabManager
     ''' <summary>
     ''' discards all non read-only tabs
     ''' </summary>
-    ''' <returns>True if SaveDialogResult is not Discard</returns>
+    ''' <returns>True unless the discard stopped, which sets SaveDialogResult to NotDefined</returns>
     Public Function DiscardAll() As Boolean
         ' Works on a snapshot list, so discarding does not change the collection being
         ' filtered.
@@ -321,9 +321,9 @@ Partial Public Class DocumentTabManager
 
         Discard(objDiscardTab)
 
-        ' Reads the shared field after Discard. If Discard leaves it untouched, the outcome of
-        ' the last Save decides the return value.
-        Return (_saveDialogResult <> SaveDialogResult.Discard)
+        ' Reads the shared field after Discard, which sets it to NotDefined only when it stops;
+        ' otherwise the field still holds the last Save's answer.
+        Return (_saveDialogResult <> SaveDialogResult.NotDefined)
     End Function
 
 
