@@ -232,8 +232,8 @@ Partial Public Class DocumentTabManager
         ' Quick jobs always take the save path, even with an empty editor list or no save
         ' items. Otherwise an empty list counts as "no unsaved changes".
         If m_objSpecification IsNot Nothing AndAlso (m_objSpecification.IsQuickJob OrElse (editors.Any AndAlso m_objSpecification.SaveListManager.HasSaveItems())) Then
-            ' A Cancel kept from an earlier call short-circuits every later save attempt. The
-            ' field is only reset to Saved once a call finds nothing to save.
+            ' A Cancel kept from an earlier call short-circuits this save attempt. A close that
+            ' was cancelled (SaveDirtyEditors) clears it, and a tab's close resets it as it ends.
             If _saveDialogResult = SaveDialogResult.Cancel Then
                 Return _saveDialogResult
             End If

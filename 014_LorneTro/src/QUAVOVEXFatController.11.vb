@@ -336,6 +336,8 @@ Partial Public Class QUAVOVEXFatController
             Select Case result
                 Case ElteNex.Enums.modEnum.SaveDialogResult.Cancel
                     bCancel = True
+                    ' The close ends here, so the kept answer is cleared and the next close asks again.
+                    m_objDocumentTabManager.SaveDialogResult = ElteNex.Enums.modEnum.SaveDialogResult.Unspecified
                     Exit Sub
                 Case ElteNex.Enums.modEnum.SaveDialogResult.No
                     'user doesn't want to save

@@ -39,4 +39,28 @@ Public Class CloseJobTests
         Assert.True(strResult = "<Txt>Value 9</Txt>|True|No file open|<Txt>Value 1</Txt>", strResult)
     End Sub
 
+    <Fact>
+    Public Sub AnotherCloseAfterCancellingTheSavePromptAsksAgainAndClosesTheJob()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = spec.CacheAccessor.Read(Of SystemEntity)().Single()}, EventArgs.Empty)
+                Dim fragment = New Xml.XmlDocument().CreateDocumentFragment()
+                fragment.InnerXml = "<Txt>Value 9</Txt>"
+                Dim edit As New Hashtable From {{"GUID", item.KeywordID.ToString()}, {"EntID", clause.EntityID.ToString()}, {"data", fragment}, {"innerText", "Value 9"}}
+                GetType(ucSpecificationEditor).GetMethod("m_objUI_EditorItemUpdated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                    Invoke(ActiveEditors.GetInstance().SpecificationEditors.Last(), {"KeywordValue", edit})
+                answers.Answer(Of ElteNex.UI.frmSaveChanges)(Sub(f) FormAnswers.Click(f, "btnCancel"))
+                NavigatorJobTests.Press(frm.biBackstageClose)
+                Dim strAfterCancel = controller.SpecURL = spec.URL
+                answers.Answer(Of ElteNex.UI.frmSaveChanges)(Sub(f) FormAnswers.Click(f, "btnDiscard"))
+                NavigatorJobTests.Press(frm.biBackstageClose)
+                Return String.Join("|", strAfterCancel, answers.AllAnswered, controller.SpecURL)
+            End Function)
+        Assert.True(strResult = "True|True|No file open", strResult)
+    End Sub
+
 End Class
