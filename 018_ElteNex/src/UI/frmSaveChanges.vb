@@ -92,9 +92,12 @@ Public Class frmSaveChanges
 
     Private Sub frmSaveChanges_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing through the title bar counts as Cancel. A button hides the form first, and the
-        ' closing that ends the hidden modal dialog (as Mono's Windows Forms raises it) keeps its choice.
+        ' closing that ends the hidden modal dialog (as Mono's Windows Forms raises it) keeps its choice;
+        ' it gets a DialogResult, without which Mono does not enable again the windows the dialog disabled.
         If e.CloseReason = CloseReason.UserClosing AndAlso Me.Visible Then
             Result = modEnum.SaveDialogResult.Cancel
+        ElseIf Not Me.Visible Then
+            DialogResult = DialogResult.Cancel
         End If
     End Sub
 
