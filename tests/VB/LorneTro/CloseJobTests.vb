@@ -20,13 +20,7 @@ Public Class CloseJobTests
         Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
         Dim strResult = NavigatorJobTests.InMainWindow(spec,
             Function(frm, controller, answers)
-                controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = spec.CacheAccessor.Read(Of SystemEntity)().Single()}, EventArgs.Empty)
-                ' The item's new value, as the editor's page sends it when the user leaves the item.
-                Dim fragment = New Xml.XmlDocument().CreateDocumentFragment()
-                fragment.InnerXml = "<Txt>Value 9</Txt>"
-                Dim edit As New Hashtable From {{"GUID", item.KeywordID.ToString()}, {"EntID", clause.EntityID.ToString()}, {"data", fragment}, {"innerText", "Value 9"}}
-                GetType(ucSpecificationEditor).GetMethod("m_objUI_EditorItemUpdated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                    Invoke(ActiveEditors.GetInstance().SpecificationEditors.Last(), {"KeywordValue", edit})
+                EditInTheSystemEditor(controller, spec, clause, item)
                 Dim strEdited = spec.GetKeywordByID(item.KeywordID).KeywordValue
                 answers.Answer(Of ElteNex.UI.frmSaveChanges)(Sub(f) FormAnswers.Click(f, "btnDiscard"))
                 NavigatorJobTests.Press(frm.biBackstageClose)
@@ -47,12 +41,7 @@ Public Class CloseJobTests
         Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
         Dim strResult = NavigatorJobTests.InMainWindow(spec,
             Function(frm, controller, answers)
-                controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = spec.CacheAccessor.Read(Of SystemEntity)().Single()}, EventArgs.Empty)
-                Dim fragment = New Xml.XmlDocument().CreateDocumentFragment()
-                fragment.InnerXml = "<Txt>Value 9</Txt>"
-                Dim edit As New Hashtable From {{"GUID", item.KeywordID.ToString()}, {"EntID", clause.EntityID.ToString()}, {"data", fragment}, {"innerText", "Value 9"}}
-                GetType(ucSpecificationEditor).GetMethod("m_objUI_EditorItemUpdated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                    Invoke(ActiveEditors.GetInstance().SpecificationEditors.Last(), {"KeywordValue", edit})
+                EditInTheSystemEditor(controller, spec, clause, item)
                 answers.Answer(Of ElteNex.UI.frmSaveChanges)(Sub(f) FormAnswers.Click(f, "btnCancel"))
                 NavigatorJobTests.Press(frm.biBackstageClose)
                 Dim strAfterCancel = controller.SpecURL = spec.URL
@@ -61,6 +50,36 @@ Public Class CloseJobTests
                 Return String.Join("|", strAfterCancel, answers.AllAnswered, controller.SpecURL)
             End Function)
         Assert.True(strResult = "True|True|No file open", strResult)
+    End Sub
+
+    <Fact>
+    Public Sub SaveOnClosingTheJobSavesTheItemsEditClosesTheJobAndLeavesTheWindowEnabled()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
+        Dim strResult = NavigatorJobTests.InMainWindow(spec,
+            Function(frm, controller, answers)
+                EditInTheSystemEditor(controller, spec, clause, item)
+                answers.Answer(Of ElteNex.UI.frmSaveChanges)(Sub(f) FormAnswers.Click(f, "btnSave"))
+                NavigatorJobTests.Press(frm.biBackstageClose)
+                Return String.Join("|", answers.AllAnswered, controller.SpecURL, frm.Enabled)
+            End Function)
+        Dim kept = _specMan.OpenSpecification(spec.URL)
+        kept.CacheAccessor.LoadEntityIntoCache(kept.GetEntityByID(clause.EntityID))
+        strResult &= "|" & kept.GetKeywordByID(item.KeywordID).KeywordValue
+        kept.Close()
+        Assert.True(strResult = "True|No file open|True|<Txt>Value 9</Txt>", strResult)
+    End Sub
+
+    ''' <summary>Opens the job's system in its editor and gives the item a new value, as the editor's page sends it when the user leaves the item.</summary>
+    Private Shared Sub EditInTheSystemEditor(controller As QUAVOVEXFatController, spec As Specification, clause As Entity, item As Keyword)
+        controller.ShowSystemEditor(New ButtonItem() With {.CommandParameter = spec.CacheAccessor.Read(Of SystemEntity)().Single()}, EventArgs.Empty)
+        Dim fragment = New Xml.XmlDocument().CreateDocumentFragment()
+        fragment.InnerXml = "<Txt>Value 9</Txt>"
+        Dim edit As New Hashtable From {{"GUID", item.KeywordID.ToString()}, {"EntID", clause.EntityID.ToString()}, {"data", fragment}, {"innerText", "Value 9"}}
+        GetType(ucSpecificationEditor).GetMethod("m_objUI_EditorItemUpdated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(ActiveEditors.GetInstance().SpecificationEditors.Last(), {"KeywordValue", edit})
     End Sub
 
 End Class
