@@ -32,6 +32,7 @@ Namespace ElteNexTests
 
         Public Function Invoke(ByVal work As [Delegate]) As Object
             TestHostSetup.ReadEveryAssemblysContracts()
+            TestHostSetup.KeepTheBrowserEngine()
             Return work.DynamicInvoke()
         End Function
     End Class

@@ -29,6 +29,20 @@ Public Class TestHostSetup
         End Try
         fldSystem.SetValue(Nothing, objOwnSystem)
         ReadEveryAssemblysContracts()
+        KeepTheBrowserEngine()
+    End Sub
+
+    ''' <summary>
+    ''' Mono's browser engine stand-in (Mono.NullBrowser) lists no browser it binds, so the Dispose of any
+    ''' browser (a window closed by a test, or one left to the finalizer) finds its list empty and takes the
+    ''' engine down; a browser made before and not yet used then has no navigation for good, and its Refresh
+    ''' or Navigate fails in a later test's main window. One entry in that list keeps the engine up.
+    ''' </summary>
+    Friend Shared Sub KeepTheBrowserEngine()
+        Dim fldHost = GetType(Windows.Forms.WebBrowserBase).GetField("webHost", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim tEngine = fldHost?.FieldType.Assembly.GetType("Mono.NullBrowser.Base")
+        If tEngine Is Nothing Then Return ' (.NET's browser is the system's)
+        DirectCast(tEngine.GetField("boundControls", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Hashtable)(GetType(TestHostSetup)) = Nothing
     End Sub
 
     ''' <summary>
