@@ -4,6 +4,8 @@ Namespace ElteNexTests
     ''' Runs a Shared function of a test in an application domain of its own whose app.config is
     ''' the given text, as the program's is. The dialogs report page views to the telemetry
     ''' (JalriVik.Insights), which needs a key from configuration; its sending goes to 127.0.0.1.
+    ''' The domain stays loaded until the test host ends: under Mono, unloading a domain that has shown
+    ''' forms and called the services brought the test host down now and then.
     ''' </summary>
     Friend NotInheritable Class ConfiguredDomain
         Inherits MarshalByRefObject
@@ -24,7 +26,6 @@ Namespace ElteNexTests
                 Dim objRunner = CType(objDomain.CreateInstanceAndUnwrap(GetType(ConfiguredDomain).Assembly.FullName, GetType(ConfiguredDomain).FullName), ConfiguredDomain)
                 Return CType(objRunner.Invoke(work), T)
             Finally
-                AppDomain.Unload(objDomain)
                 Environment.SetEnvironmentVariable("APPLICATIONINSIGHTS_CONNECTION_STRING", strOldEndpoint)
                 File.Delete(strConfigFile)
             End Try
