@@ -34,7 +34,8 @@ namespace ServiceMessages
         private void btnGetUpdates_Click(object sender, EventArgs e)
         {
             // Subscribers run before the window closes.
-            DoGetUpdates(this, new EventArgs());
+            if (DoGetUpdates != null)
+                DoGetUpdates(this, new EventArgs());
             Close();
         }
 
