@@ -59,7 +59,7 @@ namespace ServiceMessages
         private void btnUpdate_Click(object sender, EventArgs e)
         {
             // The dialog stays open, and subscribers still see the previous ButtonClicked value.
-            DoGetUpdates(this, new EventArgs());
+            if (DoGetUpdates != null) DoGetUpdates(this, new EventArgs());
             m_enmReturnValue = ReturnButtonClicked.GetUpdate;
         }
 
