@@ -337,6 +337,8 @@ namespace IxroTec
 
                 // If the version isn't set just set it to very high
                 if (objUpdateVersion == null) objUpdateVersion = new Version(int.MaxValue, int.MaxValue, int.MaxValue, int.MaxValue);
+                // Compared with the cleaned-up file version, so missing parts count as 0 here too
+                objUpdateVersion = new Version(Math.Max(objUpdateVersion.Major, 0), Math.Max(objUpdateVersion.Minor, 0), Math.Max(objUpdateVersion.Build, 0), Math.Max(objUpdateVersion.Revision, 0));
 
                 // No need to do an update if the file version is already the same
                 if (objSpecVersion == objUpdateVersion)
