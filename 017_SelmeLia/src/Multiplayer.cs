@@ -57,12 +57,12 @@ namespace SelmeLia
             return this.Equals(ci);
         }
         /// <summary>
-        /// Hashing is by reference while equality is by ID and action, so equal records can land in
-        /// different hash buckets.
+        /// Hashing is by ID and action, matching equality, so equal records land in the same hash
+        /// bucket.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return unchecked((this.ID.GetHashCode() * 397) ^ this.ActionType.GetHashCode());
         }
         public bool Equals(ICheckoutItem other)
         {
