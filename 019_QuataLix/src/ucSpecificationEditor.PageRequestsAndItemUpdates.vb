@@ -425,7 +425,7 @@ Partial Class ucSpecificationEditor
         End If
     End Sub
 
-#If OTHER_VERSION Then ' another version of members built from ucSpecificationEditor.5.vb
+#If OTHER_VERSION Then ' another version of members built from ucSpecificationEditor.ModelChangesAndSelection.vb
     Private Sub m_objOM_RemoveClassificationItem(ByVal id As String)
         ' The view keys classification items with "-" in place of every "/", so "X/1" becomes
         ' "X-1".
