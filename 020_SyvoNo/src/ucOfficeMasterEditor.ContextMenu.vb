@@ -3,7 +3,7 @@ Option Explicit On
 ''' <summary>
 ''' The system (and clause) editor's context-menu commands and the scope editor's update and
 ''' clean-up, which InitialiseContextMenuCommands, UpdateContextMenu and CleanUpContextMenuCommands
-''' call (ucOfficeMasterEditor.7.Designer.vb); they follow the work-section editor's (ucOfficeMasterEditor.9.vb).
+''' call (ucOfficeMasterEditor.RibbonCommands.Designer.vb); they follow the work-section editor's (ucOfficeMasterEditor.WorkSectionEditorContextMenu.vb).
 ''' </summary>
 Partial Public Class ucOfficeMasterEditor
 

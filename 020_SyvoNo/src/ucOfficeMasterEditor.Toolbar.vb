@@ -64,7 +64,7 @@ Partial Public Class ucOfficeMasterEditor
     End Property
 
     ' The validate notifications reach the editor through ObjectModelManager's events (joined in
-    ' ucOfficeMasterEditor.11.vb); the host's broadcast has nothing more to do here.
+    ' ucOfficeMasterEditor.ValidateActions.vb); the host's broadcast has nothing more to do here.
     Public Sub RefreshValidateFlags() Implements IEditorToolbar.RefreshValidateFlags
     End Sub
 
