@@ -177,7 +177,7 @@ Public Class ModelRestructureKeyword
 
     Public Overrides Sub UnparkKeyword()
         If Me.Payload IsNot Nothing Then
-            Me.Payload.KeywordStatus = 0
+            Me.Payload.KeywordStatus = Keyword.KeywordStatuses.Visible
         End If
         _isParked = False
         Me.AddAction(RestructureKeywordActions.Unparked)

@@ -390,10 +390,10 @@ Partial Public Class clsClauseImporter
                             'this is an existing keyword
                             .KeywordStatus = Keyword.KeywordStatuses.KeywordExists
                         Else
-                            .KeywordStatus = -1
+                            .KeywordStatus = Keyword.KeywordStatuses.Excluded
                         End If
                     Else
-                        .KeywordStatus = -1
+                        .KeywordStatus = Keyword.KeywordStatuses.Excluded
                     End If
                 ElseIf .GuidanceID = "U_Loc" Then
                     .HasSVals = True
@@ -424,7 +424,7 @@ Partial Public Class clsClauseImporter
 
                 ' A hidden keyword gets status -1, overriding any status set above.
                 If objKeyword.IsHidden Then
-                    .KeywordStatus = -1
+                    .KeywordStatus = Keyword.KeywordStatuses.Excluded
                 End If
 
                 .ParentEntityID = objNewEntity.EntityID
@@ -478,7 +478,7 @@ Partial Public Class clsClauseImporter
                     ' A type 5 keyword is placed by where its parent sits: first level when the
                     ' parent has no parent, second otherwise. A parent not found in the clause is
                     ' logged.
-                    If newKWD.KeywordType = 5 Then
+                    If newKWD.KeywordType = Keyword.KeywordTypes.UserAuthored Then
                         'If the keyword type is 5 then the current keyword is a non standard child
                         Dim objParkeywordInfo As QUAVOVEXOnlineService.KeywordInfo =
                             objClause.Keywords.Where(Function(x) x.QUAVOVEXKeywordID = objKeyword.ParentQUAVOVEXKeywordID).FirstOrDefault
@@ -576,7 +576,7 @@ Partial Public Class clsClauseImporter
                     .AuthEnvID = universalKeyword.AuthEntID
 
                     If universalKeyword.IsHidden Then
-                        .KeywordStatus = -1
+                        .KeywordStatus = Keyword.KeywordStatuses.Excluded
                     End If
 
                     If .GuidanceID = "U_Tpe" Then
@@ -588,10 +588,10 @@ Partial Public Class clsClauseImporter
                             If Not m_objUserSpecification.IsOfficeMasterEditor Then 'OMD don't want the browse comboboxes on Type Keyword
                                 .KeywordStatus = Keyword.KeywordStatuses.KeywordExists
                             Else
-                                .KeywordStatus = -1
+                                .KeywordStatus = Keyword.KeywordStatuses.Excluded
                             End If
                         Else
-                            .KeywordStatus = -1
+                            .KeywordStatus = Keyword.KeywordStatuses.Excluded
                         End If
                     End If
 

@@ -273,7 +273,7 @@ Partial Public Class clsClauseImporter
                     ' More than one entity for guidance ID
                     For x As Integer = 1 To guidanceEntities.Count - 1
                         ' Set the same entity status for all except the first
-                        guidanceEntities(x).Status = -1
+                        guidanceEntities(x).Status = Entity.EntityStatus.Excluded
                     Next
                 End If
             Next

@@ -410,7 +410,7 @@ Partial Public Class ucProjectNavigator
         ' Both passes receive only checkout items with ActionType 2.
         ' InitialiseListViewByWorkSection matches against the unfiltered list instead.
         Dim lngISpecItems As List(Of SelmeLia.ICheckoutItem) = (From x As SelmeLia.ICheckoutItem In lngCheckOutItems
-                                                                               Where x.ActionType = 2).ToList
+                                                                               Where x.ActionType = SelmeLia.CheckoutAction.CheckedOut).ToList
 
         ' This must run after Items.Clear and before the system rows are added, because it adds
         ' its rows straight to lvwSystems. Project management sections therefore come first and

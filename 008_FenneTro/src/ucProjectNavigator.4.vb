@@ -211,7 +211,7 @@ Partial Public Class ucProjectNavigator
         ' Validation icons are hidden when the user has no permission to see notifications.
         Dim isValidateSurpressed As Boolean = ValidateOptions.CurrentOptions.HasPermissionToSeeNotifications(True) = False
         ' Checkouts are read once here and shared by every item, not fetched per clause.
-        Dim entCheckouts = m_objUserSpecification.MultiplayerManager.GetItems().Where(Function(x) x.ActionType = 2).ToList()
+        Dim entCheckouts = m_objUserSpecification.MultiplayerManager.GetItems().Where(Function(x) x.ActionType = SelmeLia.CheckoutAction.CheckedOut).ToList()
 
         ' Headings are never listed, and addenda only with an addendum licence. Excluded
         ' clauses are dropped only when filterExcluded is True, so search results still show

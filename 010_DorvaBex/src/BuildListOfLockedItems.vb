@@ -176,7 +176,7 @@ Public Class BuildListOfLockedItems
 
         ' Flag types 1, 4, 8 and 9 are left out. Flag entries carry no item ID, so ItemID is
         ' Guid.Empty and the title comes from the flag type.
-        For Each flag In flags.Where(Function(f) f.FlagType <> 4 AndAlso f.FlagType <> 8 AndAlso f.FlagType <> 9 AndAlso f.FlagType <> 1)
+        For Each flag In flags.Where(Function(f) f.FlagType <> BinaryFlagType.ValidateHidden AndAlso f.FlagType <> BinaryFlagType.ValidateSuppressed AndAlso f.FlagType <> BinaryFlagType.MustCopyOutlineToRooms AndAlso f.FlagType <> BinaryFlagType.Validate)
             Dim itemType = LockedItemWrapper.ListItemTypes.ByFlagType(flag.FlagType)
 
             Dim listItem = New LockedItemWrapper() With {.ItemID = Guid.Empty,

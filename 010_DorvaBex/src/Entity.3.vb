@@ -503,7 +503,7 @@ Partial Public MustInherit Class Entity
         ' now a classification item is used as a parent CI, but not all have children
         ' as such, finally make sure it has children
         Dim cisWithChildren = (From c As SelmeLia.ICheckoutItem In ParentSpec.MultiplayerManager.GetItems()
-                               Where c.ActionType = 2).ToList()
+                               Where c.ActionType = SelmeLia.CheckoutAction.CheckedOut).ToList()
         ' now, get entities from cache
         Dim lstEntities = (From c As Entity In cisReallyUsedAsParents
                            Where cisWithChildren.FirstOrDefault(Function(ci)

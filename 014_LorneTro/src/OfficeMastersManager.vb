@@ -1153,7 +1153,7 @@ Public Class OfficeMastersManager
 
             ' Only checkout records with ActionType 2 are considered, both for blocking here
             ' and for skipping reloads below.
-            Dim checkoutItems = specification.MultiplayerManager.GetItems().Where(Function(c) c.ActionType = 2).ToList()
+            Dim checkoutItems = specification.MultiplayerManager.GetItems().Where(Function(c) c.ActionType = SelmeLia.CheckoutAction.CheckedOut).ToList()
             ' An item counts as held by someone else when either the machine or the user
             ' differs, so the same user on another machine also blocks.
             Dim checkedOutByOtherUsers As List(Of Entity) = checkoutItems.Join(entitiesToConvert, Function(checkout) checkout.ID, Function(ent) ent.EntityID, Function(checkout, ent) New With {.checkout = checkout, .ent = ent}).Where(Function(a) a.checkout.MachineName <> Environment.MachineName OrElse a.checkout.User <> UserUtility.LoggedInUserID).Select(Function(a) a.ent).ToList()

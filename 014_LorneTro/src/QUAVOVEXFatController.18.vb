@@ -491,7 +491,7 @@ Partial Public Class QUAVOVEXFatController
         Dim intCount As Integer
         SyncLock m_emptyCountLock
             Try
-                intCount = objSpec.GetEmptyKeywordValues().Count(Function(objKeyword) objKeyword.KeywordStatus = 0)
+                intCount = objSpec.GetEmptyKeywordValues().Count(Function(objKeyword) objKeyword.KeywordStatus = Keyword.KeywordStatuses.Visible)
             Catch ex As Exception
                 Logging.WriteLogEntry(ex)
                 intCount = -1

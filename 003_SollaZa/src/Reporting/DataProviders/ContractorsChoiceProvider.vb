@@ -61,7 +61,7 @@ Namespace Reporting.DataProviders
             For Each keyword As DorvaBex.Keyword In objKeywords
 
                 ' Only keywords whose KeywordStatus is 0 are reported.
-                If keyword.KeywordStatus = 0 Then
+                If keyword.KeywordStatus = DorvaBex.Keyword.KeywordStatuses.Visible Then
                     ' AllContent overrides the three category filters. Otherwise a keyword is kept
                     ' if its parent entity ID, as a string, is in any enabled list, and the checks
                     ' stop at the first match.

@@ -56,7 +56,7 @@ Namespace Reporting.DataProviders
             ' the content filter says.
             For Each objKeyword In objKeywords
                 ' Only check keywords if that's all we've asked for
-                If objKeyword.KeywordStatus = 0 Then
+                If objKeyword.KeywordStatus = DorvaBex.Keyword.KeywordStatuses.Visible Then
                     ' Only if it's in our list in include it
                     If m_contentToUse.AllContent = True Then
                         ' We're ok

@@ -68,7 +68,7 @@ Namespace Reporting.DataProviders
 
                 ' Only keywords whose KeywordStatus is 0 are reported. Any other status is
                 ' skipped.
-                If keyword.KeywordStatus = 0 Then
+                If keyword.KeywordStatus = DorvaBex.Keyword.KeywordStatuses.Visible Then
 
                     ' entDict and keyDict share the same key, so every entity iterated below has a
                     ' keyword list waiting in keyDict.
