@@ -65,7 +65,7 @@ Public Class frmSpelling
     ''' </summary>
     Private m_currentWrongElement As KeyValuePair(Of HtmlElement, List(Of String()))
 
-    ' HTM-922 - Create a list of controls that were edited
+    ' Create a list of controls that were edited
     Private m_lstIsChanged As List(Of String) = New List(Of String)
 
 #End Region ' Fields
@@ -207,7 +207,7 @@ Public Class frmSpelling
             'Only if it is still classed as a Wrong Word, do we populate the (rest of the) wrong-word form.
             If Not m_objSpell.Spell(m_currentWrongElement.Value(whichElement)(1)) Then
 
-                'ISSUE-11: highlight the word being checked.
+                'Highlight the word being checked.
                 m_objBrowserWrongWord.Style = "color: red; background: url(underline.gif) bottom repeat-x;"
                 m_objBrowserWrongWord.ScrollIntoView(True)
 
@@ -225,7 +225,7 @@ Public Class frmSpelling
 
                 btnChange.Enabled = True
 
-                'TFS #6044 No Spelling Suggestions is causing unhelpful regex exception
+                'No Spelling Suggestions is causing unhelpful regex exception
                 If lbSuggestions.Items.Count = 0 Then
                     lbSuggestions.Items.Add("(No Spelling Suggestions)")
                     ' The placeholder can't be selected, so it can never be used as replacement
@@ -248,7 +248,7 @@ Public Class frmSpelling
             If m_wrongElementIndex < m_wrongWordCollection.Count Then
                 LoadNextElement()
             Else
-                ' TR-1622 Disable the Ignore, Ignore All, Add to Dictionary and Change buttons when the wordlist 
+                ' Disable the Ignore, Ignore All, Add to Dictionary and Change buttons when the wordlist
                 ' is exhausted.
                 m_blnIsSpellCheckComplete = True
                 btnIgnore.Enabled = False
@@ -273,7 +273,7 @@ Public Class frmSpelling
             ' The highlight is cleared before advancing, so only the current word stays marked.
             m_objBrowserWrongWord.Style = ""
 
-            'ISSUE-11: Remove highlighting from the corresponding word in the browser.
+            'Remove highlighting from the corresponding word in the browser.
             If Not m_objBrowserWrongWord.GetAttribute("className") Is Nothing Then
                 m_objBrowserWrongWord.SetAttribute("className", "")
             End If
@@ -355,7 +355,7 @@ Public Class frmSpelling
         m_currentWrongElement.Value(m_wrongWordIndex)(2) = True
 
 
-        ' HTM-922 - Adds Id of changed element to list to be used to remove from appropriate abbreviations list
+        ' Adds Id of changed element to list to be used to remove from appropriate abbreviations list
         If Not m_lstIsChanged.Contains(m_currentWrongElement.Key.Id) Then
             ' Each element id is recorded only once, however many of its words change.
             m_lstIsChanged.Add(m_currentWrongElement.Key.Id)
@@ -400,7 +400,7 @@ Public Class frmSpelling
 
                 elem(2) = True
 
-                ' HTM-922 - Adds Id of changed element to list to be used to remove from appropriate abbreviations list
+                ' Adds Id of changed element to list to be used to remove from appropriate abbreviations list
                 If Not m_lstIsChanged.Contains(m_currentWrongElement.Key.Id) Then
                     m_lstIsChanged.Add(m_currentWrongElement.Key.Id)
                 End If
@@ -431,7 +431,7 @@ Public Class frmSpelling
 
                         elem(2) = True
 
-                        ' HTM-922 - Adds Id of changed element to list to be used to remove from appropriate abbreviations list
+                        ' Adds Id of changed element to list to be used to remove from appropriate abbreviations list
                         If Not m_lstIsChanged.Contains(kvp.Key.Id) Then
                             m_lstIsChanged.Add(kvp.Key.Id)
                         End If
@@ -481,7 +481,7 @@ Public Class frmSpelling
         If lbSuggestions.SelectedItems.Count = 1 Then
             btnChange.Enabled = True
             btnChangeAll.Enabled = True
-        Else '(TFS #6044 No Spelling Suggestions is causing unhelpful regex exception: disable more controls if no suggestions to select from
+        Else '(No Spelling Suggestions is causing unhelpful regex exception: disable more controls if no suggestions to select from
             btnChange.Enabled = False
             btnChangeAll.Enabled = False
         End If
@@ -493,7 +493,7 @@ Public Class frmSpelling
         ' KeyPreview is on, so F1 reaches the form even when a child control has focus.
         If e.KeyCode = Keys.F1 Then
 
-            'TR-956 Open web page.
+            'Open web page.
             ElteNex.Help.HelpManager.ShowSupportWebsite(Me.Name)
         End If
 

@@ -231,7 +231,6 @@ Partial Public Class clsClauseImporter
         'IMPORTANT: Do not change this to not(=0). As the IsStructural and hence the entity status variable is now used to
         'check for a checkin. 0= Checkin 1 = Check out. No other means was found as this is the only way that the commandNew
         'or New entity status is set so it was decided that this 1 should be kept and checked against
-        'This is part of bug 2301
         Dim bCheckoutClause As Boolean? = If(bCheckOut, objClause.Type <> 0, False) AndAlso objClause.Type <> 8
         ' Despite its name this holds the suffix requested for the new clause; "A" is used when
         ' there are no existing clauses or the type is 8.
@@ -625,7 +624,7 @@ Partial Public Class clsClauseImporter
             objUserStateWrapper.LinkTitleOverride = objNewEntity.ClauseTitleFull
 
 
-            'Bug 1781 - Keyword Sort order not working properly. Adding link to this keyword
+            'Keyword Sort order not working properly. Adding link to this keyword
             'Currently, the new link takes the sort order of the last one found, which doesn't
             'ensure unique sort order. Change to get count of children to increment sort order
 

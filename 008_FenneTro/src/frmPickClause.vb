@@ -21,7 +21,6 @@ Public Class frmPickClause
     End Sub
 
     Private Sub InitClauseTypeInfo(objClauseType As enumEntityType)
-        'BV 20911
 
         ReDim m_objClauseType(0)
         m_objClauseType(0) = objClauseType
@@ -37,7 +36,7 @@ Public Class frmPickClause
                 m_objClauseTypeBitMask = CType(2, enumEntityType)
             Case 2, 3
                 m_objClauseTypeBitMask = CType(12, enumEntityType)
-                'TFS deployment 3 issue 13553, the internal/Non-modified specification clauses should have bitmask combination of SpecMaster, SpecJStaff and SpecModifiedClause
+                'The internal/Non-modified specification clauses should have bitmask combination of SpecMaster, SpecJStaff and SpecModifiedClause
                 ReDim m_objClauseType(2)
                 m_objClauseType(0) = CType(2, enumEntityType)
                 m_objClauseType(1) = CType(3, enumEntityType)

@@ -354,7 +354,7 @@ Partial Public Class ucProjectNavigator
     ''' within the assembly leaves the value False. Code outside the assembly sees this property as
     ''' read-only through the class.
     ''' </summary>
-    Public Property EditableField As Boolean Implements ElteNex.UI.IEditorToolbar.EditableField 'SSTWO-6550
+    Public Property EditableField As Boolean Implements ElteNex.UI.IEditorToolbar.EditableField
         Get
             Return False
         End Get

@@ -305,7 +305,7 @@ Partial Public MustInherit Class Entity
     '''</summary>
     '''<return>A boolean flag denotes whether the entity is checked out or not.</return> 
     Public Function UpdateCheckedOutInformation() As Boolean
-        'TFS#16160 - Shared location for multiplayer manager calls, so that objects can be locked/unlocked within specobject.
+        'Shared location for multiplayer manager calls, so that objects can be locked/unlocked within specobject.
         Dim isCheckedOut = Me.ParentSpec.MultiplayerManager.GetCheckoutInformation(Me.ParentSpec.MultiplayerManager.CreateCheckoutItem(EntityID, Notation))
         ' Clears all four fields when there is no checkout, so values from an earlier checkout do
         ' not linger.
@@ -354,7 +354,7 @@ Partial Public MustInherit Class Entity
     '''</summary>
     Public Shared Sub CheckoutEntities(ByRef lstEntities As List(Of Entity), specification As Specification)
         Try
-            'TFS#20801: Return early to avoid 8+ second soft lock.
+            'Return early to avoid 8+ second soft lock.
             If lstEntities.Count = 0 Then Return
 
             ' With no logged-in user, nothing is checked out and the entities are left unchanged.

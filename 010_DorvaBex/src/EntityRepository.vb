@@ -664,7 +664,7 @@ Public Class EntityRepository
     ''' </summary>
     ''' <param name="ChildEntityID"></param>
     ''' <returns></returns>
-    ''' <remarks>Bug 6924: new function for AddClassEditor</remarks>
+    ''' <remarks>New function for AddClassEditor</remarks>
     Public Function GetParentEntities(ChildEntityID As Guid) As List(Of DorvaBex.Entity)
         ' Reverse of GetChildEntityIds: parents whose keywords link to the child. Neither the
         ' link's nor the parent's Excluded flag is tested here, so results can include links

@@ -27,7 +27,6 @@ Public Class JobDetailsRepository
     ''' appropriate Strings with the typeEnumName.
     ''' </summary>
     ''' <remarks>
-    ''' For QUAVOVEX-10217
     ''' </remarks>
     Public Sub Do14Fix()
 

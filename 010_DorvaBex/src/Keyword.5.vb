@@ -89,7 +89,7 @@ Partial Public Class Keyword
             Else
                 bCanMoveUp = False
             End If
-            '#9392, Check move down
+            'Check move down
             If objPreviousKeywordDetails IsNot Nothing Then
                 If objPreviousKeywordDetails.KeywordType = KeywordTypes.Universal OrElse objPreviousKeywordDetails.KeywordType = KeywordTypes.Relational Then
                     bCanMoveDown = False
@@ -355,7 +355,7 @@ Partial Public Class Keyword
                     Me.IsComponent = False
 
                     'Get the children of this keyword. If it has any children then demote them as well. 
-                    'Based on ticket #9061 - Cascade Demote
+                    'Cascade Demote
                     Dim objChildrenKeywords As Keyword() = Me.GetChildKeywords(False).ToArray()
                     If objChildrenKeywords.Any() Then
                         For Each kw As Keyword In objChildrenKeywords.ToArray()

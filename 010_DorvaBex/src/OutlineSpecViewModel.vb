@@ -144,7 +144,7 @@ Public Class OutlineSpecViewModel
                         xeSubParagraph.Add(content:=xw)
 
                         strNotation = wc.Notation
-                        'This code displays all the relationships in alphabetical order .. TFS BUG 1240
+                        'This code displays all the relationships in alphabetical order
                         Dim xEntityAlphabaticOrder = systems.Where(Function(s) s.PrimaryClassificationItem.Notation.StartsWith(strNotation)) _
                                                      .OrderBy(Function(s) s.Notation).ThenBy(Function(s) s.TypeIdentifierKeywordName).ThenBy(Function(s) s.SectionIsNotNumber).ThenBy(Function(s) s.SectionIsNotSpecial).ThenBy(Function(s) s.DisplaySuffix.Length).ThenBy(Function(s) s.DisplaySuffix).ToList
                         ' LINQ ordering is stable, so systems tied on Notation and DisplaySuffix

@@ -7,7 +7,7 @@ Public Class SpaceViewModel
     Inherits QUAVOVEXSpecObject
     Implements ICheckOutable
 
-    ''' <summary> BEN-391 </summary>
+    ''' <summary>The spaces of the specification.</summary>
     Public ReadOnly Property Spaces() As List(Of Space)
         Get
             ' Ordering on IsNullOrWhiteSpace puts titled spaces first, because False sorts

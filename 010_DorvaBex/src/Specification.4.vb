@@ -697,7 +697,7 @@ Partial Public Class Specification
             Dim lstValidateActions As List(Of ValidateAction) = Me.CacheAccessor.Read(Of ValidateAction)() _
                                                                  .Where(Function(va) va.ValidatePollingID <> strIncomplete).ToList
 
-            'get all items that are ref docs at present excluding documents linked to requirements. #10972
+            'Get all items that are ref docs at present excluding documents linked to requirements.
             lstValidateActions.RemoveAll(Function(x) x.Entity Is Nothing)
 
             'filter by services level if specified 

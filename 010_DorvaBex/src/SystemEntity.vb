@@ -195,7 +195,7 @@ Public Class SystemEntity
         If Not CheckedOutMachine = Environment.MachineName AndAlso Not CheckedOutUserId = UserUtility.LoggedInUserID Then
             ParentSpec.CacheAccessor.LoadEntityIntoCache(Me)
         End If
-        ' Need to prime the cache in here (QUAVOVEX-3923), not done it in the .clone() method because otherwise each clone call would hit the database
+        ' Need to prime the cache in here, not done it in the .clone() method because otherwise each clone call would hit the database
         Using objConn = ConnectionFactory.GetIDBConnection(ParentSpec.URL)
             objConn.Open()
             ParentSpec.CacheAccessor.PrimeCacheForUniversalKeyword(objConn)
@@ -204,7 +204,7 @@ Public Class SystemEntity
         End Using
 
         ' This is applied to the source once, before any clone is built.
-        If ShowSuffix = False Then Entity.MakeSuffixVisible(Me, SaveListItemType.Structural) 'MU-1433
+        If ShowSuffix = False Then Entity.MakeSuffixVisible(Me, SaveListItemType.Structural)
 
         For i As Integer = 1 To intNumOfTimesToClone
             Dim objCloneEntity = CloneEntity()

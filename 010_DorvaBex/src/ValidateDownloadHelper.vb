@@ -835,7 +835,6 @@ Public Class ValidateDownloadHelper
             ' Entities/Keywords based on an Office Master document. Therefore this does NOT need to create an
             ' additional instance of validate actions that are not linked to any item.
 
-            ' Related to ticket[Rascal -274] 
             ' To make the bulk updates simpler. it would be better to have only one validate action for bulk add advanced keyword. 
 
             If objGuidanceWrapper.ValidateFlagType = ValidateUtil.ActionType.ADD_KEYWORD Then

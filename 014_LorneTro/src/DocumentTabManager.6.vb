@@ -265,7 +265,7 @@ Partial Public Class DocumentTabManager
                 If SelectedTabID <> objEditorGuid Then
                     'the save only relates to a different subeditor to the one currently open
 
-                    ' DT5903: Only try selecting the targeted editor tab if that tab's editor is already open.
+                    ' Only try selecting the targeted editor tab if that tab's editor is already open.
                     Dim targetDockContainer As DotNetBar.DockContainerItem = GetDockTab(objEditorGuid)
                     ' GetDockTab may return a tab that is not among this bar's items, or none
                     ' at all. Selecting only when it is present keeps the bar from being

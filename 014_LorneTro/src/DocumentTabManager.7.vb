@@ -46,7 +46,6 @@ Partial Public Class DocumentTabManager
 
             ' Check to see if there are saved items to process (Deletes and ValidateActions at least) before opening the dialog
             ' Get ValidateActions before any other processing to avoid problems caused by the editor checks we do below
-            ' (Issue 5149)
             If TypeOf objContainer.Control Is ucSpecificationEditor Then
 
                 Dim spcEditor As ucSpecificationEditor = CType(objContainer.Control, ucSpecificationEditor)
@@ -170,7 +169,7 @@ Partial Public Class DocumentTabManager
                     End If
 
                     'TYPE and GUIDANCE ONLY
-                    'issue 6854  --  when the type of an entity is changed to Info, the associated candidate UOS is deleted
+                    'When the type of an entity is changed to Info, the associated candidate UOS is deleted
                     'in the case where the type of the entity was changed back to something other than Info, then we
                     'we need to reinstate the deleted candidate UOS.
                     'code below listens for the discard of the entity with which the Info  UOS's have been deleted

@@ -71,7 +71,7 @@ Public Class OfficeMastersManager
         NotificationCentre.DefaultCentre.AddObserver(Me, AddressOf NotificationReceived)
         m_lstAppearsWithIgnoreGuid = New List(Of Guid)
 
-        'QUAVOVEX-6107 - Manually started office master cache here as the catalogue ones are done when the properties are being initilized
+        'Manually started office master cache here as the catalogue ones are done when the properties are being initilized
         Dim omCache As OfficeMasterCache = OfficeMasterCache.SharedManager
 
         ' set up commands, so we can use them for multiple buttons
@@ -862,7 +862,7 @@ Public Class OfficeMastersManager
             }, Nothing)
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(ex)
-            'QUAVOVEX-14695 - when enable editing an office master
+            'When enable editing an office master
             Telemetry.TrackException(ex, "Office Master Enable edit", Microsoft.ApplicationInsights.DataContracts.SeverityLevel.Error, Nothing)
         Finally
             ' The wait cursor is reset in Finally, including after the early Exit Sub when

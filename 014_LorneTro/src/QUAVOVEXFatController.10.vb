@@ -586,7 +586,7 @@ Partial Public Class QUAVOVEXFatController
         Me.PostValidateChangedNotification()
 
         'Finally set the status to indicate the spec is out of date...
-        If Not LorneRen.ValidateOptions.CurrentOptions().GetIsSuppressed Then 'FB26657 do not change the status if this is suppressed.
+        If Not LorneRen.ValidateOptions.CurrentOptions().GetIsSuppressed Then 'do not change the status if this is suppressed.
             ' The spec status is set from whether any outstanding validate actions remain after
             ' the reload.
             If Me.m_objSpec.HasOutstandingValidateActions(OutstandingValidateSummary.SourceType.None) Then

@@ -174,7 +174,7 @@ Partial Public Class QUAVOVEXFatController
                         'Check if classification has been updated. If so then set the new number
                         '--------------------------------------------------------------------------
 
-                        'QUAVOVEX-2607 System entity ids have their ids changed, Clause entity id's should not
+                        'System entity ids have their ids changed, Clause entity id's should not
                         bIsEntityConverted = Entity.ChangeEntityType(pSpec, selectedEntity, sOldClassificationNumber)
 
                         'We need to reassign object reference here as the reference has changed when switching types
@@ -236,17 +236,17 @@ Partial Public Class QUAVOVEXFatController
                     ValidateActionHelper.CurrentActionHelper.CurrentEditorID = CType(objCurrentEditor.EditorID, Guid)
                     ValidateActionHelper.CurrentActionHelper.MarkAllItemsAsAccepted(False, Nothing)
                 ElseIf Not objEntitySystemLink Is Nothing AndAlso (pSpec.SaveListManager.IsInSaveList(objEntitySystemLink, SaveListManager.ActionTypes.Removed_AllParentSystemLinks) = True Or pSpec.SaveListManager.IsInSaveList(objEntitySystemLink, SaveListManager.ActionTypes.Removed) = True) Then
-                    'JEDIT-493 If there is no change in the draft, due to a classification change e.g. then local change is not in the save list so check here for the change with the new QUAVOVEXLink if the linked object has changed
+                    'If there is no change in the draft, due to a classification change e.g. then local change is not in the save list so check here for the change with the new QUAVOVEXLink if the linked object has changed
                     ValidateActionHelper.CurrentActionHelper.CurrentEditorID = CType(objCurrentEditor.EditorID, Guid)
                     ValidateActionHelper.CurrentActionHelper.MarkAllItemsAsAccepted(False, Nothing)
                 Else
                     Return False
                 End If
             Else
-                'QUAVOVEX-2662 - Cannot remove BP systems within Justify.
+                'Cannot remove BP systems within Justify.
                 'We are directly accepting the change therefore the system delete method within the KeywordModels will never be invoked.
                 If TypeOf selectedEntity Is SystemEntity Then
-                    CType(selectedEntity, SystemEntity).Remove(Nothing, True, 0, 0D, True, 0) 'QUAVOVEX-407 Explicitly set to remove any blueprints applied to this system
+                    CType(selectedEntity, SystemEntity).Remove(Nothing, True, 0, 0D, True, 0) 'Explicitly set to remove any blueprints applied to this system
                 Else
                     Dim lstParentKeywords As New List(Of Keyword)
 

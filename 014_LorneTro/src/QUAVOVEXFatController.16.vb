@@ -66,7 +66,7 @@ Partial Public Class QUAVOVEXFatController
                         End If
 
                     Case "EntityDataMapper.Add", "EntityDataMapper.Remove"
-                        ' bug 25571 - need to update the Create Document > Project Properties
+                        ' Need to update the Create Document > Project Properties
                         ' plugin if a SystemEntity is added or removed from the specification.
                         If TypeOf objSender Is SystemEntity Then
                             ' The item's Tag holds the format string with a {0} placeholder for

@@ -549,7 +549,6 @@ Partial Public Class QUAVOVEXFatController
     ''' block it.
     ''' </summary>
     Private Function CanSave() As Boolean
-        'Bugfix (2.0.3.2395) BW082
         'If a "please wait" dialog is open, the operation cannot be canuled.
 
         For Each f As Form In Application.OpenForms()

@@ -9,7 +9,6 @@ Imports NorleZo
 ''' <summary>
 ''' Create a new spex dialog
 ''' </summary>
-''' <remarks>REQ000776, REQ000777, REQ000778</remarks>
 Public Class frmNew
 
 #Region "Member Variables"

@@ -307,7 +307,6 @@ Imports QuadaTix
                 ' Read-only or missing licences get the bare admin URL. If the token cannot be
                 ' obtained, it is logged and the bare URL is used.
                 If objLicenceInfo IsNot Nothing AndAlso objLicenceInfo.ReadOnlyMode = False Then
-                    ' AB#2179
                     ' Append token for authentication
                     Try
                         ' EscapeDataString percent-encodes the token so reserved characters

@@ -41,7 +41,7 @@ Public Class SaveDeleteDlgDTO
                 ' The link-table path adds only the entity's own link-table children, with no
                 ' nesting. This avoids listing an item that also belongs to another parent.
                 If getChildrenViaLinkTable Then
-                    'QUAVOVEX-6422 - This branch is executed when we need to consider child scope items which wiill display lines through the link table i.e. need to consider the item strings which display in grey through the [si]
+                    'This branch is executed when we need to consider child scope items which wiill display lines through the link table i.e. need to consider the item strings which display in grey through the [si]
                     '                In this scenario we want to avoid nesting in the child scope items for each of the item strings as we may lose p an item string which is actually the child of another parent in the link table
                     possibleChildrenAndParents.AddRange(e.GetChildEntitiesViaLinkTable)
                 Else

@@ -626,7 +626,7 @@ Public Class QUAVOVEXSuperBoxManager
         ' there are links to delete. A selection made only of existing clauses raises it only when
         ' links are added or deleted.
         Me.ParseSelectedClauses(objClausesToDownload, objClausesToDelete, objClausesToLinkTo)
-        'SBOX-1305 Reminder not triggered when selecting Clauses to be removed from links from Supber box
+        'Reminder not triggered when selecting Clauses to be removed from links from Supber box
         If (Not Me._selectedItems.All(Function(f) f.TagType = QUAVOVEXSuperBoxItemTag.TagTypes.ExistingClause)) OrElse objClausesToDownload.Any OrElse objClausesToLinkTo.Any OrElse objClausesToDelete.Any Then
             Dim boolWillKeywordChange As Boolean = True
             ' The manufacturer and product are passed ByRef. An unchanged choice comes back as
@@ -648,7 +648,7 @@ Public Class QUAVOVEXSuperBoxManager
 
 
                 If objEditor IsNot Nothing AndAlso objEditor.EditorType = EditorTypes.Schedule Then
-                    'MMaster-37, Add clauses in active row's keyword on Superbox OK click
+                    'Add clauses in active row's keyword on Superbox OK click
                     objArgs.AddingClauseToSchedule = True
                 End If
 
@@ -1461,7 +1461,7 @@ Public Class QUAVOVEXSuperBoxManager
                 For Each Entry As QUAVOVEXOnlineService.OfficeMasterInfoCompressed In OfficeMastersInfoArray
                     intCtr += 1
 
-                    'MMaster-414 Show Office Masters according to Technical Content
+                    'Show Office Masters according to Technical Content
                     If m_objSpecification.IsOfficeMasterEditor Then
                         ' In the office master editor, only entries whose _Entity_Type is set are
                         ' listed.
@@ -1914,7 +1914,7 @@ Public Class QUAVOVEXSuperBoxManager
 
             Next
 
-            'SBDR-1351 Added clauses are not displayed in Superbox
+            'Added clauses are not displayed in Superbox
             If notFetchedystSuggestedClauses.Any Then
                 For Each strClauseId As String In notFetchedystSuggestedClauses.Keys
                     Dim clauseId As Guid
@@ -2427,7 +2427,7 @@ Public Class QUAVOVEXSuperBoxManager
                             ' names X, C, A, B give X, A, B, C.
                             Dim objOtherBldTyp As IEnumerable(Of String) = objBldTypList.Take(1)
                             Dim objBldTypFalgayBldTyp As IEnumerable(Of String) = objBldTypList.Skip(1)
-                            'SBI-82 Scaling - sort only falgaybldtype
+                            'Scaling - sort only falgaybldtype
                             arrAllowedValues = objOtherBldTyp.Concat(objBldTypFalgayBldTyp.OrderBy(Function(f) f)).ToArray()
 
                             objSuggestedValueLabel = Me.CreateLabel("BldTypValues", "Building type")
@@ -2523,7 +2523,6 @@ Public Class QUAVOVEXSuperBoxManager
             End If
         Next
 
-        'MMaster-11
         For Each objGalleryItem As DotNetBar.BaseItem In m_objSuperBox.SubItems(0).SubItems
             Try
                 If TypeOf objGalleryItem Is DotNetBar.ButtonItem Then
@@ -2647,7 +2646,7 @@ Public Class QUAVOVEXSuperBoxManager
             Try
                 If TypeOf objsubitem Is DevComponents.DotNetBar.ButtonItem Then
                     Dim btnItem As DevComponents.DotNetBar.ButtonItem = CType(objsubitem, DevComponents.DotNetBar.ButtonItem)
-                    'MMaster-11 and MMaster_333 remove handler, otherwise will causing Stackoverflow as catched button will be set checked=false
+                    'Remove handler, otherwise will causing Stackoverflow as catched button will be set checked=false
                     RemoveHandler btnItem.CheckedChanged, AddressOf ContractSelected
                     ' Other buttons are matched by text, so buttons sharing the sender's title are
                     ' left as they are.

@@ -301,7 +301,7 @@ Public Class clsUIManager
                 Dim hashArgs As New Hashtable
                 Dim strData As String
 
-                ' Bug 34563: False tracked changes
+                ' False tracked changes
                 ' Should only update mainDiv . Do not send last changed element to
                 ' "convertHTMLToXML, as it can trim leading and trailing spaces, no matter if it has
                 ' inside or outside span. 
@@ -337,7 +337,7 @@ Public Class clsUIManager
                     ' Only a Nothing InnerText counts as empty here. In that case the host is
                     ' asked to restore the original clause name instead of saving.
                     If objElement.InnerText Is Nothing Then
-                        ' Bug 22794 - Restore original text when the name is empty
+                        ' Restore original text when the name is empty
                         RaiseEvent GetOriginalClauseName(Guid.Parse(strGUid))
                     Else
                         RaiseEvent EditorItemUpdated("EntityTitle", hashArgs)
@@ -356,7 +356,7 @@ Public Class clsUIManager
                         hashArgs.Add("EntID", objElement.GetAttribute("EntID"))
                         hashArgs.Add("data", objElement.InnerText)
                         If objElement.InnerText Is Nothing Then
-                            ' Bug 22794 - Restore original text when the name is empty
+                            ' Restore original text when the name is empty
                             RaiseEvent GetOriginalKeywordName(Guid.Parse(strKeywordID))
                         Else
                             RaiseEvent EditorItemUpdated("KeywordName", hashArgs)
@@ -370,7 +370,7 @@ Public Class clsUIManager
                             RaiseEvent GetOriginalKeywordName(Guid.Parse(strKeywordID))
                         End If
                     End If
-                    ' Automatically add ":" to the end of Keyword name - Bug 2183
+                    ' Automatically add ":" to the end of Keyword name
                     If objElement.InnerText IsNot Nothing AndAlso Not objElement.InnerText.EndsWith(":") Then
                         ' The colon is added to the displayed text after the event has been
                         ' raised. The saved name therefore ends with ":" only if the user
@@ -390,7 +390,7 @@ Public Class clsUIManager
                     ' see a cleared keyword rather than converted XML.
                     If Not String.IsNullOrEmpty(objElement.InnerText) Then
                         hashArgs.Add("data", m_objTranslator.convertHTMLtoXML(objElement))
-                        hashArgs.Add("innerText", objElement.InnerText) ' Bug 2234 - Creating Guidance CLA direct into the TA is useful
+                        hashArgs.Add("innerText", objElement.InnerText) ' Creating Guidance CLA direct into the TA is useful
                     Else
                         hashArgs.Add("data", Nothing)
                         hashArgs.Add("innerText", String.Empty)
@@ -447,7 +447,7 @@ Public Class clsUIManager
             hashArgs.Add("GUID", strID.Replace("Ttle_", ""))
             hashArgs.Add("data", objElement.InnerText)
             ' oldData comes from OuterText of the same element.
-            hashArgs.Add("oldData", objElement.OuterText)  ' Bug 15563 - Added original title
+            hashArgs.Add("oldData", objElement.OuterText)  ' Added original title
             RaiseEvent EditorItemUpdated("ScheduleTitle", hashArgs)
         End If
     End Sub
@@ -850,7 +850,6 @@ Public Class clsUIManager
         Dim strTempParentID As String = strParentID
         Dim bInsideGuidance As Boolean = False
 
-        ' Bug 21420
         If strTempParentID.Contains("||missing||") Then
             ' The marker is removed from the id and reported as bMissingFlag.
             strTempParentID = strTempParentID.Replace("||missing||", "")
@@ -1139,10 +1138,10 @@ Public Class clsUIManager
                     ' Removes the existing entity first, so the new HTML takes its place. If
                     ' the conversion below returns no HTML, the entity stays removed.
                     If replaceIfExists Then
-                        ' Bug 23285: Remove the item and continue
+                        ' Remove the item and continue
                         RemoveEntity(strElementID)
                     Else
-                        ' Bug 12399: If the item already exists, don't add it again
+                        ' If the item already exists, don't add it again
                         Exit Sub
                     End If
                 End If
@@ -1163,7 +1162,7 @@ Public Class clsUIManager
             End If
 
             ' Get insertion orientation
-            ' Bug 27084 Fixing clause block rando addition 
+            ' Fixing clause block rando addition
             If CInt(m_objEditorType) = 0 Then
                 ' Editor type value 0 inserts at the start of mainDiv when no anchor id is
                 ' given. It inserts after the anchor in both other cases.
@@ -1256,7 +1255,7 @@ Public Class clsUIManager
     ''' Without an anchor element nothing happens, not even the refresh.
     ''' </summary>
     Friend Sub AddKeywordItem(ByVal objKeyword As Keyword, ByVal elemXML As XmlReader, ByVal strElementID As String, ByVal strInsertAfterElementID As String, _
-                              ByVal strEntityID As String, intBulletOverried As Integer) ' Bug 4585 Allow UI to override bullet style if entity is user
+                              ByVal strEntityID As String, intBulletOverried As Integer) ' Allow UI to override bullet style if entity is user
         Try
             Dim objElement As HtmlElement = Nothing
             Dim strHtml As String
@@ -1308,7 +1307,7 @@ Public Class clsUIManager
             ' Only keywords whose AuthEnvID is one of these two values switch the entity icon.
             ' An exactly empty Txt value switches it away from the plus icon; a Man child with
             ' a quavovexPlusID restores it.
-            If (objKeyword.AuthEnvID = "1191" OrElse objKeyword.AuthEnvID = "16692") AndAlso  'bug 10710
+            If (objKeyword.AuthEnvID = "1191" OrElse objKeyword.AuthEnvID = "16692") AndAlso
                 objKeyword.KeywordValue IsNot Nothing Then
                 If objKeyword.KeywordValue.Equals("<Txt />") Then
                     UpdateEntityFromQUAVOVEXPlus(objKeyword.ParentEntity.EntityID.ToString)
@@ -1371,7 +1370,7 @@ Public Class clsUIManager
         If objElement IsNot Nothing AndAlso objElement.DomElement IsNot Nothing Then
             Dim strNewValue As String = ""
 
-            ' Bug 44546 - Restore original keyword value if an empty keyword value was inserted
+            ' Restore original keyword value if an empty keyword value was inserted
             If kwXML IsNot Nothing Then
                 strNewValue = m_objTranslator.convertXMLtoHTML(kwXML.CreateReader, -1, False, m_intCurrentServiceLevel, ShowHiddenKeywords)
             End If
@@ -1419,7 +1418,7 @@ Public Class clsUIManager
             Dim strUpdateTitle As String = ""
 
             If Not String.IsNullOrEmpty(strNewTitle) Then
-                ' Remove any trailing carriage returns (BUG 15886)
+                ' Remove any trailing carriage returns
                 strUpdateTitle = strNewTitle
                 ' A null or empty title clears the text.
                 strUpdateTitle = strUpdateTitle.TrimEnd()
@@ -1552,14 +1551,13 @@ Public Class clsUIManager
                     strLocation = "mailto:" & strLocation.Replace("mailto:", "")
                 End If
 
-                ' Bug 15807 If the link is a website we need to prepend it with http://
+                ' If the link is a website we need to prepend it with http://
                 If objForm.LinkType = ExternalLinkType.WebSite AndAlso Not strLocation.StartsWith("http://") AndAlso Not strLocation.StartsWith("https://") Then
                     ' Only website links get the http scheme, and only when neither http nor
                     ' https is already there.
                     strLocation = "http://" & strLocation
                 End If
 
-                ' Bug 24826
                 ' We need to reset the flag here because an error on saving the spreadsheet could leave it false.
                 m_bEnableKeywordUpdate = True
                 m_htmlDoc.InvokeScript("InsertLink", New Object() {strLocation, objForm.DisplayText, 0, objForm.LinkType, 0, bInHyperLink})
@@ -1909,7 +1907,7 @@ Public Class clsUIManager
         Dim objIcon As HtmlElement = m_htmlDoc.GetElementById("ClsIcon_" & strGUID)
         If objIcon IsNot Nothing AndAlso objIcon.DomElement IsNot Nothing Then
             '$This code restores the QUAVOVEX Plus icon on the entity
-            '$ of a keyword (bug 10710)
+            '$ of a keyword
             Dim strSrc As String = objIcon.GetAttribute("src")
             ' The reverse of UpdateEntityFromQUAVOVEXPlus.
             objIcon.SetAttribute("src", strSrc.Replace("quavovex-resources", "quavovex-plus_16x16"))

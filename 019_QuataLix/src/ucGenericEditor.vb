@@ -524,7 +524,6 @@ Public Class ucGenericEditor
     Private Sub m_objUI_ClearAllContractProperties() Handles m_objUI.ClearAllContractProperties
         Dim objSpec As DorvaBex.Specification = m_objOM.GetSpecification()
 
-        ' July 2013, PT65485137
         ' The DB must be fully upgraded before the contract should be re-initialised
         ' This prevents issues from the DB version not including the SC encoding column and value
         If Not String.IsNullOrEmpty(objSpec.ContractNumber) Then
@@ -533,7 +532,6 @@ Public Class ucGenericEditor
                 Exit Sub
             End If
 
-            ' 02-Apr-13 - NSIV-2503
             ' Remove any existing sections.
             ' This will ensure these are removed from the spec if the user chooses to clear the
             ' contract from the Details editor, but not select a new contract from the Contract Selection tree.
@@ -774,7 +772,6 @@ Public Class ucGenericEditor
                 ' empty string.
                 Dim ext As String = Path.GetExtension(objDiag.FileName)
 
-                ' 04-Apr-13 - NSIV-2889
                 ' Check file is not unsafe type
                 If unsafeExtensions.Contains(ext.ToLower()) Then
                     objUnsafeTypes.DisplayBlockedFileMessage(ext)
@@ -928,7 +925,6 @@ Public Class ucGenericEditor
 
             Case ProjectDetailEditorTypes.ContractInfo
                 If elementId = "CSFormOfContract" Then
-                    ' 02-Apr-13 - NSIV-2503
                     ' Prompt for an existing contract
                     If Not String.IsNullOrEmpty(objSpec.ContractNumber) Then
                         If QUAVOVEXGenericMessageBox.ShowSectionAlreadyExists(objSpec.ContractName) = QUAVOVEXDialogResult.Yes Then
@@ -991,7 +987,6 @@ Public Class ucGenericEditor
         End If
     End Sub
 
-    ' 02-Apr-13 - NSIV-2503
     ' Remove the sections that belong to the current contract
     Public Sub DeleteSectionsForCurrentContract(ByRef objSpec As DorvaBex.Specification)
         Dim strFolder As String = String.Empty
@@ -1484,7 +1479,7 @@ Public Class ucGenericEditor
 
         UpdateCutCopyPaste()
 
-        'Ticket 425046 - Ensure data is saved when paste is selected
+        'Ensure data is saved when paste is selected
         m_objUI.ForceSelectedToSave(True)
     End Sub
 
@@ -1672,7 +1667,6 @@ Public Class ucGenericEditor
     ''' </summary>
     Private Sub UpdateFormattingItems(ByVal bEnabled As Boolean)
         If bEnabled Then
-            ' 02-Apr-13 - NSIV-2413
             ' Formatting capabilities disabled for Contract section
             m_objBoldCommand.Enabled = False
             m_objItalicCommand.Enabled = False

@@ -57,7 +57,7 @@ Partial Public Class ucSpecificationEditor
     ''' Suppressing hides the panel and clears all flags even while actions are still outstanding.
     ''' </summary>
     Private Sub m_objOM_ValidateSuppressed() Handles m_objOM.ValidateSuppressed
-        'PP-1542 Unschedule button is not removed after clicking Refresh button
+        'Unschedule button is not removed after clicking Refresh button
         ShowValidateChangedPanel(False)
         UpdateValidateRibbonItems(ValidateActionAcceptType.None)
         _uiManager.ClearAllValidateFlags()

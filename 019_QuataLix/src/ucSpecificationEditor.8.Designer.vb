@@ -568,7 +568,7 @@ Partial Class ucSpecificationEditor
             Exit Sub
         End If
 
-        'ACC-516 Unsaved keywords are not being saved before WB_RightClick
+        'Unsaved keywords are not being saved before WB_RightClick
         _uiManager.ForceSelectedToSave(False)
 
         'Since v13.4 virtual entity being or entity being checked out to the current user check also for the virtual entities then,
@@ -617,9 +617,9 @@ Partial Class ucSpecificationEditor
     ''' <param name="posMenuPosition">The point on the screen to show the menu.</param>
     ''' <remarks>
     ''' Revision History:
-    '''            - ACC-1860 - Usage of HandleValidateCustomContextMenu in child forms
-    '''            - v13.3, ACC-27, Accept validate but stay on this clause
-    '''            - v13.0, ACC-314 Editing unreviewed chases
+    '''            - Usage of HandleValidateCustomContextMenu in child forms
+    '''            - v13.3, Accept validate but stay on this clause
+    '''            - v13.0, Editing unreviewed chases
     '''            - v12.1, Office Master Feedback Loop, enabled new right click option from context menu <br />
     ''' </remarks>
     Private Sub ShowValidateCustomContextMenu(posMenuPosition As Point)
@@ -638,7 +638,7 @@ Partial Class ucSpecificationEditor
             biValidateAccept.Enabled = True
             biValidateReject.Enabled = True
 
-            'ACC-1860 - This is not the correct place to fix this issue...
+            'Not the ideal place for this check: the validate buttons are hidden for editor type 0.
             If m_EditorType = 0 Then
                 biValidateAccept.Visible = False
                 biValidateReject.Visible = False
@@ -666,7 +666,7 @@ Partial Class ucSpecificationEditor
 
         End If
 
-        'ACC-2479, if the user doesn't have right permissions the accept and reject functionality disable
+        'If the user doesn't have right permissions the accept and reject functionality disable
         If Not LorneRen.ValidateOptions.CurrentOptions.HasPermissionToUpdateSpecifications(False) Then
             biValidateAccept.Enabled = False
             biValidateReject.Enabled = False
@@ -683,14 +683,14 @@ Partial Class ucSpecificationEditor
         'if the html element is not null then
         If objHElem IsNot Nothing AndAlso (Not objHElem.DomElement Is Nothing) Then
 
-            'WB_RightClick can now be triggered by right clicking on the document itself (EWC-1311)
+            'WB_RightClick can now be triggered by right clicking on the document itself
             'Therefore, set the label on the others tab to "unknown" if the user has selected the document and not the table
             lblSchedSelectedType.Text = ""
 
             'get the class attribute of the html element 
             Dim strClassName As String = objHElem.GetAttribute("className")
 
-            'if element has a class value of return the text for the label (EWC-1336 always set the Excluded label when clicking a line which denotes an excluded entity)
+            'If element has a class value of return the text for the label (always set the Excluded label when clicking a line which denotes an excluded entity)
 
             'v12.6 Adjusted for new location class naming convention - default location class has no text in the class attribute
             If strClassName.Contains("tdParentEntityParked") Then
@@ -704,7 +704,7 @@ Partial Class ucSpecificationEditor
                 lblSchedSelectedType.Text = "unknown"
             End If
 
-            'v12.6 new class for EW3 (CSC-1430) - schedule headers are tagged with no border css
+            'v12.6 new class for EW3 - schedule headers are tagged with no border css
             If strClassName.Contains("tdNoBorder") Then lblSchedSelectedType.Text = "unknown"
 
         Else
@@ -751,7 +751,7 @@ Partial Class ucSpecificationEditor
     ''' <param name="boolIncludeContextMenuOnlyUpdates">If this is set this will also include the context menu updates of commands included on the Ribbon -  placement is important here </param>
     ''' <remarks>
     ''' Revision History<br>
-    ''' v15.4.3, Delete System and Group (QCM-5054<br>
+    ''' v15.4.3, Delete System and Group<br>
     ''' v14.2, EventsInstrumentation<br>
     ''' 2.2.5, event instrumentation added<br>
     ''' </remarks>

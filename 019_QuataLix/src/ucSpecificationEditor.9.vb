@@ -75,7 +75,7 @@ Partial Public Class ucSpecificationEditor
                         boolAddGuidanceCommand = False
                     End If
 
-                    ''QUAVOVEX-194 'Guidance, Add User Note' command
+                    ''Guidance, Add User Note' command
                     RaiseEvent ToggleGuidanceAddUserNote(boolAddGuidanceCommand)
 
                     ' The event raised just above carries the same flag, so its listeners and
@@ -94,30 +94,28 @@ Partial Public Class ucSpecificationEditor
                     ' an earlier call left.
                     Select Case m_objSelectedKeyword.KeywordStatus
                         Case 1
-                            m_objParkKeywordCommand.Enabled = False 'QUAVOVEX-105
+                            m_objParkKeywordCommand.Enabled = False
                             m_objParkKeywordCommand.Visible = False
                             m_objUnParkKeywordCommand.Enabled = True
                             m_objUnParkKeywordCommand.Visible = True
-                            m_objDeleteKeywordCommand.Enabled = True 'QUAVOVEX-289
+                            m_objDeleteKeywordCommand.Enabled = True
                             m_objDeleteKeywordCommand.Visible = True
                             m_objDeleteKeywordRibbonCommand.Enabled = True
                         Case -1
-                            m_objParkKeywordCommand.Enabled = False 'QUAVOVEX-105
+                            m_objParkKeywordCommand.Enabled = False
                             m_objParkKeywordCommand.Visible = True
                             m_objUnParkKeywordCommand.Enabled = False
                             m_objUnParkKeywordCommand.Visible = False
-                            m_objDeleteKeywordCommand.Enabled = False 'QUAVOVEX-134
+                            m_objDeleteKeywordCommand.Enabled = False
                             m_objDeleteKeywordCommand.Visible = True
                             m_objDeleteKeywordRibbonCommand.Enabled = False
                         Case 0
                             If m_objSelectedKeyword.IsTypeKeyword = False AndAlso m_objSelectedKeyword.IsIdentifier.GetValueOrDefault() = False Then
-                                'QUAVOVEX-159
                                 m_objParkKeywordCommand.Enabled = True
                                 m_objParkKeywordCommand.Visible = True
                                 m_objUnParkKeywordCommand.Enabled = False
                                 m_objUnParkKeywordCommand.Visible = False
 
-                                ''QUAVOVEX-289
                                 m_objDeleteKeywordCommand.Enabled = True
                                 m_objDeleteKeywordCommand.Visible = True
                                 m_objDeleteKeywordRibbonCommand.Enabled = True
@@ -127,7 +125,7 @@ Partial Public Class ucSpecificationEditor
                                 ' value falls to the Else branch, where every park and delete item
                                 ' is hidden.
                                 If (m_objSelectedKeyword.IsIdentifier = True) Then
-                                    m_objParkKeywordCommand.Enabled = False 'QUAVOVEX-105
+                                    m_objParkKeywordCommand.Enabled = False
                                     m_objParkKeywordCommand.Visible = True
                                     m_objUnParkKeywordCommand.Enabled = False
                                     m_objUnParkKeywordCommand.Visible = False
@@ -135,7 +133,7 @@ Partial Public Class ucSpecificationEditor
                                     m_objDeleteKeywordCommand.Visible = True
                                     m_objDeleteKeywordRibbonCommand.Enabled = False
                                 Else
-                                    'We need this ELSE to handle the Table Prompt/Option keywords - no Parking for them (QUAVOVEX-450)
+                                    'We need this ELSE to handle the Table Prompt/Option keywords - no Parking for them
                                     m_objParkKeywordCommand.Enabled = False
                                     m_objParkKeywordCommand.Visible = False
                                     m_objUnParkKeywordCommand.Enabled = False
@@ -180,7 +178,6 @@ Partial Public Class ucSpecificationEditor
                         ' case. The ribbon suffix command is only ever enabled here; otherwise it
                         ' keeps the False set at the top.
                         If Not String.IsNullOrEmpty(m_objSelectedKeyword.KeywordValue) AndAlso m_objSelectedKeyword.KeywordValue <> "<Txt />" AndAlso String.Compare(m_objSelectedKeyword.AuthEnvID, "U_Quant", True) <> 0 AndAlso String.Compare(m_objSelectedKeyword.AuthEnvID, "U_EC", True) <> 0 Then
-                            'QUAVOVEX-288
                             m_objKeywordSetAsIdentifierCommand.Enabled = True
                             m_objKeywordSetAsIdentifierCommand.Visible = True
                             m_objSetClauseSuffixRibbonCommand.Enabled = True
@@ -209,7 +206,6 @@ Partial Public Class ucSpecificationEditor
                     m_objOutdentKeywordCommand.Enabled = False
                     m_objIndentKeywordCommand.Visible = False
                     m_objIndentKeywordCommand.Enabled = False
-                    'QUAVOVEX-194
                     m_objKeywordGuidanceCommand.Enabled = False
                     m_objKeywordGuidanceCommand.Visible = False
                     m_objKeywordGuidanceAddUserNoteCommand.Visible = False
@@ -263,7 +259,7 @@ Partial Public Class ucSpecificationEditor
                         m_objUnParkClauseCommand.Visible = True
                         m_objUnParkClauseCommand.Enabled = True
                         m_objDeleteClauseCommand.Visible = True
-                        m_objDeleteClauseCommand.Enabled = True 'QUAVOVEX-227
+                        m_objDeleteClauseCommand.Enabled = True
                         m_objDeleteClauseRibbonCommand.Enabled = True
                     Case DorvaBex.Entity.EntityStatus.Deleted
                         m_objParkClauseCommand.Visible = True
@@ -271,7 +267,7 @@ Partial Public Class ucSpecificationEditor
                         m_objUnParkClauseCommand.Visible = False
                         m_objUnParkClauseCommand.Enabled = False
                         m_objDeleteClauseCommand.Visible = True
-                        m_objDeleteClauseCommand.Enabled = False 'QUAVOVEX-398
+                        m_objDeleteClauseCommand.Enabled = False
                         m_objDeleteClauseRibbonCommand.Enabled = False
                     Case DorvaBex.Entity.EntityStatus.Active
                         m_objParkClauseCommand.Visible = True
@@ -279,7 +275,7 @@ Partial Public Class ucSpecificationEditor
                         m_objUnParkClauseCommand.Visible = False
                         m_objUnParkClauseCommand.Enabled = False
                         m_objDeleteClauseCommand.Visible = True
-                        m_objDeleteClauseCommand.Enabled = True 'QUAVOVEX-227
+                        m_objDeleteClauseCommand.Enabled = True
                         m_objDeleteClauseRibbonCommand.Enabled = True
                 End Select
             Else
@@ -288,7 +284,7 @@ Partial Public Class ucSpecificationEditor
                 m_objUnParkClauseCommand.Visible = False
                 m_objUnParkClauseCommand.Enabled = False
                 m_objDeleteClauseCommand.Visible = True
-                m_objDeleteClauseCommand.Enabled = True 'QUAVOVEX-224 - can delete an actual clause group but not BS system.
+                m_objDeleteClauseCommand.Enabled = True 'can delete an actual clause group but not BS system.
 
                 ' For groups, the delete-system ribbon command is enabled only when the group is
                 ' checked out to the current user. The general gate at the end of this branch
@@ -316,8 +312,6 @@ Partial Public Class ucSpecificationEditor
 
             m_objClauseKeywordsCommand.Enabled = True
             m_objClauseKeywordsCommand.Visible = True
-            'QUAVOVEX-282
-            'QUAVOVEX-223
             If m_objSelectedEntity.IsUserClause Then
                 ' User clauses get no clause guidance items and no ribbon Add Guidance Note.
                 m_objClauseGuidanceCommand.Enabled = False
@@ -332,7 +326,6 @@ Partial Public Class ucSpecificationEditor
                 m_objClauseGuidanceAddUserNoteCommand.Visible = True
                 m_objAddGuidanceNoteRibbonCommand.Enabled = True
             End If
-            'QUAVOVEX-263 & QUAVOVEX-302 
             m_objAddToOfficeMasterSystemCommand.Enabled = If(m_objSelectedEntity.OfficeMasterID.HasValue AndAlso CBool(m_objSelectedEntity.OfficeMasterID = Guid.Empty) = False, False,
                 If(NorleZo.PermissionsManager.SharedManager.CanPerformOfficeMastersActions = False, If(m_objSelectedEntity.IsSuperSystem(),
                     False, True), True))
@@ -360,7 +353,7 @@ Partial Public Class ucSpecificationEditor
             m_objOutdentKeywordCommand.Enabled = False
             m_objIndentKeywordCommand.Visible = False
             m_objIndentKeywordCommand.Enabled = False
-            m_objKeywordGuidanceCommand.Enabled = False 'QUAVOVEX-194
+            m_objKeywordGuidanceCommand.Enabled = False
             m_objKeywordGuidanceCommand.Visible = False
             m_objKeywordGuidanceAddUserNoteCommand.Visible = False
             m_objKeywordGuidanceAddUserNoteCommand.Enabled = False
@@ -380,7 +373,6 @@ Partial Public Class ucSpecificationEditor
                 Me.m_objParkRibbonCommand.Enabled = False
             End If
 
-            ''QUAVOVEX-197 v2 and QUAVOVEX-300
             If m_objSelectedEntity.GetScheduleLinks().Any(Function(s) Not s.IsExcluded) Then
                 ' Any schedule link that is not excluded blocks scheduling again. A clause with no
                 ' links, or only excluded ones, can be scheduled. The keyword branch, by contrast,
@@ -389,7 +381,6 @@ Partial Public Class ucSpecificationEditor
             Else
                 m_objScheduleClauseRibbonCommand.Enabled = True
             End If
-            ''QUAVOVEX-197 v2 and QUAVOVEX-300
 
             If m_objSelectedEntity IsNot Nothing AndAlso m_objSelectedEntity.IsCheckedOutToCurrentUser = False Then
                 ' This must stay after every ribbon assignment in this branch, because it
@@ -400,7 +391,7 @@ Partial Public Class ucSpecificationEditor
                 m_objNewKeywordRibbonCommand.Enabled = False
                 Exit Sub
             End If
-        Else ' ''QUAVOVEX-479 - Group clauses show up as 'other'
+        Else ' Group clauses show up as 'other'
             ' Any selection that is neither a keyword nor an entity hides every clause and keyword
             ' item and disables the selection-dependent ribbon commands.
             m_objNewClauseCommand.Visible = False
@@ -412,8 +403,8 @@ Partial Public Class ucSpecificationEditor
             m_objUnParkClauseCommand.Enabled = False
             m_objDeleteClauseCommand.Visible = False
             m_objDeleteClauseCommand.Enabled = False
-            m_objClauseKeywordsCommand.Enabled = False 'QUAVOVEX-280
-            m_objClauseKeywordsCommand.Visible = False 'QUAVOVEX-280
+            m_objClauseKeywordsCommand.Enabled = False
+            m_objClauseKeywordsCommand.Visible = False
             m_objClauseGuidanceCommand.Enabled = False
             m_objClauseGuidanceCommand.Visible = False
             m_objClauseGuidanceAddUserNoteCommand.Enabled = False

@@ -266,7 +266,7 @@ Partial Public Class ucSpecificationEditor
                     'Current changespec was returning stale value . So we need to fetch fresh copy to get 
                     'the "prefix list" corresponding to the identifier keyword.We cant call refreshcache method here, 
                     'as it uses cached copy of current spec. 
-                    'QUAVOVEX-3847 if suffix exists, then update the all flags associated with the keyword otherwise 
+                    'If suffix exists, then update the all flags associated with the keyword otherwise
                     'suffix update will be skipped 
 
                     If boolIsUpdated AndAlso .IsIdentifier Then
@@ -412,7 +412,7 @@ Partial Public Class ucSpecificationEditor
     End Sub
 
     ''' <summary>
-    ''' QUAVOVEX-2748 Get relevant page children to mark keywords as dirty if changed
+    ''' Get relevant page children to mark keywords as dirty if changed
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>

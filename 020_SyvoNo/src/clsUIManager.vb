@@ -482,7 +482,7 @@ Public Class clsUIManager
                 strGuidanceId = elem.GetAttribute("GuidanceID")
             Else
                 If m_strSelectedId.Contains("KWName_") Then
-                    'KEYW-2041 - disable formatting if keyword name is selected
+                    'Disable formatting if keyword name is selected
                     If bEditable Then bAllowFormatting = False
                 End If
                 strKeywordID = m_strSelectedId.Replace("KWVal_", "")
@@ -643,7 +643,7 @@ Public Class clsUIManager
             strGUID = strGUID.Replace("_", "")
 
             Dim strID2 As String = strID.Replace("SBDrop_", "")
-            'KEYW-2099, Implemented above two lines in one line to make the code more cleaner
+            'Implemented above two lines in one line to make the code more cleaner
             Dim elem As HtmlElement = m_htmlDoc.GetElementById("KWVal_" & strID2)
 
             Dim rect As Rectangle = elem.OffsetRectangle
@@ -676,7 +676,7 @@ Public Class clsUIManager
         strGUID = strGUID.Replace("_", "")
 
         Dim strID2 As String = strID.Replace("SBDrop_", "")
-        'KEYW-2099, Implemented above two lines in one line to make the code more cleaner
+        'Implemented above two lines in one line to make the code more cleaner
         Dim elem As HtmlElement = m_htmlDoc.GetElementById("KWVal_" & strID2)
 
         Dim rect As Rectangle = elem.OffsetRectangle

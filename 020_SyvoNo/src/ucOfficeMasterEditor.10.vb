@@ -60,7 +60,6 @@ Partial Public Class ucOfficeMasterEditor
                 osbResult.ClausesToRemove = clausesToRemove
                 osbResult.ClauseLinksToRemove = {}
             End If
-            'QUAVOVEX-6193 Issue 14
             'Get the list of keywords from the current system or prelim
             osbResult.CurrentSystemOrPrelimID = m_objEntity.EntityID
             osbResult.ClausesToRemove = clausesToRemove
@@ -68,7 +67,6 @@ Partial Public Class ucOfficeMasterEditor
             'Need to tell it what keywords to lose so they can be ungoat-mentioned
             osbResult.TargetKeywords = lKeywordsToLose
 
-            ' EC-4778
             RaiseEvent HandleSuperBoxSelections(Me, osbResult)
         Catch ex As Exception
             WriteLogEntry(ex)
@@ -174,7 +172,7 @@ Partial Public Class ucOfficeMasterEditor
             'reset innerText and store it
             If Not String.IsNullOrEmpty(m_objSelectedKeyword.KeywordValue) Then
                 'reset clause text first
-                'QUAVOVEX-5878: Issue 12: Lock is requested on DataItemUpdated
+                'Lock is requested on DataItemUpdated
                 Dim objHash As New Hashtable
                 objHash.Add("GUID", m_selectedKeywordGUID)
                 objHash.Add("EntID", m_selectedEntityGUID)
@@ -320,7 +318,7 @@ Partial Public Class ucOfficeMasterEditor
         'This is really 'set 'this instance' of an identifying keyword as the keyword value
         If m_objSelectedEntity Is Nothing = False AndAlso m_objSelectedKeyword Is Nothing = False Then
 
-            'QUAVOVEX-5878: Issue 12: Lock is requested on DataItemUpdated
+            'Lock is requested on DataItemUpdated
             Cursor.Current = Cursors.WaitCursor
             ' Pending edits in the selected item are forced to save first, so the inner text read
             ' next reflects what is on screen and not the last stored value.
@@ -570,7 +568,6 @@ Partial Public Class ucOfficeMasterEditor
 
             Dim objEnt As Entity = objSpec.GetEntityByID(m_objEntity.EntityID)
 
-            ' QUAVOVEX-3022-10
             ' The office master editor has no knowledge of what entities have been checked out
             ' by the user so check if there are any entities checked out which are not checked out
             ' to us, show the cant check out dialog if true telling user that they need to

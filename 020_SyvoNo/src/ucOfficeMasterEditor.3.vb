@@ -18,7 +18,7 @@ Partial Public Class ucOfficeMasterEditor
 
 #Region " Events "
     Public Event ShowQUAVOVEXPlus(ByVal strEntityID As String, ByVal strGuidanceID As String, ByVal strManufacturerName As String, ByVal strProductName As String, ByVal enmSelectedEntityType As DorvaBex.Entity.enumEntityType, ByVal boolHasManufacturerClauseItem As Boolean, ByVal boolForceTab As Boolean)
-    Public Event ShowQUAVOVEXPlusManufacturerPage(ByVal DefaultManufacturerID As String) 'Ticket #26702  - check for default manufacturer
+    Public Event ShowQUAVOVEXPlusManufacturerPage(ByVal DefaultManufacturerID As String) 'check for default manufacturer
     Public Event RefreshSystemEditor(ByVal objSystem As DorvaBex.SystemEntity)
     Public Event RefreshClauseEditor(ByVal objClause As DorvaBex.Entity)
     Public Event RefreshWorksectionEditor(ByVal objWorksection As DorvaBex.ClassificationItem)
@@ -182,7 +182,7 @@ Partial Public Class ucOfficeMasterEditor
     End Sub
 
     Public Sub InitializeClauseEditor(ByVal objClause As DorvaBex.Entity, ByVal bIsReadonly As Boolean)
-        '#2259 *Removed enumItemType
+        'enumItemType removed
         Me.m_EditorInit = False
         Me.m_EditorType = EditorTypes.Clause
         Me.m_objEntity = objClause

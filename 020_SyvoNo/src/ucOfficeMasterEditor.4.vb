@@ -250,7 +250,7 @@ Public Class ucOfficeMasterEditor
 
 
         If Me.m_EditorType = EditorTypes.System Then
-            ' ARASNT-1032: allow the scope to change with systems selected in the UI after deleting a system.
+            ' Allow the scope to change with systems selected in the UI after deleting a system.
             Dim objGuid As Guid
             Dim objSystemEntity As SystemEntity
 
@@ -452,7 +452,7 @@ Public Class ucOfficeMasterEditor
         If updatedEntity.OfficeMasterID.HasValue Then
             Me.m_objUI.UpdateEntityAsOM(updatedEntity.OfficeMasterID.ToString)
 
-            'Arasnt-5118 - Adding an O/M Tag to a Clause
+            'Adding an O/M Tag to a Clause
             ' Use the contents for add the tag based on office master in the clause
             Try
                 ' An entity with reports but no tag reports still gets SetTagInUI with an empty
@@ -472,12 +472,12 @@ Public Class ucOfficeMasterEditor
 
         End If
 
-        'TechNotes Incident#1227: ARAS-NT-926 Deleted sections or clauses show up on the notes pane.
+        'Deleted sections or clauses show up on the notes pane.
         If bStatusChanged = True Then
             Me.m_objUI.SetEntityVisibility(strGUID, updatedEntity)
 
             'If the status of the entity is change then modification date is change too.
-            Dim schedLinkInfoArray = updatedEntity.GetScheduleLinks() 'CustCmt-Issue-439: Display change of scope when it has schedule link status change
+            Dim schedLinkInfoArray = updatedEntity.GetScheduleLinks() 'Display change of scope when it has schedule link status change
             ' Schedule text is refreshed only when at least one link is not excluded, and never
             ' inside the Schedule editor itself.
             If schedLinkInfoArray.Any(Function(f) Not f.IsExcluded) Then
@@ -504,7 +504,7 @@ Public Class ucOfficeMasterEditor
 
         Dim reader As XmlReader
 
-        ' ASDESN-55 : Corrupt UI after "delete all" followed by "undo"
+        ' Corrupt UI after "delete all" followed by "undo"
         ' refresh schedule UI to show keywords restored.
         ' m_objSchedule is NOT null for Maintain Schedule but IS null for editing entity closed with deleted Schedule table
         If Me.m_objSchedule IsNot Nothing Then
@@ -552,7 +552,7 @@ Public Class ucOfficeMasterEditor
 
     End Sub
 
-    'TechEdits-131: Create new "clean" specification based upon deleted documents
+    'Create new "clean" specification based upon deleted documents
     Private Sub m_objOM_DrawingAndDocumentDeleted(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable) Handles m_objOM.DrawingAndDocumentDeleted
 
         Dim ParentsUpdated() As Guid
@@ -794,7 +794,7 @@ Public Class ucOfficeMasterEditor
                 End If
             End If
 
-            ' Task-GAP-452:- Authoring Environment IDs for the Product Requirement [GAP-368]
+            ' Authoring Environment IDs for the Product Requirement
             If Not Me.m_objSelectedEntity Is Nothing Then
                 If Me.m_objSelectedEntity.Type = Entity.enumEntityType.Section OrElse Me.m_objSelectedEntity.Type = Entity.enumEntityType.Clause Then
                     ' Stops at the first first-level keyword whose AuthEnvID matches one of these

@@ -72,7 +72,7 @@ Partial Public Class ucOfficeMasterEditor
             If Guid.TryParse(quavovexID, objBoxGuid) Then
                 objKeyword = m_objOM.GetSpecification().GetKeywordByID(objBoxGuid)
 
-                'PWNBS-10930 - Unsquash the superbox display, since the editor used to do this itself. Multiplayer doesn't like this, because it messes with the active
+                'Unsquash the superbox display, since the editor used to do this itself. Multiplayer doesn't like this, because it messes with the active
                 'selection and it litters random keywords with attributes everywhere.
                 m_objSuperBoxManager.DisplaySuperBox(Me, pntPosition, objKeyword, rect.Width, m_EditorType)
             End If

@@ -712,7 +712,6 @@ Public Class PublishingManager
 
         ' ===============================================================================================================
         'Check for option of auto numbering clauses. Form and retain the clause notation a lookup dictionary
-        ' Fix for ticket 07216
         ' ===============================================================================================================
         QUAVOVEX_MigraHelper.dictClauseRefLookup = New Dictionary(Of String, String)
 

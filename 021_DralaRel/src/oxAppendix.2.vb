@@ -11,10 +11,10 @@ Imports SollaZa.Reporting.ViewModels
 Public MustInherit Class oxAppendix
     Inherits AppendixBase
     '
-    'SRS17 5.5.1 backgroundcolor for table heading
+    'backgroundcolor for table heading
     Protected ReadOnly darkHeadingBackgroundColour As Color = Color.White
     Protected ReadOnly headingBackgroundColour As Color = Color.White
-    'end SRS17 5.5.1
+    'end backgroundcolor for table heading
     '
     ' SRS_17_rc005 5.4.4.2	Appendix D to H, Subheadings
     'subheadings will come from each of the appendixes

@@ -187,7 +187,7 @@ Public Class oxClause
 
         For Each xElem As XElement In keywordElements
 
-            'BUG 4064: Specific keywords not shown in xml disabled - this function should not enumerate nested TL options.
+            'Specific keywords not shown in xml disabled - this function should not enumerate nested TL options.
             If xElem.Attribute("id") IsNot Nothing Then
                 ' "U_Tpe" keywords are skipped when their PrV/Txt holds no nodes at all.
                 If xElem.Attribute("id").Value.ToString.Contains("U_Tpe") Then
