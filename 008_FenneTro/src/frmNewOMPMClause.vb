@@ -310,12 +310,12 @@ Partial Public Class frmNewOMPMClause
         'Now set up sort order for the rest of relational keywords from m_objSelectedItem.i.e. the node that was selected in the tree
         'Skip the first relational keyword (system reference)
         For I As Integer = 0 To m_objRelationalKeywords.Length - 1
-            Dim objRelationalKeyword As RelationalKeyword = CType(m_objRelationalKeywords(I), RelationalKeyword)
+            Dim objRelationalKeyword As RelationalKeyword = m_objRelationalKeywords(I)
             ' For a system outline the first relational keyword already took sort order 0 above,
             ' so it is passed over here.
             If I = 0 AndAlso m_objClauseType = Entity.enumEntityType.SystemSpanOutline Then
             Else
-                objRelationalKeyword.SortOrder = CType(objSortOrder, Integer)
+                objRelationalKeyword.SortOrder = objSortOrder
                 objSortOrder += 1
             End If
 

@@ -735,7 +735,7 @@ Partial Public Class ucProjectNavigator
             objNodeTag = TryCast(objNode.Tag, LocalNodeTag)
             ' Both the type and the ScheduleID must match, since other nodes can carry the same
             ' title.
-            If CType(objNodeTag, LocalNodeTag).NodeType = LocalNodeTag.LocalNodeTypes.Schedule AndAlso CType(objNodeTag, LocalNodeTag).Schedule.ScheduleID = objSchedule.ScheduleID Then
+            If objNodeTag.NodeType = LocalNodeTag.LocalNodeTypes.Schedule AndAlso objNodeTag.Schedule.ScheduleID = objSchedule.ScheduleID Then
                 objNodeTag.Dispose()
                 objNode.Tag = Nothing
                 objNode.Remove(eTreeAction.Application)

@@ -120,7 +120,7 @@ Public Class ValidatePolling : Inherits QUAVOVEXSpecObject
             Return MyBase.Equals(obj)
         End If
 
-        Return Object.Equals(ValidatePollingID, CType(obj, Object).ValidatePollingId)
+        Return Object.Equals(ValidatePollingID, obj.ValidatePollingId)
     End Function
 
     ''' <summary>

@@ -332,7 +332,7 @@ Implements IDisposable
                If entCategoryXml IsNot Nothing Then
                    ' Only cope with added entities at this point (editing handled by edit event)
                    ' Remove the entity from the list if it is already in it and the editor is updating it (as its type will have changed)
-                   If CType(objEnt, Entity).Changes.ContainsKey("Type") = True Then
+                   If objEnt.Changes.ContainsKey("Type") = True Then
                        ' remove it from the list
                        m_objSorter.RemoveEntityGuidFromList(objEnt.EntityID.ToString)
                    End If

@@ -1619,7 +1619,7 @@ Partial Public Class ObjectModelManager
         ' their recomputed position. Otherwise RemoveEntities decides for each entity.
         If arrParentSystems.Contains(objEntPar.EntityID) Then
             For i As Integer = 0 To arrEntities.Length - 1
-                Dim guEnt As Guid = DirectCast(arrEntities(i), Guid)
+                Dim guEnt As Guid = arrEntities(i)
                 If Me.m_objSorter.ContainsEntity(guEnt.ToString) Then
                     Dim objEnt As Entity = objEntPar.GetEntityByID(guEnt)
 

@@ -436,8 +436,8 @@ Public Class ucFontStyles2
 
         ' TrimStart drops the indent used for sub-items such as "    Clause item name". The three
         ' leading spaces leave room for the image.
-        btnStyles.Text = "   " & CType(sender, Object).Text.TrimStart()
-        btnStyles.Image = CType(sender, Object).Image
+        btnStyles.Text = "   " & sender.Text.TrimStart()
+        btnStyles.Image = sender.Image
     End Sub
 
     ''' <summary>
