@@ -1042,8 +1042,8 @@ Public Class QUAVOVEXNavigatorNodeTag
     ''' taken from the notation are filled.
     ''' </summary>
     Public Shared Function CreateSpecClauseTag(ByVal objClause As Entity) As QUAVOVEXNavigatorNodeTag
-        Dim obkNavigatorNodeIinfo As QUAVOVEXNavigatorNodeTag = New QUAVOVEXNavigatorNodeTag()
-        With obkNavigatorNodeIinfo
+        Dim objNavigatorNodeTag As QUAVOVEXNavigatorNodeTag = New QUAVOVEXNavigatorNodeTag()
+        With objNavigatorNodeTag
             .NodeType = NodeTypes.SpecClause
             ' The notation is split on every underscore, and only the first three pieces are
             ' used, for the group, sub group and work section codes. Fewer than three pieces
@@ -1072,7 +1072,7 @@ Public Class QUAVOVEXNavigatorNodeTag
             End If
             .ServiceLevel = intServiceLevel
         End With
-        Return obkNavigatorNodeIinfo
+        Return objNavigatorNodeTag
     End Function
 
     ''' <summary>

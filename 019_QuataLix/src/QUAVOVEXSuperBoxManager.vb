@@ -2426,9 +2426,9 @@ Public Class QUAVOVEXSuperBoxManager
                             ' The first building type stays first and the rest are sorted, so
                             ' names X, C, A, B give X, A, B, C.
                             Dim objOtherBldTyp As IEnumerable(Of String) = objBldTypList.Take(1)
-                            Dim objBldTypFalgayBldTyp As IEnumerable(Of String) = objBldTypList.Skip(1)
-                            'Scaling - sort only falgaybldtype
-                            arrAllowedValues = objOtherBldTyp.Concat(objBldTypFalgayBldTyp.OrderBy(Function(f) f)).ToArray()
+                            Dim objRemainingBldTyp As IEnumerable(Of String) = objBldTypList.Skip(1)
+                            'Scaling - sort only the remaining building types
+                            arrAllowedValues = objOtherBldTyp.Concat(objRemainingBldTyp.OrderBy(Function(f) f)).ToArray()
 
                             objSuggestedValueLabel = Me.CreateLabel("BldTypValues", "Building type")
 

@@ -326,74 +326,74 @@ Partial Public Class clsOMManger
                                     QuadaTix.StatLogger.Log("Job", "Contract", m_objSpec.ContractNumber)
                                 End If
                                 '
-                                Dim fooElement As XElement
+                                Dim contractPropertyElement As XElement
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSName").FirstOrDefault
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSName").FirstOrDefault
                                 ' Each derived property is optional in the contract XML; any that
                                 ' are absent are skipped.
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = sc.ContractName
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = sc.ContractName
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSCountry").FirstOrDefault
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = sc.Country
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSCountry").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = sc.Country
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSPublisher").FirstOrDefault
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = sc.PublisherFullName
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSPublisher").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = sc.PublisherFullName
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSClient").FirstOrDefault
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = sc.Client
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSClient").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = sc.Client
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSRole").FirstOrDefault
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = sc.Role
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSRole").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = sc.Role
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSType").FirstOrDefault
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = sc.ContractType
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSType").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = sc.ContractType
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSWorkType").FirstOrDefault
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = sc.WorkType
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSWorkType").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = sc.WorkType
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "JDSSContractSection").FirstOrDefault
-                                If Not fooElement Is Nothing Then
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "JDSSContractSection").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
                                     ' A Nothing flag from the service is written as "No".
-                                    fooElement.Elements("PrV").Elements("Txt").Value = If(sc.Sections.GetValueOrDefault, "Yes", "No")
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = If(sc.Sections.GetValueOrDefault, "Yes", "No")
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "JDSSNominatedSectionXChangeOption").FirstOrDefault
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = If(sc.NominatedSubContracts.GetValueOrDefault, "Yes", "No")
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "JDSSNominatedSectionXChangeOption").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = If(sc.NominatedSubContracts.GetValueOrDefault, "Yes", "No")
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "JDSSBillOfQuantities").FirstOrDefault
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = If(sc.BillOfQuantities.GetValueOrDefault, "Yes", "No")
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "JDSSBillOfQuantities").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = If(sc.BillOfQuantities.GetValueOrDefault, "Yes", "No")
                                 End If
                                 '
-                                fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "JDSSContractorDesignPortion").FirstOrDefault
-                                If Not fooElement Is Nothing Then
-                                    fooElement.Elements("PrV").Elements("Txt").Value = If(sc.ContractorDesignPortion.GetValueOrDefault, "Yes", "No")
+                                contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "JDSSContractorDesignPortion").FirstOrDefault
+                                If Not contractPropertyElement Is Nothing Then
+                                    contractPropertyElement.Elements("PrV").Elements("Txt").Value = If(sc.ContractorDesignPortion.GetValueOrDefault, "Yes", "No")
                                 End If
                             End If
                         Else
                             ' Editing any contract property other than the form of contract clears
                             ' the contract name.
-                            Dim fooElement As XElement
+                            Dim contractPropertyElement As XElement
 
-                            fooElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSName").FirstOrDefault
-                            If Not fooElement Is Nothing Then
-                                fooElement.Elements("PrV").Elements("Txt").Value = ""
+                            contractPropertyElement = _contractInfoXML.Descendants("Pr").Where(Function(p) p.Attribute(clsMagiC.sN)?.Value = "CSName").FirstOrDefault
+                            If Not contractPropertyElement Is Nothing Then
+                                contractPropertyElement.Elements("PrV").Elements("Txt").Value = ""
                             End If
                         End If
 

@@ -187,9 +187,9 @@ Namespace Settings
                 ' The fallback is the text "0". Both a missing value and unparseable text give
                 ' view type 0, because TryParse leaves the result at 0 when it fails.
                 strDefaultProjectViewType = ReadRegistry(Registry.CurrentUser, REGLOC_DISPLAY_SETTINGS, REGNAME_PROJECT_NAVIGATOR_DEFAULT_VIEW_TYPE, strDefaultProjectViewType)
-                Dim intDefaultProjectViewTIpe As Integer
-                Integer.TryParse(strDefaultProjectViewType, intDefaultProjectViewTIpe)
-                Return intDefaultProjectViewTIpe
+                Dim intDefaultProjectViewType As Integer
+                Integer.TryParse(strDefaultProjectViewType, intDefaultProjectViewType)
+                Return intDefaultProjectViewType
             End Get
             Set(value As Integer)
                 ' This is stored as text. The getter parses it back with Integer.TryParse.
