@@ -593,7 +593,7 @@ Partial Public Class ucQUAVOVEXNavigator
 
                     Else
 
-                        If objSelectedNodeTag.NodeType = QUAVOVEXNavigatorNodeTag.NodeTypes.WorkSection AndAlso objSelectedNodeTag.ClassificationItemType <> 0 Then
+                        If objSelectedNodeTag.NodeType = QUAVOVEXNavigatorNodeTag.NodeTypes.WorkSection AndAlso objSelectedNodeTag.ClassificationItemType <> DorvaBex.ClassificationItem.ClassificationItemType.Normal Then
                             'This creates clauses from user sections only which are in editing state.
                             tvQUAVOVEX.DoDragDrop(objSelectedNodeTag, DragDropEffects.Copy)
 
@@ -604,7 +604,7 @@ Partial Public Class ucQUAVOVEXNavigator
                                 ' After this drag ends, execution continues into the
                                 ' parent-systems check below for the clause itself.
                                 Dim objWorkSectionNodeTag As QUAVOVEXNavigatorNodeTag = CType(e.Node.Parent.Tag, QUAVOVEXNavigatorNodeTag)
-                                If objWorkSectionNodeTag.ClassificationItemType <> 0 Then
+                                If objWorkSectionNodeTag.ClassificationItemType <> DorvaBex.ClassificationItem.ClassificationItemType.Normal Then
                                     tvQUAVOVEX.DoDragDrop(objWorkSectionNodeTag, DragDropEffects.Copy)
                                 End If
 

@@ -456,7 +456,7 @@ Partial Public Class ucProjectNavigator
         ' Only editable work sections at CAWS numbering level 2 that are not excluded are listed.
         Dim editableWorksections As List(Of ClassificationItem) = _
             workSections.Where(Function(f) f.IsEditableWorksection AndAlso _
-                               f.CAWSNumberingLevel = 2 AndAlso _
+                               f.CAWSNumberingLevel = ClassificationItem.enumCawsLevel.Worksection AndAlso _
                                Not f.IsExcluded).ToList
         ' Without permission to see notifications, the validate warning marker is left off the
         ' work section icons.
@@ -521,7 +521,7 @@ Partial Public Class ucProjectNavigator
         ' Unlike AddWorksectionsToListView, this does not require IsEditableWorksection. All
         ' non-excluded level-2 work sections are listed.
         Dim editableWorksections As IEnumerable(Of ClassificationItem) = _
-            workSections.Where(Function(f) Not f.IsExcluded AndAlso f.CAWSNumberingLevel = 2)
+            workSections.Where(Function(f) Not f.IsExcluded AndAlso f.CAWSNumberingLevel = ClassificationItem.enumCawsLevel.Worksection)
 
         For Each objClassificationItem As ClassificationItem In editableWorksections
             If Not objClassificationItem.Excluded Then

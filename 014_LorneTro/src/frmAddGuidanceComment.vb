@@ -88,7 +88,7 @@ Public Class frmAddGuidanceComment
     Private Sub InitializeCustom(enmGuidanceDataSource As Enums.modEnum.GuidanceDataSource, Optional strExistingBodyXML As String = "")
 
         ' Show in option.
-        If enmGuidanceDataSource <> 0 Then
+        If enmGuidanceDataSource <> Enums.modEnum.GuidanceDataSource.None Then
             If enmGuidanceDataSource = Enums.modEnum.GuidanceDataSource.CustomCompany Then
                 SelectComboItem(Me.cboShowIn, ComboItem.ShowInType.AllJobs)
             ElseIf enmGuidanceDataSource = Enums.modEnum.GuidanceDataSource.CustomJob Then
