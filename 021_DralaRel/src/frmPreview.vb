@@ -65,31 +65,31 @@ Public Class frmPreview
                 docPreview.Zoom = Zoom.FullPage
             Case "Maximum"
                 ' Maximum and Minimum use the same values as the 800% and 10% items.
-                docPreview.Zoom = 800
+                docPreview.Zoom = Zoom.Percent800
             Case "Minimum"
-                docPreview.Zoom = 10
+                docPreview.Zoom = Zoom.Percent10
             Case "Original Size"
                 docPreview.Zoom = Zoom.OriginalSize
             Case "10%"
-                docPreview.Zoom = 10
+                docPreview.Zoom = Zoom.Percent10
             Case "25%"
-                docPreview.Zoom = 25
+                docPreview.Zoom = Zoom.Percent25
             Case "50%"
-                docPreview.Zoom = 50
+                docPreview.Zoom = Zoom.Percent50
             Case "75%"
-                docPreview.Zoom = 75
+                docPreview.Zoom = Zoom.Percent75
             Case "100%"
-                docPreview.Zoom = 100
+                docPreview.Zoom = Zoom.Percent100
             Case "150%"
-                docPreview.Zoom = 150
+                docPreview.Zoom = Zoom.Percent150
             Case "200%"
-                docPreview.Zoom = 200
+                docPreview.Zoom = Zoom.Percent200
             Case "400%"
-                docPreview.Zoom = 400
+                docPreview.Zoom = Zoom.Percent400
             Case "600%"
-                docPreview.Zoom = 600
+                docPreview.Zoom = Zoom.Percent600
             Case "800%"
-                docPreview.Zoom = 800
+                docPreview.Zoom = Zoom.Percent800
             Case "Text Fit"
                 docPreview.Zoom = Zoom.TextFit
         End Select
