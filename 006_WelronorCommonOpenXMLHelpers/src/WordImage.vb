@@ -121,12 +121,12 @@ Public Class WordImage
                 .DistanceFromBottom = 0UI,
                 .DistanceFromLeft = CType(114300, System.UInt32),
                 .DistanceFromRight = CType(114300, System.UInt32),
-                .SimplePos = CType(False, System.Boolean),
+                .SimplePos = False,
                 .RelativeHeight = CType(251658240, System.UInt32),
-                .BehindDoc = CType(False, System.Boolean),
-                .Locked = CType(False, System.Boolean),
-                .LayoutInCell = CType(True, System.Boolean),
-                .AllowOverlap = CType(True, System.Boolean),
+                .BehindDoc = False,
+                .Locked = False,
+                .LayoutInCell = True,
+                .AllowOverlap = True,
                 .EditId = "67522DA1",
                 .AnchorId = "1045F845"
              }
@@ -224,7 +224,7 @@ Public Class WordImage
             New D.BlipExtension() With {.Uri = "{28A0092B-C50C-407E-A947-70E740481C1C}"}
 
         Dim element20 =
-            New OFFICE2010.Drawing.UseLocalDpi() With {.Val = CType(False, System.Boolean)}
+            New OFFICE2010.Drawing.UseLocalDpi() With {.Val = False}
 
         element20.AddNamespaceDeclaration("a14", "http://schemas.microsoft.com/office/drawing/2010/main")
 

@@ -835,7 +835,7 @@ Public Class QUAVOVEXSuperBoxManager
             If objQUAVOVEXPlusProdRef IsNot Nothing Then
                 ' The old node is replaced when either its quavovexPlusID or its first Txt value
                 ' differs from the new product.
-                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, CStr(objQUAVOVEXPlusProdRef.QUAVOVEXPlusProductXml.ToString())) <> 0 Or String.Compare(objExistingQUAVOVEXPlusManXML.Descendants(XName.Get("Txt", "")).FirstOrDefault(), CStr(objQUAVOVEXPlusProdRef.ProductReference)) <> 0 Then
+                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, objQUAVOVEXPlusProdRef.QUAVOVEXPlusProductXml.ToString()) <> 0 Or String.Compare(objExistingQUAVOVEXPlusManXML.Descendants(XName.Get("Txt", "")).FirstOrDefault(), CStr(objQUAVOVEXPlusProdRef.ProductReference)) <> 0 Then
                     objQUAVOVEXPlusToDelete.Add(objExistingQUAVOVEXPlusManXML.@id)
                     Return True
                 Else
