@@ -42,7 +42,6 @@ Partial Public Class clsOMManger
             If strEntityID = "" Then
                 Dim objJob As ClassificationItem = m_objSpec.GetClassificationItemByCawsNotation(strItemID.Replace("_U_Des", ""))
 
-                'bf item 60
                 objJob.DescriptionStatus = objNewStatus
                 objJob.Update(Nothing, SaveListItemType.Edit)
                 Return True
@@ -96,7 +95,6 @@ Partial Public Class clsOMManger
                 ' value.
                 objKeyword.KeywordStatus = objNewStatus
 
-                'bf step 1
                 If objNewStatus = Keyword.KeywordStatuses.Deleted Then
                     objKeyword.Remove(listEditorIdsForUpdate, isStructural)
                     objKeyword.ParentEntity.LastModifiedDate = Date.Now
