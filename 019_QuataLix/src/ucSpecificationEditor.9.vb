@@ -470,7 +470,7 @@ Partial Public Class ucSpecificationEditor
                         ' exception is not caught, so it also stops the menu update that called
                         ' this function.
                         Dim xml = XElement.Parse(objKeyword.KeywordValue)
-                        Dim items = From a In xml.Descendants("Man") 'BS8005 2.2.5.1 Table Prompt
+                        Dim items = From a In xml.Descendants("Man") 'Table Prompt
                                     Select a
                         ' Descendants does not include the root element, so a value whose root is
                         ' itself a Man element does not count. Only a Man element somewhere below
