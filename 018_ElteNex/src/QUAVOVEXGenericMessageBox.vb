@@ -111,28 +111,28 @@ Partial Public Class QUAVOVEXGenericMessageBox
         MyBase.OnFormClosed(e)
     End Sub
 
-    Private Shared Function B(ByVal strText As String, ByVal enmResult As QUAVOVEXDialogResult) As KeyValuePair(Of String, QUAVOVEXDialogResult)
+    Private Shared Function ButtonPair(ByVal strText As String, ByVal enmResult As QUAVOVEXDialogResult) As KeyValuePair(Of String, QUAVOVEXDialogResult)
         Return New KeyValuePair(Of String, QUAVOVEXDialogResult)(strText, enmResult)
     End Function
 
     Private Shared Function ButtonsFor(ByVal enmButtons As QUAVOVEXMessageBoxButtons) As KeyValuePair(Of String, QUAVOVEXDialogResult)()
         Select Case enmButtons
-            Case QUAVOVEXMessageBoxButtons.OKCancel : Return {B("OK", QUAVOVEXDialogResult.OK), B("Cancel", QUAVOVEXDialogResult.Cancel)}
-            Case QUAVOVEXMessageBoxButtons.AbortRetryIgnore : Return {B("Abort", QUAVOVEXDialogResult.Abort), B("Retry", QUAVOVEXDialogResult.Retry), B("Ignore", QUAVOVEXDialogResult.Ignore)}
-            Case QUAVOVEXMessageBoxButtons.YesNoCancel : Return {B("Yes", QUAVOVEXDialogResult.Yes), B("No", QUAVOVEXDialogResult.No), B("Cancel", QUAVOVEXDialogResult.Cancel)}
-            Case QUAVOVEXMessageBoxButtons.YesNo : Return {B("Yes", QUAVOVEXDialogResult.Yes), B("No", QUAVOVEXDialogResult.No)}
-            Case QUAVOVEXMessageBoxButtons.RetryCancel : Return {B("Retry", QUAVOVEXDialogResult.Retry), B("Cancel", QUAVOVEXDialogResult.Cancel)}
-            Case QUAVOVEXMessageBoxButtons.SaveDontSave : Return {B("Save", QUAVOVEXDialogResult.Save), B("Don't save", QUAVOVEXDialogResult.DontSave)}
-            Case QUAVOVEXMessageBoxButtons.SaveDontSaveCancel : Return {B("Save", QUAVOVEXDialogResult.Save), B("Don't save", QUAVOVEXDialogResult.DontSave), B("Cancel", QUAVOVEXDialogResult.Cancel)}
-            Case QUAVOVEXMessageBoxButtons.Close : Return {B("Close", QUAVOVEXDialogResult.Close)}
-            Case QUAVOVEXMessageBoxButtons.CloseCancel : Return {B("Close", QUAVOVEXDialogResult.Close), B("Cancel", QUAVOVEXDialogResult.Cancel)}
-            Case QUAVOVEXMessageBoxButtons.RefreshClose : Return {B("Refresh", QUAVOVEXDialogResult.Yes), B("Close", QUAVOVEXDialogResult.Close)}
-            Case QUAVOVEXMessageBoxButtons.Cancel : Return {B("Cancel", QUAVOVEXDialogResult.Cancel)}
-            Case QUAVOVEXMessageBoxButtons.OverwriteCancel : Return {B("Overwrite", QUAVOVEXDialogResult.Yes), B("Cancel", QUAVOVEXDialogResult.Cancel)}
-            Case QUAVOVEXMessageBoxButtons.RestartClose : Return {B("Restart", QUAVOVEXDialogResult.Restart), B("Close", QUAVOVEXDialogResult.Close)}
-            Case QUAVOVEXMessageBoxButtons.ExportOmission : Return {B("Export", QUAVOVEXDialogResult.Yes), B("Cancel", QUAVOVEXDialogResult.Cancel)}
-            Case QUAVOVEXMessageBoxButtons.NavigatorView : Return {B("View as tree", QUAVOVEXDialogResult.ViewAsTree), B("View as list", QUAVOVEXDialogResult.ViewAsList)}
-            Case Else : Return {B("OK", QUAVOVEXDialogResult.OK)}
+            Case QUAVOVEXMessageBoxButtons.OKCancel : Return {ButtonPair("OK", QUAVOVEXDialogResult.OK), ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)}
+            Case QUAVOVEXMessageBoxButtons.AbortRetryIgnore : Return {ButtonPair("Abort", QUAVOVEXDialogResult.Abort), ButtonPair("Retry", QUAVOVEXDialogResult.Retry), ButtonPair("Ignore", QUAVOVEXDialogResult.Ignore)}
+            Case QUAVOVEXMessageBoxButtons.YesNoCancel : Return {ButtonPair("Yes", QUAVOVEXDialogResult.Yes), ButtonPair("No", QUAVOVEXDialogResult.No), ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)}
+            Case QUAVOVEXMessageBoxButtons.YesNo : Return {ButtonPair("Yes", QUAVOVEXDialogResult.Yes), ButtonPair("No", QUAVOVEXDialogResult.No)}
+            Case QUAVOVEXMessageBoxButtons.RetryCancel : Return {ButtonPair("Retry", QUAVOVEXDialogResult.Retry), ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)}
+            Case QUAVOVEXMessageBoxButtons.SaveDontSave : Return {ButtonPair("Save", QUAVOVEXDialogResult.Save), ButtonPair("Don't save", QUAVOVEXDialogResult.DontSave)}
+            Case QUAVOVEXMessageBoxButtons.SaveDontSaveCancel : Return {ButtonPair("Save", QUAVOVEXDialogResult.Save), ButtonPair("Don't save", QUAVOVEXDialogResult.DontSave), ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)}
+            Case QUAVOVEXMessageBoxButtons.Close : Return {ButtonPair("Close", QUAVOVEXDialogResult.Close)}
+            Case QUAVOVEXMessageBoxButtons.CloseCancel : Return {ButtonPair("Close", QUAVOVEXDialogResult.Close), ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)}
+            Case QUAVOVEXMessageBoxButtons.RefreshClose : Return {ButtonPair("Refresh", QUAVOVEXDialogResult.Yes), ButtonPair("Close", QUAVOVEXDialogResult.Close)}
+            Case QUAVOVEXMessageBoxButtons.Cancel : Return {ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)}
+            Case QUAVOVEXMessageBoxButtons.OverwriteCancel : Return {ButtonPair("Overwrite", QUAVOVEXDialogResult.Yes), ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)}
+            Case QUAVOVEXMessageBoxButtons.RestartClose : Return {ButtonPair("Restart", QUAVOVEXDialogResult.Restart), ButtonPair("Close", QUAVOVEXDialogResult.Close)}
+            Case QUAVOVEXMessageBoxButtons.ExportOmission : Return {ButtonPair("Export", QUAVOVEXDialogResult.Yes), ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)}
+            Case QUAVOVEXMessageBoxButtons.NavigatorView : Return {ButtonPair("View as tree", QUAVOVEXDialogResult.ViewAsTree), ButtonPair("View as list", QUAVOVEXDialogResult.ViewAsList)}
+            Case Else : Return {ButtonPair("OK", QUAVOVEXDialogResult.OK)}
         End Select
     End Function
 
@@ -159,61 +159,61 @@ Partial Public Class QUAVOVEXGenericMessageBox
     Public Shared Function ShowNavigatorRefreshRequired(ByVal enmAction As PostRemoveAction, ByVal intItemCount As Integer) As QUAVOVEXDialogResult
         Return Ask(String.Format("{0} item(s) in the project navigator have been changed by another user", intItemCount),
                    String.Format("The project navigator must be refreshed before you can {0}. Refresh it now?", ActionText(enmAction)),
-                   SystemIcons.Information, "Refresh required", {B("Refresh", QUAVOVEXDialogResult.OK), B("Cancel", QUAVOVEXDialogResult.Cancel)})
+                   SystemIcons.Information, "Refresh required", {ButtonPair("Refresh", QUAVOVEXDialogResult.OK), ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)})
     End Function
 
     Public Shared Function ShowNavigatorRefreshRequired(ByVal strTitle As String, ByVal strModifiedDate As String, ByVal strModifiedBy As String, ByVal enmAction As PostRemoveAction) As QUAVOVEXDialogResult
         Return Ask(String.Format("'{0}' has been removed by {1} on {2}", strTitle, strModifiedBy, strModifiedDate),
                    String.Format("The project navigator must be refreshed before you can {0}. Refresh it now?", ActionText(enmAction)),
-                   SystemIcons.Information, "Refresh required", {B("Refresh", QUAVOVEXDialogResult.Yes), B("Cancel", QUAVOVEXDialogResult.No)})
+                   SystemIcons.Information, "Refresh required", {ButtonPair("Refresh", QUAVOVEXDialogResult.Yes), ButtonPair("Cancel", QUAVOVEXDialogResult.No)})
     End Function
 
     Public Shared Function ShowClausesHaveBeenRemoved(ByVal enmAction As PostRemoveAction) As QUAVOVEXDialogResult
         Return Ask("Clauses have been removed by another user",
                    String.Format("The project navigator must be refreshed before you can {0}. Refresh it now?", ActionText(enmAction)),
-                   SystemIcons.Information, "Refresh required", {B("Refresh", QUAVOVEXDialogResult.Yes), B("Cancel", QUAVOVEXDialogResult.No)})
+                   SystemIcons.Information, "Refresh required", {ButtonPair("Refresh", QUAVOVEXDialogResult.Yes), ButtonPair("Cancel", QUAVOVEXDialogResult.No)})
     End Function
 
     Public Shared Function ShowClauseHasBeenScheduled() As QUAVOVEXDialogResult
         Return Ask("This clause has been scheduled by another user",
                    "The project navigator must be refreshed to show the change. Refresh it now?",
-                   SystemIcons.Information, "Refresh required", {B("Refresh", QUAVOVEXDialogResult.Yes), B("Cancel", QUAVOVEXDialogResult.No)})
+                   SystemIcons.Information, "Refresh required", {ButtonPair("Refresh", QUAVOVEXDialogResult.Yes), ButtonPair("Cancel", QUAVOVEXDialogResult.No)})
     End Function
 
     Public Shared Sub ShowUpdatePermissionError()
         Ask("You don't have permission to update specifications",
             "Ask your administrator for permission to accept or reject changes.",
-            SystemIcons.Warning, "Permission required", {B("OK", QUAVOVEXDialogResult.OK)})
+            SystemIcons.Warning, "Permission required", {ButtonPair("OK", QUAVOVEXDialogResult.OK)})
     End Sub
 
     Public Shared Sub DuplicatedUserWarning(ByVal strUser As String)
         Ask(String.Format("'{0}' already has this job open", strUser),
             "The same user can't open a job twice at the same time. Close the job on the other computer and try again.",
-            SystemIcons.Warning, "Job already open", {B("OK", QUAVOVEXDialogResult.OK)})
+            SystemIcons.Warning, "Job already open", {ButtonPair("OK", QUAVOVEXDialogResult.OK)})
     End Sub
 
     Public Shared Function ShowSectionAlreadyExists(ByVal strTitle As String) As QUAVOVEXDialogResult
         Return Ask(String.Format("'{0}' is already in this job", strTitle),
                    "Do you want to replace the section that is in the job?",
-                   SystemIcons.Question, "Section already exists", {B("Replace", QUAVOVEXDialogResult.Yes), B("Keep", QUAVOVEXDialogResult.No)})
+                   SystemIcons.Question, "Section already exists", {ButtonPair("Replace", QUAVOVEXDialogResult.Yes), ButtonPair("Keep", QUAVOVEXDialogResult.No)})
     End Function
 
     Public Shared Function ShowSectionAlreadyAdded(ByVal strSectionName As String, ByVal strAddedDate As String, ByVal strUser As String) As QUAVOVEXDialogResult
         Return Ask(String.Format("'{0}' was added by {1} on {2}", strSectionName, strUser, strAddedDate),
                    "Refresh the project navigator to see it?",
-                   SystemIcons.Information, "Section already added", {B("Refresh", QUAVOVEXDialogResult.Yes), B("Close", QUAVOVEXDialogResult.No)})
+                   SystemIcons.Information, "Section already added", {ButtonPair("Refresh", QUAVOVEXDialogResult.Yes), ButtonPair("Close", QUAVOVEXDialogResult.No)})
     End Function
 
     Public Shared Sub ShowPDFUsedByAnotherProcess(ByVal strFilePath As String)
         Ask("Can't publish to PDF because this file is already in use",
             String.Format("Close '{0}' in the program that has it open, or choose another file name, and try again.", strFilePath),
-            SystemIcons.Error, "Publish to PDF", {B("OK", QUAVOVEXDialogResult.OK)})
+            SystemIcons.Error, "Publish to PDF", {ButtonPair("OK", QUAVOVEXDialogResult.OK)})
     End Sub
 
     Public Shared Sub ShowSpreadsheetUsedByAnotherProcess(ByVal strFilePath As String)
         Ask("Can't export because this spreadsheet is already in use",
             String.Format("Close '{0}' in the program that has it open, or choose another file name, and try again.", strFilePath),
-            SystemIcons.Error, "Export", {B("OK", QUAVOVEXDialogResult.OK)})
+            SystemIcons.Error, "Export", {ButtonPair("OK", QUAVOVEXDialogResult.OK)})
     End Sub
 
     Public Shared Function ShowExportOmmissions(ByVal objOwner As IWin32Window) As QUAVOVEXDialogResult
@@ -225,14 +225,14 @@ Partial Public Class QUAVOVEXGenericMessageBox
     Public Shared Function ShowSuccessMessage(ByVal strTitle As String, ByVal strNotation As String) As QUAVOVEXDialogResult
         Return Ask(String.Format("{0} {1} has been added", strNotation, strTitle),
                    "Where do you want to see it?",
-                   SystemIcons.Information, "Added", {B("In the list", QUAVOVEXDialogResult.YesToAll), B("In the tree", QUAVOVEXDialogResult.No), B("Close", QUAVOVEXDialogResult.Close)})
+                   SystemIcons.Information, "Added", {ButtonPair("In the list", QUAVOVEXDialogResult.YesToAll), ButtonPair("In the tree", QUAVOVEXDialogResult.No), ButtonPair("Close", QUAVOVEXDialogResult.Close)})
     End Function
 
     Public Shared Function ShowSpacesOrDocumentsDeleteWarning(ByVal enmEditorType As ProjectDetailEditorTypes, ByVal strName As String, ByVal intCount As Integer, ByVal bUnsavedChanges As Boolean) As QUAVOVEXDialogResult
         Dim strKind As String = If(enmEditorType = ProjectDetailEditorTypes.Spaces, "space", "document")
         Return Ask(String.Format("Delete the {0} '{1}'?", strKind, strName),
                    String.Format("{0} item(s) refer to it.{1}", intCount, If(bUnsavedChanges, " Your unsaved changes to it are lost.", "")),
-                   SystemIcons.Warning, "Delete", {B("Delete", QUAVOVEXDialogResult.Delete), B("Cancel", QUAVOVEXDialogResult.Cancel)})
+                   SystemIcons.Warning, "Delete", {ButtonPair("Delete", QUAVOVEXDialogResult.Delete), ButtonPair("Cancel", QUAVOVEXDialogResult.Cancel)})
     End Function
 
 #End Region
