@@ -88,12 +88,11 @@ Partial Public Class ucSpecificationEditor
                     ''keep Schedule enabled to allow multiple addition of same keyword to schedules
                     m_objScheduleClauseRibbonCommand.Enabled = True
 
-                    ' KeywordStatus is matched against raw numbers here but against
-                    ' KeywordStatuses.Activated further down. Any value other than 1, -1 or 0 sets
-                    ' none of the park, unpark, delete or new clause items, so they keep the state
-                    ' an earlier call left.
+                    ' Any KeywordStatus other than Parked, Excluded or Visible sets none of the
+                    ' park, unpark, delete or new clause items, so they keep the state an earlier
+                    ' call left.
                     Select Case m_objSelectedKeyword.KeywordStatus
-                        Case 1
+                        Case DorvaBex.Keyword.KeywordStatuses.Parked
                             m_objParkKeywordCommand.Enabled = False
                             m_objParkKeywordCommand.Visible = False
                             m_objUnParkKeywordCommand.Enabled = True
@@ -101,7 +100,7 @@ Partial Public Class ucSpecificationEditor
                             m_objDeleteKeywordCommand.Enabled = True
                             m_objDeleteKeywordCommand.Visible = True
                             m_objDeleteKeywordRibbonCommand.Enabled = True
-                        Case -1
+                        Case DorvaBex.Keyword.KeywordStatuses.Excluded
                             m_objParkKeywordCommand.Enabled = False
                             m_objParkKeywordCommand.Visible = True
                             m_objUnParkKeywordCommand.Enabled = False
@@ -109,7 +108,7 @@ Partial Public Class ucSpecificationEditor
                             m_objDeleteKeywordCommand.Enabled = False
                             m_objDeleteKeywordCommand.Visible = True
                             m_objDeleteKeywordRibbonCommand.Enabled = False
-                        Case 0
+                        Case DorvaBex.Keyword.KeywordStatuses.Visible
                             If m_objSelectedKeyword.IsTypeKeyword = False AndAlso m_objSelectedKeyword.IsIdentifier.GetValueOrDefault() = False Then
                                 m_objParkKeywordCommand.Enabled = True
                                 m_objParkKeywordCommand.Visible = True
