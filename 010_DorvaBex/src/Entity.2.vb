@@ -295,8 +295,7 @@ Partial Public MustInherit Class Entity
         ' A null editor list means every editor in the save list.
         If editorIDs Is Nothing Then editorIDs = Me.ParentSpec.SaveListManager.GetAllEditorIdsFromSaveList()
         ' Each flag is (item, parent system); the parent system is the editor that holds the add.
-        Dim ret = flags.Where(Function(tpl) editorIDs.Contains(tpl.Item2)).Any()
-        Return ret
+        Return flags.Where(Function(tpl) editorIDs.Contains(tpl.Item2)).Any()
     End Function
 
     ''' <summary>

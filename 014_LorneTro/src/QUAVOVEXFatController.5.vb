@@ -347,8 +347,7 @@ Partial Public Class QUAVOVEXFatController
         Dim dlgResult = saveAllDlg.ShowDialog(QUAVOVEXFatController.SharedController.OwningForm)
         If dlgResult = DialogResult.Cancel Then Return Enums.modEnum.SaveDialogResult.ResultCancel
 
-        Dim result = saveAllDlg.SaveDialogResult
-        Return result
+        Return saveAllDlg.SaveDialogResult
     End Function
 
     Public Sub Save(ByVal sender As Object, ByVal e As EventArgs)
