@@ -231,7 +231,6 @@ Partial Public Class clsClauseImporter
         'IMPORTANT: Do not change this to not(=0). As the IsStructural and hence the entity status variable is now used to
         'check for a checkin. 0= Checkin 1 = Check out. No other means was found as this is the only way that the commandNew
         'or New entity status is set so it was decided that this 1 should be kept and checked against
-        'This is part of bug 2301
         Dim bCheckoutClause As Boolean? = If(bCheckOut, objClause.Type <> 0, False) AndAlso objClause.Type <> 8
         ' Despite its name this holds the suffix requested for the new clause; "A" is used when
         ' there are no existing clauses or the type is 8.
@@ -390,10 +389,10 @@ Partial Public Class clsClauseImporter
                             'this is an existing keyword
                             .KeywordStatus = Keyword.KeywordStatuses.KeywordExists
                         Else
-                            .KeywordStatus = -1
+                            .KeywordStatus = Keyword.KeywordStatuses.Excluded
                         End If
                     Else
-                        .KeywordStatus = -1
+                        .KeywordStatus = Keyword.KeywordStatuses.Excluded
                     End If
                 ElseIf .GuidanceID = "U_Loc" Then
                     .HasSVals = True
@@ -424,7 +423,7 @@ Partial Public Class clsClauseImporter
 
                 ' A hidden keyword gets status -1, overriding any status set above.
                 If objKeyword.IsHidden Then
-                    .KeywordStatus = -1
+                    .KeywordStatus = Keyword.KeywordStatuses.Excluded
                 End If
 
                 .ParentEntityID = objNewEntity.EntityID
@@ -478,7 +477,7 @@ Partial Public Class clsClauseImporter
                     ' A type 5 keyword is placed by where its parent sits: first level when the
                     ' parent has no parent, second otherwise. A parent not found in the clause is
                     ' logged.
-                    If newKWD.KeywordType = 5 Then
+                    If newKWD.KeywordType = Keyword.KeywordTypes.UserAuthored Then
                         'If the keyword type is 5 then the current keyword is a non standard child
                         Dim objParkeywordInfo As QUAVOVEXOnlineService.KeywordInfo =
                             objClause.Keywords.Where(Function(x) x.QUAVOVEXKeywordID = objKeyword.ParentQUAVOVEXKeywordID).FirstOrDefault
@@ -576,7 +575,7 @@ Partial Public Class clsClauseImporter
                     .AuthEnvID = universalKeyword.AuthEntID
 
                     If universalKeyword.IsHidden Then
-                        .KeywordStatus = -1
+                        .KeywordStatus = Keyword.KeywordStatuses.Excluded
                     End If
 
                     If .GuidanceID = "U_Tpe" Then
@@ -588,10 +587,10 @@ Partial Public Class clsClauseImporter
                             If Not m_objUserSpecification.IsOfficeMasterEditor Then 'OMD don't want the browse comboboxes on Type Keyword
                                 .KeywordStatus = Keyword.KeywordStatuses.KeywordExists
                             Else
-                                .KeywordStatus = -1
+                                .KeywordStatus = Keyword.KeywordStatuses.Excluded
                             End If
                         Else
-                            .KeywordStatus = -1
+                            .KeywordStatus = Keyword.KeywordStatuses.Excluded
                         End If
                     End If
 
@@ -625,7 +624,7 @@ Partial Public Class clsClauseImporter
             objUserStateWrapper.LinkTitleOverride = objNewEntity.ClauseTitleFull
 
 
-            'Bug 1781 - Keyword Sort order not working properly. Adding link to this keyword
+            'Keyword Sort order not working properly. Adding link to this keyword
             'Currently, the new link takes the sort order of the last one found, which doesn't
             'ensure unique sort order. Change to get count of children to increment sort order
 

@@ -295,8 +295,7 @@ Partial Public MustInherit Class Entity
         ' A null editor list means every editor in the save list.
         If editorIDs Is Nothing Then editorIDs = Me.ParentSpec.SaveListManager.GetAllEditorIdsFromSaveList()
         ' Each flag is (item, parent system); the parent system is the editor that holds the add.
-        Dim ret = flags.Where(Function(tpl) editorIDs.Contains(tpl.Item2)).Any()
-        Return ret
+        Return flags.Where(Function(tpl) editorIDs.Contains(tpl.Item2)).Any()
     End Function
 
     ''' <summary>
@@ -305,7 +304,7 @@ Partial Public MustInherit Class Entity
     '''</summary>
     '''<return>A boolean flag denotes whether the entity is checked out or not.</return> 
     Public Function UpdateCheckedOutInformation() As Boolean
-        'TFS#16160 - Shared location for multiplayer manager calls, so that objects can be locked/unlocked within specobject.
+        'Shared location for multiplayer manager calls, so that objects can be locked/unlocked within specobject.
         Dim isCheckedOut = Me.ParentSpec.MultiplayerManager.GetCheckoutInformation(Me.ParentSpec.MultiplayerManager.CreateCheckoutItem(EntityID, Notation))
         ' Clears all four fields when there is no checkout, so values from an earlier checkout do
         ' not linger.
@@ -354,7 +353,7 @@ Partial Public MustInherit Class Entity
     '''</summary>
     Public Shared Sub CheckoutEntities(ByRef lstEntities As List(Of Entity), specification As Specification)
         Try
-            'TFS#20801: Return early to avoid 8+ second soft lock.
+            'Return early to avoid 8+ second soft lock.
             If lstEntities.Count = 0 Then Return
 
             ' With no logged-in user, nothing is checked out and the entities are left unchanged.

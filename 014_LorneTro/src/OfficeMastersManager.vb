@@ -71,7 +71,7 @@ Public Class OfficeMastersManager
         NotificationCentre.DefaultCentre.AddObserver(Me, AddressOf NotificationReceived)
         m_lstAppearsWithIgnoreGuid = New List(Of Guid)
 
-        'QUAVOVEX-6107 - Manually started office master cache here as the catalogue ones are done when the properties are being initilized
+        'Manually started office master cache here as the catalogue ones are done when the properties are being initilized
         Dim omCache As OfficeMasterCache = OfficeMasterCache.SharedManager
 
         ' set up commands, so we can use them for multiple buttons
@@ -862,7 +862,7 @@ Public Class OfficeMastersManager
             }, Nothing)
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(ex)
-            'QUAVOVEX-14695 - when enable editing an office master
+            'When enable editing an office master
             Telemetry.TrackException(ex, "Office Master Enable edit", Microsoft.ApplicationInsights.DataContracts.SeverityLevel.Error, Nothing)
         Finally
             ' The wait cursor is reset in Finally, including after the early Exit Sub when
@@ -1153,7 +1153,7 @@ Public Class OfficeMastersManager
 
             ' Only checkout records with ActionType 2 are considered, both for blocking here
             ' and for skipping reloads below.
-            Dim checkoutItems = specification.MultiplayerManager.GetItems().Where(Function(c) c.ActionType = 2).ToList()
+            Dim checkoutItems = specification.MultiplayerManager.GetItems().Where(Function(c) c.ActionType = SelmeLia.CheckoutAction.CheckedOut).ToList()
             ' An item counts as held by someone else when either the machine or the user
             ' differs, so the same user on another machine also blocks.
             Dim checkedOutByOtherUsers As List(Of Entity) = checkoutItems.Join(entitiesToConvert, Function(checkout) checkout.ID, Function(ent) ent.EntityID, Function(checkout, ent) New With {.checkout = checkout, .ent = ent}).Where(Function(a) a.checkout.MachineName <> Environment.MachineName OrElse a.checkout.User <> UserUtility.LoggedInUserID).Select(Function(a) a.ent).ToList()

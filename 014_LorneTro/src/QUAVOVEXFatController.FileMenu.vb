@@ -347,8 +347,7 @@ Partial Public Class QUAVOVEXFatController
         Dim dlgResult = saveAllDlg.ShowDialog(QUAVOVEXFatController.SharedController.OwningForm)
         If dlgResult = DialogResult.Cancel Then Return Enums.modEnum.SaveDialogResult.ResultCancel
 
-        Dim result = saveAllDlg.SaveDialogResult
-        Return result
+        Return saveAllDlg.SaveDialogResult
     End Function
 
     Public Sub Save(ByVal sender As Object, ByVal e As EventArgs)
@@ -549,7 +548,6 @@ Partial Public Class QUAVOVEXFatController
     ''' block it.
     ''' </summary>
     Private Function CanSave() As Boolean
-        'Bugfix (2.0.3.2395) BW082
         'If a "please wait" dialog is open, the operation cannot be canuled.
 
         For Each f As Form In Application.OpenForms()

@@ -75,7 +75,7 @@ Partial Public Class ucSpecificationEditor
                         boolAddGuidanceCommand = False
                     End If
 
-                    ''QUAVOVEX-194 'Guidance, Add User Note' command
+                    ''Guidance, Add User Note' command
                     RaiseEvent ToggleGuidanceAddUserNote(boolAddGuidanceCommand)
 
                     ' The event raised just above carries the same flag, so its listeners and
@@ -88,36 +88,33 @@ Partial Public Class ucSpecificationEditor
                     ''keep Schedule enabled to allow multiple addition of same keyword to schedules
                     m_objScheduleClauseRibbonCommand.Enabled = True
 
-                    ' KeywordStatus is matched against raw numbers here but against
-                    ' KeywordStatuses.Activated further down. Any value other than 1, -1 or 0 sets
-                    ' none of the park, unpark, delete or new clause items, so they keep the state
-                    ' an earlier call left.
+                    ' Any KeywordStatus other than Parked, Excluded or Visible sets none of the
+                    ' park, unpark, delete or new clause items, so they keep the state an earlier
+                    ' call left.
                     Select Case m_objSelectedKeyword.KeywordStatus
-                        Case 1
-                            m_objParkKeywordCommand.Enabled = False 'QUAVOVEX-105
+                        Case DorvaBex.Keyword.KeywordStatuses.Parked
+                            m_objParkKeywordCommand.Enabled = False
                             m_objParkKeywordCommand.Visible = False
                             m_objUnParkKeywordCommand.Enabled = True
                             m_objUnParkKeywordCommand.Visible = True
-                            m_objDeleteKeywordCommand.Enabled = True 'QUAVOVEX-289
+                            m_objDeleteKeywordCommand.Enabled = True
                             m_objDeleteKeywordCommand.Visible = True
                             m_objDeleteKeywordRibbonCommand.Enabled = True
-                        Case -1
-                            m_objParkKeywordCommand.Enabled = False 'QUAVOVEX-105
+                        Case DorvaBex.Keyword.KeywordStatuses.Excluded
+                            m_objParkKeywordCommand.Enabled = False
                             m_objParkKeywordCommand.Visible = True
                             m_objUnParkKeywordCommand.Enabled = False
                             m_objUnParkKeywordCommand.Visible = False
-                            m_objDeleteKeywordCommand.Enabled = False 'QUAVOVEX-134
+                            m_objDeleteKeywordCommand.Enabled = False
                             m_objDeleteKeywordCommand.Visible = True
                             m_objDeleteKeywordRibbonCommand.Enabled = False
-                        Case 0
+                        Case DorvaBex.Keyword.KeywordStatuses.Visible
                             If m_objSelectedKeyword.IsTypeKeyword = False AndAlso m_objSelectedKeyword.IsIdentifier.GetValueOrDefault() = False Then
-                                'QUAVOVEX-159
                                 m_objParkKeywordCommand.Enabled = True
                                 m_objParkKeywordCommand.Visible = True
                                 m_objUnParkKeywordCommand.Enabled = False
                                 m_objUnParkKeywordCommand.Visible = False
 
-                                ''QUAVOVEX-289
                                 m_objDeleteKeywordCommand.Enabled = True
                                 m_objDeleteKeywordCommand.Visible = True
                                 m_objDeleteKeywordRibbonCommand.Enabled = True
@@ -127,7 +124,7 @@ Partial Public Class ucSpecificationEditor
                                 ' value falls to the Else branch, where every park and delete item
                                 ' is hidden.
                                 If (m_objSelectedKeyword.IsIdentifier = True) Then
-                                    m_objParkKeywordCommand.Enabled = False 'QUAVOVEX-105
+                                    m_objParkKeywordCommand.Enabled = False
                                     m_objParkKeywordCommand.Visible = True
                                     m_objUnParkKeywordCommand.Enabled = False
                                     m_objUnParkKeywordCommand.Visible = False
@@ -135,7 +132,7 @@ Partial Public Class ucSpecificationEditor
                                     m_objDeleteKeywordCommand.Visible = True
                                     m_objDeleteKeywordRibbonCommand.Enabled = False
                                 Else
-                                    'We need this ELSE to handle the Table Prompt/Option keywords - no Parking for them (QUAVOVEX-450)
+                                    'We need this ELSE to handle the Table Prompt/Option keywords - no Parking for them
                                     m_objParkKeywordCommand.Enabled = False
                                     m_objParkKeywordCommand.Visible = False
                                     m_objUnParkKeywordCommand.Enabled = False
@@ -180,7 +177,6 @@ Partial Public Class ucSpecificationEditor
                         ' case. The ribbon suffix command is only ever enabled here; otherwise it
                         ' keeps the False set at the top.
                         If Not String.IsNullOrEmpty(m_objSelectedKeyword.KeywordValue) AndAlso m_objSelectedKeyword.KeywordValue <> "<Txt />" AndAlso String.Compare(m_objSelectedKeyword.AuthEnvID, "U_Quant", True) <> 0 AndAlso String.Compare(m_objSelectedKeyword.AuthEnvID, "U_EC", True) <> 0 Then
-                            'QUAVOVEX-288
                             m_objKeywordSetAsIdentifierCommand.Enabled = True
                             m_objKeywordSetAsIdentifierCommand.Visible = True
                             m_objSetClauseSuffixRibbonCommand.Enabled = True
@@ -209,7 +205,6 @@ Partial Public Class ucSpecificationEditor
                     m_objOutdentKeywordCommand.Enabled = False
                     m_objIndentKeywordCommand.Visible = False
                     m_objIndentKeywordCommand.Enabled = False
-                    'QUAVOVEX-194
                     m_objKeywordGuidanceCommand.Enabled = False
                     m_objKeywordGuidanceCommand.Visible = False
                     m_objKeywordGuidanceAddUserNoteCommand.Visible = False
@@ -263,7 +258,7 @@ Partial Public Class ucSpecificationEditor
                         m_objUnParkClauseCommand.Visible = True
                         m_objUnParkClauseCommand.Enabled = True
                         m_objDeleteClauseCommand.Visible = True
-                        m_objDeleteClauseCommand.Enabled = True 'QUAVOVEX-227
+                        m_objDeleteClauseCommand.Enabled = True
                         m_objDeleteClauseRibbonCommand.Enabled = True
                     Case DorvaBex.Entity.EntityStatus.Deleted
                         m_objParkClauseCommand.Visible = True
@@ -271,7 +266,7 @@ Partial Public Class ucSpecificationEditor
                         m_objUnParkClauseCommand.Visible = False
                         m_objUnParkClauseCommand.Enabled = False
                         m_objDeleteClauseCommand.Visible = True
-                        m_objDeleteClauseCommand.Enabled = False 'QUAVOVEX-398
+                        m_objDeleteClauseCommand.Enabled = False
                         m_objDeleteClauseRibbonCommand.Enabled = False
                     Case DorvaBex.Entity.EntityStatus.Active
                         m_objParkClauseCommand.Visible = True
@@ -279,7 +274,7 @@ Partial Public Class ucSpecificationEditor
                         m_objUnParkClauseCommand.Visible = False
                         m_objUnParkClauseCommand.Enabled = False
                         m_objDeleteClauseCommand.Visible = True
-                        m_objDeleteClauseCommand.Enabled = True 'QUAVOVEX-227
+                        m_objDeleteClauseCommand.Enabled = True
                         m_objDeleteClauseRibbonCommand.Enabled = True
                 End Select
             Else
@@ -288,7 +283,7 @@ Partial Public Class ucSpecificationEditor
                 m_objUnParkClauseCommand.Visible = False
                 m_objUnParkClauseCommand.Enabled = False
                 m_objDeleteClauseCommand.Visible = True
-                m_objDeleteClauseCommand.Enabled = True 'QUAVOVEX-224 - can delete an actual clause group but not BS system.
+                m_objDeleteClauseCommand.Enabled = True 'can delete an actual clause group but not BS system.
 
                 ' For groups, the delete-system ribbon command is enabled only when the group is
                 ' checked out to the current user. The general gate at the end of this branch
@@ -316,8 +311,6 @@ Partial Public Class ucSpecificationEditor
 
             m_objClauseKeywordsCommand.Enabled = True
             m_objClauseKeywordsCommand.Visible = True
-            'QUAVOVEX-282
-            'QUAVOVEX-223
             If m_objSelectedEntity.IsUserClause Then
                 ' User clauses get no clause guidance items and no ribbon Add Guidance Note.
                 m_objClauseGuidanceCommand.Enabled = False
@@ -332,7 +325,6 @@ Partial Public Class ucSpecificationEditor
                 m_objClauseGuidanceAddUserNoteCommand.Visible = True
                 m_objAddGuidanceNoteRibbonCommand.Enabled = True
             End If
-            'QUAVOVEX-263 & QUAVOVEX-302 
             m_objAddToOfficeMasterSystemCommand.Enabled = If(m_objSelectedEntity.OfficeMasterID.HasValue AndAlso CBool(m_objSelectedEntity.OfficeMasterID = Guid.Empty) = False, False,
                 If(NorleZo.PermissionsManager.SharedManager.CanPerformOfficeMastersActions = False, If(m_objSelectedEntity.IsSuperSystem(),
                     False, True), True))
@@ -360,7 +352,7 @@ Partial Public Class ucSpecificationEditor
             m_objOutdentKeywordCommand.Enabled = False
             m_objIndentKeywordCommand.Visible = False
             m_objIndentKeywordCommand.Enabled = False
-            m_objKeywordGuidanceCommand.Enabled = False 'QUAVOVEX-194
+            m_objKeywordGuidanceCommand.Enabled = False
             m_objKeywordGuidanceCommand.Visible = False
             m_objKeywordGuidanceAddUserNoteCommand.Visible = False
             m_objKeywordGuidanceAddUserNoteCommand.Enabled = False
@@ -380,7 +372,6 @@ Partial Public Class ucSpecificationEditor
                 Me.m_objParkRibbonCommand.Enabled = False
             End If
 
-            ''QUAVOVEX-197 v2 and QUAVOVEX-300
             If m_objSelectedEntity.GetScheduleLinks().Any(Function(s) Not s.IsExcluded) Then
                 ' Any schedule link that is not excluded blocks scheduling again. A clause with no
                 ' links, or only excluded ones, can be scheduled. The keyword branch, by contrast,
@@ -389,7 +380,6 @@ Partial Public Class ucSpecificationEditor
             Else
                 m_objScheduleClauseRibbonCommand.Enabled = True
             End If
-            ''QUAVOVEX-197 v2 and QUAVOVEX-300
 
             If m_objSelectedEntity IsNot Nothing AndAlso m_objSelectedEntity.IsCheckedOutToCurrentUser = False Then
                 ' This must stay after every ribbon assignment in this branch, because it
@@ -400,7 +390,7 @@ Partial Public Class ucSpecificationEditor
                 m_objNewKeywordRibbonCommand.Enabled = False
                 Exit Sub
             End If
-        Else ' ''QUAVOVEX-479 - Group clauses show up as 'other'
+        Else ' Group clauses show up as 'other'
             ' Any selection that is neither a keyword nor an entity hides every clause and keyword
             ' item and disables the selection-dependent ribbon commands.
             m_objNewClauseCommand.Visible = False
@@ -412,8 +402,8 @@ Partial Public Class ucSpecificationEditor
             m_objUnParkClauseCommand.Enabled = False
             m_objDeleteClauseCommand.Visible = False
             m_objDeleteClauseCommand.Enabled = False
-            m_objClauseKeywordsCommand.Enabled = False 'QUAVOVEX-280
-            m_objClauseKeywordsCommand.Visible = False 'QUAVOVEX-280
+            m_objClauseKeywordsCommand.Enabled = False
+            m_objClauseKeywordsCommand.Visible = False
             m_objClauseGuidanceCommand.Enabled = False
             m_objClauseGuidanceCommand.Visible = False
             m_objClauseGuidanceAddUserNoteCommand.Enabled = False
@@ -479,7 +469,7 @@ Partial Public Class ucSpecificationEditor
                         ' exception is not caught, so it also stops the menu update that called
                         ' this function.
                         Dim xml = XElement.Parse(objKeyword.KeywordValue)
-                        Dim items = From a In xml.Descendants("Man") 'BS8005 2.2.5.1 Table Prompt
+                        Dim items = From a In xml.Descendants("Man") 'Table Prompt
                                     Select a
                         ' Descendants does not include the root element, so a value whose root is
                         ' itself a Man element does not count. Only a Man element somewhere below
