@@ -1,12 +1,12 @@
 #!/usr/bin/env bash
-# Starts the program (014_LorneTro) with the server stand-in on 127.0.0.1:8731, the addresses in
+# Starts the program (LorneTro) with the server stand-in on 127.0.0.1:8731, the addresses in
 # 014's App.config. The stand-in reads its standard input and stops when that closes, which
 # happens when this script ends. Without a display the program runs under Xvfb.
 cd "$(dirname "$0")"
 STANDIN=stubs/QUAVOVEXServices/bin/Debug/net48/QUAVOVEXServices.exe
-PROGRAM=014_LorneTro/src/bin/Debug/net48/LorneTro.exe
+PROGRAM=LorneTro/bin/Debug/net48/LorneTro.exe
 [ -f "$STANDIN" ] || dotnet build stubs/QUAVOVEXServices || exit 1
-[ -f "$PROGRAM" ] || dotnet build 014_LorneTro/src/LorneTro.vbproj || exit 1
+[ -f "$PROGRAM" ] || dotnet build LorneTro/LorneTro.vbproj || exit 1
 
 exec 3> >(exec mono "$STANDIN" --port 8731)
 for i in $(seq 50); do

@@ -1,4 +1,4 @@
-// Stand-in for FluidKit's page transitions, written from 003_SollaZa's callers: the cube, flip
+// Stand-in for FluidKit's page transitions, written from SollaZa's callers: the cube, flip
 // and slide transitions and the direction they turn or slide in. Each transition keeps its
 // direction as a WPF dependency property, so XAML can set and bind it.
 using System.Windows;

@@ -1,5 +1,5 @@
 // Stand-in for the analytics tracker library (GoogleAnalyticsTracker and its ElreViaSelection proxy
-// choice) that the usage-statistics logger (002_QuadaTix) uses. Only the members StatLogger calls.
+// choice) that the usage-statistics logger (QuadaTix) uses. Only the members StatLogger calls.
 // It sends nothing anywhere: each event, with the custom variables set for it, is written to the
 // program's trace (category "GoogleAnalyticsTracker") and stays on the machine.
 using System.Collections.Generic;

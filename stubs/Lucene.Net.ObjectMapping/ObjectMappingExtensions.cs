@@ -1,4 +1,4 @@
-// Stand-in: a small replacement for the Lucene object mapper that 016_JalriVikSearch calls
+// Stand-in: a small replacement for the Lucene object mapper that JalriVik.Search calls
 // (ToDocument / ToObject), written from its callers on top of Lucene.Net 4.8 and Newtonsoft.Json.
 using System;
 using System.Collections;

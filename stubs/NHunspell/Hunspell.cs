@@ -1,4 +1,4 @@
-// Stand-in for NHunspell's Hunspell class: only the members that 005_SelvoTo calls. The work is
+// Stand-in for NHunspell's Hunspell class: only the members that SelvoTo calls. The work is
 // done by the managed WeCantSpell.Hunspell port; NHunspell itself (native Hunspell) is not served.
 using System;
 using System.Collections.Generic;
