@@ -66,7 +66,7 @@ Partial Public Class ucSpecificationEditor
     End Sub
 
     ' The editor gets these notifications through clsOMManger's events (ClauseAcceptChange,
-    ' ClauseRenumber, ClauseSwitchToUser, ValidateAcceptReject), joined in ucSpecificationEditor.Joined.vb.
+    ' ClauseRenumber, ClauseSwitchToUser, ValidateAcceptReject), joined in ucSpecificationEditor.PageLoadingAndRelays.vb.
     Public Sub HandleAcceptClauseChange(ByVal objEntity As Object, ByVal objUserInfo As Hashtable) Implements IEditorToolbar.HandleAcceptClauseChange
     End Sub
 
