@@ -30,7 +30,9 @@ Namespace AboutApp.View
             ' next call loads it again.
             If m_objCredits Is Nothing Then
                 Dim objStreamInfo As Windows.Resources.StreamResourceInfo = Application.GetResourceStream(New System.Uri("/SollaZa;component/AboutApp/Resources/credits.xaml", UriKind.Relative))
-                m_objCredits = TryCast(XamlReader.Load(objStreamInfo.Stream), FlowDocument)
+                Using objStream As System.IO.Stream = objStreamInfo.Stream
+                    m_objCredits = TryCast(XamlReader.Load(objStream), FlowDocument)
+                End Using
             End If
             GetCredits = m_objCredits
         End Function
