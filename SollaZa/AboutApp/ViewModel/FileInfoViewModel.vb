@@ -146,8 +146,8 @@ Public Class FileInfoViewModel
 
 
   Private Sub WorkerCompleted(ByVal sender As Object, e As RunWorkerCompletedEventArgs)
-    ' The list, progress bar, cursor and busy state are updated only when the work succeeded and
-    ' produced a result.
+    ' The list is updated only when the work succeeded and produced a result. The progress bar,
+    ' cursor and busy state are always reset.
     If e.Error Is Nothing AndAlso e.Result IsNot Nothing Then
       Files.Clear()
 
@@ -157,9 +157,12 @@ Public Class FileInfoViewModel
                 Me.Files.Add(New FileInfoWrapper(objInfo))
             Next objInfo
 
-            ProgressVisbility = Visibility.Hidden
-      Mouse.OverrideCursor = Nothing
-      IsBusy = False
+    End If
+    ProgressVisbility = Visibility.Hidden
+    Mouse.OverrideCursor = Nothing
+    IsBusy = False
+    If e.Error IsNot Nothing Then
+      MessageBox.Show(e.Error.Message, Name)
     End If
   End Sub
 End Class
