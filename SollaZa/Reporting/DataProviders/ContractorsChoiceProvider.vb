@@ -70,17 +70,17 @@ Namespace Reporting.DataProviders
                         allowKeyword = True
                     Else
                         If m_contentToUse.ShowPM = True Then
-                            If m_contentToUse.PMIDs.Contains(keyword.ParentEntity.EntityID.ToString) Then
+                            If m_contentToUse.PMIDs.Contains(keyword.ParentEntityID.ToString) Then
                                 allowKeyword = True
                             End If
                         End If
                         If Not allowKeyword AndAlso m_contentToUse.ShowSystems = True Then
-                            If m_contentToUse.SystemIDs.Contains(keyword.ParentEntity.EntityID.ToString) Then
+                            If m_contentToUse.SystemIDs.Contains(keyword.ParentEntityID.ToString) Then
                                 allowKeyword = True
                             End If
                         End If
                         If Not allowKeyword AndAlso m_contentToUse.ShowSchedules = True Then
-                            If m_contentToUse.ScheduleIDs.Contains(keyword.ParentEntity.EntityID.ToString) Then
+                            If m_contentToUse.ScheduleIDs.Contains(keyword.ParentEntityID.ToString) Then
                                 allowKeyword = True
                             End If
                         End If
