@@ -114,7 +114,7 @@ Public Class UserNotesProvider
 
                         objDescription = New DescriptionItemViewModel
                         objDescription.DisplayName = txtText
-                        objDescription.Tag = arrUserGuidance
+                        objDescription.Tag = objNote
                         objSecondLevelItem.Descriptions.Add(objDescription)
                     End If
                 End If
