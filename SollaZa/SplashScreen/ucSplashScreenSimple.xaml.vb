@@ -39,6 +39,10 @@ Namespace SplashScreen
 
             timer.Start()
 
+            ' The timer only runs while the control is in the visual tree.
+            AddHandler Unloaded, Sub(s, ev) timer.Stop()
+            AddHandler Loaded, Sub(s, ev) timer.Start()
+
             m_objFadeIn = CType(Resources("FadeInStoryBoard"), Storyboard)
             m_objFadeOut = CType(Resources("FadeOutStoryBoard"), Storyboard)
         End Sub
