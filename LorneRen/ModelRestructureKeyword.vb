@@ -212,10 +212,22 @@ Public Class ModelRestructureKeyword
         'retrieve the keyword information
         If _isRestructureFromOfficeMaster AndAlso parentEntity.OfficeMasterID.HasValue AndAlso parentEntity.OfficeMasterID <> Guid.Empty Then
             Dim officeMastersClient24 = New OfficeMastersClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
-            keywordInfo = officeMastersClient24.GetOfficeMasterKeywordForValidate(Me.KeywordId, parentEntity.OfficeMasterID.Value, False, obfuscatedToken)
+            Try
+                keywordInfo = officeMastersClient24.GetOfficeMasterKeywordForValidate(Me.KeywordId, parentEntity.OfficeMasterID.Value, False, obfuscatedToken)
+                officeMastersClient24.Close()
+            Catch
+                officeMastersClient24.Abort()
+                Throw
+            End Try
         Else
             Dim clauseDownloadService24 = New ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
-            keywordInfo = clauseDownloadService24.GetKeywordForValidate(Me.KeywordId, obfuscatedToken)
+            Try
+                keywordInfo = clauseDownloadService24.GetKeywordForValidate(Me.KeywordId, obfuscatedToken)
+                clauseDownloadService24.Close()
+            Catch
+                clauseDownloadService24.Abort()
+                Throw
+            End Try
         End If
         'create a new keyword
         Dim k = Keyword.CreateKeyword(parentEntity.ParentSpec)
