@@ -100,6 +100,8 @@ Public Class RestructureEngine
           End If
 
 
+        Else
+          Move(keywordId, insertSortOrder, parentKeywordId)
         End If
       End If
 
