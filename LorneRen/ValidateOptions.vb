@@ -83,6 +83,7 @@ Public Class ValidateOptions
                     ' Copies the suppression held in the options back into the multiplayer
                     ' flag.
                     m_objSpecification.MultiplayerManager.SuppressValidate(userid, dateSuppress)
+                    IsSuppressed = True
                     Return
                 Else
                     'must be unsuppressed
