@@ -121,7 +121,7 @@ Public Class XMLRestructureKeyword
         Else
             _parentKeywordID = Guid.Parse(keyword.@ParentKeywordID)
         End If
-        Integer.Parse(keyword.@QUAVOVEXSortOrder)
+        _sortOrder = Integer.Parse(keyword.@QUAVOVEXSortOrder)
         _hasValue = False
         _isExcluded = True
         _isParked = False
@@ -200,7 +200,7 @@ Public Class XMLRestructureKeyword
         Dim noteValue As String = String.Empty
 
         If Not Me.Payload Is Nothing Then
-            Me.Payload.Add(New XElement("ValidateNote"))
+            If Me.Payload.<ValidateNote>.FirstOrDefault Is Nothing Then Me.Payload.Add(New XElement("ValidateNote"))
 
             ' Has the keyword been rehomed?
             If (From f In _actions Where f = RestructureKeywordActions.NewTempItem Select f Distinct).OrderBy(Function(f) f).Any Then
