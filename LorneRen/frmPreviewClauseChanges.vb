@@ -73,22 +73,22 @@ Public Class frmPreviewClauseChanges
 
         ' ContinueWith without options runs whether or not LoadClauseHtml succeeded.
         ' LoadClauseHtml also traps its own errors, so the browser is still initialised after a
-        ' failed load, with the HTML strings left as Nothing. The continuation runs on a
-        ' thread-pool thread.
+        ' failed load, with the HTML strings left as Nothing. The continuation runs on the
+        ' thread that created the form, through its synchronization context.
         Try
             ' Load the XML to HMTL transform and start converting in background task
             Task.Factory.StartNew(Sub() LoadClauseHtml()).ContinueWith(Sub()
                                                                            InitialiseWebBrowser()
-                                                                       End Sub)
+                                                                       End Sub, TaskScheduler.FromCurrentSynchronizationContext())
         Catch ex As AggregateException
             Logging.WriteLogEntry(ex)
         End Try
     End Sub
 
     Private Sub InitialiseWebBrowser()
-        ' This is reached from the task continuation, off the UI thread. The WebBrowser may only
-        ' be touched on the thread that created it, so the call is re-posted synchronously through
-        ' Invoke.
+        ' This is reached from the task continuation. The WebBrowser may only be touched on the
+        ' thread that created it, so any call from another thread is re-posted synchronously
+        ' through Invoke.
         If InvokeRequired Then
             Invoke(New Action(Sub()
                                   InitialiseWebBrowser()
