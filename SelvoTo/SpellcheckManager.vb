@@ -48,6 +48,7 @@ Public MustInherit Class SpellcheckManager
 
         'get the spell check object and load dictionary
         Dim objSpell As Hunspell = GetSharedSpeller()
+        If objSpell Is Nothing Then Exit Sub
         ' Custom and QUAVOVEX words live only in the in-memory speller, and the speller is
         ' disposed after each check. They must therefore be reloaded every time.
         ReadFromCustomAndQUAVOVEXDictionary(objSpell)
@@ -100,25 +101,29 @@ Public MustInherit Class SpellcheckManager
         If File.Exists(strFileCustom) Then
             Dim objSRCustom As StreamReader = New StreamReader(strFileCustom, Encoding.UTF8)
 
-            While Not objSRCustom.EndOfStream
-                objSpell.Add(objSRCustom.ReadLine())
-            End While
-
-            objSRCustom.Close()
-            objSRCustom.Dispose()
-            objSRCustom = Nothing
+            Try
+                While Not objSRCustom.EndOfStream
+                    objSpell.Add(objSRCustom.ReadLine())
+                End While
+            Finally
+                objSRCustom.Close()
+                objSRCustom.Dispose()
+                objSRCustom = Nothing
+            End Try
         End If
 
         If File.Exists(strFileQUAVOVEX) Then
             Dim objSRNBS As StreamReader = New StreamReader(strFileQUAVOVEX, Encoding.UTF8)
 
-            While Not objSRNBS.EndOfStream
-                objSpell.Add(objSRNBS.ReadLine())
-            End While
-
-            objSRNBS.Close()
-            objSRNBS.Dispose()
-            objSRNBS = Nothing
+            Try
+                While Not objSRNBS.EndOfStream
+                    objSpell.Add(objSRNBS.ReadLine())
+                End While
+            Finally
+                objSRNBS.Close()
+                objSRNBS.Dispose()
+                objSRNBS = Nothing
+            End Try
         End If
 
     End Sub
@@ -384,6 +389,7 @@ Public MustInherit Class SpellcheckManager
             End If
 
             m_intCurrentLoc = intStartLoc + 1
+            If bOK1 AndAlso bOK2 AndAlso intLtSignLoc <= intGtSignLoc Then Exit Do
         Loop
     End Sub
 
@@ -394,6 +400,7 @@ Public MustInherit Class SpellcheckManager
     ''' </summary>
     Public Shared Sub ShowWordList(ByVal objOwner As IWin32Window)
         Dim objSpell As Hunspell = GetSharedSpeller()
+        If objSpell Is Nothing Then Exit Sub
         ReadFromCustomAndQUAVOVEXDictionary(objSpell)
 
         Dim objFrm As frmWordList = New frmWordList(objSpell)
