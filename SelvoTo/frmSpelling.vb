@@ -142,7 +142,9 @@ Public Class frmSpelling
         ' Add any initialization after the InitializeComponent() call.
         m_objSpell = objSpell
         m_strHtml = strHtml
-        LoadNextElement()
+        If m_wrongWordCollection.Count > 0 Then
+            LoadNextElement()
+        End If
 
         m_blnSuppressFeedbackMessage = blnSuppressFeedbackMessage
 
@@ -465,6 +467,9 @@ Public Class frmSpelling
         AddHandler m_frmWordList.ResetSpellCheckerInParent, AddressOf ResetSpellChecker
 
         m_frmWordList.ShowDialog(Me)
+
+        RemoveHandler m_frmWordList.ResetSpellCheckerInParent, AddressOf ResetSpellChecker
+        m_frmWordList.Dispose()
 
     End Sub
 
