@@ -107,7 +107,7 @@ Public Class QUAVOVEXDefaultWordStyles
             .QuickStyle = True,
             .KeepNext = True,
             .KeepLines = True,
-            .OutlineLevel = 0,
+            .OutlineLevel = 1,
             .SpacingBefore = CInt(240 * 0.833333),
             .SpacingAfter = 0
             }
@@ -236,9 +236,9 @@ Public Class QUAVOVEXDefaultWordStyles
                                                                                            .Size = 8UI,
                                                                                            .Space = 4UI}
         paragraphBorder.Append(bottomBorder)
-        ' Appended after the style is created, so it follows any paragraph properties already
-        ' set.
-        paragraphStyleProperties.Append(paragraphBorder)
+        ' Set after the style is created; the property places it in schema order among the
+        ' paragraph properties already set.
+        paragraphStyleProperties.ParagraphBorders = paragraphBorder
 
         Return paragraphStyle
     End Function
