@@ -73,6 +73,10 @@ Partial Public MustInherit Class WordExporter
 
         AssertIsNotNull(_wordProcessingDocument)
 
+        ' Section properties must be the last child of the body.
+        _sectionProperties.Remove()
+        _wordProcessingDocument.MainDocumentPart.Document.Body.Append(_sectionProperties)
+
         _wordProcessingDocument.Close()
 
     End Sub
@@ -229,9 +233,9 @@ Partial Public MustInherit Class WordExporter
 
         Dim body As Body = _wordProcessingDocument.MainDocumentPart.Document.Body
 
-        ' The break is a direct child of Body, not inside a paragraph; CleanUpDocumentEnd only
-        ' removes a trailing element of exactly this type.
-        body.Append(New Break() With {.Type = BreakValues.Page})
+        ' The break sits in a run inside its own paragraph; CleanUpDocumentEnd only removes a
+        ' trailing paragraph of exactly this shape.
+        body.Append(New Paragraph(New Run(New Break() With {.Type = BreakValues.Page})))
 
     End Sub
 
@@ -335,7 +339,7 @@ Partial Public MustInherit Class WordExporter
         ' stays.
         Dim lastElement As OpenXmlElement = _wordProcessingDocument.MainDocumentPart.Document.Body.LastChild
 
-        If TypeOf lastElement Is DocumentFormat.OpenXml.Wordprocessing.Break Then
+        If TypeOf lastElement Is Paragraph AndAlso lastElement.ChildElements.Count = 1 AndAlso TypeOf lastElement.FirstChild Is Run AndAlso lastElement.FirstChild.ChildElements.Count = 1 AndAlso TypeOf lastElement.FirstChild.FirstChild Is DocumentFormat.OpenXml.Wordprocessing.Break Then
             lastElement.Remove()
         End If
 
@@ -416,11 +420,13 @@ Partial Public MustInherit Class WordExporter
     Private Function GetImageTypeFromExtension(fileName As String) As ImagePartType
         Dim extension As String = Path.GetExtension(fileName)
         ' Extensions are matched without regard to case. Any extension not listed, such as
-        ' ".jpeg", ".tiff" or ".gif", falls through to Bmp.
+        ' ".tiff", falls through to Bmp.
         Dim imageTypes As New Dictionary(Of String, ImagePartType)(StringComparer.OrdinalIgnoreCase)
 
         imageTypes.Add(".png", ImagePartType.Png)
         imageTypes.Add(".jpg", ImagePartType.Jpeg)
+        imageTypes.Add(".jpeg", ImagePartType.Jpeg)
+        imageTypes.Add(".gif", ImagePartType.Gif)
         imageTypes.Add(".bmp", ImagePartType.Bmp)
         imageTypes.Add(".tif", ImagePartType.Tiff)
         imageTypes.Add(".ico", ImagePartType.Icon)
