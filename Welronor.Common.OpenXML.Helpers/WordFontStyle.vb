@@ -35,7 +35,7 @@ Public Class WordFontStyle
         If Font IsNot Nothing Then
             ' Only the ASCII slot takes the named font; the other slots follow the theme
             ' fonts.
-            oRunProperties.Append(New RunFonts With {.Ascii = Font, .AsciiTheme = ThemeFontValues.MinorHighAnsi, .HighAnsiTheme = ThemeFontValues.MinorHighAnsi, .EastAsiaTheme = ThemeFontValues.MinorEastAsia, .ComplexScriptTheme = ThemeFontValues.MinorBidi}) ' <w:rFonts w:ascii="Calibri" w:eastAsiaTheme="minorEastAsia" w:hAnsiTheme="minorHAnsi" w:cstheme="minorBidi"/>
+            oRunProperties.Append(New RunFonts With {.Ascii = Font, .HighAnsiTheme = ThemeFontValues.MinorHighAnsi, .EastAsiaTheme = ThemeFontValues.MinorEastAsia, .ComplexScriptTheme = ThemeFontValues.MinorBidi}) ' <w:rFonts w:ascii="Calibri" w:eastAsiaTheme="minorEastAsia" w:hAnsiTheme="minorHAnsi" w:cstheme="minorBidi"/>
         End If
 
         ' Nothing and False both skip here; no explicit off element is written, unlike
