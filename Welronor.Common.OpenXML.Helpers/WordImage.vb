@@ -297,7 +297,7 @@ Public Class WordImage
         element31.Append(element32)
 
         ' wp:anchor is a schema sequence: simplePos, positionH, positionV, extent,
-        ' effectExtent, wrap, docPr, then graphic. Appending in another order yields a
+        ' effectExtent, wrap, docPr, cNvGraphicFramePr, then graphic. Appending in another order yields a
         ' document Word may refuse to open.
         element1.Append(element2)
 
@@ -312,6 +312,8 @@ Public Class WordImage
         element1.Append(element7)
 
         element1.Append(element8)
+
+        element1.Append(element9)
 
         element1.Append(element10)
 
