@@ -26,7 +26,7 @@ Public Class WordTable
         ' check.
         tProperties.Append(New TableBorders())
         If style IsNot Nothing Then
-            tProperties.Append(New TableStyle() With {
+            tProperties.PrependChild(New TableStyle() With {
                 .Val = style
             })
         End If
