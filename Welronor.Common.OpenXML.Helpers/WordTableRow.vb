@@ -48,9 +48,9 @@ Public Class WordTableRow
         ' Width is in dxa, 1440 per inch, so 2880 gives a two-inch cell.
         Dim cell As New TableCell(
             New TableCellProperties(
-                New Shading() With {.Fill = StringValue.FromString(WordExporter.ColorToHex(backgroundColour, False)), .Val = ShadingPatternValues.Clear},
                 New TableCellWidth() With {.Type = TableWidthUnitValues.Dxa, .Width = width.ToString},
                 New GridSpan() With {.Val = columnSpan},
+                New Shading() With {.Fill = StringValue.FromString(WordExporter.ColorToHex(backgroundColour, False)), .Val = ShadingPatternValues.Clear},
                 New TableCellMargin(New RightMargin() With {.Width = CStr(DefaultRightMargin), .Type = TableWidthUnitValues.Dxa})))
 
         ' Paragraphs keep array order; pass at least one, as a table cell must end with a
@@ -61,7 +61,7 @@ Public Class WordTableRow
 
         Me._openXmlTableRow.Append(cell)
 
-        ' The borders go into the properties element created above, after the margin.
+        ' The borders go into the properties element created above, before the shading.
         SetCellBorders(cell, borders)
 
         Return Me
@@ -86,7 +86,8 @@ Public Class WordTableRow
                 cellProperties.RightBorder = New RightBorder() With {.Val = BorderValues.Single}
             End If
 
-            cell.GetFirstChild(Of TableCellProperties).Append(cellProperties)
+            Dim tcPr As TableCellProperties = cell.GetFirstChild(Of TableCellProperties)()
+            tcPr.InsertBefore(cellProperties, tcPr.GetFirstChild(Of Shading)())
         End If
     End Sub
 End Class
