@@ -819,12 +819,14 @@ Public Class QUAVOVEXNavigatorNodeTag
         If Not objSourceDocumentCILinks Is Nothing AndAlso objSourceDocumentCILinks.Any Then
             For Each objSourceDocumentCILink As SourceDocumentCILinkInfo In objSourceDocumentCILinks
                 ' SourceID comes from the CI link here, while Title and ServiceLevel come from
-                ' its SourceDocumentLink.
-                objNavigatorNodeTag.WorksectionSourceDocuments.Add(New SourceDocumentTag With {.SourceID = objSourceDocumentCILink.SourceID,
-                                                                                               .Title = objSourceDocumentCILink.SourceDocumentLink.Title,
-                                                                                               .ServiceLevel = objSourceDocumentCILink.SourceDocumentLink.ServiceLevel})
+                ' its SourceDocumentLink. Links without a loaded source document are skipped.
+                If objSourceDocumentCILink.SourceDocumentLink IsNot Nothing Then
+                    objNavigatorNodeTag.WorksectionSourceDocuments.Add(New SourceDocumentTag With {.SourceID = objSourceDocumentCILink.SourceID,
+                                                                                                   .Title = objSourceDocumentCILink.SourceDocumentLink.Title,
+                                                                                                   .ServiceLevel = objSourceDocumentCILink.SourceDocumentLink.ServiceLevel})
 
-                intServiceLevel = intServiceLevel Or objSourceDocumentCILink.SourceDocumentLink.ServiceLevel
+                    intServiceLevel = intServiceLevel Or objSourceDocumentCILink.SourceDocumentLink.ServiceLevel
+                End If
             Next
         End If
         objNavigatorNodeTag.ServiceLevel = intServiceLevel
@@ -832,19 +834,18 @@ Public Class QUAVOVEXNavigatorNodeTag
     End Function
 
     ''' <summary>
-    ''' Adds the given source documents to an existing work section tag and recombines its
-    ''' service level from them.
+    ''' Replaces the source documents of an existing work section tag with the given ones and
+    ''' recombines its service level from them.
     ''' </summary>
     Public Shared Sub UpdateWorkSectionTagServiceLevel(ByRef objWorkSectionNodeInfo As QUAVOVEXNavigatorNodeTag,
                                                        ByVal objSourceDocuments() As SourceDocumentInfo)
         Try
             Dim intServiceLevel As Integer = 0
+            objWorkSectionNodeInfo.WorksectionSourceDocuments.Clear()
             If Not objSourceDocuments Is Nothing AndAlso objSourceDocuments.Count > 0 Then
                 For Each objSourceDocumentInfo As SourceDocumentInfo In objSourceDocuments
-                    ' Documents are appended to the existing list without clearing it.
-                    ' ServiceLevel is recomputed from this call's documents only, so after a
-                    ' second call the list still holds earlier entries that no longer count
-                    ' toward ServiceLevel.
+                    ' The list is cleared first, so it holds only this call's documents,
+                    ' matching the ServiceLevel recomputed from them.
                     objWorkSectionNodeInfo.WorksectionSourceDocuments.Add(New SourceDocumentTag With {.SourceID = objSourceDocumentInfo.SourceID,
                                                                                                          .Title = objSourceDocumentInfo.Title,
                                                                                                          .ServiceLevel = objSourceDocumentInfo.ServiceLevel})
