@@ -32,7 +32,7 @@ Public Class SuggestedContractItemTag
 
     Public Shared Function CreateItemTag(objSuggestedContract As SuggestedContract) As SuggestedContractItemTag
         Dim objItemTag As New SuggestedContractItemTag With {
-            .BillOfQuantities = CStr(objSuggestedContract.BillOfQuantities.Value),
+            .BillOfQuantities = If(objSuggestedContract.BillOfQuantities.HasValue, CStr(objSuggestedContract.BillOfQuantities.Value), Nothing),
             .Building = objSuggestedContract.Building,
             .Client = objSuggestedContract.Client,
             .Code = objSuggestedContract.Code,
