@@ -28,6 +28,7 @@ Partial Public Class clsClauseImporter
         'Thirdly, we get the clause information for all of the clauses we need
         Dim objOfficeMastersClient = New QUAVOVEXOnlineService.OfficeMastersClient(Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
         Dim objClauseDownloadService = New QUAVOVEXOnlineService.ClauseDownloadServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
+        Try
 
         ' We now get all the clauses for each WorkSected and then import them. We can only do one workSection at a time in the API layer.
         Dim lstEntities As List(Of QUAVOVEXOnlineService.EntityInfo)
@@ -57,6 +58,25 @@ Partial Public Class clsClauseImporter
         End If
 
         UpdateProgressMessage(9, "Finalising...")
+        Finally
+            CloseServiceClient(objOfficeMastersClient)
+            CloseServiceClient(objClauseDownloadService)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Closes a service client, aborting it when it is faulted or cannot be closed cleanly.
+    ''' </summary>
+    Private Sub CloseServiceClient(ByVal objClient As ICommunicationObject)
+        If objClient.State = CommunicationState.Faulted Then
+            objClient.Abort()
+            Return
+        End If
+        Try
+            objClient.Close()
+        Catch
+            objClient.Abort()
+        End Try
     End Sub
 
     ''' <summary>
@@ -156,8 +176,8 @@ Partial Public Class clsClauseImporter
                 If m_objListener.Worker.CancellationPending = False Then
                     Select Case objNewEnt.Type
                         Case DorvaBex.Entity.enumEntityType.Clause, DorvaBex.Entity.enumEntityType.SystemPerformance To DorvaBex.Entity.enumEntityType.FacilitiesManagement
-                            ' Each built clause adds 9, so three clauses report 9, 18 and 27.
-                            _overallProgress += 9
+                            ' Each built clause adds an equal share of 90 across all entities to import.
+                            _overallProgress += 90 / Math.Max(1, _progressMessageItemsCount)
                             If _progressEntitiesCount = 1 Then
                                 m_objListener.Worker.ReportProgress(Convert.ToInt32(_overallProgress), New String() {_progTitle, "Building clause…"})
                             Else
