@@ -16,6 +16,7 @@ Partial Public Class clsClauseImporter
                                       Optional bChildEntity As Boolean = False) As Entity
 
         Dim dictNewKeywords As New Dictionary(Of String, Keyword)
+        Dim dictRewrittenKeywordIDs As New Dictionary(Of String, String)
         Dim objNoParent As New List(Of Keyword)
         Dim objFirstLevel As New List(Of Keyword)
         Dim objSecondLevel As New List(Of Keyword)
@@ -403,16 +404,17 @@ Partial Public Class clsClauseImporter
                     ' objKeyword so that the parent pass and the appears-with pass below find it
                     ' in dictNewKeywords under the same key.
                     .QUAVOVEXKeywordID = objClause.Notation & objKeyword.QUAVOVEXKeywordID.Replace("_KWDID_", "_" & newKeyword.KeywordID.ToString & "_")
+                    dictRewrittenKeywordIDs(objKeyword.QUAVOVEXKeywordID) = .QUAVOVEXKeywordID
                     objKeyword.QUAVOVEXKeywordID = .QUAVOVEXKeywordID
                 Else
                     .QUAVOVEXKeywordID = objKeyword.QUAVOVEXKeywordID
                 End If
 
                 ' An empty guidance ID falls back to the QUAVOVEXKeywordID.
-                If .GuidanceID = "" Then
+                If objKeyword.GuidanceID = "" Then
                     .GuidanceID = .QUAVOVEXKeywordID & suffx
                 Else
-                    .GuidanceID = .GuidanceID & suffx
+                    .GuidanceID = objKeyword.GuidanceID & suffx
                 End If
 
                 If objKeyword.KeywordType Is Nothing Then
@@ -468,10 +470,16 @@ Partial Public Class clsClauseImporter
                 ' Every keyword reaching this lookup must have a QUAVOVEXKeywordID that was added
                 ' in the first pass; a missing or empty key makes the indexer throw
                 ' KeyNotFoundException.
+                If String.IsNullOrEmpty(objKeyword.QUAVOVEXKeywordID) Then
+                    Continue For
+                End If
                 Dim newKWD As Keyword = dictNewKeywords(objKeyword.QUAVOVEXKeywordID)
                 ' VB compares Nothing as equal to "" here, so a keyword without a parent ID goes
                 ' to the no-parent list.
                 If objKeyword.ParentQUAVOVEXKeywordID <> "" Then
+                    If dictRewrittenKeywordIDs.ContainsKey(objKeyword.ParentQUAVOVEXKeywordID) Then
+                        objKeyword.ParentQUAVOVEXKeywordID = dictRewrittenKeywordIDs(objKeyword.ParentQUAVOVEXKeywordID)
+                    End If
                     Dim parentKeyword As Keyword = dictNewKeywords(objKeyword.ParentQUAVOVEXKeywordID)
                     newKWD.ParentKeywordID = parentKeyword.KeywordID
                     ' A type 5 keyword is placed by where its parent sits: first level when the
@@ -685,7 +693,7 @@ Partial Public Class clsClauseImporter
             Try
                 If objKeyword.IsAppearsWith Then
                     Dim newKeyword As Keyword = dictNewKeywords(objKeyword.QUAVOVEXKeywordID)
-                    For Each objAppearsWith In objKeyword.AppearsWithEntities
+                    For Each objAppearsWith In If(objKeyword.AppearsWithEntities, New QUAVOVEXOnlineService.EntityInfo() {})
                         'For a parent keyword ensure that the entity is saved before creating the link to it
                         'The entity is only saved if it has not been saved already
                         If newKeyword IsNot Nothing Then
