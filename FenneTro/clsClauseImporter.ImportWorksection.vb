@@ -105,13 +105,15 @@ Partial Public Class clsClauseImporter
             objCurrentWorkSection.SourceClassificationItemID = objWorkSection.WorkSectionClassificationItemID
 
             ' Set the ItemCreatedDate property using current server time
+            Dim objService As ElteNex.QUAVOVEXOnlineService.ValidateClient = Nothing
             Try
                 ' Any failure, including a failed Close, falls back to local time. Close is only
                 ' reached after a successful call.
-                Dim objService = New ElteNex.QUAVOVEXOnlineService.ValidateClient(Settings.OnlineResourceSettings.WebServiceEndpointName_Validate)
+                objService = New ElteNex.QUAVOVEXOnlineService.ValidateClient(Settings.OnlineResourceSettings.WebServiceEndpointName_Validate)
                 objCurrentWorkSection.CreatedDate = objService.GetCurrentServerTime()
                 objService.Close()
             Catch ex As Exception
+                If objService IsNot Nothing Then objService.Abort()
                 ' Could not connect to server, so use local time instead
                 objCurrentWorkSection.CreatedDate = DateTime.Now
             End Try
@@ -264,7 +266,7 @@ Partial Public Class clsClauseImporter
                 ' duplicates with the same guidance ID as an OOTB defined section.
                 Dim guidanceEntities = objClauseEntities.Where(Function(e)
                                                                    ' Filter for guidance ID, excluding _USR ending and 'A'
-                                                                   Return Regex.Replace(e.GuidanceID.Replace("_USR", ""), "[A-Za-z]{1}$", "").Equals(guidanceID)
+                                                                   Return e.GuidanceID IsNot Nothing AndAlso Regex.Replace(e.GuidanceID.Replace("_USR", ""), "[A-Za-z]{1}$", "").Equals(guidanceID)
                                                                End Function).ToArray
                 ' Within a group sharing a guidance ID, the entity with the lowest SortOrder keeps
                 ' its status and every other one gets -1. The outer loop meets the same group once
