@@ -83,7 +83,7 @@ Partial Public Class clsClauseImporter
 	''' </summary>
 	Private Sub GetRecursiveChildEntites(objEntityInfo As QUAVOVEXOnlineService.EntityInfo, ByRef intEntityCount As Integer, ByRef lstChildEntites As List(Of QUAVOVEXOnlineService.EntityInfo))
 		For Each objKeyword In objEntityInfo.Keywords
-			If objKeyword.IsAppearsWith OrElse objKeyword.AppearsWithEntities IsNot Nothing Then
+			If objKeyword.IsAppearsWith AndAlso objKeyword.AppearsWithEntities IsNot Nothing Then
 				For Each objRelatedEntityInfo In objKeyword.AppearsWithEntities
 					If Not lstChildEntites.Select(Function(c) c.EntityID).Contains(objRelatedEntityInfo.EntityID) Then
 						Dim lstEntities = m_objUserSpecification.GetEntitiesByCawsNotation(objRelatedEntityInfo.Notation)
@@ -292,7 +292,7 @@ Partial Public Class clsClauseImporter
 				' name as it was.
 				If String.IsNullOrEmpty(objNodeTagInfo.GroupName) OrElse String.IsNullOrEmpty(objNodeTagInfo.SubGroupName) OrElse String.IsNullOrEmpty(objNodeTagInfo.WorkSectionName) Then
 					Dim strTitle As String = String.Empty
-					Dim objCawsService = New CAWSServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
+					Using objCawsService As New CAWSServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
 					If String.IsNullOrEmpty(objNodeTagInfo.GroupName) Then
 						strTitle = objCawsService.GetClassificationItemTitle(objNodeTagInfo.Group)
 						If Not String.IsNullOrEmpty(strTitle) Then objNodeTagInfo.GroupName = strTitle
@@ -305,6 +305,7 @@ Partial Public Class clsClauseImporter
 						strTitle = objCawsService.GetClassificationItemTitle(objNodeTagInfo.Group & "_" & objNodeTagInfo.SubGroup & "_" & objNodeTagInfo.WorkSection)
 						If Not String.IsNullOrEmpty(strTitle) Then objNodeTagInfo.WorkSectionName = strTitle
 					End If
+					End Using
 				End If
 
 				.IsOfficeMaster = True
