@@ -39,11 +39,19 @@ Partial Public Class clsClauseImporter
             Dim objOfficeMaster As QUAVOVEXOnlineService.OfficeMasterInfoCompressed
             Dim objEntityInfo As QUAVOVEXOnlineService.EntityInfo
             Dim WebToken = LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
-            If m_objUserSpecification.IsOfficeMasterEditor Then
-                objOfficeMaster = objClient.GetOfficeMasterForEditor2(objEntity.ClauseID, True, WebToken, False)
-            Else
-                objOfficeMaster = objClient.GetOfficeMasterByID2(objEntity.ClauseID, WebToken)
-            End If
+            Try
+                If m_objUserSpecification.IsOfficeMasterEditor Then
+                    objOfficeMaster = objClient.GetOfficeMasterForEditor2(objEntity.ClauseID, True, WebToken, False)
+                Else
+                    objOfficeMaster = objClient.GetOfficeMasterByID2(objEntity.ClauseID, WebToken)
+                End If
+            Finally
+                If objClient.State = CommunicationState.Faulted Then
+                    objClient.Abort()
+                Else
+                    objClient.Close()
+                End If
+            End Try
 
             objEntityInfo = MapOfficeMasterInfoCompressedToEntityInfo(objOfficeMaster)
 
@@ -163,7 +171,15 @@ Partial Public Class clsClauseImporter
             Dim objClient = New QUAVOVEXOnlineService.OfficeMastersClient(Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
             Dim WebToken = LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
 
-            objSourceDocuments = objClient.GetSourceDocumentsForOfficeMaster(objOfficeMasterInfo._OfficeMaster_ID, WebToken)
+            Try
+                objSourceDocuments = objClient.GetSourceDocumentsForOfficeMaster(objOfficeMasterInfo._OfficeMaster_ID, WebToken)
+            Finally
+                If objClient.State = CommunicationState.Faulted Then
+                    objClient.Abort()
+                Else
+                    objClient.Close()
+                End If
+            End Try
 
             ' A null or empty result leaves SourceDocuments unassigned rather than set to an empty
             ' array.
