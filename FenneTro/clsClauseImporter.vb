@@ -102,8 +102,10 @@ Partial Public Class clsClauseImporter
                 If m_objListener.Cancel = True Then e.Cancel = True
             End If
         Catch ex As Exception
-            ' The exception is swallowed, so the worker completes without an error result.
-            Logging.WriteLogEntry(Logging.enumItemSeverity.Error, "Error adding worksection")
+            ' The exception is reported to the listener and pending changes are discarded.
+            Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("Error adding worksection: {0}", ex.ToString))
+            m_objUserSpecification.CacheAccessor.Discard()
+            m_objListener.ErrorHandler(ex)
 
         End Try
     End Sub
@@ -132,8 +134,7 @@ Partial Public Class clsClauseImporter
                                Optional existingStepsOverride As Integer = 0,
                                Optional suppressOfficeMasterIdCorrection As Boolean = True)
         Try
-            ' This is reset to False only at the end of the system clause path. The service error
-            ' exits and the office master exit below all return with it still True.
+            ' This is reset to False when the method returns, on every path.
             m_objUserSpecification.SuppressEmptyValueUpdate = True
 
             ' _overallProgress accumulates across calls on the same instance.
@@ -153,15 +154,18 @@ Partial Public Class clsClauseImporter
             Dim objClassificationItem As QUAVOVEXOnlineService.EntityClassificationItem = Nothing
 
             If Not objUserState.IsOfficeMaster Then
+                Dim client As QUAVOVEXOnlineService.ClauseDownloadServiceClient = Nothing
                 Try
-                    Dim client As New QUAVOVEXOnlineService.ClauseDownloadServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
+                    client = New QUAVOVEXOnlineService.ClauseDownloadServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
                     Dim token As String = NorleZo.LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
                     ' GetClauseClassificationInfo needs the Notation from GetClause2, so this
                     ' order is fixed. If no clause comes back, the resulting exception is caught
                     ' below and reported like a service error.
                     objClause = client.GetClause2(objClauseInfo.Group, objClauseInfo.SubGroup, objClauseInfo.WorkSection, objClauseInfo.ClauseNumber, token)
                     objClassificationItem = client.GetClauseClassificationInfo(objClause.Notation, token)
+                    client.Close()
                 Catch ex As Exception
+                    If client IsNot Nothing Then client.Abort()
                     QUAVOVEXLogging.Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
 
                     ' Timeouts reach the listener as AddToJobTimeOutException. Any other exception
@@ -181,9 +185,10 @@ Partial Public Class clsClauseImporter
             ' at the end of this method.
             If objUserState.IsOfficeMaster Then
                 Dim objInfo As QUAVOVEXOnlineService.OfficeMasterInfoCompressed = Nothing
+                Dim svcClient As QUAVOVEXOnlineService.OfficeMastersClient = Nothing
 
                 Try
-                    Dim svcClient As New QUAVOVEXOnlineService.OfficeMastersClient(Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
+                    svcClient = New QUAVOVEXOnlineService.OfficeMastersClient(Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
                     Dim obfuscatedToken As String = NorleZo.LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
 
                     If m_objUserSpecification.IsOfficeMasterEditor Then
@@ -198,8 +203,10 @@ Partial Public Class clsClauseImporter
                     Else
                         objInfo = svcClient.GetOfficeMasterByID2(objClauseInfo.ClauseID, obfuscatedToken)
                     End If
+                    svcClient.Close()
 
                 Catch ex As Exception
+                    If svcClient IsNot Nothing Then svcClient.Abort()
                     QUAVOVEXLogging.Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
 
                     m_objListener.ErrorHandler(ex)
@@ -273,6 +280,8 @@ Partial Public Class clsClauseImporter
             ' The exception is rethrown with its stack intact. The worker methods catch and log
             ' it.
             Throw
+        Finally
+            m_objUserSpecification.SuppressEmptyValueUpdate = False
         End Try
 
     End Sub
@@ -293,11 +302,13 @@ Partial Public Class clsClauseImporter
             Try
                 Dim token As String = NorleZo.LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
                 objClause = client.GetClause2(objWrapper.Group, objWrapper.SubGroup, objWrapper.WorkSection, objWrapper.ClauseNumber, token)
+                client.Close()
                 ImportClause(objClause, objWrapper, Nothing, False, False, New UserStateWrapper, True, False, Nothing, False)
                 m_objUserSpecification.CacheAccessor.Commit()
 
 
             Catch ex As Exception
+                client.Abort()
                 QUAVOVEXLogging.Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
                 m_objListener.ErrorHandler(ex)
                 Exit Sub
@@ -331,7 +342,13 @@ Partial Public Class clsClauseImporter
             objLocalSpecEntityID = DownloadOfficeMasterSync(objEntity, objKeyword, Nothing, Nothing, 1, bCheckOut, isStructural, primaryParentSystemId)
         Else
             Dim client As New QUAVOVEXOnlineService.ClauseDownloadServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
-            objClause = client.GetClause2(objEntity.Group, objEntity.SubGroup, objEntity.WorkSection, objEntity.ClauseNumber, token)
+            Try
+                objClause = client.GetClause2(objEntity.Group, objEntity.SubGroup, objEntity.WorkSection, objEntity.ClauseNumber, token)
+                client.Close()
+            Catch
+                client.Abort()
+                Throw
+            End Try
 
             If objClause IsNot Nothing Then
                 ' No lookup is passed, so the existing-clause reuse check in the private overload
@@ -409,15 +426,17 @@ Partial Public Class clsClauseImporter
 
             'Get the full details for this clause that we need to actually download it
             If objEntityClassificationItem.IsOfficeMaster Then
+                Dim svcClient As QUAVOVEXOnlineService.OfficeMastersClient = Nothing
                 Try
                     Dim objInfo As QUAVOVEXOnlineService.OfficeMasterInfoCompressed = Nothing
-                    Dim svcClient As New QUAVOVEXOnlineService.OfficeMastersClient(Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
+                    svcClient = New QUAVOVEXOnlineService.OfficeMastersClient(Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
 
                     If m_objUserSpecification.IsOfficeMasterEditor Then
                         objInfo = svcClient.GetOfficeMasterForEditor2(objEntityClassificationItem.ClauseID, True, token, False)
                     Else
                         objInfo = svcClient.GetOfficeMasterByID2(objEntityClassificationItem.ClauseID, token)
                     End If
+                    svcClient.Close()
                     objEntity = MapOfficeMasterInfoCompressedToEntityInfo(objInfo)
 
                     ' The classification carried by the office master info is preferred; the
@@ -429,16 +448,20 @@ Partial Public Class clsClauseImporter
                     End If
 
                 Catch ex As Exception
+                    If svcClient IsNot Nothing Then svcClient.Abort()
                     Throw
                 End Try
 
             Else
+                Dim clauseDownloadClient As QUAVOVEXOnlineService.ClauseDownloadServiceClient = Nothing
                 Try
-                    Dim clauseDownloadClient As New QUAVOVEXOnlineService.ClauseDownloadServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
+                    clauseDownloadClient = New QUAVOVEXOnlineService.ClauseDownloadServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
                     objEntity = clauseDownloadClient.GetClause2(objEntityClassificationItem.Group, objEntityClassificationItem.SubGroup, objEntityClassificationItem.WorkSection, objEntityClassificationItem.ClauseNumber, token)
                     objClassificationItem = clauseDownloadClient.GetClauseClassificationInfo(objEntityClassificationItem.Notation, token)
+                    clauseDownloadClient.Close()
 
                 Catch ex As Exception
+                    If clauseDownloadClient IsNot Nothing Then clauseDownloadClient.Abort()
                     Throw
 
                 End Try
@@ -471,6 +494,7 @@ Partial Public Class clsClauseImporter
         For Each objIdentifier As QUAVOVEXOnlineService.EntityClassificationItem In objIdArray
             If entitiesByClassifications.ContainsKey(objIdentifier) Then
                 Dim entity As QUAVOVEXOnlineService.EntityInfo = entitiesByClassifications(objIdentifier)
+                m_objUserSpecification.SuppressEmptyValueUpdate = True
                 Dim workSectionID As Guid = DownloadClauseSync(objIdentifier, entity, objKeyword, objClauseLookup, intItem, intOfTotal, bCheckOut,
                                                                isStructural, primaryParentSystemId, editorIds)
                 lstIDs.Add(workSectionID)
@@ -597,6 +621,7 @@ Partial Public Class clsClauseImporter
         ' One client of each kind is shared by every worksection in this call.
         Dim clausedownLoadClient As New QUAVOVEXOnlineService.ClauseDownloadServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
         ' Perform data caching
+        Try
         For Each objWorksectionClauseInfo As QUAVOVEXNavigatorNodeTag In workSectionInfo
             ' All worksections are fetched before any import, so the step count covers every
             ' clause before progress starts moving.
@@ -608,6 +633,10 @@ Partial Public Class clsClauseImporter
             _progressMessageItemsCount += entityInfos.Count
             entityInfoCachingDictionary.Add(New clsWorksectionToEntityInfoWrapper(objWorksectionClauseInfo, entityInfos))
         Next
+        Finally
+            CloseServiceClient(officeMastersClient)
+            CloseServiceClient(clausedownLoadClient)
+        End Try
 
         ' Perform actual clause import
         For Each workSection As clsWorksectionToEntityInfoWrapper In entityInfoCachingDictionary
