@@ -113,6 +113,6 @@ Public Class frmAddToJobOptions
     End Property
 
     Private Sub Panel1_Paint(sender As Object, e As PaintEventArgs) Handles Panel1.Paint
-        e.Graphics.DrawLine(Pens.LightGray, e.ClipRectangle.Left, e.ClipRectangle.Top, e.ClipRectangle.Right, e.ClipRectangle.Top)
+        e.Graphics.DrawLine(Pens.LightGray, 0, 0, Panel1.ClientSize.Width, 0)
     End Sub
 End Class
