@@ -429,9 +429,8 @@ Partial Public Class frmNewOMPMClause
             m_objSelectedItem = dialog.SelectedItem
             AddButtonItemForSelectedClassificationItem(m_objSelectedItem)
         Else
-            ' Cancelling clears m_objSelectedItem; the classification button text is left as it
-            ' was.
-            m_objSelectedItem = Nothing
+            ' Cancelling keeps m_objSelectedItem and the classification button text as they
+            ' were.
         End If
     End Sub
     ''' <summary>
@@ -464,6 +463,7 @@ Partial Public Class frmNewOMPMClause
             End If
 
             InitClauseTypeInfo(objEntityType)
+            UpdateClauseInUseList()
         End If
     End Sub
 
@@ -622,9 +622,9 @@ Partial Public Class frmNewOMPMClause
             objButtonItem.Tag = objGroup(0)
             objButtonItem.OptionGroup = "SuggestedClause"
             AddHandler objButtonItem.Click, AddressOf SuggestedClauseClicked
-            ' RaiseClick runs SuggestedClauseClicked before this item is in SubItems.
-            If intI = 0 Then objButtonItem.RaiseClick()
+            ' RaiseClick runs SuggestedClauseClicked after this item is in SubItems.
             Me.btnClassification.SubItems.Insert(0, objButtonItem)
+            If intI = 0 Then objButtonItem.RaiseClick()
             intI += 1
         Next
 
@@ -720,6 +720,15 @@ Partial Public Class frmNewOMPMClause
         End If
     End Sub
 
+    Private Sub CloseServiceClient(ByVal objClient As System.ServiceModel.ICommunicationObject)
+        If objClient Is Nothing Then Exit Sub
+        Try
+            objClient.Close()
+        Catch ex As Exception
+            objClient.Abort()
+        End Try
+    End Sub
+
     Private Sub btnShowInUse_Click(sender As Object, e As EventArgs) Handles btnShowInUse.Click
 
         btnShowInUse.Visible = False
@@ -753,6 +762,7 @@ Partial Public Class frmNewOMPMClause
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub Service_GetClauses2Completed(sender As Object, e As QUAVOVEXSpecificationOnlineServices.GetClauses2CompletedEventArgs)
+        CloseServiceClient(TryCast(sender, System.ServiceModel.ICommunicationObject))
         Dim listViewItems As New List(Of ListViewItem)
         Dim uniqueValues As New Dictionary(Of String, Object)
 
@@ -833,6 +843,7 @@ Partial Public Class frmNewOMPMClause
     End Sub
 
     Private Sub Service_GetOfficeMastersPMClausesforWorkSectionCompleted(sender As Object, e As QUAVOVEXSpecificationOnlineServices.GetOfficeMastersPMClausesforWorkSectionCompletedEventArgs)
+        CloseServiceClient(TryCast(sender, System.ServiceModel.ICommunicationObject))
         Dim listViewItems As New List(Of ListViewItem)
         Dim uniqueValues As New Dictionary(Of String, Object)
 
@@ -915,7 +926,11 @@ Partial Public Class frmNewOMPMClause
         ' If no sub-item is checked, the guidance ID stays empty and is still sent.
         For Each objButtonItem As ButtonItem In Me.btnClassification.SubItems
             If objButtonItem.Checked Then
-                strGuidanceId = CType(objButtonItem.Tag, QUAVOVEXNavigatorNodeTag).WorkSectionGuidanceID
+                If TypeOf objButtonItem.Tag Is QUAVOVEXSpecificationOnlineServices.EntityClassificationItem Then
+                    strGuidanceId = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(CType(objButtonItem.Tag, QUAVOVEXSpecificationOnlineServices.EntityClassificationItem)).WorkSectionGuidanceID
+                Else
+                    strGuidanceId = CType(objButtonItem.Tag, QUAVOVEXNavigatorNodeTag).WorkSectionGuidanceID
+                End If
                 Exit For
             End If
         Next
@@ -945,7 +960,7 @@ Partial Public Class frmNewOMPMClause
 
         For Each objListViewItem As ListViewItem In Me.lvwInUse.Items
             ' Only the number is compared, against whatever lvwInUse holds at that moment.
-            If objListViewItem.Text.StartsWith(intClauseNumber.ToString()) Then
+            If objListViewItem.Text = intClauseNumber.ToString() Then
                 Return True
             End If
         Next
@@ -1181,6 +1196,7 @@ Partial Public Class frmNewOMPMClause
 
 
     Private Sub Service_GetContractsForWorksectionCompleted(sender As Object, e As QUAVOVEXSpecificationOnlineServices.GetContractsForWorksectionAndServiceLevelCompletedEventArgs)
+        CloseServiceClient(TryCast(sender, System.ServiceModel.ICommunicationObject))
         ' On an error, or when no contracts come back, the menu keeps what it showed before.
         If e.Error IsNot Nothing Then
             Exit Sub
@@ -1228,18 +1244,22 @@ Partial Public Class frmNewOMPMClause
         Next
         Me.btnContract.SubItems.AddRange(lstContracts.ToArray)
 
-        ' The first returned contract is the default. The spec's contract number, when set,
-        ' overrides text and tag.
+        ' The first returned contract is the default. The spec's contract number, when set, is
+        ' chosen instead: its item when among the returned contracts, else its code alone.
         Dim objButtonItem As ButtonItem = CType(Me.btnContract.SubItems(0), ButtonItem)
-        Me.btnContract.Text = objButtonItem.Text
-        Me.btnContract.Tag = objButtonItem.Tag
-
         If selectedContractCode <> "" Then
-            Me.btnContract.Text = selectedContractDescription
-            Me.btnContract.Tag = selectedContractCode
+            For Each objContractItem As ButtonItem In lstContracts
+                If selectedContractCode = CStr(objContractItem.Tag) Then objButtonItem = objContractItem
+            Next
         End If
-
-        objButtonItem.Checked = True
+        If selectedContractCode <> "" AndAlso selectedContractCode <> CStr(objButtonItem.Tag) Then
+            Me.btnContract.Text = selectedContractCode
+            Me.btnContract.Tag = selectedContractCode
+        Else
+            Me.btnContract.Text = objButtonItem.Text
+            Me.btnContract.Tag = objButtonItem.Tag
+            objButtonItem.Checked = True
+        End If
 
 
     End Sub
