@@ -93,6 +93,7 @@ Public Class frmPickClause
     Private Sub UcQUAVOVEXNavigator1_NoItemSelected(sender As Object) Handles UcQUAVOVEXNavigator1.NoItemSelected
         btnOK.Enabled = False
         m_objSelectedItem = Nothing
+        txtSelected.Text = ""
     End Sub
 
     Private Function HasServiceLevelToAddNode(objItemTag As QUAVOVEXNavigatorNodeTag) As Boolean
