@@ -75,6 +75,13 @@ Public Class frmSelectContract
 
     Private Sub Service_ReturnContractListCompleted(sender As Object, e As ReturnContractListCompletedEventArgs)
 
+        CloseServiceClient(DirectCast(sender, System.ServiceModel.ICommunicationObject))
+
+        If e.Error IsNot Nothing Then
+            Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
+            Return
+        End If
+
         ' A null result leaves the contract list empty.
         If e.Result IsNot Nothing Then
 
@@ -135,7 +142,7 @@ Public Class frmSelectContract
 
             Dim objCAWSServiceClient As New CAWSServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
             AddHandler objCAWSServiceClient.GetContractSpecificWorkSectionsCompleted, AddressOf Service_GetContractSpecificWorkSectionsCompleted
-            objCAWSServiceClient.GetContractSpecificWorkSectionsAsync(objContractTag.Code, Nothing)
+            objCAWSServiceClient.GetContractSpecificWorkSectionsAsync(objContractTag.Code, objContractTag)
 
         Else
             'No contract selected, so clear out sections and unselect contract
@@ -150,6 +157,19 @@ Public Class frmSelectContract
     End Sub
 
     Private Sub Service_GetContractSpecificWorkSectionsCompleted(sender As Object, e As GetContractSpecificWorkSectionsCompletedEventArgs)
+
+        CloseServiceClient(DirectCast(sender, System.ServiceModel.ICommunicationObject))
+
+        ' Replies for a contract that is no longer selected are ignored.
+        If e.UserState IsNot SelectedContract Then Return
+
+        ' A failed request leaves no sections of another contract to return.
+        If e.Error IsNot Nothing Then
+            clbSections.Items.Clear()
+            btnOK.Enabled = False
+            Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
+            Return
+        End If
 
         If e.Result IsNot Nothing Then
 
@@ -217,6 +237,32 @@ Public Class frmSelectContract
         Else
             btnOK.Enabled = True
         End If
+
+    End Sub
+
+    Private Sub clbSections_ItemCheck(sender As Object, e As Windows.Forms.ItemCheckEventArgs) Handles clbSections.ItemCheck
+
+        ' The tick changes after this event, so count the new value in.
+        Dim intChecked As Integer = clbSections.CheckedItems.Count
+        If e.CurrentValue <> Windows.Forms.CheckState.Unchecked Then intChecked -= 1
+        If e.NewValue <> Windows.Forms.CheckState.Unchecked Then intChecked += 1
+        btnOK.Enabled = intChecked > 0
+
+    End Sub
+
+    Private Shared Sub CloseServiceClient(objClient As System.ServiceModel.ICommunicationObject)
+
+        Try
+            If objClient.State = System.ServiceModel.CommunicationState.Faulted Then
+                objClient.Abort()
+            Else
+                objClient.Close()
+            End If
+        Catch ex As System.ServiceModel.CommunicationException
+            objClient.Abort()
+        Catch ex As TimeoutException
+            objClient.Abort()
+        End Try
 
     End Sub
 
