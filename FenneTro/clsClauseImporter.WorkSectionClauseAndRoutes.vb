@@ -83,7 +83,9 @@ Partial Public Class clsClauseImporter
             .QUAVOVEXPlusID = objClause.QUAVOVEXPlusID
             .QUAVOVEXPublicationLabel = objClause.QUAVOVEXPublicationLabel
             .SortOrder = objClause.SortOrder
-            .Status = Entity.EntityStatus.None
+            If Not (TypeOf objEntity Is ManufacturerProductEntity AndAlso m_objUserSpecification.Stage = Specification.enumStages.Master) Then
+                .Status = Entity.EntityStatus.None
+            End If
             .IsHeading = objClause.IsHeading
             .PrimaryClassificationItemID = objNewCI.ClassificationItemID
             .Suffix = objClause.Suffix
@@ -228,6 +230,7 @@ Partial Public Class clsClauseImporter
                         .VisibleText = objExternalDocumentInfo.VisibleText
                         .WorkSectionKey = objExternalDocumentInfo.WorksectionKey
                     End With
+                    objExternalDocument.Add()
                 Next
             End If
 
