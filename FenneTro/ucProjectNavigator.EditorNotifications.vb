@@ -258,7 +258,7 @@ Partial Public Class ucProjectNavigator
                 ' The Schedule node is marked when any schedule node reached by the walk had
                 ' outstanding actions.
                 If bHasOutstandingSchedules Then
-                    nodeSchedule.ImageKey = String.Format("{0}-update", nodeSchedule.ImageKey)
+                    nodeSchedule.ImageKey = String.Format("{0}-update", nodeSchedule.ImageKey.Replace("-update", ""))
                 Else
                     nodeSchedule.ImageKey = nodeSchedule.ImageKey.Replace("-update", "")
                 End If
