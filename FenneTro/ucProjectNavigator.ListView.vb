@@ -340,7 +340,7 @@ Partial Public Class ucProjectNavigator
             Else
                 strSuffix = "-"
             End If
-            If objItm.Text <> strTitle OrElse objItm.SubItems(0).Text <> strSuffix Then
+            If objItm.Text <> strTitle OrElse objItm.SubItems(1).Text <> strSuffix Then
 
                 objItm.Text = strTitle
                 objItm.SubItems(1).Text = strSuffix
