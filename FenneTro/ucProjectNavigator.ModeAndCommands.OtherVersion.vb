@@ -254,7 +254,7 @@ Partial Public Class ucProjectNavigator
 
         ProjectExpandAllNodesCommand = New Command
         biProjectNavigatorExpandAllNodes.Command = ProjectExpandAllNodesCommand
-        ProjectExpandCurrentNodeCommand.Enabled = False
+        ProjectExpandAllNodesCommand.Enabled = False
         AddHandler ProjectExpandAllNodesCommand.Executed, AddressOf TreeViewProjectExpandAllNodes
 
         ProjectCollapseCurrentNodeCommand = New Command
@@ -670,7 +670,7 @@ Partial Public Class ucProjectNavigator
                 ' then "B" matches under both "A" and "C", only the "B" under "A" opens.
                 For Each tvFoundNode As Node In tvFoundNodes
 
-                    If tvFoundNode.Parent.Name = sParentNodeId Then
+                    If tvFoundNode.Parent IsNot Nothing AndAlso tvFoundNode.Parent.Name = sParentNodeId Then
 
                         tvFoundNode.Expand()
                         sParentNodeId = tvFoundNode.Name
