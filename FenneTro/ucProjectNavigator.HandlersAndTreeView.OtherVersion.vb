@@ -376,19 +376,15 @@ Private Sub ProjectViewModeListView(ByVal sender As Object, ByVal e As System.Ev
 End Sub
 
 Private Sub ProjectViewModeTreeView(ByVal sender As Object, ByVal e As System.EventArgs)
-    ' The flag is shared with the list-view handler, so a skip left pending there also swallows
-    ' the next non-mouse call here. This branch never sets the flag itself.
+    ' A non-mouse call switches too and clears the flag the list-view handler may have left, so a
+    ' keyboard switch back to the tree is not swallowed.
     If m_objCurrentMode <> ProjectNavigatorModes.TreeView Then
         If sender.IsMouseDown Then
             UpdateNavigatorMode(ProjectNavigatorModes.TreeView)
             m_bViewJustChanged = False
         Else
-            If m_bViewJustChanged Then
-                'drops down so skip
-                m_bViewJustChanged = False
-                Return
-            End If
             UpdateNavigatorMode(ProjectNavigatorModes.TreeView)
+            m_bViewJustChanged = False
         End If
     End If
 End Sub
