@@ -34,6 +34,8 @@ Partial Public Class ucProjectNavigator
         ProjectCollapseAllNodesCommand.Enabled = tvSpec.CanCollapseAllNodes()
 
         ProjectNewSystemCommand.Enabled = False
+        ProjectCreateRevisionLabelCommand.Enabled = False
+        ProjectViewRevisionHistoryCommand.Enabled = False
         ProjectRemoveFromMyProjectCommand.Enabled = False
         ProjectDuplicateSystemCommand.Enabled = False
         ProjectDuplicateSystemNTimesCommand.Enabled = False
@@ -174,6 +176,7 @@ Partial Public Class ucProjectNavigator
                             ' Scheduling and deleting a clause are enabled before the parent
                             ' check. The check below can only turn scheduling off again.
                             ProjectCreateNewScheduleCommand.Enabled = True
+                            ProjectCreateNewScheduleCommand.Visible = True
                             RibbonScheduleClauseCommand.Enabled = True
                             RibbonDeleteClauseCommand.Enabled = True
 
