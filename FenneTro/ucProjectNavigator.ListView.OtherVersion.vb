@@ -93,11 +93,11 @@ Partial Public Class ucProjectNavigator
         ' "Main Roof" but not "Subroof". The IsNot Nothing test stops two entities that both lack
         ' a code from matching, because VB string equality counts Nothing as equal to Nothing. The
         ' first match wins.
-        Dim objCoMatchingEntity As ICheckoutItem = checkedOutItems.Where(Function(x) x.ID.Equals(objEntity.EntityID) Or
+        Dim objCoMatchingEntity As ICheckoutItem = checkedOutItems.Where(Function(x) (x.ID.Equals(objEntity.EntityID) Or
                                                                                      (TypeOf (x) Is ICheckedoutEntity AndAlso ((DirectCast(x, ICheckedoutEntity).PrimaryWorksectionCode = objEntity.PrimaryWorksectionCode AndAlso
                                                                                                                                   objEntity.PrimaryWorksectionCode IsNot Nothing) OrElse
                                                                                                                                 (objEntity.IsCreatedByQUAVOVEX AndAlso (" " + DirectCast(x, ICheckedoutEntity).Title).EndsWith(" " + objEntity.Title)))
-                                                                                     ) _
+                                                                                     )) _
                                                                                  AndAlso TypeOf (x) Is IBinaryFileItem).FirstOrDefault()
 
 
@@ -409,7 +409,7 @@ Partial Public Class ucProjectNavigator
             End If
 
 
-            If lvwSystemItem.Text <> strTitle OrElse lvwSystemItem.SubItems(0).Text <> strSUffix Then
+            If lvwSystemItem.Text <> strTitle OrElse lvwSystemItem.SubItems(1).Text <> strSUffix Then
                 lvwSystemItem.Text = strTitle
                 ' The suffix column is SubItems(1) and the date is SubItems(4), following the
                 ' order in which AddSystemsToListView adds the columns.
