@@ -52,7 +52,7 @@ Partial Class ucProjectNavigator
 
         ProjectExpandAllNodesCommand = New DevComponents.DotNetBar.Command
         Me.biProjectNavigatorExpandAllNodes.Command = Me.ProjectExpandAllNodesCommand
-        ProjectExpandCurrentNodeCommand.Enabled = False
+        ProjectExpandAllNodesCommand.Enabled = False
         AddHandler ProjectExpandAllNodesCommand.Executed, AddressOf TreeViewProjectExpandAllNodes
 
         ProjectCollapseCurrentNodeCommand = New DevComponents.DotNetBar.Command
