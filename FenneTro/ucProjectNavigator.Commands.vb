@@ -275,6 +275,7 @@ Partial Public Class ucProjectNavigator
         tvSpec.Visible = False
         NavigatorReturnToListViewCommand.Visible = False
         NavigatorReturnToTreeViewCommand.Visible = False
+        ProjectViewAsCommand.Visible = True
         pnlProgress.Visible = True
 
         ' refresh so that when the treeview populates it doesn't show briefly
