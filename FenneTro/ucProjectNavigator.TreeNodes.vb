@@ -201,7 +201,11 @@ Partial Public Class ucProjectNavigator
                 objCell2.Name = "CAWS"
                 objSystemNode.Cells.Add(objCell2)
                 objSystemNode.ExpandVisibility = eNodeExpandVisibility.Visible
-                objWorkSectionNode.Nodes.Insert(intIndex, objSystemNode, eTreeAction.Application)
+                If intIndex = -1 OrElse intIndex > objWorkSectionNode.Nodes.Count Then
+                    objWorkSectionNode.Nodes.Add(objSystemNode, eTreeAction.Application)
+                Else
+                    objWorkSectionNode.Nodes.Insert(intIndex, objSystemNode, eTreeAction.Application)
+                End If
 
             End If
 
@@ -710,7 +714,7 @@ Partial Public Class ucProjectNavigator
 
                 ' The root's icon gets "-update" appended when this schedule has outstanding
                 ' validation actions.
-                If objNode IsNot Nothing AndAlso changesactionsoutstanding Then
+                If objNode IsNot Nothing AndAlso changesactionsoutstanding AndAlso Not objNode.ImageKey.EndsWith("-update") Then
                     objNode.ImageKey &= "-update"
                 End If
 
