@@ -415,6 +415,7 @@ Partial Public Class ucQUAVOVEXNavigator
 
         Dim entID As Guid = cawsServiceClient.GetNBSIDFromNotation(strNotation)
         Dim enttype As Integer = cawsServiceClient.GetEntType(entID)
+        cawsServiceClient.Close()
 
         If _isSpecOpen Then
             ' Only a non-empty ID whose entity type is a system is added directly as a system.
@@ -492,6 +493,7 @@ Partial Public Class ucQUAVOVEXNavigator
 
         Dim lstTags As New List(Of QUAVOVEXNavigatorNodeTag)
         Dim navNb As QUAVOVEXNavigatorNodeTag = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(proxyClient.GetClauseClassificationInfoByID(NBSID, strWebServiceToken))
+        proxyClient.Close()
         lstTags.Add(navNb)
         Dim arrClauses() As QUAVOVEXNavigatorNodeTag = lstTags.ToArray()
 
