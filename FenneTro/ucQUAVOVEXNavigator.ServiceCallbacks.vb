@@ -13,7 +13,10 @@ Partial Public Class ucQUAVOVEXNavigator
 
     Private Sub Service_GetSubGroupsCompleted(ByVal sender As Object, ByVal e As GetSubGroupsCompletedEventArgs)
 
-        If IsInErrorState(e.[Error]) Then Return
+        If IsInErrorState(e.[Error]) Then
+            RemoveHandler CType(sender, CAWSServiceClient).GetSubGroupsCompleted, AddressOf Service_GetSubGroupsCompleted
+            Return
+        End If
 
         Dim nodeList As New List(Of Node)()
         ' The request's user state is read as the node under which these results are placed.
@@ -91,7 +94,9 @@ Partial Public Class ucQUAVOVEXNavigator
                     ' First throws if no work sections come back. Both Select blocks test the same
                     ' Type, so at most one flag is added.
                     If nodSubGroup.Tag.Group = "00" Then
-                        Dim WS = (New CAWSServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)).GetWorkSections(nodSubGroup.Tag.Group, nodSubGroup.Tag.SubGroup)
+                        Dim wsClient As New CAWSServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
+                        Dim WS = wsClient.GetWorkSections(nodSubGroup.Tag.Group, nodSubGroup.Tag.SubGroup)
+                        wsClient.Close()
                         Select Case WS.First.Type
                             Case 2, 3 'case for MCRT preliminaries typical
                                 ' The flag is added with +=, so it is applied only once on a
@@ -154,7 +159,10 @@ Partial Public Class ucQUAVOVEXNavigator
 
     Private Sub Service_GetWorkSectionsCompleted(ByVal sender As Object, ByVal e As GetWorkSectionsCompletedEventArgs)
 
-        If IsInErrorState(e.[Error]) Then Return
+        If IsInErrorState(e.[Error]) Then
+            RemoveHandler CType(sender, CAWSServiceClient).GetWorkSectionsCompleted, AddressOf Service_GetWorkSectionsCompleted
+            Return
+        End If
 
 
         Dim nodeList As New List(Of Node)()
@@ -266,7 +274,10 @@ Partial Public Class ucQUAVOVEXNavigator
 
     Private Sub Service_GetSystemsCompleted(ByVal sender As Object, ByVal e As GetSystemsCompletedEventArgs)
 
-        If IsInErrorState(e.[Error]) Then Return
+        If IsInErrorState(e.[Error]) Then
+            RemoveHandler CType(sender, CAWSServiceClient).GetSystemsCompleted, AddressOf Service_GetSystemsCompleted
+            Return
+        End If
 
         Dim nodeList As New List(Of Node)()
         Dim parentNode = TryCast(e.UserState, Node)
@@ -288,7 +299,10 @@ Partial Public Class ucQUAVOVEXNavigator
 
     Private Sub Service_GetClauses3Completed(ByVal sender As Object, ByVal e As GetClauses3CompletedEventArgs)
 
-        If IsInErrorState(e.[Error]) Then Return
+        If IsInErrorState(e.[Error]) Then
+            RemoveHandler CType(sender, CAWSServiceClient).GetClauses3Completed, AddressOf Service_GetClauses3Completed
+            Return
+        End If
 
         Dim nodeList As New List(Of Node)()
         Dim parentNode = TryCast(e.UserState, Node)
@@ -304,14 +318,17 @@ Partial Public Class ucQUAVOVEXNavigator
         PopulateTreeView(parentNode, nodeList.ToArray, False)
 
         'tidy up event handler
-        RemoveHandler CType(sender, CAWSServiceClient).GetSystemsCompleted, AddressOf Service_GetSystemsCompleted
+        RemoveHandler CType(sender, CAWSServiceClient).GetClauses3Completed, AddressOf Service_GetClauses3Completed
 
 
     End Sub
 
     Private Sub Service_ReturnContractListCompleted(ByVal sender As Object, ByVal e As ReturnContractListCompletedEventArgs)
 
-        If IsInErrorState(e.[Error]) Then Return
+        If IsInErrorState(e.[Error]) Then
+            RemoveHandler CType(sender, SuggestedValuesClient).ReturnContractListCompleted, AddressOf Service_ReturnContractListCompleted
+            Return
+        End If
 
         Dim nodeList As New List(Of Node)()
         Dim parentNode = TryCast(e.UserState, Node)
@@ -338,9 +355,10 @@ Partial Public Class ucQUAVOVEXNavigator
     End Sub
 
     ''' <summary>
-    ''' Only EndpointNotFoundException and CommunicationException count. FaultException derives from
-    ''' CommunicationException and is included; TimeoutException is not. A null exception gives
-    ''' False, so the caller goes on to read the result.
+    ''' Only EndpointNotFoundException and CommunicationException trigger the fail-safe. FaultException
+    ''' derives from CommunicationException and is included; TimeoutException is not. Any other error
+    ''' is logged and also gives True. A null exception gives False, so the caller goes on to read
+    ''' the result.
     ''' </summary>
     Private Function IsInErrorState(ByVal ex As System.Exception) As Boolean
         'Deal with any server communication issues
@@ -349,12 +367,19 @@ Partial Public Class ucQUAVOVEXNavigator
             LostConnectionFailSafe()
             Return True
         End If
+        If ex IsNot Nothing Then
+            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.Message)
+            Return True
+        End If
         Return False
     End Function
 
     Private Sub Service_GetClausesInContractSpecificSection2Completed(ByVal sender As Object, ByVal e As GetClausesInContractSpecificSection2CompletedEventArgs)
 
-        If IsInErrorState(e.[Error]) Then Return
+        If IsInErrorState(e.[Error]) Then
+            RemoveHandler CType(sender, CAWSServiceClient).GetClausesInContractSpecificSection2Completed, AddressOf Service_GetClausesInContractSpecificSection2Completed
+            Return
+        End If
 
         Dim nodeList As New List(Of Node)()
         Dim parentNode = TryCast(e.UserState, Node)
