@@ -54,7 +54,6 @@ Partial Public Class ucQUAVOVEXNavigator
                 Dim strImageKey = GetImageKey(entJob.Type)
                 Dim strType = GetTypeFriendlyText(entJob.Type)
                 lviNodeJob.ImageKey = strImageKey
-                lviNodeJob.SubItems.Add("-")
                 lviNodeJob.SubItems.Add(strType)
                 Dim arr = entJob.Notation.Split("_"c)
                 ' Notation must split on "_" into at least three parts, or indexing throws; for
@@ -75,7 +74,6 @@ Partial Public Class ucQUAVOVEXNavigator
                 lviNodeJob = SetServiceLevel(navTagJob.ServiceLevel, lviNodeJob)
 
                 If entJob.EntityID = m_ClauseToDisable.GetValueOrDefault Then
-                    lviNodeJob = SetServiceLevel(navTagJob.ServiceLevel, lviNodeJob)
                     lviNodeJob.ToolTipText = "This is the current clause. You can only cross-reference to other clauses."
                 End If
 
@@ -430,14 +428,18 @@ Partial Public Class ucQUAVOVEXNavigator
                         Dim CawsWs As New CawsServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
                         Dim objParentSystems As Boolean
                         Dim NBSID As Guid
-                        ' Office masters carry a guidance notation rather than an id, so the id is
-                        ' looked up from the service first.
-                        If objTag.IsOfficeMaster Then
-                            NBSID = CawsWs.GetNBSIDFromNotation(objTag.ClauseGuidanceID)
-                        Else
-                            NBSID = objTag.ClauseID
-                        End If
-                        objParentSystems = CawsWs.HasParentSystems(NBSID)
+                        Try
+                            ' Office masters carry a guidance notation rather than an id, so the id is
+                            ' looked up from the service first.
+                            If objTag.IsOfficeMaster Then
+                                NBSID = CawsWs.GetNBSIDFromNotation(objTag.ClauseGuidanceID)
+                            Else
+                                NBSID = objTag.ClauseID
+                            End If
+                            objParentSystems = CawsWs.HasParentSystems(NBSID)
+                        Finally
+                            If CawsWs.State = CommunicationState.Faulted Then CawsWs.Abort() Else CawsWs.Close()
+                        End Try
                         ' A clause that belongs to no system still starts a drag, but with
                         ' DragDropEffects.None, so it cannot be dropped.
                         If objParentSystems Then
