@@ -99,6 +99,7 @@ Partial Public Class ucQUAVOVEXNavigator
         Cursor.Current = Cursors.AppStarting
 
         tvQUAVOVEX.BeginUpdate()
+        Try
 
         For Each nsParentNode As DevComponents.AdvTree.Node In tvQUAVOVEX.Nodes
 
@@ -155,8 +156,10 @@ Partial Public Class ucQUAVOVEXNavigator
 
             End If
         Next
-        tvQUAVOVEX.EndUpdate()
-        Cursor.Current = Cursors.Default
+        Finally
+            tvQUAVOVEX.EndUpdate()
+            Cursor.Current = Cursors.Default
+        End Try
         ' Pending messages are pumped so the tree repaints and the cursor resets now. Any queued
         ' UI events also run before the caller continues.
         Application.DoEvents()
@@ -200,7 +203,7 @@ Partial Public Class ucQUAVOVEXNavigator
                                         n.Visible = True
 
                                         'Check if there is an updated OfficeMaster in this node
-                                        If OfficeMasterCache.SharedManager.ClassificationItemContainsOfficeMastersNeedingUpdate(nsCINotation) Then
+                                        If OfficeMasterCache.SharedManager.ClassificationItemContainsOfficeMastersNeedingUpdate(nsCINotation) AndAlso Not n.ImageKey.Contains("update") Then
                                             n.ImageKey = n.ImageKey + "-update"
                                         End If
 
@@ -324,7 +327,7 @@ Partial Public Class ucQUAVOVEXNavigator
                                                 n.Visible = True
 
                                                 'Check if there is an updated OfficeMaster in this node
-                                                If OfficeMasterCache.SharedManager.ClassificationItemContainsOfficeMastersNeedingUpdate(nsCINotation) Then
+                                                If OfficeMasterCache.SharedManager.ClassificationItemContainsOfficeMastersNeedingUpdate(nsCINotation) AndAlso Not n.ImageKey.Contains("update") Then
                                                     n.ImageKey = n.ImageKey + "-update"
                                                 End If
 
@@ -501,8 +504,8 @@ Partial Public Class ucQUAVOVEXNavigator
             End If
 
         Catch ex As Exception
-            ' Exceptions are logged and swallowed. A failure inside UpdateOfficeMastersInTreeView
-            ' can leave the tree between BeginUpdate and EndUpdate.
+            ' Exceptions are logged and swallowed. UpdateOfficeMastersInTreeView ends its own
+            ' BeginUpdate before a failure reaches this point.
             QUAVOVEXLogging.Logging.WriteLogEntry(ex)
             Return
 
