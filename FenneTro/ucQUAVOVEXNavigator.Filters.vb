@@ -487,14 +487,15 @@ CheckServiceLevel:
 
                         ' Cancels any running search first, then gives this one a new token, so
                         ' only the latest search can fill the list.
-                        Dim results = Await ExecuteSearch(_cancellationTokenSource.Token)
+                        Dim searchTokenSource = _cancellationTokenSource
+                        Dim results = Await ExecuteSearch(searchTokenSource.Token)
 
                         Dim quavovexFilteredresults = GetFilteredQuavovexResults(results.Item1)
                         Dim officeMasterFilteredResults = GetFilteredOfficeMasterResults(results.Item2)
 
                         ' A search replaced while awaiting must not overwrite the newer search's
                         ' results.
-                        If (_cancellationTokenSource.IsCancellationRequested) Then
+                        If (searchTokenSource.IsCancellationRequested) Then
                             Exit Select
                         End If
 
