@@ -86,9 +86,9 @@ Public Class BuildListOfLockedItems
             listItem.EntityType = entityClause.Type
             listItem.ListItemType = GetListItemTypeForEntityType(entityClause.Type)
 
-            ' Falls back to the creation date. .Value throws if CreatedDate is also empty.
+            ' Falls back to the creation date. An empty CreatedDate gives DateTime.MinValue.
             If CheckoutItem.LastModified Is Nothing Then
-                listItem.CheckedOutDate = entityClause.CreatedDate.Value
+                listItem.CheckedOutDate = entityClause.CreatedDate.GetValueOrDefault()
             End If
 
             Return True
