@@ -356,8 +356,9 @@ Partial Public Class CacheAccessor
                     Dim rootEntitySysLinksBelow = rootEntitySysLinksRepo.GetByEntityIds(primeSystemCriteria.EntityLinks.ToArray())
                     Dim allEntitySysLinks = rootEntitySysLinks.Union(rootEntitySysLinksBelow).ToArray()
 
-                    'Remove extra entries from cache. 
-                    Dim systemRemove As IEnumerable(Of EntityParentSystemLinkInfo) = Read(Of EntityParentSystemLinkInfo)().Where(Function(entitySys) Not primeSystemCriteria.EntityLinks.Contains(entitySys.EntityID)).ToList.Except(allEntitySysLinks)
+                    'Remove extra entries from cache. Links of these entities that the database no
+                    'longer holds go; unsaved links in the save queue stay.
+                    Dim systemRemove As IEnumerable(Of EntityParentSystemLinkInfo) = Read(Of EntityParentSystemLinkInfo)().Where(Function(entitySys) primeSystemCriteria.EntityLinks.Contains(entitySys.EntityID) AndAlso Not entitySys.IsInSaveQueue).ToList.Except(allEntitySysLinks).ToList()
                     RemoveMany(systemRemove)
                     'Add extra entries to cache
                     For Each rootEntityLink In allEntitySysLinks
