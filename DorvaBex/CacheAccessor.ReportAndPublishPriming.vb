@@ -63,7 +63,7 @@ Partial Public Class CacheAccessor
                 ' We don't want to prime the cache with both an item in the SaveQueue AND in the database,
                 ' The item in the database will be DIFFERENT than the one the user is changing and it will cause
                 ' annoying behaviour.
-                If Not keyword.IsInSaveQueue AndAlso Not checkedOutIds.Contains(keyword.ParentEntityID.Value) Then
+                If Not keyword.IsInSaveQueue AndAlso (Not keyword.ParentEntityID.HasValue OrElse Not checkedOutIds.Contains(keyword.ParentEntityID.Value)) Then
                     ' The checkout test uses the keyword's parent entity ID, not the keyword's own
                     ' ID. A keyword whose parent is checked out keeps its cached copy.
                     AddToCache(Of Keyword)(keyword.EntityKey, keyword, replaceExistingObject)
@@ -642,7 +642,8 @@ Partial Public Class CacheAccessor
             End Using
 
         Catch ex As Exception
-
+            Telemetry.TrackException(ex, "PrimeCacheForPublishing", SeverityLevel.Error, Nothing)
+            Throw
         End Try
 
     End Sub
