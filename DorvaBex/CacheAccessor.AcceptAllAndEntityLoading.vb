@@ -90,6 +90,10 @@ Partial Public Class CacheAccessor
                 conn.Close()
             End Using
         Catch ex As Exception
+            ClearCache()
+            Discard()
+            Telemetry.TrackException(ex)
+            Throw
         End Try
 
     End Sub
@@ -229,6 +233,7 @@ Partial Public Class CacheAccessor
         Catch ex As CannotAccessBinaryLocationException
             Throw
         Catch exNotSpecific As Exception
+            success = False
             ' For an editor type outside 0, 1, 3 and 6, this throws InvalidEnumArgumentException
             ' out of the catch.
             RemoveGenericEditorFlag(projectDetailsEditorType)
@@ -482,9 +487,9 @@ Partial Public Class CacheAccessor
 
                     ' The notation must split into at least three non-empty parts on "_", or the
                     ' indexing below throws. For example, "A_B_C_D" gives the levels "A", "A_B"
-                    ' and "A_B_C". It is taken from the entity passed in, so every pass primes the
-                    ' same three levels.
-                    Dim classItemNotation = objEntity.Notation.Split(New Char() {"_"c}, StringSplitOptions.RemoveEmptyEntries)
+                    ' and "A_B_C". It is taken from the current entity, so each pass primes that
+                    ' entity's three levels.
+                    Dim classItemNotation = objCurrentEntity.Notation.Split(New Char() {"_"c}, StringSplitOptions.RemoveEmptyEntries)
                     Dim level1Notation As String = classItemNotation(0)
                     Dim level2Notation As String = $"{classItemNotation(0)}_{classItemNotation(1)}"
                     Dim level3Notation As String = $"{classItemNotation(0)}_{classItemNotation(1)}_{classItemNotation(2)}"
