@@ -163,9 +163,11 @@ Partial Public Class CacheAccessor
                 conn.Close()
             End Using
         Catch ex As Exception
-            ' Errors are logged here and not rethrown, so the worker finishes without
-            ' reporting an error.
+            ' Errors are logged here, queued additions are discarded, and the error is
+            ' rethrown so the worker reports it.
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"LoadOutlineInToCache | {ex.Message}")
+            Me.Discard()
+            Throw
         End Try
     End Sub
 
@@ -263,12 +265,13 @@ Partial Public Class CacheAccessor
                     End If
                 Next
             Next
+            ' The queue is cleared only after every entry was committed.
+            ClearQueue()
+            Return True
         Catch ex As Exception
             Insights.Client.Telemetry.TrackException(ex, "Commit", SeverityLevel.Error, Nothing)
         End Try
-        ' The queue is cleared even when an exception occurred, so a failed commit drops any
-        ' entries not yet committed. The result is always False.
-        ClearQueue()
+        ' A failed commit keeps the queue and returns False.
         Return False
     End Function
 
