@@ -79,7 +79,7 @@ Public Class Classification
             If (Not Value = m_strClassificationName) Then
                 Dim objOldValue As String = m_strClassificationName
                 m_strClassificationName = Value
-                OnPropertyChanged(NameOf(ClassificationName), m_strClassificationName)
+                OnPropertyChanged(NameOf(ClassificationName), objOldValue)
             End If
         End Set
     End Property
@@ -92,7 +92,7 @@ Public Class Classification
             If (Not Value = m_strSource) Then
                 Dim objOldValue As String = m_strSource
                 m_strSource = Value
-                OnPropertyChanged(NameOf(Source), m_strSource)
+                OnPropertyChanged(NameOf(Source), objOldValue)
             End If
         End Set
     End Property
@@ -106,7 +106,7 @@ Public Class Classification
             If (Not Value = m_strEdition) Then
                 Dim oldValue As String = m_strEdition
                 m_strEdition = Value
-                OnPropertyChanged(NameOf(Edition), m_strEdition)
+                OnPropertyChanged(NameOf(Edition), oldValue)
             End If
         End Set
     End Property
@@ -122,7 +122,7 @@ Public Class Classification
             If (Not m_objEditionDate.Equals(Value)) Then
                 Dim objOldValue As Date? = m_objEditionDate
                 m_objEditionDate = Value
-                OnPropertyChanged(NameOf(EditionDate), m_objEditionDate)
+                OnPropertyChanged(NameOf(EditionDate), objOldValue)
             End If
         End Set
     End Property
@@ -135,7 +135,7 @@ Public Class Classification
             If (Not value = m_objGuidanceID) Then
                 Dim objOldValue As String = m_objGuidanceID
                 m_objGuidanceID = value
-                OnPropertyChanged(NameOf(GuidanceID), m_objGuidanceID)
+                OnPropertyChanged(NameOf(GuidanceID), objOldValue)
             End If
         End Set
     End Property
