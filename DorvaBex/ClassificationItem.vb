@@ -476,16 +476,18 @@ Partial Public Class ClassificationItem
     Public ReadOnly Property LastModifiedDate As String
         Get
             Dim items = Me.GetEntities
-            ' Ascending order puts the entity with the earliest LastModifiedDate first, with
-            ' undated entities before dated ones. If its modification date precedes its
-            ' creation date, the creation date is returned. With no entities, this item's own
-            ' CreatedDate is used, so it must be set. The Date is returned through the String
-            ' return type.
-            Dim item = items.OrderBy(Function(f As Entity) f.LastModifiedDate).FirstOrDefault
+            ' Descending order puts the entity with the latest LastModifiedDate first, with
+            ' undated entities after dated ones. If its modification date precedes its
+            ' creation date, or it has no modification date, the creation date is returned.
+            ' With no entities, this item's own CreatedDate is used, so it must be set. The
+            ' Date is returned through the String return type.
+            Dim item = items.OrderByDescending(Function(f As Entity) f.LastModifiedDate).FirstOrDefault
             If (Not item Is Nothing) AndAlso (item.LastModifiedDate.HasValue) AndAlso (item.LastModifiedDate.Value < item.CreatedDate.Value) Then
                 Return item.CreatedDate.Value
-            ElseIf (Not item Is Nothing) Then
+            ElseIf (Not item Is Nothing) AndAlso (item.LastModifiedDate.HasValue) Then
                 Return item.LastModifiedDate.Value
+            ElseIf (Not item Is Nothing) Then
+                Return item.CreatedDate.Value
             Else
                 Return Me.CreatedDate.Value
             End If
@@ -497,7 +499,7 @@ Partial Public Class ClassificationItem
             Dim items = Me.GetEntities
             ' This picks the same entity as LastModifiedDate, so the user and the date
             ' describe one entity. Nothing is returned when there are no entities.
-            Dim item = items.OrderBy(Function(f As Entity) f.LastModifiedDate).FirstOrDefault
+            Dim item = items.OrderByDescending(Function(f As Entity) f.LastModifiedDate).FirstOrDefault
             If (Not item Is Nothing) AndAlso (item.LastModifiedDate.HasValue) AndAlso (item.LastModifiedDate.Value < item.CreatedDate.Value) Then
                 Return item.CreatedUserID
             ElseIf (Not item Is Nothing) Then
@@ -1389,12 +1391,12 @@ Partial Public Class ClassificationItem
             'coa derived sort order is stored in the DB so just read it.
             Dim loopCount As Integer = 0
 
-            ' Entities are ordered by SortSectionNumber, then by DisplaySuffix as text, then
-            ' by suffix length. The stored sort number is used as read and nothing here
-            ' recalculates it.
+            ' Entities are ordered by SortSectionNumber, then by suffix length, then by
+            ' DisplaySuffix as text; a missing suffix counts as empty. The stored sort number
+            ' is used as read and nothing here recalculates it.
             For Each objEntity As Entity In (From clause As Entity In objEntities
-                                             Let suffix = clause.DisplaySuffix
-                                             Order By clause.SortSectionNumber, suffix, suffix.Length
+                                             Let suffix = If(clause.DisplaySuffix, String.Empty)
+                                             Order By clause.SortSectionNumber, suffix.Length, suffix
                                              Select clause).ToList()
 
                 ' initialize notification info
@@ -1907,17 +1909,16 @@ Partial Public Class ClassificationItem
 
                 End If
 
-                ' if keyword is not parked, escape the loop and exit
-                If bIsParked = False Then
+                ' if keyword is neither parked nor excluded, escape the loop and exit
+                If bIsParked = False AndAlso bIsExcluded = False Then
 
-                    ' The loop stops at the first value that clears either flag, so later
-                    ' values are not checked. If the first value is not parked but is
-                    ' excluded, isExcluded stays True even when a later value is not excluded.
+                    ' The loop stops once both flags are cleared, so later values cannot
+                    ' change either flag.
                     Exit For
 
                 End If
 
-                If bIsExcluded = False Then
+                If bIsExcluded = False AndAlso bIsParked = False Then
 
                     Exit For
 
@@ -2000,7 +2001,9 @@ Partial Public Class ClassificationItem
             'NOTE: don't proceed with the query if the item is anything other than a worksection (prelim or system)
             Dim isWorkSection As Boolean
 
-            isWorkSection = (Me.Type = ClassificationItemType.WorkSection)
+            ' Prelim groups and sub-groups share their work section's type; only the prelim work
+            ' section itself carries validate actions by ID, so the groups keep the notation check.
+            isWorkSection = (Me.Type = ClassificationItemType.WorkSection OrElse (Me.IsPrelim AndAlso Me.CAWSNumberingLevel = enumCawsLevel.Worksection))
 
             'System groups (05) are also work sections but they do not have validate info
             Dim otherInfo As String()
