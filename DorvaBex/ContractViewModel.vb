@@ -49,7 +49,7 @@ Public Class ContractViewModel
         UpdateCheckedOutInformation()
 
         ' XElement.Parse throws if ContractInfo is empty or not well-formed XML.
-        Dim contractInfo = XElement.Parse(Instance(Me.ParentSpec).ContractInfo)
+        Dim contractInfo = XElement.Parse(Me.ContractInfo)
 
         Dim xml_dox = New XDocument(New XDeclaration("1.0", "utf-8", Nothing))
 
