@@ -102,7 +102,7 @@ Public Class DrawingAndDocument
             Return CType(m_intType.GetValueOrDefault(), DrawingAndDocument.enumDrawingAndDocumentTypes)
         End Get
         Set(ByVal value As DrawingAndDocument.enumDrawingAndDocumentTypes)
-            If CInt(value) <> m_intType Then
+            If Not m_intType.Equals(CInt(value)) Then
                 Dim intOldValue As Nullable(Of Integer) = m_intType
                 m_intType = CInt(value)
                 OnPropertyChanged("Type", intOldValue)
@@ -144,7 +144,7 @@ Public Class DrawingAndDocument
             Return CType(m_intPurpose.GetValueOrDefault(), DrawingAndDocument.enumDrawingAndDocumentPurposes)
         End Get
         Set(ByVal value As DrawingAndDocument.enumDrawingAndDocumentPurposes)
-            If CInt(value) <> m_intPurpose Then
+            If Not m_intPurpose.Equals(CInt(value)) Then
                 Dim intOldValue As Nullable(Of Integer) = m_intPurpose
                 m_intPurpose = CInt(value)
                 OnPropertyChanged("Purpose", intOldValue)
