@@ -25,26 +25,29 @@ Public Class DrawingAndDocumentRepository
         Try
             Dim objQuery As QueryObject = m_objQueryFactory.GetSqlFor_SelectAll()
             Using cmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, objQuery.SqlStatement, m_objConnection)
-                Dim reader As IDataReader = cmd.ExecuteReader
-                Do While reader.Read
-                    Dim bizObj As DrawingAndDocument = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), DrawingAndDocument)
-                    bizObj.ParentSpec = m_objSpec
-                    bizObj.IsPersisted = True
-                    lstResults.Add(bizObj)
-                Loop
-                'If found results, and a predicate has been provided, then filter the result set using it
-                If lstResults.Count > 0 AndAlso Not predicate Is Nothing Then Return lstResults.Where(predicate).ToList
+                Using reader As IDataReader = cmd.ExecuteReader
+                    Do While reader.Read
+                        Dim bizObj As DrawingAndDocument = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), DrawingAndDocument)
+                        bizObj.ParentSpec = m_objSpec
+                        bizObj.IsPersisted = True
+                        lstResults.Add(bizObj)
+                    Loop
+                End Using
             End Using
         Catch ex As SQLite.SQLiteException
             If ex.ResultCode = 6 Then      'database is locked
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"DrawingAndDocumentRepository.GetAll() - Database is locked{Environment.NewLine}{ex.StackTrace}")
             ElseIf ex.ResultCode = 5 Then  'database is busy
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"DrawingAndDocumentRepository.GetAll() - Database is busy{Environment.NewLine}{ex.StackTrace}")
+            Else
+                Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"DrawingAndDocumentRepository.GetAll() - SQLite exception thrown{Environment.NewLine}{ex.StackTrace}")
             End If
         Catch ex As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"DrawingAndDocumentRepository.GetAll() - Exception thrown{Environment.NewLine}{ex.StackTrace}")
         End Try
 
+        'If found results, and a predicate has been provided, then filter the result set using it
+        If lstResults.Count > 0 AndAlso Not predicate Is Nothing Then Return lstResults.Where(predicate).ToList
         Return lstResults
     End Function
 #End Region
