@@ -155,7 +155,7 @@ Partial Public MustInherit Class Entity
             Dim LastModDate As New XElement(XName.Get("lastModifiedDate", ""))
             ' A null date adds Nothing and gives a self-closing empty element. A value is added as
             ' a DateTime, which LINQ to XML writes in ISO 8601 round-trip form.
-            LastModDate.Add(If(Me.LastModifiedDate Is Nothing, Nothing, Me.LastModifiedDate.Value))
+            LastModDate.Add(If(Me.LastModifiedDate Is Nothing, Nothing, CObj(Me.LastModifiedDate.Value)))
             .Add(LastModDate)
             Dim createdUserid As New XElement(XName.Get("createdUserID", ""))
             createdUserid.Add(Me.CreatedUserID)
