@@ -107,9 +107,9 @@ Partial Public MustInherit Class Entity
                 For Each linkedItem As Entity In linkedItemsAll.ToArray
                     ' load binary item to sync checkout information
                     Dim checkedoutLinkedItem = binarycheckedout.First(Function(c) c.ID = linkedItem.EntityID)
-                    ' Index 0 is this entity when it was inserted at the front above. Its checkout
-                    ' details are set on Me directly rather than through the list.
-                    If i = 0 Then
+                    ' The entry with this entity's ID has its checkout details set on Me directly
+                    ' rather than through the list.
+                    If linkedItem.EntityID = mainEntityID Then
                         ' set checkout information to current item (parent clause)
                         CheckedOutTime = checkedoutLinkedItem.LastModified
                         CheckedOutUserId = checkedoutLinkedItem.User
