@@ -14,7 +14,7 @@ Partial Public MustInherit Class Entity
                        On keyword.KeywordID Equals link.ParentKeywordID
                      Join childEnt In ParentSpec.CacheAccessor.Read(Of Entity)
                        On link.ChildEntityID Equals childEnt.EntityID
-                     Where link.ChildEntityID = parentEntityId
+                     Where ent.EntityID = parentEntityId
                      Select childEnt).ToList
                 Select e.EntityID).ToList
     End Function
