@@ -152,7 +152,7 @@ Partial Public MustInherit Class Entity
         'This joins the keywords with their linked external documents, then does a group by on the double key of Reference ID (Identifier Starting Notation) and Link ID
         Dim lstExternalDocuments = (From keyword In lstKeywords, externalDoc In ParentSpec.CacheAccessor.Read(Of ExternalDocument)
                                     Where (keyword.QUAVOVEXKeywordID.StartsWith(externalDoc.ReferenceID) OrElse String.Equals(keyword.KeywordID.ToString, externalDoc.ReferenceID, StringComparison.InvariantCultureIgnoreCase)) AndAlso
-                                                                       (externalDoc.IsInSaveQueue OrElse Not IsExcluded)
+                                                                       (externalDoc.IsInSaveQueue OrElse Not externalDoc.IsExcluded)
                                     Group externalDoc By ReferenceID = externalDoc.ReferenceID, LinkID = externalDoc.LinkID
                                     Into Group
                                     Select Group).ToList
@@ -252,7 +252,9 @@ Partial Public MustInherit Class Entity
                 ' shows as "H-10/A".
                 str = Notation.Replace("_", "-")
                 Dim place As Integer = str.LastIndexOf("-")
-                str = str.Remove(place, 1).Insert(place, "/")
+                If place >= 0 Then
+                    str = str.Remove(place, 1).Insert(place, "/")
+                End If
             End If
             Return str
         End Get
