@@ -778,7 +778,7 @@ Partial Public MustInherit Class Entity
          Return bExcluded
       End Get
       Set(ByVal value As Boolean)
-         Status = EntityStatus.Excluded
+         Excluded = value
       End Set
    End Property
 
