@@ -41,24 +41,28 @@ Public Class EntityParentSystemLinkInfoRepository
         'This is vulnerable to a SQL injection attack.  So as long as we make sure systemIds are Guids, we should be good.
         Dim sql As String = String.Format("SELECT ""EntityID"", ""SystemID"", ""IsExcluded"" FROM ""LinkEntityToParentSystem"" WHERE ""SystemID"" IN ({0})", value)
 
-        ' On any failure, the links read before the error are still returned, so a caller
-        ' cannot tell a failed read from a partial one.
+        ' On a locked or busy database, or a non-SQLite failure, the links read before the
+        ' error are still returned, so a caller cannot tell a failed read from a partial one.
         Try
             Using command As System.Data.IDbCommand = Factories.ConnectionFactory.GetIDBCommand(m_objSpec.URL, sql, m_objConnection)
-                Dim reader As System.Data.IDataReader = command.ExecuteReader()
-                While reader.Read()
-                    Dim currentLink = m_bizObjMapperFactory.MapEntityParentSystemLinkInfo(reader)
-                    currentLink.ParentSpec = m_objSpec
-                    currentLink.IsPersisted = True
-                    links.Add(currentLink)
-                End While
+                Using reader As System.Data.IDataReader = command.ExecuteReader()
+                    While reader.Read()
+                        Dim currentLink = m_bizObjMapperFactory.MapEntityParentSystemLinkInfo(reader)
+                        currentLink.ParentSpec = m_objSpec
+                        currentLink.IsPersisted = True
+                        links.Add(currentLink)
+                    End While
+                End Using
             End Using
         Catch objError As Data.SQLite.SQLiteException
-            ' Only locked and busy result codes get a log entry here.
+            ' Locked and busy result codes are logged here; other result codes are logged and rethrown.
             If objError.ResultCode = Data.SQLite.SQLiteErrorCode.Locked Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"EntityParentSystemLinkInfoRepository.GetBySystemId() - Database is locked{Environment.NewLine}{objError.StackTrace}")
             ElseIf objError.ResultCode = Data.SQLite.SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"EntityParentSystemLinkInfoRepository.GetBySystemId() - Database is busy{Environment.NewLine}{objError.StackTrace}")
+            Else
+                Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"EntityParentSystemLinkInfoRepository.GetBySystemId() - Database error {objError.ResultCode}{Environment.NewLine}{objError.StackTrace}")
+                Throw
             End If
         Catch exError As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"EntityParentSystemLinkInfoRepository.GetBySystemId() - Exception thrown{Environment.NewLine}{exError.StackTrace}")
@@ -100,6 +104,9 @@ Public Class EntityParentSystemLinkInfoRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"EntityParentSystemLinkInfoRepository.GetByEntityIds() - Database is locked{Environment.NewLine}{objError.StackTrace}")
             ElseIf objError.ResultCode = Data.SQLite.SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"EntityParentSystemLinkInfoRepository.GetByEntityIds() - Database is busy{Environment.NewLine}{objError.StackTrace}")
+            Else
+                Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"EntityParentSystemLinkInfoRepository.GetByEntityIds() - Database error {objError.ResultCode}{Environment.NewLine}{objError.StackTrace}")
+                Throw
             End If
         Catch exError As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"EntityParentSystemLinkInfoRepository.GetByEntityIds() - Exception thrown{Environment.NewLine}{exError.StackTrace}")
@@ -119,15 +126,16 @@ Public Class EntityParentSystemLinkInfoRepository
         Dim oLinks As List(Of EntityParentSystemLinkInfo) = New List(Of EntityParentSystemLinkInfo)
         Try
             Using command As System.Data.IDbCommand = Factories.ConnectionFactory.GetIDBCommand(m_objSpec.URL, strQuery, m_objConnection)
-                Dim reader As System.Data.IDataReader = command.ExecuteReader()
-                While reader.Read()
-                    ' Unlike the two methods above, this uses the generic mapper, and the
-                    ' result is cast back to the link type.
-                    Dim oLink As EntityParentSystemLinkInfo = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), EntityParentSystemLinkInfo)
-                    oLink.ParentSpec = m_objSpec
-                    oLink.IsPersisted = True
-                    oLinks.Add(oLink)
-                End While
+                Using reader As System.Data.IDataReader = command.ExecuteReader()
+                    While reader.Read()
+                        ' Unlike the two methods above, this uses the generic mapper, and the
+                        ' result is cast back to the link type.
+                        Dim oLink As EntityParentSystemLinkInfo = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), EntityParentSystemLinkInfo)
+                        oLink.ParentSpec = m_objSpec
+                        oLink.IsPersisted = True
+                        oLinks.Add(oLink)
+                    End While
+                End Using
             End Using
         Catch objError As Data.SQLite.SQLiteException
             If objError.ResultCode = Data.SQLite.SQLiteErrorCode.Locked Then
