@@ -66,7 +66,7 @@ Public Class ExternalDocument
 			If (value <> m_objExternalDocumentID) Then
 				Dim objOldValue = m_objExternalDocumentID
 				m_objExternalDocumentID = value
-				OnPropertyChanged("ExternalDocumentId", objOldValue)
+				OnPropertyChanged("ExternalDocumentID", objOldValue)
 			End If
 		End Set
 	End Property
