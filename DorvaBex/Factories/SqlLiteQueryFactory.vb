@@ -1504,7 +1504,7 @@ Namespace Factories
             Dim sql As String = "SELECT ""ObjectID"", ""Reference"", ""Title"", ""OriginalFilename"", """ &
                     "Content"" FROM ObjectStore WHERE {0}"
             Dim paramList As Dictionary(Of String, Object) = GetMappedObjectStoreParameters(objectStore, True)
-            Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithInsertClause(sql, paramList)
+            Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithWhereClause(sql, paramList)
             Return returnQOBject
         End Function
 
@@ -1529,7 +1529,7 @@ Namespace Factories
         Private Function DeleteObjectStore_SqlLite(objectStore As ObjectStore) As QueryObject
             Dim sql As String = "DELETE FROM ObjectStore WHERE {0}"
             Dim paramList As Dictionary(Of String, Object) = GetMappedObjectStoreParameters(objectStore, True)
-            Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithInsertClause(sql, paramList)
+            Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithWhereClause(sql, paramList)
             Return returnQOBject
         End Function
 
@@ -1551,7 +1551,7 @@ Namespace Factories
         Private Function GetOptionsByID_SqlLite(options As Options) As QueryObject
             Dim sql As String = "SELECT ""OptionKey"", ""OptionValue"" FROM Options WHERE {0}"
             Dim paramList As Dictionary(Of String, Object) = GetMappedOptionsParameters(options, True)
-            Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithInsertClause(sql, paramList)
+            Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithWhereClause(sql, paramList)
             Return returnQOBject
         End Function
 
@@ -1574,7 +1574,7 @@ Namespace Factories
         Private Function DeleteOptions_SqlLite(options As Options) As QueryObject
             Dim sql As String = "DELETE FROM Options WHERE {0}"
             Dim paramList As Dictionary(Of String, Object) = GetMappedOptionsParameters(options, True)
-            Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithInsertClause(sql, paramList)
+            Dim returnQOBject As QueryObject = QueryObject.CreateQueryObject_WithWhereClause(sql, paramList)
             Return returnQOBject
         End Function
 
