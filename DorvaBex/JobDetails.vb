@@ -119,7 +119,7 @@ Public Class JobDetails
         End Set
     End Property
 
-    Private Shared m_intID As Integer
+    Private m_intID As Integer
     Public Property ID() As Integer
         Get
             Return m_intID
