@@ -37,12 +37,13 @@ Public Class JobDetailsRepository
         ' null and nothing is updated. Exceptions are not caught here and reach the caller.
         Dim strSql = "SELECT ""BuildingType"" , ""ProjectType"" FROM Document WHERE ""ID"" = 1"
         Using cmd = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSql, m_objConnection)
-            Dim reader = cmd.ExecuteReader
-            Do While reader.Read
-                ' DBNull maps to Nothing, so HasValue later tells whether the column was set.
-                buildingTypeNullable = If(IsDBNull(reader("BuildingType")), Nothing, reader("BuildingType"))
-                projectTypeNullable = If(IsDBNull(reader("ProjectType")), Nothing, reader("ProjectType"))
-            Loop
+            Using reader = cmd.ExecuteReader
+                Do While reader.Read
+                    ' DBNull maps to Nothing, so HasValue later tells whether the column was set.
+                    buildingTypeNullable = If(IsDBNull(reader("BuildingType")), Nothing, reader("BuildingType"))
+                    projectTypeNullable = If(IsDBNull(reader("ProjectType")), Nothing, reader("ProjectType"))
+                Loop
+            End Using
         End Using
 
         'if either value is not null then...
