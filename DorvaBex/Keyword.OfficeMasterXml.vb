@@ -107,7 +107,7 @@ Partial Public Class Keyword
                 <numericValue><%= Me.NumericValue %></numericValue>
                 <lastModifiedDate><%= Me.LastModifiedDate %></lastModifiedDate>
                 <lastModifiedUserID><%= Me.LastModifiedUserID %></lastModifiedUserID>
-                <isIdentifier><%= If(Me.IsIdentifier.HasValue, Nothing, Nothing) %></isIdentifier>
+                <isIdentifier><%= If(Me.IsIdentifier.HasValue, Me.IsIdentifier, Nothing) %></isIdentifier>
                 <checkedOutUserId><%= Me.CheckedOutUserId %></checkedOutUserId>
                 <checkedOutTime><%= If(Me.CheckedOutTime Is Nothing, "", Me.CheckedOutTime.Value.ToString("G")) %></checkedOutTime>
                 <checkedOutMachine><%= Me.CheckedOutMachine %></checkedOutMachine>
