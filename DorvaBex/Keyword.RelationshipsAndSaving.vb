@@ -339,15 +339,16 @@ Partial Public Class Keyword
         MyBase.Add(bSuppressNotification, objEditorIDs, saveListItemType)
 
         ' Only user-authored keywords touch the parent entity.
-        If KeywordType = KeywordTypes.UserAuthored AndAlso ParentEntity IsNot Nothing Then
+        Dim objParentEntity As Entity = If(KeywordType = KeywordTypes.UserAuthored, ParentEntity, Nothing)
+        If objParentEntity IsNot Nothing Then
 
             ' We are adding, so no change check required
             ' We need to update the parent entity 
             Dim currDate As Date = Date.Now
 
-            ParentEntity.LastModifiedDate = currDate
-            ParentEntity.LastModifiedUserID = LastModifiedUserID
-            ParentEntity.Update(bSuppressNotification, objEditorIDs, saveListItemType)
+            objParentEntity.LastModifiedDate = currDate
+            objParentEntity.LastModifiedUserID = LastModifiedUserID
+            objParentEntity.Update(bSuppressNotification, objEditorIDs, saveListItemType)
         End If
 
         ' Here any save type other than Editor counts as structural. Update treats only Structural
@@ -441,9 +442,12 @@ Partial Public Class Keyword
                 ' The modifier is always the logged-in user, and the parent entity gets the same
                 ' time and user.
                 LastModifiedUserID = QUAVOVEXSpecMan.LoggedInUser.UserID
-                ParentEntity.LastModifiedDate = currDate
-                ParentEntity.LastModifiedUserID = LastModifiedUserID
-                ParentEntity.Update(bSuppressNotification, objEditorIDs, saveListItemType)
+                Dim objParentEntity As Entity = ParentEntity
+                If objParentEntity IsNot Nothing Then
+                    objParentEntity.LastModifiedDate = currDate
+                    objParentEntity.LastModifiedUserID = LastModifiedUserID
+                    objParentEntity.Update(bSuppressNotification, objEditorIDs, saveListItemType)
+                End If
             End If
 
             If Not bSuppressNotification Then
