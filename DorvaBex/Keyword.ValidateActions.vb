@@ -129,6 +129,10 @@ Partial Public Class Keyword
     ''' Updates the QUAVOVEXKeywordID and GuidanceID of all child keywords.
     ''' </summary>
     Private Sub UpdateChildGuidanceIds(newId As String, oldQUAVOVEXKeywordID As String, oldGuidanceID As String, editorIDs As List(Of Guid), saveListItemType As SaveListItemType)
+        UpdateChildGuidanceIds(newId, newId, oldQUAVOVEXKeywordID, oldGuidanceID, editorIDs, saveListItemType)
+    End Sub
+
+    Private Sub UpdateChildGuidanceIds(newId As String, newGuidanceId As String, oldQUAVOVEXKeywordID As String, oldGuidanceID As String, editorIDs As List(Of Guid), saveListItemType As SaveListItemType)
 
         ' Only children and grandchildren are renamed; deeper levels are left alone. Keywords
         ' missing either ID are skipped. String.Replace rewrites every occurrence of the old
@@ -141,7 +145,7 @@ Partial Public Class Keyword
 
         For Each child In lstKeywords
             child.QUAVOVEXKeywordID = child.QUAVOVEXKeywordID.Replace(oldQUAVOVEXKeywordID, newId)
-            child.GuidanceID = child.GuidanceID.Replace(oldGuidanceID, newId)
+            child.GuidanceID = child.GuidanceID.Replace(oldGuidanceID, newGuidanceId)
             child.Update(True, False, False, editorIDs, saveListItemType)
             Dim lstSubKeywords = child.GetChildKeywords(False).Where(
                 Function(kk)
@@ -150,8 +154,8 @@ Partial Public Class Keyword
                 End Function).ToList
             For Each subKeyword In lstSubKeywords
                 subKeyword.QUAVOVEXKeywordID = subKeyword.QUAVOVEXKeywordID.Replace(oldQUAVOVEXKeywordID, newId)
-                subKeyword.GuidanceID = subKeyword.GuidanceID.Replace(oldGuidanceID, newId)
-                subKeyword.Update(True, False, False, editorIDs, SaveListItemType.Editor)
+                subKeyword.GuidanceID = subKeyword.GuidanceID.Replace(oldGuidanceID, newGuidanceId)
+                subKeyword.Update(True, False, False, editorIDs, saveListItemType)
             Next
         Next
     End Sub
@@ -198,10 +202,11 @@ Partial Public Class Keyword
                 Me.QUAVOVEXKeywordID = $"{strOldQUAVOVEXKeywordId.Substring(0, strOldQUAVOVEXKeywordId.LastIndexOf("_"))}_{Me.AuthEnvID}"
                 Me.GuidanceID = $"{strOldGuidanceId.Substring(0, strOldGuidanceId.LastIndexOf("_"))}_{Me.AuthEnvID}"
 
-                ' From here strNewID holds the rebuilt ID, so the child rename and the "NewID"
-                ' notification entry use it rather than the value passed in.
+                ' From here strNewID holds the rebuilt ID, so the child keyword ID rename and the
+                ' "NewID" notification entry use it rather than the value passed in. Child
+                ' guidance IDs take the rebuilt GuidanceID.
                 strNewID = Me.QUAVOVEXKeywordID
-                UpdateChildGuidanceIds(strNewID, strOldQUAVOVEXKeywordId, strOldGuidanceId, lstEditorIDs, oSaveListItemType)
+                UpdateChildGuidanceIds(strNewID, Me.GuidanceID, strOldQUAVOVEXKeywordId, strOldGuidanceId, lstEditorIDs, oSaveListItemType)
             End If
 
             If xNewDefaultValue IsNot Nothing AndAlso xNewDefaultValue.ToString <> Me.KeywordValue Then
