@@ -122,7 +122,7 @@ Partial Public Class Keyword
                     ' this name, so names stay unique within one parent.
                     bCanPromote = Not KeywordCollectionContainsName(ParentKeyword.ParentKeyword.GetChildKeywords(False).ToList, KeywordName)
                 Else
-                    If (Me.ParentKeyword IsNot Nothing AndAlso objPreviousKeywordDetails.ParentKeyword Is Nothing) Then
+                    If (Me.ParentKeyword IsNot Nothing AndAlso (objPreviousKeywordDetails Is Nothing OrElse objPreviousKeywordDetails.ParentKeyword Is Nothing)) Then
                         If ParentKeyword.ParentKeyword Is Nothing Then
                             ' Promotion to top level is refused when a top-level keyword of the
                             ' entity already has this name.
