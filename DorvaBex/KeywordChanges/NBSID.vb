@@ -163,9 +163,9 @@ Public Class NBSID
 
     Public Function IsChildOf(other As NBSID) As Boolean
         Dim isChild = False
-        ' Any deeper id whose text starts with the other matches, so a grandchild counts as well
-        ' as a child.
-        If KeywordLevel > other.KeywordLevel AndAlso ToString.StartsWith(other.ToString) Then
+        ' Any deeper id whose text starts with the other followed by an underscore matches, so a
+        ' grandchild counts as well as a child.
+        If KeywordLevel > other.KeywordLevel AndAlso ToString.StartsWith(other.ToString & "_") Then
             isChild = True
         End If
 
