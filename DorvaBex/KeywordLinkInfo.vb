@@ -57,7 +57,7 @@ Public Class KeywordLinkInfo
                         objConnection.Open()
                         Using objKeywordMapper As New KeywordRepository(Me.ParentSpec, objConnection)
                             objItem = objKeywordMapper.Get(m_objParentKeywordID)
-                            objItem.ParentSpec = m_objParentSpec
+                            If objItem IsNot Nothing Then objItem.ParentSpec = m_objParentSpec
                         End Using
                         objConnection.Close()
                     End Using
