@@ -30,26 +30,29 @@ Public Class KeywordLinkInfoRepository
         Try
             Using objCmd As IDbCommand = Factories.ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
                 objCmd.Parameters.Add(Factories.ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id1", ParentKeywordID))
-                Dim objReader As IDataReader = objCmd.ExecuteReader
-                While objReader.Read
+                Using objReader As IDataReader = objCmd.ExecuteReader
+                    While objReader.Read
 
-                    objKeywordLinkInfo = m_bizObjMapperFactory.MapKeywordLinkInfo(objReader)
-                    ' Each mapped row is tied to this repository's specification and flagged as
-                    ' persisted before it is collected.
-                    objKeywordLinkInfo.ParentSpec = m_objSpec
-                    objKeywordLinkInfo.IsPersisted = True
-                    colKeywordLinkInfo.Add(objKeywordLinkInfo)
+                        objKeywordLinkInfo = m_bizObjMapperFactory.MapKeywordLinkInfo(objReader)
+                        ' Each mapped row is tied to this repository's specification and flagged as
+                        ' persisted before it is collected.
+                        objKeywordLinkInfo.ParentSpec = m_objSpec
+                        objKeywordLinkInfo.IsPersisted = True
+                        colKeywordLinkInfo.Add(objKeywordLinkInfo)
 
-                End While
+                    End While
+                End Using
             End Using
         Catch ex As System.Data.SQLite.SQLiteException
-            ' Only Locked and Busy are logged here; any other SQLite result code is dropped
-            ' without a log entry. In every failing case the rows read before the error are still
+            ' Locked and Busy get their own log entries; any other SQLite result code is logged
+            ' with its code. In every failing case the rows read before the error are still
             ' returned.
             If ex.ResultCode = SQLiteErrorCode.Locked Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByParentKeywordID() - Database is locked{0}{1}", Environment.NewLine, ex.StackTrace))
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByParentKeywordID() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
+            Else
+                QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByParentKeywordID() - SQLite error {0}: {1}{2}{3}", ex.ResultCode, ex.Message, Environment.NewLine, ex.StackTrace))
             End If
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByParentKeywordID() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
@@ -91,21 +94,24 @@ Public Class KeywordLinkInfoRepository
         Try
             Using objCmd As IDbCommand = Factories.ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
                 ' No parameters are added because the IDs are already part of strSQL.
-                Dim objReader As IDataReader = objCmd.ExecuteReader
-                While objReader.Read
+                Using objReader As IDataReader = objCmd.ExecuteReader
+                    While objReader.Read
 
-                    objKeywordLinkInfo = m_bizObjMapperFactory.MapKeywordLinkInfo(objReader)
-                    objKeywordLinkInfo.ParentSpec = m_objSpec
-                    objKeywordLinkInfo.IsPersisted = True
-                    colKeywordLinkInfo.Add(objKeywordLinkInfo)
+                        objKeywordLinkInfo = m_bizObjMapperFactory.MapKeywordLinkInfo(objReader)
+                        objKeywordLinkInfo.ParentSpec = m_objSpec
+                        objKeywordLinkInfo.IsPersisted = True
+                        colKeywordLinkInfo.Add(objKeywordLinkInfo)
 
-                End While
+                    End While
+                End Using
             End Using
         Catch ex As System.Data.SQLite.SQLiteException
             If ex.ResultCode = SQLiteErrorCode.Locked Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByParentsKeywordIDs() - Database is locked{0}{1}", Environment.NewLine, ex.StackTrace))
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByParentsKeywordIDs() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
+            Else
+                QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByParentsKeywordIDs() - SQLite error {0}: {1}{2}{3}", ex.ResultCode, ex.Message, Environment.NewLine, ex.StackTrace))
             End If
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByParentsKeywordIDs() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
@@ -126,21 +132,24 @@ Public Class KeywordLinkInfoRepository
         Try
             Using objCmd As IDbCommand = Factories.ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
                 objCmd.Parameters.Add(Factories.ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id1", entityID))
-                Dim objReader As IDataReader = objCmd.ExecuteReader
-                While objReader.Read
+                Using objReader As IDataReader = objCmd.ExecuteReader
+                    While objReader.Read
 
-                    objKeywordLinkInfo = m_bizObjMapperFactory.MapKeywordLinkInfo(objReader)
-                    objKeywordLinkInfo.ParentSpec = m_objSpec
-                    objKeywordLinkInfo.IsPersisted = True
-                    colKeywordLinkInfo.Add(objKeywordLinkInfo)
+                        objKeywordLinkInfo = m_bizObjMapperFactory.MapKeywordLinkInfo(objReader)
+                        objKeywordLinkInfo.ParentSpec = m_objSpec
+                        objKeywordLinkInfo.IsPersisted = True
+                        colKeywordLinkInfo.Add(objKeywordLinkInfo)
 
-                End While
+                    End While
+                End Using
             End Using
         Catch ex As System.Data.SQLite.SQLiteException
             If ex.ResultCode = SQLiteErrorCode.Locked Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByChildEntityID() - Database is locked{0}{1}", Environment.NewLine, ex.StackTrace))
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByChildEntityID() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
+            Else
+                QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByChildEntityID() - SQLite error {0}: {1}{2}{3}", ex.ResultCode, ex.Message, Environment.NewLine, ex.StackTrace))
             End If
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByChildEntityID() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
@@ -196,6 +205,8 @@ Public Class KeywordLinkInfoRepository
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByEntityIds() - Database is locked{0}{1}", Environment.NewLine, ex.StackTrace))
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByEntityIds() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
+            Else
+                QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByEntityIds() - SQLite error {0}: {1}{2}{3}", ex.ResultCode, ex.Message, Environment.NewLine, ex.StackTrace))
             End If
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("KeywordLinkInfoRepository.GetByEntityIds() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
