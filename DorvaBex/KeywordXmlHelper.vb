@@ -22,7 +22,7 @@ Public Class KeywordXmlHelper
 				For i As Integer = 0 To objInnerXML.Count() - 1
 					Dim objString2 As String = objInnerXML(i)
 					If i = objInnerXML.Count - 1 Then
-						objString2 &= "."
+						If Not objString2.EndsWith(".") Then objString2 &= "."
 					ElseIf i = objInnerXML.Count - 2 Then
 						objString2 &= ";<Brk />and "
 					Else
@@ -89,8 +89,8 @@ Public Class KeywordXmlHelper
 	End Function
 
 	''' <summary>
-	''' SingleOrDefault throws if two Doc elements share the id, and Nothing from no match makes the
-	''' next line throw. The match compares against Guid.ToString(), which is lowercase, and the
+	''' SingleOrDefault throws if two Doc elements share the id; with no match the value is left
+	''' as it is. The match compares against Guid.ToString(), which is lowercase, and the
 	''' comparison is case-sensitive.
 	''' </summary>
 	Private Shared Sub RemoveDocumentWithId(ByRef elementList As List(Of XElement), documentId As Guid)
@@ -98,9 +98,11 @@ Public Class KeywordXmlHelper
 		  Function(node) node.Name = "Doc" AndAlso node.Attribute("type").Value = documentId.ToString()
 		)
 
-		' The link element is swapped for plain text with the same wording. Value is unescaped, so
-		' text holding "<" or "&" makes XElement.Parse throw.
-		Dim _newElement = XElement.Parse("<Txt>" + elementToRemove.Value + "</Txt>")
+		If elementToRemove Is Nothing Then Return
+
+		' The link element is swapped for plain text with the same wording. The wording is added
+		' as text content, so "<" or "&" in it is kept as written.
+		Dim _newElement = New XElement("Txt", elementToRemove.Value)
 		elementToRemove.ReplaceWith(_newElement)
 	End Sub
 
@@ -109,7 +111,9 @@ Public Class KeywordXmlHelper
 		  Function(node) node.Name = "Spa" AndAlso node.Attribute("type").Value = spaceId.ToString()
 		)
 
-		Dim _newElement = XElement.Parse("<Txt>" + elementToRemove.Value + "</Txt>")
+		If elementToRemove Is Nothing Then Return
+
+		Dim _newElement = New XElement("Txt", elementToRemove.Value)
 		elementToRemove.ReplaceWith(_newElement)
 	End Sub
 
