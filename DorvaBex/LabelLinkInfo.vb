@@ -107,7 +107,7 @@ Partial Public Class LabelLinkInfo
 
     Public Property BodyLastModifiedDate() As Nullable(Of Date)
         Get
-            Return Nothing
+            Return m_objBodyLastModifiedDate
         End Get
         Set(Value As Nullable(Of Date))
             If Not m_objBodyLastModifiedDate.Equals(Value) Then
