@@ -23,11 +23,12 @@ Public Class LabelLinkInfoRepository
             Using command As System.Data.IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, oSelectAll.SqlStatement, m_objConnection)
                 ' The label id is passed as a parameter rather than formatted into the SQL.
                 command.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@LabelId", labelId))
-                Dim reader As System.Data.IDataReader = command.ExecuteReader()
-                While reader.Read()
-                    Dim objLink As LabelLinkInfo = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), LabelLinkInfo)
-                    links.Add(objLink)
-                End While
+                Using reader As System.Data.IDataReader = command.ExecuteReader()
+                    While reader.Read()
+                        Dim objLink As LabelLinkInfo = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), LabelLinkInfo)
+                        links.Add(objLink)
+                    End While
+                End Using
                 ' Returning here still disposes the command at End Using.
                 Return links
             End Using
@@ -37,6 +38,8 @@ Public Class LabelLinkInfoRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"LabelLinkInfoRepository.GetForLabel() - Database is locked{Environment.NewLine}{objError.StackTrace}")
             ElseIf objError.ResultCode = Data.SQLite.SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"LabelLinkInfoRepository.GetForLabel() - Database is busy{Environment.NewLine}{objError.StackTrace}")
+            Else
+                Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"LabelLinkInfoRepository.GetForLabel() - Database error {objError.ResultCode}{Environment.NewLine}{objError.StackTrace}")
             End If
         Catch exError As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, $"LabelLinkInfoRepository.GetForLabel() - Exception thrown{Environment.NewLine}{exError.StackTrace}")
