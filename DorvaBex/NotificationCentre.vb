@@ -167,10 +167,16 @@ Public Class NotificationCentre
         ' Define local variables
         Private _Observer As WeakReference
         Private _NotificationReceivedDelegate As NotificationReceivedDelegate
+        Private _DelegateMethod As System.Reflection.MethodInfo
 
         Public Sub New(ByVal objObsever As Object, ByVal objDelegate As NotificationReceivedDelegate)
             Observer = New WeakReference(objObsever)
-            NotificationReceivedDelegate = objDelegate
+            If objDelegate IsNot Nothing AndAlso objDelegate.Target Is objObsever AndAlso objDelegate.GetInvocationList().Length = 1 Then
+                ' Keep only the method, so the delegate does not hold the observer alive
+                _DelegateMethod = objDelegate.Method
+            Else
+                NotificationReceivedDelegate = objDelegate
+            End If
 
         End Sub
 
@@ -185,9 +191,15 @@ Public Class NotificationCentre
 
         Public Property NotificationReceivedDelegate() As NotificationReceivedDelegate
             Get
+                If _DelegateMethod IsNot Nothing Then
+                    Dim objTarget As Object = Observer.Target
+                    If objTarget Is Nothing Then Return Nothing
+                    Return DirectCast([Delegate].CreateDelegate(GetType(NotificationReceivedDelegate), objTarget, _DelegateMethod), NotificationReceivedDelegate)
+                End If
                 Return _NotificationReceivedDelegate
             End Get
             Set(ByVal objData As NotificationReceivedDelegate)
+                _DelegateMethod = Nothing
                 _NotificationReceivedDelegate = objData
             End Set
         End Property
@@ -197,8 +209,9 @@ Public Class NotificationCentre
                                     ByVal objUserInfo As Hashtable)
 
             ' Observers that have been collected are skipped silently.
-            If Observer.IsAlive AndAlso Not (NotificationReceivedDelegate Is Nothing) Then
-                NotificationReceivedDelegate.Invoke(strNotificationName, objSender, objUserInfo)
+            Dim objDelegate As NotificationReceivedDelegate = NotificationReceivedDelegate
+            If Observer.IsAlive AndAlso Not (objDelegate Is Nothing) Then
+                objDelegate.Invoke(strNotificationName, objSender, objUserInfo)
             End If
 
         End Sub
