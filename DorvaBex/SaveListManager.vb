@@ -160,6 +160,9 @@ Public Class SaveListManager
       ' A locked database is reported as Busy rather than Failed.
       If ex.ResultCode = SQLiteErrorCode.Busy Then
         e.Result = TransactionState.Busy
+      Else
+        WriteLogEntry(enumItemSeverity.Error, String.Format("Fatal error occurred during Save Editor - {0}", ex.StackTrace))
+        e.Result = TransactionState.Failed
       End If
     Catch ex As Exception
       WriteLogEntry(enumItemSeverity.Error, String.Format("Fatal error occurred during Save Editor - {0}", ex.StackTrace))
@@ -233,6 +236,9 @@ Public Class SaveListManager
     Catch ex As SQLiteException
       If ex.ResultCode = SQLiteErrorCode.Busy Then
         e.Result = TransactionState.Busy
+      Else
+        WriteLogEntry(enumItemSeverity.Error, String.Format("Fatal error occurred during save all - {0}", ex.StackTrace))
+        e.Result = TransactionState.Failed
       End If
     Catch ex As Exception
       WriteLogEntry(enumItemSeverity.Error, String.Format("Fatal error occurred during save all - {0}", ex.StackTrace))
@@ -288,6 +294,8 @@ Public Class SaveListManager
       If ex.ResultCode = SQLiteErrorCode.Busy Then
         ' A busy database restarts the whole structural save, cache commit included.
         SaveStructure()
+      Else
+        Throw
       End If
     Catch ex As Exception
       Throw ex
@@ -348,6 +356,7 @@ Public Class SaveListManager
     Dim currentEditorId As Guid = Guid.Empty
     Dim currentEditorTitle As String = String.Empty
     Dim editorSequence As Integer = 0
+    Dim isRolledBack As Boolean = False
 
     ' This counts groups the same way the loop below advances editorSequence. Example: first
     ' editors A, A, B give numEditors 2 and sequences 1, 1, 2. An item with no editor IDs falls
@@ -391,7 +400,7 @@ Public Class SaveListManager
                 WriteToDb(item, conn, trans, cmd)
                 m_ProcessedItems.Add(item)
 
-                If Not currentEditorId = item.EditorIDs.FirstOrDefault Then
+                If editorSequence = 0 OrElse Not currentEditorId = item.EditorIDs.FirstOrDefault Then
                   currentEditorId = item.EditorIDs.FirstOrDefault
 
                   If editorNamesById.ContainsKey(currentEditorId) Then
@@ -425,6 +434,7 @@ Public Class SaveListManager
 
             If listener IsNot Nothing AndAlso listener.Worker.CancellationPending Then
               trans.Rollback()
+              isRolledBack = True
             Else
               trans.Commit()
 
@@ -444,9 +454,11 @@ Public Class SaveListManager
 
         ' Indexes, action items and the queue are only updated once the transaction block finishes
         ' without an exception.
-        UpdateIndexes(saveItems)
-        CleanUpBinaryFile(saveItems, False)
-        CleanUpSaveQueue()
+        If Not isRolledBack Then
+          UpdateIndexes(saveItems)
+          CleanUpBinaryFile(saveItems, False)
+          CleanUpSaveQueue()
+        End If
       Catch ex As Exception
         If conn IsNot Nothing Then
           conn.Close()
@@ -751,13 +763,13 @@ Public Class SaveListManager
 
         ' Unpersisted items left with no editor are removed from the cache before their queue
         ' entries are dropped, because both steps use the same empty-editor test.
-        Dim sliToRemove As List(Of QUAVOVEXSpecObject) = m_objSaveList.Where(Function(saveListItem) saveListItem.EditorIDs.Count = 0 AndAlso
+        Dim sliToRemove As List(Of QUAVOVEXSpecObject) = editorSaveListItems.Where(Function(saveListItem) saveListItem.EditorIDs.Count = 0 AndAlso
                                          Not saveListItem.Item.IsPersisted).Select(Function(saveListItem) saveListItem.Item).ToList()
 
         m_objSpec.CacheAccessor.RemoveMany(sliToRemove)
 
         ' Items still listed under another editor stay queued.
-        m_objSaveList.RemoveAll(Function(x) x.EditorIDs.Count = 0)
+        m_objSaveList.RemoveAll(Function(x) x.EditorIDs.Count = 0 AndAlso editorSaveListItems.Contains(x))
 
         ' isDiscarding defaults to True, so created entities queued for this editor are checked
         ' in.
@@ -798,7 +810,7 @@ Public Class SaveListManager
         lE.EditorIDs.Remove(editorId)
       Next
 
-      m_objSaveList.RemoveAll(Function(x) x.EditorIDs.Count = 0)
+      m_objSaveList.RemoveAll(Function(x) x.EditorIDs.Count = 0 AndAlso editorSaveListItems.Contains(x))
 
       ' Action items and system dirty flags are only handled when an entity was among the matched
       ' items.
@@ -834,7 +846,7 @@ Public Class SaveListManager
         sli.EditorIDs.Remove(editorId)
       Next
 
-      m_objSaveList.RemoveAll(Function(x) x.EditorIDs.Count = 0)
+      m_objSaveList.RemoveAll(Function(x) x.EditorIDs.Count = 0 AndAlso editorSaveListItems.Contains(x))
       CleanUpBinaryFile(editorSaveListItems)
       CleanDiscardedEditors()
     End If
