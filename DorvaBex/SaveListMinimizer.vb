@@ -80,7 +80,9 @@ Public Module SaveListMinimizer
 
     ''' <summary>
     ''' Latest action is Update. After a Create, all Updates go and the Create stays. After an
-    ''' Update or SoftDelete, only the first Update goes, so Update, Update keeps the second.
+    ''' Update, only the first Update goes, so Update, Update keeps the second. After a
+    ''' SoftDelete, an Update that leaves the item excluded goes; one that includes it again
+    ''' replaces the SoftDelete.
     ''' </summary>
     Private Function MinimzeUpdateAction(ByVal existingSaveListItems As List(Of SaveListItem)) As List(Of SaveListItem)
 
@@ -92,7 +94,11 @@ Public Module SaveListMinimizer
             Case SaveListManager.ActionTypes.Update
                 minimizedList.Add(existingSaveListItems.FirstOrDefault(Function(sli) sli.Action = SaveListManager.ActionTypes.Update))
             Case SaveListManager.ActionTypes.SoftDelete
-                minimizedList.Add(existingSaveListItems.FirstOrDefault(Function(sli) sli.Action = SaveListManager.ActionTypes.Update))
+                If existingSaveListItems.Last.Item.IsExcluded Then
+                    minimizedList.Add(existingSaveListItems.FirstOrDefault(Function(sli) sli.Action = SaveListManager.ActionTypes.Update))
+                Else
+                    minimizedList.Add(existingSaveListItems.FirstOrDefault(Function(sli) sli.Action = SaveListManager.ActionTypes.SoftDelete))
+                End If
             Case Else
                 Throw New Exception("SaveListMinimizer.MinimzeUpdateAction - Invalid save list sequence")
         End Select
