@@ -402,9 +402,9 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
 
     ''' <summary>
     ''' The notation is taken from the entity only while the field is empty or Nothing. If the
-    ''' entity has a non-excluded link to any schedule, its link to this schedule is re-included
+    ''' entity has a link to this schedule, excluded or not, that link is re-included
     ''' and updated. The method then returns without calling Me.Update. A new link is created
-    ''' only when the entity has no non-excluded link at all.
+    ''' only when the entity has no link to this schedule.
     ''' </summary>
     Public Sub LinkWithEntities(objEntity As Entity, editorIds As List(Of Guid), saveListType As SaveListItemType)
 
@@ -412,7 +412,7 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
             Me.m_strCawsNotation = objEntity.CAWSNotation
         End If
 
-        If objEntity.GetScheduleLinks.Where(Function(f) Not f.Excluded).Any Then
+        If objEntity.GetScheduleLinks.Where(Function(f) f.ScheduleID = Me.m_objScheduleID).Any Then
             For Each tmpDocLink In objEntity.GetScheduleLinks
                 If tmpDocLink.ScheduleID = Me.m_objScheduleID Then
                     tmpDocLink.IsExcluded = False
