@@ -33,6 +33,7 @@ Public Class ScheduleLinkInfo
             If Value <> m_objEntityID Then
                 Dim objInitVal As Guid = m_objEntityID
                 m_objEntityID = Value
+                MyBase.OnPropertyChanged(NameOf(EntityID), objInitVal)
             End If
         End Set
     End Property
@@ -55,6 +56,7 @@ Public Class ScheduleLinkInfo
             If Value <> m_objScheduleID Then
                 Dim objInitVal As Guid = m_objScheduleID
                 m_objScheduleID = Value
+                MyBase.OnPropertyChanged(NameOf(ScheduleID), objInitVal)
             End If
         End Set
     End Property
