@@ -122,7 +122,7 @@ Public Class SourceDocumentEntityLinkInfo
         oc.Add("Specification", ParentSpec)
         oc.Add("SourceDocument", SourceID)
         oc.Add("ParentSystems", EntityID)
-        NotificationCentre.DefaultCentre.PostNotification("SourceDocumentLinkInfoDataMapper.Add", Me, oc)
+        NotificationCentre.DefaultCentre.PostNotification(NotificationType, Me, oc)
 
     End Sub
 
