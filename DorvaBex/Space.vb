@@ -171,7 +171,7 @@ Public Class Space
     ''' is the space itself removed.
     ''' </summary>
     Public Overrides Sub Remove(objEditorIDs As List(Of Guid), isStructural As Boolean, Optional hardRemove As Boolean = False, Optional removeFromCache As Boolean = False)
-        For Each objSpaceLink As SpaceEntityLinkInfo In GetEntityLinks()
+        For Each objSpaceLink As SpaceEntityLinkInfo In GetEntityLinks().Concat(GetEntityLinks(True)).ToList()
             objSpaceLink.Remove(objEditorIDs, isStructural, hardRemove, removeFromCache)
         Next
 
