@@ -149,10 +149,10 @@ Partial Public Class Specification
 
         Dim objKeywordList As New List(Of Keyword)
 
-        ' And evaluates every operand, so k.ParentEntity.IsExcluded is read for every keyword.
-        ' Every cached keyword must have a ParentEntity here. An IsComponent of Nothing counts as
+        ' Uses AndAlso before the parent check, so a keyword with no ParentEntity is dropped
+        ' instead of being dereferenced. An IsComponent of Nothing counts as
         ' not a component.
-        objKeywordList = CacheAccessor.Read(Of Keyword).Where(Function(k) (k.IsComponent Is Nothing OrElse k.IsComponent <> True) And Not k.IsExcluded And k.KeywordStatus <> Keyword.KeywordStatuses.Parked And Not k.ParentEntity.IsExcluded).ToList()
+        objKeywordList = CacheAccessor.Read(Of Keyword).Where(Function(k) (k.IsComponent Is Nothing OrElse k.IsComponent <> True) And Not k.IsExcluded And k.KeywordStatus <> Keyword.KeywordStatuses.Parked AndAlso k.ParentEntity IsNot Nothing AndAlso Not k.ParentEntity.IsExcluded).ToList()
 
         CacheAccessor.Read(Of Entity).ToArray()
         'Keep this - and adjust to exclude revision bars and omissions along with the other exclude criteria elewhere on this page.
@@ -231,6 +231,7 @@ Partial Public Class Specification
             listener.Cancel = True
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(ex)
+            Throw
         End Try
 
     End Sub
@@ -294,7 +295,7 @@ Partial Public Class Specification
 
                         'If the link is confirmed as being broken OR the link target no longer exists (can't tell the difference) OR is not confirmed as being present in the active links table then it should get flagged for further checking. Better to flag as a possible broken link and have the user check it.
                         If blIsBroken Then
-                            If Not foundLinks.Where(Function(f) f.ParentEntityID = objParentEntityID).Any Then
+                            If Not foundLinks.Where(Function(f) f Is kw).Any Then
                                 foundLinks.Add(kw)
                             End If
                         End If
