@@ -181,7 +181,7 @@ Partial Public Class Specification
     Public Function IsValidateUpdateInProgess() As Boolean
         Dim bIsUpdateInProgress As Boolean = False
         ' Only the newest QUAVOVEX poll decides. With no poll at all, no update is in progress.
-        Dim objCurrentValidatePoll As ValidatePolling = (From vp In Me.CacheAccessor.Read(Of ValidatePolling)() Where vp.ServerID = "QUAVOVEX" Order By vp.StartDate Descending).FirstOrDefault()
+        Dim objCurrentValidatePoll As ValidatePolling = (From vp In Me.CacheAccessor.Read(Of ValidatePolling)() Where vp.ServerID = "QUAVOVEX" Order By vp.Complete, vp.StartDate Descending).FirstOrDefault()
 
         If objCurrentValidatePoll IsNot Nothing Then
             bIsUpdateInProgress = Not objCurrentValidatePoll.Complete
@@ -396,7 +396,7 @@ Partial Public Class Specification
     Public Function GetCurrentValidatePolling() As ValidatePolling
         ' Only polls whose ServerID is "QUAVOVEX" are considered, so the second poll created
         ' alongside each one never decides whether a poll is current.
-        Return (From vp In Me.CacheAccessor.Read(Of ValidatePolling)() Where vp.ServerID = "QUAVOVEX" Order By vp.StartDate Descending).FirstOrDefault()
+        Return (From vp In Me.CacheAccessor.Read(Of ValidatePolling)() Where vp.ServerID = "QUAVOVEX" Order By vp.Complete, vp.StartDate Descending).FirstOrDefault()
     End Function
 #End Region
 End Class
