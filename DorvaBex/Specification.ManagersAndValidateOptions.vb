@@ -333,7 +333,7 @@ Partial Public Class Specification
                 .SelectMany(Function(clause) clause.GetKeywordLinks(),
                             Function(clause, links) New With {clause, links, .keywordStatus = links.ParentKeyword.KeywordStatus}) _
                     .Where(Function(a) a.clause.SourceEntityID.GetValueOrDefault = Guid.Empty AndAlso
-                                (a.keywordStatus <> Keyword.KeywordStatuses.Parked OrElse
+                                (a.keywordStatus <> Keyword.KeywordStatuses.Parked AndAlso
                                  a.keywordStatus <> Keyword.KeywordStatuses.Excluded)) _
                     .Select(Function(a) a.clause) _
                     .ToList()
