@@ -38,7 +38,7 @@ Partial Public Class Specification
     End Sub
 
     ''' <summary>
-    ''' The ID is written straight to the shared field, so no ID change notification is raised.
+    ''' The ID is written straight to the field, so no ID change notification is raised.
     ''' Stage starts at 1, and the file handle is taken as soon as the URL is known.
     ''' </summary>
     Public Sub New(ByVal intID As Integer, ByVal strUrl As String)
@@ -107,10 +107,10 @@ Partial Public Class Specification
 #Region "Private Members"
 
     ''' <summary>
-    ''' Shared, so every Specification instance reads and writes this one value. Setting ID on one
-    ''' instance changes the ID, and so the JobDetails lookup, of every other open instance.
+    ''' Held per instance, so setting ID on one Specification does not change the ID, or the
+    ''' JobDetails lookup, of any other open instance.
     ''' </summary>
-    Private Shared m_intID As Integer
+    Private m_intID As Integer
 
 #End Region
 
@@ -686,7 +686,7 @@ Partial Public Class Specification
     Public ReadOnly Property JobDetails As JobDetails
         Get
             ' Read from the cache on every call, with no field holding the result. It returns
-            ' Nothing when no cached JobDetails has the current shared ID.
+            ' Nothing when no cached JobDetails has this instance's ID.
             Return Me.CacheAccessor.Read(Of JobDetails).Where(Function(x) x.ID = Me.ID).FirstOrDefault
 
         End Get
