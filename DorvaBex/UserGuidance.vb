@@ -43,12 +43,13 @@ Public Class UserGuidance
     ''' <param name="parent">The Id of the parent object to which this userGuidance item belongs</param>
     Public Sub SetParent(ByVal parent As IHasUserGuidance, ByVal strClassificationId As String)
         ' The backing fields are written directly, so no OnPropertyChanged is raised for the
-        ' parent IDs. No ID is ever cleared, so giving a parent of another kind leaves two IDs set
-        ' and ParentId then returns Guid.Empty. A parent of none of the three types, or Nothing,
+        ' parent IDs. Setting one parent ID clears the others, so a parent of another kind
+        ' replaces the old one; a keyword keeps the EntityID of its clause, which the caller sets
+        ' first. A parent of none of the three types, or Nothing,
         ' sets no ID and no Notation.
-        If TypeOf parent Is Keyword Then m_objKeywordID = parent.GenericId
-        If TypeOf parent Is Entity Then m_objEntityID = parent.GenericId
-        If TypeOf parent Is ClassificationItem Then m_objClassificationItemID = parent.GenericId
+        If TypeOf parent Is Keyword Then m_objKeywordID = parent.GenericId : m_objClassificationItemID = Nothing
+        If TypeOf parent Is Entity Then m_objEntityID = parent.GenericId : m_objKeywordID = Nothing : m_objClassificationItemID = Nothing
+        If TypeOf parent Is ClassificationItem Then m_objClassificationItemID = parent.GenericId : m_objKeywordID = Nothing : m_objEntityID = Nothing
 
         ' Notation goes through its property, so unlike the parent ID this change is reported.
         SetNotation(parent, strClassificationId)
