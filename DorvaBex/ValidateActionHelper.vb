@@ -441,7 +441,7 @@ Public Class ValidateActionHelper
     ''' <summary>
     ''' Returns True only when new guidance was added. It returns False for a non office master
     ''' spec, for an existing guidance with the same source item and flag type, or when any
-    ''' exception is thrown, which is swallowed.
+    ''' exception is thrown, which is logged.
     ''' </summary>
     Private Function RecordChangeForOfficeMasters(objSpecification As Specification, itemId As Guid, enmFlagType As ValidateUtil.ActionType, Optional guidanceXML As String = Nothing) As Boolean
         Try
@@ -474,6 +474,7 @@ Public Class ValidateActionHelper
             Return True
 
         Catch objexp As Exception
+            QUAVOVEXLogging.Logging.WriteLogEntry(objexp)
             Return False
         End Try
     End Function
