@@ -147,7 +147,7 @@ Public MustInherit Class ValidateActionMinimiser
             'We want all actions associated to this entity that have been added or updated
             'Action times should remain the same between these records, so we just need to order by modified date to the latest to restructure the output.
             'For all clause actions where we need to focus on the clause (default value / suggested value / reclassify / renumber / move / renames), we take the last modified date to calculate display mode
-            Dim vgRestructured = lstValidateActions.Where(Function(f) f.ItemID <> Nothing).Select(Function(f) f.ValidateGuidanceLink).Where(Function(f) f.ValidateFlagType = 24).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
+            Dim vgRestructured = lstValidateActions.Where(Function(f) f.ItemID <> Nothing).Select(Function(f) f.ValidateGuidanceLink).Where(Function(f) f IsNot Nothing AndAlso f.ValidateFlagType = 24).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
 
             ' Only the latest type 24 action among those linked to an item is kept.
             If vgRestructured IsNot Nothing Then
@@ -865,17 +865,19 @@ Public MustInherit Class ValidateActionMinimiser
             hashsetOfKeywordGuidsNeedToConsiderThemAsPotentialParents.Add(chkguid.Key)
 
             'if there is a replacement, for a parent, swap to that
-            While dictionaryOfExistingKeywordIdsToTheirReplacements.ContainsKey(chkguid.Value.PreviousSourceKeywordID)
-                Dim replacementParent = itemsWithPreviousSource.FirstOrDefault(Function(f) f.Value.PreviousSourceKeywordID = dictionaryOfExistingKeywordIdsToTheirReplacements(chkguid.Value.PreviousSourceKeywordID))
+            Dim previousSourceKeywordID = chkguid.Value.PreviousSourceKeywordID
+            While dictionaryOfExistingKeywordIdsToTheirReplacements.ContainsKey(previousSourceKeywordID)
+                Dim replacementParent = itemsWithPreviousSource.FirstOrDefault(Function(f) f.Value.PreviousSourceKeywordID = dictionaryOfExistingKeywordIdsToTheirReplacements(previousSourceKeywordID))
                 If replacementParent.Value IsNot Nothing Then
                     chkguid = New KeyValuePair(Of Guid, AdditionalInfo)(chkguid.Key, replacementParent.Value)
                 End If
+                previousSourceKeywordID = dictionaryOfExistingKeywordIdsToTheirReplacements(previousSourceKeywordID)
             End While
 
             ' Dictionary.Add throws on a duplicate key, so each existing keyword must map to
             ' exactly one item by this point. The loop above moves a later item that follows the
             ' same keyword along the chain of items already placed after it.
-            dictionaryOfExistingKeywordIdsToTheirReplacements.Add(chkguid.Value.PreviousSourceKeywordID, chkguid.Key)
+            dictionaryOfExistingKeywordIdsToTheirReplacements.Add(previousSourceKeywordID, chkguid.Key)
         Next
 
         'We are going from level 1, therefore we should be looking for top level components first
@@ -925,11 +927,11 @@ Public MustInherit Class ValidateActionMinimiser
                         ' Only items with a type 10 (added) action are repositioned. The latest
                         ' type 12 (moved) action on the same item replaces the position given by
                         ' the add.
-                        Dim associatedInsertUpdate = validateActions.Where(Function(action) action.ValidateGuidanceLink.ValidateFlagType = 10 AndAlso action.ItemID = clauseItemId).FirstOrDefault
+                        Dim associatedInsertUpdate = validateActions.Where(Function(action) action.ValidateGuidanceLink IsNot Nothing AndAlso action.ValidateGuidanceLink.ValidateFlagType = 10 AndAlso action.ItemID = clauseItemId).FirstOrDefault
 
                         If associatedInsertUpdate IsNot Nothing Then
                             Dim vaInfo As AdditionalInfo
-                            Dim updateToConsider = validateActions.Where(Function(action) action.ValidateGuidanceLink.ValidateFlagType = 12 AndAlso action.ItemID = clauseItemId). _
+                            Dim updateToConsider = validateActions.Where(Function(action) action.ValidateGuidanceLink IsNot Nothing AndAlso action.ValidateGuidanceLink.ValidateFlagType = 12 AndAlso action.ItemID = clauseItemId). _
                                             OrderByDescending(Function(action) action.DateLastModified).FirstOrDefault
 
                             vaInfo = Nothing
