@@ -29,22 +29,25 @@ Public Class ValidateActionRepository
             Using cmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
                 ' The ID is bound as a parameter rather than concatenated into the SQL text.
                 cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id", ParentID))
-                Dim reader As IDataReader = cmd.ExecuteReader
-                Do While reader.Read
-                    Dim MyObj As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
-                    MyObj.ParentSpec = m_objSpec
-                    ' Marks the object as already stored, since it was loaded from the database.
-                    MyObj.IsPersisted = True
-                    lstResults.Add(MyObj)
-                Loop
+                Using reader As IDataReader = cmd.ExecuteReader
+                    Do While reader.Read
+                        Dim MyObj As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
+                        MyObj.ParentSpec = m_objSpec
+                        ' Marks the object as already stored, since it was loaded from the database.
+                        MyObj.IsPersisted = True
+                        lstResults.Add(MyObj)
+                    Loop
+                End Using
             End Using
         Catch ex As SQLite.SQLiteException
             ' Result codes 6 and 5 are SQLite's locked and busy codes. Any other SQLiteException
-            ' is not logged, and the partial list is returned.
+            ' is logged as a general SQLite error, and the partial list is returned.
             If ex.ResultCode = 6 Then      'database is locked
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - Database is locked{Environment.NewLine}{ex.StackTrace}")
             ElseIf ex.ResultCode = 5 Then  'database is busy
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - Database is busy{Environment.NewLine}{ex.StackTrace}")
+            Else
+                Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - SQLite error {ex.ResultCode}: {ex.Message}{Environment.NewLine}{ex.StackTrace}")
             End If
         Catch ex As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - Exception thrown{Environment.NewLine}{ex.StackTrace}")
@@ -54,29 +57,32 @@ Public Class ValidateActionRepository
 
     ''' <summary>
     ''' Outstanding actions (ActionStatus 0) whose system/prelim parent or entity parent is an
-    ''' excluded entity. Because the join uses OR, an action whose two parents are different
-    ''' excluded entities comes back twice.
+    ''' excluded entity. Although the join uses OR, an action whose two parents are different
+    ''' excluded entities comes back only once.
     ''' </summary>
     Public Function GetOutstandingActionsWithExcludedParentEntities() As List(Of ValidateAction)
-        Dim strSQL = "SELECT ""ValidateActionID"" , ""ItemID"" , ""ParentEntityID"" , ""ParentSystemOrPrelimID"" , ""ParentSystemOrPrelimNotation"" , ""ParentKeywordID"" , ""ValidateGuidanceID"" , ""DateCreated"" , ""DateLastModified"" , ""ActionStatus"" , ""AdditionalInfo"" , ""IsParked"" FROM ValidateAction JOIN Entity ON ValidateAction.ParentSystemOrPrelimID=Entity.EntityID OR ValidateAction.ParentEntityID=Entity.EntityID WHERE Entity.Excluded = 1 AND ValidateAction.ActionStatus = 0"
+        Dim strSQL = "SELECT DISTINCT ""ValidateActionID"" , ""ItemID"" , ""ParentEntityID"" , ""ParentSystemOrPrelimID"" , ""ParentSystemOrPrelimNotation"" , ""ParentKeywordID"" , ""ValidateGuidanceID"" , ""DateCreated"" , ""DateLastModified"" , ""ActionStatus"" , ""AdditionalInfo"" , ""IsParked"" FROM ValidateAction JOIN Entity ON ValidateAction.ParentSystemOrPrelimID=Entity.EntityID OR ValidateAction.ParentEntityID=Entity.EntityID WHERE Entity.Excluded = 1 AND ValidateAction.ActionStatus = 0"
 
         Dim lstResults As New List(Of ValidateAction)
 
         Try
             Using cmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
-                Dim reader As IDataReader = cmd.ExecuteReader
-                Do While reader.Read
-                    Dim MyObj As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
-                    MyObj.ParentSpec = m_objSpec
-                    MyObj.IsPersisted = True
-                    lstResults.Add(MyObj)
-                Loop
+                Using reader As IDataReader = cmd.ExecuteReader
+                    Do While reader.Read
+                        Dim MyObj As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
+                        MyObj.ParentSpec = m_objSpec
+                        MyObj.IsPersisted = True
+                        lstResults.Add(MyObj)
+                    Loop
+                End Using
             End Using
         Catch ex As SQLite.SQLiteException
             If ex.ResultCode = 6 Then      'database is locked
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - Database is locked{Environment.NewLine}{ex.StackTrace}")
             ElseIf ex.ResultCode = 5 Then  'database is busy
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - Database is busy{Environment.NewLine}{ex.StackTrace}")
+            Else
+                Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - SQLite error {ex.ResultCode}: {ex.Message}{Environment.NewLine}{ex.StackTrace}")
             End If
         Catch ex As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - Exception thrown{Environment.NewLine}{ex.StackTrace}")
@@ -96,19 +102,22 @@ Public Class ValidateActionRepository
 
         Try
             Using cmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
-                Dim reader As IDataReader = cmd.ExecuteReader
-                Do While reader.Read
-                    Dim MyObj As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
-                    MyObj.ParentSpec = m_objSpec
-                    MyObj.IsPersisted = True
-                    lstResults.Add(MyObj)
-                Loop
+                Using reader As IDataReader = cmd.ExecuteReader
+                    Do While reader.Read
+                        Dim MyObj As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
+                        MyObj.ParentSpec = m_objSpec
+                        MyObj.IsPersisted = True
+                        lstResults.Add(MyObj)
+                    Loop
+                End Using
             End Using
         Catch ex As SQLite.SQLiteException
             If ex.ResultCode = 6 Then      'database is locked
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - Database is locked{Environment.NewLine}{ex.StackTrace}")
             ElseIf ex.ResultCode = 5 Then  'database is busy
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - Database is busy{Environment.NewLine}{ex.StackTrace}")
+            Else
+                Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - SQLite error {ex.ResultCode}: {ex.Message}{Environment.NewLine}{ex.StackTrace}")
             End If
         Catch ex As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, $"ValidateActionRepository.GetByParentSystemPrelimID() - Exception thrown{Environment.NewLine}{ex.StackTrace}")
