@@ -58,7 +58,7 @@ Public Class ValidateGuidance
             If (Value <> Me.m_objValidateGuidanceID) Then
                 Dim objInitVal As Guid = Me.m_objValidateGuidanceID
                 Me.m_objValidateGuidanceID = Value
-                Me.OnPropertyChanged("ValidateGuidanceId", objInitVal)
+                Me.OnPropertyChanged("ValidateGuidanceID", objInitVal)
             End If
         End Set
     End Property
