@@ -76,7 +76,8 @@ Public Class XmlKeywordMover
             Case KeywordChanges.MoveType.DEMOTE_ONE,
                  KeywordChanges.MoveType.DEMOTE_TWO
                 ProcessDemoted(enmMovementType, m_idStartingID, idNewID)
-            Case KeywordChanges.MoveType.PARENT_CHANGED
+            Case KeywordChanges.MoveType.PARENT_CHANGED,
+                 KeywordChanges.MoveType.GRANDPARENT_CHANGED
                 ProcessParentChanged(enmMovementType, idNewID)
             Case KeywordChanges.MoveType.KEYWORD_CHANGED
                 ProcessKeywordChanged(idNewID)
@@ -171,9 +172,9 @@ Public Class XmlKeywordMover
         xPrevious = m_xKeyword
         lstChildKeywords = GetChildKeywords()
         ' When xCurrentKeyword is m_xKeyword, this is still its old identifier, because
-        ' ProcessMovement rewrites it only after this returns.
+        ' ProcessMovement rewrites it only after this returns, so the new identifier is used instead.
         strID = ExtractQUAVOVEXKeywordID(xCurrentKeyword)
-        idNewParentKeywordID = New KeywordChanges.NBSID(strID)
+        idNewParentKeywordID = If(xCurrentKeyword Is m_xKeyword, idNew, New KeywordChanges.NBSID(strID))
 
         For Each xKeywordChild As XElement In lstChildKeywords      'Make all children demoted one level
             blnHasChangedKeupdType = False
@@ -355,9 +356,9 @@ Public Class XmlKeywordMover
         MarkParentNotComponentIfOnlyChild(xNewChildKeyword)
         xNewChildKeyword.Remove()
 
-        ' xPreviousKeyword must not be Nothing. Equals compares references here: if it is the new
+        ' Equals compares references here: if there is no previous keyword, or it is the new
         ' parent, the child goes first in the container.
-        If xPreviousKeyword.Equals(xNewParentKeyword) Then
+        If xPreviousKeyword Is Nothing OrElse xPreviousKeyword.Equals(xNewParentKeyword) Then
             xNewContainer.AddFirst(xNewChildKeyword)
         Else
             xPreviousKeyword.AddAfterSelf(xNewChildKeyword)
