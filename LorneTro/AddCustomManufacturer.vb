@@ -42,6 +42,12 @@ Public Class AddCustomManufacturer
                 objManufacturerToGetKeyword = objManufacturer
             End If
 
+            ' Without a keyword (a company added from the guidance page) only the manufacturer is
+            ' added or updated.
+            If objKeyword Is Nothing Then
+                Exit Sub
+            End If
+
             'Now get the updated keyword from the spec
             objKeyword = _specification.GetKeywordByID(objKeyword.KeywordID)
 
@@ -95,8 +101,9 @@ Public Class AddCustomManufacturer
             ' A single notification is raised once all writes are done.
             objKeyword.ParentEntity.RaiseUpdateNotification()
         Catch ex As Exception
-            ' Any failure is logged by message only and swallowed. Writes made before it remain.
-            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.Message)
+            ' Any failure is logged in full and passed on to the caller. Writes made before it remain.
+            QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.ToString())
+            Throw
         End Try
     End Sub
 
