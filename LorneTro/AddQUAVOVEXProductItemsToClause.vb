@@ -51,7 +51,7 @@ Public Class AddQUAVOVEXProductItemsToClause
     ''' <summary>
     ''' Parks or removes the clause's existing first-level items, then inserts the product's
     ''' properties after the product reference keyword. Any exception is logged and tracked here and
-    ''' not rethrown, so callers never see a failure.
+    ''' then rethrown, so callers see the failure.
     ''' </summary>
     Private Sub PeformAddQUAVOVEXPlusToSpec(objProductKeyword As Keyword, strProductXML As String, strProductTitle As String, strClauseOverride As String, objListener As ICacheProgress, boolSuppressEndProgress As Boolean, isFromAddToJob As Boolean)
         Dim arrEditorIDs As List(Of Guid) = EditorIdHelper.GetEditorIdsForUpdate(objProductKeyword)
@@ -144,6 +144,7 @@ Public Class AddQUAVOVEXProductItemsToClause
         Catch ex As Exception
             WriteLogEntry(enumItemSeverity.Error, ex.Message)
             Client.Telemetry.TrackException(ex, "Add QUAVOVEX Plus clause to spec", SeverityLevel.Error, Nothing)
+            Throw
         End Try
 
     End Sub
