@@ -9,6 +9,7 @@ Public Class CheckForOpenRightClickMenusBeforeSaveReminder
     Private _isWaitingForMenusToClose As Boolean = False
 
     Public Sub Reset(requestForSaveReminder As IRequestForSaveReminder) Implements ICheckBeforeShowingSaveReminder.Reset
+        RemoveHandler ElteNex.RightClickMenu.OnAllMenusClosed, AddressOf OnAllMenusClose
         AddHandler ElteNex.RightClickMenu.OnAllMenusClosed, AddressOf OnAllMenusClose
         _requestForSaveReminder = requestForSaveReminder
     End Sub
