@@ -266,6 +266,7 @@ Partial Public Class DocumentTabManager
             ' A cancelled dialog leaves without building the editor or placing a tab on the bar.
             If objCache Is Nothing = False AndAlso objCache.Cancel = True Then
                 'the operation was cancelled so return
+                m_objOpenDocumentTabs.Remove(objItem)
                 Exit Sub
             Else
                 ' The dialog's result decides whether the editor opens read-only.
@@ -346,6 +347,7 @@ Partial Public Class DocumentTabManager
 
             If objCache Is Nothing = False AndAlso objCache.Cancel = True Then
                 'the operation was cancelled so return
+                m_objOpenDocumentTabs.Remove(objItem)
                 Exit Sub
             Else
                 bReadOnly = Convert.ToBoolean(objCache.Result)
@@ -419,6 +421,7 @@ Partial Public Class DocumentTabManager
 
             If objCache Is Nothing = False AndAlso objCache.Cancel = True Then
                 'the operation was cancelled so return
+                m_objOpenDocumentTabs.Remove(objItem)
                 Exit Sub
             Else
                 bReadOnly = Convert.ToBoolean(objCache.Result)
@@ -490,6 +493,7 @@ Partial Public Class DocumentTabManager
 
             If objCache Is Nothing = False AndAlso objCache.Cancel = True Then
                 'the operation was cancelled so return
+                m_objOpenDocumentTabs.Remove(objItem)
                 Exit Sub
             Else
                 bReadOnly = Convert.ToBoolean(objCache.Result)
