@@ -169,7 +169,7 @@ Partial Public Class DocumentTabManager
                     RaiseEvent TabClosed()
                 Case Specialized.NotifyCollectionChangedAction.Remove
                     objButton.SubItems.RemoveAt(e.OldStartingIndex)
-                    If objButton.SubItems.Count = 0 Then
+                    If objButton.SubItems.Count < 2 Then
                         RibbonShowDocumentListCommand.Enabled = False
                     End If
                     RaiseEvent TabClosed()
