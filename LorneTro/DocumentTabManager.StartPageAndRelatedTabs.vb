@@ -312,11 +312,10 @@ Partial Public Class DocumentTabManager
         'get the related tab guids
         '------------------------------------------------------------
         Dim objEntityLinks As ScheduleLinkInfo() = schedule.GetScheduleLinks
-        ' One ID per schedule link. SelectedTabID is then added for the schedule itself, which
-        ' assumes the schedule's tab is the selected one.
+        ' One ID per schedule link. The schedule's own ID is then added for the schedule itself.
         Dim objRelatedDockTabGuids As List(Of Guid) = (From schedLinkInfo In objEntityLinks Select schedLinkInfo.EntityID).ToList
         'and the schedule
-        objRelatedDockTabGuids.Add(SelectedTabID)
+        objRelatedDockTabGuids.Add(schedule.ScheduleID)
 
         'now get the related dock tabs
         '------------------------------------------------------------
@@ -333,10 +332,10 @@ Partial Public Class DocumentTabManager
         Dim lstChangedKeywords As List(Of Keyword) = entity.GetUniversalKeywords.ToList
         If lstChangedKeywords.Any(Function(x) x.Changes.Count > 0) Then
             ' The scope editor tab name is built as "Scope_" plus the spec's ScopeEditorID. If
-            ' that tab is active, only the entity's spec editor tab is added, and only if it
+            ' another tab is active, only the entity's spec editor tab is added, and only if it
             ' is open. Otherwise the scope editor tab is added even if it is not found;
             ' GetRelatedDockTabs removes that null.
-            If m_objDockTabs.SelectedDockContainerItem IsNot Nothing AndAlso DirectCast(m_objDockTabs.SelectedDockContainerItem, BaseItem).Name = strScopeEditorTabID Then
+            If m_objDockTabs.SelectedDockContainerItem IsNot Nothing AndAlso DirectCast(m_objDockTabs.SelectedDockContainerItem, BaseItem).Name <> strScopeEditorTabID Then
                 'a) want to optimise the UI for execution from the spec editor (where active tab will be doc/main editor but scope editor may also be open)
                 'therefore, by preference: drop through to the next statement to refresh the spec editor (e.g. doc editor or main editor or insights)
                 'therefore, only if the spec editor is not open do we also need to refresh the (restricted) scope editor
