@@ -355,9 +355,10 @@ Partial Public Class DocumentTabManager
             'so move the bar to the documents
             If Not String.IsNullOrEmpty(objBar.Text) Then
                 m_objDockManager.Bars.Remove(objBar)
-                ' Once the bar is removed, the first remaining bar becomes the current document
-                ' bar.
-                m_objDockTabs = m_objDockManager.Bars(0)
+                ' Once the bar is removed, the first remaining document bar, if any, becomes the
+                ' current document bar.
+                Dim objDocumentBar As Bar = m_objDockManager.Bars.OfType(Of Bar)().FirstOrDefault(Function(b) b.DockSide = eDockSide.Document)
+                If objDocumentBar IsNot Nothing Then m_objDockTabs = objDocumentBar
             Else
                 'otherwise the empty bar remains on the document area
                 'nb this case only happens when the user closes all tabbed windows but leaves 'stacked' windows at the side of the docking area,
