@@ -257,6 +257,7 @@ Partial Public Class DocumentTabManager
                         Exit For
                     End If
                 Next
+                saveSelection = (counter = 1)
             End If
 
             If saveSelection = True Then
