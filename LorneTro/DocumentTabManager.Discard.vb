@@ -42,7 +42,7 @@ Partial Public Class DocumentTabManager
 
         For Each objContainer As DockContainerItem In dockContainerItems
 
-            activeEditorGuid = GetGuidFromEditorName(dockContainerItems.FirstOrDefault.Name)
+            activeEditorGuid = GetGuidFromEditorName(objContainer.Name)
 
             ' Check to see if there are saved items to process (Deletes and ValidateActions at least) before opening the dialog
             ' Get ValidateActions before any other processing to avoid problems caused by the editor checks we do below
