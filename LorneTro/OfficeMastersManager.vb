@@ -1192,9 +1192,9 @@ Public Class OfficeMastersManager
             'If the count is unequal then there is atleast 1 Duplicate Office Master
             If allEntitiesWithDistinctOMs.Count() <> allEntitiesWithOMs.Count() Then
                 worker.Cancel = True
-                ' All distinct ids are passed on, and a message is built for each id that
-                ' matches at least one clause.
-                Dim duplicatedOMGuids() As Guid = allEntitiesWithDistinctOMs.ToArray()
+                ' Only ids carried by more than one clause are passed on, and a message is
+                ' built for each of them.
+                Dim duplicatedOMGuids() As Guid = allEntitiesWithOMs.GroupBy(Function(g) g).Where(Function(g) g.Count() > 1).Select(Function(g) g.Key).ToArray()
                 Dim listOfDuplicates As List(Of String) = GetDuplicatedOfficeMasterErrorMessages(duplicatedOMGuids, entitiesToConvert)
                 ShowCantCreateDuplicateOMsMessage(listOfDuplicates)
                 Exit Sub
@@ -1246,9 +1246,13 @@ Public Class OfficeMastersManager
                 ' generate a new specification and add the entities and all ties to that specification
                 eventArgs.Result = entitiesToConvert
             Catch ex As Exception
+                If Not worker.Worker.CancellationPending Then
+                    Entity.CheckinEntities(entitiesToConvert, specification)
+                End If
                 Throw
             Finally
-                ' Entities are checked in here only when the work was cancelled. On success
+                ' Entities are checked in here when the work was cancelled, and in the Catch
+                ' above when it fails without cancellation. On success
                 ' they stay checked out, and AddEntityToOfficeMasterFromJob checks them in
                 ' once publishing ends.
                 If worker.Worker.CancellationPending Then
