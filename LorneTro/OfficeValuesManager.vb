@@ -50,7 +50,11 @@ Public Class OfficeValuesManager : Implements INBSUIManager, IDisposable
             Dim strWebToken As String = LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
             Dim objWS As New QUAVOVEXOnlineService.OfficeValuesClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeValues)
             Dim lstValues As List(Of QUAVOVEXOnlineService.clsOfficeValue)
-            lstValues = objWS.GetOfficeValuesByKeywordID2(objKWID, strWebToken).ToList
+            Try
+                lstValues = objWS.GetOfficeValuesByKeywordID2(objKWID, strWebToken).ToList
+            Finally
+                CloseClient(objWS)
+            End Try
 
             ' The dialog is given UpdateValues as its save callback, so it saves with this
             ' manager's licence details.
@@ -83,7 +87,7 @@ Public Class OfficeValuesManager : Implements INBSUIManager, IDisposable
             Dim objKeywordID As Guid
             If objKeyword.OfficeMasterID IsNot Nothing Then
                 objKeywordID = CType(objKeyword.OfficeMasterID, Guid)
-            ElseIf objKeyword.SourceKeywordID IsNot Nothing Then
+            ElseIf objKeyword.SourceKeywordID IsNot Nothing AndAlso objKeyword.SourceKeywordID <> Guid.Empty Then
                 objKeywordID = CType(objKeyword.SourceKeywordID, Guid)
             Else
                 objKeywordID = objKeyword.KeywordID
@@ -141,15 +145,32 @@ Public Class OfficeValuesManager : Implements INBSUIManager, IDisposable
             If dicUpdatedValues.Count > 0 Then
                 Dim objClient As New QUAVOVEXOnlineService.OfficeValuesClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeValues)
                 Dim strID As String = LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
-                bSucess = objClient.UpdateOfficeValues(dicUpdatedValues, bUpdatePriorities, strID)
+                Try
+                    bSucess = objClient.UpdateOfficeValues(dicUpdatedValues, bUpdatePriorities, strID)
+                Finally
+                    CloseClient(objClient)
+                End Try
             End If
         Catch ex As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
+            bSucess = False
         End Try
 
         Return bSucess
 
     End Function
+
+    Private Shared Sub CloseClient(ByVal objClient As System.ServiceModel.ICommunicationObject)
+        Try
+            If objClient.State = System.ServiceModel.CommunicationState.Faulted Then
+                objClient.Abort()
+            Else
+                objClient.Close()
+            End If
+        Catch
+            objClient.Abort()
+        End Try
+    End Sub
 
 
 #End Region
