@@ -289,7 +289,7 @@ Public Class ProjectNavigatorManager
     Private Sub m_objProjectNavigatorUserControl_RemoveClassificationItem(classificationItem As ClassificationItem) Handles m_objProjectNavigatorUserControl.RemoveClassificationItem
         Cursor.Current = Cursors.WaitCursor
         Dim workSectionAction As modEnum.PostRemoveAction
-        Dim workSectionType As frmAbstractSaveDelete.ItemType
+        Dim workSectionType As frmAbstractSaveDelete.ItemType = If(classificationItem.IsPrelimOrEditableWorksection, frmAbstractSaveDelete.ItemType.Preliminaries, frmAbstractSaveDelete.ItemType.WorkSection)
         Dim itemIds() As Guid
         ' The IDs of the child entities and of all their parent systems are gathered without
         ' duplicates, so that other users editing any affected system can be warned before
@@ -1086,7 +1086,7 @@ Public Class ProjectNavigatorManager
                 For Each clauseIDString As String In objSuperBoxResults.ClausesToRemove
                     Dim clauseID As Guid
                     If Guid.TryParse(clauseIDString, clauseID) Then
-                        If objSpec.GetEntityByID(clauseID).Type <> Entity.enumEntityType.SystemEntity Then
+                        If objSpec.GetEntityByID(clauseID) IsNot Nothing AndAlso objSpec.GetEntityByID(clauseID).Type <> Entity.enumEntityType.SystemEntity Then
                             validClausesToRemoveGuidance.Add(clauseIDString)
                         End If
                     End If
@@ -1330,10 +1330,11 @@ Public Class ProjectNavigatorManager
     ''' an empty array. The caller checks Length &gt; 0 first.
     ''' </summary>
     Private Sub LinkToExistingClauses(ByVal clausesToLinkTo As Entity(), ByVal targetKeyword As Keyword, ByVal activeEditorId As Guid, ByVal parentSystemIds As List(Of Guid), ByVal objListener As frmCacheProgress)
+        Dim objSpec As Specification = Nothing
         Try
             Dim entitiesToLinkTo As New List(Of KeywordLinkInfo)
             Dim allChildEntities As New List(Of Entity)
-            Dim objSpec As Specification = clausesToLinkTo.First().ParentSpec
+            objSpec = clausesToLinkTo.First().ParentSpec
             Dim progressPrompt As String = ""
             If objListener IsNot Nothing Then
                 If clausesToLinkTo.Count > 1 Then
@@ -1448,7 +1449,11 @@ Public Class ProjectNavigatorManager
             Next
             objListener?.Worker.ReportProgress(CInt(currentProgress), {progressPrompt, "Finalising..."})
         Catch ex As Exception
-
+            Logging.WriteLogEntry(ex)
+            If objSpec IsNot Nothing Then
+                objSpec.CacheAccessor.Discard()
+            End If
+            Throw
         End Try
     End Sub
 
@@ -1724,6 +1729,9 @@ Public Class ProjectNavigatorManager
 
     Private Sub HookUpPanelCommands()
 
+        If QUAVOVEXResourcesCommand IsNot Nothing Then
+            DisposePanelCommands()
+        End If
         'Wire up the RibbonWindow menu items to the commands
         QUAVOVEXResourcesCommand = New DevComponents.DotNetBar.Command
         AddHandler QUAVOVEXResourcesCommand.Executed, AddressOf ToggleProjectPanel
