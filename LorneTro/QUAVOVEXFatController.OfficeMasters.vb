@@ -161,11 +161,12 @@ Partial Public Class QUAVOVEXFatController
                 Sub() ShowPromptToSaveForAddToOfficeMasterFromJob(primaryEntity, saveItems, dialogMessage))
         Else
             ' Tell the user there are unsaved changes
-            Dim frm As New frmSaveRequiredForOMPublish(primaryEntity, saveItems, dialogMessage)
+            Using frm As New frmSaveRequiredForOMPublish(primaryEntity, saveItems, dialogMessage)
 
-            ' Resets any wait cursor left by the caller before the modal dialog is shown.
-            m_objOwner.Cursor = Cursors.Default
-            frm.ShowDialog(m_objOwner)
+                ' Resets any wait cursor left by the caller before the modal dialog is shown.
+                m_objOwner.Cursor = Cursors.Default
+                frm.ShowDialog(m_objOwner)
+            End Using
         End If
 
 
