@@ -84,7 +84,10 @@ Partial Public Class QUAVOVEXFatController
                     Dim frmPreview As New LorneRen.frmPreviewClauseChanges(CType(selectedEntity, QUAVOVEXSpecObject).ParentSpec, selectedEntity, xUpdatedParagraph)
 
                     ' Only Cancel aborts, before anything is written; any other result carries on.
-                    Select Case frmPreview.ShowDialog
+                    Dim previewResult As DialogResult = frmPreview.ShowDialog
+                    frmPreview.Dispose()
+
+                    Select Case previewResult
                         Case DialogResult.Cancel
                             Exit Sub
                     End Select
