@@ -401,6 +401,7 @@ Partial Public Class QUAVOVEXFatController
                 Dim objEntityClassificationInfo As EntityClassificationItem = New EntityClassificationItem
                 Dim strWebServiceToken As String = LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
                 Dim objClauseDownloadServiceClient As New ElteNex.QUAVOVEXOnlineService.ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
+                Try
                 If bIsOfficeMasterEntity Then
                     Dim uSource As Guid = lstNewRlEnts.Where(Function(xRlEnt)
                                                                  Return xRlEnt.<OfficeMasterID>.Value = strSourceEntityID
@@ -452,6 +453,13 @@ Partial Public Class QUAVOVEXFatController
                         objEntityClassificationInfo.IsOfficeMaster = False
                     End If
                 End If
+                Finally
+                    If objClauseDownloadServiceClient.State = CommunicationState.Faulted Then
+                        objClauseDownloadServiceClient.Abort()
+                    Else
+                        objClauseDownloadServiceClient.Close()
+                    End If
+                End Try
                 ' Entries for which the service returns Nothing, or that lack a usable notation,
                 ' are left out. The result can therefore be shorter than dicEntityLinksToAdd.
                 If objEntityClassificationInfo IsNot Nothing Then
