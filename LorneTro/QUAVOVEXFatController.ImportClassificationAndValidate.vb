@@ -63,6 +63,7 @@ Partial Public Class QUAVOVEXFatController
 
             Dim objClauseDownload As New ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
             Dim objNewClassificationInfo = objClauseDownload.GetClauseClassificationInfo(strNewNotation, obfuscatedToken)
+            objClauseDownload.Close()
 
             ' A Nothing response leaves the specification untouched and the result stays False.
             If Not objNewClassificationInfo Is Nothing Then
@@ -88,6 +89,7 @@ Partial Public Class QUAVOVEXFatController
                     ' The full group list is fetched from the service every time a missing group
                     ' has to be created.
                     Dim groups As GroupClassificationItem() = caws.GetGroups()
+                    caws.Close()
 
                     ' If no group in the service list has this folder ID, FirstOrDefault yields 0.
                     ' A group whose Type is null also yields 0, so the new group's type is 0 in
@@ -443,6 +445,7 @@ Partial Public Class QUAVOVEXFatController
                 ' Guid.Parse throws on a malformed ID. The empty Catch below then means no preview
                 ' is shown and no error is reported.
                 Dim objOfficeMasterInfo As OfficeMasterInfoCompressed = objOfficeMastersClient.GetOfficeMasterByID2(Guid.Parse(strOfficeMasterID), strObfuscatedToken)
+                objOfficeMastersClient.Close()
 
                 If objOfficeMasterInfo IsNot Nothing Then
                     Dim objClauseImporter As New FenneTro.clsClauseImporter(OfficeMastersManager.GetOfficeSpec, Nothing, m_objLicenceInfo)
@@ -453,6 +456,7 @@ Partial Public Class QUAVOVEXFatController
             Else
                 Dim objClauseDownload As New QUAVOVEXOnlineService.ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
                 objEntityInfo = objClauseDownload.GetClause(strNotation, strObfuscatedToken)
+                objClauseDownload.Close()
             End If
 
             If Not objEntityInfo Is Nothing Then
@@ -499,8 +503,7 @@ Partial Public Class QUAVOVEXFatController
 
                 If Not String.IsNullOrEmpty(objKeyword.KeywordValue) Then
                     ' An empty value leaves PrV empty. A value that is not well-formed XML throws,
-                    ' and the Catch below returns the element with only the properties built so
-                    ' far.
+                    ' and the Catch below logs the error and passes it on to the caller.
                     objKeywordValue = XElement.Parse(objKeyword.KeywordValue)
                 End If
 
@@ -568,7 +571,8 @@ Partial Public Class QUAVOVEXFatController
             Next
 
         Catch ex As Exception
-
+            Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
+            Throw
         End Try
 
         Return xelPreambleTemplateXML
