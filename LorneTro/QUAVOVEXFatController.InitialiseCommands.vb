@@ -459,9 +459,10 @@ Partial Public Class QUAVOVEXFatController
         ' file is not checked for existence first.
         OpenDocument(strSpecToOpen, False)
 
-        ' If no entity has this notation and Nothing comes back, reading Type on the next line
-        ' throws, and the caller only logs it.
+        ' If no entity has this notation and Nothing comes back, the document is left open
+        ' without selecting an entity.
         Dim objEntity As DorvaBex.Entity = m_objSpec.GetEntityByCawsNotation(strClassificationNotation)
+        If objEntity Is Nothing Then Exit Sub
 
 
         If objEntity.Type = enumEntityType.enumGroupEntity Then
@@ -495,7 +496,14 @@ Partial Public Class QUAVOVEXFatController
 
 
             Dim objClient As New ValidateClient(Settings.OnlineResourceSettings.WebServiceEndpointName_Validate)
-            Dim dtServerTime As DateTime = objClient.GetCurrentServerTime()
+            Dim dtServerTime As DateTime
+            Try
+                dtServerTime = objClient.GetCurrentServerTime()
+                objClient.Close()
+            Catch
+                objClient.Abort()
+                Throw
+            End Try
             ' Both times are compared in UTC so that a time zone difference is not counted as
             ' drift. For example, a server at 10:07 UTC and a local clock at 10:00 UTC give +7
             ' minutes.
