@@ -266,6 +266,11 @@ Partial Public Class QUAVOVEXFatController
                             MessageBoxButtons.OK, _
                             MessageBoxIcon.Error)
 
+            If m_objSpec IsNot Nothing Then
+                CloseDocument(False, True)
+                m_objSpec = Nothing
+            End If
+
             bSuccess = False
 
             Exit Function
@@ -494,7 +499,7 @@ Partial Public Class QUAVOVEXFatController
     ''' <summary>
     ''' When reopenDocument is True, dock tabs and the spec are closed and the file is reopened
     ''' under its saved name. Save and Save All pass False. Exceptions are logged and shown, and the
-    ''' method still returns True.
+    ''' method returns False.
     ''' </summary>
     Public Function SaveAsDocument(Optional ByVal reopenDocument As Boolean = True) As Boolean
         Cursor.Current = Cursors.WaitCursor
@@ -536,6 +541,8 @@ Partial Public Class QUAVOVEXFatController
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
 
             MessageBox.Show("Error saving specification file. Error message: " & ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Cursor.Current = Cursors.Default
+            Return False
         End Try
 
         Cursor.Current = Cursors.Default
