@@ -67,6 +67,9 @@ Partial Public Class QUAVOVEXFatController
 
             'Check for reject of job wizard
             If objFrmNew Is Nothing Then
+                ' An earlier attempt in the wizard may have suppressed polling, so it is
+                ' released here.
+                If Not m_objValidateManager Is Nothing Then m_objValidateManager.SuppressPolling = False
                 Exit Sub
             End If
 
@@ -92,9 +95,9 @@ Partial Public Class QUAVOVEXFatController
             m_objSpec = m_objSpecMan.CreateNewSpecificationFile(strFileLocation, objFrmNew.JobRef, objFrmNew.JobTitle, CType(objFrmNew.cbCurrentStage.SelectedIndex + 1, DorvaBex.Specification.enumStages), blnNeedsOOMUpdate)
 
             'Set contract details on spec if selected
-            If objFrmNew.cbAddContract.SelectedIndex > 0 Then
-                ' Index 0 of cbAddContract means no contract. Any other item must be a
-                ' SuggestedContractItemTag or the cast throws.
+            If objFrmNew.cbAddContract.SelectedIndex > 1 Then
+                ' Indexes 0 and 1 of cbAddContract are the fixed entries and name no contract.
+                ' Every later item is a SuggestedContractItemTag.
                 Dim strContractCode As String = CType(objFrmNew.cbAddContract.Items(objFrmNew.cbAddContract.SelectedIndex), FenneTro.SuggestedContractItemTag).Code
                 SetSpecificationContract(strContractCode)
             End If
@@ -136,6 +139,9 @@ Partial Public Class QUAVOVEXFatController
 
             MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
+
+        ' Polling suppressed by the wizard is released on every path that reaches here
+        If Not m_objValidateManager Is Nothing Then m_objValidateManager.SuppressPolling = False
 
         ' Reset the cursor to default
         System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -230,9 +236,10 @@ Partial Public Class QUAVOVEXFatController
                             End If
                         End If
                     Catch ex As Exception
-                        ' Any failure here only logs to the console and shows the wizard
-                        ' again. It never ends the loop.
-                        Console.WriteLine(ex.ToString)
+                        ' Any failure here is logged and shown to the user, and the wizard is
+                        ' shown again. It never ends the loop.
+                        QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.Message)
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End Try
 
                 ' Any result other than OK ends the wizard with no job.
@@ -259,13 +266,12 @@ Partial Public Class QUAVOVEXFatController
 
         If objFrmNew.cbAddContract.SelectedIndex > 0 Then
             If objFrmNew.cbAddContract.SelectedIndex = 1 Then
-                ' Index 1 loads the automatic sections straight away and returns an empty
-                ' list, so the caller's later load has nothing to repeat.
-                LoadWorkSectionsIntoSpec(wrkWorkSectionsToDownload, wasExisting, temporaryFileLocation)
+                ' Index 1 returns only the automatic sections, which the caller loads once
+                ' the new job is open.
 
                 ' Reset the cursor to default
                 System.Windows.Forms.Cursor.Current = Cursors.Default
-                Return New List(Of FenneTro.QUAVOVEXNavigatorNodeTag)
+                Return wrkWorkSectionsToDownload
             End If
 
             ' Higher indexes let the user pick clauses for the chosen contract, appended to
@@ -303,8 +309,10 @@ Partial Public Class QUAVOVEXFatController
         Try
             ' Contract details come from the SuggestedValues web service endpoint named in
             ' settings.
-            Dim client As New ElteNex.QUAVOVEXOnlineService.SuggestedValuesClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_SuggestedValues)
-            Dim selectedContract As ElteNex.QUAVOVEXOnlineService.SuggestedContract = client.ReturnSuggestedContractForCode(contractCode)
+            Dim selectedContract As ElteNex.QUAVOVEXOnlineService.SuggestedContract
+            Using client As New ElteNex.QUAVOVEXOnlineService.SuggestedValuesClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_SuggestedValues)
+                selectedContract = client.ReturnSuggestedContractForCode(contractCode)
+            End Using
 
             If Not selectedContract Is Nothing Then
                 SetContractDetailsFromObject(selectedContract)
