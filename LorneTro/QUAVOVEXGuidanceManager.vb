@@ -419,10 +419,10 @@ Public Class QUAVOVEXGuidanceManager
                 DisplayWorkSectionGuidance(m_strLastNotation)
 
             Case SyncType.Entity
-                DisplayEntityGuidance(m_strLastNotation, m_objLastEntityID)
+                DisplayEntityGuidance(m_strLastNotation, m_objLastEntityID, m_bIsOfficeMasterEditor)
 
             Case SyncType.Keyword
-                DisplayKeywordGuidance(m_strLastNotation, m_objLastEntityID)
+                DisplayKeywordGuidance(m_strLastNotation, m_objLastEntityID, m_bIsOfficeMasterEditor)
 
         End Select
     End Sub
@@ -1014,7 +1014,12 @@ Public Class QUAVOVEXGuidanceManager
                     strClassificationID = String.Format("{0}_{1}_{2}_{3}_USR", lstBits(0), lstBits(1), lstBits(2), lstBits(3))
                 End If
 
-                Dim objUserGuidance() As QUAVOVEXOnlineService.clsUserGuidanceComment = svcUserGuidance.GetGuidanceCommentByClassification(strClassificationID, guidanceType, bGetChildEntityComments, strToken)
+                Dim objUserGuidance() As QUAVOVEXOnlineService.clsUserGuidanceComment = Nothing
+                Try
+                    objUserGuidance = svcUserGuidance.GetGuidanceCommentByClassification(strClassificationID, guidanceType, bGetChildEntityComments, strToken)
+                Finally
+                    If svcUserGuidance.State = System.ServiceModel.CommunicationState.Faulted Then svcUserGuidance.Abort() Else svcUserGuidance.Close()
+                End Try
                 If objUserGuidance Is Nothing Then Exit Sub
 
                 ' Group notes and order by date added
@@ -1035,7 +1040,7 @@ Public Class QUAVOVEXGuidanceManager
                         m_objGuidanceBrowser.AppendUserPracticeCommentHTML(grpGuidance.Key, strGuidanceHTML, False, "")
 
                         ' Here we set the Global User Comments TITLE if there are USR comments
-                        If strClassificationID.Contains("_USR") = True Then
+                        If strClassificationID.Contains("_USR") = True AndAlso Not m_objSpecification Is Nothing Then
                             m_objGuidanceBrowser.SetUserPracticeCommentTitle(m_objSpecification.GetEntityByCawsNotation(strClassificationID.Replace("_USR", "")).Title)
                         End If
                     End If
@@ -1088,9 +1093,13 @@ Public Class QUAVOVEXGuidanceManager
             Dim hasSeperatedUSR = gLastBrowsedNotation.Split(CChar("_"))
             If hasSeperatedUSR.Count = 4 Then
                 Dim svcCAWS As New QUAVOVEXOnlineService.CAWSServiceClient(Settings.OnlineResourceSettings.WebServiceEndpointName_CAWSService)
-                Dim quavovexId = svcCAWS.GetNBSIDFromNotation(gLastBrowsedNotation)
+                Try
+                    Dim quavovexId = svcCAWS.GetNBSIDFromNotation(gLastBrowsedNotation)
 
-                If svcCAWS.GetEntType(quavovexId) = 0 OrElse svcCAWS.HasParentSystems(quavovexId) Then Return True
+                    If svcCAWS.GetEntType(quavovexId) = 0 OrElse svcCAWS.HasParentSystems(quavovexId) Then Return True
+                Finally
+                    If svcCAWS.State = System.ServiceModel.CommunicationState.Faulted Then svcCAWS.Abort() Else svcCAWS.Close()
+                End Try
             End If
 
             Return False
@@ -1821,7 +1830,7 @@ Public Class QUAVOVEXGuidanceManager
         End If
 
         ' Store current state for next time
-        m_bWasValidatePanelVisible = bShow
+        m_bWasValidatePanelVisible = bShow And Not bValidateSuppressedHidden
     End Sub
 #End Region
 
