@@ -413,17 +413,21 @@ Partial Public Class ReportManager
 
         System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 
+        Dim objLinkResolverClient As QUAVOVEXOnlineService.LinkResolverClient = Nothing
+
         Try
 
-            Dim objLinkResolverClient As New QUAVOVEXOnlineService.LinkResolverClient(Settings.OnlineResourceSettings.WebServiceEndpointName_LinkResolver)
+            objLinkResolverClient = New QUAVOVEXOnlineService.LinkResolverClient(Settings.OnlineResourceSettings.WebServiceEndpointName_LinkResolver)
 
             Dim objLinkInfo As QUAVOVEXOnlineService.LinkInfo = objLinkResolverClient.ResolveLink3(objExternalDocument.LinkID, objExternalDocument.SourceDB, objExternalDocument.Tpe, objExternalDocument.Tpe2)
+            objLinkResolverClient.Close()
 
             Dim strURL As String = QUAVOVEXSuperPanelManager.GetUrlWithSilentLogin(objExternalDocument.SourceDB, objLinkInfo)
 
             Util.GeneralUtils.LaunchExternalApp(strURL, True, Nothing, Nothing)
 
         Catch ex As Exception
+            If objLinkResolverClient IsNot Nothing Then objLinkResolverClient.Abort()
             ' Any failure, such as no connection or an unresolved link, is only logged. The user
             ' sees no message.
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.[Error], ex.Message)
@@ -699,6 +703,7 @@ Partial Public Class ReportManager
         Me.ManufacturersReportCommand.Enabled = True
         Me.ExternalReferencesReportCommand.Enabled = True
         Me.DocAndDrawReportCommand.Enabled = True
+        Me.FlagsReportCommand.Enabled = True
         Me.OtherSpecialValuesReportCommand.Enabled = True
         Me.UserNotesReportCommand.Enabled = True
         Me.EmptyValuesReportCommand.Enabled = True
