@@ -214,7 +214,7 @@ Public Class EditMilestone
     End Sub
 
     Public Function Edit(label As Label) As Boolean Implements IEditMilestone.Edit
-        Dim editForm As New frmEditRevisionLabel(label)
+        Using editForm As New frmEditRevisionLabel(label)
         ' An already deleted milestone returns True without opening the dialog.
         If _isMilestoneDeleted.CheckWithGenericMessage(label) Then Return True
         If editForm.ShowDialog() = DialogResult.OK Then
@@ -236,5 +236,6 @@ Public Class EditMilestone
         Else
             Return False
         End If
+        End Using
     End Function
 End Class
