@@ -11,6 +11,8 @@ Public Class SplashScreenManager
     ' Typed Object (the window is a frmSplashScreen) so that the class loads where WPF is missing (Mono).
     Private Shared m_objWpfWindow As Object
     Private Shared m_objSharedManager As SplashScreenManager
+    Private Shared m_blnCloseRequested As Boolean
+    Private Shared ReadOnly m_objLock As New Object
 
 
     Public Shared Sub DisplaySplashScreen()
@@ -19,6 +21,9 @@ Public Class SplashScreenManager
         ' Create the manager before starting the thread; ShowSplashScreen hands it to the window
         ' as its listener.
         m_objSharedManager = New SplashScreenManager
+        SyncLock m_objLock
+            m_blnCloseRequested = False
+        End SyncLock
 
         Dim objThread As New Thread(New ThreadStart(AddressOf ShowSplashScreen))
         ' WPF windows need a single-threaded apartment, so the splash thread must be STA.
@@ -29,10 +34,15 @@ Public Class SplashScreenManager
     End Sub
 
     Public Shared Sub CloseSplashScreen()
-        If m_objWpfWindow IsNot Nothing Then
+        Dim objWindow As Object
+        SyncLock m_objLock
+            objWindow = m_objWpfWindow
+            If objWindow Is Nothing Then m_blnCloseRequested = True
+        End SyncLock
+        If objWindow IsNot Nothing Then
             ' The window belongs to the splash thread, so closing goes through its Dispatcher and
             ' waits until done.
-            m_objWpfWindow.Dispatcher.Invoke(New MethodInvoker(AddressOf DestroySplashScreen))
+            objWindow.Dispatcher.Invoke(New MethodInvoker(AddressOf DestroySplashScreen))
         End If
     End Sub
 
@@ -53,7 +63,10 @@ Public Class SplashScreenManager
     End Sub
 
     Private Shared Sub ShowSplashScreen()
-        m_objWpfWindow = New frmSplashScreen(m_objSharedManager)
+        SyncLock m_objLock
+            If m_blnCloseRequested Then Return
+            m_objWpfWindow = New frmSplashScreen(m_objSharedManager)
+        End SyncLock
         ElementHost.EnableModelessKeyboardInterop(m_objWpfWindow)
 
         m_objWpfWindow.SetApplicationInfo(My.Application.Info)
