@@ -428,6 +428,7 @@ Public Class frmAddGuidanceComment
 
             End If
         End If
+        frmLink.Dispose()
         Me.FocusWebBrowser()
 
     End Sub
@@ -535,6 +536,8 @@ Public Class frmAddGuidanceComment
         g.DrawLine(pen, sx, sy, w, sy)
         ' A highlight line one pixel below the shadow line gives an etched look.
         g.DrawLine(penH, sx + 1, sy + 1, w + 1, sy + 1)
+        pen.Dispose()
+        penH.Dispose()
 
     End Sub
 
