@@ -122,9 +122,10 @@ Public Class frmCrashReport
         Dim sb As New System.Text.StringBuilder()
         Dim moSearcher As New ManagementObjectSearcher("SELECT * FROM Win32_OperatingSystem")
         Dim moProperty As System.Management.PropertyData
+        Dim moResults As ManagementObjectCollection = moSearcher.Get
 
 
-        For Each mo As ManagementObject In moSearcher.Get
+        For Each mo As ManagementObject In moResults
             For Each moProperty In mo.Properties
                 Try
                     Dim xeSummary As New XElement(XName.Get(moProperty.Name))
@@ -137,7 +138,10 @@ Public Class frmCrashReport
                 End Try
 
             Next
+            mo.Dispose()
         Next
+        moResults.Dispose()
+        moSearcher.Dispose()
 
         Dim xeWin32CompInfo As XElement
         Dim xeWin32CompInfoChildren As XElement
@@ -146,8 +150,9 @@ Public Class frmCrashReport
         xeWin32CompInfoChildren = xeWin32CompInfo
 
         Dim moProductSearcher As New ManagementObjectSearcher("SELECT * FROM Win32_ComputerSystem")
+        Dim moProductResults As ManagementObjectCollection = moProductSearcher.Get
 
-        For Each mo As ManagementObject In moProductSearcher.Get
+        For Each mo As ManagementObject In moProductResults
             For Each moProperty In mo.Properties
                 Try
                     If moProperty.Value IsNot Nothing Then
@@ -174,7 +179,10 @@ Public Class frmCrashReport
                     Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
                 End Try
             Next
+            mo.Dispose()
         Next
+        moProductResults.Dispose()
+        moProductSearcher.Dispose()
 
         Dim xeComputerInfo As XElement
         xeComputerInfo = New XElement(XName.Get("ComputerInformation"))
@@ -243,6 +251,8 @@ Public Class frmCrashReport
             Return
         End If
 
+        service = Nothing
+        Try
         service = New QUAVOVEXOnlineService.ErrorReportClient(Settings.OnlineResourceSettings.WebServiceEndpointName_ErrorReport)
 
         errorReportDocument = New QUAVOVEXOnlineService.ErrorReportDoc()
@@ -256,8 +266,15 @@ Public Class frmCrashReport
         End Try
         errorReportDocument.ProductInfo = GetProductInformation()
         service.SubmitErrorReport(errorReportDocument)
+        service.Close()
+        Catch ex As Exception
+            Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
+            If service IsNot Nothing Then
+                service.Abort()
+            End If
+        End Try
 
-        ' The dialog closes only after SubmitErrorReport returns.
+        ' The dialog closes once SubmitErrorReport returns or fails.
         Me.Close()
 
     End Sub
