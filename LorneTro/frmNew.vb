@@ -261,6 +261,8 @@ Public Class frmNew
     Private Sub GetContractCommonWorkSectionsCompleted(ByVal sender As Object, ByVal e As GetContractCommonWorkSectionsCompletedEventArgs)
         Dim lviSectionsToInsert As List(Of ListViewItem) = New List(Of ListViewItem)
 
+        CloseProxy(sender)
+
         If Not e.Error Is Nothing Then
             ' EndpointNotFoundException derives from CommunicationException. On a connection
             ' failure the spinner is hidden and the section list is left as it was.
@@ -269,6 +271,9 @@ Public Class frmNew
                 CircularProgress1.Visible = False
                 Exit Sub
             End If
+            CircularProgress1.IsRunning = False
+            CircularProgress1.Visible = False
+            Exit Sub
         End If
 
         If Not e.Result Is Nothing Then
@@ -329,12 +334,16 @@ Public Class frmNew
     Private Sub GetContractsCompleted(ByVal sender As Object, ByVal e As ReturnContractListCompletedEventArgs)
         Dim ciToInsert As List(Of SuggestedContractItemTag) = New List(Of SuggestedContractItemTag)
 
+        CloseProxy(sender)
+
         If Not e.Error Is Nothing Then
             If TypeOf e.Error Is System.ServiceModel.EndpointNotFoundException Or TypeOf e.Error Is System.ServiceModel.CommunicationException Then
                 ' On a connection failure the combo box is disabled with "Later" still selected.
                 cbAddContract.Enabled = False
                 Exit Sub
             End If
+            cbAddContract.Enabled = False
+            Exit Sub
         End If
 
         If Not e.Result Is Nothing Then
@@ -354,6 +363,20 @@ Public Class frmNew
         cbAddContract.BeginUpdate()
         cbAddContract.Items.AddRange(ciToInsert.ToArray)
         cbAddContract.EndUpdate()
+    End Sub
+
+    Private Sub CloseProxy(ByVal objSender As Object)
+        Dim objProxy As System.ServiceModel.ICommunicationObject = TryCast(objSender, System.ServiceModel.ICommunicationObject)
+        If objProxy Is Nothing Then Exit Sub
+        Try
+            If objProxy.State = System.ServiceModel.CommunicationState.Faulted Then
+                objProxy.Abort()
+            Else
+                objProxy.Close()
+            End If
+        Catch ex As Exception
+            objProxy.Abort()
+        End Try
     End Sub
 
     Private Sub frmNew_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
