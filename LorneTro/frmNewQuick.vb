@@ -33,13 +33,31 @@ Public Class frmNewQuick
 
     End Sub
 
+    Private Sub CloseServiceClient(client As ElteNex.QUAVOVEXOnlineService.CAWSServiceClient)
+        If client Is Nothing Then Return
+        Try
+            If client.State = ServiceModel.CommunicationState.Faulted Then
+                client.Abort()
+            Else
+                client.Close()
+            End If
+        Catch
+            client.Abort()
+        End Try
+    End Sub
+
     Private Sub GetContractCommonWorkSectionsCompleted(sender As Object, e As ElteNex.QUAVOVEXOnlineService.GetContractCommonWorkSectionsCompletedEventArgs)
         Dim listitems As New List(Of ListViewItem)
+        CloseServiceClient(TryCast(sender, ElteNex.QUAVOVEXOnlineService.CAWSServiceClient))
 
         If e.Error IsNot Nothing Then
-            ' On a connection failure the spinner stops and the list stays empty, so the dialog
+            ' On any failure the spinner stops and the list stays empty, so the dialog
             ' can still be confirmed with no sections.
             If TypeOf (e.Error) Is ServiceModel.EndpointNotFoundException Or TypeOf (e.Error) Is ServiceModel.CommunicationException Then
+                Me.CircularProgress1.IsRunning = False
+                Me.CircularProgress1.Visible = False
+                Exit Sub
+            Else
                 Me.CircularProgress1.IsRunning = False
                 Me.CircularProgress1.Visible = False
                 Exit Sub
