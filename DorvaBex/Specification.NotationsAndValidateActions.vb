@@ -504,10 +504,10 @@ Partial Public Class Specification
             If intCurrentContract = 0 Then
                 ' With no contract selected, every outstanding action counts, split-contract ones
                 ' included.
-                bHasOutStandingValidateActions = CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ParentSystemOrPrelimID = objPrelimWorksectionID AndAlso va.ValidatePollingID <> strIncomplete).Any
+                bHasOutStandingValidateActions = CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ParentSystemOrPrelimID = objPrelimWorksectionID AndAlso va.ValidatePollingID <> strIncomplete AndAlso va.ActionStatus = ValidateAction.OutStandingStatus AndAlso Not va.IsParked).Any
             Else
                 'get all outstanding validate actions for prelim worksection
-                Dim prelimValidateActions As List(Of ValidateAction) = CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ParentSystemOrPrelimID = objPrelimWorksectionID AndAlso va.ValidatePollingID <> strIncomplete).ToList
+                Dim prelimValidateActions As List(Of ValidateAction) = CacheAccessor.Read(Of ValidateAction).Where(Function(va) va.ParentSystemOrPrelimID = objPrelimWorksectionID AndAlso va.ValidatePollingID <> strIncomplete AndAlso va.ActionStatus = ValidateAction.OutStandingStatus AndAlso Not va.IsParked).ToList
                 'and check whether there are validate actions that should have been accepted. i.e. FFOC, Sub, Div or pricing items have been moved.
                 For Each objValidateAction As ValidateAction In prelimValidateActions
                     ' Only split-contract responsibility changes are checked against the current
