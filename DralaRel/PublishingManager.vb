@@ -1252,12 +1252,13 @@ Public Class PublishingManager
 
     ''' <summary>
     ''' Primes the cache on the copy, plus the two compared revision labels when revisions are
-    ''' included. Every exception is swallowed, so publishing continues with whatever was primed.
+    ''' included. A failed prime of the job reaches the worker; a failed label prime is
+    ''' swallowed, so publishing continues without that revision.
     ''' </summary>
     Private Sub LoadJobContents(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
-        Try
-            m_localSpecification.CacheAccessor.PrimeCacheForPublishing(sender, e)
+        m_localSpecification.CacheAccessor.PrimeCacheForPublishing(sender, e)
 
+        Try
             If RevisonManager.SharedManager.RevisionsIncluded Then
 
                 RevisonManager.SharedManager.UpdateLabelWrapperList()
