@@ -99,4 +99,28 @@ Public Class ProjectContentTests
         reopened.Close()
     End Sub
 
+    <Fact>
+    Public Sub AnImageTakenOutOfAHeaderIsDeletedAndTheOtherStoredFilesStay()
+        Dim spec = NewJob()
+        Dim stored As New List(Of ObjectStore)
+        For Each name In {"logo.png", "old-logo.png"}
+            Dim imagePath = Path.Combine(_folder, name)
+            File.WriteAllBytes(imagePath, {1, 2, 3, 250})
+            Dim item = ObjectStore.CreateObjectStore(spec)
+            Assert.True(item.AddImageFromPath(imagePath))
+            item.Add()
+            stored.Add(item)
+        Next
+        spec.SaveListManager.SaveAll(Nothing)
+
+        ' As the header and footer panel drops an image that its new content no longer holds.
+        DirectCast(spec.GetObjectStoreByID(stored(1).ObjectID), QUAVOVEXSpecObject).Remove(Nothing, True, True, True)
+        spec.SaveListManager.SaveStructure()
+
+        Dim reopened = Reopen(spec)
+        Assert.Null(reopened.GetObjectStoreByID(stored(1).ObjectID))
+        Assert.Equal("logo.png", reopened.GetObjectStoreByID(stored(0).ObjectID).Title)
+        reopened.Close()
+    End Sub
+
 End Class
