@@ -89,4 +89,92 @@ Public Class JobFileTests
         spec.Close()
     End Sub
 
+    <Fact>
+    Public Sub ASaveCancelledBeforeItsCommitKeepsTheChangesToSave()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        AddThirdItem(spec, clause)
+
+        ' The user presses Cancel on the progress dialog as the save starts.
+        spec.SaveListManager.SaveAll(New CancellingProgress())
+        Assert.True(spec.SaveListManager.HasSaveItems())
+
+        spec.SaveListManager.SaveAll(Nothing)
+        Assert.Contains("Item 3", ReopenedItemNames(spec, clause))
+    End Sub
+
+    <Fact>
+    Public Sub DiscardingAnEditorKeepsTheChangesToSaveOfNoEditor()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        AddThirdItem(spec, clause)
+
+        ' The system's editor is closed without saving its own change.
+        Dim system As Entity = spec.GetSystems().Single()
+        system.Title = "Roof system, not kept"
+        system.Update(True, New List(Of Guid) From {system.EntityID})
+        spec.SaveListManager.Discard(system.EntityID)
+
+        spec.SaveListManager.SaveAll(Nothing)
+        Assert.Contains("Item 3", ReopenedItemNames(spec, clause))
+    End Sub
+
+    Private Shared Sub AddThirdItem(spec As Specification, clause As Entity)
+        Dim kw = Keyword.CreateKeyword(spec)
+        kw.ParentEntityID = clause.EntityID
+        kw.KeywordName = "Item 3"
+        kw.KeywordValue = "<Txt>Value 3</Txt>"
+        kw.KeywordType = Keyword.KeywordTypes.UserAuthored
+        kw.SortOrder = 3
+        kw.Add(False, Nothing, SaveListItemType.Structural)
+    End Sub
+
+    Private Function ReopenedItemNames(spec As Specification, clause As Entity) As List(Of String)
+        Dim reopened = Reopen(spec)
+        reopened.CacheAccessor.LoadEntityIntoCache(CType(reopened.GetSystems().Single(), Entity))
+        Dim names = reopened.GetEntityByID(clause.EntityID).GetKeywords().Select(Function(k) k.KeywordName).ToList()
+        reopened.Close()
+        Return names
+    End Function
+
+    ''' <summary>The progress dialog's part in a save: its Cancel is pressed at the first progress it shows.</summary>
+    Private NotInheritable Class CancellingProgress
+        Implements ICacheProgress
+
+        Private ReadOnly _worker As New System.ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
+
+        Public Sub New()
+            AddHandler _worker.ProgressChanged, Sub(sender, e) _worker.CancelAsync()
+        End Sub
+
+        Public ReadOnly Property Worker As System.ComponentModel.BackgroundWorker Implements ICacheProgress.Worker
+            Get
+                Return _worker
+            End Get
+        End Property
+        Public Property Cancel As Boolean Implements ICacheProgress.Cancel
+        Public ReadOnly Property IsMarquee As Boolean Implements ICacheProgress.IsMarquee
+        Public Sub ReportProgress(percentProgress As Integer, userState As Object) Implements ICacheProgress.ReportProgress
+        End Sub
+        Public Sub SetCancelEnabled(enabled As Boolean) Implements ICacheProgress.SetCancelEnabled
+        End Sub
+        Public Sub SetMarquee() Implements ICacheProgress.SetMarquee
+        End Sub
+        Public Sub SetBlock() Implements ICacheProgress.SetBlock
+        End Sub
+        Public Sub MakeHidden() Implements ICacheProgress.MakeHidden
+        End Sub
+        Public Sub ErrorHandler(ex As Exception) Implements ICacheProgress.ErrorHandler
+            Throw ex
+        End Sub
+        Public Function FilePicker(defaultDirectory As String, defaultFileName As String, extension As String, filter As String) As FilePickerResult Implements ICacheProgress.FilePicker
+            Return Nothing
+        End Function
+        Public Function FolderPicker(defaultDirectory As String) As FolderPickerResult Implements ICacheProgress.FolderPicker
+            Return Nothing
+        End Function
+    End Class
+
 End Class
