@@ -218,7 +218,7 @@ Public Class SuggestedContractItemTag
         ' ContractItem holds the same object, so callers can reach fields the tag does not copy.
         Dim objSuggestedContractItemTag As New SuggestedContractItemTag() With
             {
-            .BillOfQuantities = CStr(objSuggestedContract.BillOfQuantities.Value),
+            .BillOfQuantities = If(objSuggestedContract.BillOfQuantities.HasValue, CStr(objSuggestedContract.BillOfQuantities.Value), Nothing),
             .Building = objSuggestedContract.Building,
             .Client = objSuggestedContract.Client,
             .Code = objSuggestedContract.Code,
