@@ -60,6 +60,27 @@ Namespace FenneTroTests
             End Using
         End Sub
 
+        <Fact>
+        Public Sub SelectContractCannotBeConfirmedWithEverySectionUnticked()
+            Using dlg As New frmSelectContract(frmSelectContract.SelectContractDialogType.ContractAndSections, LibraryNavigatorTests.Licence())
+                dlg.SetSelectedContract("MIN-WK")
+                dlg.Show()
+                Dim sections As CheckedListBox = Find(Of CheckedListBox)(dlg, "clbSections")
+                LibraryNavigatorTests.PumpUntil(Function() sections.Items.Count > 0)
+                Dim ok As Button = Find(Of Button)(dlg, "btnOK")
+                Assert.True(ok.Enabled)
+
+                ' As the space bar unticks a section: the tick changes, the selection does not.
+                For i As Integer = 0 To sections.Items.Count - 1
+                    sections.SetItemChecked(i, False)
+                Next
+                Assert.False(ok.Enabled)
+
+                sections.SetItemChecked(0, True)
+                Assert.True(ok.Enabled)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
