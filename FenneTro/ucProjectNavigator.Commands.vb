@@ -386,7 +386,7 @@ Partial Public Class ucProjectNavigator
                 sparentID = arrNodes(0).Name
             Else
                 For Each node As DevComponents.AdvTree.Node In arrNodes
-                    If node.Parent.Name = sparentID Then
+                    If node.Parent IsNot Nothing AndAlso node.Parent.Name = sparentID Then
                         node.Expand()
                         sparentID = node.Name
                     End If
