@@ -75,9 +75,9 @@ Partial Public Class ucProjectNavigator
     End Sub
 
     ''' <summary>
-    ''' Same two-run pattern as the list view handler, but the button-up branch never sets
-    ''' m_bViewJustChanged to True. So in this handler the flag can only come from the list view
-    ''' handler.
+    ''' Same two-run pattern as the list view handler, but a non-mouse call always switches and
+    ''' clears the flag the list view handler may have left, so a keyboard switch back to the tree
+    ''' is not swallowed.
     ''' </summary>
     Private Sub ProjectViewModeTreeView(sender As Object, e As EventArgs)
         If _currentMode <> ProjectNavigatorModes.TreeView Then
@@ -85,10 +85,7 @@ Partial Public Class ucProjectNavigator
                 Me.SwitchNavigationMode(ProjectNavigatorModes.TreeView)
                 Me.m_bViewJustChanged = False
             Else
-                If Me.m_bViewJustChanged Then
-                    Me.m_bViewJustChanged = False
-                    Exit Sub
-                End If
+                Me.m_bViewJustChanged = False
                 Me.UpdateNavigatorMode(ProjectNavigatorModes.TreeView)
             End If
         End If
