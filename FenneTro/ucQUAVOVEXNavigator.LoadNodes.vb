@@ -243,8 +243,7 @@ Partial Public Class ucQUAVOVEXNavigator
     Private Sub Service_GetGroupsCompleted(ByVal sender As Object, ByVal e As QUAVOVEXOnlineService.GetGroupsCompletedEventArgs)
 
         Dim lstNode As New List(Of Node)
-        ' On an error the tree and the loading label are left unchanged, and the handler stays
-        ' attached.
+        ' On an error the tree and the loading label are left unchanged.
         If Not IsInErrorState(e.Error) Then
 
             ' Load groups into treeview
@@ -420,10 +419,9 @@ Partial Public Class ucQUAVOVEXNavigator
             ' The cache refresh is started but not awaited. The Office Master flags above were
             ' read before it ran.
             Task.Run(Sub() OfficeMasterCache.SharedManager.UpdateCache(True, False))
-            ' The handler is removed only on the success path.
-            RemoveHandler CType(sender, QUAVOVEXOnlineService.CAWSServiceClient).GetGroupsCompleted, AddressOf Service_GetGroupsCompleted
 
         End If
+        RemoveHandler CType(sender, QUAVOVEXOnlineService.CAWSServiceClient).GetGroupsCompleted, AddressOf Service_GetGroupsCompleted
 
     End Sub
 
