@@ -122,6 +122,30 @@ Namespace LorneTroTests
         End Sub
 
         <Fact>
+        Public Sub TheWizardWithTheContractSelectorChoiceMakesTheJobWithTheAutomaticSections()
+            Dim strResult = RunSignedIn(
+                Sub(answers)
+                    answers.Answer(Of frmNew)(Sub(f)
+                                                  WaitFor(Function() f.lvSections.Items.Count > 0 AndAlso f.cbAddContract.Items.Count > 2)
+                                                  f.txtFileLocation.Text = _folder
+                                                  f.cbAddContract.SelectedIndex = 1 ' "Using the contract selector"
+                                                  FormAnswers.Click(f, "btnOK")
+                                              End Sub)
+                End Sub,
+                Function(frm, ctl)
+                    Press(frm.biHomeNewJobWizard)
+                    If ctl.SpecURL <> Path.Combine(_folder, "001 BlankSpec.spex") Then Return "made: " & ctl.SpecURL
+                    Press(frm.biSaveAll)
+                    Press(frm.biBackstageClose)
+                    Return ctl.SpecURL
+                End Function)
+            Assert.True(strResult = "No file open", strResult)
+            Dim job = New DorvaBex.QUAVOVEXSpecMan("tester@example.org", "tester", "licence", 7, Nothing).OpenSpecification(Path.Combine(_folder, "001 BlankSpec.spex"))
+            Assert.Equal("Project particulars", job.GetClassificationItemByNotation("00_10_10")?.Title)
+            job.Close()
+        End Sub
+
+        <Fact>
         Public Sub OptionsTestTheConnectionAndKeepTheSilentLoginsStorageAndSaveRemindersAndExitEndsTheProgram()
             Dim strTested As String = Nothing
             Dim strResult = RunSignedIn(
