@@ -69,6 +69,7 @@ Namespace Reporting.DataProviders
                 ' Only keywords whose KeywordStatus is 0 are reported. Any other status is
                 ' skipped.
                 If keyword.KeywordStatus = DorvaBex.Keyword.KeywordStatuses.Visible Then
+                    If keyword.ParentEntity Is Nothing Then Continue For
 
                     ' entDict and keyDict share the same key, so every entity iterated below has a
                     ' keyword list waiting in keyDict.
