@@ -40,8 +40,8 @@ Namespace Reporting.DataProviders
         ''' <param name="objFirstLevelItem">First level item</param>
         ''' <param name="objKeywordsFound">Keywords</param>
         Private Sub ParseReportResults(ByRef objFirstLevelItem As FirstLevelItemViewModel, ByVal objKeywordsFound As DorvaBex.Keyword(), ByVal objSpecification As DorvaBex.Specification)
-            ' Every keyword returned is listed. No KeywordStatus check or content-area filter is
-            ' applied here.
+            ' Every keyword returned with a parent entity is listed. No KeywordStatus check or
+            ' content-area filter is applied here.
             Dim objEntity As DorvaBex.Entity
             Dim objKeyword As DorvaBex.Keyword
             Dim objSecondLevelItem As SecondLevelItemViewModel
@@ -52,6 +52,7 @@ Namespace Reporting.DataProviders
 
             ' Loop through the results adding an ID to the list for each unique Entity found
             For Each objKeyword In objKeywordsFound
+                If objKeyword.ParentEntity Is Nothing Then Continue For
 
                 ' Add the Entity
                 If dicEntities.ContainsKey(objKeyword.ParentEntity.EntityID) = False Then
