@@ -99,6 +99,30 @@ Namespace OpenXMLHelpers
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Two sections parted by a page break, as the publishing part writes them: the break sits
+        ''' in a run of its own paragraph and the section properties close the body, as Word needs.
+        ''' </summary>
+        <Fact>
+        Public Sub PageBreakBetweenSections_IsInAParagraphAndTheSectionPropertiesEndTheBody()
+            Dim export As New WordExport(_path)
+            export.AddParagraph(New WordParagraph("Heading 1").AppendText("F10 Brick walling"))
+            export.AddPageBreak()
+            export.AddParagraph(New WordParagraph("Heading 1").AppendText("F30 Accessories"))
+            export.Finish()
+
+            Try
+                Using doc = WordprocessingDocument.Open(_path, False)
+                    Dim body = doc.MainDocumentPart.Document.Body
+                    Assert.DoesNotContain(body.ChildElements, Function(e) e.LocalName = "br")
+                    Assert.Equal(BreakValues.Page, body.Elements(Of Paragraph)().Single(Function(p) p.InnerText = "").Descendants(Of Break)().Single().Type.Value)
+                    Assert.IsType(Of SectionProperties)(body.LastChild)
+                End Using
+            Finally
+                File.Delete(_path)
+            End Try
+        End Sub
+
         <Fact>
         Public Sub HeaderImageAndHyperlink_PointAtTheirParts()
             Dim png = Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAIAAACQd1PeAAAADElEQVR4nGP4z8AAAAMBAQDJ/pLvAAAAAElFTkSuQmCC")
