@@ -104,9 +104,9 @@ Partial Public MustInherit Class Entity
 
       For Each objSourceDocumentEntityLink As SourceDocumentEntityLinkInfo In arrSourceDocumentEntityLinks
 
-        If objSourceDocumentEntityLink IsNot Nothing Then
+        If objSourceDocumentEntityLink IsNot Nothing AndAlso objSourceDocumentEntityLink.SourceDocumentLink IsNot Nothing Then
           ' ServiceLevel values are combined bitwise, not summed. For example, 1 Or 4 Or 4 gives
-          ' 5. Null links are skipped, and with no links the result is 0.
+          ' 5. Null links and links whose document is gone are skipped, and with no links the result is 0.
           intAllSourceDocsSL = intAllSourceDocsSL Or objSourceDocumentEntityLink.SourceDocumentLink.ServiceLevel
         End If
 

@@ -45,13 +45,13 @@ Public Class SourceDocumentEntityLinkInfo
                         ' A new SourceDocument carrying only SourceID is the argument passed
                         ' to Get.
                         objSource = objSourceDocumentDataMapper.Get(objNewSD)
-                        objSource.ParentSpec = m_objParentSpec
+                        If objSource IsNot Nothing Then objSource.ParentSpec = m_objParentSpec
                     End Using
 
                     IDBCon.Close()
 
                     ' Cached under the loaded object's own EntityKey.
-                    ParentSpec.CacheAccessor.Add(Of SourceDocument)(objSource.EntityKey, objSource, True)
+                    If objSource IsNot Nothing Then ParentSpec.CacheAccessor.Add(Of SourceDocument)(objSource.EntityKey, objSource, True)
                 End Using
             End If
             Return objSource
