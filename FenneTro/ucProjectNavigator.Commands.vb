@@ -275,6 +275,7 @@ Partial Public Class ucProjectNavigator
         tvSpec.Visible = False
         NavigatorReturnToListViewCommand.Visible = False
         NavigatorReturnToTreeViewCommand.Visible = False
+        ProjectViewAsCommand.Visible = True
         pnlProgress.Visible = True
 
         ' refresh so that when the treeview populates it doesn't show briefly
@@ -385,7 +386,7 @@ Partial Public Class ucProjectNavigator
                 sparentID = arrNodes(0).Name
             Else
                 For Each node As DevComponents.AdvTree.Node In arrNodes
-                    If node.Parent.Name = sparentID Then
+                    If node.Parent IsNot Nothing AndAlso node.Parent.Name = sparentID Then
                         node.Expand()
                         sparentID = node.Name
                     End If
