@@ -215,6 +215,7 @@ Public Class frmOptions
             btnTest.Text = "Test Connection"
 
             If Not objService Is Nothing Then
+                CloseClient(objService)
                 objService = Nothing
                 GC.Collect()
             End If
@@ -267,6 +268,7 @@ Public Class frmOptions
             ' keeps the dialog open.
             Settings.ProxySettings.ProxyPort = Convert.ToInt32(txtPort.Text)
             Settings.ProxySettings.BypassProxy = chkBypass.Checked
+            Settings.ProxySettings.DoNotUseProxy = False
 
             If rbWindowsAuth.Checked Then
                 Settings.ProxySettings.ProxyUsername = ""
@@ -649,6 +651,18 @@ Public Class frmOptions
         pnlPanelToShow.Visible = True
     End Sub
 
+    Private Shared Sub CloseClient(ByVal objClient As System.ServiceModel.ICommunicationObject)
+        Try
+            If objClient.State = System.ServiceModel.CommunicationState.Faulted Then
+                objClient.Abort()
+            Else
+                objClient.Close()
+            End If
+        Catch
+            objClient.Abort()
+        End Try
+    End Sub
+
 #End Region
 
     Private Sub frmNew_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
@@ -676,6 +690,7 @@ Public Class frmOptions
             ' success message is shown only when no exception occurred.
             Exit Sub
         Finally
+            CloseClient(objProxy)
             QUAVOVEXSpecificationUtil.Benchmarker.BenchMark.End("Specification.RemoveLocks", "Office Values")
         End Try
 
@@ -700,6 +715,7 @@ Public Class frmOptions
                 MessageBox.Show("there was an error while removing the office master locks", "Lock removal error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             Finally
+                CloseClient(objProxy)
                 QUAVOVEXSpecificationUtil.Benchmarker.BenchMark.End("Specification.RemoveLocks", "Office Masters")
             End Try
 
