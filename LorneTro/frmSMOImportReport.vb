@@ -26,9 +26,8 @@ Partial Public Class frmSMOImportReport
         Dim sb As New StringBuilder("<table><tr><td>Title</td><td>Notation</td><td>Fail reason</td></tr>")
 
         For Each unsuccessfulClause In report.UnsuccessfulClauses
-            ' The fail reason is formatted directly, so this column shows the enum member's name,
-            ' not the text from GetTextforFailReason.
-            sb.AppendFormat("<tr><td>{0}</td><td>{1}</td><td>{2}</td></tr>", EncodeText(unsuccessfulClause.Title), EncodeText(unsuccessfulClause.Notation), unsuccessfulClause.HasFailedReason)
+            ' The fail reason column shows the text from GetTextforFailReason.
+            sb.AppendFormat("<tr><td>{0}</td><td>{1}</td><td>{2}</td></tr>", EncodeText(unsuccessfulClause.Title), EncodeText(unsuccessfulClause.Notation), smoReport.GetTextforFailReason(unsuccessfulClause.HasFailedReason))
         Next
 
         sb.Append("</table>")
