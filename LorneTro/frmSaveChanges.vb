@@ -75,6 +75,7 @@ Public Class frmSaveChanges
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
         If keyData = Keys.Escape Then 'You can choose to catch any specific key combination here...
+            If Not btnCancel.Enabled Then Return True
             Result = modEnum.SaveDialogResult.eCancel
             Me.Hide()
             Return True
