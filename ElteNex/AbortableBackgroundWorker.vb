@@ -18,12 +18,16 @@ Public Class AbortableBackgroundWorker
             ' Cancel makes RunWorkerCompleted report Cancelled. ResetAbort stops the abort from
             ' being raised again at the end of this Catch.
             Thread.ResetAbort() 'Prevents ThreadAbortException propagation
+        Finally
+            workerThread = Nothing
         End Try
     End Sub
 
     Public Sub Abort()
-        If workerThread IsNot Nothing Then
-            workerThread.Abort()
+        ' Read once: the worker clears the field when DoWork ends.
+        Dim objThread As Thread = workerThread
+        If objThread IsNot Nothing Then
+            objThread.Abort()
             workerThread = Nothing
         End If
     End Sub
