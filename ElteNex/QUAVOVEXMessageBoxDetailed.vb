@@ -71,8 +71,11 @@ Public Class QUAVOVEXMessageBoxDetailed
         fileInUseDialog.Caption = "Export to Microsoft Word"
         fileInUseDialog.SubMessage = subText
         fileInUseDialog.Details = details
-        fileInUseDialog.MessageIcon = SystemIcons.Error.ToBitmap
+        Dim errorIcon As Bitmap = SystemIcons.Error.ToBitmap
+        fileInUseDialog.MessageIcon = errorIcon
         fileInUseDialog.ShowDialog()
+        fileInUseDialog.Dispose()
+        errorIcon.Dispose()
     End Sub
 
     Public Shared Sub ShowFileInUseMessageExportToCobie(subText As String, details As String)
@@ -81,8 +84,11 @@ Public Class QUAVOVEXMessageBoxDetailed
         fileInUseDialog.Caption = "Export to COBie"
         fileInUseDialog.SubMessage = subText
         fileInUseDialog.Details = details
-        fileInUseDialog.MessageIcon = SystemIcons.Error.ToBitmap
+        Dim errorIcon As Bitmap = SystemIcons.Error.ToBitmap
+        fileInUseDialog.MessageIcon = errorIcon
         fileInUseDialog.ShowDialog()
+        fileInUseDialog.Dispose()
+        errorIcon.Dispose()
     End Sub
 
     Public Shared Sub ShowFileInUseMessageOfficeMasterContentIndex(subText As String, details As String)
@@ -91,7 +97,10 @@ Public Class QUAVOVEXMessageBoxDetailed
         fileInUseDialog.Caption = "Office Master Content Index"
         fileInUseDialog.SubMessage = subText
         fileInUseDialog.Details = details
-        fileInUseDialog.MessageIcon = SystemIcons.Error.ToBitmap
+        Dim errorIcon As Bitmap = SystemIcons.Error.ToBitmap
+        fileInUseDialog.MessageIcon = errorIcon
         fileInUseDialog.ShowDialog()
+        fileInUseDialog.Dispose()
+        errorIcon.Dispose()
     End Sub
 End Class
