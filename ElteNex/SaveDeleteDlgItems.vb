@@ -57,7 +57,7 @@ Public Class SaveDeleteDlgItems
             ParentNumber = GetNumber(parent)
             ParentSuffix = If(String.IsNullOrEmpty(parent.DisplaySuffix), String.Empty, parent.TypeIdentifierFromSuffix)
             ParentType = If(String.IsNullOrEmpty(parent.Type), " ", parent.Type)
-            ParentLastModifiedDate = GetDate(parent.LastQUAVOVEXValidatedDate)
+            ParentLastModifiedDate = GetDate(parent.LastModifiedDate)
             ParentLastModifiedUserId = If(String.IsNullOrEmpty(parent.LastModifiedUserID), " ", parent.LastModifiedUserID)
 
         Catch ex As Exception
@@ -247,7 +247,7 @@ Public Class SaveDeleteDlgItems
         If CSIType.ToLower.Contains("type ") Then
             Return CSIType.Split(" ").LastOrDefault
         Else
-            CSIType.Trim()
+            CSIType = CSIType.Trim()
             'get the last one in the space-delimited list in case more than one type is specified
             Return CSIType.Split(" ").LastOrDefault
         End If
