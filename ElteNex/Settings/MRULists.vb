@@ -24,7 +24,7 @@ Namespace Settings
         ''' </remarks>
         Public Shared ReadOnly Property MRUDocuments() As String()
             Get
-                Dim objRegKey As RegistryKey
+                Dim objRegKey As RegistryKey = Nothing
 
                 Dim dictMRU As New Dictionary(Of String, String)
                 Dim listMRU As New List(Of String)
@@ -56,6 +56,8 @@ Namespace Settings
                     ' A missing key gives an empty array. On a registry error, the entries read
                     ' before the failure are still returned.
                     QUAVOVEXLogging.Logging.WriteLogEntry(ex)
+                Finally
+                    If objRegKey IsNot Nothing Then objRegKey.Close()
                 End Try
                 Return listMRU.ToArray
             End Get
@@ -157,7 +159,7 @@ Namespace Settings
         Private Shared Sub UpdateMRUDocuments(ByVal objMRUDocuments As String())
             Dim iCount As Integer = 0
 
-            Dim objRegKey As RegistryKey
+            Dim objRegKey As RegistryKey = Nothing
             Try
                 objRegKey = Registry.CurrentUser.OpenSubKey(REGLOC_MRU_SETTINGS_DOCUMENTS, True)
                 If objRegKey IsNot Nothing Then
@@ -180,6 +182,8 @@ Namespace Settings
                 Next
             Catch ex As Exception
                 QUAVOVEXLogging.Logging.WriteLogEntry(ex)
+            Finally
+                If objRegKey IsNot Nothing Then objRegKey.Close()
             End Try
         End Sub
 
@@ -194,7 +198,7 @@ Namespace Settings
 
         Public Shared ReadOnly Property MRUPlaces() As String()
             Get
-                Dim objRegKey As RegistryKey
+                Dim objRegKey As RegistryKey = Nothing
                 Dim dictMRU As New Dictionary(Of String, String)
                 Dim listMRU As New List(Of String)
                 Try
@@ -219,6 +223,8 @@ Namespace Settings
                     End If
                 Catch ex As Exception
                     QUAVOVEXLogging.Logging.WriteLogEntry(ex)
+                Finally
+                    If objRegKey IsNot Nothing Then objRegKey.Close()
                 End Try
                 Return listMRU.ToArray
             End Get
@@ -259,7 +265,7 @@ Namespace Settings
         Private Shared Sub UpdateMRUPlaces(ByVal objMRUPlaces As String())
             Dim iCount As Integer = 0
 
-            Dim objRegKey As RegistryKey
+            Dim objRegKey As RegistryKey = Nothing
             Try
                 objRegKey = Registry.CurrentUser.OpenSubKey(REGLOC_MRU_SETTINGS_PLACES, True)
                 If objRegKey IsNot Nothing Then
@@ -280,6 +286,8 @@ Namespace Settings
                 Next
             Catch ex As Exception
                 QUAVOVEXLogging.Logging.WriteLogEntry(ex)
+            Finally
+                If objRegKey IsNot Nothing Then objRegKey.Close()
             End Try
         End Sub
 
