@@ -23,6 +23,7 @@ Namespace Settings
                     objRegKey = ParentKey.CreateSubKey(SubKey)
                 End If
                 objRegKey.SetValue(ValueName, Value)
+                objRegKey.Close()
             Catch ex As Exception
                 QUAVOVEXLogging.Logging.WriteLogEntry(ex)
             End Try
@@ -38,6 +39,7 @@ Namespace Settings
                     objRegKey = ParentKey.CreateSubKey(SubKey)
                 End If
                 objRegKey.SetValue(ValueName, Value)
+                objRegKey.Close()
             Catch ex As Exception
                 QUAVOVEXLogging.Logging.WriteLogEntry(ex)
             End Try
@@ -54,6 +56,7 @@ Namespace Settings
                 objRegKey = ParentKey.OpenSubKey(SubKey, False)
                 If objRegKey IsNot Nothing Then
                     objReturnValue = objRegKey.GetValue(ValueName)
+                    objRegKey.Close()
                 End If
             Catch ex As Exception
                 QUAVOVEXLogging.Logging.WriteLogEntry(ex)
