@@ -44,7 +44,8 @@ Namespace Settings
 
         Public Shared Property QUAVOVEXBeacon As String
             Get
-                Return IIf(Settings.OnlineResourceSettings.QUAVOVEXGuidanceURL.EndsWith("/"), OnlineResourceSettings.QUAVOVEXGuidanceURL + My.Settings.QUAVOVEXBeacon, OnlineResourceSettings.QUAVOVEXGuidanceURL + "/" + My.Settings.QUAVOVEXBeacon)
+                Dim strDefaultBeacon As String = IIf(Settings.OnlineResourceSettings.QUAVOVEXGuidanceURL.EndsWith("/"), OnlineResourceSettings.QUAVOVEXGuidanceURL + My.Settings.QUAVOVEXBeacon, OnlineResourceSettings.QUAVOVEXGuidanceURL + "/" + My.Settings.QUAVOVEXBeacon)
+                Return RegistryUtilities.ReadRegistry(Microsoft.Win32.Registry.CurrentUser, REGLOC_STATS_SETTINGS, REGNAME_NBSBEACON_URL, strDefaultBeacon)
             End Get
             Set(value As String)
                 RegistryUtilities.WriteRegistry(Microsoft.Win32.Registry.CurrentUser, REGLOC_STATS_SETTINGS, REGNAME_NBSBEACON_URL, value)
