@@ -22,11 +22,12 @@ Public Class StringOperations
     Public Shared Function ConcatonateTags(ByVal tags As List(Of String)) As String
         Dim tagText As String = String.Empty
         If (tags.Any) Then
-            For Each tag As String In tags
+            For i As Integer = 0 To tags.Count - 1
+                Dim tag As String = tags(i)
                 tagText += tag
                 ' The separator goes after every tag except the last, so "a" and "b" give "a; b".
                 ' An empty list gives an empty string.
-                If (tags.IndexOf(tag) <> tags.Count - 1) Then
+                If (i <> tags.Count - 1) Then
                     tagText += "; "
                 End If
             Next
