@@ -81,7 +81,7 @@ Public Class frmSaveChanges
     End Sub
 
     Protected Overrides Function ProcessCmdKey(ByRef msg As Windows.Forms.Message, ByVal keyData As Windows.Forms.Keys) As Boolean
-        If keyData = Keys.Escape Then
+        If keyData = Keys.Escape AndAlso btnCancel.Enabled Then
             Result = modEnum.SaveDialogResult.Cancel
             Me.Hide()
             Return True
