@@ -86,11 +86,8 @@ Public Class GeneralUtils
             Return True
         Catch ex As Exception
             WriteLogEntry(enumItemSeverity.Exception_Error, ex.Message)
-            ' The caller's variable is only overwritten when it already held an exception. A
-            ' Nothing argument stays Nothing.
-            If (Not objException Is Nothing) Then
-                objException = ex
-            End If
+            ' The caller's variable receives the exception that stopped the launch.
+            objException = ex
             If bShowErrorMessage Then
                 MessageBox.Show("Error launching application. Error message: " & ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
@@ -249,8 +246,10 @@ Public Class GeneralUtils
         End If
 
         Try
-            ' Reading the access control list is the probe. Only UnauthorizedAccessException fails
-            ' the check; other errors are logged and the result stands.
+            ' Creating a temporary file and reading the access control list are the probes. Only
+            ' UnauthorizedAccessException fails the check; other errors are logged and the result stands.
+            Using objProbe As New FileStream(Path.Combine(objDestinationDirectoryInfo.FullName, Path.GetRandomFileName()), FileMode.CreateNew, FileAccess.Write, FileShare.None, 1, FileOptions.DeleteOnClose)
+            End Using
             objDestinationDirectoryInfo.GetAccessControl()
         Catch ex As System.UnauthorizedAccessException
             WriteLogEntry(enumItemSeverity.Exception_Error, ex.Message)
