@@ -76,8 +76,9 @@ Public Class NextGenServicesPingTestResult
     ''' result, so callers should check ExceptionOnTest before the version properties.
     ''' </summary>
     Public Shared Function PingTestWebService() As NextGenServicesPingTestResult
+        Dim objCAWSService As CAWSServiceClient = Nothing
         Try
-            Dim objCAWSService As New CAWSServiceClient(OnlineResourceSettings.WebServiceEndpointName_CAWSService)
+            objCAWSService = New CAWSServiceClient(OnlineResourceSettings.WebServiceEndpointName_CAWSService)
             Dim objPingTestResult As WebServiceInfo = objCAWSService.PingWebService2()
             Dim objReturnValue As New NextGenServicesPingTestResult(objPingTestResult.ServiceVersion, objPingTestResult.MinimumClientVersion)
             Return objReturnValue
@@ -85,6 +86,14 @@ Public Class NextGenServicesPingTestResult
             WriteLogEntry(enumItemSeverity.Exception_Error, ex.Message)
             Dim objReturnValue As New NextGenServicesPingTestResult(ex)
             Return objReturnValue
+        Finally
+            If objCAWSService IsNot Nothing Then
+                Try
+                    objCAWSService.Close()
+                Catch
+                    objCAWSService.Abort()
+                End Try
+            End If
         End Try
     End Function
 End Class
