@@ -7,7 +7,7 @@ Public Class frmAddGuidanceLink
     Private _LinkLocation As String
     Private _LinkType As Enums.modEnum.ExternalLinkType
     Private _DisplayText As String
-    Private _OpenURLInNewWindow As Boolean
+    Private _OpenURLInNewWindow As Boolean = True
 
 
     #End Region
@@ -67,6 +67,7 @@ Public Class frmAddGuidanceLink
 
     Public Sub New(strDisplayText As String, Optional bOpenURLInNewWindow As Boolean = True)
         Me.New()
+        Me.OpenURLInNewWindow = bOpenURLInNewWindow
         If Not String.IsNullOrEmpty(strDisplayText) Then
             Me.txtDisplayText.Text = strDisplayText
 
@@ -77,6 +78,7 @@ Public Class frmAddGuidanceLink
         ' Builds the combo items first, because SelectComboItem only finds items already in the
         ' list.
         Me.New()
+        Me.OpenURLInNewWindow = bOpenURLInNewWindow
         If Not String.IsNullOrEmpty(strLinkLocation) Then
 
             'mailto only added programatically. Formatting from original docs requires non 'about:' urls
@@ -122,8 +124,6 @@ Public Class frmAddGuidanceLink
         If Me.txtLink.Text.Contains(">") Then
             Me.txtLink.Text = Me.txtLink.Text.Replace(">", "")
         End If
-        Me.OpenURLInNewWindow = True
-
         ' DisplayText is set before the type is checked, so a rejected click still updates it.
         If String.IsNullOrEmpty(Me.txtDisplayText.Text) Then
             'display text may not always be necessary in order to support accessibility requirements, so set the text to be the link itself if not supplied
@@ -191,7 +191,7 @@ Public Class frmAddGuidanceLink
             Req.Timeout = 10000
             ' HEAD asks for headers only, so the page body is not downloaded.
             Req.Method = "HEAD"
-            Dim webResponse As Net.HttpWebResponse = TryCast(Req.GetResponse, Net.HttpWebResponse)
+            Using webResponse As Net.HttpWebResponse = TryCast(Req.GetResponse, Net.HttpWebResponse)
 
 
             ' Error statuses raise WebException and end in the catch. A success status other than
@@ -200,6 +200,7 @@ Public Class frmAddGuidanceLink
                 MessageBox.Show("This link is valid.", "Link OK.", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             End If
+            End Using
         Catch ex As Exception
 
             ' Every failure, including a malformed address, gives this same message and is logged
@@ -213,7 +214,7 @@ Public Class frmAddGuidanceLink
 
     Private Function GetDocumentPath(ByVal originalPath As String) As String
 
-        Dim fileDialog As New OpenFileDialog()
+        Using fileDialog As New OpenFileDialog()
         fileDialog.InitialDirectory = originalPath
         If fileDialog.ShowDialog() = DialogResult.OK Then
             Return fileDialog.FileName
@@ -221,6 +222,7 @@ Public Class frmAddGuidanceLink
             ' Cancelling keeps the existing text instead of clearing it.
             Return originalPath
         End If
+        End Using
     End Function
 
     Private Sub cboLinkTo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLinkTo.SelectedIndexChanged
@@ -232,7 +234,8 @@ Public Class frmAddGuidanceLink
                 Me.btnLinkorBrowse.Enabled = True
                 Me.btnLinkorBrowse.Text = "Browse..."
             Case ComboItem.LinkType.WebPage
-                Me.btnLinkorBrowse.Visible = False
+                Me.btnLinkorBrowse.Visible = True
+                Me.btnLinkorBrowse.Text = "Test Link"
                 SetTestLinkOptionAvailability()
         End Select
     End Sub
