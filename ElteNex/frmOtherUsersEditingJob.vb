@@ -210,15 +210,15 @@ Public Class frmOtherUsersEditingJob
     Protected Overrides Sub PopulateListView()
         Try
             ' Rows are listed in order of the edited item's name, not by user.
-            Me._listItems = Me._listItems.OrderBy(Function(item) item.ChildName).ToList()
+            Me._listItems = Me._listItems?.OrderBy(Function(item) item.ChildName).ToList()
             If Me._listItems IsNot Nothing AndAlso Me._listItems.Count > 0 Then
                 For Each componentItem As SaveDeleteDlgItems In Me._listItems
                     Dim lstColumn1 As ListViewItem
                     lstColumn1 = New ListViewItem(componentItem.ChildLastModifiedUserId)
                     lstColumn1.SubItems.Add(componentItem.ChildName)
 
-                    ' Rows without a notation get no Classification or Number cells, so the
-                    ' following cells move one column left.
+                    ' Rows without a notation get blank Classification and Number cells in clause
+                    ' dialogs, so the following cells stay in their columns.
                     If componentItem.ChildNotation IsNot Nothing Then
                         ' A notation like "A/12" puts "A" under Classification and "12" under
                         ' Number. With more than one slash, only the first and last parts are
@@ -236,6 +236,9 @@ Public Class frmOtherUsersEditingJob
                                 lstColumn1.SubItems.Add(String.Empty)
                             End If
                         End If
+                    ElseIf Me._itemType <> ItemType.Section Then
+                        lstColumn1.SubItems.Add(String.Empty)
+                        lstColumn1.SubItems.Add(String.Empty)
                     End If
 
                     lstColumn1.SubItems.Add(componentItem.ChildSuffix)
