@@ -191,6 +191,7 @@ Public Class QUAVOVEXSuperPanelManager
                 Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 Util.GeneralUtils.LaunchExternalApp(strUrl, True, Nothing, Nothing)
                 Windows.Forms.Cursor.Current = Cursors.Default
+                Exit Sub
             End If
 
 
@@ -448,6 +449,7 @@ Public Class QUAVOVEXSuperPanelManager
         Dim objWebserviceClient As New QUAVOVEXOnlineService.LinkResolverClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_LinkResolver)
         Dim objLinkInfo As QUAVOVEXOnlineService.LinkInfo
 
+        Try
         Select Case intDestination
 
             Case 1  ' QUAVOVEX All
@@ -548,6 +550,13 @@ Public Class QUAVOVEXSuperPanelManager
                 End If
 
         End Select
+        Finally
+            If objWebserviceClient.State = System.ServiceModel.CommunicationState.Faulted Then
+                objWebserviceClient.Abort()
+            Else
+                objWebserviceClient.Close()
+            End If
+        End Try
 
         Using objG As Graphics = Me.m_objWindow.CreateGraphics
 
@@ -735,38 +744,38 @@ Public Class QUAVOVEXSuperPanelManager
         Dim strNBSplusUrl As String = objMan.QUAVOVEXPlusID
 
         If bAllowRemove Then
-            strQuavovexPlusLinkText = String.Format("<a href=""{0}"" name=""{1}"">{2}</a> - <a href=""{3}"" name=""{4}"">Edit</a> - <a href=""{5}"" name=""{6}"">Remove</a>", strNBSplusUrl, QUAVOVEX_PLUS_MAN_GOTO, objMan.ManufacturerName, objMan.ManufacturerID, QUAVOVEX_PLUS_MAN_EDIT, objMan.QUAVOVEXPlusID, QUAVOVEX_PLUS_MAN_REMOVE)
+            strQuavovexPlusLinkText = String.Format("<a href=""{0}"" name=""{1}"">{2}</a> - <a href=""{3}"" name=""{4}"">Edit</a> - <a href=""{5}"" name=""{6}"">Remove</a>", strNBSplusUrl, QUAVOVEX_PLUS_MAN_GOTO, HttpUtility.HtmlEncode(objMan.ManufacturerName), objMan.ManufacturerID, QUAVOVEX_PLUS_MAN_EDIT, objMan.QUAVOVEXPlusID, QUAVOVEX_PLUS_MAN_REMOVE)
         Else
-            strQuavovexPlusLinkText = String.Format("<a href=""{0}"" name=""{1}"">{2}</a>", strNBSplusUrl, QUAVOVEX_PLUS_MAN_GOTO, objMan.ManufacturerName)
+            strQuavovexPlusLinkText = String.Format("<a href=""{0}"" name=""{1}"">{2}</a>", strNBSplusUrl, QUAVOVEX_PLUS_MAN_GOTO, HttpUtility.HtmlEncode(objMan.ManufacturerName))
         End If
 
-        Dim strHyperlink As String = String.Format("<a href=""{0}"" name=""{1}"">{0}</a>", objMan.Url, LINK_GOTO)
-        Dim strEmailHyperlink As String = String.Format("<a href=""mailto:{0}"" name=""{1}"">{0}</a>", objMan.Email, LINK_GOTO)
+        Dim strHyperlink As String = String.Format("<a href=""{0}"" name=""{1}"">{0}</a>", HttpUtility.HtmlEncode(objMan.Url), LINK_GOTO)
+        Dim strEmailHyperlink As String = String.Format("<a href=""mailto:{0}"" name=""{1}"">{0}</a>", HttpUtility.HtmlEncode(objMan.Email), LINK_GOTO)
 
 
-        strQuavovexPlusLinkText &= "<br />" & objMan.AddressLine01
+        strQuavovexPlusLinkText &= "<br />" & HttpUtility.HtmlEncode(objMan.AddressLine01)
 
         If Not (String.IsNullOrEmpty(objMan.AddressLine02)) Then
-            strQuavovexPlusLinkText &= "<br />" & objMan.AddressLine02
+            strQuavovexPlusLinkText &= "<br />" & HttpUtility.HtmlEncode(objMan.AddressLine02)
         End If
 
         If Not (String.IsNullOrEmpty(objMan.AddressLine03)) Then
-            strQuavovexPlusLinkText &= "<br />" & objMan.AddressLine03
+            strQuavovexPlusLinkText &= "<br />" & HttpUtility.HtmlEncode(objMan.AddressLine03)
         End If
 
         If Not (String.IsNullOrEmpty(objMan.AddressLine04)) Then
-            strQuavovexPlusLinkText &= "<br />" & objMan.AddressLine04
+            strQuavovexPlusLinkText &= "<br />" & HttpUtility.HtmlEncode(objMan.AddressLine04)
         End If
 
         If Not (String.IsNullOrEmpty(objMan.AddressLine05)) Then
-            strQuavovexPlusLinkText &= "<br />" & objMan.AddressLine05
+            strQuavovexPlusLinkText &= "<br />" & HttpUtility.HtmlEncode(objMan.AddressLine05)
         End If
 
         If Not (String.IsNullOrEmpty(objMan.AddressLine06)) Then
-            strQuavovexPlusLinkText &= "<br />" & objMan.AddressLine06
+            strQuavovexPlusLinkText &= "<br />" & HttpUtility.HtmlEncode(objMan.AddressLine06)
         End If
 
-        strQuavovexPlusLinkText &= "<br />" & objMan.PostCode
+        strQuavovexPlusLinkText &= "<br />" & HttpUtility.HtmlEncode(objMan.PostCode)
         strQuavovexPlusLinkText &= "<br />" & strHyperlink
         strQuavovexPlusLinkText &= "<br />" & strEmailHyperlink
 
