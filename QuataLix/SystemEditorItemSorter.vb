@@ -272,8 +272,10 @@ Public Class SystemEditorItemSorter
                     Exit Sub
             End Select
 
-            ' Removes whichever entry holds this sort key in the list.
-            RemoveItemFromList(objList, strSortKey)
+            ' Removes the entry holding this sort key only when it belongs to this entity.
+            If objList.ContainsKey(strSortKey) AndAlso objList(strSortKey) = strGuidKey Then
+                RemoveItemFromList(objList, strSortKey)
+            End If
         End If
     End Sub
 
