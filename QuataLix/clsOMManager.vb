@@ -401,7 +401,10 @@ Public Class ScopeEditorItemSorter
         'get the key
         Dim strCAWSNotation As String = "SystemContentBlock_" & strGuid
         'remove it
-        RemoveItemFromList(strCAWSNotation)
+        Dim objNode As DevComponents.AdvTree.Node = FindNodeByTag(m_objRootNode.Nodes, strCAWSNotation)
+        If objNode IsNot Nothing Then
+            objNode.Remove()
+        End If
     End Sub
 
     Public Sub RemoveClassificationItemFromList(ByVal objClassificationItem As ClassificationItem)
@@ -475,13 +478,26 @@ Public Class ScopeEditorItemSorter
         Dim blnReturnValue As Boolean
         Dim strCAWSNotation As String = "SystemContentBlock_" & strGuid
 
-        If m_objRootNode.Nodes.Find(strCAWSNotation, True).Length > 0 Then
+        If FindNodeByTag(m_objRootNode.Nodes, strCAWSNotation) IsNot Nothing Then
             blnReturnValue = True
         Else
             blnReturnValue = False
         End If
 
         Return blnReturnValue
+    End Function
+
+    Private Function FindNodeByTag(ByVal objNodes As DevComponents.AdvTree.NodeCollection, ByVal strTag As String) As DevComponents.AdvTree.Node
+        For Each objNode As DevComponents.AdvTree.Node In objNodes
+            If TypeOf objNode.Tag Is String AndAlso CStr(objNode.Tag) = strTag Then
+                Return objNode
+            End If
+            Dim objFound As DevComponents.AdvTree.Node = FindNodeByTag(objNode.Nodes, strTag)
+            If objFound IsNot Nothing Then
+                Return objFound
+            End If
+        Next
+        Return Nothing
     End Function
 
     ''' <summary>
