@@ -121,7 +121,7 @@ Partial Public Class clsOMManger
                 lstSystemEntityIDs = (From objID In objScopeXML.Descendants("Ent").Elements("ID") Select Guid.Parse(objID.Value)).ToList
             End If
 
-            Return objScopeXML.CreateReader
+            Return If(objScopeXML IsNot Nothing, objScopeXML.CreateReader, Nothing)
         Else
             Return Nothing
         End If
