@@ -313,7 +313,14 @@ Partial Public Class clsOMManger
                             ' This is a blocking call to the online service on the UI thread. A
                             ' network or service error lands in the inner Catch before
                             ' ContractInfo is written back, so even the edited property is lost.
-                            Dim sc As QUAVOVEXOnlineService.SuggestedContract = onlineAccess.ReturnSuggestedContractForCode(objData("innerText").ToString)
+                            Dim sc As QUAVOVEXOnlineService.SuggestedContract = Nothing
+                            Try
+                                sc = onlineAccess.ReturnSuggestedContractForCode(objData("innerText").ToString)
+                                onlineAccess.Close()
+                            Catch
+                                onlineAccess.Abort()
+                                Throw
+                            End Try
 
                             ' When no contract matches the code, only the edited property and its
                             ' modification stamps are saved. The derived fields keep their old
