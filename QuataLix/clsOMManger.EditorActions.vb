@@ -63,11 +63,8 @@ Partial Public Class clsOMManger
 
                 Dim objKeyword As Keyword = objEntity.GetKeywordByID(Guid.Parse(strItemID))
 
-                ' Identifier keywords are refused here, and False is returned before anything is
-                ' changed or saved.
-                If objKeyword.IsIdentifier Then
-                    Return False
-                End If
+                ' Identifier keywords are cleared further below, before the status is changed and
+                ' saved.
 
                 ' The editor ids are collected once, before the status changes, and every save
                 ' below gets this same list, so all of them target the same editors.
@@ -181,8 +178,9 @@ Partial Public Class clsOMManger
             ' When linked entities are checked out, the dialog lists each one with its user,
             ' nothing is deleted and False is returned.
             Dim saveDeleteList = checkedOutEntityList.Select(Function(x) New SaveDeleteDlgItems(m_objSpec.GetEntityByID(x.ID), x.User)).ToList()
-            Dim dialog = New frmOtherUsersEditingJob(saveDeleteList, frmOtherUsersEditingJob.OthersEditingJobType.DocumentOrSpace, frmAbstractSaveDelete.ItemType.Document, New With {.Title = documentString})
-            dialog.ShowDialog()
+            Using dialog = New frmOtherUsersEditingJob(saveDeleteList, frmOtherUsersEditingJob.OthersEditingJobType.DocumentOrSpace, frmAbstractSaveDelete.ItemType.Document, New With {.Title = documentString})
+                dialog.ShowDialog()
+            End Using
         Catch ex As Exception
 
             ' Errors go to the caller rather than being logged, so a missing document surfaces as
@@ -254,8 +252,9 @@ Partial Public Class clsOMManger
             ' When linked entities are checked out, the dialog lists each one with its user,
             ' nothing is deleted and False is returned.
             Dim saveDeleteList = checkedOutEntityList.Select(Function(x) New SaveDeleteDlgItems(m_objSpec.GetEntityByID(x.ID), x.User)).ToList()
-            Dim dialog = New frmOtherUsersEditingJob(saveDeleteList, frmOtherUsersEditingJob.OthersEditingJobType.Space, frmAbstractSaveDelete.ItemType.Document, New With {.Title = objSpace.Title})
-            dialog.ShowDialog()
+            Using dialog = New frmOtherUsersEditingJob(saveDeleteList, frmOtherUsersEditingJob.OthersEditingJobType.Space, frmAbstractSaveDelete.ItemType.Document, New With {.Title = objSpace.Title})
+                dialog.ShowDialog()
+            End Using
         Catch ex As Exception
             Throw ex
 
@@ -312,7 +311,7 @@ Partial Public Class clsOMManger
             Return hasGuidance
         End If
 
-        If Not Guid.TryParse(strEntityID, entityGuid) And Not Guid.TryParse(strKeywordID, keywordGuid) Then
+        If Not Guid.TryParse(strEntityID, entityGuid) Or Not Guid.TryParse(strKeywordID, keywordGuid) Then
             Return hasGuidance
         End If
 
@@ -398,8 +397,8 @@ Partial Public Class clsOMManger
                     Next
                 End If
             End If
-            ' False is returned on this path as well, even after unscheduling.
-            Return False
+            ' True is returned on this path once unscheduling has run.
+            Return True
 
         Catch ex As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.FAIL, ex.Message)
