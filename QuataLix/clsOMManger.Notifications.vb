@@ -518,7 +518,7 @@ Partial Public Class clsOMManger
 
             ' When the current system is a parent, the entities are rebuilt from the system's own
             ' data and re-added. Otherwise they are removed from the editor.
-            If parentSystems.Contains(m_objSystem.EntityID) Then 'equals is important
+            If parentSystems IsNot Nothing AndAlso Me.m_objSystem IsNot Nothing AndAlso parentSystems.Contains(m_objSystem.EntityID) Then 'equals is important
 
                 For count As Integer = 0 To guids.Length - 1
 
