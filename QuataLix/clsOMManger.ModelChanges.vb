@@ -70,7 +70,7 @@ Implements IDisposable
        Private Sub HandleScheduleUpdated(ByVal objSender As Object, ByVal objUserInfo As System.Collections.Hashtable)
            If IsNothing(m_objSchedule) = False Then
                ' This is the negation of the deletion test in HandleScheduleRemoved.
-               If m_objSchedule.IsExcluded = False OrElse (m_objSchedule.GetScheduleLinks().Any(Function(l) l.IsExcluded = False)) Then
+               If m_objSchedule.IsExcluded = False AndAlso (m_objSchedule.GetScheduleLinks().Any(Function(l) l.IsExcluded = False)) Then
                    RaiseEvent RefreshSchedule(objSender, objUserInfo)
                End If
            Else
@@ -191,7 +191,7 @@ Implements IDisposable
                            objUserInfo.Add("Show1stLevelKeywordValueID", previousKeyword.KeywordID.ToString)
                        Else
                            ' the keyword being made first has NO children, so the keyword will be AT THE FIRST LEVEL and therefore should be visible
-                           objUserInfo.Add("Show1stLevelKeywordValueID", previousKeyword.KeywordID.ToString)
+                           objUserInfo.Add("Show1stLevelKeywordValueID", keyword.KeywordID.ToString)
                        End If
                    End If
                End If
