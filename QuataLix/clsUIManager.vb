@@ -273,6 +273,7 @@ Public Class clsUIManager
     ''' </summary>
     Private Sub UpdateKeyword(ByVal strID As String, ByVal bAllowDuplicateNames As Boolean, _
                               ByVal bShowDuplicateWarning As Boolean, Optional ByVal temporarallyDisableUpdate As Boolean = False)
+        Dim bDisabledHere As Boolean = False
         Try
 
             ' While updates are disabled, the whole call is dropped. InsertHyperlink disables
@@ -285,6 +286,7 @@ Public Class clsUIManager
             If m_bEnableKeywordUpdate AndAlso temporarallyDisableUpdate Then
                 m_bEnableKeywordUpdateOriginal = m_bEnableKeywordUpdate
                 m_bEnableKeywordUpdate = False
+                bDisabledHere = True
             End If
 
             If strID.StartsWith("Sched_") OrElse strID.StartsWith("ClsSchedule") Then Exit Sub
@@ -408,8 +410,9 @@ Public Class clsUIManager
             Throw
         Finally
             ' Finally runs on every exit from the Try, including the early Exit Sub returns.
-            ' It sets the flag back to m_bEnableKeywordUpdateOriginal whenever the two differ.
-            If m_bEnableKeywordUpdate <> m_bEnableKeywordUpdateOriginal Then
+            ' When this call disabled updates, it sets the flag back to
+            ' m_bEnableKeywordUpdateOriginal.
+            If bDisabledHere AndAlso m_bEnableKeywordUpdate <> m_bEnableKeywordUpdateOriginal Then
                 m_bEnableKeywordUpdate = m_bEnableKeywordUpdateOriginal
             End If
         End Try
@@ -1479,7 +1482,7 @@ Public Class clsUIManager
         Dim strLink As String = "As <a class='scheduleTitle' href='nbso://RlEnt?id=%1' id='Sched_%1'>%2</a>"
         If Not objSLI.IsExcluded Then
             strLink = strLink.Replace("%1", objSLI.ScheduleID.ToString)
-            strLink = strLink.Replace("%2", objSLI.ScheduleLink.Title)
+            strLink = strLink.Replace("%2", HttpUtility.HtmlEncode(objSLI.ScheduleLink.Title))
         Else
             strLink = ""
         End If
@@ -1568,6 +1571,7 @@ Public Class clsUIManager
             ' Always re-enables keyword updates, even after Cancel or an exception. This
             ' restores the state the dialog changed.
             m_bEnableKeywordUpdate = True
+            objForm.Dispose()
         End Try
 
     End Sub
@@ -1863,16 +1867,16 @@ Public Class clsUIManager
 
         ' Strips an element id down to its GUID. Worked example: "KWVal_" plus a 36-character
         ' GUID plus "_2" is 44 characters long. The second half starts at index 22, which is
-        ' inside the GUID, and it holds "_2", so everything from the last underscore is cut.
+        ' inside the GUID, and it holds "_2", so everything from the first underscore in that half is cut.
         ' The loop then drops "KWVal_". This relies on the prefix being shorter than the GUID,
         ' so the midpoint falls inside the GUID. Without a suffix, the second half holds only
         ' GUID characters, which use hyphens, not underscores, so nothing is cut.
         Dim strReturn As String = strhtmlID
         'If the second half of the ID contains an underscore
-        'then remove the suffix after the last one
+        'then remove the suffix from the first one there
         If strReturn.Substring(strReturn.Length \ 2).Contains("_") Then
-            ' Grab last underscore.
-            strReturn = strReturn.Substring(0, strReturn.LastIndexOf("_"))
+            ' Grab first underscore in the second half.
+            strReturn = strReturn.Substring(0, strReturn.IndexOf("_", strReturn.Length \ 2))
         End If
 
         ' Drops everything up to and including the first underscore, repeating until none is
