@@ -305,6 +305,7 @@ Public Partial Class ucSpecificationEditor
         biScopeEditorKeywordGuidanceAddUserNote.Command = Nothing
         biScopeEditorKeywordGuidanceEditUserNote.Command = Nothing
         biScopeEditorKeywordGuidanceDeleteUserNote.Command = Nothing
+        biScopeEditorKeywordSetIdentifier.Command = Nothing
         biScopeEditorClassificationItemKeywords.Command = Nothing
 
         m_objClauseKeywordsCommand.Dispose()
@@ -343,6 +344,13 @@ Public Partial Class ucSpecificationEditor
         RemoveHandler m_objKeywordSetAsIdentifierCommand.Executed, AddressOf KeywordSetAsIdentifier
         m_objKeywordSetAsIdentifierCommand.Dispose()
         m_objKeywordSetAsIdentifierCommand = Nothing
+
+        m_objClassificationItemKeywordsCommand.Dispose()
+        m_objClassificationItemKeywordsCommand = Nothing
+
+        RemoveHandler m_objClassificationItemKeywordsAddIdentifierCommand.Executed, AddressOf ClassificationItemAddIdentifier
+        m_objClassificationItemKeywordsAddIdentifierCommand.Dispose()
+        m_objClassificationItemKeywordsAddIdentifierCommand = Nothing
 
         ' ribbon bar buttons
 
@@ -473,7 +481,7 @@ Public Partial Class ucSpecificationEditor
                         m_objUnParkKeywordCommand.Visible = False
                         m_objDeleteKeywordCommand.Enabled = False
                         m_objDeleteKeywordCommand.Visible = True
-                        m_objDeleteKeywordRibbonCommand.Enabled = True
+                        m_objDeleteKeywordRibbonCommand.Enabled = False
 
                 End Select
 
