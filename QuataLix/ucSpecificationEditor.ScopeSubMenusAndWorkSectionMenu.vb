@@ -322,12 +322,18 @@ Partial Public Class ucSpecificationEditor
         Me.biWorkSectionEditorClauseGuidanceDeleteUserNote.Command = Nothing
 
         Me.biWorkSectionEditorNewClause.Command = Nothing
+        Me.biWorkSectionEditorDeleteClause.Command = Nothing
+        Me.biWorkSectionEditorNewKeyword.Command = Nothing
         Me.biWorkSectionEditorDeleteKeyword.Command = Nothing
         Me.biWorkSectionEditorParkKeyword.Command = Nothing
         Me.biWorkSectionEditorUnParkKeyword.Command = Nothing
         Me.biWorkSectionEditorDeleteKeyword.Command = Nothing
 
         Me.biWorkSectionEditorKeywordGuidance.Command = Nothing
+        Me.biWorksectionEditorKeywordMoveUp.Command = Nothing
+        Me.biWorkSectionEditorKeywordMoveDown.Command = Nothing
+        Me.biWorkSectionEditorKeywordDecreaseListLevel.Command = Nothing
+        Me.biWorksectionEditorKeywordIncreaseListLevel.Command = Nothing
         Me.biWorkSectionEditorKeywordGuidanceAddUserNote.Command = Nothing
         Me.biWorkSectionEditorKeywordGuidanceEditUserNote.Command = Nothing
         Me.biWorkSectionEditorKeywordGuidanceDeleteUserNote.Command = Nothing
@@ -357,6 +363,10 @@ Partial Public Class ucSpecificationEditor
         Me.m_objAddToOfficeMasterWSCommand.Dispose()
         Me.m_objAddToOfficeMasterWSCommand = Nothing
 
+        RemoveHandler Me.m_objDeleteClauseCommand.Executed, AddressOf DeleteClause
+        Me.m_objDeleteClauseCommand.Dispose()
+        Me.m_objDeleteClauseCommand = Nothing
+
         RemoveHandler Me.m_objParkKeywordCommand.Executed, AddressOf ParkKeyword
         Me.m_objParkKeywordCommand.Dispose()
         Me.m_objParkKeywordCommand = Nothing
@@ -375,6 +385,26 @@ Partial Public Class ucSpecificationEditor
         RemoveHandler Me.m_objKeywordGuidanceAddUserNoteCommand.Executed, AddressOf KeywordGuidanceAddUserNote
         Me.m_objKeywordGuidanceAddUserNoteCommand.Dispose()
         Me.m_objKeywordGuidanceAddUserNoteCommand = Nothing
+
+        RemoveHandler Me.m_objNewKeywordCommand.Executed, AddressOf NewKeyword
+        Me.m_objNewKeywordCommand.Dispose()
+        Me.m_objNewKeywordCommand = Nothing
+
+        RemoveHandler Me.m_objMoveKeywordDownCommand.Executed, AddressOf MoveKeywordDown
+        Me.m_objMoveKeywordDownCommand.Dispose()
+        Me.m_objMoveKeywordDownCommand = Nothing
+
+        RemoveHandler Me.m_objMoveKeywordUpCommand.Executed, AddressOf MoveKeywordUp
+        Me.m_objMoveKeywordUpCommand.Dispose()
+        Me.m_objMoveKeywordUpCommand = Nothing
+
+        RemoveHandler Me.m_objIndentKeywordCommand.Executed, AddressOf IndentKeyword
+        Me.m_objIndentKeywordCommand.Dispose()
+        Me.m_objIndentKeywordCommand = Nothing
+
+        RemoveHandler Me.m_objOutdentKeywordCommand.Executed, AddressOf OutdentKeyword
+        Me.m_objOutdentKeywordCommand.Dispose()
+        Me.m_objOutdentKeywordCommand = Nothing
 
         ' Ribbon Items Commands
 
