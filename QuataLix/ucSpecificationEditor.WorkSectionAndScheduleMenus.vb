@@ -219,7 +219,7 @@ Partial Class ucSpecificationEditor
         End Select
 
         ' Office-master clauses are never deletable, whatever the selection type.
-        If m_objSelectedEntity.IsOfficeMaster Then
+        If m_objSelectedEntity Is Nothing OrElse m_objSelectedEntity.IsOfficeMaster Then
             m_objDeleteClauseRibbonCommand.Enabled = False
             m_objDeleteClauseCommand.Enabled = False
             m_objDeleteClauseCommand.Visible = False
@@ -248,18 +248,17 @@ Partial Class ucSpecificationEditor
     End Sub
 
     ''' <summary>
-    ''' This runs each time the menu opens and re-enables the add-user-note command for the current
-    ''' selection type. It overrides whatever UpdateWorkSectionEditorContextMenu set for that
-    ''' command.
+    ''' This runs each time the menu opens and matches the add-user-note command for the current
+    ''' selection type to the guidance command that UpdateWorkSectionEditorContextMenu set.
     ''' </summary>
     Private Sub biWorkSectionEditorContextMenu_PopupShowing(sender As Object, e As EventArgs) Handles biWorkSectionEditorContextMenu.PopupShowing
         Select Case CurrentlySelectedType
             Case enSelectionTypes.Entity
-                m_objClauseGuidanceAddUserNoteCommand.Enabled = True
-                m_objClauseGuidanceAddUserNoteCommand.Visible = True
+                m_objClauseGuidanceAddUserNoteCommand.Enabled = m_objClauseGuidanceCommand.Enabled
+                m_objClauseGuidanceAddUserNoteCommand.Visible = m_objClauseGuidanceCommand.Visible
             Case enSelectionTypes.Keyword
-                m_objKeywordGuidanceAddUserNoteCommand.Visible = True
-                m_objKeywordGuidanceAddUserNoteCommand.Enabled = True
+                m_objKeywordGuidanceAddUserNoteCommand.Visible = m_objKeywordGuidanceCommand.Visible
+                m_objKeywordGuidanceAddUserNoteCommand.Enabled = m_objKeywordGuidanceCommand.Enabled
         End Select
     End Sub
 
@@ -378,6 +377,9 @@ Partial Class ucSpecificationEditor
         RemoveHandler m_objDeleteKeywordCommand.Executed, AddressOf DeleteKeyword
         m_objDeleteKeywordCommand.Dispose()
         m_objDeleteKeywordCommand = Nothing
+        RemoveHandler m_objScheduleKeywordsAddUniKeywordCommand.Executed, AddressOf ScheduleAddUniversalKeyword
+        m_objScheduleKeywordsAddUniKeywordCommand.Dispose()
+        m_objScheduleKeywordsAddUniKeywordCommand = Nothing
         biScheduleEditorUnParkClause.Command = Nothing
         RemoveHandler m_objScheduleUnParkClauseCommand.Executed, AddressOf ScheduleActivateEntity
         m_objScheduleUnParkClauseCommand.Dispose()
@@ -404,7 +406,7 @@ Partial Class ucSpecificationEditor
         RemoveHandler m_objSetClauseSuffixRibbonCommand.Executed, AddressOf KeywordSetAsIdentifier
         m_objSetClauseSuffixRibbonCommand.Dispose()
         m_objSetClauseSuffixRibbonCommand = Nothing
-        RemoveHandler m_objResetToQUAVOVEXCommand.Executed, AddressOf KeywordSetAsIdentifier
+        RemoveHandler m_objResetToQUAVOVEXCommand.Executed, AddressOf ClauseResetToQUAVOVEX
         m_objResetToQUAVOVEXCommand.Dispose()
         m_objResetToQUAVOVEXCommand = Nothing
     End Sub
