@@ -266,7 +266,9 @@ Partial Public Class ucSpecificationEditor
         ' Display the user a dialog with the Delete recommendation.
         Dim deleteHelperFrm As New ElteNex.frmDelete(New List(Of SaveDeleteDlgItems) From {saveDeleteDlgItem}, ElteNex.frmAbstractSaveDelete.ItemType.Clause)
 
-        If deleteHelperFrm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        Dim deleteResult As Windows.Forms.DialogResult = deleteHelperFrm.ShowDialog(Me)
+        deleteHelperFrm.Dispose()
+        If deleteResult = Windows.Forms.DialogResult.OK Then
             ' Removes the clause only from the current classification item, and only after the
             ' user confirms. The editor view is updated after the data.
             preliminaryClause.Remove(New List(Of Guid) From {m_objClassificationItem.ClassificationItemID}, False, True, False, True)
@@ -302,6 +304,7 @@ Partial Public Class ucSpecificationEditor
     Private Sub ClauseResetToQUAVOVEX(sender As Object, e As EventArgs)
         Dim confirmationDialog As New frmRestToQUAVOVEX()
         Dim confirmationResult As System.Windows.Forms.DialogResult = confirmationDialog.ShowDialog()
+        confirmationDialog.Dispose()
         If confirmationResult = System.Windows.Forms.DialogResult.OK Then
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
             Dim resultArgs As New QUAVOVEXSuperBoxResultEventArgs
@@ -331,6 +334,7 @@ Partial Public Class ucSpecificationEditor
             Return
         End If
 
+        Dim previousStatus As Keyword.KeywordStatuses = objKeyword.KeywordStatus
         Try
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 
@@ -343,7 +347,10 @@ Partial Public Class ucSpecificationEditor
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
 
         Catch ex As Exception
+            objKeyword.KeywordStatus = previousStatus
+            Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
+            Windows.Forms.MessageBox.Show(Me, ex.Message)
         End Try
     End Sub
 
