@@ -88,10 +88,10 @@ Partial Public Class ucSpecificationEditor
             btnRefresh.Visible = False
             btnUnschedule.Visible = False
         End If
-        SetEditorLayout()
         ' This stores the requested state, not the permission-filtered visibility, for
         ' SetEditorLayout to use while the control is hidden.
         m_bWasValidatePanelVisible = bShow
+        SetEditorLayout()
         'reset the cursor for the control so they don't see an Ibeam when the mouse hovers over 
         lblValidatePanel.Cursor = Cursors.Default
         btnRefresh.Cursor = Cursors.Default
@@ -125,7 +125,7 @@ Partial Public Class ucSpecificationEditor
             Case 1
                 ' By default the single visible bar is taken to be the ribbon.
                 wbEditor.Location = New Point(1, Me.TitleTopBar.Height)
-                If lblValidatePanel.Visible Then
+                If bValidatePanelVisible Then
                     'move browser down to go underneath the validate panel with the same x coordinate.
                     wbEditor.Location = New Point(1, lblValidatePanel.Height)
                     'move validate panel to top location
