@@ -230,11 +230,15 @@ Partial Public Class ucSpecificationEditor
         biValidateAcceptChangeAndMoveNext.Command = Nothing
         biValidateAcceptChange.Command = Nothing
         biValidateAcceptAllChanges.Command = Nothing
+        biValidateAcceptAllRefDocChanges.Command = Nothing
         biValidateRejectChangeAndMoveNext.Command = Nothing
         biValidateRejectChange.Command = Nothing
         biValidateShowReport.Command = Nothing
         biValidateHideUpdates.Command = Nothing
         biValidateSuppressUpdates.Command = Nothing
+        biValidateOMOpenEditor.Command = Nothing
+        biValidateOMFeedbackQUAVOVEX.Command = Nothing
+        biValidateOMFeedbackOfficeMaster.Command = Nothing
 
         'Detach handlers
         RemoveHandler m_objValidateAcceptAndMoveNextCommand.Executed, AddressOf Me.ValidateAcceptAndMoveNext
@@ -444,9 +448,9 @@ Partial Public Class ucSpecificationEditor
     End Function
 
     Private Sub m_objAddToOfficeMasterWSCommand_Completed(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' Only Nothing is caught here; an empty or malformed string passes and Guid.Parse throws
-        ' below.
-        If m_selectedEntityGUID Is Nothing Then
+        ' Nothing and an empty string are caught here; a malformed string passes and Guid.Parse
+        ' throws below.
+        If String.IsNullOrEmpty(m_selectedEntityGUID) Then
             MessageBox.Show("Unable to find selected clause")
             Exit Sub
         End If
@@ -457,7 +461,7 @@ Partial Public Class ucSpecificationEditor
     End Sub
 
     Private Sub m_objAddToOfficeMasterSystemCommand_Completed(ByVal sender As Object, ByVal e As System.EventArgs)
-        If m_selectedEntityGUID Is Nothing Then
+        If String.IsNullOrEmpty(m_selectedEntityGUID) Then
             MessageBox.Show("Unable to find selected clause")
             Exit Sub
         End If
