@@ -383,7 +383,7 @@ Partial Class ucSpecificationEditor
             Else
                 elemXML = New XElement(XName.Get("Txt", ""))
             End If
-            _uiManager.UpdatedKeyword(elemXML, objKeyword.KeywordID.ToString(), objKeyword.UpdateInfoText, False, True)
+            _uiManager.UpdatedKeyword(elemXML, guidKeywordID.ToString(), If(objKeyword IsNot Nothing, objKeyword.UpdateInfoText, Nothing), False, True)
         Next
     End Sub
     ''' <summary>
