@@ -267,7 +267,7 @@ Partial Public Class ucSpecificationEditor
                 ' Dependent items are only touched when the base keyword currently holds a "<Man"
                 ' element. The user must then answer Yes; No or Cancel leaves the handler before
                 ' anything is changed.
-                If Not String.IsNullOrEmpty(objBaseExprKeyword.KeywordValue) AndAlso objBaseExprKeyword.KeywordValue.Contains("<Man") Then
+                If objBaseExprKeyword IsNot Nothing AndAlso Not String.IsNullOrEmpty(objBaseExprKeyword.KeywordValue) AndAlso objBaseExprKeyword.KeywordValue.Contains("<Man") Then
                     If MessageBox.Show("Removing this item will delete clause items related to the currently defined product." & vbCrLf & vbCrLf & "Do you wish to continue?", Application.ProductName, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.Yes Then
                         objBaseExprKeyword.KeywordValue = "<Txt />"
                         objBaseExprKeyword.Update(clauseGUIDs)
@@ -361,6 +361,7 @@ Partial Public Class ucSpecificationEditor
             htDrawDocUpdate.Add("innerText", strFileName)
             m_objOM.ProjectDetailsItemUpdated("KeywordValue", htDrawDocUpdate)
         End If
+        objDialog.Dispose()
     End Sub
 
     Private Sub m_objSuperPanelManager_ShowAllDocuments(ByVal sender As QUAVOVEXSuperPanelManager, ByVal objEditorType As ProjectDetailEditorTypes) Handles m_objSuperPanelManager.ShowProjectDetailsWindow
