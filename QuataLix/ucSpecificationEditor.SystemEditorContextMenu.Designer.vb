@@ -209,6 +209,8 @@ Partial Class ucSpecificationEditor
         biSystemEditorUnscheduleEntity.Command = Nothing
         biSystemEditorCreateNewSchedule.Command = Nothing
 
+        biSystemEditorAddToOfficeMaster.Command = Nothing
+
         biSystemEditorNewKeyword.Command = Nothing
         biSystemEditorParkKeyword.Command = Nothing
         biSystemEditorUnParkKeyword.Command = Nothing
@@ -221,6 +223,7 @@ Partial Class ucSpecificationEditor
         biSystemEditorKeywordGuidanceAddUserNote.Command = Nothing
         biSystemEditorKeywordGuidanceEditUserNote.Command = Nothing
         biSystemEditorKeywordGuidanceDeleteUserNote.Command = Nothing
+        biSystemEditorKeywordSetIdentifier.Command = Nothing
 
         RemoveHandler m_objNewClauseCommand.Executed, AddressOf Me.NewClause
         m_objNewClauseCommand.Dispose()
