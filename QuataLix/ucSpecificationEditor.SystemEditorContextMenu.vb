@@ -499,7 +499,7 @@ Partial Public Class ucSpecificationEditor
         If CurrentlySelectedType = enSelectionTypes.Keyword Then
             If m_objSelectedEntity.GetScheduleLinks().Any(Function(s) Not s.IsExcluded) Then
                 ' With no selected keyword the check-out test is skipped, so the item is enabled.
-                If m_objSelectedKeyword IsNot Nothing AndAlso m_objSelectedKeyword.ParentEntity.IsCheckedOutToCurrentUser = False Then
+                If m_objSelectedKeyword IsNot Nothing AndAlso m_objSelectedKeyword.ParentEntity IsNot Nothing AndAlso m_objSelectedKeyword.ParentEntity.IsCheckedOutToCurrentUser = False Then
                     m_objScheduleUnscheduleCommand.Enabled = False
                 Else
                     m_objScheduleUnscheduleCommand.Enabled = True
@@ -510,7 +510,7 @@ Partial Public Class ucSpecificationEditor
             Else
                 m_objScheduleUnscheduleCommand.Enabled = False
                 m_objScheduleUnscheduleCommand.Visible = False
-                If m_objSelectedKeyword IsNot Nothing AndAlso m_objSelectedKeyword.ParentEntity.IsCheckedOutToCurrentUser = False Then
+                If m_objSelectedKeyword IsNot Nothing AndAlso m_objSelectedKeyword.ParentEntity IsNot Nothing AndAlso m_objSelectedKeyword.ParentEntity.IsCheckedOutToCurrentUser = False Then
                     m_objClauseCreateScheduleCommand.Enabled = False
                 Else
                     m_objClauseCreateScheduleCommand.Enabled = True
