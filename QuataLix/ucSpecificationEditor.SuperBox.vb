@@ -207,7 +207,7 @@ Partial Public Class ucSpecificationEditor
                 ' added. Any link whose target is not among the picked drawings and documents is
                 ' removed, so an empty pick removes all of them.
                 Dim drawingRelationshipsToDelete = From link In .GetDrawingsAndDocumentsLinks()
-                                                   Where Not (Aggregate spaceLink In objSuperBoxResults.DrawingsAndDocuments
+                                                   Where objSuperBoxResults.DrawingsAndDocuments IsNot Nothing AndAlso Not (Aggregate spaceLink In objSuperBoxResults.DrawingsAndDocuments
                                                               Into Any(link.DrawingAndDocument.Equals(spaceLink))
                                                               )
 
@@ -224,7 +224,7 @@ Partial Public Class ucSpecificationEditor
                 ' Spaces are compared against every space of the keyword's parent entity, so one
                 ' keyword's pick changes the space links of the whole entity.
                 Dim spaceRelationshipsToDelete = From link In .ParentEntity.GetSpaces()
-                                                    Where Not (Aggregate spaceLink In objSuperBoxResults.Spaces
+                                                    Where objSuperBoxResults.Spaces IsNot Nothing AndAlso Not (Aggregate spaceLink In objSuperBoxResults.Spaces
                                                                Into Any(link.Space.Equals(spaceLink))
                                                                )
 
