@@ -48,6 +48,8 @@ Public Class ucSuperBoxBottomPanel
         Dim p2 As New Pen(Color.FromArgb(245, 245, 245))
         g.DrawLine(p, -1, 0, Width, 0)
         g.DrawLine(p2, -1, 1, Width, 1)
+        p.Dispose()
+        p2.Dispose()
     End Sub
 
     Private Sub btnCancel_LostFocus(sender As Object, e As EventArgs) Handles btnCancel.LostFocus
