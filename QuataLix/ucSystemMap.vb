@@ -99,11 +99,12 @@ Public Class ucSystemMap
             End If
             e.Node.Nodes.Add(newNode)
 
-            ' Each new child gets an index entry under every index copy of its parent. This lets
-            ' later updates and removals find it wherever it appears.
+            ' Each new child gets an index entry under the index entry of the node being expanded.
+            ' This lets later updates and removals find it wherever it appears.
             Dim objAdvTreeNodes As DevComponents.AdvTree.Node() = m_objRootNode.Nodes.Find(objEntity.EntityID.ToString(), True)
             If objAdvTreeNodes.Length > 0 Then
                 For Each objParentNode As DevComponents.AdvTree.Node In objAdvTreeNodes
+                    If objParentNode.Tag IsNot e.Node Then Continue For
                     Dim objAdvTreeNode As New DevComponents.AdvTree.Node
                     objAdvTreeNode.Name = objChild.EntityID.ToString()
                     objAdvTreeNode.Tag = newNode
@@ -238,6 +239,7 @@ Public Class ucSystemMap
         objNode.Tag = contentNode
         ' The index entry must exist before Expand below, because BeforeExpand looks up the
         ' expanded node's ID in the index to attach the child entries.
+        m_objRootNode.Nodes.Clear()
         m_objRootNode.Nodes.Add(objNode)
         tgxMap.BeginUpdate()
         tgxMap.Nodes.Clear()
@@ -282,7 +284,7 @@ Public Class ucSystemMap
         Dim objAdvTreeNodes As DevComponents.AdvTree.Node() = m_objRootNode.Nodes.Find(objEntity.EntityID.ToString(), True)
         If objAdvTreeNodes.Length > 0 Then
             For Each objAdvTreeNode As DevComponents.AdvTree.Node In objAdvTreeNodes
-                CType(objAdvTreeNode.Tag, DevComponents.Tree.Node).Text = objEntity.Title
+                CType(objAdvTreeNode.Tag, DevComponents.Tree.Node).Text = objEntity.ClauseTitleFull
             Next
         End If
     End Sub
@@ -366,11 +368,17 @@ Public Class ucSystemMap
                                 Continue For
                         End Select
 
+                        ' A copy whose children are not loaded yet is left for BeforeExpand to fill.
+                        Dim objParentDiagramNode As DevComponents.Tree.Node = CType(objAdvTreeNode.Tag, DevComponents.Tree.Node)
+                        If objAdvTreeNode.Nodes.Count = 0 AndAlso Not objParentDiagramNode.Expanded Then
+                            objParentDiagramNode.ExpandVisibility = eNodeExpandVisibility.Visible
+                            Continue For
+                        End If
                         ' The check searches only this copy's subtree, so each copy gets at most
                         ' one node per entity.
                         If objAdvTreeNode.Nodes.Find(objEnt.EntityID.ToString, True).Length <= 0 Then
                             Dim objNode As New DevComponents.Tree.Node()
-                            objNode.Text = objEnt.Title
+                            objNode.Text = objEnt.ClauseTitleFull
 
                             objNode.Image = ilClauseTypes.Images(objEnt.Type)
                             objNode.Name = objEnt.EntityID.ToString()
