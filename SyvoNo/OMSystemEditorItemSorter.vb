@@ -101,7 +101,7 @@ Public Class OMSystemEditorItemSorter
 
         ' Underscores and letter pairs are stripped from the notation, e.g. "Ab_12_3" becomes
         ' "123". A capital not followed by a lower-case letter stays.
-        Dim strSortKey As String = Regex.Replace(objEntity.PrimaryClassificationItem.Notation, "_|[A-z][a-z]", "")
+        Dim strSortKey As String = Regex.Replace(objEntity.PrimaryClassificationItem.Notation, "_|[A-Za-z][a-z]", "")
         ' An existing lookup entry is never overwritten, so the first key and type recorded for an
         ' ID stay.
         If Not m_objLookUpTable.ContainsKey(objEntity.EntityID.ToString()) Then
@@ -241,7 +241,7 @@ Public Class OMSystemEditorItemSorter
                 Case Else
                     Return
             End Select
-            RemoveItemFromList(objList, strSortKey)
+            If objList.ContainsKey(strSortKey) AndAlso objList(strSortKey) = strValue Then RemoveItemFromList(objList, strSortKey)
         End If
     End Sub
 
