@@ -240,6 +240,9 @@ Partial Public Class ObjectModelManager
         Dim xDoc As XDocument
 
         xDoc = GetWorksectionXMLWrapperForPMEntity()
+        If xDoc Is Nothing Then
+            Return Nothing
+        End If
 
         If Not bIsReadOnly Then
             bIsReadOnly = IsCheckedOut(xDoc)
@@ -1246,7 +1249,7 @@ Partial Public Class ObjectModelManager
 
         Dim entGuid As Guid
         Dim kWGuid As Guid
-        If (Not Guid.TryParse(strEntityID, entGuid)) And (Not Guid.TryParse(strKeywordID, kWGuid)) Then
+        If (Not Guid.TryParse(strEntityID, entGuid)) OrElse (Not Guid.TryParse(strKeywordID, kWGuid)) Then
             Return False
         End If
 
@@ -1693,7 +1696,7 @@ Partial Public Class ObjectModelManager
             If Not objKw.ParentKeyword Is Nothing AndAlso objKw.ParentKeyword.ParentKeyword Is Nothing Then
                 objUserInfo.Add("Hide1stLevelKeywordValueID", objKw.ParentKeyword.KeywordID.ToString())
                 objKw.ParentKeyword.IsComponent = True
-                objKw.Update()
+                objKw.ParentKeyword.Update()
 
                 objUserInfo.Add("Show1stLevelKeywordValueID", objKw.KeywordID.ToString())
                 objKw.IsComponent = False
@@ -1712,7 +1715,7 @@ Partial Public Class ObjectModelManager
                     If Not objPrevsious Is Nothing AndAlso objPrevsious.ChildKeywordsForceGet().Count = 0 Then
                         objUserInfo.Add("Show1stLevelKeywordValueID", objPrevsious.KeywordID.ToString())
                         objPrevsious.IsComponent = False
-                        objKw.Update()
+                        objPrevsious.Update()
                     End If
                 End If
             End If
