@@ -173,9 +173,10 @@ Public Class TaggingUtilities
     ''' <param name="invalidTags"></param>
     ''' <remarks></remarks>
     Public Shared Sub ShowInvalidTagCharactersMessage(parent As Form, ByVal invalidTags As List(Of String), ByVal messageType As OfficeMasterTaggingMessageType)
-        Dim message As New frmOfficeMasterTaggingMessage(messageType, invalidTags)
-        ' Modal: this call blocks until the form is closed.
-        message.ShowDialog(parent)
+        Using message As New frmOfficeMasterTaggingMessage(messageType, invalidTags)
+            ' Modal: this call blocks until the form is closed.
+            message.ShowDialog(parent)
+        End Using
     End Sub
 
     ''' <summary>
@@ -187,8 +188,9 @@ Public Class TaggingUtilities
     Public Shared Sub ShowInvalidTagLengthMessage(parent As Form, ByVal invalidTags As List(Of String), ByVal messageType As OfficeMasterTaggingMessageType)
         ' Same body as ShowInvalidTagCharactersMessage, so only the messageType passed in decides
         ' what the form shows.
-        Dim message As New frmOfficeMasterTaggingMessage(messageType, invalidTags)
-        message.ShowDialog(parent)
+        Using message As New frmOfficeMasterTaggingMessage(messageType, invalidTags)
+            message.ShowDialog(parent)
+        End Using
     End Sub
 #End Region
 End Class
