@@ -475,7 +475,7 @@ Public Class clsUIManager
                 strEntityId = m_strSelectedId.Replace("Ttle_", "")
                 strGuidanceId = elem.GetAttribute("GuidanceID")
 
-            ElseIf strKeywordID.Contains("_U_") Then
+            ElseIf m_strSelectedId.Contains("_U_") Then
                 strKeywordID = m_strSelectedId.Replace("KWVal_", "")
                 strKeywordID = strKeywordID.Substring(0, strKeywordID.IndexOf("_U_"))
                 strEntityId = elem.GetAttribute("EntID")
@@ -966,7 +966,7 @@ Public Class clsUIManager
             ElseIf m_objEditorType = ucOfficeMasterEditor.EditorTypes.System OrElse m_objEditorType = ucOfficeMasterEditor.EditorTypes.Clause Then
                 ' An "Ents_" anchor means the item goes at the start of the matching HeadingItem_
                 ' child. A heading holding only a single space placeholder is emptied first.
-                If strInsertAfterElementID.StartsWith("Ents_") Then
+                If Not String.IsNullOrEmpty(strInsertAfterElementID) AndAlso strInsertAfterElementID.StartsWith("Ents_") Then
                     loc = HtmlElementInsertionOrientation.AfterBegin
                     elem = elem.Children(strInsertAfterElementID.Replace("Ents_", "HeadingItem_"))
                     If elem.InnerText = " " Then elem.InnerText = ""
@@ -1229,7 +1229,7 @@ Public Class clsUIManager
         If Not objSLI.IsExcluded Then
             ' %1 fills both the link target and the element ID; %2 is the schedule title.
             strHTML = strHTML.Replace("%1", objSLI.ScheduleID.ToString)
-            strHTML = strHTML.Replace("%2", objSLI.ScheduleLink.Title)
+            strHTML = strHTML.Replace("%2", System.Net.WebUtility.HtmlEncode(objSLI.ScheduleLink.Title))
         Else
             ' Excluded schedules send empty markup along with the hidden flag.
             strHTML = ""
