@@ -148,6 +148,7 @@ Public Class frmAddOfficeMasterFromJob
 
         Next
 
+        proxy.Close()
         proxy = Nothing
 
         If m_boolHasDuplicates = True Then
