@@ -188,7 +188,7 @@ Public Class frmCantCheckoutOM
                 Clipboard.SetText(sbClipboardData.ToString)
             End If
         Catch ex As Exception
-
+            QUAVOVEXLogging.Logging.WriteLogEntry(ex)
         End Try
     End Sub
 
