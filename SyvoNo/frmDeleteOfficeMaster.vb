@@ -141,6 +141,7 @@ Public Class frmDeleteOfficeMaster
         Dim objWebservice As New QUAVOVEXOnlineService.OfficeMastersClient(Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
         Dim sObfuscatedToken As String = LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
         Dim colParents() As QUAVOVEXOnlineService.OfficeMasterInfoLite = objWebservice.GetOMParentLite(m_primaryOfficeMasterCacheItem.OfficeMaster_ID, m_primaryOfficeMasterCacheItem.IsDraft, sObfuscatedToken)
+        objWebservice.Close()
 
         Me.AdvTree1.Nodes.Clear()
         ' Sorted by classification only. Parent nodes get no Tag or checkbox because this list is
@@ -212,6 +213,7 @@ Public Class frmDeleteOfficeMaster
         Dim objWebservice As New QUAVOVEXOnlineService.OfficeMastersClient(Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
         Dim sObfuscatedToken As String = LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
         Dim colChildren() As QUAVOVEXOnlineService.OfficeMasterInfoLite = objWebservice.GetOMChildrenLite(m_primaryOfficeMasterCacheItem.OfficeMaster_ID, m_primaryOfficeMasterCacheItem.IsDraft, sObfuscatedToken)
+        objWebservice.Close()
 
         Dim cacheItem As OMCacheItem
         Me.AdvTree1.Nodes.Clear()
