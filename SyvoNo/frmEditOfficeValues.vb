@@ -162,8 +162,16 @@ Public Class frmEditOfficeValues
         End If
 
         ' The remove call is made only when the service still reports the value as in use.
-        If objClient.IsOfficeValueInUse2(m_strToken, oGuid) Then _
-            objClient.RemoveOfficeValueInUse2(m_strToken, oGuid)
+        Try
+            If objClient.IsOfficeValueInUse2(m_strToken, oGuid) Then _
+                objClient.RemoveOfficeValueInUse2(m_strToken, oGuid)
+        Finally
+            If objClient.State = System.ServiceModel.CommunicationState.Faulted Then
+                objClient.Abort()
+            Else
+                objClient.Close()
+            End If
+        End Try
 
     End Sub
 
@@ -252,11 +260,12 @@ Public Class frmEditOfficeValues
             Dim iIndex As Integer = lvValues.Items.IndexOf(lvValues.SelectedItems(0))
             If iIndex <> 0 Then
                 Dim objWrapper As clsValueWrapper = GetSelectedOfficeValue()
+                Dim objAbove As clsValueWrapper = TryCast(lvValues.Items(iIndex - 1).Tag, clsValueWrapper)
                 m_lstCurrentValues.Remove(objWrapper)
                 ' Remove then insert moves the wrapper one place up in m_lstCurrentValues, which
                 ' is the order shown and the order sent to the callback. The default True passed
                 ' on by RefreshValues flags priorities.
-                m_lstCurrentValues.Insert(iIndex - 1, objWrapper)
+                m_lstCurrentValues.Insert(m_lstCurrentValues.IndexOf(objAbove), objWrapper)
                 RefreshValues(objWrapper)
             End If
         End If
@@ -268,8 +277,9 @@ Public Class frmEditOfficeValues
             Dim iIndex As Integer = lvValues.Items.IndexOf(lvValues.SelectedItems(0))
             If iIndex <> iLastPos Then
                 Dim objWrapper As clsValueWrapper = GetSelectedOfficeValue()
+                Dim objBelow As clsValueWrapper = TryCast(lvValues.Items(iIndex + 1).Tag, clsValueWrapper)
                 m_lstCurrentValues.Remove(objWrapper)
-                m_lstCurrentValues.Insert(iIndex + 1, objWrapper)
+                m_lstCurrentValues.Insert(m_lstCurrentValues.IndexOf(objBelow) + 1, objWrapper)
                 RefreshValues(objWrapper)
             End If
         End If
@@ -304,6 +314,7 @@ Public Class frmEditOfficeValues
             Case Keys.Enter
                 UpdateValueText()
             Case Keys.Escape
+                txtEdit.Text = ""
                 txtEdit.Visible = False
                 lvValues.Focus()
         End Select
