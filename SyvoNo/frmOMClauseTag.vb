@@ -165,8 +165,9 @@ Public Class frmOMClauseTag
     End Sub
 
     Private Sub ValidateAndAddTags()
+        Dim service As ElteNex.QUAVOVEXOnlineService.OfficeMastersClient = Nothing
         Try
-            Dim service As New ElteNex.QUAVOVEXOnlineService.OfficeMastersClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
+            service = New ElteNex.QUAVOVEXOnlineService.OfficeMastersClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
             Dim token As String = NorleZo.LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
 
             Dim duplicateOffieMasters As New List(Of ElteNex.QUAVOVEXOnlineService.OfficeMasterInfoLite)
@@ -259,6 +260,7 @@ Public Class frmOMClauseTag
             ' Runs on every path, including the early Exit Sub returns after a message.
             Cursor.Current = Cursors.Default
             Application.UseWaitCursor = False
+            CloseService(service)
         End Try
     End Sub
 
@@ -286,6 +288,19 @@ Public Class frmOMClauseTag
         service.GetAllTagInfosAsync(token)
     End Sub
 
+    Private Sub CloseService(ByVal client As ElteNex.QUAVOVEXOnlineService.OfficeMastersClient)
+        If client Is Nothing Then Return
+        Try
+            If client.State = System.ServiceModel.CommunicationState.Faulted Then
+                client.Abort()
+            Else
+                client.Close()
+            End If
+        Catch ex As Exception
+            client.Abort()
+        End Try
+    End Sub
+
 #Region "GetAllTagInfoAsync Completed Handler"
     ''' <summary>
     ''' Called by Async web service.  Populates the listview
@@ -295,17 +310,17 @@ Public Class frmOMClauseTag
     ''' <remarks></remarks>
     Private Sub GetAllTagInfosAsyncComplete(sender As Object, e As ElteNex.QUAVOVEXOnlineService.GetAllTagInfosCompletedEventArgs)
         Try
-            ' Check for errors
-            If e.Error IsNot Nothing Then
-                ' Rethrown so the failure is logged by the Catch below, leaving the list empty.
-                Throw e.Error
-            End If
-
             Dim client As ElteNex.QUAVOVEXOnlineService.OfficeMastersClient = TryCast(sender, ElteNex.QUAVOVEXOnlineService.OfficeMastersClient)
             If client IsNot Nothing Then
                 ' Detaches the handler so the client created for this call no longer refers to
                 ' this form.
                 RemoveHandler client.GetAllTagInfosCompleted, AddressOf GetAllTagInfosAsyncComplete
+            End If
+
+            ' Check for errors
+            If e.Error IsNot Nothing Then
+                ' Rethrown so the failure is logged by the Catch below, leaving the list empty.
+                Throw e.Error
             End If
 
             If e.Result IsNot Nothing AndAlso e.Result.Length > 0 Then
@@ -341,11 +356,14 @@ Public Class frmOMClauseTag
             CircularProgress1.IsRunning = False
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(ex)
+            CircularProgress1.Visible = False
+            CircularProgress1.IsRunning = False
         Finally
             Cursor.Current = Cursors.Default
             Application.UseWaitCursor = False
 
             SetTextToEndOfInput()
+            CloseService(TryCast(sender, ElteNex.QUAVOVEXOnlineService.OfficeMastersClient))
         End Try
     End Sub
 #End Region
