@@ -72,7 +72,7 @@ Public Class frmOfficeMasterTaggingMessage
     End Sub
 
     Private Sub InitialiseInvalidCharacters(ByVal tags As List(Of String), ByVal messageType As OfficeMasterTaggingMessageType)
-        Dim invalidCharacters = TaggingUtilities.InvalidCharacters
+        Dim invalidCharacters = New List(Of String)(TaggingUtilities.InvalidCharacters)
 
         ' The semicolon is added to the local list only when at least one tag contains the
         ' delimiter.
@@ -80,7 +80,7 @@ Public Class frmOfficeMasterTaggingMessage
             invalidCharacters.Add(";")
         End If
 
-        lblSecondaryInstruction.Text = BuildInvalidCharactersString(TaggingUtilities.InvalidCharacters)
+        lblSecondaryInstruction.Text = BuildInvalidCharactersString(invalidCharacters)
 
         ' With no tags, only the secondary text changes and the designer's heading stays.
         If tags Is Nothing OrElse tags.Count <= 0 Then
@@ -166,6 +166,8 @@ Public Class frmOfficeMasterTaggingMessage
                     lblSecondaryInstruction.Text = "Please try again."
 
                 Case OfficeMasterTaggingMessageType.CannotEditTag
+                    lblMainInstruction.Text = "Can’t change tag."
+                    lblSecondaryInstruction.Text = "Tags must be unique."
             End Select
 
         Else
