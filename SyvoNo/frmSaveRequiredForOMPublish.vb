@@ -180,6 +180,7 @@ Public Class frmSaveRequiredForOMPublish
             ' Skipping an empty builder avoids Clipboard.SetText, which rejects an empty string.
             If strClipboard.Length > 0 Then Clipboard.SetText(strClipboard.ToString)
         Catch ex As Exception
+            Logging.WriteLogEntry(ex)
         End Try
     End Sub
 
