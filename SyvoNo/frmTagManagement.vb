@@ -4,7 +4,7 @@ Imports NorleZo
 
 Public Class frmTagManagement
     Private m_objLicenceInfo As LicenceInfo
-    Private m_lstTags As List(Of TagItem)
+    Private m_lstTags As New List(Of TagItem)
 
     Private m_sortColumn As Integer
     Private m_updateCacheOnFormClose As Boolean
@@ -188,6 +188,7 @@ Public Class frmTagManagement
                         lstError.Add(newTag)
                 End Select
             Next
+            listServiceClient.Close()
 
             If lstFailed.Count > 0 Then
                 Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotAddNewTag, lstFailed)
@@ -254,6 +255,7 @@ Public Class frmTagManagement
                         lstFailed.Add(tagItem.Value)
                 End Select
             Next
+            listServiceClient.Close()
 
             If lstFailed.Count > 0 Then
                 Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotDeleteTag, lstFailed)
@@ -313,13 +315,14 @@ Public Class frmTagManagement
                                            ByVal e As QUAVOVEXOnlineService.GetAllTagInfosCompletedEventArgs)
 
         Try
-            If e.Error IsNot Nothing Then Throw e.Error
-
             Dim listServiceClient As QUAVOVEXOnlineService.OfficeMastersClient = TryCast(sender, QUAVOVEXOnlineService.OfficeMastersClient)
             If listServiceClient IsNot Nothing Then
                 RemoveHandler listServiceClient.GetAllTagInfosCompleted,
                     AddressOf GetAllTagInfosAsyncComplete
+                If e.Error Is Nothing Then listServiceClient.Close() Else listServiceClient.Abort()
             End If
+
+            If e.Error IsNot Nothing Then Throw e.Error
 
             ' m_lstTags is replaced with a new list on every completed load. An empty result
             ' leaves it empty and the view cleared.
@@ -352,6 +355,9 @@ Public Class frmTagManagement
 
         Catch ex As Exception
             Logging.WriteLogEntry(ex)
+            CircularProgress1.Visible = False
+            CircularProgress1.IsRunning = False
+            MessageBox.Show("Error loading tags.", "QUAVOVEX Create", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Finally
             ' set the cursor back to default
             Cursor.Current = Cursors.Default
@@ -393,6 +399,7 @@ Public Class frmTagManagement
             ' Try to rename the tag - return the result
             ' If successful then update the tag entry
             Dim result As Integer = listServiceClient.EditTag(tagId, newTag, webToken)
+            listServiceClient.Close()
             Dim reloadData As Boolean = False
             Select Case result
                 Case 1
