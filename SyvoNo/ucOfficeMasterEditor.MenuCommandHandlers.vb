@@ -62,7 +62,6 @@ Partial Public Class ucOfficeMasterEditor
             End If
             'Get the list of keywords from the current system or prelim
             osbResult.CurrentSystemOrPrelimID = m_objEntity.EntityID
-            osbResult.ClausesToRemove = clausesToRemove
 
             'Need to tell it what keywords to lose so they can be ungoat-mentioned
             osbResult.TargetKeywords = lKeywordsToLose
