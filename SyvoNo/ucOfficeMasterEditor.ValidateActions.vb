@@ -252,7 +252,7 @@ Partial Public Class ucOfficeMasterEditor
 
     Public Sub ScrollToPreviousValidateAction(objBeforeID As Guid)
         If m_objUI IsNot Nothing Then
-            m_objUI.ScrollToNextValidateAction(objBeforeID)
+            m_objUI.ScrollToPreviousValidateAction(objBeforeID)
         End If
     End Sub
 
