@@ -346,6 +346,15 @@ Partial Public Class ucOfficeMasterEditor
     End Sub
 
     Private Sub ucSpecificationEditor_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If (Not Me.m_objOM Is Nothing) AndAlso (Not Me.m_objUI Is Nothing) AndAlso
+            Me.m_EditorInit Then
+
+            'close our specific cammand bars and clean up our commands
+            Me.CleanupToolbarCommands()
+            Me.CleanUpContextMenuCommands()
+
+        End If
+
         'clean up the object model and the UI
         If (Not Me.m_objOM Is Nothing) Then
             Me.m_objOM.Dispose()
@@ -359,15 +368,6 @@ Partial Public Class ucOfficeMasterEditor
 
         Me.m_objSuperBoxManager = Nothing
         Me.m_objSuperPanelManager = Nothing
-
-        If (Not Me.m_objOM Is Nothing) AndAlso (Not Me.m_objUI Is Nothing) AndAlso
-            Me.m_EditorInit Then
-
-            'close our specific cammand bars and clean up our commands
-            Me.CleanupToolbarCommands()
-            Me.CleanUpContextMenuCommands()
-
-        End If
 
     End Sub
 
@@ -515,10 +515,14 @@ Partial Public Class ucOfficeMasterEditor
     ''' Refreshes the entity after the bulk update has been completed
     ''' </summary>
     Private Sub m_objUI_RefreshEditor() Handles m_objUI.RefreshEditor
-        ' System, clause and work-section initialisers all set m_objEntity, so each of them raises
-        ' RefreshSystemEditor from here.
+        ' System, clause and work-section initialisers all set m_objEntity, so the editor type
+        ' decides which refresh event is raised.
         If Not Me.m_objEntity Is Nothing Then
-            RaiseEvent RefreshSystemEditor(Me.m_objEntity)
+            If Me.m_EditorType = EditorTypes.System Then
+                RaiseEvent RefreshSystemEditor(Me.m_objEntity)
+            ElseIf Me.m_EditorType = EditorTypes.Clause Then
+                RaiseEvent RefreshClauseEditor(Me.m_objEntity)
+            End If
         ElseIf Not Me.m_objClassificationItem Is Nothing Then
             RaiseEvent RefreshWorksectionEditor(Me.m_objClassificationItem)
         ElseIf Not Me.m_objSchedule Is Nothing Then
