@@ -310,7 +310,7 @@ Public Class ucOfficeMasterEditor
                 newKywd = New XElement(XName.Get("Txt"))
             End If
 
-            Me.m_objUI.UpdatedKeyword(newKywd, objKeyword.KeywordID.ToString, objKeyword.UpdateInfoText, False, True)
+            Me.m_objUI.UpdatedKeyword(newKywd, objKeywordID.ToString, If(objKeyword IsNot Nothing, objKeyword.UpdateInfoText, Nothing), False, True)
 
         Next
 
