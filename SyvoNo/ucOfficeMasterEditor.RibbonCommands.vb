@@ -222,60 +222,60 @@ Partial Public Class ucOfficeMasterEditor
     ''' Each symbol is passed to InsertNewSymbol as an HTML numeric character reference, not as a
     ''' literal character. Any new symbol should follow the same form.
     ''' </summary>
-    Private Sub InsertSymbolCapitalAlpha()
+    Private Sub InsertSymbolCapitalAlpha(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#913;")
     End Sub
-    Private Sub InsertSymbolCapitalBeta()
+    Private Sub InsertSymbolCapitalBeta(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#914;")
     End Sub
-    Private Sub InsertSymbolCapitalChi()
+    Private Sub InsertSymbolCapitalChi(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#935;")
     End Sub
-    Private Sub InsertSymbolCapitalDelta()
+    Private Sub InsertSymbolCapitalDelta(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#916;")
     End Sub
-    Private Sub InsertSymbolCapitalLambda()
+    Private Sub InsertSymbolCapitalLambda(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' This reference uses the hexadecimal form, while the others are decimal. HTML accepts
         ' both forms.
         m_objUI.InsertNewSymbol("&#x39B;")
     End Sub
-    Private Sub InsertSymbolCapitalSigma()
+    Private Sub InsertSymbolCapitalSigma(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#931;")
     End Sub
-    Private Sub InsertSymbolCapitalOmega()
+    Private Sub InsertSymbolCapitalOmega(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#937;")
     End Sub
-    Private Sub InsertSymbolCapitalPsi()
+    Private Sub InsertSymbolCapitalPsi(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#936;")
     End Sub
-    Private Sub InsertSymbolSmallAlpha()
+    Private Sub InsertSymbolSmallAlpha(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#945;")
     End Sub
-    Private Sub InsertSymbolSmallBeta()
+    Private Sub InsertSymbolSmallBeta(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#946;")
     End Sub
-    Private Sub InsertSymbolSmallChi()
+    Private Sub InsertSymbolSmallChi(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#967;")
     End Sub
-    Private Sub InsertSymbolSmallDelta()
+    Private Sub InsertSymbolSmallDelta(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#948;")
     End Sub
-    Private Sub InsertSymbolSmallLambda()
+    Private Sub InsertSymbolSmallLambda(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#955;")
     End Sub
-    Private Sub InsertSymbolMu()
+    Private Sub InsertSymbolMu(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#956;")
     End Sub
-    Private Sub InsertSymbolPi()
+    Private Sub InsertSymbolPi(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#960;")
     End Sub
-    Private Sub InsertSymbolSmallSigma()
+    Private Sub InsertSymbolSmallSigma(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#963;")
     End Sub
-    Private Sub InsertSymbolSmallOmega()
+    Private Sub InsertSymbolSmallOmega(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#969;")
     End Sub
-    Private Sub InsertSymbolSmallPsi()
+    Private Sub InsertSymbolSmallPsi(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#968;")
     End Sub
 
@@ -283,64 +283,64 @@ Partial Public Class ucOfficeMasterEditor
 
 #Region "Special Symbols"
 
-    Private Sub InsertSymbolDegree()
+    Private Sub InsertSymbolDegree(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#176;")
     End Sub
-    Private Sub InsertSymbolPlusOrMinus()
+    Private Sub InsertSymbolPlusOrMinus(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#177;")
     End Sub
-    Private Sub InsertSymbolRaisedDot()
+    Private Sub InsertSymbolRaisedDot(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#8226;")
     End Sub
-    Private Sub InsertSymbolDivide()
+    Private Sub InsertSymbolDivide(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#247;")
     End Sub
-    Private Sub InsertSymbolRegistered()
+    Private Sub InsertSymbolRegistered(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#174;")
     End Sub
-    Private Sub InsertSymbolCopyright()
+    Private Sub InsertSymbolCopyright(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#169;")
     End Sub
-    Private Sub InsertSymbolTrademark()
+    Private Sub InsertSymbolTrademark(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#153;")
     End Sub
-    Private Sub InsertSymbolPowerOfOne()
+    Private Sub InsertSymbolPowerOfOne(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#185;")
     End Sub
-    Private Sub InsertSymbolSquared()
+    Private Sub InsertSymbolSquared(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#178;")
     End Sub
-    Private Sub InsertSymbolCubed()
+    Private Sub InsertSymbolCubed(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#179;")
     End Sub
-    Private Sub InsertSymbolQuarter()
+    Private Sub InsertSymbolQuarter(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#188;")
     End Sub
-    Private Sub InsertSymbolHalf()
+    Private Sub InsertSymbolHalf(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#189;")
     End Sub
-    Private Sub InsertSymbolThreeQuarters()
+    Private Sub InsertSymbolThreeQuarters(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#190;")
     End Sub
-    Private Sub InsertSymbolGraveAccentedCapitalE()
+    Private Sub InsertSymbolGraveAccentedCapitalE(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#200;")
     End Sub
-    Private Sub InsertSymbolGraveAccentedSmallE()
+    Private Sub InsertSymbolGraveAccentedSmallE(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#232;")
     End Sub
-    Private Sub InsertSymbolAccuteAccentedSmallE()
+    Private Sub InsertSymbolAccuteAccentedSmallE(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#233;")
     End Sub
-    Private Sub InsertSymbolEmDash()
+    Private Sub InsertSymbolEmDash(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#8212;")
     End Sub
-    Private Sub InsertSymbolGreaterThanOrEqualTo()
+    Private Sub InsertSymbolGreaterThanOrEqualTo(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#8805;")
     End Sub
-    Private Sub InsertSymbolLessThanOrEqualTo()
+    Private Sub InsertSymbolLessThanOrEqualTo(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#8804;")
     End Sub
-    Private Sub InsertSymbolNot()
+    Private Sub InsertSymbolNot(ByVal sender As System.Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#172;")
     End Sub
 

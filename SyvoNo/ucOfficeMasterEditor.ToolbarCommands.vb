@@ -528,6 +528,161 @@ Partial Public Class ucOfficeMasterEditor
         m_objInsertHyperlinkCommand.Dispose()
         m_objInsertHyperlinkCommand = Nothing
 
+        m_objInsertSymbolCommand.Dispose()
+        m_objInsertSymbolCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalAlphaCommand.Executed, AddressOf InsertSymbolCapitalAlpha
+        m_objInsertSymbolCapitalAlphaCommand.Dispose()
+        m_objInsertSymbolCapitalAlphaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalBetaCommand.Executed, AddressOf InsertSymbolCapitalBeta
+        m_objInsertSymbolCapitalBetaCommand.Dispose()
+        m_objInsertSymbolCapitalBetaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalChiCommand.Executed, AddressOf InsertSymbolCapitalChi
+        m_objInsertSymbolCapitalChiCommand.Dispose()
+        m_objInsertSymbolCapitalChiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalDeltaCommand.Executed, AddressOf InsertSymbolCapitalDelta
+        m_objInsertSymbolCapitalDeltaCommand.Dispose()
+        m_objInsertSymbolCapitalDeltaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalLambdaCommand.Executed, AddressOf InsertSymbolCapitalLambda
+        m_objInsertSymbolCapitalLambdaCommand.Dispose()
+        m_objInsertSymbolCapitalLambdaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalSigmaCommand.Executed, AddressOf InsertSymbolCapitalSigma
+        m_objInsertSymbolCapitalSigmaCommand.Dispose()
+        m_objInsertSymbolCapitalSigmaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalOmegaCommand.Executed, AddressOf InsertSymbolCapitalOmega
+        m_objInsertSymbolCapitalOmegaCommand.Dispose()
+        m_objInsertSymbolCapitalOmegaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalPsiCommand.Executed, AddressOf InsertSymbolCapitalPsi
+        m_objInsertSymbolCapitalPsiCommand.Dispose()
+        m_objInsertSymbolCapitalPsiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallAlphaCommand.Executed, AddressOf InsertSymbolSmallAlpha
+        m_objInsertSymbolSmallAlphaCommand.Dispose()
+        m_objInsertSymbolSmallAlphaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallBetaCommand.Executed, AddressOf InsertSymbolSmallBeta
+        m_objInsertSymbolSmallBetaCommand.Dispose()
+        m_objInsertSymbolSmallBetaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallChiCommand.Executed, AddressOf InsertSymbolSmallChi
+        m_objInsertSymbolSmallChiCommand.Dispose()
+        m_objInsertSymbolSmallChiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallDeltaCommand.Executed, AddressOf InsertSymbolSmallDelta
+        m_objInsertSymbolSmallDeltaCommand.Dispose()
+        m_objInsertSymbolSmallDeltaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallLambdaCommand.Executed, AddressOf InsertSymbolSmallLambda
+        m_objInsertSymbolSmallLambdaCommand.Dispose()
+        m_objInsertSymbolSmallLambdaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolMuCommand.Executed, AddressOf InsertSymbolMu
+        m_objInsertSymbolMuCommand.Dispose()
+        m_objInsertSymbolMuCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolPiCommand.Executed, AddressOf InsertSymbolPi
+        m_objInsertSymbolPiCommand.Dispose()
+        m_objInsertSymbolPiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallSigmaCommand.Executed, AddressOf InsertSymbolSmallSigma
+        m_objInsertSymbolSmallSigmaCommand.Dispose()
+        m_objInsertSymbolSmallSigmaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallOmegaCommand.Executed, AddressOf InsertSymbolSmallOmega
+        m_objInsertSymbolSmallOmegaCommand.Dispose()
+        m_objInsertSymbolSmallOmegaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallPsiCommand.Executed, AddressOf InsertSymbolSmallPsi
+        m_objInsertSymbolSmallPsiCommand.Dispose()
+        m_objInsertSymbolSmallPsiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolDegreeCommand.Executed, AddressOf InsertSymbolDegree
+        m_objInsertSymbolDegreeCommand.Dispose()
+        m_objInsertSymbolDegreeCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolPlusOrMinusCommand.Executed, AddressOf InsertSymbolPlusOrMinus
+        m_objInsertSymbolPlusOrMinusCommand.Dispose()
+        m_objInsertSymbolPlusOrMinusCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolRaisedDotCommand.Executed, AddressOf InsertSymbolRaisedDot
+        m_objInsertSymbolRaisedDotCommand.Dispose()
+        m_objInsertSymbolRaisedDotCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolDivideCommand.Executed, AddressOf InsertSymbolDivide
+        m_objInsertSymbolDivideCommand.Dispose()
+        m_objInsertSymbolDivideCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolRegisteredCommand.Executed, AddressOf InsertSymbolRegistered
+        m_objInsertSymbolRegisteredCommand.Dispose()
+        m_objInsertSymbolRegisteredCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCopyrightCommand.Executed, AddressOf InsertSymbolCopyright
+        m_objInsertSymbolCopyrightCommand.Dispose()
+        m_objInsertSymbolCopyrightCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolTrademarkCommand.Executed, AddressOf InsertSymbolTrademark
+        m_objInsertSymbolTrademarkCommand.Dispose()
+        m_objInsertSymbolTrademarkCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolPowerOfOneCommand.Executed, AddressOf InsertSymbolPowerOfOne
+        m_objInsertSymbolPowerOfOneCommand.Dispose()
+        m_objInsertSymbolPowerOfOneCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSquaredCommand.Executed, AddressOf InsertSymbolSquared
+        m_objInsertSymbolSquaredCommand.Dispose()
+        m_objInsertSymbolSquaredCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCubedCommand.Executed, AddressOf InsertSymbolCubed
+        m_objInsertSymbolCubedCommand.Dispose()
+        m_objInsertSymbolCubedCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolQuarterCommand.Executed, AddressOf InsertSymbolQuarter
+        m_objInsertSymbolQuarterCommand.Dispose()
+        m_objInsertSymbolQuarterCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolHalfCommand.Executed, AddressOf InsertSymbolHalf
+        m_objInsertSymbolHalfCommand.Dispose()
+        m_objInsertSymbolHalfCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolThreeQuartersCommand.Executed, AddressOf InsertSymbolThreeQuarters
+        m_objInsertSymbolThreeQuartersCommand.Dispose()
+        m_objInsertSymbolThreeQuartersCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolGraveAccentedCapitalECommand.Executed, AddressOf InsertSymbolGraveAccentedCapitalE
+        m_objInsertSymbolGraveAccentedCapitalECommand.Dispose()
+        m_objInsertSymbolGraveAccentedCapitalECommand = Nothing
+
+        RemoveHandler m_objInsertSymbolGraveAccentedSmallECommand.Executed, AddressOf InsertSymbolGraveAccentedSmallE
+        m_objInsertSymbolGraveAccentedSmallECommand.Dispose()
+        m_objInsertSymbolGraveAccentedSmallECommand = Nothing
+
+        RemoveHandler m_objInsertSymbolAccuteAccentedSmallECommand.Executed, AddressOf InsertSymbolAccuteAccentedSmallE
+        m_objInsertSymbolAccuteAccentedSmallECommand.Dispose()
+        m_objInsertSymbolAccuteAccentedSmallECommand = Nothing
+
+        RemoveHandler m_objInsertSymbolEmDashCommand.Executed, AddressOf InsertSymbolEmDash
+        m_objInsertSymbolEmDashCommand.Dispose()
+        m_objInsertSymbolEmDashCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolGreaterThanOrEqualToCommand.Executed, AddressOf InsertSymbolGreaterThanOrEqualTo
+        m_objInsertSymbolGreaterThanOrEqualToCommand.Dispose()
+        m_objInsertSymbolGreaterThanOrEqualToCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolLessThanOrEqualToCommand.Executed, AddressOf InsertSymbolLessThanOrEqualTo
+        m_objInsertSymbolLessThanOrEqualToCommand.Dispose()
+        m_objInsertSymbolLessThanOrEqualToCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolNotCommand.Executed, AddressOf InsertSymbolNot
+        m_objInsertSymbolNotCommand.Dispose()
+        m_objInsertSymbolNotCommand = Nothing
+
 
         ' The display toggles and spell check are released in the same way as the formatting
         ' commands.
