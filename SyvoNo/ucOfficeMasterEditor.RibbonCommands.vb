@@ -186,6 +186,7 @@ Partial Public Class ucOfficeMasterEditor
             ' With no editable elements there is nothing to check, so the spellchecker is never
             ' called.
             If lstSelectedElements.Any = False Then
+                Cursor.Current = Cursors.Default
                 Exit Sub
             End If
             ' SpellcheckComplete is the callback for each checked element. It receives the element
