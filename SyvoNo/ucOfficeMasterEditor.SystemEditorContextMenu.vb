@@ -194,7 +194,7 @@ Partial Public Class ucOfficeMasterEditor
                     'Check for the set as identifier command (Nothing but not set as keyword)
                     If m_objSelectedKeyword.KeywordType = Keyword.KeywordTypes.Clause _
                         AndAlso Not m_objSelectedKeyword.IsIdentifier.GetValueOrDefault() Then
-                        ' Every path in this block hides and disables Set As Identifier.
+                        ' Only the content check below shows and enables Set As Identifier.
                         If m_objSelectedKeyword.KeywordStatus = Keyword.KeywordStatuses.Normal Then
                             ' String.Compare with ignoreCase True matches "u_quant" as well as
                             ' "U_Quant". A Nothing AuthEnvID compares unequal to both names.
@@ -203,9 +203,9 @@ Partial Public Class ucOfficeMasterEditor
                                 String.Compare(m_objSelectedKeyword.AuthEnvID, "U_Quant", True) <> 0 AndAlso _
                                 String.Compare(m_objSelectedKeyword.AuthEnvID, "U_EC", True) <> 0 Then
 
-                                m_objKeywordSetAsIdentifierCommand.Enabled = False
-                                m_objKeywordSetAsIdentifierCommand.Visible = False
-                                m_objSetClauseSuffixRibbonCommand.Enabled = False
+                                m_objKeywordSetAsIdentifierCommand.Enabled = True
+                                m_objKeywordSetAsIdentifierCommand.Visible = True
+                                m_objSetClauseSuffixRibbonCommand.Enabled = True
 
                             Else
                                 ' An empty value, a value of exactly "<Txt />", or an AuthEnvID of
