@@ -164,6 +164,12 @@ Partial Public Class ucOfficeMasterEditor
         biWorkSectionEditorClauseGuidanceEditUserNote.Command = Nothing
         biWorkSectionEditorClauseGuidanceDeleteUserNote.Command = Nothing
         biWorkSectionEditorNewClause.Command = Nothing
+        biWorkSectionEditorDuplicateClause.Command = Nothing
+        biWorkSectionEditorNewKeyword.Command = Nothing
+        biWorksectionEditorKeywordMoveUp.Command = Nothing
+        biWorkSectionEditorKeywordMoveDown.Command = Nothing
+        biWorkSectionEditorKeywordDecreaseListLevel.Command = Nothing
+        biWorksectionEditorKeywordIncreaseListLevel.Command = Nothing
 
         biWorkSectionEditorDeleteKeyword.Command = Nothing
         biWorkSectionEditorParkKeyword.Command = Nothing
@@ -192,6 +198,10 @@ Partial Public Class ucOfficeMasterEditor
         m_objDuplicateClauseCommand.Dispose()
         m_objDuplicateClauseCommand = Nothing
 
+        RemoveHandler m_objNewKeywordCommand.Executed, AddressOf NewKeyword
+        m_objNewKeywordCommand.Dispose()
+        m_objNewKeywordCommand = Nothing
+
         RemoveHandler m_objParkKeywordCommand.Executed, AddressOf ParkKeyword
         m_objParkKeywordCommand.Dispose()
         m_objParkKeywordCommand = Nothing
@@ -210,6 +220,22 @@ Partial Public Class ucOfficeMasterEditor
         RemoveHandler m_objKeywordGuidanceAddUserNoteCommand.Executed, AddressOf KeywordGuidanceAddUserNote
         m_objKeywordGuidanceAddUserNoteCommand.Dispose()
         m_objKeywordGuidanceAddUserNoteCommand = Nothing
+
+        RemoveHandler m_objMoveKeywordDownCommand.Executed, AddressOf MoveKeywordDown
+        m_objMoveKeywordDownCommand.Dispose()
+        m_objMoveKeywordDownCommand = Nothing
+
+        RemoveHandler m_objMoveKeywordUpCommand.Executed, AddressOf MoveKeywordUp
+        m_objMoveKeywordUpCommand.Dispose()
+        m_objMoveKeywordUpCommand = Nothing
+
+        RemoveHandler m_objIndentKeywordCommand.Executed, AddressOf IndentKeyword
+        m_objIndentKeywordCommand.Dispose()
+        m_objIndentKeywordCommand = Nothing
+
+        RemoveHandler m_objOutdentKeywordCommand.Executed, AddressOf OutdentKeyword
+        m_objOutdentKeywordCommand.Dispose()
+        m_objOutdentKeywordCommand = Nothing
 
         RemoveHandler m_objAddGuidanceNoteRibbonCommand.Executed, AddressOf GuidanceAddUserNote
         m_objAddGuidanceNoteRibbonCommand.Dispose()
