@@ -128,11 +128,13 @@ Public MustInherit Class BaseExcelExporter : Inherits ExportBase : Implements IE
     End Function
 
     Protected Sub DefineName(ByVal sheetName As String, ByVal defineName As String, ByVal cellRange As String, Optional ByVal definedNameHidden As Boolean = False)
-        Dim nameList As New DefinedNames
+        Dim nameList As DefinedNames = _spreadsheet.WorkbookPart.Workbook.GetFirstChild(Of DefinedNames)()
+        Dim isNewList As Boolean = nameList Is Nothing
+        If isNewList Then nameList = New DefinedNames
         ' Example: sheet "Index", range "$A$3:$C$3" gives the formula text "Index!$A$3:$C$3".
         Dim newName As New DefinedName With {.Text = $"{sheetName}!{cellRange}", .Name = $"{defineName}", .Hidden = definedNameHidden}
         nameList.Append(newName)
-        _spreadsheet.WorkbookPart.Workbook.Append(nameList)
+        If isNewList Then _spreadsheet.WorkbookPart.Workbook.Append(nameList)
     End Sub
 
     Protected Function GetSheetName(ByVal sheetIndex As Integer) As String
@@ -143,7 +145,6 @@ Public MustInherit Class BaseExcelExporter : Inherits ExportBase : Implements IE
     End Function
 
     Private Sub AddHeaders(ByVal headerData As SheetData)
-        headerData.AppendChild(New SheetData)
 
         Dim titleRow As New Row With {.RowIndex = 1UI, .CustomHeight = True, .Height = 39.75}
         Dim headerRow As New Row With {.RowIndex = 2UI, .CustomHeight = True, .Height = 21}
@@ -181,7 +182,6 @@ Public MustInherit Class BaseExcelExporter : Inherits ExportBase : Implements IE
     End Function
 
     Private Sub AddColumns(ByVal columnData As SheetData)
-        columnData.AppendChild(New SheetData())
 
         'Adding the column ID, format, filters
         Dim namesRow As New Row With {.RowIndex = 3UI, .CustomHeight = True, .Height = 25.5}
@@ -262,7 +262,7 @@ Public MustInherit Class BaseExcelExporter : Inherits ExportBase : Implements IE
     Private Sub CreateCellFormats()
         ' The position of each format in this list is its StyleIndex. CreateTextCell callers pass
         ' 2, 3 and 4, and their meaning depends on this order.
-        Dim cellfromats As New CellFormats With {.Count = 3UI}
+        Dim cellfromats As New CellFormats With {.Count = 8UI}
         ' index 0
         Dim defaultFormat As New CellFormat With {.FormatId = 0UI, .FontId = 0UI, .BorderId = 0UI, .FillId = 0UI}
         cellfromats.Append(defaultFormat)
