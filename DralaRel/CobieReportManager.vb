@@ -174,9 +174,9 @@ Public Class CobieReportManager
             If systemEntitiesGuids.Count <> 0 Then
                 Dim systemEntities = _spec.GetEntitiesByEntityIDs(systemEntitiesGuids).Where(Function(a) a.IsParked = False And a.IsExcluded = False).ToList
                 For Each systemEntity In systemEntities
-                    ' The full title is the key, so two parent systems with the same title make
-                    ' Add throw.
-                    mappedItemToReturnToReport.SystemBelongsTo.Add(systemEntity.ClauseTitleFull, systemEntity.CAWSNotation)
+                    ' The full title is the key, so of two parent systems with the same title
+                    ' only the last is kept.
+                    mappedItemToReturnToReport.SystemBelongsTo(systemEntity.ClauseTitleFull) = systemEntity.CAWSNotation
                 Next
                 ' Rebuilt ordered by notation, then by title.
                 mappedItemToReturnToReport.SystemBelongsTo = mappedItemToReturnToReport.SystemBelongsTo.OrderBy(Function(value) value.Value).ThenBy(Function(key) key.Key).ToDictionary(Function(key) key.Key, Function(value) value.Value)
