@@ -141,6 +141,7 @@ Public Class ExportToCobie
     ''' </summary>
     Private Sub SaveAndShowFiles()
         _completedExcelFile.SaveAs(New System.IO.FileInfo(FilePath))
+        _completedExcelFile.Dispose()
         System.Diagnostics.Process.Start(FilePath)
         System.Diagnostics.Process.Start(_completedExportReport.Name)
     End Sub
@@ -175,7 +176,10 @@ Public Class ExportToCobie
 
         ' The template is opened for reading only; SaveAs later writes to the chosen path, not
         ' here.
-        Dim pck As New OfficeOpenXml.ExcelPackage(System.IO.File.OpenRead(filepath))
+        Dim pck As OfficeOpenXml.ExcelPackage
+        Using templateStream As System.IO.FileStream = System.IO.File.OpenRead(filepath)
+            pck = New OfficeOpenXml.ExcelPackage(templateStream)
+        End Using
         Return pck
     End Function
 
