@@ -69,7 +69,7 @@ Public Class FontChecker
                 If fnt.Italic Then strStyle += " Italic"
                 If fnt.Underline = Underline.Single Then strStyle += " Underline"
                 ' A font with none of these styles is reported as "Regular".
-                If strStyle = "" Then strStyle = "Regular"
+                If strStyle = "" Then strStyle = "Regular" Else strStyle = strStyle.TrimStart()
 
                 ' The same font can come from both managers, so each name and style pair is listed
                 ' once.
@@ -119,7 +119,7 @@ Public Class FontChecker
             Case FontStyle.Italic
                 fnt.Italic = True
             Case FontStyle.Underline
-                fnt.Italic = True
+                fnt.Underline = Underline.Single
         End Select
         Return GenerateMigDoc(fnt)
 
