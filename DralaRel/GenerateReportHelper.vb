@@ -1,4 +1,5 @@
 Imports DorvaBex
+Imports System.Net
 
 ''' <summary>
 ''' Each member appends one fixed HTML fragment at the stream's current position. Most fragments
@@ -57,7 +58,7 @@ Public Class GenerateReportHelper
         ' Only Nothing selects the plain form. An empty but non-null collection still takes the
         ' Else branch and prints "Used by:" with no systems after it.
         If clause.SystemBelongsTo Is Nothing Then
-            bytes = encoding.GetBytes(vbNewLine & "<span>" & clause.QUAVOVEXCode & " " & clause.Title & "</span>" & vbNewLine &
+            bytes = encoding.GetBytes(vbNewLine & "<span>" & WebUtility.HtmlEncode(clause.QUAVOVEXCode & " " & clause.Title) & "</span>" & vbNewLine &
                                              "                            ")
             fileStream.Write(bytes, 0, bytes.Length)
 
@@ -67,7 +68,7 @@ Public Class GenerateReportHelper
             ' entries inside the inner one, and the final write closes both. If a Write throws
             ' between these calls, the file is left with the spans unclosed.
             bytes = encoding.GetBytes(String.Format(vbNewLine & "                    <span>{0} {1}</br><span class=""used-by"">Used by:" & vbNewLine &
-                                             "                            ", clause.QUAVOVEXCode, clause.Title))
+                                             "                            ", WebUtility.HtmlEncode(Convert.ToString(clause.QUAVOVEXCode)), WebUtility.HtmlEncode(Convert.ToString(clause.Title))))
             fileStream.Write(bytes, 0, bytes.Length)
 
 
@@ -78,7 +79,7 @@ Public Class GenerateReportHelper
                 ' with Value "V" gives "V K". The break tag in front of each entry puts it on its
                 ' own line under "Used by:".
                 bytes = encoding.GetBytes(String.Format(vbNewLine & "</br>{0} {1}" & vbNewLine &
-                                             "                            ", sys.Value, sys.Key))
+                                             "                            ", WebUtility.HtmlEncode(Convert.ToString(sys.Value)), WebUtility.HtmlEncode(Convert.ToString(sys.Key))))
                 fileStream.Write(bytes, 0, bytes.Length)
             Next
 
