@@ -10,7 +10,7 @@ Public Class HTMLCompare
             Return sText.Replace("<P>", "").Replace("</P>", "").Replace("&nbsp", "").Replace("&quavovex", "").Replace("P", "")
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.Message)
-            Return sText.ToString & " *** COMPLIANCE ENGINE ERRROR *** Please save the cell to avoid errors "
+            Return sText & " *** COMPLIANCE ENGINE ERRROR *** Please save the cell to avoid errors "
         End Try
 
     End Function
@@ -20,7 +20,7 @@ Public Class HTMLCompare
             Return sText.Replace("&nbsp", "").Replace("&quavovex", "").Replace("P", "")
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.Message)
-            Return sText.ToString & " *** COMPLIANCE ENGINE ERRROR *** Please save the cell to avoid errors "
+            Return sText & " *** COMPLIANCE ENGINE ERRROR *** Please save the cell to avoid errors "
         End Try
 
     End Function
