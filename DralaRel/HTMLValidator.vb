@@ -20,12 +20,12 @@ Friend MustInherit Class HtmlValidator
     ''' Quotes unquoted attribute values inside opening tags, so that they parse as XML. For
     ''' example, &lt;TD width=50&gt; becomes &lt;TD width="50"&gt;.
     ''' </summary>
-    Private Shared m_regExpFixAttribs As New Regex("(?<=(<[^/][^>]*))(?<prop>[\S]+)=(?<val>(?=[^""'])[^\s>]*)", RegexOptions.None)
+    Private Shared m_regExpFixAttribs As New Regex("(?<=(<[^/][^>]*\s))(?<prop>[^\s=""'>]+)=(?<val>(?=[^""'])[^\s>]*)", RegexOptions.None)
     ''' <summary>
     ''' Removes opening P tags that carry attributes, which the plain "&lt;P&gt;" replace below does
     ''' not catch.
     ''' </summary>
-    Private Shared m_regExpFixPtags As New Regex("<P[^>]*>", RegexOptions.None)
+    Private Shared m_regExpFixPtags As New Regex("<P(\s[^>]*)?>", RegexOptions.None)
 
     ''' <summary>
     ''' m_b_init is set only after both stylesheets load, so a failed load is tried again on the
