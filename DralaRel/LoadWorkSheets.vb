@@ -142,7 +142,9 @@ Public Class LoadWorkSheets
         excelRange.Style.Fill.PatternType = previousStyle.Fill.PatternType
         ' EPPlus gives the colour as a hex string without a leading #, so one is added for
         ' FromHtml.
-        excelRange.Style.Fill.BackgroundColor.SetColor(System.Drawing.ColorTranslator.FromHtml(String.Format("#{0}", previousStyle.Fill.BackgroundColor.Rgb)))
+        If Not String.IsNullOrEmpty(previousStyle.Fill.BackgroundColor.Rgb) Then
+            excelRange.Style.Fill.BackgroundColor.SetColor(System.Drawing.ColorTranslator.FromHtml(String.Format("#{0}", previousStyle.Fill.BackgroundColor.Rgb)))
+        End If
     End Sub
 
     Private Shared Function GetColumnHeadings(ByVal workSheet As ExcelWorksheet) As Dictionary(Of String, Integer)
