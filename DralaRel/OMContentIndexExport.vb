@@ -280,9 +280,10 @@ Public Class GenerateOfficeMasterData
     Public Function GetOMContentList(progressValues As ProgressTracker) As List(Of OMContent_OfficeMaster)
         Dim OMContentList As New List(Of OMContent_OfficeMaster)
 
-        Dim i As Integer = 1
+        Dim i As Integer = 0
         For Each officeMaster In _officeMasters
             OMContentList.Add(LoadData(New OMContent_OfficeMaster, officeMaster))
+            i += 1
         Next
         progressValues.iteratedCount = i
 
@@ -355,7 +356,7 @@ Public Class GenerateOfficeValueData
     Friend Function GetOfficeValueList(OMContentList As List(Of OMContent_OfficeMaster), progressValues As ProgressTracker) As List(Of OMContent_OfficeValues)
         Dim resultOfficeValues As New List(Of OMContent_OfficeValues)
 
-        Dim i As Integer = 1
+        Dim i As Integer = 0
         For Each officeValue As QUAVOVEXOnlineService.ContentIndexOfficeValue In _officeValues
             Dim designerData = LoadData(officeValue, OMContentList)
             ' Rows are kept only when no earlier row matches on all five fields. Each check scans
@@ -363,7 +364,7 @@ Public Class GenerateOfficeValueData
             If resultOfficeValues.Where(Function(a) a.ClauseReference = designerData.ClauseReference AndAlso a.ClauseTitle = designerData.ClauseTitle AndAlso a.OfficeDefault = designerData.OfficeDefault AndAlso a.OfficeValue = designerData.OfficeValue AndAlso a.Keyword = designerData.Keyword).ToList.Count = 0 Then
                 resultOfficeValues.Add(designerData)
             End If
-
+            i += 1
         Next
         progressValues.iteratedCount += i
 
