@@ -134,10 +134,10 @@ Friend Class PersistanceManager
         'store xml - this will get the checked value
         Dim report As XElement = XElement.Parse(printReport.XML)
         ' Only the checked attribute is rewritten; the rest of the stored snapshot keeps the
-        ' settings from its last full save. Boolean.ToString writes True or False, which the
-        ' loaders parse case-insensitively. The stored XML must carry a checked attribute,
+        ' settings from its last full save. The value is lower-cased to match the true or false
+        ' text GetSaveReportXML writes. The stored XML must carry a checked attribute,
         ' which GetSaveReportXML always writes, or this line throws.
-        report.Attribute("checked").Value = checked.ToString
+        report.Attribute("checked").Value = checked.ToString.ToLowerInvariant
         printReport.XML = report.ToString
 
 
@@ -651,14 +651,14 @@ Friend Class PersistanceManager
         Dim XPageOptions = _
         <PageOptions isPortrait=<%= pageMgr.IsPagePortraitOrientation %>><%= pageMgr.PagePaperSize.ToString %></PageOptions>
         xSaveElem.Add(XPageOptions)
-        ' Each title's number is the index of the first title with the same text. Identical
-        ' titles therefore all save the same number and reload into that one column.
+        ' Each title's number is its own position in the list, so identical titles still
+        ' save distinct numbers and reload into their own columns.
         Dim XCashColumns = _
         <CashColumns show=<%= pageMgr.ShowCashColumns %>
                 number=<%= pageMgr.NumberOfCashColumns %>
                 width=<%= pageMgr.WidthOfCashColumnInCM %>>
-                <%= From strTitle As String In pageMgr.CashColumnTitles _
-                    Select <ccTitle number=<%= Array.IndexOf(pageMgr.CashColumnTitles, strTitle) %>><%= strTitle %></ccTitle> %>
+                <%= pageMgr.CashColumnTitles.Select(Function(strTitle As String, i As Integer) _
+                    <ccTitle number=<%= i %>><%= strTitle %></ccTitle>) %>
             </CashColumns>
         xSaveElem.Add(XCashColumns)
         Dim xFromPaperSetup = _
