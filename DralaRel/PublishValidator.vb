@@ -46,15 +46,19 @@ Friend Class PublishValidator
         objXDocument.Add(objXElement)
         ' An empty namespace here makes the set use the schema's own targetNamespace.
         objXmlSchema.Add("", objQUAVOVEXPageSchema)
+        Dim intErrorCountBefore As Integer = Errors.Count
         Try
-            ' Schema violations go to the handler and do not throw, so this can still return True
-            ' while Errors has entries. Callers must check Errors as well as the result.
+            ' Schema violations go to the handler and do not throw; they are detected
+            ' afterwards by comparing the number of entries in Errors.
             objXDocument.Validate(objXmlSchema, AddressOf xmlSettingsValidationEventHandler)
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.Message)
             Errors.Add("The comment body XML is not valid QUAVOVEX Publish XML")
             Return False
         End Try
+        If Errors.Count > intErrorCountBefore Then
+            Return False
+        End If
         Return True
     End Function
 
