@@ -241,11 +241,12 @@ Public Class PublishingManager
     Private Sub InitialiseLocalSpec()
 
         If Not m_objSpecification Is Nothing Then
+            Dim tmpFile As String = Nothing
             Try
                 ' For MP spec, we need to use a local copy to prevent UI locking
                 If m_objSpecification.IsNetworkSpec Then
                     Dim info As New System.IO.FileInfo(m_objSpecification.URL)
-                    Dim tmpFile As String = My.Computer.FileSystem.GetTempFileName()
+                    tmpFile = My.Computer.FileSystem.GetTempFileName()
                     ' GetTempFileName has already created an empty file at that path, so CopyTo
                     ' must be allowed to overwrite it.
                     info.CopyTo(tmpFile, True)
@@ -259,6 +260,13 @@ Public Class PublishingManager
                 End If
             Catch ex As Exception
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
+                If tmpFile IsNot Nothing Then
+                    Try
+                        System.IO.File.Delete(tmpFile)
+                    Catch exDelete As Exception
+                        Logging.WriteLogEntry(exDelete)
+                    End Try
+                End If
                 m_localSpecification = m_objSpecification
             End Try
         End If
@@ -534,7 +542,11 @@ Public Class PublishingManager
 
             _listener.Worker.ReportProgress(0, New String() {Nothing, "Printing…"})
             'print
-            objSRFDoc.PrintMigraDoc(pSettings, frmPreviewPage.docPreview.Renderer)
+            Try
+                objSRFDoc.PrintMigraDoc(pSettings, frmPreviewPage.docPreview.Renderer)
+            Finally
+                frmPreviewPage.Dispose()
+            End Try
 
         End If
 
@@ -560,7 +572,7 @@ Public Class PublishingManager
             End If
 
         Catch ex As Exception
-
+            Logging.WriteLogEntry(ex)
         End Try
 
     End Sub
@@ -872,7 +884,7 @@ Public Class PublishingManager
     Private Function SetUpXMLForExporting(Optional bForceSystems As Boolean = False) As List(Of XDocument)
 
         ' Unlike SetUpSRFDoc, the title is title-cased here.
-        AutosDictionary.SetValue("SpecTitle", My.Application.Culture.TextInfo.ToTitleCase(m_localSpecification.Title))
+        AutosDictionary.SetValue("SpecTitle", If(String.IsNullOrEmpty(m_localSpecification.Title), String.Empty, My.Application.Culture.TextInfo.ToTitleCase(m_localSpecification.Title)))
 
         Dim xDocList As New List(Of XDocument)
 
