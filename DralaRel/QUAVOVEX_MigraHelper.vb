@@ -455,7 +455,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
 
                     Dim adjacentSBI As XElement()
                     'Adjacent Shared items
-                    adjacentSBI = xElemSrc...<SharedByItem>.ToArray
+                    adjacentSBI = xElemSrc.<SharedByItem>.ToArray
 
                     For Each nextSharedByItem As XElement In adjacentSBI
 
@@ -531,7 +531,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
         ' Text appears only if one of the branches above attached xHyperlink to ftTarget.
         ' Example: notation "A1", title "Walls", subitem "-Brick" gives "A1 Walls -Brick".
         ' With no subitem it gives "A1 Walls".
-        If ContentManager.SharedManager.ReportOutputDestination <> OutputDestination.Screen Then
+        If ContentManager.SharedManager.ReportOutputDestination = OutputDestination.Screen Then
             If blnNoLink Then
                 xHyperlink.AddFormattedText(String.Format("{0} {1} {2}", cpNotation, cpTitle, cpSubItem), TextFormat.Underline)
             Else
@@ -756,7 +756,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
             ' A missing src gives 0 and falls to Case Else. A non-numeric src throws, which is
             ' logged, and the function returns "".
             Dim intSrc As Integer = Convert.ToInt32(strQString.Item("Src"))
-            Dim ls As New ElteNex.QUAVOVEXOnlineService.LinkResolverClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_LinkResolver)
+            Using ls As New ElteNex.QUAVOVEXOnlineService.LinkResolverClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_LinkResolver)
 
             Dim gid As String = ""
             Dim tid2 As String = ""
@@ -797,6 +797,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
                 Case Else
 
             End Select
+            End Using
 
             Return ""
 
