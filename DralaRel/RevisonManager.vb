@@ -193,9 +193,17 @@ Friend Class RevisonManager
             If m_bIsInit = False Then
                 Return False
             Else
-                ' Reading this property rebuilds the label list, with the same side effects on
-                ' FirstRevision and SecondRevision as UpdateLabelWrapperList.
+                ' Reading this property rebuilds the label list, with the same side effect on
+                ' FirstRevision as UpdateLabelWrapperList. A selected SecondRevision label that
+                ' still exists stays selected.
+                Dim objSecond As clsLabelWrapper = SecondRevision
                 UpdateLabelWrapperList()
+                If objSecond IsNot Nothing Then
+                    Dim lblSecond As clsLabelWrapper = m_lstLabelWrapper.FirstOrDefault(Function(x) x.RevisionLabel.LabelID = objSecond.RevisionLabel.LabelID)
+                    If lblSecond IsNot Nothing Then
+                        SecondRevision = lblSecond
+                    End If
+                End If
                 Return m_lstLabelWrapper.Count > 1
             End If
         End Get
@@ -211,6 +219,7 @@ Friend Class RevisonManager
 
     Private m_xSectionRevisionXML As XElement
     Private m_xDocRevisionXML As XElement
+    Private m_xDocRevisionSource As XElement
 
     ''' <summary>
     ''' Sets internal xdocs to nothing - called when current differences are updated.
@@ -219,6 +228,7 @@ Friend Class RevisonManager
         ' Both caches must be cleared after the specification changes, or the tables keep showing
         ' the old comparison.
         m_xDocRevisionXML = Nothing
+        m_xDocRevisionSource = Nothing
         m_xSectionRevisionXML = Nothing
     End Sub
 
@@ -425,13 +435,12 @@ Friend Class RevisonManager
             clsCell.AddParagraph("Modified")
 
 
-            ' The comparison is built once and cached until ResetComparisons. The subset filters
-            ' below remove elements from this cached tree, so the removals carry over to later
-            ' chapters until the cache is reset. For example, a Project Management filter that
-            ' drops the 05-20-60 prelim also hides it from the Specification chapter.
-            If m_xDocRevisionXML Is Nothing Then
-                m_xDocRevisionXML = RevisionComparer.CompareProjectBetweenCurrentAndLabel(m_objSpec, FirstRevision.RevisionLabel, New CompareMilestoneProgressWithDelegate(AddressOf UpdateComparisonProgress), False)
+            ' The comparison is built once and cached until ResetComparisons. Each call works on
+            ' a copy of it, so the subset filters below only affect the current chapter.
+            If m_xDocRevisionSource Is Nothing Then
+                m_xDocRevisionSource = RevisionComparer.CompareProjectBetweenCurrentAndLabel(m_objSpec, FirstRevision.RevisionLabel, New CompareMilestoneProgressWithDelegate(AddressOf UpdateComparisonProgress), False)
             End If
+            m_xDocRevisionXML = If(m_xDocRevisionSource Is Nothing, Nothing, New XElement(m_xDocRevisionSource))
 
             Select Case CurrentChapterSelection
                 Case RevisionsListChapterTitle.ProjectManagement
@@ -502,7 +511,7 @@ Friend Class RevisonManager
                     End If
                 Case RevisionsListChapterTitle.OutlineSpecification
                     ' Outline Specification filters the same "Systems" element as the by-system
-                    ' Specification chapter, so both chapters share one pruned list.
+                    ' Specification chapter, in this call's copy of the comparison.
                     Dim xOutlineSectionsComparison As XElement = m_xDocRevisionXML.Element("Systems")
                     Dim xOutlineSections As XElement() = xContent.Element("OutlineSpec").Elements.ToArray()
                     Dim values As New List(Of String)
