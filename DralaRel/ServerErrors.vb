@@ -19,6 +19,7 @@
       msgBox.StartPosition = FormStartPosition.CenterScreen
       ' Show MessageBox
       msgBox.ShowDialog()
+      msgBox.Dispose()
     End Sub
 
     Public Shared Sub ServerNotReached()
@@ -32,6 +33,7 @@
       msgBox.StartPosition = FormStartPosition.CenterScreen
       ' Show MessageBox
       msgBox.ShowDialog()
+      msgBox.Dispose()
     End Sub
 
     ''' <summary>
@@ -48,5 +50,6 @@
       msgBox.StartPosition = FormStartPosition.CenterScreen
       ' Show MessageBox
       msgBox.ShowDialog()
+      msgBox.Dispose()
     End Sub
   End Class
