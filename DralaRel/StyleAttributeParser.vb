@@ -47,11 +47,11 @@ Public Class StyleAttributeParser
         If Me.attributes.ContainsKey("WIDTH") Then
 
             Dim x = Me.attributes("WIDTH")
-            ' Only digits are kept, so "144px" gives 144. A value with no digits makes
-            ' Convert.ToInt32 throw.
-            Dim digits = New String(x.Where(Function(c) Char.IsDigit(c)).ToArray())
+            ' Only digits, a decimal point and a minus sign are kept, so "144px" gives 144. A
+            ' value with no digits makes the conversion throw.
+            Dim digits = New String(x.Where(Function(c) Char.IsDigit(c) OrElse c = "."c OrElse c = "-"c).ToArray())
 
-            Return Convert.ToInt32(digits)
+            Return Convert.ToInt32(Convert.ToDouble(digits, System.Globalization.CultureInfo.InvariantCulture))
 
         End If
 
@@ -64,9 +64,9 @@ Public Class StyleAttributeParser
         If Me.attributes.ContainsKey("HEIGHT") Then
 
             Dim x = Me.attributes("HEIGHT")
-            Dim digits = New String(x.Where(Function(c) Char.IsDigit(c)).ToArray())
+            Dim digits = New String(x.Where(Function(c) Char.IsDigit(c) OrElse c = "."c OrElse c = "-"c).ToArray())
 
-            Return Convert.ToInt32(digits)
+            Return Convert.ToInt32(Convert.ToDouble(digits, System.Globalization.CultureInfo.InvariantCulture))
 
         End If
 
