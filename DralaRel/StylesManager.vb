@@ -100,7 +100,7 @@ Friend Class StylesManager
                     Dim strname As String = styleelem.Name
                     ' Removing the setting before adding it means a Nothing value below leaves the
                     ' setting absent, so the style inherits it from its ancestors.
-                    xelemstyle.Descendants(strname).Remove()
+                    xelemstyle.<Font>.Elements(strname).Remove()
                     If Not styleelem.GetValue(True) Is Nothing Then
                         Dim xelemnew As New XElement(strname, styleelem.GetValue(True))
                         xelemnew.SetAttributeValue("dataType", styleelem.dataType)
@@ -260,7 +260,7 @@ Friend Class StylesManager
                 Dim fontData As Byte() = System.IO.File.ReadAllBytes(afile)
                 tmpFC.AddFont(fontData, strfamilyname)
             End If
-
+            tmpCollection.Dispose()
         Next
         Return tmpFC
     End Function
@@ -280,7 +280,7 @@ Friend Class StylesManager
                 Dim fontData As Byte() = System.IO.File.ReadAllBytes(afile)
                 tmpFC.AddFont(fontData, strfamilyname)
             End If
-
+            tmpCollection.Dispose()
         Next
 
     End Sub
@@ -338,6 +338,7 @@ Friend Class StylesManager
     End Function
 
     Friend Function ValidateStyleXml(ByVal strXML As String, ByVal objStyleSchema As System.Xml.XmlReader) As Boolean
+        Dim intErrorCount As Integer = Errors.Count
 
         ' An empty string counts as valid.
         If String.IsNullOrEmpty(strXML) Then
@@ -366,7 +367,7 @@ Friend Class StylesManager
         End Try
 
         'Any errors picked up in the settings?
-        If Errors.Any Then
+        If Errors.Count > intErrorCount Then
             Return False
         End If
 
