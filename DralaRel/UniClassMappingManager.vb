@@ -51,10 +51,12 @@ Public Class UniClassMappingManager
     End Function
 
     Private Function GetUniclassMappings(quavovexCodesFromSpec() As String) As List(Of Uniclass2015MappedItem)
+        Dim client As Uniclass2015MappingServiceClient = Nothing
         Try
             ' The timeout and endpoint handlers must stay ahead of the general Exception handler,
             ' or it would catch those failures first.
-            Return (New Uniclass2015MappingServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_Uniclass2015MappingService).ConvertQUAVOVEXCodes(quavovexCodesFromSpec)).ToList
+            client = New Uniclass2015MappingServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_Uniclass2015MappingService)
+            Return (client.ConvertQUAVOVEXCodes(quavovexCodesFromSpec)).ToList
 
         Catch ex As TimeoutException
             ServerErrors.ServerTimout()
@@ -62,6 +64,14 @@ Public Class UniClassMappingManager
             ServerErrors.ServerNotReached()
         Catch ex As Exception
             ServerErrors.OtherServerError()
+        Finally
+            If client IsNot Nothing Then
+                Try
+                    client.Close()
+                Catch
+                    client.Abort()
+                End Try
+            End If
         End Try
 
         ' Reached only after a failure has been reported to the user, so callers must handle
