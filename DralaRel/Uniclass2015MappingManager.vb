@@ -73,13 +73,17 @@ Public Class Uniclass2015MappingManager
 	Private Function GetMappingsFromAPI(nbsCodesFromSpec() As String, licenceToken As String) As List(Of Uniclass2015MappedItem)
 		Try
 			Using client As New TallaRex.Transport.ServiceClient.Uniclass2015ServiceClient(licenceToken, ElteNex.Settings.OnlineResourceSettings.MappingWebAPI)
-				Dim mappings = client.GetMappings(nbsCodesFromSpec).Result
+				Dim mappings = client.GetMappings(nbsCodesFromSpec).GetAwaiter().GetResult()
 				Return MapDTOObjectToUniclass2015MappedItem(mappings)
 			End Using
 
 		Catch timeOutEx As TimeoutException
 			ServerErrors.ServerTimout()
+		Catch canceled As TaskCanceledException
+			ServerErrors.ServerTimout()
 		Catch endpoint As ServiceModel.EndpointNotFoundException
+			ServerErrors.ServerNotReached()
+		Catch unreached As Net.Http.HttpRequestException
 			ServerErrors.ServerNotReached()
 		Catch ex As Exception
 			ServerErrors.OtherServerError()
