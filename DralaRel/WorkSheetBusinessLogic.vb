@@ -226,8 +226,8 @@ Public Class WorkSheetBusinessLogic
 
             For Each manufacturerKeyword As Keyword In _spec.GetManufacturerKeywords
 
-                ' Like treats *, ?, # and [ in a manufacturer name as pattern characters.
-                If manufacturerKeyword.KeywordValueInnerText Like "*" + manufacturerInfo.ManufacturerName + "*" Then
+                ' The manufacturer name is matched as plain text anywhere in the keyword value.
+                If InStr(manufacturerKeyword.KeywordValueInnerText, manufacturerInfo.ManufacturerName) > 0 Then
 
                     ' Exit For stops at the first keyword that matches. A parked or excluded match
                     ' skips that manufacturer even if a later keyword would match.
