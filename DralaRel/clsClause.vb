@@ -109,9 +109,9 @@ Friend Class clsClause
             Else
                 'Sort out clauses with suffices with digits post QUAVOVEX have suffix and gone to a digit only classification
                 Dim c As String = xElem.<CawsNot>.Value
-                ' Drops one trailing letter, e.g. "G20A" becomes "G20". An empty CawsNot makes
-                ' Last throw, so the clause is dropped.
-                If (Char.IsLetter(c.Last)) Then
+                ' Drops one trailing letter, e.g. "G20A" becomes "G20". An empty or missing
+                ' CawsNot is left as it is.
+                If (Not String.IsNullOrEmpty(c) AndAlso Char.IsLetter(c.Last)) Then
                     c = c.Substring(0, c.Length - 1)
                 End If
                 newClause.m_XelemClauseNumber = New XElement("Ttl", c)
@@ -333,14 +333,14 @@ Friend Class clsClause
 
                 If bFromWS Then
                     ft = p.AddFormattedText
-                    QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, CStr(<Strk><%= m_XelemClauseNumber.Value.ToString %></Strk>))
+                    QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemClauseNumber.Value.ToString %></Strk>)
                     p.AddSpace(1)
                     ft = p.AddFormattedText
                     QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemName.Value.ToString %></Strk>)
                 Else
                     If ContentManager.SharedManager.ShowClauseNumbers Then
                         ft = p.AddFormattedText
-                        QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, CStr(<Strk><%= m_XelemClauseNumber.Value.ToString %></Strk>))
+                        QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemClauseNumber.Value.ToString %></Strk>)
                         p.AddSpace(1)
                     End If
 
@@ -424,7 +424,7 @@ Friend Class clsClause
                             If compactedList IsNot Nothing Then 'Leave as empty string because this is the Systems Page for the compacted print. That is NOT being printed.
                                 For Each iClause In compactedList
                                     If iClause.m_XelemName.Value.ToString = m_XelemName.Value.ToString Then
-                                        If m_XelemParentEnts Is Nothing Then
+                                        If m_XelemParentEnts Is Nothing OrElse m_XelemParentEnts.Element("SharedByItem") Is Nothing Then
                                             Exit For
                                         End If
 
