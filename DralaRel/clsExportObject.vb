@@ -73,7 +73,7 @@ Public Class clsExportKeyword
             IsVisible = False
         Else
             IsParked = False
-            IsVisible = True
+            IsVisible = Not IsExcluded
         End If
 
         Me.KeywordLevel = strLevel
@@ -165,6 +165,7 @@ Public Class clsExportKeyword
 
                 ' loop through the keywords
                 For Each child In xElemChildKeywords
+                    Try
 
                     ' create the new keyword
                     Dim objNewChildKeyword As New clsExportKeyword(child, objParentSystem, Me, strLevel + 1, objSpec)
@@ -172,6 +173,9 @@ Public Class clsExportKeyword
                     ' add it to the list of children keywords
                     lstChildKeywords.Add(objNewChildKeyword)
 
+                    Catch ex As Exception
+                        Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, ex.Message)
+                    End Try
                 Next
 
                 ' set the collection of keywords
@@ -202,7 +206,7 @@ Public Class clsExportKeyword
             IsVisible = False
         Else
             IsParked = False
-            IsVisible = True
+            IsVisible = Not IsExcluded
         End If
 
         Me.KeywordLevel = strLevel
@@ -287,6 +291,7 @@ Public Class clsExportKeyword
 
                 ' loop through the keywords
                 For Each child In xElemChildKeywords
+                    Try
 
                     ' create the new keyword
                     Dim objNewChildKeyword As New clsExportKeyword(child, objParentClause, Me, strLevel + 1, objSpec)
@@ -294,6 +299,9 @@ Public Class clsExportKeyword
                     ' add it to the list of children keywords
                     lstChildKeywords.Add(objNewChildKeyword)
 
+                    Catch ex As Exception
+                        Logging.WriteLogEntry(Logging.enumItemSeverity.Warning, ex.Message)
+                    End Try
                 Next
 
                 ' set the collection of keywords
