@@ -142,7 +142,7 @@ Friend Class clsGeneralDescriptionSection
                 ElseIf k.@id.ToString.EndsWith("U_Tpe") Then
                     ' "U_Tpe" keywords are kept only when isIdentifier converts to True. CBool
                     ' throws on text it cannot convert.
-                    If k.<isIdentifier>.Value IsNot "" AndAlso CBool(k.<isIdentifier>.Value) Then
+                    If Not String.IsNullOrEmpty(k.<isIdentifier>.Value) AndAlso CBool(k.<isIdentifier>.Value) Then
                         m_lstKeywords.Add(oKwd)
                     End If
                 Else
@@ -231,18 +231,17 @@ Friend Class clsGeneralDescriptionSection
             Dim bContains As Boolean = False
 
             If Me.m_lstSubSects.Any() Then
-                ' Each child without a match is marked skipped. The loop stops at the first child
-                ' that matches, so later siblings are neither searched nor marked.
+                ' Each child without a match is marked skipped. Every child is searched, including
+                ' those after the first match.
                 For Each oSub As clsGeneralDescriptionSection In Me.m_lstSubSects
                     If oSub.ContainsSelectedSection(lstOfGuids) Then
-                        Return True
+                        bContains = True
                     Else
                         oSub.Skip = True
                     End If
                 Next
             End If
-            ' This is reached only when neither this node nor any child matched, so it is always
-            ' False.
+            ' True when any child matched, otherwise False.
             Return bContains
         End If
     End Function
