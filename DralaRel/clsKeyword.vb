@@ -86,6 +86,7 @@ Public Class clsKeyword
     '''     Adds the keyword to the provided section
     ''' </summary>
     Friend Sub GenerateMigraDoc(ByRef sect As Section, bContinueList As Boolean, bShowBlankInserts As Boolean, strBlankInsertsText As String, Optional bIsGenDes As Boolean = False)
+        If bContinueList Then m_bConList = True
 
         ' A paragraph is written for a value, for a blank shown as a placeholder, or for a parent
         ' of children.
@@ -159,6 +160,7 @@ Public Class clsKeyword
     End Sub
 
     Friend Sub GenerateRTFMigraDoc(ByRef sect As Section, bContinueList As Boolean, bShowBlankInserts As Boolean, strBlankInsertsText As String, Optional bIsGenDes As Boolean = False)
+        If bContinueList Then m_bConList = True
 
         If Not m_xElemValue Is Nothing OrElse bShowBlankInserts OrElse m_lstChildren.Any Then
             Dim para As Paragraph = sect.AddParagraph()
@@ -233,7 +235,7 @@ Public Class clsKeyword
         para.Format.LeftIndent = Unit.FromMillimeter(13)
         para.Format.ListInfo = listinfo
         ' The flag belongs to this instance and starts False, so only a second generation of the
-        ' same keyword continues the earlier list.
+        ' same keyword, or a call asked to continue the list, continues the earlier list.
         m_bConList = True
     End Sub
 
