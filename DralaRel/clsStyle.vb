@@ -43,7 +43,7 @@ Friend Class clsStyle
             Select Case xStyleElem.@dataType
                 'Create the appropriate object, cast to litteral objects to manage formatting.
                 Case "double"
-                    objVal = Double.Parse(xStyleElem.Value)
+                    objVal = Double.Parse(xStyleElem.Value, System.Globalization.CultureInfo.InvariantCulture)
                 Case "integer"
                     objVal = Integer.Parse(xStyleElem.Value)
                 Case "boolean"
@@ -163,7 +163,7 @@ Friend Class clsStyleElement
         'Create the appropriate object, cast to litteral objects to manage formatting.
         Select Case styleElem.@dataType
             Case "double"
-                objLocalVal = Double.Parse(styleElem.Value)
+                objLocalVal = Double.Parse(styleElem.Value, System.Globalization.CultureInfo.InvariantCulture)
             Case "boolean"
                 objLocalVal = Boolean.Parse(styleElem.Value)
             Case "integer"
