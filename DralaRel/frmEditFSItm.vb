@@ -66,9 +66,9 @@ Friend Class frmEditFSItm
         If Math.Abs(dCost - 2.718281828459045) <= 0.001 AndAlso Math.Abs(dCost - 2.718281828459045) >= -0.001 Then
             tbCost.Text = ""
         Else
-            ' Drops the first character of the currency text. With a one-character leading symbol,
-            ' 1234.5 shows as 1,234.50.
-            tbCost.Text = dCost.ToString("c").Substring(1)
+            ' Shows the cost as a grouped number with the currency's decimal digits and no symbol,
+            ' so 1234.5 shows as 1,234.50.
+            tbCost.Text = dCost.ToString("N" & System.Globalization.NumberFormatInfo.CurrentInfo.CurrencyDecimalDigits.ToString())
         End If
 
 
