@@ -107,7 +107,8 @@ Friend Class frmSelectContent
 
         End Select
 
-        If Me.m_lstStringSelected.Any() Then
+        Dim intCheckedCount As Integer = Me.UcProjectNavigator1.ListViewControl.CheckedItems.Count
+        If intCheckedCount > 0 AndAlso intCheckedCount < Me.UcProjectNavigator1.ListViewControl.Items.Count Then
             Me.cbAll.CheckState = CheckState.Indeterminate
         End If
     End Sub
