@@ -310,7 +310,7 @@ Friend Class mdAppendix
 
                         c = r(0) 'clause item
                         ' For system tags this column shows the row's own title. Otherwise it
-                        ' shows the level-two item's parent systems.
+                        ' shows the row's parent systems.
                         p = c.AddParagraph
 
                         'add parent system to reference
@@ -319,13 +319,12 @@ Friend Class mdAppendix
                             'for system items - the text is the extent text
                             p.AddText(l3.Title)
 
-                        ElseIf TypeOf l2.Tag Is DorvaBex.Entity Then
+                        ElseIf TypeOf l3.Tag Is DorvaBex.Entity Then
 
                             'for construction items pick out all the parent systems for reference
-                            Dim ent As DorvaBex.Entity = DirectCast(l2.Tag, DorvaBex.Entity)
-                            ' Parent systems come from the level-two tag, not from l3, so
-                            ' every row under one level-two item lists the same parent
-                            ' systems.
+                            Dim ent As DorvaBex.Entity = DirectCast(l3.Tag, DorvaBex.Entity)
+                            ' Parent systems come from the row's own tag, so each row lists
+                            ' the parent systems of its own clause.
                             Dim parentSystems() As Guid = ent.GetParentSystemIDs
 
                             'initialise the loop index
