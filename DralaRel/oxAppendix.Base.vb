@@ -60,7 +60,7 @@ Public MustInherit Class oxAppendix
         Dim row As New WordTableRow
         For i As Integer = 0 To subHeadings.Count - 1
             ' One subheading cell is added per subheading, each spanning one column.
-            row.AddCell(New WordParagraph("QUAVOVEX Report Table Subheading").AppendText(subHeadings(i)), tableWidths(0), 1, headingBackgroundColour)
+            row.AddCell(New WordParagraph("QUAVOVEX Report Table Subheading").AppendText(subHeadings(i)), tableWidths(i), 1, headingBackgroundColour)
         Next
         table.AddRow(row)
     End Sub
