@@ -61,7 +61,7 @@ Public Class oxOutlineSpecificationSection
 
         If xElem.@ttl Is Nothing Then
             Me.Title = xElem.Elements("PInf").Elements("ClsNum").Value & " " & xElem.Elements("PInf").Elements("Ttl").Value
-            If xElem.Elements("PInf").Elements("ClsSuf") IsNot Nothing Then
+            If xElem.Elements("PInf").Elements("ClsSuf").Any() Then
                 Me.Title += " " & xElem.Elements("PInf").Elements("ClsSuf").Value
             End If
         Else
