@@ -300,7 +300,7 @@ Public Class oxSeparatorPage
                     ' If so delete any clause/system entries not included.
 
                     'Recompile the full list of all tracks in place against the project first.
-                    _xElem = RevisionComparer.CompareProjectBetweenCurrentAndLabel(_spec, RevisonManager.SharedManager.FirstRevision.RevisionLabel, New CompareMilestoneProgressWithDelegate(AddressOf RevisonManager.SharedManager.UpdateComparisonProgress), False)
+                    _xSectionRevisionXML = RevisionComparer.CompareProjectBetweenCurrentAndLabel(_spec, RevisonManager.SharedManager.FirstRevision.RevisionLabel, New CompareMilestoneProgressWithDelegate(AddressOf RevisonManager.SharedManager.UpdateComparisonProgress), False)
 
                     'First get a list of the Itemised Work Sections included on the Published document.
                     Dim xPrintSettingchaptersNode As XElement = _xSectionRevisionXML.Element("Systems")
@@ -332,7 +332,7 @@ Public Class oxSeparatorPage
                         End If
                     Else
                         'Get a reference to the Chapters default node.
-                        Dim xChapters As XElement = _xElem.Element("WorkSections")
+                        Dim xChapters As XElement = _xSectionRevisionXML.Element("WorkSections")
                         Dim workSectionsIncluded() As XElement = xPrintSettingsContent.Element("Specification").Elements.ToArray
 
                         Dim workSectionNotations As New List(Of String)
