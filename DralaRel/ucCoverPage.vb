@@ -148,11 +148,11 @@ Public Class ucCoverPage
         _suppressInvokeScript = True
         Dim alignment As String
         Select Case _selectedItemId
-            Case "Header"
+            Case "header"
                 alignment = _covPageManager.GetSeperatorElementAlignment(_selectedPage, TypographicManager.enPageElems.Header)
-            Case "Body"
+            Case "body"
                 alignment = _covPageManager.GetSeperatorElementAlignment(_selectedPage, TypographicManager.enPageElems.Body)
-            Case "Footer"
+            Case "footer"
                 alignment = _covPageManager.GetSeperatorElementAlignment(_selectedPage, TypographicManager.enPageElems.Footer)
             Case Else
                 alignment = ""
@@ -502,11 +502,11 @@ Public Class ucCoverPage
 
             ' The last filter combines every codec's extensions, joined with ";".
             ofd.Filter = String.Format("{0}{1}{2} |{3}", ofd.Filter, strJoin, "All Picture Files", strAllFiles.TrimEnd(";"))
-            ofd.FilterIndex = filterIndex - 2
+            ofd.FilterIndex = filterIndex \ 2 + 1
 
             If ofd.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-                Dim newlyAddedImage = System.Drawing.Image.FromFile(ofd.FileName)
+                Using newlyAddedImage = System.Drawing.Image.FromFile(ofd.FileName)
                 ' The limit is 800 px on either side. A logo over it in either dimension is
                 ' refused, and nothing is stored.
                 If (newlyAddedImage.Width > 800 OrElse
@@ -531,6 +531,7 @@ Public Class ucCoverPage
                     MessageBox.Show(Me, strMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return
                 End If
+                End Using
 
                 ' The image is stored with the specification and registered as an addition. Its
                 ' ObjectID is written into the img tag as guid, which ties the page HTML to the
@@ -641,11 +642,11 @@ Public Class ucCoverPage
 
         _suppressInvokeScript = True
         Select Case _selectedItemId
-            Case "Header"
+            Case "header"
                 alignment = _covPageManager.GetSeperatorElementAlignment(_selectedPage, TypographicManager.enPageElems.Header)
-            Case "Body"
+            Case "body"
                 alignment = _covPageManager.GetSeperatorElementAlignment(_selectedPage, TypographicManager.enPageElems.Body)
-            Case "Footer"
+            Case "footer"
                 alignment = _covPageManager.GetSeperatorElementAlignment(_selectedPage, TypographicManager.enPageElems.Footer)
             Case Else
                 alignment = ""
