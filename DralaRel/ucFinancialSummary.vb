@@ -67,6 +67,7 @@ Public Class ucFinancialSummary
                     Me.UcProjectNavigator1.ListViewControl.Items.Insert(1, itm)
                     ' Double-clicking a navigator row goes through the same add path as the add
                     ' button.
+                    RemoveHandler UcProjectNavigator1.ListViewControl.MouseDoubleClick, AddressOf NBSList_MouseDoubleClick
                     AddHandler UcProjectNavigator1.ListViewControl.MouseDoubleClick, AddressOf NBSList_MouseDoubleClick
 
 
@@ -235,9 +236,9 @@ Public Class ucFinancialSummary
         If Math.Abs(fsToAdd.Cost - Math.E) <= 0.001 AndAlso Math.Abs(fsToAdd.Cost - Math.E) >= -0.001 Then
             itmOB.SubItems.Add("")
         Else
-            ' The "c" format puts the currency symbol first, and Substring(1) drops that first
-            ' character; with a £ culture 1234.5 gives "£1,234.50", shown as "1,234.50".
-            itmOB.SubItems.Add(fsToAdd.Cost.ToString("c").Substring(1))
+            ' The cost uses the culture's currency format without the currency symbol; with a
+            ' £ culture 1234.5 is shown as "1,234.50".
+            itmOB.SubItems.Add(FormatCost(fsToAdd.Cost))
         End If
 
         If location = -1 Then
@@ -467,7 +468,7 @@ Public Class ucFinancialSummary
                 ' rows.
                 itmOB.SubItems.Item(2).Text = ""
             Else
-                itmOB.SubItems.Item(2).Text = itmEdited.Cost.ToString("c").Substring(1)
+                itmOB.SubItems.Item(2).Text = FormatCost(itmEdited.Cost)
             End If
 
         End If
@@ -507,6 +508,12 @@ Public Class ucFinancialSummary
         Me.btnAddNBS.PerformClick()
 
     End Sub
+
+    Private Shared Function FormatCost(dblCost As Double) As String
+        Dim nfi As System.Globalization.NumberFormatInfo = CType(System.Globalization.NumberFormatInfo.CurrentInfo.Clone(), System.Globalization.NumberFormatInfo)
+        nfi.CurrencySymbol = ""
+        Return dblCost.ToString("c", nfi).Trim()
+    End Function
 
     Public Shared Function ValidateTitle(strTitle As String) As Boolean
 
