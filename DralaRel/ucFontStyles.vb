@@ -51,7 +51,7 @@ Public Class ucFontStyles
             cbFontName.Items.Add(currentFont.Name)
         Next
         LazySetupSizes()
-        Call populateButton()
+        Call ForceStylesReload()
 
 
     End Sub
@@ -303,7 +303,15 @@ Public Class ucFontStyles
                     Case "False"
                         strNewVal = ""
                 End Select
-            Case "Underline", "Strikeout"
+            Case "Strikeout"
+                strCSSRule = "text-decoration"
+                Select Case strNewVal
+                    Case "True"
+                        strNewVal = "line-through"
+                    Case "False"
+                        strNewVal = ""
+                End Select
+            Case "Underline"
                 strCSSRule = "text-decoration"
                 Select Case strNewVal
                     Case "True"
