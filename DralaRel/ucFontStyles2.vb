@@ -471,8 +471,9 @@ Public Class ucFontStyles2
             m_StyleManager.SaveStyle(objstyle)
         Next
 
-        Dim adStyles As New frmStyleAdvanced()
-        adStyles.ShowDialog()
+        Using adStyles As New frmStyleAdvanced()
+            adStyles.ShowDialog()
+        End Using
 
         WB_StylesSetUP()
 
