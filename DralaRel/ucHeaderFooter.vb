@@ -627,6 +627,7 @@ Imports DevComponents.DotNetBar
         ' Changing the ribbon controls here raises their change events. Suppressing script stops
         ' those events from sending formatting commands back into the browser.
         _suppressScript = True
+        Try
 
         If source = "Header" Then
             'Header.
@@ -640,7 +641,7 @@ Imports DevComponents.DotNetBar
                     Me.btnHFUnderline.Checked = False
                     Me.comboHFontName.SelectedItem = "Calibri"
                     Me.colHPickerFont.SelectedColor = Color.Black
-                    Me.comboHFontSize.SelectedItem = 10
+                    Me.comboHFontSize.SelectedItem = "10"
                 Case "Underline"
                     Me.btnHFUnderline.Checked = True
                 Case "Italic"
@@ -660,7 +661,7 @@ Imports DevComponents.DotNetBar
                     Me.btnFUnderline.Checked = False
                     Me.comboFFontName.SelectedItem = "Calibri"
                     Me.colFPickerFont.SelectedColor = Color.Black
-                    Me.comboFFontSize.SelectedItem = 10
+                    Me.comboFFontSize.SelectedItem = "10"
                 Case "Underline"
                     Me.btnFUnderline.Checked = True
                 Case "Italic"
@@ -672,7 +673,9 @@ Imports DevComponents.DotNetBar
             End Select
         End If
 
+        Finally
         _suppressScript = False
+        End Try
     End Sub
 
     ''' <summary>
@@ -708,9 +711,11 @@ Imports DevComponents.DotNetBar
             ' Validate height and width.
             If IsValidWidthHeight(img) Then
                 Dim [error] As String = ImageSizeErrorMessage(img)
+                img.Dispose()
                 MessageBox.Show(Me, [error], Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return
             End If
+            img.Dispose()
 
             Dim objStore As ObjectStore = AddLogoToStore(openFile.FileName)
             Dim src As String = objStore.GetTempLocation
@@ -775,7 +780,7 @@ Imports DevComponents.DotNetBar
 
         Dim arrayCodecs() As Imaging.ImageCodecInfo = Imaging.ImageCodecInfo.GetImageEncoders()
         Dim delimiter As String = String.Empty
-        Dim i As Integer = 0
+        Dim i As Integer = 1
         Dim fileInfo As String = String.Empty
 
         For Each codecInfo As Imaging.ImageCodecInfo In arrayCodecs
@@ -792,7 +797,7 @@ Imports DevComponents.DotNetBar
                 openFile.FilterIndex = i
             End If
 
-            i += 2
+            i += 1
 
             ' Collects every codec's extension pattern, separated by ";", for the final "All
             ' Picture Files" entry.
@@ -803,7 +808,7 @@ Imports DevComponents.DotNetBar
         openFile.Filter = String.Format("{0}{1}{2} |{3}", openFile.Filter, delimiter, "All Picture Files",
                                         fileInfo.TrimEnd(";"c))
 
-        openFile.FilterIndex = (i - 2)
+        openFile.FilterIndex = i
         Return openFile
     End Function
 
