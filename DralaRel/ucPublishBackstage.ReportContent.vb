@@ -106,6 +106,9 @@ Partial Public Class ucPublishBackstage
 
         Me._suppressBackendUpdate = False
 
+        UncheckReportMenu()
+        sender.Checked = True
+
         UpdateQuickRefText()
     End Sub
 
