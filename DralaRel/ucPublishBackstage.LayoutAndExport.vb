@@ -361,11 +361,12 @@ Partial Public Class ucPublishBackstage
                 btnPublish.Text = "Generate report"
                 btnPublish.Image = My.Resources.on_screen_button
 
-            ' PDF shows the shared PDF/print options but does not re-show the PDF-only panel
+            ' PDF shows the shared PDF/print options and re-shows the PDF-only panel
             ' hidden by Print.
             Case "btnOutputFormatPDF"
                 flpOnScreen.Visible = False
                 flpOptionsPDFPrint.Visible = True
+                flpOptionsPDFOnly.Visible = True
                 btnOutputFormat.Image = My.Resources.pdf_icon_16x16
                 btnPublish.Text = "Create PDF"
                 btnPublish.Image = My.Resources.pdf_icon
@@ -393,7 +394,7 @@ Partial Public Class ucPublishBackstage
 
     ''' <summary>
     ''' Disables the publish button and shows a wait cursor for the whole export, then restores both
-    ''' once Publish returns.
+    ''' once Publish returns or fails.
     ''' </summary>
     Private Sub ExportPublishType(exportRoute As ExportType)
         Me.PublishButtonState(False)
@@ -411,13 +412,16 @@ Partial Public Class ucPublishBackstage
 
         Me.Cursor = Cursors.WaitCursor
         ' The exporter runs synchronously on the UI thread. The cursor and button are restored
-        ' only after it returns.
-        _publishManager.Publish(PublishingManager.PublishType.Export, Nothing, exportRoute)
+        ' after it returns or fails.
+        Try
+            _publishManager.Publish(PublishingManager.PublishType.Export, Nothing, exportRoute)
 
 
 
-        Me.Cursor = Cursors.Default
-        Me.PublishButtonState(True)
+        Finally
+            Me.Cursor = Cursors.Default
+            Me.PublishButtonState(True)
+        End Try
 
 
 
