@@ -150,27 +150,32 @@ Partial Public Class ucPublishBackstage
 
     ''' <summary>
     ''' The title, font styles and print settings are written before the action runs, so the output
-    ''' reflects what is on screen. The buttons are re-enabled only if the action returns normally.
+    ''' reflects what is on screen. The buttons are re-enabled whether or not the action succeeds.
     ''' </summary>
     Private Sub DoPrintAction(printAction As Action)
         ' Disable the publish buttons
         PublishButtonState(False)
-        AutosDictionary.SetValue("ReportTitle", lblReportTitle.Text)
-        UcFontStyles1.ForceStyleSave()
+        Try
+            AutosDictionary.SetValue("ReportTitle", lblReportTitle.Text)
+            UcFontStyles1.ForceStyleSave()
 
-        PersistanceManager.SavePrintSettings()
-        printAction.Invoke()
+            PersistanceManager.SavePrintSettings()
+            printAction.Invoke()
 
-
-        PublishButtonState(True)
+        Finally
+            PublishButtonState(True)
+        End Try
     End Sub
 
     Private Sub BeginPublish(type As PublishingManager.PublishType, Optional printerOptions As PrinterSettings = Nothing)
         Me.Cursor = Cursors.WaitCursor
         ' This call is synchronous, so the wait cursor stays up for the whole publish. CSV is
         ' passed as the export type for every publish type.
-        _publishManager.Publish(type, printerOptions, ExportType.CSV)
-        Me.Cursor = Cursors.Default
+        Try
+            _publishManager.Publish(type, printerOptions, ExportType.CSV)
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
     End Sub
 
     Private Sub RemoveCustomReports(itemsToRemove As List(Of PrintReport))
@@ -189,7 +194,7 @@ Partial Public Class ucPublishBackstage
 
     Private Function ProcessCustomReportDialog() As PrintReport
         ' build form here
-        Dim dialog As New frmSaveReport(PersistanceManager.GetListOfUserReportsFromSpec)
+        Using dialog As New frmSaveReport(PersistanceManager.GetListOfUserReportsFromSpec)
         Dim result As DialogResult = dialog.ShowDialog
         ' Deletions made in the dialog are applied even when it is cancelled.
         If dialog.ItemsToRemove.Count > 0 Then
@@ -218,6 +223,7 @@ Partial Public Class ucPublishBackstage
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.Message)
             End Try
         End If
+        End Using
         Return Nothing
     End Function
 
