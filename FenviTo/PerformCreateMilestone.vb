@@ -24,7 +24,10 @@ Public Class PerformCreateMilestone
     End Sub
 
     Private Sub ProgressCompelte(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
-        Dim result As CreateNewMilestoneResult = e.Result
+        Dim result As CreateNewMilestoneResult = Nothing
+        If Not e.Cancelled Then
+            result = e.Result
+        End If
         ' A missing result becomes None so subscribers always receive an object.
         If result Is Nothing Then
             result = New CreateNewMilestoneResult(frmCreateRevisionLabel.CreateRevisionResultType.None)
