@@ -199,7 +199,7 @@ Partial Public MustInherit Class RevisionComparer
             If Not xWorksectionComparison Is Nothing Then
 
                 Dim entityContent As XElement = Nothing
-                If Not lstSecondLabelWorksections Is Nothing Then
+                If Not objSecondLabel Is Nothing Then
                     entityContent = CompareWorksectionRevisionLabels(objSpecification, lstWorksection, objFirstLabel, objSecondLabel)
                 Else
                     ' in this case (only first label) we are simply comparing the first label worksection entities and the corresponding current worksection entities
@@ -380,6 +380,7 @@ Partial Public MustInherit Class RevisionComparer
         ' and "removed" set when the element was built are kept.
         If (changeElement IsNot Nothing AndAlso String.IsNullOrEmpty(changeElement.Value)) Then
             Dim worksectionChanges = (From changeE In xComparison.Elements("Worksection") Where changeE.@id = objWorksectionID.ToString).ToList().Elements("Comparison").Elements("Entities").Elements("Entity").Elements("Change").Select(Function(c) c).ToList()
+            isRemove = worksectionChanges.Count > 0
 
             For Each change As XElement In worksectionChanges
                 ' "removed" is checked before "changed", so a worksection whose entities all read
@@ -389,7 +390,7 @@ Partial Public MustInherit Class RevisionComparer
                 End If
                 If change.Value <> CHANGE_UNCHANGED_TEXT Then
                     isChanged = True
-                    Exit For
+                    If Not isRemove Then Exit For
                 End If
             Next
 
