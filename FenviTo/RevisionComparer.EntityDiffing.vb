@@ -351,7 +351,7 @@ Partial Public MustInherit Class RevisionComparer
             If Not String.IsNullOrEmpty(sUniqueID) Then
                 xOriginalKeyword = xOriginalEntity.Descendants(XName.Get("Pr")).Where(Function(xTmp) xTmp.Elements(XName.Get("id")).Value = _
                                                                                           sUniqueID).FirstOrDefault()
-                If xOriginalKeyword IsNot Nothing OrElse xOriginalKeyword.Nodes.Count <= 0 Then
+                If xOriginalKeyword IsNot Nothing AndAlso xOriginalKeyword.Nodes.Count > 0 Then
                     'if there is no keyword value tag and there never has been, there is nothing to change.
                     If Not (xChangedKeyword.Elements(XName.Get("PrV")).FirstOrDefault Is Nothing And xOriginalKeyword.Elements(XName.Get("PrV")).FirstOrDefault() Is Nothing) Then
                         'the values at the keyword container are different
