@@ -69,9 +69,9 @@ Public Class frmAllRevisions
 
     Public Sub PopulateLabelHistory(Optional objNewLabelID As Guid = Nothing)
 
-        UcLabelHistory1.PopulateLabelHistory(m_objSpecification, Nothing)
+        UcLabelHistory1.PopulateLabelHistory(m_objSpecification, objNewLabelID)
 
-        UcLabelHistory1.SelectToday(True)
+        If objNewLabelID = Guid.Empty Then UcLabelHistory1.SelectToday(True)
 
     End Sub
 
