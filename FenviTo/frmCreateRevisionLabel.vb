@@ -140,7 +140,7 @@ Public Class frmCreateRevisionLabel
 
         Dim saveList = New SaveDeleteDlgDTO(activeEditors, m_objSpecification).GetAllSaveItems()
 
-        Dim dlgSaveAll = New frmSaveAll(saveList, frmSaveAll.SaveAllType.LabelJobs, Nothing)
+        Using dlgSaveAll = New frmSaveAll(saveList, frmSaveAll.SaveAllType.LabelJobs, Nothing)
         ' Any result other than Cancel goes on to save.
         Select Case dlgSaveAll.ShowDialog
             Case DialogResult.Cancel
@@ -152,6 +152,7 @@ Public Class frmCreateRevisionLabel
         End If
 
         Return CBool(dlgSaveAll.SaveDialogResult)
+        End Using
     End Function
 
     Private Function CheckForOtherUsers() As Boolean
@@ -159,10 +160,11 @@ Public Class frmCreateRevisionLabel
         ' When other users are editing the job, creation goes ahead only if their dialog
         ' returns OK.
         If lstMultiUserEditors.Count > 0 Then
-            Dim dlgOtherUsers = New frmOtherUsersEditingJob(lstMultiUserEditors, frmOtherUsersEditingJob.OthersEditingJobType.CreateMilestone)
+            Using dlgOtherUsers = New frmOtherUsersEditingJob(lstMultiUserEditors, frmOtherUsersEditingJob.OthersEditingJobType.CreateMilestone)
             If dlgOtherUsers.ShowDialog() <> DialogResult.OK Then
                 Return False
             End If
+            End Using
         End If
 
         Return True
