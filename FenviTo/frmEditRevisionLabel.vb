@@ -38,9 +38,10 @@ Public Class frmEditRevisionLabel
                 Me.txtNotes.Text = Me.CurrentLabel.Reason
                 Me.lblCreated.Text = String.Format("{0:dd MMMM yyyy, HH:mm:ss}", Me.CurrentLabel.DateCreated)
                 Me.lblCreatedBy.Text = Me.CurrentLabel.CreatedUserID
-                ' If Value throws InvalidOperationException, the Catch below ends population here
-                ' and the backup fields stay unset.
-                Me.lblSize.Text = RevisionUtils.GetReadableFileSize(Me.CurrentLabel.Size.Value)
+                ' The size is shown only when one is recorded; the backup fields are set either way.
+                If Me.CurrentLabel.Size.HasValue Then
+                    Me.lblSize.Text = RevisionUtils.GetReadableFileSize(Me.CurrentLabel.Size.Value)
+                End If
 
                 If Not String.IsNullOrEmpty(Me.CurrentLabel.SnapshotLocation) Then
                     Me.txtBackupLocation.Text = Me.CurrentLabel.SnapshotLocation
@@ -123,20 +124,21 @@ Public Class frmEditRevisionLabel
         Dim strReturnedPath As String
 
         'Show the Open File dialog
-        Dim fDialog As New OpenFileDialog()
-        fDialog.InitialDirectory = originalPath
+        Using fDialog As New OpenFileDialog()
+            fDialog.InitialDirectory = originalPath
 
-        fDialog.Filter = "Backup files (*.bak)|*.bak"
+            fDialog.Filter = "Backup files (*.bak)|*.bak"
 
-        ' Show the dialog and get result.
-        Dim result As DialogResult = fDialog.ShowDialog()
+            ' Show the dialog and get result.
+            Dim result As DialogResult = fDialog.ShowDialog()
 
-        If result = Windows.Forms.DialogResult.OK Then
-            strReturnedPath = fDialog.FileName
-        Else
-            ' Cancelling leaves the current path unchanged.
-            strReturnedPath = originalPath
-        End If
+            If result = Windows.Forms.DialogResult.OK Then
+                strReturnedPath = fDialog.FileName
+            Else
+                ' Cancelling leaves the current path unchanged.
+                strReturnedPath = originalPath
+            End If
+        End Using
 
         Return strReturnedPath
     End Function
