@@ -21,6 +21,8 @@ Public Class ucLabelHistory
 
     Private m_objListItem As ListViewItem = Nothing
 
+    Private m_objItalicFont As Font = Nothing
+
 #Region "Instantiation"
 
     Public Sub New()
@@ -96,7 +98,8 @@ Public Class ucLabelHistory
             ' revisions.
             If (objLabel.DateCreated = Date.MaxValue) OrElse (objLabelWrapper.IsDummy) Then
                 objListItem.ForeColor = Color.Gray
-                objListItem.Font = New Font(lvLabels.Font, FontStyle.Italic)
+                If m_objItalicFont Is Nothing Then m_objItalicFont = New Font(lvLabels.Font, FontStyle.Italic)
+                objListItem.Font = m_objItalicFont
             End If
 
             ' An omitted objNewLabelID is Guid.Empty, which would match the Today row's empty
@@ -114,6 +117,7 @@ Public Class ucLabelHistory
         If objSpecification IsNot Nothing Then
             ' A null job date prints as the default Date value.
             lblCreated.Text = String.Format("Job created by {0} on {1}", objSpecification.CreatedUserID, objSpecification.DateCreated.GetValueOrDefault)
+            lblCreated.Visible = True
         Else
             lblCreated.Visible = False
         End If
