@@ -177,6 +177,43 @@ Namespace LorneTroTests
         End Sub
 
         <Fact>
+        Public Sub AManualProxyChosenAfterNoProxyIsKeptAndShownAgain()
+            Dim strShown As String = Nothing
+            Dim strResult = RunSignedIn(
+                Sub(answers)
+                    answers.Answer(Of frmOptions)(Sub(f)
+                                                      f.biProxy.RaiseClick()
+                                                      f.rbNoProxy.Checked = True
+                                                      FormAnswers.Click(f, "btnOK")
+                                                  End Sub)
+                    ' Local addresses bypass the proxy, so the test's own services are still reached directly.
+                    answers.Answer(Of frmOptions)(Sub(f)
+                                                      f.biProxy.RaiseClick()
+                                                      f.rbManualProxy.Checked = True
+                                                      f.txtAddress.Text = "127.0.0.1"
+                                                      f.txtPort.Text = "3128"
+                                                      f.chkBypass.Checked = True
+                                                      f.rbWindowsAuth.Checked = True
+                                                      FormAnswers.Click(f, "btnOK")
+                                                  End Sub)
+                    ' Seen again, then set back to no proxy.
+                    answers.Answer(Of frmOptions)(Sub(f)
+                                                      f.biProxy.RaiseClick()
+                                                      strShown = $"{f.rbManualProxy.Checked} {f.txtAddress.Text}:{f.txtPort.Text}"
+                                                      f.rbNoProxy.Checked = True
+                                                      FormAnswers.Click(f, "btnOK")
+                                                  End Sub)
+                End Sub,
+                Function(frm, ctl)
+                    Press(frm.biBackstageOptions)
+                    Press(frm.biBackstageOptions)
+                    Press(frm.biBackstageOptions)
+                    Return strShown
+                End Function)
+            Assert.True(strResult = "True 127.0.0.1:3128", strResult)
+        End Sub
+
+        <Fact>
         Public Sub SigningOutLeavesTheProgramReadOnlyAndOffersSignInAgain()
             Dim strResult = RunSignedIn(
                 Sub(answers)
