@@ -6,6 +6,7 @@ Namespace ElteNexTests
 
     ''' <summary>The insert/edit hyperlink dialog (frmAddGuidanceLink), driven through its buttons.</summary>
     Public Class HyperlinkDialogTests
+        Implements IClassFixture(Of StandInServer)
 
         Private Shared Function Find(Of T As Control)(ByVal objForm As Form, ByVal strName As String) As T
             Return CType(objForm.Controls.Find(strName, True).Single(), T)
@@ -26,6 +27,21 @@ Namespace ElteNexTests
                 Assert.Equal(ExternalLinkType.URL, dlg.LinkType)
                 Assert.Equal("Old page", dlg.DisplayText)
                 Assert.Equal(DialogResult.OK, dlg.DialogResult)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub TestsAWebLinkFromItsButton()
+            Using dlg As New frmAddGuidanceLink("about:http://127.0.0.1:8741/Guidance/caws.aspx", "Outline", ExternalLinkType.URL), answers As New FormAnswers()
+                dlg.Show()
+                Dim strSaid As String = Nothing
+                GetType(FormAnswers).GetMethod("Answer").MakeGenericMethod(GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)).
+                    Invoke(answers, {New Action(Of Form)(Sub(box)
+                                                             strSaid = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                                                             box.Close()
+                                                         End Sub)})
+                Find(Of Button)(dlg, "btnLinkorBrowse").PerformClick()
+                Assert.Equal("This link is valid.", strSaid)
             End Using
         End Sub
 
