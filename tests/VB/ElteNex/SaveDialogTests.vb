@@ -27,6 +27,26 @@ Namespace ElteNexTests
                          ConfiguredDomain.Run(ConfiguredDomain.TelemetryConfig, AddressOf AnswerSaveChanges))
         End Sub
 
+        ''' <summary>Escape pressed on the dialog, as the message loop hands a key to the focused form; then Don't Save, where the dialog still shows.</summary>
+        Private Shared Function AnswerEscapeWithoutCancel() As modEnum.SaveDialogResult
+            Using dlg As New UI.frmSaveChanges("Job 1"), answers As New FormAnswers()
+                dlg.DisableCancelButton()
+                answers.Answer(Of UI.frmSaveChanges)(Sub(f)
+                                                         Const WM_KEYDOWN As Integer = &H100
+                                                         Dim msg = Message.Create(f.Handle, WM_KEYDOWN, New IntPtr(Keys.Escape), IntPtr.Zero)
+                                                         f.PreProcessMessage(msg)
+                                                         If f.Visible Then FormAnswers.Click(f, "btnDiscard")
+                                                     End Sub)
+                dlg.ShowDialog()
+                Return dlg.Result
+            End Using
+        End Function
+
+        <Fact>
+        Public Sub EscapeDoesNotCancelWhenCancelIsDisabled()
+            Assert.Equal(modEnum.SaveDialogResult.DontSave, ConfiguredDomain.Run(ConfiguredDomain.TelemetryConfig, AddressOf AnswerEscapeWithoutCancel))
+        End Sub
+
     End Class
 
 End Namespace
