@@ -125,6 +125,32 @@ Namespace QuataLixTests
         End Sub
 
         <Fact>
+        Public Sub AnItemThatGivesTheClauseItsSuffixCanBeParkedAndThenNoLongerGivesIt()
+            Dim spec = NewJob()
+            Dim clause = AddSystemWithClause(spec)
+            Dim system = LoadedSystem(spec)
+            Dim colour = Keyword.CreateKeyword(spec)
+            colour.ParentEntityID = clause.EntityID
+            colour.GuidanceID = clause.GuidanceID & "_U_Col"
+            colour.QUAVOVEXKeywordID = colour.GuidanceID
+            colour.KeywordName = "Colour"
+            colour.KeywordValue = "<Txt>Red</Txt>"
+            colour.KeywordType = Keyword.KeywordTypes.Universal
+            colour.SortOrder = 3
+            colour.Add(False, Nothing, SaveListItemType.Structural)
+            Dim om As New clsOMManger(New Windows.Forms.Panel(), _licence)
+            om.InitForSystemEditor(system)
+            ' The clause takes its suffix from the item (Clause Suffix), then the page parks the item.
+            om.KeywordSetAsIdentifier(clause, colour, "Red")
+            Assert.True(colour.IsIdentifier)
+
+            Assert.True(om.SetKeywordStatus(colour.KeywordID.ToString(), Keyword.KeywordStatuses.Parked, clause.EntityID.ToString(), False))
+            Assert.Equal(Keyword.KeywordStatuses.Parked, colour.KeywordStatus)
+            Assert.False(colour.IsIdentifier.GetValueOrDefault())
+            spec.Close()
+        End Sub
+
+        <Fact>
         Public Sub RemovingAClauseLinkInTheSuperPanelHandsTheHostTheLinkToDrop()
             Dim spec = NewJob()
             Dim clause = AddSystemWithClause(spec)
