@@ -1357,7 +1357,7 @@ Public Class clsUIManager
 
     ''' <summary>
     ''' Reduces an element ID or a bare GUID to the GUID. If an underscore appears in the second
-    ''' half of the string, the last underscore and everything after it are dropped. Then everything
+    ''' half of the string, the first one there and everything after it are dropped. Then everything
     ''' up to each remaining underscore is stripped. Example: "KWVal_" plus a 36-character GUID plus
     ''' "_2" is 44 characters long, so the check starts at index 22, finds "_2" and trims it; the
     ''' loop then removes "KWVal_". A bare GUID has no underscore and is returned unchanged, and an
@@ -1369,7 +1369,7 @@ Public Class clsUIManager
         ' Only the latter half is checked so the prefix underscore, which sits early in the ID, is
         ' never mistaken for a trailing suffix. With "KWVal_" plus a 36-character GUID (42
         ' characters), the check starts at index 21, well past the prefix underscore at index 5.
-        If strTemp.Substring(strTemp.Length \ 2).Contains("_") Then strTemp = strTemp.Substring(0, strTemp.LastIndexOf("_"))
+        If strTemp.Substring(strTemp.Length \ 2).Contains("_") Then strTemp = strTemp.Substring(0, strTemp.IndexOf("_", strTemp.Length \ 2))
 
         While strTemp.Contains("_")
             strTemp = strTemp.Substring(strTemp.IndexOf("_") + 1)
