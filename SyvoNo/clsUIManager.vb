@@ -1312,6 +1312,7 @@ Public Class clsUIManager
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Information, ex.Message)
         Finally
             m_bEnableKeywordUpdate = True
+            frm.Dispose()
         End Try
     End Sub
 
