@@ -116,6 +116,7 @@ Partial Public Class ucOfficeMasterEditor
             'send to the editor object
             m_objOM.ProjectDetailsItemUpdated("KeywordValue", ht)
         End If
+        od.Dispose()
 
     End Sub
 
