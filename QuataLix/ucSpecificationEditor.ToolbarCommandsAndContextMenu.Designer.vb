@@ -207,19 +207,19 @@ Partial Class ucSpecificationEditor
         End Get
     End Property
 
-    Private Sub InsertSymbolEmDash()
+    Private Sub InsertSymbolEmDash(ByVal sender As System.Object, ByVal e As System.EventArgs)
         _uiManager.InsertNewSymbol("&#8212;")
     End Sub
 
-    Private Sub InsertSymbolGreaterThanOrEqualTo()
+    Private Sub InsertSymbolGreaterThanOrEqualTo(ByVal sender As System.Object, ByVal e As System.EventArgs)
         _uiManager.InsertNewSymbol("&#8805;")
     End Sub
 
-    Private Sub InsertSymbolLessThanOrEqualTo()
+    Private Sub InsertSymbolLessThanOrEqualTo(ByVal sender As System.Object, ByVal e As System.EventArgs)
         _uiManager.InsertNewSymbol("&#8804;")
     End Sub
 
-    Private Sub InsertSymbolNot()
+    Private Sub InsertSymbolNot(ByVal sender As System.Object, ByVal e As System.EventArgs)
         _uiManager.InsertNewSymbol("&#172;")
     End Sub
 
