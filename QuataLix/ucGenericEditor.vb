@@ -1298,6 +1298,122 @@ Public Class ucGenericEditor
         RemoveHandler m_objInsertHyperlinkCommand.Executed, AddressOf InsertHyperlink
         m_objInsertHyperlinkCommand.Dispose() : m_objInsertHyperlinkCommand = Nothing
 
+        m_objInsertSymbolCommand.Dispose() : m_objInsertSymbolCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalAlphaCommand.Executed, AddressOf InsertSymbolCapitalAlpha
+        m_objInsertSymbolCapitalAlphaCommand.Dispose() : m_objInsertSymbolCapitalAlphaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalBetaCommand.Executed, AddressOf InsertSymbolCapitalBeta
+        m_objInsertSymbolCapitalBetaCommand.Dispose() : m_objInsertSymbolCapitalBetaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalChiCommand.Executed, AddressOf InsertSymbolCapitalChi
+        m_objInsertSymbolCapitalChiCommand.Dispose() : m_objInsertSymbolCapitalChiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalDeltaCommand.Executed, AddressOf InsertSymbolCapitalDelta
+        m_objInsertSymbolCapitalDeltaCommand.Dispose() : m_objInsertSymbolCapitalDeltaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalLambdaCommand.Executed, AddressOf InsertSymbolCapitalLambda
+        m_objInsertSymbolCapitalLambdaCommand.Dispose() : m_objInsertSymbolCapitalLambdaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalSigmaCommand.Executed, AddressOf InsertSymbolCapitalSigma
+        m_objInsertSymbolCapitalSigmaCommand.Dispose() : m_objInsertSymbolCapitalSigmaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalOmegaCommand.Executed, AddressOf InsertSymbolCapitalOmega
+        m_objInsertSymbolCapitalOmegaCommand.Dispose() : m_objInsertSymbolCapitalOmegaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCapitalPsiCommand.Executed, AddressOf InsertSymbolCapitalPsi
+        m_objInsertSymbolCapitalPsiCommand.Dispose() : m_objInsertSymbolCapitalPsiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallAlphaCommand.Executed, AddressOf InsertSymbolSmallAlpha
+        m_objInsertSymbolSmallAlphaCommand.Dispose() : m_objInsertSymbolSmallAlphaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallBetaCommand.Executed, AddressOf InsertSymbolSmallBeta
+        m_objInsertSymbolSmallBetaCommand.Dispose() : m_objInsertSymbolSmallBetaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallChiCommand.Executed, AddressOf InsertSymbolSmallChi
+        m_objInsertSymbolSmallChiCommand.Dispose() : m_objInsertSymbolSmallChiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallDeltaCommand.Executed, AddressOf InsertSymbolSmallDelta
+        m_objInsertSymbolSmallDeltaCommand.Dispose() : m_objInsertSymbolSmallDeltaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallLambdaCommand.Executed, AddressOf InsertSymbolSmallLambda
+        m_objInsertSymbolSmallLambdaCommand.Dispose() : m_objInsertSymbolSmallLambdaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolMuCommand.Executed, AddressOf InsertSymbolMu
+        m_objInsertSymbolMuCommand.Dispose() : m_objInsertSymbolMuCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolPiCommand.Executed, AddressOf InsertSymbolPi
+        m_objInsertSymbolPiCommand.Dispose() : m_objInsertSymbolPiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallSigmaCommand.Executed, AddressOf InsertSymbolSmallSigma
+        m_objInsertSymbolSmallSigmaCommand.Dispose() : m_objInsertSymbolSmallSigmaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallOmegaCommand.Executed, AddressOf InsertSymbolSmallOmega
+        m_objInsertSymbolSmallOmegaCommand.Dispose() : m_objInsertSymbolSmallOmegaCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSmallPsiCommand.Executed, AddressOf InsertSymbolSmallPsi
+        m_objInsertSymbolSmallPsiCommand.Dispose() : m_objInsertSymbolSmallPsiCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolDegreeCommand.Executed, AddressOf InsertSymbolDegree
+        m_objInsertSymbolDegreeCommand.Dispose() : m_objInsertSymbolDegreeCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolPlusOrMinusCommand.Executed, AddressOf InsertSymbolPlusOrMinus
+        m_objInsertSymbolPlusOrMinusCommand.Dispose() : m_objInsertSymbolPlusOrMinusCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolRaisedDotCommand.Executed, AddressOf InsertSymbolRaisedDot
+        m_objInsertSymbolRaisedDotCommand.Dispose() : m_objInsertSymbolRaisedDotCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolDivideCommand.Executed, AddressOf InsertSymbolDivide
+        m_objInsertSymbolDivideCommand.Dispose() : m_objInsertSymbolDivideCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolRegisteredCommand.Executed, AddressOf InsertSymbolRegistered
+        m_objInsertSymbolRegisteredCommand.Dispose() : m_objInsertSymbolRegisteredCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCopyrightCommand.Executed, AddressOf InsertSymbolCopyright
+        m_objInsertSymbolCopyrightCommand.Dispose() : m_objInsertSymbolCopyrightCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolTrademarkCommand.Executed, AddressOf InsertSymbolTrademark
+        m_objInsertSymbolTrademarkCommand.Dispose() : m_objInsertSymbolTrademarkCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolPowerOfOneCommand.Executed, AddressOf InsertSymbolPowerOfOne
+        m_objInsertSymbolPowerOfOneCommand.Dispose() : m_objInsertSymbolPowerOfOneCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolSquaredCommand.Executed, AddressOf InsertSymbolSquared
+        m_objInsertSymbolSquaredCommand.Dispose() : m_objInsertSymbolSquaredCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolCubedCommand.Executed, AddressOf InsertSymbolCubed
+        m_objInsertSymbolCubedCommand.Dispose() : m_objInsertSymbolCubedCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolQuarterCommand.Executed, AddressOf InsertSymbolQuarter
+        m_objInsertSymbolQuarterCommand.Dispose() : m_objInsertSymbolQuarterCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolHalfCommand.Executed, AddressOf InsertSymbolHalf
+        m_objInsertSymbolHalfCommand.Dispose() : m_objInsertSymbolHalfCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolThreeQuartersCommand.Executed, AddressOf InsertSymbolThreeQuarters
+        m_objInsertSymbolThreeQuartersCommand.Dispose() : m_objInsertSymbolThreeQuartersCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolGraveAccentedCapitalECommand.Executed, AddressOf InsertSymbolGraveAccentedCapitalE
+        m_objInsertSymbolGraveAccentedCapitalECommand.Dispose() : m_objInsertSymbolGraveAccentedCapitalECommand = Nothing
+
+        RemoveHandler m_objInsertSymbolGraveAccentedSmallECommand.Executed, AddressOf InsertSymbolGraveAccentedSmallE
+        m_objInsertSymbolGraveAccentedSmallECommand.Dispose() : m_objInsertSymbolGraveAccentedSmallECommand = Nothing
+
+        RemoveHandler m_objInsertSymbolAccuteAccentedSmallECommand.Executed, AddressOf InsertSymbolAccuteAccentedSmallE
+        m_objInsertSymbolAccuteAccentedSmallECommand.Dispose() : m_objInsertSymbolAccuteAccentedSmallECommand = Nothing
+
+        RemoveHandler m_objInsertSymbolEmDashCommand.Executed, AddressOf InsertSymbolEmDash
+        m_objInsertSymbolEmDashCommand.Dispose() : m_objInsertSymbolEmDashCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolGreaterThanOrEqualToCommand.Executed, AddressOf InsertSymbolGreaterThanOrEqualTo
+        m_objInsertSymbolGreaterThanOrEqualToCommand.Dispose() : m_objInsertSymbolGreaterThanOrEqualToCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolLessThanOrEqualToCommand.Executed, AddressOf InsertSymbolLessThanOrEqualTo
+        m_objInsertSymbolLessThanOrEqualToCommand.Dispose() : m_objInsertSymbolLessThanOrEqualToCommand = Nothing
+
+        RemoveHandler m_objInsertSymbolNotCommand.Executed, AddressOf InsertSymbolNot
+        m_objInsertSymbolNotCommand.Dispose() : m_objInsertSymbolNotCommand = Nothing
+
         RemoveHandler m_objToggleInfoColumnCommand.Executed, AddressOf ToggleInfoColumn
         m_objToggleInfoColumnCommand.Dispose() : m_objToggleInfoColumnCommand = Nothing
 
@@ -1492,155 +1608,155 @@ Public Class ucGenericEditor
     ''' Each symbol is passed as HTML numeric character reference text, not as a character. Both
     ''' decimal and hexadecimal forms are used.
     ''' </summary>
-    Private Sub InsertSymbolCapitalAlpha()
+    Private Sub InsertSymbolCapitalAlpha(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#913;")
     End Sub
 
-    Private Sub InsertSymbolCapitalBeta()
+    Private Sub InsertSymbolCapitalBeta(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#914;")
     End Sub
 
-    Private Sub InsertSymbolCapitalChi()
+    Private Sub InsertSymbolCapitalChi(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#935;")
     End Sub
 
-    Private Sub InsertSymbolCapitalDelta()
+    Private Sub InsertSymbolCapitalDelta(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#916;")
     End Sub
 
-    Private Sub InsertSymbolCapitalLambda()
+    Private Sub InsertSymbolCapitalLambda(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#x39B;")
     End Sub
 
-    Private Sub InsertSymbolCapitalSigma()
+    Private Sub InsertSymbolCapitalSigma(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#931;")
     End Sub
 
-    Private Sub InsertSymbolCapitalOmega()
+    Private Sub InsertSymbolCapitalOmega(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#937;")
     End Sub
 
-    Private Sub InsertSymbolCapitalPsi()
+    Private Sub InsertSymbolCapitalPsi(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#936;")
     End Sub
 
-    Private Sub InsertSymbolSmallAlpha()
+    Private Sub InsertSymbolSmallAlpha(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#945;")
     End Sub
 
-    Private Sub InsertSymbolSmallBeta()
+    Private Sub InsertSymbolSmallBeta(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#946;")
     End Sub
 
-    Private Sub InsertSymbolSmallChi()
+    Private Sub InsertSymbolSmallChi(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#967;")
     End Sub
 
-    Private Sub InsertSymbolSmallDelta()
+    Private Sub InsertSymbolSmallDelta(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#948;")
     End Sub
 
-    Private Sub InsertSymbolSmallLambda()
+    Private Sub InsertSymbolSmallLambda(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#955;")
     End Sub
 
-    Private Sub InsertSymbolMu()
+    Private Sub InsertSymbolMu(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#956;")
     End Sub
 
-    Private Sub InsertSymbolPi()
+    Private Sub InsertSymbolPi(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#960;")
     End Sub
 
-    Private Sub InsertSymbolSmallSigma()
+    Private Sub InsertSymbolSmallSigma(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#963;")
     End Sub
 
-    Private Sub InsertSymbolSmallOmega()
+    Private Sub InsertSymbolSmallOmega(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#969;")
     End Sub
 
-    Private Sub InsertSymbolSmallPsi()
+    Private Sub InsertSymbolSmallPsi(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#968;")
     End Sub
 
-    Private Sub InsertSymbolDegree()
+    Private Sub InsertSymbolDegree(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#176;")
     End Sub
 
-    Private Sub InsertSymbolPlusOrMinus()
+    Private Sub InsertSymbolPlusOrMinus(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#177;")
     End Sub
 
-    Private Sub InsertSymbolRaisedDot()
+    Private Sub InsertSymbolRaisedDot(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#8226;")
     End Sub
 
-    Private Sub InsertSymbolDivide()
+    Private Sub InsertSymbolDivide(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#247;")
     End Sub
 
-    Private Sub InsertSymbolRegistered()
+    Private Sub InsertSymbolRegistered(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#174;")
     End Sub
 
-    Private Sub InsertSymbolCopyright()
+    Private Sub InsertSymbolCopyright(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#169;")
     End Sub
 
-    Private Sub InsertSymbolTrademark()
+    Private Sub InsertSymbolTrademark(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#153;")
     End Sub
 
-    Private Sub InsertSymbolPowerOfOne()
+    Private Sub InsertSymbolPowerOfOne(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#185;")
     End Sub
 
-    Private Sub InsertSymbolSquared()
+    Private Sub InsertSymbolSquared(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#178;")
     End Sub
 
-    Private Sub InsertSymbolCubed()
+    Private Sub InsertSymbolCubed(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#179;")
     End Sub
 
-    Private Sub InsertSymbolQuarter()
+    Private Sub InsertSymbolQuarter(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#188;")
     End Sub
 
-    Private Sub InsertSymbolHalf()
+    Private Sub InsertSymbolHalf(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#189;")
     End Sub
 
-    Private Sub InsertSymbolThreeQuarters()
+    Private Sub InsertSymbolThreeQuarters(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#190;")
     End Sub
 
-    Private Sub InsertSymbolGraveAccentedCapitalE()
+    Private Sub InsertSymbolGraveAccentedCapitalE(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#200;")
     End Sub
 
-    Private Sub InsertSymbolGraveAccentedSmallE()
+    Private Sub InsertSymbolGraveAccentedSmallE(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#232;")
     End Sub
 
-    Private Sub InsertSymbolAccuteAccentedSmallE()
+    Private Sub InsertSymbolAccuteAccentedSmallE(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#233;")
     End Sub
 
-    Private Sub InsertSymbolEmDash()
+    Private Sub InsertSymbolEmDash(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#8212;")
     End Sub
 
-    Private Sub InsertSymbolGreaterThanOrEqualTo()
+    Private Sub InsertSymbolGreaterThanOrEqualTo(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#8805;")
     End Sub
 
-    Private Sub InsertSymbolLessThanOrEqualTo()
+    Private Sub InsertSymbolLessThanOrEqualTo(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#8804;")
     End Sub
 
-    Private Sub InsertSymbolNot()
+    Private Sub InsertSymbolNot(ByVal sender As Object, ByVal e As System.EventArgs)
         m_objUI.InsertNewSymbol("&#172;")
     End Sub
 #End Region
