@@ -115,6 +115,7 @@ Partial Public Class ucOfficeMasterEditor
             If Not objCommand.CommandParameter Is Nothing Then
                 Dim objKeyword As Keyword = TryCast(objCommand.CommandParameter, Keyword)
                 If Not objKeyword Is Nothing Then
+                    Dim previousStatus As Keyword.KeywordStatuses = objKeyword.KeywordStatus
                     Try
                         Cursor.Current = Cursors.WaitCursor
                         ' Setting the status to None makes the keyword shown. The Finally block
@@ -123,7 +124,10 @@ Partial Public Class ucOfficeMasterEditor
                         objKeyword.Update(Nothing, SaveListItemType.Updated)
                         Cursor.Current = Cursors.Default
                     Catch ex As Exception
+                        objKeyword.KeywordStatus = previousStatus
+                        Cursor.Current = Cursors.Default
                         WriteLogEntry(enumItemSeverity.Alert, ex.Message)
+                        MessageBox.Show(Me, ex.Message)
                     Finally
                         'save list structure after expand/collapse
                         objKeyword.ParentSpec.SaveListManager.SaveStructure()
