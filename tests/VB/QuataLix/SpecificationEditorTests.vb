@@ -86,6 +86,22 @@ Namespace QuataLixTests
             reopened.Close()
         End Sub
 
+        <Fact>
+        Public Sub AScopeEditorNotYetOnScreenPutsTheUpdatesPanelAtTheTopAndThePageBelowIt()
+            Dim spec = NewJob()
+            AddSystemWithClause(spec)
+            ' The editor is on a window not yet shown, as in a tab that is not the selected one.
+            Using form As New Windows.Forms.Form(), editor As New ucSpecificationEditor(_licence)
+                form.Controls.Add(editor)
+                editor.InitializeScopeEditor(spec, False)
+                editor.ShowValidateChangedPanel(True)
+                Assert.Equal(New Drawing.Point(1, 1), editor.lblValidatePanel.Location)
+                Assert.Equal(New Drawing.Point(1, editor.lblValidatePanel.Height), editor.wbEditor.Location)
+                editor.Closing(spec)
+            End Using
+            spec.Close()
+        End Sub
+
         ''' <summary>Selects a clause item in the editor as the page does when it is clicked.</summary>
         Private Shared Sub SelectItem(editor As ucSpecificationEditor, item As Keyword)
             GetType(ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
