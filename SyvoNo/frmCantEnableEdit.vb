@@ -192,7 +192,7 @@ Public Class frmCantEnableEdit
                 Clipboard.SetText(sb.ToString)
             End If
         Catch ex As Exception
-
+            QUAVOVEXLogging.Logging.WriteLogEntry(ex)
         End Try
     End Sub
 
