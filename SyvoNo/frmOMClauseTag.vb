@@ -231,6 +231,7 @@ Public Class frmOMClauseTag
                         End If
 
                         form.ShowDialog(Me)
+                        form.Dispose()
                         Exit Sub
                     End If
                 End If
