@@ -191,12 +191,14 @@ Public Class frmTagManagement
             listServiceClient.Close()
 
             If lstFailed.Count > 0 Then
-                Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotAddNewTag, lstFailed)
-                f.ShowDialog(Me)
+                Using f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotAddNewTag, lstFailed)
+                    f.ShowDialog(Me)
+                End Using
             End If
             If lstError.Count > 0 Then
-                Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.ErrorAddingNewTag, lstError)
-                f.ShowDialog(Me)
+                Using f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.ErrorAddingNewTag, lstError)
+                    f.ShowDialog(Me)
+                End Using
             End If
 
             If ReloadData Then
@@ -258,8 +260,9 @@ Public Class frmTagManagement
             listServiceClient.Close()
 
             If lstFailed.Count > 0 Then
-                Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotDeleteTag, lstFailed)
-                f.ShowDialog(Me)
+                Using f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotDeleteTag, lstFailed)
+                    f.ShowDialog(Me)
+                End Using
             End If
 
             If ReloadData Then
@@ -387,8 +390,9 @@ Public Class frmTagManagement
         If m_lstTags.Any(Function(t) t.TagName = newTag) = True Then
             ' Refuse the edit - produce a message 
             Dim lstNames As New List(Of String) From {newTag, oldTag}
-            Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotEditTag, lstNames)
-            f.ShowDialog()
+            Using f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotEditTag, lstNames)
+                f.ShowDialog()
+            End Using
             Return False
         Else
             ' tag is not already there, so let's try and update it through the web service
