@@ -169,6 +169,44 @@ Public Class OfficeMasterDialogTests
     End Function
 
     <Fact>
+    Public Sub EditOfficeValuesMovesAValuePastTheNextAfterOneIsDeleted()
+        Dim sent As String() = ElteNexTests.ConfiguredDomain.Run(File.ReadAllText(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile), AddressOf MoveOfficeValueAfterADelete)
+        Assert.Equal({"Brick Deleted", "Timber Unchanged", "Stone Unchanged"}, sent)
+    End Sub
+
+    ''' <summary>The keyword's values as the office-values job fetches them: the first is deleted, then the next moved down.</summary>
+    Private Shared Function MoveOfficeValueAfterADelete() As String()
+        Dim objKeyword As New Keyword With {.KeywordID = Guid.NewGuid(), .QUAVOVEXKeywordID = "A_B_C_10_U_Facing"}
+        Dim objClient As New OfficeValuesClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeValues)
+        For Each strValue In {"Brick", "Stone", "Timber"}
+            objClient.InsertOfficeValue(New clsOfficeValue With {._KeywordID = objKeyword.KeywordID, ._ClassificationID = objKeyword.QUAVOVEXKeywordID,
+                                        ._Priority = objClient.GetOfficeValuesByKeywordID2(objKeyword.KeywordID, "").Length, ._ValueXML = "<Txt>" & strValue & "</Txt>"}, "")
+        Next
+        Dim lstValues = objClient.GetOfficeValuesByKeywordID2(objKeyword.KeywordID, "").ToList()
+        Dim lstSent As List(Of clsValueWrapper) = Nothing
+        Dim upload As frmEditOfficeValues.UpdateValues =
+            Function(kw, values, priorities)
+                lstSent = values
+                Return True
+            End Function
+        Using dlg As New frmEditOfficeValues("", objKeyword, lstValues, upload)
+            dlg.Show()
+            Dim lv = Find(Of ListView)(dlg, "lvValues")
+            Using objAnswers As New FormAnswers
+                ' "Are you sure...?" is answered Yes (Mono's message box is a form of its own).
+                GetType(FormAnswers).GetMethod("Answer").MakeGenericMethod(GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)).
+                    Invoke(objAnswers, {New Action(Of Form)(Sub(box) box.Controls.OfType(Of Button).Single(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())})
+                lv.Items(0).Selected = True
+                Find(Of Button)(dlg, "btnDelete").PerformClick()
+            End Using
+            lv.Items(0).Selected = True
+            Find(Of Button)(dlg, "btnDown").PerformClick()
+            Find(Of Button)(dlg, "btnOK").PerformClick()
+            Return lstSent.Select(Function(w) XElement.Parse(w.ValueObject._ValueXML).Value & " " & w.ValueStatus.ToString()).ToArray()
+        End Using
+    End Function
+
+    <Fact>
     Public Sub MessageDialogsReturnTheButtonChosen()
         ' The one-editor message reports a page view: its telemetry needs a key from configuration.
         Assert.Equal(DialogResult.OK, ElteNexTests.ConfiguredDomain.Run(ElteNexTests.ConfiguredDomain.TelemetryConfig, AddressOf CloseOneEditorMessage))
