@@ -120,4 +120,39 @@ Public Class OfficeMasterEditorTests
         Assert.False(objNoRights.Controls.Find("btnOMUnlock", True).Single().Enabled)
     End Sub
 
+    <Fact>
+    Public Sub DeletingAClauseThatAnotherSystemAlsoNamesDropsOnlyThisSystemsLink()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim system As SystemEntity = spec.GetSystems().Single()
+        ' A second system names the same clause in one of its items, so the clause has two parents.
+        Dim other = SystemEntity.CreateNewEntity(spec)
+        other.Title = "Wall system"
+        other.PrimaryClassificationItemID = system.PrimaryClassificationItemID
+        other.Add(True, Nothing, SaveListItemType.Structural)
+        Dim otherItem = Keyword.CreateKeyword(spec)
+        otherItem.ParentEntityID = other.EntityID
+        otherItem.KeywordName = "Performance"
+        otherItem.KeywordValue = "<Txt><RlEnt id=""" & clause.EntityID.ToString() & """ /></Txt>"
+        otherItem.KeywordType = Keyword.KeywordTypes.Relational
+        otherItem.Add(False, Nothing, SaveListItemType.Structural)
+        KeywordLinkInfo.CreateKeywordLinkInfo(otherItem, clause, clause.Title).Add(False, Nothing, SaveListItemType.Structural)
+
+        Dim objLicence As New LicenceInfo With {.ReadOnlyMode = False, .State = LicenceInfo.LicenceState.Ok, .CurrentUser = New SeatInfo With {.EmailAddress = "user@example.com"}}
+        Dim objEditor As New ucOfficeMasterEditor(objLicence)
+        m_frmHost.Controls.Add(objEditor)
+        m_frmHost.Show()
+        objEditor.InitializeSystemEditor(system, False)
+        Dim result As ElteNex.QUAVOVEXSuperBoxResultEventArgs = Nothing
+        AddHandler objEditor.HandleSuperBoxSelections, Sub(sender, e) result = e
+
+        ' The user clicks the clause in the system's page and deletes it from the menu.
+        GetType(ucOfficeMasterEditor).GetMethod("m_objUI_ElementSelected", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objEditor,
+            {clause.EntityID.ToString(), "", "", ucOfficeMasterEditor.ValidateActionAcceptType.None})
+        Member(Of DevComponents.DotNetBar.ButtonItem)(objEditor, "_biSystemEditorDeleteClause").RaiseClick()
+
+        Assert.Equal({clause.EntityID.ToString()}, result.ClauseLinksToRemove)
+        Assert.Empty(result.ClausesToRemove)
+    End Sub
+
 End Class
