@@ -266,6 +266,7 @@ Partial Class ucOfficeMasterEditor
     End Sub
     Private Sub CleanUpContextMenuCommands()
         CleanUpPopupButtonContextMenuCommands()
+        CleanUpValidateContextMenuCommands()
         Select Case m_EditorType
             Case EditorTypes.System, EditorTypes.Clause
                 CleanUpSystemEditorContextMenuCommands()
