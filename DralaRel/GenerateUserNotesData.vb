@@ -23,11 +23,11 @@ Public Class GenerateUserNotesData
 
     Friend Function GetUserNotes(ByVal progressValues As ProgressTracker) As List(Of OMContent_UserNotes)
         Dim listOfNotes As New List(Of OMContent_UserNotes)
-        Dim i As Integer = 1
+        Dim i As Integer = 0
         For Each note In _userNotes
             listOfNotes.Add(LoadData(note))
+            i += 1
         Next
-        ' i is never changed, so progress advances by one per call, however many notes there are.
         progressValues.iteratedCount += i
         Return listOfNotes
     End Function
