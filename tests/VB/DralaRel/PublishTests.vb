@@ -155,8 +155,8 @@ Namespace DralaRelTests
 
         ''' <summary>
         ''' Print: the worker lays the job's pages out in the hidden preview and hands its renderer to
-        ''' the printer. No printer is installed here, so the print system refuses, as the box says;
-        ''' where one is, the pages go to the file.
+        ''' the printer; the preview goes once the pages are sent. No printer is installed here, so the
+        ''' print system refuses, as the box says; where one is, the pages go to the file.
         ''' </summary>
         <Fact>
         Public Sub PrintLaysOutTheJobsPagesAndSendsThemToThePrinter()
@@ -164,11 +164,19 @@ Namespace DralaRelTests
             AddSectionWithClause(spec)
             Dim target As String = Path.Combine(_folder, "job.prn")
             Dim settings As New System.Drawing.Printing.PrinterSettings With {.PrintToFile = True, .PrintFileName = target}
-            Dim boxes = Publish(spec, Sub(m, l) m.CreatePrintedVersion(l.Worker, New DoWorkEventArgs(New Object() {l, settings})))
+            Dim pages As Integer = -1
+            Dim boxes = Publish(spec, Sub(m, l)
+                                          ' The pages the preview holds as the worker reports that it prints.
+                                          AddHandler l.Worker.ProgressChanged, Sub(s, a)
+                                                                                   If CType(a.UserState, String())(1) = "Printing…" Then pages = Application.OpenForms.OfType(Of frmPreview).Single().docPreview.PageCount
+                                                                               End Sub
+                                          m.CreatePrintedVersion(l.Worker, New DoWorkEventArgs(New Object() {l, settings}))
+                                      End Sub)
             spec.Close()
-            Dim preview = Application.OpenForms.OfType(Of frmPreview).Single()
-            preview.Close()
-            Assert.Equal(2, preview.docPreview.PageCount)
+            Dim previews = Application.OpenForms.OfType(Of frmPreview).ToList()
+            previews.ForEach(Sub(p) p.Close())
+            Assert.Equal(2, pages)
+            Assert.Empty(previews)
             Assert.True(File.Exists(target) OrElse boxes.Single().Contains("No printers are installed"), String.Join(vbLf, boxes))
         End Sub
 
