@@ -55,6 +55,48 @@ Namespace DralaRelTests
             spec.Close()
         End Sub
 
+        ''' <summary>
+        ''' COBie with Uniclass: a clause that two systems of one title name is reported under that
+        ''' title, and the export goes on.
+        ''' </summary>
+        <Fact>
+        Public Sub CobieExportReportsAClauseOfTwoSystemsOfOneTitle()
+            Dim spec = NewJob()
+            Dim clause = AddSystemWithClause(spec)
+            Dim system = SystemEntity.CreateNewEntity(spec)
+            system.Title = "Roof system"
+            system.GuidanceID = "A_B_C_06"
+            system.PrimaryClassificationItemID = spec.GetClassificationItemByNotation("A_B_C").ClassificationItemID
+            system.Add(True, Nothing, SaveListItemType.Structural)
+            Dim systemItem = Keyword.CreateKeyword(spec)
+            systemItem.ParentEntityID = system.EntityID
+            systemItem.KeywordName = "Performance"
+            systemItem.KeywordValue = "<Txt><RlEnt id=""" & clause.EntityID.ToString() & """ /></Txt>"
+            systemItem.KeywordType = Keyword.KeywordTypes.Relational
+            systemItem.SortOrder = 1
+            systemItem.Add(False, Nothing, SaveListItemType.Structural)
+            KeywordLinkInfo.CreateKeywordLinkInfo(systemItem, clause, clause.Title).Add(False, Nothing, SaveListItemType.Structural)
+            Entity.SyncLinkEntityToParentSystem(spec, {CType(clause, Entity)}.ToList(), Nothing, True)
+            spec.SaveListManager.SaveAll(Nothing)
+            Dim target As String = Path.Combine(_folder, "cobie.xlsx")
+
+            Dim exporter As New ExportToCobie(spec, spec.URL, New ContentManager(), New TestListener(target),
+                                              spec.GetClauseNotationsForCobieExport(), "token", spec.GetUserCreatedClauses().ToList())
+            Dim failure As Exception
+            Using answers As New FormAnswers()
+                answers.Answer(Of ExportToCobieForm)(Sub(form)
+                                                         form.UniclassSelected.Checked = True
+                                                         form.OkBtn.PerformClick()
+                                                     End Sub)
+                failure = Record.Exception(Sub() RunExport(AddressOf exporter.Export))
+            End Using
+            Assert.Null(failure)
+            Dim report = File.ReadAllText(Path.Combine(_folder, "cobie_Report.html"))
+            Assert.Contains("Roof performance</br><span class=""used-by"">Used by:", report)
+            Assert.Contains("Roof system", report.Substring(report.IndexOf("Used by:")))
+            spec.Close()
+        End Sub
+
         ''' <summary>PDF: the worker of "Create PDF" writes a PDF whose text holds the job's clauses.</summary>
         <Fact>
         Public Sub PdfHoldsTheJobsClauses()
