@@ -271,6 +271,27 @@ Namespace DralaRelTests
         End Sub
 
         ''' <summary>
+        ''' Styles: a font size picked for the whole document, saved as the styles tab saves it when it
+        ''' is left, is in the job file with the print settings; the headings keep their own sizes.
+        ''' (The tab's preview page needs a web browser that is not here.)
+        ''' </summary>
+        <Fact>
+        Public Sub DocumentFontSizeIsSavedAndTheHeadingsKeepTheirOwn()
+            Dim spec = NewJob()
+            Dim manager As New PublishingManager()
+            manager.InitialiseWithSpec(spec)
+            Dim wholeDocument = StylesManager.SharedManager.GetStyle("WD")
+            wholeDocument.SetNamedSetting("fontSize", 12.0)
+            StylesManager.SharedManager.SaveStyle(wholeDocument)
+            PersistanceManager.SavePrintSettings()
+            manager.SpecFileClosing(True)
+            spec = Reopen(spec)
+            Dim sizes = XElement.Parse(spec.PrintSettings).Descendants("Style").ToDictionary(Function(st) st.@migraName, Function(st) st.<Font>.<fontSize>.Value)
+            spec.Close()
+            Assert.Equal(("12", "14", "8"), (sizes("WD"), sizes("Heading1"), sizes("sysEnd")))
+        End Sub
+
+        ''' <summary>
         ''' CSV by system and by work section: the library's system, duplicated from the job navigator, each copy
         ''' given its own Bricks in its editor, is written with its own values.
         ''' </summary>
