@@ -321,10 +321,11 @@ Class clsFSItem
             If Abs(m_dblCost - E) <= 0.001 AndAlso Abs(m_dblCost - E) >= -0.001 Then
                 Return String.Empty
             Else
-                ' Substring(1) drops the leading currency symbol, because the column header
-                ' already shows it. For example, 1234.5 under en-GB gives "£1,234.50", which
-                ' becomes "1,234.50".
-                Return m_dblCost.ToString("c").Substring(1)
+                ' The currency symbol is left out, because the column header already shows it.
+                ' For example, 1234.5 under en-GB gives "1,234.50".
+                Dim nfi As System.Globalization.NumberFormatInfo = CType(System.Globalization.NumberFormatInfo.CurrentInfo.Clone(), System.Globalization.NumberFormatInfo)
+                nfi.CurrencySymbol = ""
+                Return m_dblCost.ToString("c", nfi).Trim()
             End If
         End Get
     End Property
@@ -436,7 +437,7 @@ Class clsFSItem
                 rw.Format.Font.Bold = True
                 rw.Cells(0).AddParagraph(m_strDisplayCode + " " + m_strDisplayTitle)
                 If (Abs(m_dblCost - E) > 0.001) OrElse Not (Abs(m_dblCost - E) >= -0.001) Then
-                    rw.Cells(1).AddParagraph(m_dblCost.ToString("c").Substring(1))
+                    rw.Cells(1).AddParagraph(FormattedCost)
                 End If
             ' Space rows leave both cells empty and act as a visual gap.
             Case fsItemType.Space
@@ -445,7 +446,7 @@ Class clsFSItem
 
                 rw.Cells(0).AddParagraph(m_strDisplayCode + " " + m_strDisplayTitle)
                 If (Abs(m_dblCost - E) > 0.001) OrElse Not (Abs(m_dblCost - E) >= -0.001) Then
-                    rw.Cells(1).AddParagraph(m_dblCost.ToString("c").Substring(1))
+                    rw.Cells(1).AddParagraph(FormattedCost)
                 End If
         End Select
     End Sub
