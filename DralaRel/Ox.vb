@@ -505,9 +505,9 @@ Public Class XMLClause
 
             Else
                 Dim notation = Me._clauseXML.Elements("CawsNot").Value
-                ' A trailing letter is dropped, e.g. "F10A" gives "F10"; CawsNot must be non-empty
-                ' or Last throws.
-                If Char.IsLetter(notation.Last) Then
+                ' A trailing letter is dropped, e.g. "F10A" gives "F10". An empty or missing
+                ' CawsNot is left as it is.
+                If Not String.IsNullOrEmpty(notation) AndAlso Char.IsLetter(notation.Last) Then
                     notation = notation.Substring(0, notation.Length - 1)
                 End If
                 Dim clauseNotation As String
