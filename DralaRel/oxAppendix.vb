@@ -34,9 +34,8 @@ Public Class oxDrawingsAppendix
 
                 For Each thirdLevelItem As SollaZa.Reporting.ViewModels.ThirdLevelItemViewModel In secondLevelItem.ThirdLevelItems
                     Dim row As New WordTableRow
-                    ' The second-level tag is passed as the second object, alongside the row's own
-                    ' tag.
-                    ProcessEntities(row, thirdLevelItem.Tag, _tableWidths, secondLevelItem.Tag, Nothing)
+                    ' The parent systems come from the row's own tag.
+                    ProcessEntities(row, thirdLevelItem.Tag, _tableWidths, Nothing, Nothing)
                     ProcessClause(row, thirdLevelItem, _tableWidths, True)
 
                     AddRowIfNotNothing(table, row)
