@@ -292,6 +292,26 @@ Namespace DralaRelTests
         End Sub
 
         ''' <summary>
+        ''' The report menu of the publish tab: the preset chosen last is the one checked, also when another
+        ''' preset was chosen before it.
+        ''' </summary>
+        <Fact>
+        Public Sub ThePresetChosenIsCheckedInTheReportMenu()
+            Dim spec = NewJob()
+            Dim strResult = NavigatorJobTests.InMainWindow(spec,
+                Function(frm, controller, answers)
+                    frm.Office2007StartButton1.RaiseClick() ' File > Publish
+                    frm.Backstage.SelectedTab = frm.stiBackstagePublish
+                    With frm.UcPublishBackstage1
+                        .btnReportQUAVOVEXProjMan.RaiseClick()
+                        .btnReportQUAVOVEXFullSpec.RaiseClick()
+                        Return String.Join(" ", .btnReportCurrent.SubItems.OfType(Of DevComponents.DotNetBar.ButtonItem)().Where(Function(b) b.Checked).Select(Function(b) b.Name))
+                    End With
+                End Function)
+            Assert.Equal("btnReportQUAVOVEXFullSpec", strResult)
+        End Sub
+
+        ''' <summary>
         ''' CSV by system and by work section: the library's system, duplicated from the job navigator, each copy
         ''' given its own Bricks in its editor, is written with its own values.
         ''' </summary>
