@@ -312,6 +312,36 @@ Namespace DralaRelTests
         End Sub
 
         ''' <summary>
+        ''' Word: the financial summary shows each cost whole, without the currency symbol, also in a culture
+        ''' whose symbol follows the number.
+        ''' </summary>
+        <Fact>
+        Public Sub WordFinancialSummaryShowsTheWholeCostWhereTheSymbolFollowsTheNumber()
+            Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                Dim spec = NewJob()
+                AddSectionWithClause(spec)
+                Dim target As String = Path.Combine(_folder, "job.docx")
+                Dim model As New clsExportObject With {.FilePathSuggest = _folder, .FileNameSuggest = "job", .Specification = spec}
+                Publish(spec, Sub(m, l)
+                                  ' What the financial summary tab holds once a user item is added with its cost.
+                                  FinancialSummaryManager.SharedManager.IncludeFinancialSummary = True
+                                  FinancialSummaryManager.SharedManager.AddFSItem(clsFSItem.Create(clsFSItem.fsItemType.User, "Zephyr canopy", 1234.5))
+                                  m.DoExport(l.Worker, New DoWorkEventArgs(New Object() {l, model, modCommon.ExportType.Docx}))
+                              End Sub, target)
+                spec.Close()
+                Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(target, False)
+                    Dim text = doc.MainDocumentPart.Document.InnerText
+                    Assert.Contains("Zephyr canopy", text)
+                    Assert.Contains("1.234,50", text)
+                End Using
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' CSV by system and by work section: the library's system, duplicated from the job navigator, each copy
         ''' given its own Bricks in its editor, is written with its own values.
         ''' </summary>
