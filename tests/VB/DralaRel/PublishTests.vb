@@ -342,6 +342,36 @@ Namespace DralaRelTests
         End Sub
 
         ''' <summary>
+        ''' Word: the documents and drawings appendix names, beside each clause a drawing is linked from, the
+        ''' systems that clause stands in.
+        ''' </summary>
+        <Fact>
+        Public Sub WordDrawingsAppendixNamesTheParentSystemsOfEachClause()
+            Dim spec = NewJob()
+            AddSectionWithClause(spec)
+            Dim clause = spec.CacheAccessor.Read(Of SystemPerformanceEntity)().Single()
+            ' A drawing linked from one of the clause's items, as the editor's document link leaves it.
+            Dim drawing = DrawingAndDocument.CreateDrawingAndDocument(spec)
+            drawing.Reference = "DWG-01"
+            drawing.Title = "Roof plan"
+            drawing.Add()
+            DrawingAndDocumentLinkInfo.CreateDrawingAndDocumentLinkInfo(clause.GetKeywords().Single(Function(k) k.KeywordName = "Item 1"), drawing).Add(False, Nothing, SaveListItemType.Structural)
+            spec.SaveListManager.SaveAll(Nothing)
+            Dim target As String = Path.Combine(_folder, "job.docx")
+            Dim model As New clsExportObject With {.FilePathSuggest = _folder, .FileNameSuggest = "job", .Specification = spec}
+            Publish(spec, Sub(m, l)
+                              ContentManager.SharedManager.IncludeDocsAndDrawingsReport = True ' the publish tab's appendix option
+                              m.DoExport(l.Worker, New DoWorkEventArgs(New Object() {l, model, modCommon.ExportType.Docx}))
+                          End Sub, target)
+            spec.Close()
+            Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(target, False)
+                Dim text = doc.MainDocumentPart.Document.InnerText
+                Dim appendix = text.Substring(text.LastIndexOf("DWG-01 Roof plan"))
+                Assert.Contains("Roof system", appendix)
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' CSV by system and by work section: the library's system, duplicated from the job navigator, each copy
         ''' given its own Bricks in its editor, is written with its own values.
         ''' </summary>
