@@ -348,15 +348,7 @@ Namespace DralaRelTests
         <Fact>
         Public Sub WordDrawingsAppendixNamesTheParentSystemsOfEachClause()
             Dim spec = NewJob()
-            AddSectionWithClause(spec)
-            Dim clause = spec.CacheAccessor.Read(Of SystemPerformanceEntity)().Single()
-            ' A drawing linked from one of the clause's items, as the editor's document link leaves it.
-            Dim drawing = DrawingAndDocument.CreateDrawingAndDocument(spec)
-            drawing.Reference = "DWG-01"
-            drawing.Title = "Roof plan"
-            drawing.Add()
-            DrawingAndDocumentLinkInfo.CreateDrawingAndDocumentLinkInfo(clause.GetKeywords().Single(Function(k) k.KeywordName = "Item 1"), drawing).Add(False, Nothing, SaveListItemType.Structural)
-            spec.SaveListManager.SaveAll(Nothing)
+            AddSectionWithClauseAndDrawing(spec)
             Dim target As String = Path.Combine(_folder, "job.docx")
             Dim model As New clsExportObject With {.FilePathSuggest = _folder, .FileNameSuggest = "job", .Specification = spec}
             Publish(spec, Sub(m, l)
@@ -370,6 +362,33 @@ Namespace DralaRelTests
                 Assert.Contains("Roof system", appendix)
             End Using
         End Sub
+
+        ''' <summary>PDF: the documents and drawings appendix names the parent systems of each clause a drawing is linked from.</summary>
+        <Fact>
+        Public Sub PdfDrawingsAppendixNamesTheParentSystemsOfEachClause()
+            ' As in PdfHoldsTheJobsClauses: the telemetry's key, and the search index's library started first.
+            Dim config = XDocument.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
+            config.Root.Element("appSettings").Add(<add key="InstrumentationKey" value=<%= ElteNexTests.ConfiguredDomain.TELEMETRY_KEY %>/>)
+            Dim first = NewJob("first.spex")
+            AddSectionWithClause(first)
+            first.Close()
+            Dim text = ElteNexTests.ConfiguredDomain.Run(Of String)(config.ToString(), AddressOf PublishPdfWithDrawing)
+            Assert.Contains("Roof system", text.Substring(text.LastIndexOf("Roof plan")))
+        End Sub
+
+        Private Shared Function PublishPdfWithDrawing() As String
+            Using test As New PublishTests()
+                Dim spec = test.NewJob()
+                AddSectionWithClauseAndDrawing(spec)
+                Dim target As String = Path.Combine(test._folder, "job.pdf")
+                Dim boxes = test.Publish(spec, Sub(m, l)
+                                                   ContentManager.SharedManager.IncludeDocsAndDrawingsReport = True ' the publish tab's appendix option
+                                                   m.CreatePDF(l.Worker, New DoWorkEventArgs(New Object() {l, target}))
+                                               End Sub, target)
+                spec.Close()
+                Return String.Join(vbLf, boxes) & PdfText(target)
+            End Using
+        End Function
 
         ''' <summary>
         ''' CSV by system and by work section: the library's system, duplicated from the job navigator, each copy
@@ -429,6 +448,18 @@ Namespace DralaRelTests
             subGroup.Add(False, Nothing, SaveListItemType.Structural)
             Dim caws = Classification.GetCAWSClassification(spec)
             For Each ci In spec.CacheAccessor.Read(Of ClassificationItem)() : ci.ClassificationID = caws.ClassificationID : Next
+            spec.SaveListManager.SaveAll(Nothing)
+        End Sub
+
+        ''' <summary>The job of AddSectionWithClause, with a drawing linked from one of the clause's items, as the editor's document link leaves it; saved.</summary>
+        Private Shared Sub AddSectionWithClauseAndDrawing(spec As DorvaBex.Specification)
+            AddSectionWithClause(spec)
+            Dim clause = spec.CacheAccessor.Read(Of SystemPerformanceEntity)().Single()
+            Dim drawing = DrawingAndDocument.CreateDrawingAndDocument(spec)
+            drawing.Reference = "DWG-01"
+            drawing.Title = "Roof plan"
+            drawing.Add()
+            DrawingAndDocumentLinkInfo.CreateDrawingAndDocumentLinkInfo(clause.GetKeywords().Single(Function(k) k.KeywordName = "Item 1"), drawing).Add(False, Nothing, SaveListItemType.Structural)
             spec.SaveListManager.SaveAll(Nothing)
         End Sub
 
