@@ -126,6 +126,23 @@ Namespace FenviToTests
             reopened.Close()
         End Sub
 
+        <Fact>
+        Public Sub EditingAMilestoneWithNoRecordedSizeShowsItsBackup()
+            Dim spec = NewJob()
+            Dim objLabel = DorvaBex.Label.CreateLabel(spec)
+            objLabel.Prefix = "A"
+            objLabel.Label = "Stage A"
+            objLabel.DateCreated = #1/5/2024#
+            objLabel.SnapshotLocation = Path.Combine(_folder, "before tender.bak")
+            objLabel.Add()
+            spec.SaveListManager.SaveAll(Nothing)
+            Dim kept = Reopen(spec)
+            Using dlg As New frmEditRevisionLabel(kept.GetAllRevisionLabels().Single())
+                Assert.Equal(objLabel.SnapshotLocation, dlg.Controls.Find("txtBackupLocation", True).Single().Text)
+            End Using
+            kept.Close()
+        End Sub
+
         Private Shared Sub Press(dlg As Form, strButton As String)
             DirectCast(dlg.GetType().GetProperty(strButton, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), DevComponents.DotNetBar.ButtonItem).RaiseClick()
         End Sub
