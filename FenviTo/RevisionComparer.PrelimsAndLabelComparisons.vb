@@ -56,7 +56,7 @@ Partial Public MustInherit Class RevisionComparer
                 ' Compare the first and second label entities for the prelims.
                 ' Return entities for prelims that match from the first label.
                 Dim xEntitiesComparison As XElement = Nothing
-                If objSecondWorksections IsNot Nothing Then ' Two revision labels to compare.
+                If objSecondLabel IsNot Nothing Then ' Two revision labels to compare.
                     xEntitiesComparison = ComparePrelimRevisionLabels(objSpecification, objWorksection, objFirstLabel, objSecondLabel)
                 Else ' One revision label and the current data.
                     xEntitiesComparison = ComparePrelimToRevisionLabel(objSpecification, objWorksection, objFirstLabel)
@@ -262,8 +262,6 @@ Partial Public MustInherit Class RevisionComparer
 
         ' Check the entities changed status to determine the prelims changed status.
         Dim bIsChanged As Boolean = False
-        ' Starts as True, so a prelim whose comparison holds no entity Change elements at all ends
-        ' up marked "removed".
         Dim bIsRemoved As Boolean = True
         ' Only a Prelim with an empty Change is recalculated. An "added" Prelim keeps its text,
         ' and a worksection with no Prelim element gives Nothing here and is skipped.
@@ -275,6 +273,8 @@ Partial Public MustInherit Class RevisionComparer
 
             Dim objChangeStatusItems As List(Of XElement) = (From x As XElement In xVersionEntities
                                                              Select x).ToList
+            ' A prelim with no entity changes at all is unchanged, not removed.
+            bIsRemoved = objChangeStatusItems.Count > 0
 
             For Each xChangeStatus As XElement In objChangeStatusItems
 
