@@ -475,7 +475,7 @@ Public Class clsUIManager
                 strEntityId = m_strSelectedId.Replace("Ttle_", "")
                 strGuidanceId = elem.GetAttribute("GuidanceID")
 
-            ElseIf strKeywordID.Contains("_U_") Then
+            ElseIf m_strSelectedId.Contains("_U_") Then
                 strKeywordID = m_strSelectedId.Replace("KWVal_", "")
                 strKeywordID = strKeywordID.Substring(0, strKeywordID.IndexOf("_U_"))
                 strEntityId = elem.GetAttribute("EntID")
@@ -966,7 +966,7 @@ Public Class clsUIManager
             ElseIf m_objEditorType = ucOfficeMasterEditor.EditorTypes.System OrElse m_objEditorType = ucOfficeMasterEditor.EditorTypes.Clause Then
                 ' An "Ents_" anchor means the item goes at the start of the matching HeadingItem_
                 ' child. A heading holding only a single space placeholder is emptied first.
-                If strInsertAfterElementID.StartsWith("Ents_") Then
+                If Not String.IsNullOrEmpty(strInsertAfterElementID) AndAlso strInsertAfterElementID.StartsWith("Ents_") Then
                     loc = HtmlElementInsertionOrientation.AfterBegin
                     elem = elem.Children(strInsertAfterElementID.Replace("Ents_", "HeadingItem_"))
                     If elem.InnerText = " " Then elem.InnerText = ""
@@ -1229,7 +1229,7 @@ Public Class clsUIManager
         If Not objSLI.IsExcluded Then
             ' %1 fills both the link target and the element ID; %2 is the schedule title.
             strHTML = strHTML.Replace("%1", objSLI.ScheduleID.ToString)
-            strHTML = strHTML.Replace("%2", objSLI.ScheduleLink.Title)
+            strHTML = strHTML.Replace("%2", System.Net.WebUtility.HtmlEncode(objSLI.ScheduleLink.Title))
         Else
             ' Excluded schedules send empty markup along with the hidden flag.
             strHTML = ""
@@ -1312,6 +1312,7 @@ Public Class clsUIManager
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Information, ex.Message)
         Finally
             m_bEnableKeywordUpdate = True
+            frm.Dispose()
         End Try
     End Sub
 
@@ -1357,7 +1358,7 @@ Public Class clsUIManager
 
     ''' <summary>
     ''' Reduces an element ID or a bare GUID to the GUID. If an underscore appears in the second
-    ''' half of the string, the last underscore and everything after it are dropped. Then everything
+    ''' half of the string, the first one there and everything after it are dropped. Then everything
     ''' up to each remaining underscore is stripped. Example: "KWVal_" plus a 36-character GUID plus
     ''' "_2" is 44 characters long, so the check starts at index 22, finds "_2" and trims it; the
     ''' loop then removes "KWVal_". A bare GUID has no underscore and is returned unchanged, and an
@@ -1369,7 +1370,7 @@ Public Class clsUIManager
         ' Only the latter half is checked so the prefix underscore, which sits early in the ID, is
         ' never mistaken for a trailing suffix. With "KWVal_" plus a 36-character GUID (42
         ' characters), the check starts at index 21, well past the prefix underscore at index 5.
-        If strTemp.Substring(strTemp.Length \ 2).Contains("_") Then strTemp = strTemp.Substring(0, strTemp.LastIndexOf("_"))
+        If strTemp.Substring(strTemp.Length \ 2).Contains("_") Then strTemp = strTemp.Substring(0, strTemp.IndexOf("_", strTemp.Length \ 2))
 
         While strTemp.Contains("_")
             strTemp = strTemp.Substring(strTemp.IndexOf("_") + 1)

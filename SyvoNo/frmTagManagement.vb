@@ -4,7 +4,7 @@ Imports NorleZo
 
 Public Class frmTagManagement
     Private m_objLicenceInfo As LicenceInfo
-    Private m_lstTags As List(Of TagItem)
+    Private m_lstTags As New List(Of TagItem)
 
     Private m_sortColumn As Integer
     Private m_updateCacheOnFormClose As Boolean
@@ -188,14 +188,17 @@ Public Class frmTagManagement
                         lstError.Add(newTag)
                 End Select
             Next
+            listServiceClient.Close()
 
             If lstFailed.Count > 0 Then
-                Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotAddNewTag, lstFailed)
-                f.ShowDialog(Me)
+                Using f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotAddNewTag, lstFailed)
+                    f.ShowDialog(Me)
+                End Using
             End If
             If lstError.Count > 0 Then
-                Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.ErrorAddingNewTag, lstError)
-                f.ShowDialog(Me)
+                Using f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.ErrorAddingNewTag, lstError)
+                    f.ShowDialog(Me)
+                End Using
             End If
 
             If ReloadData Then
@@ -254,10 +257,12 @@ Public Class frmTagManagement
                         lstFailed.Add(tagItem.Value)
                 End Select
             Next
+            listServiceClient.Close()
 
             If lstFailed.Count > 0 Then
-                Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotDeleteTag, lstFailed)
-                f.ShowDialog(Me)
+                Using f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotDeleteTag, lstFailed)
+                    f.ShowDialog(Me)
+                End Using
             End If
 
             If ReloadData Then
@@ -313,13 +318,14 @@ Public Class frmTagManagement
                                            ByVal e As QUAVOVEXOnlineService.GetAllTagInfosCompletedEventArgs)
 
         Try
-            If e.Error IsNot Nothing Then Throw e.Error
-
             Dim listServiceClient As QUAVOVEXOnlineService.OfficeMastersClient = TryCast(sender, QUAVOVEXOnlineService.OfficeMastersClient)
             If listServiceClient IsNot Nothing Then
                 RemoveHandler listServiceClient.GetAllTagInfosCompleted,
                     AddressOf GetAllTagInfosAsyncComplete
+                If e.Error Is Nothing Then listServiceClient.Close() Else listServiceClient.Abort()
             End If
+
+            If e.Error IsNot Nothing Then Throw e.Error
 
             ' m_lstTags is replaced with a new list on every completed load. An empty result
             ' leaves it empty and the view cleared.
@@ -352,6 +358,9 @@ Public Class frmTagManagement
 
         Catch ex As Exception
             Logging.WriteLogEntry(ex)
+            CircularProgress1.Visible = False
+            CircularProgress1.IsRunning = False
+            MessageBox.Show("Error loading tags.", "QUAVOVEX Create", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Finally
             ' set the cursor back to default
             Cursor.Current = Cursors.Default
@@ -381,8 +390,9 @@ Public Class frmTagManagement
         If m_lstTags.Any(Function(t) t.TagName = newTag) = True Then
             ' Refuse the edit - produce a message 
             Dim lstNames As New List(Of String) From {newTag, oldTag}
-            Dim f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotEditTag, lstNames)
-            f.ShowDialog()
+            Using f As New frmOfficeMasterTaggingMessage(OfficeMasterTaggingMessageType.CannotEditTag, lstNames)
+                f.ShowDialog()
+            End Using
             Return False
         Else
             ' tag is not already there, so let's try and update it through the web service
@@ -393,6 +403,7 @@ Public Class frmTagManagement
             ' Try to rename the tag - return the result
             ' If successful then update the tag entry
             Dim result As Integer = listServiceClient.EditTag(tagId, newTag, webToken)
+            listServiceClient.Close()
             Dim reloadData As Boolean = False
             Select Case result
                 Case 1

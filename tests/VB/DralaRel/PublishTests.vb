@@ -55,6 +55,48 @@ Namespace DralaRelTests
             spec.Close()
         End Sub
 
+        ''' <summary>
+        ''' COBie with Uniclass: a clause that two systems of one title name is reported under that
+        ''' title, and the export goes on.
+        ''' </summary>
+        <Fact>
+        Public Sub CobieExportReportsAClauseOfTwoSystemsOfOneTitle()
+            Dim spec = NewJob()
+            Dim clause = AddSystemWithClause(spec)
+            Dim system = SystemEntity.CreateNewEntity(spec)
+            system.Title = "Roof system"
+            system.GuidanceID = "A_B_C_06"
+            system.PrimaryClassificationItemID = spec.GetClassificationItemByNotation("A_B_C").ClassificationItemID
+            system.Add(True, Nothing, SaveListItemType.Structural)
+            Dim systemItem = Keyword.CreateKeyword(spec)
+            systemItem.ParentEntityID = system.EntityID
+            systemItem.KeywordName = "Performance"
+            systemItem.KeywordValue = "<Txt><RlEnt id=""" & clause.EntityID.ToString() & """ /></Txt>"
+            systemItem.KeywordType = Keyword.KeywordTypes.Relational
+            systemItem.SortOrder = 1
+            systemItem.Add(False, Nothing, SaveListItemType.Structural)
+            KeywordLinkInfo.CreateKeywordLinkInfo(systemItem, clause, clause.Title).Add(False, Nothing, SaveListItemType.Structural)
+            Entity.SyncLinkEntityToParentSystem(spec, {CType(clause, Entity)}.ToList(), Nothing, True)
+            spec.SaveListManager.SaveAll(Nothing)
+            Dim target As String = Path.Combine(_folder, "cobie.xlsx")
+
+            Dim exporter As New ExportToCobie(spec, spec.URL, New ContentManager(), New TestListener(target),
+                                              spec.GetClauseNotationsForCobieExport(), "token", spec.GetUserCreatedClauses().ToList())
+            Dim failure As Exception
+            Using answers As New FormAnswers()
+                answers.Answer(Of ExportToCobieForm)(Sub(form)
+                                                         form.UniclassSelected.Checked = True
+                                                         form.OkBtn.PerformClick()
+                                                     End Sub)
+                failure = Record.Exception(Sub() RunExport(AddressOf exporter.Export))
+            End Using
+            Assert.Null(failure)
+            Dim report = File.ReadAllText(Path.Combine(_folder, "cobie_Report.html"))
+            Assert.Contains("Roof performance</br><span class=""used-by"">Used by:", report)
+            Assert.Contains("Roof system", report.Substring(report.IndexOf("Used by:")))
+            spec.Close()
+        End Sub
+
         ''' <summary>PDF: the worker of "Create PDF" writes a PDF whose text holds the job's clauses.</summary>
         <Fact>
         Public Sub PdfHoldsTheJobsClauses()
@@ -155,8 +197,8 @@ Namespace DralaRelTests
 
         ''' <summary>
         ''' Print: the worker lays the job's pages out in the hidden preview and hands its renderer to
-        ''' the printer. No printer is installed here, so the print system refuses, as the box says;
-        ''' where one is, the pages go to the file.
+        ''' the printer; the preview goes once the pages are sent. No printer is installed here, so the
+        ''' print system refuses, as the box says; where one is, the pages go to the file.
         ''' </summary>
         <Fact>
         Public Sub PrintLaysOutTheJobsPagesAndSendsThemToThePrinter()
@@ -164,11 +206,19 @@ Namespace DralaRelTests
             AddSectionWithClause(spec)
             Dim target As String = Path.Combine(_folder, "job.prn")
             Dim settings As New System.Drawing.Printing.PrinterSettings With {.PrintToFile = True, .PrintFileName = target}
-            Dim boxes = Publish(spec, Sub(m, l) m.CreatePrintedVersion(l.Worker, New DoWorkEventArgs(New Object() {l, settings})))
+            Dim pages As Integer = -1
+            Dim boxes = Publish(spec, Sub(m, l)
+                                          ' The pages the preview holds as the worker reports that it prints.
+                                          AddHandler l.Worker.ProgressChanged, Sub(s, a)
+                                                                                   If CType(a.UserState, String())(1) = "Printing…" Then pages = Application.OpenForms.OfType(Of frmPreview).Single().docPreview.PageCount
+                                                                               End Sub
+                                          m.CreatePrintedVersion(l.Worker, New DoWorkEventArgs(New Object() {l, settings}))
+                                      End Sub)
             spec.Close()
-            Dim preview = Application.OpenForms.OfType(Of frmPreview).Single()
-            preview.Close()
-            Assert.Equal(2, preview.docPreview.PageCount)
+            Dim previews = Application.OpenForms.OfType(Of frmPreview).ToList()
+            previews.ForEach(Sub(p) p.Close())
+            Assert.Equal(2, pages)
+            Assert.Empty(previews)
             Assert.True(File.Exists(target) OrElse boxes.Single().Contains("No printers are installed"), String.Join(vbLf, boxes))
         End Sub
 
@@ -219,6 +269,126 @@ Namespace DralaRelTests
             manager.SpecFileClosing(True)
             spec.Close()
         End Sub
+
+        ''' <summary>
+        ''' Styles: a font size picked for the whole document, saved as the styles tab saves it when it
+        ''' is left, is in the job file with the print settings; the headings keep their own sizes.
+        ''' (The tab's preview page needs a web browser that is not here.)
+        ''' </summary>
+        <Fact>
+        Public Sub DocumentFontSizeIsSavedAndTheHeadingsKeepTheirOwn()
+            Dim spec = NewJob()
+            Dim manager As New PublishingManager()
+            manager.InitialiseWithSpec(spec)
+            Dim wholeDocument = StylesManager.SharedManager.GetStyle("WD")
+            wholeDocument.SetNamedSetting("fontSize", 12.0)
+            StylesManager.SharedManager.SaveStyle(wholeDocument)
+            PersistanceManager.SavePrintSettings()
+            manager.SpecFileClosing(True)
+            spec = Reopen(spec)
+            Dim sizes = XElement.Parse(spec.PrintSettings).Descendants("Style").ToDictionary(Function(st) st.@migraName, Function(st) st.<Font>.<fontSize>.Value)
+            spec.Close()
+            Assert.Equal(("12", "14", "8"), (sizes("WD"), sizes("Heading1"), sizes("sysEnd")))
+        End Sub
+
+        ''' <summary>
+        ''' The report menu of the publish tab: the preset chosen last is the one checked, also when another
+        ''' preset was chosen before it.
+        ''' </summary>
+        <Fact>
+        Public Sub ThePresetChosenIsCheckedInTheReportMenu()
+            Dim spec = NewJob()
+            Dim strResult = NavigatorJobTests.InMainWindow(spec,
+                Function(frm, controller, answers)
+                    frm.Office2007StartButton1.RaiseClick() ' File > Publish
+                    frm.Backstage.SelectedTab = frm.stiBackstagePublish
+                    With frm.UcPublishBackstage1
+                        .btnReportQUAVOVEXProjMan.RaiseClick()
+                        .btnReportQUAVOVEXFullSpec.RaiseClick()
+                        Return String.Join(" ", .btnReportCurrent.SubItems.OfType(Of DevComponents.DotNetBar.ButtonItem)().Where(Function(b) b.Checked).Select(Function(b) b.Name))
+                    End With
+                End Function)
+            Assert.Equal("btnReportQUAVOVEXFullSpec", strResult)
+        End Sub
+
+        ''' <summary>
+        ''' Word: the financial summary shows each cost whole, without the currency symbol, also in a culture
+        ''' whose symbol follows the number.
+        ''' </summary>
+        <Fact>
+        Public Sub WordFinancialSummaryShowsTheWholeCostWhereTheSymbolFollowsTheNumber()
+            Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                Dim spec = NewJob()
+                AddSectionWithClause(spec)
+                Dim target As String = Path.Combine(_folder, "job.docx")
+                Dim model As New clsExportObject With {.FilePathSuggest = _folder, .FileNameSuggest = "job", .Specification = spec}
+                Publish(spec, Sub(m, l)
+                                  ' What the financial summary tab holds once a user item is added with its cost.
+                                  FinancialSummaryManager.SharedManager.IncludeFinancialSummary = True
+                                  FinancialSummaryManager.SharedManager.AddFSItem(clsFSItem.Create(clsFSItem.fsItemType.User, "Zephyr canopy", 1234.5))
+                                  m.DoExport(l.Worker, New DoWorkEventArgs(New Object() {l, model, modCommon.ExportType.Docx}))
+                              End Sub, target)
+                spec.Close()
+                Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(target, False)
+                    Dim text = doc.MainDocumentPart.Document.InnerText
+                    Assert.Contains("Zephyr canopy", text)
+                    Assert.Contains("1.234,50", text)
+                End Using
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Word: the documents and drawings appendix names, beside each clause a drawing is linked from, the
+        ''' systems that clause stands in.
+        ''' </summary>
+        <Fact>
+        Public Sub WordDrawingsAppendixNamesTheParentSystemsOfEachClause()
+            Dim spec = NewJob()
+            AddSectionWithClauseAndDrawing(spec)
+            Dim target As String = Path.Combine(_folder, "job.docx")
+            Dim model As New clsExportObject With {.FilePathSuggest = _folder, .FileNameSuggest = "job", .Specification = spec}
+            Publish(spec, Sub(m, l)
+                              ContentManager.SharedManager.IncludeDocsAndDrawingsReport = True ' the publish tab's appendix option
+                              m.DoExport(l.Worker, New DoWorkEventArgs(New Object() {l, model, modCommon.ExportType.Docx}))
+                          End Sub, target)
+            spec.Close()
+            Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(target, False)
+                Dim text = doc.MainDocumentPart.Document.InnerText
+                Dim appendix = text.Substring(text.LastIndexOf("DWG-01 Roof plan"))
+                Assert.Contains("Roof system", appendix)
+            End Using
+        End Sub
+
+        ''' <summary>PDF: the documents and drawings appendix names the parent systems of each clause a drawing is linked from.</summary>
+        <Fact>
+        Public Sub PdfDrawingsAppendixNamesTheParentSystemsOfEachClause()
+            ' As in PdfHoldsTheJobsClauses: the telemetry's key, and the search index's library started first.
+            Dim config = XDocument.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
+            config.Root.Element("appSettings").Add(<add key="InstrumentationKey" value=<%= ElteNexTests.ConfiguredDomain.TELEMETRY_KEY %>/>)
+            Dim first = NewJob("first.spex")
+            AddSectionWithClause(first)
+            first.Close()
+            Dim text = ElteNexTests.ConfiguredDomain.Run(Of String)(config.ToString(), AddressOf PublishPdfWithDrawing)
+            Assert.Contains("Roof system", text.Substring(text.LastIndexOf("Roof plan")))
+        End Sub
+
+        Private Shared Function PublishPdfWithDrawing() As String
+            Using test As New PublishTests()
+                Dim spec = test.NewJob()
+                AddSectionWithClauseAndDrawing(spec)
+                Dim target As String = Path.Combine(test._folder, "job.pdf")
+                Dim boxes = test.Publish(spec, Sub(m, l)
+                                                   ContentManager.SharedManager.IncludeDocsAndDrawingsReport = True ' the publish tab's appendix option
+                                                   m.CreatePDF(l.Worker, New DoWorkEventArgs(New Object() {l, target}))
+                                               End Sub, target)
+                spec.Close()
+                Return String.Join(vbLf, boxes) & PdfText(target)
+            End Using
+        End Function
 
         ''' <summary>
         ''' CSV by system and by work section: the library's system, duplicated from the job navigator, each copy
@@ -278,6 +448,18 @@ Namespace DralaRelTests
             subGroup.Add(False, Nothing, SaveListItemType.Structural)
             Dim caws = Classification.GetCAWSClassification(spec)
             For Each ci In spec.CacheAccessor.Read(Of ClassificationItem)() : ci.ClassificationID = caws.ClassificationID : Next
+            spec.SaveListManager.SaveAll(Nothing)
+        End Sub
+
+        ''' <summary>The job of AddSectionWithClause, with a drawing linked from one of the clause's items, as the editor's document link leaves it; saved.</summary>
+        Private Shared Sub AddSectionWithClauseAndDrawing(spec As DorvaBex.Specification)
+            AddSectionWithClause(spec)
+            Dim clause = spec.CacheAccessor.Read(Of SystemPerformanceEntity)().Single()
+            Dim drawing = DrawingAndDocument.CreateDrawingAndDocument(spec)
+            drawing.Reference = "DWG-01"
+            drawing.Title = "Roof plan"
+            drawing.Add()
+            DrawingAndDocumentLinkInfo.CreateDrawingAndDocumentLinkInfo(clause.GetKeywords().Single(Function(k) k.KeywordName = "Item 1"), drawing).Add(False, Nothing, SaveListItemType.Structural)
             spec.SaveListManager.SaveAll(Nothing)
         End Sub
 

@@ -86,6 +86,22 @@ Namespace QuataLixTests
             reopened.Close()
         End Sub
 
+        <Fact>
+        Public Sub AScopeEditorNotYetOnScreenPutsTheUpdatesPanelAtTheTopAndThePageBelowIt()
+            Dim spec = NewJob()
+            AddSystemWithClause(spec)
+            ' The editor is on a window not yet shown, as in a tab that is not the selected one.
+            Using form As New Windows.Forms.Form(), editor As New ucSpecificationEditor(_licence)
+                form.Controls.Add(editor)
+                editor.InitializeScopeEditor(spec, False)
+                editor.ShowValidateChangedPanel(True)
+                Assert.Equal(New Drawing.Point(1, 1), editor.lblValidatePanel.Location)
+                Assert.Equal(New Drawing.Point(1, editor.lblValidatePanel.Height), editor.wbEditor.Location)
+                editor.Closing(spec)
+            End Using
+            spec.Close()
+        End Sub
+
         ''' <summary>Selects a clause item in the editor as the page does when it is clicked.</summary>
         Private Shared Sub SelectItem(editor As ucSpecificationEditor, item As Keyword)
             GetType(ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
@@ -121,6 +137,32 @@ Namespace QuataLixTests
                 Assert.DoesNotContain(item2, userItems())
                 editor.Closing(spec)
             End Using
+            spec.Close()
+        End Sub
+
+        <Fact>
+        Public Sub AnItemThatGivesTheClauseItsSuffixCanBeParkedAndThenNoLongerGivesIt()
+            Dim spec = NewJob()
+            Dim clause = AddSystemWithClause(spec)
+            Dim system = LoadedSystem(spec)
+            Dim colour = Keyword.CreateKeyword(spec)
+            colour.ParentEntityID = clause.EntityID
+            colour.GuidanceID = clause.GuidanceID & "_U_Col"
+            colour.QUAVOVEXKeywordID = colour.GuidanceID
+            colour.KeywordName = "Colour"
+            colour.KeywordValue = "<Txt>Red</Txt>"
+            colour.KeywordType = Keyword.KeywordTypes.Universal
+            colour.SortOrder = 3
+            colour.Add(False, Nothing, SaveListItemType.Structural)
+            Dim om As New clsOMManger(New Windows.Forms.Panel(), _licence)
+            om.InitForSystemEditor(system)
+            ' The clause takes its suffix from the item (Clause Suffix), then the page parks the item.
+            om.KeywordSetAsIdentifier(clause, colour, "Red")
+            Assert.True(colour.IsIdentifier)
+
+            Assert.True(om.SetKeywordStatus(colour.KeywordID.ToString(), Keyword.KeywordStatuses.Parked, clause.EntityID.ToString(), False))
+            Assert.Equal(Keyword.KeywordStatuses.Parked, colour.KeywordStatus)
+            Assert.False(colour.IsIdentifier.GetValueOrDefault())
             spec.Close()
         End Sub
 
