@@ -361,7 +361,7 @@ Partial Public MustInherit Class Entity
                 Dim loggedInUserServiceLevel = UserUtility.LoggedInServiceLevel
                 Dim entities As New List(Of ICheckoutItem)
                 Dim cm As IMultiplayerManager = specification.MultiplayerManager
-                'QUAVOVEX 5309: Need to check the Service Level of the USR clause against USER. If both match then allow user to edit USR clauses
+                'Need to check the Service Level of the USR clause against USER. If both match then allow user to edit USR clauses
                 For Each ent In lstEntities
                     ' An entity qualifies when its service level shares at least one bit with the
                     ' user's. For example, 5 And 4 gives 4, which is above 0. A GuidanceID ending

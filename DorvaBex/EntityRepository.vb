@@ -30,9 +30,9 @@ Public Class EntityRepository
                     ' item is never built, and Get returns Nothing for it exactly as for a
                     ' missing id.
                     If IsDBNull(dataReader("PrimaryClassificationItemID")) Then
-                        'Orphan entities are ignored for sync - task 4224
+                        'Orphan entities are ignored for sync
                         'orphaned entities also occurs in lite version when using Open with Office function
-                        '2161 //this is happing when user closes utility tool when it is in export process.
+                        'this is happing when user closes utility tool when it is in export process.
                         Return Nothing
                     End If
 
@@ -638,7 +638,7 @@ Public Class EntityRepository
 
                 Dim dataReader As IDataReader = idbCommand.ExecuteReader
                 While dataReader.Read
-                    '4224: change from quitting to ignoring orphaned entities
+                    'Orphaned entities are ignored rather than quit on
                     Dim val = If(IsDBNull(dataReader("EntityID")), Nothing, dataReader("EntityID"))
                     result.Add(val)
                 End While
@@ -705,7 +705,7 @@ Public Class EntityRepository
     ''' Get entities that can be orphaned
     ''' </summary>
     ''' <returns></returns>
-    ''' <remarks>4734: new function to get orphaning entity</remarks>
+    ''' <remarks></remarks>
     Public Function GetOrphanedEntities() As List(Of DorvaBex.Entity)
         ' Returns non-excluded entities whose parent systems are all excluded. Rows are
         ' grouped per child, and MIN(pe.Excluded) = 1 holds only when no parent in the group

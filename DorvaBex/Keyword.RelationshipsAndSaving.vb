@@ -25,7 +25,7 @@ Partial Public Class Keyword
                     Dim isStructural = saveType = SaveListItemType.Structural
                     ' Links are read while the child is still in place, because Remove below
                     ' deletes its dependents.
-                    childKeyword.UnlinkEntity(childKeyword.GetChildEntityLinks.Select(Function(f) f.ChildEntityID.ToString).ToArray, editorIDs, isStructural) 'PBI 22001: Unlink child entities linked to keyword before copy
+                    childKeyword.UnlinkEntity(childKeyword.GetChildEntityLinks.Select(Function(f) f.ChildEntityID.ToString).ToArray, editorIDs, isStructural) 'Unlink child entities linked to keyword before copy
                     childKeyword.Remove(editorIDs, isStructural)
 
                 End If

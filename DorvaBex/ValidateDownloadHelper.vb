@@ -302,7 +302,6 @@ Public Class ValidateDownloadHelper
                             Throw New Exception("No primary Office Master entity has been set.")
                         End If
 
-                        ' Implementing[Rascal - 465] OM - QUAVOVEX Validate Engine fails when comparing base OM to any revision of OM base specifications
                         ' The Office Master specifications do not refer to any System and therefore we can just use the primary Office Master
                         ' entity for all child entities. It doesn't matter as part of the UpdateSpecWithValidateFlags function what the parent system
                         ' GUID is set to as the Bulk Update does not use this when associated array of validate items.
@@ -406,7 +405,6 @@ Public Class ValidateDownloadHelper
                             Throw New Exception("No primary Office Master entity has been set.")
                         End If
 
-                        ' Implementing[Rascal - 465] OM - QUAVOVEX Validate Engine fails when comparing base OM to any revision of OM base specifications
                         ' The Office Master specifications do not refer to any System and therefore we can just use the primary Office Master
                         ' entity for all child entities. It doesn't matter as part of the UpdateSpecWithValidateFlags function what the parent system
                         ' GUID is set to as the Bulk Update does not use this when associated array of validate items.
@@ -800,7 +798,6 @@ Public Class ValidateDownloadHelper
         If lstDerivedItems.Count > 0 Then
             For Each objDerivedItem As ValidateItemWrapper In lstDerivedItems
 
-                ' Implementing[Rascal - 497] Specifier can not Delete Bulk Added Advanced keyword if new Office Master requirements has applied to same Entity
                 ' Bulk add advanced keyword cannot be deleted if the entity has been set as QUAVOVEXPlus.
                 ' All other validate actions are allowed.
                 If objDerivedItem.IsEntitySetAsQUAVOVEXPlus AndAlso objValidateGuidance.ValidateFlagType = ValidateUtil.ActionType.ADD_ADVANCED_KEYWORD Then
@@ -830,7 +827,6 @@ Public Class ValidateDownloadHelper
             ' This is a generic guidance item which only contains additional information so add a secondary
             ' element into the business objects.
 
-            ' Implementing[Rascal - 465] OM - QUAVOVEX Validate Engine fails when comparing base OM to any revision of OM base specifications
             ' The list of derived items CAN contain only one validate item wrapper if the validate actions are for
             ' Entities/Keywords based on an Office Master document. Therefore this does NOT need to create an
             ' additional instance of validate actions that are not linked to any item.
