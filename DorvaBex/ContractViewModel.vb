@@ -51,9 +51,9 @@ Public Class ContractViewModel
         ' XElement.Parse throws if ContractInfo is empty or not well-formed XML.
         Dim contractInfo = XElement.Parse(Me.ContractInfo)
 
-        Dim xml_dox = New XDocument(New XDeclaration("1.0", "utf-8", Nothing))
+        Dim xmlDoc = New XDocument(New XDeclaration("1.0", "utf-8", Nothing))
 
-        xml_dox.Add( _
+        xmlDoc.Add( _
             New XElement("QUAVOVEXPage", _
                        New XAttribute("xmlns", ""), _
                        New XElement("PInf", _
@@ -69,7 +69,7 @@ Public Class ContractViewModel
                      ) _
                     )
 
-        Return xml_dox
+        Return xmlDoc
 
     End Function
 

@@ -261,33 +261,33 @@ Partial Public MustInherit Class Entity
                                                              Select v).ToList
 
         Dim parked As Boolean
-        Dim doTheWhateverTheFuckThing_GetHardToBeSureThisIsCorrectAndAuthoritativeButSetsParked As Boolean
+        Dim setActionsParked As Boolean
         ' Validate actions change only when the exclusion is cleared, which unparks them, or
         ' when the stage's own status field changes: Status01 at Performance and Status02 at
         ' Full. In those cases parked follows whether Status is Parked. Any other change
         ' leaves the actions untouched.
         If lstValidateActions.Any Then
             parked = False
-            doTheWhateverTheFuckThing_GetHardToBeSureThisIsCorrectAndAuthoritativeButSetsParked = False
+            setActionsParked = False
             If Me.Changes.ContainsKey("Excluded") AndAlso Not Me.Excluded Then
                 parked = False
-                doTheWhateverTheFuckThing_GetHardToBeSureThisIsCorrectAndAuthoritativeButSetsParked = True
+                setActionsParked = True
             ElseIf Me.Changes.ContainsKey("Status01") And Me.ParentSpec.Stage = Specification.enumStages.Performance Then
-                doTheWhateverTheFuckThing_GetHardToBeSureThisIsCorrectAndAuthoritativeButSetsParked = True
+                setActionsParked = True
                 If Me.Status = Entity.EntityStatus.Parked Then
                     parked = True
                 Else
                     parked = False
                 End If
             ElseIf Me.Changes.ContainsKey("Status02") And Me.ParentSpec.Stage = Specification.enumStages.Full Then
-                doTheWhateverTheFuckThing_GetHardToBeSureThisIsCorrectAndAuthoritativeButSetsParked = True
+                setActionsParked = True
                 If Me.Status = Entity.EntityStatus.Parked Then
                     parked = True
                 Else
                     parked = False
                 End If
             End If
-            If doTheWhateverTheFuckThing_GetHardToBeSureThisIsCorrectAndAuthoritativeButSetsParked Then
+            If setActionsParked Then
                 For Each objValidateAction In lstValidateActions
                     objValidateAction.IsParked = parked
                     objValidateAction.Update(objEditorIDs, saveQueueItemType)

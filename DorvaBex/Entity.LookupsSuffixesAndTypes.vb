@@ -339,25 +339,25 @@ Partial Public MustInherit Class Entity
         Else
             ' Letters are read as base-26 digits with A=1, so "A"=1, "Z"=26, "AA"=27 and "AB"=28.
             ' Up to six letters always fit in an Integer; longer values can overflow.
-            Dim rca As Char() = suffixA.ToUpperInvariant().ToCharArray()
+            Dim lettersA As Char() = suffixA.ToUpperInvariant().ToCharArray()
             Dim ta As Integer = 0
-            For i As Integer = 0 To rca.Length - 1
+            For i As Integer = 0 To lettersA.Length - 1
 
                 ta *= 26
 
                 ' Should check for invalid chars.
-                ta += (Convert.ToInt32(rca(i)) - Convert.ToInt32("A"c) + 1)
+                ta += (Convert.ToInt32(lettersA(i)) - Convert.ToInt32("A"c) + 1)
 
             Next
 
-            Dim rcb As Char() = suffixB.ToUpperInvariant().ToCharArray()
+            Dim lettersB As Char() = suffixB.ToUpperInvariant().ToCharArray()
             Dim tb As Integer = 0
-            For i As Integer = 0 To rcb.Length - 1
+            For i As Integer = 0 To lettersB.Length - 1
 
                 tb *= 26
 
                 ' Should check for invalid chars.
-                tb += (Convert.ToInt32(rcb(i)) - Convert.ToInt32("A"c) + 1)
+                tb += (Convert.ToInt32(lettersB(i)) - Convert.ToInt32("A"c) + 1)
 
             Next
 

@@ -14,11 +14,11 @@ Partial Public MustInherit Class Entity
         Dim EBdyU As New XElement("EBdyU")
         Dim EBdy As New XElement("EBdy")
 
-        Dim alkw = Me.GetAllKeywords()
+        Dim allKeywords = Me.GetAllKeywords()
         ' Only top-level keywords are taken. Universal keywords are kept even when excluded, and
         ' other keywords only when not excluded.
-        Dim lkwZero = (From kw In alkw Where (kw.ParentKeyword Is Nothing AndAlso (Not kw.Excluded Or kw.KeywordType = Keyword.KeywordTypes.Universal))).ToList()
-        For Each kw In lkwZero
+        Dim topLevelKeywords = (From kw In allKeywords Where (kw.ParentKeyword Is Nothing AndAlso (Not kw.Excluded Or kw.KeywordType = Keyword.KeywordTypes.Universal))).ToList()
+        For Each kw In topLevelKeywords
             ' A keyword is skipped only when IsTemporaryValidate is True and IsExcluded is False.
             ' A null IsTemporaryValidate keeps the keyword.
             If Not kw.IsTemporaryValidate Is Nothing AndAlso kw.IsTemporaryValidate = True AndAlso kw.IsExcluded = False Then
@@ -115,9 +115,9 @@ Partial Public MustInherit Class Entity
             Dim specDataQUAVOVEXPlusPK As New XElement(XName.Get("quavovexPlusID", ""))
             specDataQUAVOVEXPlusPK.Add(QUAVOVEXPlusID)
             .Add(specDataQUAVOVEXPlusPK)
-            Dim ttlTtl As New XElement(XName.Get("title", ""))
-            ttlTtl.Add(Title)
-            .Add(ttlTtl)
+            Dim specDataTitle As New XElement(XName.Get("title", ""))
+            specDataTitle.Add(Title)
+            .Add(specDataTitle)
             Dim xmlBody As New XElement(XName.Get("bodyXML", ""))
             xmlBody.Add(BodyXml)
             .Add(xmlBody)

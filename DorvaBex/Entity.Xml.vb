@@ -25,11 +25,11 @@ Partial Public MustInherit Class Entity
 
         'If not System, we need to get parent entities
         If Not TypeOf Me Is SystemEntity Then
-            Dim aParentV1 As KeywordLinkInfo() = Me.GetParentKeywordLinks()
+            Dim parentKeywordLinks As KeywordLinkInfo() = Me.GetParentKeywordLinks()
 
             ' Links whose parent entity is excluded are dropped. For example, 3 links with 1
             ' excluded parent leave 2.
-            oParentLinks = (From f In aParentV1 Where f.ParentKeyword.ParentEntity.IsExcluded = False).ToList 'Not excluded
+            oParentLinks = (From f In parentKeywordLinks Where f.ParentKeyword.ParentEntity.IsExcluded = False).ToList 'Not excluded
 
         End If
 
@@ -169,8 +169,8 @@ Partial Public MustInherit Class Entity
         ' it, and scope output leaves it empty.
         nodeOMTags = New XElement("OMTags")
         If Not bScopeXML Then
-            Dim aReps() As Report = Me.GetReports()
-            For Each rep As Report In aReps
+            Dim reports() As Report = Me.GetReports()
+            For Each rep As Report In reports
                 If Not rep Is Nothing AndAlso rep.ReportEnum = Report.enumReportTypes.OFFICE_MASTER_TAG Then
                     nodeOMTags.Add(<OMTag><%= rep.ReportName %></OMTag>)
                 End If

@@ -623,19 +623,19 @@ Public Class SaveListManager
 
     QUAVOVEXSpecificationUtil.Benchmarker.BenchMark.Create("CleanUpTypes-CreatedEnts", String.Empty)
 
-    For Each ceE In createdEntities.Where(Function(ent) ent.Type <> Entity.enumEntityType.Preliminary)
-      Dim entSetIds = Entity.GetEntityIdsByNotation(m_objSpec, ceE.Notation, conn)
+    For Each createdEntity In createdEntities.Where(Function(ent) ent.Type <> Entity.enumEntityType.Preliminary)
+      Dim entSetIds = Entity.GetEntityIdsByNotation(m_objSpec, createdEntity.Notation, conn)
 
-      If entSetIds.Except({ceE.EntityID}.ToList).Count >= 1 Then
+      If entSetIds.Except({createdEntity.EntityID}.ToList).Count >= 1 Then
         Dim removedOtherEntDuringUpdates As Boolean = False
 
-        For Each otherIDCE In entSetIds.Except({ceE.EntityID}.ToList)
-          Dim otherEnt = Entity.GetEntityByID(m_objSpec, otherIDCE)
+        For Each otherId In entSetIds.Except({createdEntity.EntityID}.ToList)
+          Dim otherEnt = Entity.GetEntityByID(m_objSpec, otherId)
 
           QUAVOVEXSpecificationUtil.Benchmarker.BenchMark.Create("PrimeEntityForTypeCleanUp", String.Empty)
 
           If otherEnt Is Nothing Then
-            otherEnt = m_objSpec.CacheAccessor.PrimeEntityForTypeCleanUp(conn, otherIDCE)
+            otherEnt = m_objSpec.CacheAccessor.PrimeEntityForTypeCleanUp(conn, otherId)
           End If
 
           QUAVOVEXSpecificationUtil.Benchmarker.BenchMark.End("PrimeEntityForTypeCleanUp", String.Empty)
@@ -654,13 +654,13 @@ Public Class SaveListManager
         If removedOtherEntDuringUpdates Then
           ' The new entity's suffix is shown only if at least one other entity with the same
           ' notation was found.
-          Entity.MakeSuffixVisible(ceE, saveType, editorIds, False)
+          Entity.MakeSuffixVisible(createdEntity, saveType, editorIds, False)
           typeCleanUpOccurred = True
         End If
       ElseIf entSetIds.Count = 1 Then
         ' Reached only when the single ID found is this entity's own, so no other entity shares
         ' its notation.
-        ceE.ResetSuffix(editorIds, saveType)
+        createdEntity.ResetSuffix(editorIds, saveType)
         typeCleanUpOccurred = True
       End If
     Next
@@ -671,19 +671,19 @@ Public Class SaveListManager
 
     QUAVOVEXSpecificationUtil.Benchmarker.BenchMark.Create("CleanUpTypes-DeletedEnts", String.Empty)
 
-    For Each deE In deletedEntities.Where(Function(ent) ent.Type <> Entity.enumEntityType.Preliminary)
-      Dim entSetIds = Entity.GetEntityIdsByNotation(m_objSpec, deE.Notation, conn)
+    For Each deletedEntity In deletedEntities.Where(Function(ent) ent.Type <> Entity.enumEntityType.Preliminary)
+      Dim entSetIds = Entity.GetEntityIdsByNotation(m_objSpec, deletedEntity.Notation, conn)
 
       ' if only two ents with same not
-      If entSetIds.Except({deE.EntityID}.ToList).Count = 1 Then
+      If entSetIds.Except({deletedEntity.EntityID}.ToList).Count = 1 Then
         ' A suffix is reset only when exactly one other entity keeps the notation; with two or
         ' more left, suffixes stay visible. Example: A and B share a notation and B is deleted, so
         ' A's suffix is reset.
-        For Each otherIDDE In entSetIds.Except({deE.EntityID}.ToList)
-          Dim otherEnt = Entity.GetEntityByID(m_objSpec, otherIDDE)
+        For Each otherId In entSetIds.Except({deletedEntity.EntityID}.ToList)
+          Dim otherEnt = Entity.GetEntityByID(m_objSpec, otherId)
 
           If otherEnt Is Nothing Then
-            otherEnt = m_objSpec.CacheAccessor.PrimeEntityForTypeCleanUp(conn, otherIDDE)
+            otherEnt = m_objSpec.CacheAccessor.PrimeEntityForTypeCleanUp(conn, otherId)
           End If
 
           If otherEnt IsNot Nothing Then

@@ -836,44 +836,44 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
                 suffixes.Add(XElement.Parse(suf.ToString))
             Next
 
-            Dim hData As XElement = New XElement("Horizontal")
-            Dim usedBx As Boolean = False
-            hData.Add(allKwds)
+            Dim horizontalElement As XElement = New XElement("Horizontal")
+            Dim hasUsedBy As Boolean = False
+            horizontalElement.Add(allKwds)
 
-            For Each uBEl As XElement In objUsedBy
-                If uBEl IsNot Nothing Then
-                    usedBx = True
+            For Each usedByElement As XElement In objUsedBy
+                If usedByElement IsNot Nothing Then
+                    hasUsedBy = True
                     Exit For
                 End If
             Next
 
-            If usedBx = True Then
+            If hasUsedBy = True Then
                 ' The Shared by pseudo keyword goes first so it becomes the first column. It
                 ' is added only when at least one used-by entry is not Nothing.
-                Dim kwdsEl As XElement = hData.Descendants(XName.Get("Keywords", "")).FirstOrDefault()
+                Dim kwdsEl As XElement = horizontalElement.Descendants(XName.Get("Keywords", "")).FirstOrDefault()
                 Dim usedByKw As XElement = New XElement("Keyword", New XAttribute("id", "UsedBy"), New XAttribute("quavovexKeywordID", "UsedBy"), New XAttribute("isParked", "false"),
                                                          New XAttribute("isExcluded", "false"), New XAttribute("isComponent", "false"), New XElement("Name", "Shared by"), New XElement("ChildKeywords", ""))
                 kwdsEl.AddFirst(usedByKw)
             End If
 
             '"depth" attrubute for first set of tables number of child keywords deep.
-            Dim hDepth As Integer = 0
+            Dim depth As Integer = 0
             ' depth is 1 when no keyword has children and 2 when some do. It is 3 when some
             ' child keyword has children of its own; deeper nesting still reports 3.
-            If hData.Descendants("ChildKeywords").Elements("Keyword").Any Then
-                If hData.Descendants("ChildKeywords").Elements("Keyword").Descendants("ChildKeywords").Elements("Keyword").Any Then
-                    hDepth = 3
+            If horizontalElement.Descendants("ChildKeywords").Elements("Keyword").Any Then
+                If horizontalElement.Descendants("ChildKeywords").Elements("Keyword").Descendants("ChildKeywords").Elements("Keyword").Any Then
+                    depth = 3
                 Else
-                    hDepth = 2
+                    depth = 2
                 End If
             Else
-                hDepth = 1
+                depth = 1
             End If
 
-            hData.SetAttributeValue("depth", hDepth)
+            horizontalElement.SetAttributeValue("depth", depth)
 
             'bin value elements from html structure.
-            hData.Descendants("Values").Remove()
+            horizontalElement.Descendants("Values").Remove()
 
             'add "cols" attributes
             Dim cCount As Integer
@@ -882,7 +882,7 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
             ' or is a leaf, plus its own child count. Example: a non-component keyword with
             ' two non-component leaf children gives 1+1+1 = 3. A component child that has 2
             ' children adds 0+2.
-            For Each kElem As XElement In hData.Descendants("Keyword")
+            For Each kElem As XElement In horizontalElement.Descendants("Keyword")
                 If kElem.Elements("ChildKeywords").Elements.Any Then
                     If CBool(kElem.@isComponent) Then
                         cCount = 0
@@ -904,15 +904,15 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
             Next
 
             'Need to test which documents have been filtered.
-            Dim testIds As List(Of String) = hData.Descendants("Keyword").Where(Function(fkw) fkw.@isExcluded = "false").Select(Function(se As XElement) se.Elements("Name").Value).ToList
+            Dim testIds As List(Of String) = horizontalElement.Descendants("Keyword").Where(Function(fkw) fkw.@isExcluded = "false").Select(Function(se As XElement) se.Elements("Name").Value).ToList
             Dim verElement = New XElement("Entities", suffixes)
-            hData.Add(verElement)
+            horizontalElement.Add(verElement)
 
             Dim nCount As Integer = 0
             For Each x As XElement In verElement.Elements
 
                 Dim objKeywordss = (New XElement("Keywords", ""))
-                Dim kdsXL = New XElement(objKeywordss)
+                Dim keywordsElement = New XElement(objKeywordss)
                 Dim kwVal As New Dictionary(Of String, List(Of XElement))
 
                 ' The suffix text moves into rwName and the element text is cleared, so child
@@ -920,7 +920,7 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
                 x.SetAttributeValue("rwName", x.Value)
                 x.Value = ""
 
-                If usedBx = True Then
+                If hasUsedBy = True Then
                     ' UsedBy entries are taken by position, so objUsedBy must hold one entry
                     ' per suffix, in the same order. A Nothing entry adds no content.
                     x.Add(objUsedBy(nCount))
@@ -933,14 +933,14 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
                 ' Each row gets a full copy of the keywords, then drops every Pr not tagged
                 ' with this entity's entityID, so a row shows only its own values. The
                 ' entityID tags come from GetScheduleKeywordList.
-                Dim prss = x.Descendants("Pr").Where(Function(dk) Not dk.Elements("entityID").Value = dId).ToList
-                For Each k As XElement In prss
+                Dim otherPrs = x.Descendants("Pr").Where(Function(dk) Not dk.Elements("entityID").Value = dId).ToList
+                For Each k As XElement In otherPrs
                     k.Remove()
                 Next
 
-                Dim ridz = objKeywords.Descendants("Pr").Where(Function(dk) dk.Elements("entityID").Value = dId).ToList
+                Dim entityPrs = objKeywords.Descendants("Pr").Where(Function(dk) dk.Elements("entityID").Value = dId).ToList
                 Dim tn As String
-                For Each u As XElement In ridz
+                For Each u As XElement In entityPrs
                     tn = u.@id
                     If Not kwVal.ContainsKey(tn) Then
                         kwVal.Add(tn, New List(Of XElement))
@@ -948,7 +948,7 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
                     kwVal.Item(tn).Add(u)
                 Next
 
-                Me.ParseKeywords(Me.RootNode, kdsXL, kwVal)
+                Me.ParseKeywords(Me.RootNode, keywordsElement, kwVal)
 
                 'if par3 entity missing add "Empty" element
                 For Each objKeyWord As XElement In x.Descendants("Keyword").ToList
@@ -961,7 +961,7 @@ Public Class Schedule : Inherits QUAVOVEXSpecObject : Implements ICheckOutable
                 Next
             Next
 
-            Return hData
+            Return horizontalElement
 
         Catch ex As Exception
             MessageBox.Show(ex.ToString)

@@ -369,9 +369,9 @@ Partial Public Class Specification
 
         Dim blresult As Boolean = False
 
-        For loop1 As Integer = 1 To Len(stringValue)
+        For position As Integer = 1 To Len(stringValue)
 
-            Select Case Asc(Mid(CStr(stringValue), loop1, 1))
+            Select Case Asc(Mid(CStr(stringValue), position, 1))
 
                 Case 65 To 90 ' Capital Aa to Zz
                     blresult = True

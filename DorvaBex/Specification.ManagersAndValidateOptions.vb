@@ -34,10 +34,10 @@ Partial Public Class Specification
         If (validateActions IsNot Nothing AndAlso validateActions.Any()) Then
             ' Grouping by ItemID resolves each item once, and every action for that item
             ' receives the same value.
-            Dim vatByOuncleanedKeywords = validateActions.ToLookup(Of Guid)(Function(a) a.ItemID)
+            Dim actionsByItemId = validateActions.ToLookup(Of Guid)(Function(a) a.ItemID)
 
             'Iterate each uncleaned keyword and get a parent item that uses this keyword
-            For Each validateAction In vatByOuncleanedKeywords
+            For Each validateAction In actionsByItemId
                 Dim keywordId = validateAction.Key
                 ' False when the resolved item is Parked, True otherwise; the value is copied
                 ' into IsParked as it stands. Nothing means no state could be resolved, and

@@ -988,15 +988,15 @@ Partial Public Class Specification
     ''' </summary>
     Public Function CheckForOrphanEntities() As List(Of Guid)
 
-        Dim ocrphanList As List(Of Guid)
+        Dim orphanList As List(Of Guid)
         Using connection = DorvaBex.Factories.ConnectionFactory.GetIDBConnection(URL)
             connection.Open()
             Using entityRepo = New EntityRepository(Me, connection)
-                ocrphanList = entityRepo.FindOrphanEntities
+                orphanList = entityRepo.FindOrphanEntities
             End Using
             connection.Close()
         End Using
-        Return ocrphanList
+        Return orphanList
 
     End Function
 

@@ -860,16 +860,16 @@ Public MustInherit Class ValidateActionMinimiser
         ' pass repeatable and has no bearing on placement.
         Dim itemsWithPreviousSource As KeyValuePair(Of Guid, AdditionalInfo)() = clauseItemIdAndAdditionalInfo.Where(Function(f) f.Value.PreviousSourceKeywordID <> Nothing).OrderBy(Function(s) s.Value.PreviousSourceKeywordID).ToArray
 
-        For Each chkguid As KeyValuePair(Of Guid, AdditionalInfo) In itemsWithPreviousSource
+        For Each itemAndInfo As KeyValuePair(Of Guid, AdditionalInfo) In itemsWithPreviousSource
 
-            hashsetOfKeywordGuidsNeedToConsiderThemAsPotentialParents.Add(chkguid.Key)
+            hashsetOfKeywordGuidsNeedToConsiderThemAsPotentialParents.Add(itemAndInfo.Key)
 
             'if there is a replacement, for a parent, swap to that
-            Dim previousSourceKeywordID = chkguid.Value.PreviousSourceKeywordID
+            Dim previousSourceKeywordID = itemAndInfo.Value.PreviousSourceKeywordID
             While dictionaryOfExistingKeywordIdsToTheirReplacements.ContainsKey(previousSourceKeywordID)
                 Dim replacementParent = itemsWithPreviousSource.FirstOrDefault(Function(f) f.Value.PreviousSourceKeywordID = dictionaryOfExistingKeywordIdsToTheirReplacements(previousSourceKeywordID))
                 If replacementParent.Value IsNot Nothing Then
-                    chkguid = New KeyValuePair(Of Guid, AdditionalInfo)(chkguid.Key, replacementParent.Value)
+                    itemAndInfo = New KeyValuePair(Of Guid, AdditionalInfo)(itemAndInfo.Key, replacementParent.Value)
                 End If
                 previousSourceKeywordID = dictionaryOfExistingKeywordIdsToTheirReplacements(previousSourceKeywordID)
             End While
@@ -877,7 +877,7 @@ Public MustInherit Class ValidateActionMinimiser
             ' Dictionary.Add throws on a duplicate key, so each existing keyword must map to
             ' exactly one item by this point. The loop above moves a later item that follows the
             ' same keyword along the chain of items already placed after it.
-            dictionaryOfExistingKeywordIdsToTheirReplacements.Add(previousSourceKeywordID, chkguid.Key)
+            dictionaryOfExistingKeywordIdsToTheirReplacements.Add(previousSourceKeywordID, itemAndInfo.Key)
         Next
 
         'We are going from level 1, therefore we should be looking for top level components first

@@ -31,11 +31,11 @@ Public Class ValidateActionRepository
                 cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id", ParentID))
                 Using reader As IDataReader = cmd.ExecuteReader
                     Do While reader.Read
-                        Dim MyObj As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
-                        MyObj.ParentSpec = m_objSpec
+                        Dim action As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
+                        action.ParentSpec = m_objSpec
                         ' Marks the object as already stored, since it was loaded from the database.
-                        MyObj.IsPersisted = True
-                        lstResults.Add(MyObj)
+                        action.IsPersisted = True
+                        lstResults.Add(action)
                     Loop
                 End Using
             End Using
@@ -69,10 +69,10 @@ Public Class ValidateActionRepository
             Using cmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
                 Using reader As IDataReader = cmd.ExecuteReader
                     Do While reader.Read
-                        Dim MyObj As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
-                        MyObj.ParentSpec = m_objSpec
-                        MyObj.IsPersisted = True
-                        lstResults.Add(MyObj)
+                        Dim action As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
+                        action.ParentSpec = m_objSpec
+                        action.IsPersisted = True
+                        lstResults.Add(action)
                     Loop
                 End Using
             End Using
@@ -104,10 +104,10 @@ Public Class ValidateActionRepository
             Using cmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
                 Using reader As IDataReader = cmd.ExecuteReader
                     Do While reader.Read
-                        Dim MyObj As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
-                        MyObj.ParentSpec = m_objSpec
-                        MyObj.IsPersisted = True
-                        lstResults.Add(MyObj)
+                        Dim action As ValidateAction = TryCast(m_bizObjMapperFactory.MapBusinessObject(reader), ValidateAction)
+                        action.ParentSpec = m_objSpec
+                        action.IsPersisted = True
+                        lstResults.Add(action)
                     Loop
                 End Using
             End Using
