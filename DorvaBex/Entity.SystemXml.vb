@@ -133,7 +133,7 @@ Partial Public MustInherit Class Entity
         'Get list of ValidateAction.ItemID for valid issues
         Dim allValidRelatedIssueItems As List(Of Guid) = (From va As ValidateAction In lstRawFlags
                                                           Where va.ActionStatus = 0 AndAlso Not va.IsParked AndAlso
-                                va.ValidateGuidanceLink.ValidateFlagType = 27
+                                va.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED
                                                           Select va.ItemID).ToList
 
         'Filter valid related issues, leaving only those flags which
@@ -141,7 +141,7 @@ Partial Public MustInherit Class Entity
         Dim filteredFlags As List(Of ValidateAction) =
             (From va As ValidateAction In lstRawFlags
              Where allValidRelatedIssueItems.Contains(va.ItemID) AndAlso
-                   va.ValidateGuidanceLink.ValidateFlagType <> 27).ToList
+                   va.ValidateGuidanceLink.ValidateFlagType <> ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED).ToList
 
         'The final list is then the input list, excluding the items which we discovered
         Return lstRawFlags.Except(filteredFlags).ToList

@@ -363,7 +363,7 @@ Partial Public MustInherit Class Entity
           objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RENAMED)
           objValidateGuidance.LastModifiedDate = Date.Now()
           objValidateGuidance.SourceItemID = EntityID
-          objValidateGuidance.TechnicalChangeType = 1
+          objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
           lstReclassifyValidateGuidance.Add(objValidateGuidance)
         End If
       End If
@@ -389,7 +389,7 @@ Partial Public MustInherit Class Entity
           objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED)
           objValidateGuidance.LastModifiedDate = Date.Now()
           objValidateGuidance.SourceItemID = EntityID
-          objValidateGuidance.TechnicalChangeType = 1
+          objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
           lstReclassifyValidateGuidance.Add(objValidateGuidance)
         End If
       End If
@@ -420,14 +420,14 @@ Partial Public MustInherit Class Entity
             objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RECLASSIFIED_NEW)
             objValidateGuidance.LastModifiedDate = Date.Now()
             objValidateGuidance.SourceItemID = EntityID
-            objValidateGuidance.TechnicalChangeType = 1
+            objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
             lstReclassifyValidateGuidance.Add(objValidateGuidance)
           Else
             Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
             objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED)
             objValidateGuidance.LastModifiedDate = Date.Now()
             objValidateGuidance.SourceItemID = EntityID
-            objValidateGuidance.TechnicalChangeType = 1
+            objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
             lstReclassifyValidateGuidance.Add(objValidateGuidance)
           End If
 

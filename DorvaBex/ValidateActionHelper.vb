@@ -466,7 +466,7 @@ Public Class ValidateActionHelper
             ovg.ValidateFlagType = enmFlagType
             ovg.LastModifiedDate = DateTime.Now
             ovg.SourceItemID = itemId
-            ovg.TechnicalChangeType = 1
+            ovg.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
             ovg.GuidanceXML = guidanceXML
             ovg.SourceType = ValidateUtil.SourceType.OfficeMaster
             ' If Add throws, the catch returns False even though the fields were already set.

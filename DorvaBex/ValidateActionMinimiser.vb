@@ -147,7 +147,7 @@ Public MustInherit Class ValidateActionMinimiser
             'We want all actions associated to this entity that have been added or updated
             'Action times should remain the same between these records, so we just need to order by modified date to the latest to restructure the output.
             'For all clause actions where we need to focus on the clause (default value / suggested value / reclassify / renumber / move / renames), we take the last modified date to calculate display mode
-            Dim vgRestructured = lstValidateActions.Where(Function(f) f.ItemID <> Nothing).Select(Function(f) f.ValidateGuidanceLink).Where(Function(f) f IsNot Nothing AndAlso f.ValidateFlagType = 24).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
+            Dim vgRestructured = lstValidateActions.Where(Function(f) f.ItemID <> Nothing).Select(Function(f) f.ValidateGuidanceLink).Where(Function(f) f IsNot Nothing AndAlso f.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_NEW).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
 
             ' Only the latest type 24 action among those linked to an item is kept.
             If vgRestructured IsNot Nothing Then
@@ -174,7 +174,7 @@ Public MustInherit Class ValidateActionMinimiser
                 xMinimisedActionsRoot.Add(xVA)
             Next
 
-            Dim vgNewClauseList = objNewValidateGuidanceActionIds.Where(Function(g) g.ValidateFlagType = 26).OrderByDescending(Function(g) g.LastModifiedDate)
+            Dim vgNewClauseList = objNewValidateGuidanceActionIds.Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RECLASSIFIED_NEW).OrderByDescending(Function(g) g.LastModifiedDate)
             Dim vgNewClause = vgNewClauseList.FirstOrDefault  'Take last modified date for the clause
 
             ' The type 26 entry takes its cid from Reclass and its number from Renumber in the
@@ -191,7 +191,7 @@ Public MustInherit Class ValidateActionMinimiser
             ' Type 26 already carries the new number, so type 6 is written only when there is no
             ' type 26.
             If vgNewClause Is Nothing Then
-                Dim vgNumChangeClause = objNewValidateGuidanceActionIds.Where(Function(g) g.ValidateFlagType = 6).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
+                Dim vgNumChangeClause = objNewValidateGuidanceActionIds.Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
                 If vgNumChangeClause IsNot Nothing Then
                     Dim xMinimisedActionsRoot As XElement = xMinimisedActions.Elements("MinimisedActions").First()
                     Dim xVA As XElement = <Action type=<%= 6 %>
@@ -203,7 +203,7 @@ Public MustInherit Class ValidateActionMinimiser
 
             End If
 
-            Dim vgRenamedClause = objNewValidateGuidanceActionIds.Where(Function(g) g.ValidateFlagType = 5).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
+            Dim vgRenamedClause = objNewValidateGuidanceActionIds.Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RENAMED).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
             If vgRenamedClause IsNot Nothing Then
                 Dim xMinimisedActionsRoot As XElement = xMinimisedActions.Elements("MinimisedActions").First()
                 Dim xVA As XElement = <Action type=<%= 5 %>
@@ -212,7 +212,7 @@ Public MustInherit Class ValidateActionMinimiser
                 xMinimisedActionsRoot.Add(xVA)
             End If
 
-            Dim vgRestructuredClause = objNewValidateGuidanceActionIds.Where(Function(g) g.ValidateFlagType = 27).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
+            Dim vgRestructuredClause = objNewValidateGuidanceActionIds.Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED).OrderByDescending(Function(g) g.LastModifiedDate).FirstOrDefault
             If vgRestructuredClause IsNot Nothing Then
                 Dim xMinimisedActionsRoot As XElement = xMinimisedActions.Elements("MinimisedActions").First()
                 ' The type 27 entry embeds the whole info element of the guidance's first action.
@@ -261,7 +261,7 @@ Public MustInherit Class ValidateActionMinimiser
 
             'New keywords
             Dim vgNewKeyword = objNewKeywordActionGuids.
-                Where(Function(g) g.ValidateFlagType = 10).
+                Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_ADDED).
                 OrderByDescending(Function(g) g.LastModifiedDate).
                 FirstOrDefault
 
@@ -276,7 +276,7 @@ Public MustInherit Class ValidateActionMinimiser
             End If
 
             Dim vgReinstatedList = objNewKeywordActionGuids.
-                Where(Function(g) g.ValidateFlagType = 28).
+                Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_REINTRODUCED).
                 OrderByDescending(Function(g) g.LastModifiedDate)
             Dim vgReinstated = vgReinstatedList.FirstOrDefault
             If vgReinstated IsNot Nothing Then
@@ -292,7 +292,7 @@ Public MustInherit Class ValidateActionMinimiser
 
 
             Dim vgMoved = objNewKeywordActionGuids.
-                Where(Function(g) g.ValidateFlagType = 12).
+                Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_MOVED).
                 OrderByDescending(Function(g) g.LastModifiedDate).
                 FirstOrDefault
 
@@ -307,7 +307,7 @@ Public MustInherit Class ValidateActionMinimiser
             End If
 
             Dim vgRenamedKeyword = objNewKeywordActionGuids.
-                Where(Function(g) g.ValidateFlagType = 30).
+                Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_RENAMED_QUAVOVEX).
                 OrderByDescending(Function(g) g.LastModifiedDate).
                 FirstOrDefault
 
@@ -325,7 +325,7 @@ Public MustInherit Class ValidateActionMinimiser
             ' is shown.
             If vgRenamedKeyword Is Nothing Then
                 Dim vgKeywordChanged = objNewKeywordActionGuids.
-                    Where(Function(g) g.ValidateFlagType = 11).
+                    Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_RENAMED_OM).
                     OrderByDescending(Function(g) g.LastModifiedDate).
                     FirstOrDefault
 
@@ -342,8 +342,8 @@ Public MustInherit Class ValidateActionMinimiser
             ' Types 13 and 14 are merged: the latest of either is written as type 14 with its
             ' Value element.
             Dim vgNewDefault = objNewKeywordActionGuids.
-                Where(Function(g) g.ValidateFlagType = 14 OrElse
-                g.ValidateFlagType = 13).
+                Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_DVAL_UPDATED OrElse
+                g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_DVAL_ADDED).
                 OrderByDescending(Function(g) g.LastModifiedDate).
                 FirstOrDefault
 
@@ -359,7 +359,7 @@ Public MustInherit Class ValidateActionMinimiser
             End If
 
             Dim vgNewSuggestedValues = objNewKeywordActionGuids.
-                Where(Function(g) g.ValidateFlagType = 16).
+                Where(Function(g) g.ValidateFlagType = ValidateUtil.ActionType.UPDATE_SVAL_MODIFIED).
                 OrderByDescending(Function(g) g.LastModifiedDate).
                 FirstOrDefault
 
@@ -927,11 +927,11 @@ Public MustInherit Class ValidateActionMinimiser
                         ' Only items with a type 10 (added) action are repositioned. The latest
                         ' type 12 (moved) action on the same item replaces the position given by
                         ' the add.
-                        Dim associatedInsertUpdate = validateActions.Where(Function(action) action.ValidateGuidanceLink IsNot Nothing AndAlso action.ValidateGuidanceLink.ValidateFlagType = 10 AndAlso action.ItemID = clauseItemId).FirstOrDefault
+                        Dim associatedInsertUpdate = validateActions.Where(Function(action) action.ValidateGuidanceLink IsNot Nothing AndAlso action.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_ADDED AndAlso action.ItemID = clauseItemId).FirstOrDefault
 
                         If associatedInsertUpdate IsNot Nothing Then
                             Dim vaInfo As AdditionalInfo
-                            Dim updateToConsider = validateActions.Where(Function(action) action.ValidateGuidanceLink IsNot Nothing AndAlso action.ValidateGuidanceLink.ValidateFlagType = 12 AndAlso action.ItemID = clauseItemId). _
+                            Dim updateToConsider = validateActions.Where(Function(action) action.ValidateGuidanceLink IsNot Nothing AndAlso action.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_MOVED AndAlso action.ItemID = clauseItemId). _
                                             OrderByDescending(Function(action) action.DateLastModified).FirstOrDefault
 
                             vaInfo = Nothing
