@@ -360,7 +360,7 @@ Partial Public MustInherit Class Entity
         Me.Title = newTitle
         If Me.ParentSpec.IsOfficeMasterEditor Then
           Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-          objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RENAMED)
+          objValidateGuidance.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RENAMED
           objValidateGuidance.LastModifiedDate = Date.Now()
           objValidateGuidance.SourceItemID = EntityID
           objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
@@ -386,7 +386,7 @@ Partial Public MustInherit Class Entity
         clauseRestructured = True
         If Me.ParentSpec.IsOfficeMasterEditor Then
           Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-          objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED)
+          objValidateGuidance.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED
           objValidateGuidance.LastModifiedDate = Date.Now()
           objValidateGuidance.SourceItemID = EntityID
           objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
@@ -417,14 +417,14 @@ Partial Public MustInherit Class Entity
 
           If strOldNumberPartsForRes <> strNewNumberPartsForRes Then
             Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-            objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RECLASSIFIED_NEW)
+            objValidateGuidance.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RECLASSIFIED_NEW
             objValidateGuidance.LastModifiedDate = Date.Now()
             objValidateGuidance.SourceItemID = EntityID
             objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
             lstReclassifyValidateGuidance.Add(objValidateGuidance)
           Else
             Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-            objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED)
+            objValidateGuidance.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED
             objValidateGuidance.LastModifiedDate = Date.Now()
             objValidateGuidance.SourceItemID = EntityID
             objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
