@@ -28,7 +28,7 @@ Public Class JobDetailsRepository
     ''' </summary>
     ''' <remarks>
     ''' </remarks>
-    Public Sub Do14Fix()
+    Public Sub FillBuildingAndProjectTypeStrings()
 
         'look for existing "BuildingTypeString" in Document table
         Dim buildingTypeNullable? As Integer = Nothing

@@ -143,7 +143,7 @@ Public Class QUAVOVEXSpecMan
                 End If
             End Using
             Using repo As New JobDetailsRepository(objSpec, conn)
-                repo.Do14Fix()
+                repo.FillBuildingAndProjectTypeStrings()
             End Using
             conn.Close()
         End Using
