@@ -204,8 +204,7 @@ Public Class Classification
         Dim agg = objSpecification.GetClassifications()
         ' First throws if the specification has no "CAWS" classification. If there are several,
         ' the first in order wins.
-        Dim cawsClassification = agg.Where(Function(c) c.ClassificationName = "CAWS").First()
-        Return cawsClassification
+        Return agg.Where(Function(c) c.ClassificationName = "CAWS").First()
     End Function
 
     ''' <summary>

@@ -652,8 +652,7 @@ Partial Public Class ClassificationItem
         ' return children
         Dim entities As IEnumerable(Of Entity) = Me.ParentSpec.CacheAccessor.Read(Of Entity).
             Where(Function(e As Entity) e.PrimaryClassificationItemID = Me.ClassificationItemID)
-        Dim sorted = entities.OrderBy(Function(e As Entity) e.PrimaryClassificationItem.Notation).ToArray()
-        Return sorted
+        Return entities.OrderBy(Function(e As Entity) e.PrimaryClassificationItem.Notation).ToArray()
 
     End Function
 

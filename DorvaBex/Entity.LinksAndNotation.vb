@@ -62,8 +62,7 @@ Partial Public MustInherit Class Entity
         End Using
 
         ' Union also drops duplicates, using Keyword's own equality.
-        Dim lstIdentifierKeywords As List(Of Keyword) = lstIdentifiers.Union(lstNotationIdentifiers).ToList
-        Return lstIdentifierKeywords
+        Return lstIdentifiers.Union(lstNotationIdentifiers).ToList
     End Function
 
     ''' <summary>

@@ -96,9 +96,7 @@ Partial Public MustInherit Class Entity
     End Sub
 
     Shared Function GetEntityByID(spec As Specification, entityId As Guid) As Entity
-        Dim entitiesByID = spec.ParentSpec.CacheAccessor.Read(Of Entity)().Where(Function(x) x.EntityID = entityId).Select(Function(entities) entities).FirstOrDefault()
-
-        Return entitiesByID
+        Return spec.ParentSpec.CacheAccessor.Read(Of Entity)().Where(Function(x) x.EntityID = entityId).Select(Function(entities) entities).FirstOrDefault()
     End Function
 
     ''' <summary>

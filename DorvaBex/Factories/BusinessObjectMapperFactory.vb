@@ -12,8 +12,7 @@ Namespace Factories
         Public Shared Function GetInstance(objType As System.Type) As IBusinessObjectMapperFactory
 
             SyncLock _padlock
-                Dim factory As IBusinessObjectMapperFactory = New SqlLiteBusinessObjectMapperFactory With {.FactoryType = objType}
-                Return factory
+                Return New SqlLiteBusinessObjectMapperFactory With {.FactoryType = objType}
             End SyncLock
 
         End Function

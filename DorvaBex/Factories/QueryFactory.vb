@@ -9,8 +9,7 @@ Namespace Factories
         Public Shared Function GetInstance(objType As System.Type) As IQueryFactory
 
             SyncLock _padlock
-                Dim factory As IQueryFactory = New SqlLiteQueryFactory With {.FactoryType = objType}
-                Return factory
+                Return New SqlLiteQueryFactory With {.FactoryType = objType}
             End SyncLock
 
         End Function
