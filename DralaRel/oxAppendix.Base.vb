@@ -16,11 +16,10 @@ Public MustInherit Class oxAppendix
     Protected ReadOnly headingBackgroundColour As Color = Color.White
     'end backgroundcolor for table heading
     '
-    ' SRS_17_rc005 5.4.4.2	Appendix D to H, Subheadings
+    ' Appendix D to H, Subheadings
     'subheadings will come from each of the appendixes
     Protected _tableWidths() As Integer
     Protected _subHeadings() As String
-    'end SRS_17_rc005 5.4.4.2
     '
     Public MustOverride Sub BuildTable(ByRef table)
     Public MustOverride ReadOnly Property Title() As String
@@ -53,8 +52,7 @@ Public MustInherit Class oxAppendix
         document.AddPageBreak()
     End Sub
 
-    '<WM_24767_3>
-    '5.4.4.2	Appendix D to H, Subheadings
+    'Appendix D to H, Subheadings
     'subheading for columns come from each of the sub appendix
     Protected Sub CreateSubHeadings(ByRef table As WordTable, subHeadings As String(), tableWidths As Integer())
         Dim row As New WordTableRow
@@ -64,7 +62,6 @@ Public MustInherit Class oxAppendix
         Next
         table.AddRow(row)
     End Sub
-    '</WM_24767_3>
 
     Protected Sub CreateHeading(ByRef table As WordTable, title As String, tableWidths As Integer(), backgroundColor As Color)
         ' Only Nothing suppresses the heading row. An empty string still adds an empty heading
@@ -102,14 +99,14 @@ Public MustInherit Class oxAppendix
             Dim currentPara As New WordParagraph(Nothing)
             ' Parent IDs that do not resolve to an entity are skipped. Each found parent gets
             ' its own paragraph.
-            For Each parentGuid In currentEntity.GetParentSystemIDs ' WM_21717_6 replacing GetParentSectionIDs with GetParentSystemIDs
+            For Each parentGuid In currentEntity.GetParentSystemIDs
                 Dim parentEntity = currentEntity.ParentSpec.GetEntityByID(parentGuid)
                 If parentEntity IsNot Nothing Then
                     currentPara.AppendText(parentEntity.ClauseTitleFull)
                     currentPara.AppendText(" and ")
                     paras.Add(currentPara)
                     currentPara = New WordParagraph(Nothing)
-                End If 'WM_21717_6
+                End If
             Next
             ' Each paragraph ends with a separate " and " append. Removing the last
             ' paragraph's final append turns parents A, B into "A and ", "B". With no parents
@@ -139,8 +136,8 @@ Public MustInherit Class oxAppendix
         ' Spaces in the notation become slashes. With the option on, a SystemEntity shows
         ' "System Outline" instead of its title. For example, "F 10" gives "F/10 System
         ' Outline". This goes in the second column.
-        Dim clause = $"{newEntity.CAWSNotation.Replace(" ", "/")} {If(haveSystemOutlineOption And TypeOf (newEntity) Is SystemEntity, "System Outline", objectToProcess.Title)}" ' WM_21591_4 WM_21732_1
-        row.AddCell(New WordParagraph(Nothing).AppendText(clause), tableWidths(1), 1) ' SRS_17_rc005 5.4.4.2	Appendix D to H
+        Dim clause = $"{newEntity.CAWSNotation.Replace(" ", "/")} {If(haveSystemOutlineOption And TypeOf (newEntity) Is SystemEntity, "System Outline", objectToProcess.Title)}"
+        row.AddCell(New WordParagraph(Nothing).AppendText(clause), tableWidths(1), 1)
     End Sub
 
     ''' <summary>
@@ -150,7 +147,6 @@ Public MustInherit Class oxAppendix
         If row Is Nothing Then Exit Sub
         table.AddRow(row)
     End Sub
-    ' WM_22816_3
     Protected Sub AddBulletedColumn(ByRef row As WordTableRow, objectToProcess As Object, tableWidths As Integer())
         Dim wordParagraphs As New List(Of WordParagraph)
         For Each descriptionItem In objectToProcess.Descriptions
@@ -159,15 +155,11 @@ Public MustInherit Class oxAppendix
 
         row.AddCell(wordParagraphs.ToArray, tableWidths(2), 1)
     End Sub
-    ' WM_22816_3
 
     Protected Function HandleIfEmpty(document As WordExporter) As Boolean
         If Not FirstLevelItems.Any() Then
             Dim displayText As String = String.Empty
             Select Case _appendixType
-                '<WM_45>
-                '<WM_65_1>
-                ' WM_19142_3 WM_19142_1
                 Case AppendixBase.AppendixType.ContractorsReport
                     displayText = "No contractors decisions to display."
                 Case AppendixBase.AppendixType.ExternalLinks
@@ -182,8 +174,6 @@ Public MustInherit Class oxAppendix
                     displayText = "No special values to display."
                 Case AppendixBase.AppendixType.EmptyValueReport
                     displayText = "No empty values to display."
-                    '</WM_65_1>
-                    '</WM_45>
             End Select
 
             ' Appendix types not listed above still get a paragraph here, with empty text.

@@ -100,10 +100,10 @@ Public MustInherit Class oxBase(Of T)
         document.AddParagraph(systemOrSectionTitle)
     End Sub
 
-    Protected Sub EndOfSystemOrSection(document As WordExporter, isSystem As Boolean) 'WM_20165_2
+    Protected Sub EndOfSystemOrSection(document As WordExporter, isSystem As Boolean)
         ' End text is left out for the outline specification, for notations starting "00", and
         ' when ShowEndOfSystem is off.
-        If Title <> "Outline Specification" AndAlso Not Notation.StartsWith("00") AndAlso ContentManager.SharedManager.ShowEndOfSystem Then ' WM_21966_10
+        If Title <> "Outline Specification" AndAlso Not Notation.StartsWith("00") AndAlso ContentManager.SharedManager.ShowEndOfSystem Then
             Dim endOfSectionParagraph = New WordParagraph("QUAVOVEX End Of Section")
             Dim endOfSectionText As String = If(isSystem, ContentManager.SharedManager.EndOfSystemText, ContentManager.SharedManager.EndOfSectionText)
             endOfSectionParagraph.AppendText(endOfSectionText)
