@@ -19,7 +19,7 @@ Public Class clsPrintSchedule
     Private m_colDark As MigraDocCore.DocumentObjectModel.Color
     Private m_colLight As MigraDocCore.DocumentObjectModel.Color
 
-    Private m_boolAreAddingCandyPadding As Boolean
+    Private m_boolAreAddingGroupPadding As Boolean
 
     '*********************************************************************************************************
     '*********************************************************************************************************
@@ -252,9 +252,9 @@ Public Class clsPrintSchedule
 
         ' The spare padding row after each top-level group is switched on here, and both vertical
         ' fill methods read this flag.
-        m_boolAreAddingCandyPadding = True
+        m_boolAreAddingGroupPadding = True
 
-        If m_boolAreAddingCandyPadding = True Then
+        If m_boolAreAddingGroupPadding = True Then
             For k As Integer = 1 To intParentKeywordCount + intAllKeywordCount
                 tbl.AddRow()
             Next
@@ -415,7 +415,7 @@ Public Class clsPrintSchedule
                     Exit Sub
                 End If
 
-                If m_boolAreAddingCandyPadding = True Then
+                If m_boolAreAddingGroupPadding = True Then
                     ' The padding row is merged across the table and painted white, overriding the
                     ' column shading, so it shows as a gap between groups.
                     cll = tbl.Rows(intRowNo).Cells(0)
@@ -506,7 +506,7 @@ Public Class clsPrintSchedule
                 ' After the child loops, intRowNo is on the last row this group wrote. Adding 2
                 ' steps over the padding row added by V_AddFirstColumn, so the next group's values
                 ' land on its keyword name.
-                If m_boolAreAddingCandyPadding = True Then
+                If m_boolAreAddingGroupPadding = True Then
                     intRowNo += 2
                 Else
                     intRowNo += 1
