@@ -21,9 +21,9 @@ Public Class oxOutlineSpecification
 
         For Each xElem In query
             ' Top-level sections start at level 1, so they never get a heading style of their own.
-            Dim ooss As New oxOutlineSpecificationSection(xElem, 1)
-            If ooss IsNot Nothing Then
-                Me.SubItems.Add(ooss)
+            Dim outlineSection As New oxOutlineSpecificationSection(xElem, 1)
+            If outlineSection IsNot Nothing Then
+                Me.SubItems.Add(outlineSection)
             End If
         Next
     End Sub
@@ -145,8 +145,8 @@ Public Class oxOutlineSpecificationSection
             Next
         End If
 
-        For Each oxoss As oxOutlineSpecificationSection In Me.SubItems
-            oxoss.Generate(document)
+        For Each subSection As oxOutlineSpecificationSection In Me.SubItems
+            subSection.Generate(document)
         Next
     End Sub
 

@@ -105,15 +105,15 @@ Public Class ucFontStyles
 
             AddHandler btnStyle.SubItems.Item(0).Click, AddressOf Me.HandleStyleClick
 
-            For Each hf As XElement In headStyleElement.<Style>.Elements("Font").Elements()
-                Dim cthif As New clsStyleElement(hf)
+            For Each fontElement As XElement In headStyleElement.<Style>.Elements("Font").Elements()
+                Dim fontSetting As New clsStyleElement(fontElement)
 
-                If cthif.Name = "Color" Then
+                If fontSetting.Name = "Color" Then
                     ' Colours go to the page in HTML form. A named colour gives its name, and
                     ' Color.FromArgb(255, 0, 0) gives "#FF0000".
-                    Me.UpdateWebUI(cthif.Name, ColorTranslator.ToHtml(cthif.GetValue(False)), headStyleElement.<Style>.@migraName)
+                    Me.UpdateWebUI(fontSetting.Name, ColorTranslator.ToHtml(fontSetting.GetValue(False)), headStyleElement.<Style>.@migraName)
                 Else
-                    Me.UpdateWebUI(cthif.Name, cthif.GetValue(False), headStyleElement.<Style>.@migraName)
+                    Me.UpdateWebUI(fontSetting.Name, fontSetting.GetValue(False), headStyleElement.<Style>.@migraName)
                 End If
             Next
 
@@ -135,13 +135,13 @@ Public Class ucFontStyles
             Dim sbtn As New DevComponents.DotNetBar.ButtonItem(el.@migraName, el.@UIName)
             sbtn.AutoCollapseOnClick = True
 
-            For Each iff As XElement In el.Elements("Font").Elements()
-                Dim cthif As New clsStyleElement(iff)
+            For Each fontElement As XElement In el.Elements("Font").Elements()
+                Dim fontSetting As New clsStyleElement(fontElement)
 
-                If cthif.Name = "Color" Then
-                    Me.UpdateWebUI(cthif.Name, ColorTranslator.ToHtml(cthif.GetValue(False)), el.@migraName)
+                If fontSetting.Name = "Color" Then
+                    Me.UpdateWebUI(fontSetting.Name, ColorTranslator.ToHtml(fontSetting.GetValue(False)), el.@migraName)
                 Else
-                    Me.UpdateWebUI(cthif.Name, cthif.GetValue(False), el.@migraName)
+                    Me.UpdateWebUI(fontSetting.Name, fontSetting.GetValue(False), el.@migraName)
                 End If
             Next
 
