@@ -591,7 +591,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
 
                     ' The text must match a tag exactly, including case and spaces. Leading or
                     ' trailing spaces send it to Case Else.
-                    Select Case CStr(CType(tagObj, XText).Value)
+                    Select Case CType(tagObj, XText).Value
 
                         Case "[!Page x of y]"
                             formattedTextR.AddText("Page ")
@@ -831,7 +831,7 @@ Friend MustInherit Class QUAVOVEX_MigraHelper
             Dim newImageFilePath = ImageScaler.Scale(filePath, wid, hei)
 
             ' The path returned by ImageScaler.Scale replaces the source path.
-            formattedText.AddImage(MigraDocCore.DocumentObjectModel.Shapes.ImageFile.FromFile(CStr(newImageFilePath)))
+            formattedText.AddImage(MigraDocCore.DocumentObjectModel.Shapes.ImageFile.FromFile(newImageFilePath))
 
         End If
 

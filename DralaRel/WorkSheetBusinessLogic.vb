@@ -80,7 +80,7 @@ Public Class WorkSheetBusinessLogic
         Dim generalRequirementKeywords As New List(Of Keyword)
 
         ' SingleOrDefault throws if a clause carries more than one general requirement keyword.
-        Dim generalClause As Keyword = DirectCast(clause.GetKeywords().SingleOrDefault(Function(x) x.IsGeneralRequirement), Keyword)
+        Dim generalClause As Keyword = clause.GetKeywords().SingleOrDefault(Function(x) x.IsGeneralRequirement)
 
         If generalClause IsNot Nothing Then
             Dim generalLinks As KeywordLinkInfo() = generalClause.GetChildEntityLinks()

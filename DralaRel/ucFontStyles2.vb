@@ -81,7 +81,7 @@ Public Class ucFontStyles2
             If wbStyles.Document IsNot Nothing Then
                 ' The document may still be loading, so script failures here are ignored and the
                 ' size is applied again when the control becomes visible.
-                wbStyles.Document.InvokeScript("addCSSRule", New Object() {".tblResize", "width", CInt(pnlPageLoc.Width - 90) & "px"})
+                wbStyles.Document.InvokeScript("addCSSRule", New Object() {".tblResize", "width", (pnlPageLoc.Width - 90) & "px"})
             End If
         Catch ex As Exception
 
@@ -98,7 +98,7 @@ Public Class ucFontStyles2
             pnlPageLoc.Left = (pnlCanvas.Width - pnlPageLoc.Width) \ 2
 
             Try
-                wbStyles.Document.InvokeScript("addCSSRule", New Object() {".tblResize", "width", CInt(pnlPageLoc.Width - 90) & "px"})
+                wbStyles.Document.InvokeScript("addCSSRule", New Object() {".tblResize", "width", (pnlPageLoc.Width - 90) & "px"})
             Catch ex As Exception
 
             End Try
