@@ -1384,21 +1384,21 @@ Public Class TypographicManager
                             If para.Section.Comment.Contains("Chapter") Then
                                 Select Case AutosDictionary.GetValue("ChapterTitle")
                                     Case "Project Management"
-                                        intGroup = 0
+                                        intGroup = RevisonManager.RevisionsListChapterTitle.ProjectManagement
                                     Case "Outline Specification"
-                                        intGroup = 1
+                                        intGroup = RevisonManager.RevisionsListChapterTitle.OutlineSpecification
                                     Case "Specification"
-                                        intGroup = 2
+                                        intGroup = RevisonManager.RevisionsListChapterTitle.Specification
                                     Case "Schedules"
-                                        intGroup = 3
+                                        intGroup = RevisonManager.RevisionsListChapterTitle.Schedules
                                 End Select
                             ElseIf para.Section.Comment.Contains("Group") Then
                                 ' A group title starting with "00" selects group 0. Every other
                                 ' group title selects group 2.
                                 If AutosDictionary.GetValue("GroupTitle").StartsWith("00") Then
-                                    intGroup = 0
+                                    intGroup = RevisonManager.RevisionsListChapterTitle.ProjectManagement
                                 Else
-                                    intGroup = 2
+                                    intGroup = RevisonManager.RevisionsListChapterTitle.Specification
                                 End If
                             End If
 

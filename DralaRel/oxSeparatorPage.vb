@@ -70,21 +70,21 @@ Public Class oxSeparatorPage
                         If _pageType = enSeperatorPages.Chapter Then
                             Select Case AutosDictionary.GetValue("ChapterTitle")
                                 Case "Project Management"
-                                    chapterType = 0
+                                    chapterType = RevisonManager.RevisionsListChapterTitle.ProjectManagement
                                 Case "Outline Specification"
-                                    chapterType = 1
+                                    chapterType = RevisonManager.RevisionsListChapterTitle.OutlineSpecification
                                 Case "Specification"
-                                    chapterType = 2
+                                    chapterType = RevisonManager.RevisionsListChapterTitle.Specification
                                 Case "Schedules"
-                                    chapterType = 3
+                                    chapterType = RevisonManager.RevisionsListChapterTitle.Schedules
                             End Select
                         ElseIf _pageType = enSeperatorPages.Group Then
                             ' A group title starting with "00" maps to 0, and any other group
                             ' title maps to 2.
                             If AutosDictionary.GetValue("GroupTitle").StartsWith("00") Then
-                                chapterType = 0
+                                chapterType = RevisonManager.RevisionsListChapterTitle.ProjectManagement
                             Else
-                                chapterType = 2
+                                chapterType = RevisonManager.RevisionsListChapterTitle.Specification
                             End If
                         End If
                         GenerateCoverPageRevisionTable(document, CType(chapterType, RevisonManager.RevisionsListChapterTitle))
