@@ -254,9 +254,7 @@ Public MustInherit Class BaseExcelExporter : Inherits ExportBase : Implements IE
 
     Protected Function CreateTextCell(ByVal header As String, ByVal text As String, Optional ByVal styleIndex As Integer = 0) As Cell
         ' The text is written directly into the cell rather than into a shared string table.
-        Dim textCell = New Cell With {.DataType = CellValues.String, .CellReference = header, .StyleIndex = CUInt(styleIndex), .CellValue = New CellValue(text)}
-
-        Return textCell
+        Return New Cell With {.DataType = CellValues.String, .CellReference = header, .StyleIndex = CUInt(styleIndex), .CellValue = New CellValue(text)}
     End Function
 
     Private Sub CreateCellFormats()

@@ -416,14 +416,11 @@ Class clsFSItem
     Friend Function ToXML() As XElement
         Select Case m_FSType
             Case fsItemType.User
-                Dim xElem As XElement = <fsUser code=<%= m_strDisplayCode %> text=<%= m_strDisplayTitle %>><%= m_dblCost %></fsUser>
-                Return xElem
+                Return <fsUser code=<%= m_strDisplayCode %> text=<%= m_strDisplayTitle %>><%= m_dblCost %></fsUser>
             Case fsItemType.Title
-                Dim xElem As XElement = <fsTitle code=<%= m_strDisplayCode %> text=<%= m_strDisplayTitle %>><%= m_dblCost %></fsTitle>
-                Return xElem
+                Return <fsTitle code=<%= m_strDisplayCode %> text=<%= m_strDisplayTitle %>><%= m_dblCost %></fsTitle>
             Case fsItemType.QUAVOVEX
-                Dim xElem As XElement = <fsQUAVOVEX id=<%= m_strID %> code=<%= m_strDisplayCode %> text=<%= m_strDisplayTitle %>><%= m_dblCost %></fsQUAVOVEX>
-                Return xElem
+                Return <fsQUAVOVEX id=<%= m_strID %> code=<%= m_strDisplayCode %> text=<%= m_strDisplayTitle %>><%= m_dblCost %></fsQUAVOVEX>
             Case Else
                 Return New XElement("fsSpace")
         End Select

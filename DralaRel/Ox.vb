@@ -541,8 +541,7 @@ Public Class XMLClause
         If Me._clauseXML.Descendants("PInf").Elements("Tpe").Value = "SYSTEM" Then
             ' The suffix is joined with a space even when empty, e.g. "Walls" and "A" give "Walls
             ' A".
-            Dim systemTitle = Me._clauseXML.Elements("PInf").Elements("Ttl").First.Value & " " & Me._clauseXML.Elements("PInf").Elements("ClsSuf").Value
-            Return systemTitle
+            Return Me._clauseXML.Elements("PInf").Elements("Ttl").First.Value & " " & Me._clauseXML.Elements("PInf").Elements("ClsSuf").Value
         Else
 
             Dim title = Me._clauseXML.Elements("PInf").Elements("Ttl").First.Value & " " & Me._clauseXML.Elements("PInf").Elements("ClsSuf").Value

@@ -930,8 +930,7 @@ Public Class clsPrintSchedule
             Try
                 ' Takes the first Title element anywhere in the document. An exception is logged
                 ' and gives an empty title.
-                Dim strtitle As String = XMLHelper.Value(m_xElemSchedule.Descendants(XName.Get("Title", "")))
-                Return strtitle
+                Return XMLHelper.Value(m_xElemSchedule.Descendants(XName.Get("Title", "")))
             Catch ex As Exception
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.Message)
                 Return ""
