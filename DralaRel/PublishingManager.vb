@@ -1838,7 +1838,7 @@ Public Class PublishingManager
     Private Function MultiUserSpecification(ByVal publishType As PublishType) As Boolean
 
 
-        Dim pmp_result As Boolean = True
+        Dim result As Boolean = True
         Dim usersEditing As List(Of SaveDeleteDlgItems) = OtherUsersEditingJobHelper.GetMultiUserEditors(m_objSpecification)
 
         If usersEditing.Any() Then
@@ -1847,12 +1847,12 @@ Public Class PublishingManager
             Dim frmO As New frmOtherUsersEditingJob(usersEditing, dialogType, frmOtherUsersEditingJob.ItemType.Clause)
 
             If frmO.ShowDialog(m_owner.ParentForm) = DialogResult.Cancel Then
-                pmp_result = False
+                result = False
             End If
 
         End If
 
-        Return pmp_result
+        Return result
 
     End Function
 

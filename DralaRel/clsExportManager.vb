@@ -473,8 +473,8 @@ Public Class clsExportManager
             Try
 
                 ' These are top-level keywords: they have no parent keyword and are at level "0".
-                Dim objlK As New clsExportKeyword(objChildK, objParentSystem, Nothing, "0", m_objExporter.Specification)
-                retList.Add(objlK)
+                Dim objTopKeyword As New clsExportKeyword(objChildK, objParentSystem, Nothing, "0", m_objExporter.Specification)
+                retList.Add(objTopKeyword)
             Catch ex As Exception
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
             End Try
@@ -511,9 +511,9 @@ Public Class clsExportManager
 
         For Each objChildK As XElement In xEBdyEls
             Try
-                Dim objlK As New clsExportKeyword(objChildK, objParentClause, Nothing, "0", m_objExporter.Specification)
-                objlK.XML = objChildK
-                retList.Add(objlK)
+                Dim objTopKeyword As New clsExportKeyword(objChildK, objParentClause, Nothing, "0", m_objExporter.Specification)
+                objTopKeyword.XML = objChildK
+                retList.Add(objTopKeyword)
             Catch ex As Exception
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, ex.Message)
             End Try
