@@ -1373,7 +1373,7 @@ Public Class TypographicManager
                         txt.AddText(xtt.Value)
                     End If
                 Else
-                    If CType(xTxt, XElement).Value.ToString.Contains("[!Details of amended sections]") Then
+                    If CType(xTxt, XElement).Value.Contains("[!Details of amended sections]") Then
                         ' Stays 0 when the chapter title matches none of the four names, when the
                         ' section is neither a chapter nor a group page, or when the lookup
                         ' throws.
@@ -1406,7 +1406,7 @@ Public Class TypographicManager
                             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Warning, ex.Message)
                         End Try
                         RevisonManager.SharedManager.GenerateCoverPageRevisionTable(para.Section, intGroup)
-                    ElseIf CType(xTxt, XElement).Value.ToString.Contains("[!Details of amended clauses]") Then
+                    ElseIf CType(xTxt, XElement).Value.Contains("[!Details of amended clauses]") Then
                         ' Only SystemPage and SectionPage sections get a type. Other separator
                         ' pages pass an empty string.
                         Dim strSecType As String = ""

@@ -193,11 +193,11 @@ Friend Class clsClause
             For Each xPr As XElement In xElem.Descendants("Pr").Select(Function(el) el)
 
                 ' A U_Tpe keyword is kept only when its PrV/Txt has content.
-                If xPr.Attribute("id") Is Nothing OrElse Not xPr.Attribute("id").Value.ToString.Contains("U_Tpe") OrElse xPr.Elements("PrV").Elements("Txt").DescendantNodes.Count <> 0 Then
+                If xPr.Attribute("id") Is Nothing OrElse Not xPr.Attribute("id").Value.Contains("U_Tpe") OrElse xPr.Elements("PrV").Elements("Txt").DescendantNodes.Count <> 0 Then
                     If xPr.Parent.Name.LocalName <> "PrV" Then ' Only replace when the node isn't a Description field
                         ' U_Des keywords are kept only when ShowDescriptionKeywordInSpecification
                         ' is on.
-                        If xPr.Attribute("id") Is Nothing OrElse Not xPr.Attribute("id").Value.ToString.Contains("U_Des") OrElse ContentManager.SharedManager.ShowDescriptionKeywordInSpecification Then
+                        If xPr.Attribute("id") Is Nothing OrElse Not xPr.Attribute("id").Value.Contains("U_Des") OrElse ContentManager.SharedManager.ShowDescriptionKeywordInSpecification Then
                             ' tpe is compared as a number, so tpe 3 is dropped unless
                             ' PrintRelationalKeywords is on. A non-numeric tpe throws and drops
                             ' the whole clause.
@@ -333,22 +333,22 @@ Friend Class clsClause
 
                 If bFromWS Then
                     ft = p.AddFormattedText
-                    QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemClauseNumber.Value.ToString %></Strk>)
+                    QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemClauseNumber.Value %></Strk>)
                     p.AddSpace(1)
                     ft = p.AddFormattedText
-                    QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemName.Value.ToString %></Strk>)
+                    QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemName.Value %></Strk>)
                 Else
                     If ContentManager.SharedManager.ShowClauseNumbers Then
                         ft = p.AddFormattedText
-                        QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemClauseNumber.Value.ToString %></Strk>)
+                        QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemClauseNumber.Value %></Strk>)
                         p.AddSpace(1)
                     End If
 
                     ft = p.AddFormattedText
-                    QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemName.Value.ToString %></Strk>)
+                    QUAVOVEX_MigraHelper.GenerateMigraContentFromXElment(ft, <Strk><%= m_XelemName.Value %></Strk>)
                 End If
 
-                p.AddBookmark(m_XelemClauseID.Value.ToString)
+                p.AddBookmark(m_XelemClauseID.Value)
             End If
 
             Dim revisionParagraph As Paragraph = sect.AddParagraph
@@ -394,19 +394,19 @@ Friend Class clsClause
             Dim AddName As Boolean = True
             ' Both the Not value and the GUID are bookmarked, so a link by either id lands on this
             ' heading.
-            p.AddBookmark(m_XelemClauseID.Value.ToString)
+            p.AddBookmark(m_XelemClauseID.Value)
             p.AddBookmark(m_strGUID.ToString)
             Dim ft As FormattedText
 
 
             If bFromWS Then
                 ft = p.AddFormattedText
-                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value.ToString)
+                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value)
 
                 p.AddSpace(1)
 
                 ft = p.AddFormattedText
-                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemName.Value.ToString)
+                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemName.Value)
             Else
                 If ContentManager.SharedManager.ShowClauseNumbers Then
                     ' On Screen output the number is followed by a space. Other destinations add
@@ -415,7 +415,7 @@ Friend Class clsClause
                         If m_strClauseGroupBelongedTo = "System outline" Then
                             'This section assigns and prints the clause title in the System Word Specification as a special one accessible from the system index (i.e. the title of the system and extra information such as project title, date, address, etc)
                             ft = p.AddFormattedText
-                            QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value.ToString)
+                            QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value)
                         Else
                             ' In a compacted print the number is replaced by a combined title
                             ' link. If no clause in compactedList has this name, no number is
@@ -423,7 +423,7 @@ Friend Class clsClause
                             ' prints without a number.
                             If compactedList IsNot Nothing Then 'Leave as empty string because this is the Systems Page for the compacted print. That is NOT being printed.
                                 For Each iClause In compactedList
-                                    If iClause.m_XelemName.Value.ToString = m_XelemName.Value.ToString Then
+                                    If iClause.m_XelemName.Value = m_XelemName.Value Then
                                         If m_XelemParentEnts Is Nothing OrElse m_XelemParentEnts.Element("SharedByItem") Is Nothing Then
                                             Exit For
                                         End If
@@ -435,10 +435,10 @@ Friend Class clsClause
                                         Dim firstSharedItem = added.Elements("SharedByItem").FirstOrDefault
                                         If firstSharedItem IsNot Nothing AndAlso firstSharedItem.<LinkID>.Value <> "" Then
                                             ft = p.AddFormattedText()
-                                            QUAVOVEX_MigraHelper.GeneratedCompactedPrintingTitleLinks(ft, m_XelemClauseNumber.Value.ToString, m_XelemName.Value.ToString, firstSharedItem.<LinkID>.Value)
+                                            QUAVOVEX_MigraHelper.GeneratedCompactedPrintingTitleLinks(ft, m_XelemClauseNumber.Value, m_XelemName.Value, firstSharedItem.<LinkID>.Value)
                                         ElseIf (added.<LinkID>.Value IsNot Nothing) Then
                                             ft = p.AddFormattedText()
-                                            QUAVOVEX_MigraHelper.GeneratedCompactedPrintingTitleLinks(ft, m_XelemClauseNumber.Value.ToString, m_XelemName.Value.ToString, added.<LinkID>.Value)
+                                            QUAVOVEX_MigraHelper.GeneratedCompactedPrintingTitleLinks(ft, m_XelemClauseNumber.Value, m_XelemName.Value, added.<LinkID>.Value)
                                         End If
 
 
@@ -450,12 +450,12 @@ Friend Class clsClause
                                 Next
                             Else
                                 ft = p.AddFormattedText
-                                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value.ToString)
+                                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value)
                             End If
                         End If
                     Else
                         ft = p.AddFormattedText
-                        QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value.ToString)
+                        QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value)
                         p.AddSpace(1)
                     End If
                 End If
@@ -463,7 +463,7 @@ Friend Class clsClause
 continueme:
                 If AddName = True Then
                     'if first instance of the clause then carry out
-                    Dim txt As String = " " & m_XelemName.Value.ToString
+                    Dim txt As String = " " & m_XelemName.Value
 
                     ft = p.AddFormattedText
                     QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, txt)
@@ -623,22 +623,22 @@ continueme:
 
             If bFromWS Then
                 ft = p.AddFormattedText
-                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value.ToString)
+                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value)
                 p.AddSpace(1)
                 ft = p.AddFormattedText
-                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemName.Value.ToString)
+                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemName.Value)
             Else
                 If ContentManager.SharedManager.ShowClauseNumbers Then
                     ft = p.AddFormattedText
-                    QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value.ToString)
+                    QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemClauseNumber.Value)
                     p.AddSpace(1)
                 End If
 
                 ft = p.AddFormattedText
-                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemName.Value.ToString)
+                QUAVOVEX_MigraHelper.GenerateMigraContentFromString(ft, m_XelemName.Value)
             End If
 
-            p.AddBookmark(m_XelemClauseID.Value.ToString)
+            p.AddBookmark(m_XelemClauseID.Value)
         End If
 
         'HERE WE DEFINE THE LIST AND MEMORY VARIABLES BASED ON USER SETTINGS

@@ -981,7 +981,7 @@ Public Class clsPrintSchedule
         ' Every descendant element is written, nested ones included, each followed by a comma, so
         ' the line ends with a trailing comma.
         For Each xelemcl As XElement In xelem.Descendants
-            tOut.Write(xelemcl.Value.ToString & ",")
+            tOut.Write(xelemcl.Value & ",")
         Next
 
         tOut.WriteLine()

@@ -49,7 +49,7 @@ Friend Class clsStyle
                 Case "boolean"
                     objVal = Boolean.Parse(xStyleElem.Value)
                 Case "string"
-                    objVal = xStyleElem.Value.ToString
+                    objVal = xStyleElem.Value
                 Case "color"
                     objVal = Color.FromArgb(CInt(xStyleElem.@R), CInt(xStyleElem.@G), CInt(xStyleElem.@B))
                 Case Else

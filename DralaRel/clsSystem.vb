@@ -246,7 +246,7 @@ Friend Class clsSystem
         para.Style = "Heading1"
         If ContentManager.SharedManager.ShowClauseNumbers Then
             Dim migraPar As MigraDocCore.DocumentObjectModel.FormattedText = para.AddFormattedText()
-            QUAVOVEX_MigraHelper.GenerateMigraContentFromString(migraPar, m_XelemClauseNumber.Value.ToString)
+            QUAVOVEX_MigraHelper.GenerateMigraContentFromString(migraPar, m_XelemClauseNumber.Value)
             para.AddSpace(1)
         End If
         para.AddText(m_strSectionName)
@@ -287,7 +287,7 @@ Friend Class clsSystem
         para.Style = "Heading1"
         If ContentManager.SharedManager.ShowClauseNumbers Then
             Dim migraPar As MigraDocCore.DocumentObjectModel.FormattedText = para.AddFormattedText()
-            QUAVOVEX_MigraHelper.GenerateMigraContentFromString(migraPar, m_XelemClauseNumber.Value.ToString)
+            QUAVOVEX_MigraHelper.GenerateMigraContentFromString(migraPar, m_XelemClauseNumber.Value)
             para.AddSpace(1)
         End If
         para.AddText(m_strSectionName)

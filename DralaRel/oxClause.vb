@@ -190,7 +190,7 @@ Public Class oxClause
             'Specific keywords not shown in xml disabled - this function should not enumerate nested TL options.
             If xElem.Attribute("id") IsNot Nothing Then
                 ' "U_Tpe" keywords are skipped when their PrV/Txt holds no nodes at all.
-                If xElem.Attribute("id").Value.ToString.Contains("U_Tpe") Then
+                If xElem.Attribute("id").Value.Contains("U_Tpe") Then
                     If xElem.Elements("PrV").Elements("Txt").DescendantNodes.Count = 0 Then Continue For
                 End If
             End If
@@ -200,7 +200,7 @@ Public Class oxClause
 
             If xElem.Attribute("id") IsNot Nothing Then
                 ' Description keywords print only when the content setting allows them.
-                If xElem.Attribute("id").Value.ToString.Contains("U_Des") Then
+                If xElem.Attribute("id").Value.Contains("U_Des") Then
                     If ContentManager.SharedManager.ShowDescriptionKeywordInSpecification = False Then Continue For
                 End If
             End If

@@ -60,7 +60,7 @@ Public Class oxSeparatorPage
                 Else
                     ' Value joins all descendant text, so the tag is found even when it is
                     ' nested deeper inside the element.
-                    If CType(child, XElement).Value.ToString.Contains("[!Details of amended sections]") Then
+                    If CType(child, XElement).Value.Contains("[!Details of amended sections]") Then
                         'Insert Table as we found a "[!Details of amended sections]" tag inside the sub elements.
                         'Add the current paragraph if it has runs, then insert the chapter revisions table.
                         If newParagraph.RunCount > 0 Then
@@ -91,7 +91,7 @@ Public Class oxSeparatorPage
                     End If
                     ' Both tags can sit in one element. The chapter table is then inserted
                     ' before the section table.
-                    If CType(child, XElement).Value.ToString.Contains("[!Details of amended clauses]") Then
+                    If CType(child, XElement).Value.Contains("[!Details of amended clauses]") Then
                         'Insert Table as we found a "[!Details of amended clauses]" tag inside the sub elements.
                         'Add the current paragraph if it has runs, then insert the section revisions table.
                         If newParagraph.RunCount > 0 Then
@@ -571,12 +571,12 @@ Public Class oxSeparatorPage
         'Step 1: remove all Brk elements that are not after text, or come in above text
         For Each node As XNode In xElem.Nodes
             Dim hftagParent As XElement = ParentOfType(node.Parent, "HFTag")
-            If node.NodeType = Xml.XmlNodeType.Text AndAlso Not String.IsNullOrWhiteSpace(CType(node, XText).Value.ToString()) Then
+            If node.NodeType = Xml.XmlNodeType.Text AndAlso Not String.IsNullOrWhiteSpace(CType(node, XText).Value) Then
                 If hasBreaks Then
                     ' Text inside an HFTag must equal a listed tag exactly. Otherwise the
                     ' pending break is kept for the next qualifying text rather than placed
                     ' here.
-                    If hftagParent Is Nothing OrElse Me.IsIncludedHFTag(CType(node, XText).Value.ToString()) = True Then
+                    If hftagParent Is Nothing OrElse Me.IsIncludedHFTag(CType(node, XText).Value) = True Then
                         'Insert the Empty Break Element before the text node, as the prior Break element has been removed already.
                         If hftagParent IsNot Nothing Then
                             hftagParent.AddBeforeSelf(New XElement("Brk"))
