@@ -181,51 +181,51 @@ Public Class TypographicManager
         ' Nothing is treated as empty input. The new content then holds no guid, so every image in
         ' the old panel is deleted.
         If strHeaderHTML Is Nothing Then strHeaderHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
-        CleanUpUnwantedImages(m_XHeader.Elements("Left").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
+        CleanUpUnwantedImages(m_XHeader.Elements("Left").FirstOrDefault, contentElement)
         ' Only the child nodes go. The Left element and its align attribute stay, so alignment
         ' survives a content update.
         m_XHeader.Elements("Left").Descendants().Remove()
 
-        m_XHeader.Elements("Left").FirstOrDefault.Add(dummyXelement)
+        m_XHeader.Elements("Left").FirstOrDefault.Add(contentElement)
     End Sub
     Friend Sub UpdateHeaderCenter(strHeaderHTML As String)
         If strHeaderHTML Is Nothing Then strHeaderHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
-        CleanUpUnwantedImages(m_XHeader.Elements("Center").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
+        CleanUpUnwantedImages(m_XHeader.Elements("Center").FirstOrDefault, contentElement)
         m_XHeader.Elements("Center").Descendants().Remove()
 
-        m_XHeader.Elements("Center").FirstOrDefault.Add(dummyXelement)
+        m_XHeader.Elements("Center").FirstOrDefault.Add(contentElement)
     End Sub
     Friend Sub UpdateHeaderRight(strHeaderHTML As String)
         If strHeaderHTML Is Nothing Then strHeaderHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
-        CleanUpUnwantedImages(m_XHeader.Elements("Right").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
+        CleanUpUnwantedImages(m_XHeader.Elements("Right").FirstOrDefault, contentElement)
         m_XHeader.Elements("Right").Descendants().Remove()
 
-        m_XHeader.Elements("Right").FirstOrDefault.Add(dummyXelement)
+        m_XHeader.Elements("Right").FirstOrDefault.Add(contentElement)
     End Sub
 
     Friend Sub UpdateFooterLeft(strFooterHTML As String)
         If strFooterHTML Is Nothing Then strFooterHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
-        CleanUpUnwantedImages(m_XFooter.Elements("Left").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
+        CleanUpUnwantedImages(m_XFooter.Elements("Left").FirstOrDefault, contentElement)
         m_XFooter.Elements("Left").Descendants().Remove()
-        m_XFooter.Elements("Left").FirstOrDefault.Add(dummyXelement)
+        m_XFooter.Elements("Left").FirstOrDefault.Add(contentElement)
     End Sub
     Friend Sub UpdateFooterCenter(strFooterHTML As String)
         If strFooterHTML Is Nothing Then strFooterHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
-        CleanUpUnwantedImages(m_XFooter.Elements("Center").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
+        CleanUpUnwantedImages(m_XFooter.Elements("Center").FirstOrDefault, contentElement)
         m_XFooter.Elements("Center").Descendants().Remove()
-        m_XFooter.Elements("Center").FirstOrDefault.Add(dummyXelement)
+        m_XFooter.Elements("Center").FirstOrDefault.Add(contentElement)
     End Sub
     Friend Sub UpdateFooterRight(strFooterHTML As String)
         If strFooterHTML Is Nothing Then strFooterHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
-        CleanUpUnwantedImages(m_XFooter.Elements("Right").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
+        CleanUpUnwantedImages(m_XFooter.Elements("Right").FirstOrDefault, contentElement)
         m_XFooter.Elements("Right").Descendants().Remove()
-        m_XFooter.Elements("Right").FirstOrDefault.Add(dummyXelement)
+        m_XFooter.Elements("Right").FirstOrDefault.Add(contentElement)
     End Sub
 
     ''' <summary>
