@@ -96,43 +96,41 @@ Public Class OfficeMasterFileHelper
     ''' </summary>
     Private Sub GetWorksheetHeader(ByRef worksheet As ExcelWorksheet, subheadings As Dictionary(Of String, Integer), pageTitle As String)
         'Title and Exported Date Header
-        worksheet.Row(1).Height = 37.5
-        ' Rows 1 and 3 and columns 1, 3 and 4 are hard-coded here. Changing TitleRow,
-        ' subheadingsRow or the column constants does not move them.
-        worksheet.Cells(1, 1).Value = pageTitle
-        worksheet.Cells(1, 1).Style.Font.Size = 18
-        worksheet.Cells(1, 1).Style.VerticalAlignment = OfficeOpenXml.Style.ExcelVerticalAlignment.Bottom
-        worksheet.Cells(1, 3).Value = "Exported:"
-        worksheet.Cells(1, 3).Style.Font.Size = 16
-        worksheet.Cells(1, 3).Style.VerticalAlignment = OfficeOpenXml.Style.ExcelVerticalAlignment.Bottom
-        worksheet.Cells(1, 3).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Right
+        worksheet.Row(ConstantDataForOMContentIndex.TitleRow).Height = 37.5
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.titleColumn).Value = pageTitle
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.titleColumn).Style.Font.Size = 18
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.titleColumn).Style.VerticalAlignment = OfficeOpenXml.Style.ExcelVerticalAlignment.Bottom
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.exportedDateTextColumn).Value = "Exported:"
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.exportedDateTextColumn).Style.Font.Size = 16
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.exportedDateTextColumn).Style.VerticalAlignment = OfficeOpenXml.Style.ExcelVerticalAlignment.Bottom
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.exportedDateTextColumn).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Right
         ' Local machine date as zero-padded year-month-day text, not an Excel date value.
-        worksheet.Cells(1, 4).Value = DateTime.Now.ToString("yyyy-MM-dd")
-        worksheet.Cells(1, 4).Style.Font.Size = 16
-        worksheet.Cells(1, 4).Style.VerticalAlignment = OfficeOpenXml.Style.ExcelVerticalAlignment.Bottom
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.DateColumn).Value = DateTime.Now.ToString("yyyy-MM-dd")
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.DateColumn).Style.Font.Size = 16
+        worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, ConstantDataForOMContentIndex.DateColumn).Style.VerticalAlignment = OfficeOpenXml.Style.ExcelVerticalAlignment.Bottom
         ' Column 2 is empty, but it is styled anyway so the whole title block matches.
         For i As Integer = 1 To 4
-            worksheet.Cells(1, i).Style.Font.Bold = True
-            worksheet.Cells(1, i).Style.Font.Name = "Arial"
+            worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, i).Style.Font.Bold = True
+            worksheet.Cells(ConstantDataForOMContentIndex.TitleRow, i).Style.Font.Name = "Arial"
         Next
 
         'Subheadings
-        worksheet.Row(3).Height = 26.25
+        worksheet.Row(ConstantDataForOMContentIndex.subheadingsRow).Height = 26.25
         ' A row-level style covers all of row 3, not just the heading columns.
-        worksheet.Row(3).Style.Fill.PatternType = OfficeOpenXml.Style.ExcelFillStyle.Solid
-        worksheet.Row(3).Style.Fill.BackgroundColor.SetColor(System.Drawing.Color.FromArgb(243, 247, 253))
-        worksheet.Row(3).Style.Border.Bottom.Style = OfficeOpenXml.Style.ExcelBorderStyle.Thin
-        worksheet.Row(3).Style.Border.Top.Style = OfficeOpenXml.Style.ExcelBorderStyle.Thin
-        worksheet.Row(3).Style.Border.Left.Style = OfficeOpenXml.Style.ExcelBorderStyle.Thin
-        worksheet.Row(3).Style.Border.Right.Style = OfficeOpenXml.Style.ExcelBorderStyle.Thin
+        worksheet.Row(ConstantDataForOMContentIndex.subheadingsRow).Style.Fill.PatternType = OfficeOpenXml.Style.ExcelFillStyle.Solid
+        worksheet.Row(ConstantDataForOMContentIndex.subheadingsRow).Style.Fill.BackgroundColor.SetColor(System.Drawing.Color.FromArgb(243, 247, 253))
+        worksheet.Row(ConstantDataForOMContentIndex.subheadingsRow).Style.Border.Bottom.Style = OfficeOpenXml.Style.ExcelBorderStyle.Thin
+        worksheet.Row(ConstantDataForOMContentIndex.subheadingsRow).Style.Border.Top.Style = OfficeOpenXml.Style.ExcelBorderStyle.Thin
+        worksheet.Row(ConstantDataForOMContentIndex.subheadingsRow).Style.Border.Left.Style = OfficeOpenXml.Style.ExcelBorderStyle.Thin
+        worksheet.Row(ConstantDataForOMContentIndex.subheadingsRow).Style.Border.Right.Style = OfficeOpenXml.Style.ExcelBorderStyle.Thin
 
         Dim columnIndex As Integer = 1
         For Each subheading In subheadings
-            worksheet.Cells(3, columnIndex).Value = subheading.Key
-            worksheet.Cells(3, columnIndex).Style.Font.Name = "Arial"
-            worksheet.Cells(3, columnIndex).Style.Font.Size = 11
-            worksheet.Cells(3, columnIndex).Style.Font.Bold = True
-            worksheet.Cells(3, columnIndex).Style.VerticalAlignment = OfficeOpenXml.Style.ExcelVerticalAlignment.Center
+            worksheet.Cells(ConstantDataForOMContentIndex.subheadingsRow, columnIndex).Value = subheading.Key
+            worksheet.Cells(ConstantDataForOMContentIndex.subheadingsRow, columnIndex).Style.Font.Name = "Arial"
+            worksheet.Cells(ConstantDataForOMContentIndex.subheadingsRow, columnIndex).Style.Font.Size = 11
+            worksheet.Cells(ConstantDataForOMContentIndex.subheadingsRow, columnIndex).Style.Font.Bold = True
+            worksheet.Cells(ConstantDataForOMContentIndex.subheadingsRow, columnIndex).Style.VerticalAlignment = OfficeOpenXml.Style.ExcelVerticalAlignment.Center
             columnIndex += 1
         Next
 
