@@ -1068,7 +1068,7 @@ Public Class TypographicManager
     ''' The error flag on Obsolete makes any call fail to compile.
     ''' </summary>
     <Obsolete("", True)>
-    Friend Sub GenerateSeparatorPage2(ByRef doc As MigraDocCore.DocumentObjectModel.Document, pageToRender As enSeperatorPages, Optional bShowConstructionLines As Boolean = False)
+    Friend Sub GenerateSeparatorPageInTable(ByRef doc As MigraDocCore.DocumentObjectModel.Document, pageToRender As enSeperatorPages, Optional bShowConstructionLines As Boolean = False)
         Dim sect As MigraDocCore.DocumentObjectModel.Section = doc.AddSection
         sect.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Portrait
         sect.PageSetup.PageFormat = MigraDocCore.DocumentObjectModel.PageFormat.A4
