@@ -78,7 +78,6 @@ Partial Public Class DocumentTabManager
                     ' Generator editors skip the title and suffix checks and the final per-editor
                     ' discard. They still go through the restore branches.
                     If spcEditor.EditorType <> ucSpecificationEditor.EditorTypes.TTgGeneratorEditor Then
-                        ' code change for 5111
                         Dim lstValidData As List(Of Entity) = (From itm As SaveListItem In m_objSpecification.SaveListManager.GetEditorSaveItems(activeEditorGuid)
                                                                Where TypeOf itm.Item Is Entity AndAlso
                                                                    (itm.Item.Changes.ContainsKey("Title") Or itm.Item.Changes.ContainsKey("Suffix")) AndAlso

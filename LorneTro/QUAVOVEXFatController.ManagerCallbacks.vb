@@ -534,7 +534,7 @@ Partial Public Class QUAVOVEXFatController
 
 
     Private Sub m_objDocumentTabManager_ShowSelectContract(ByVal strContractCode As String) Handles m_objDocumentTabManager.ShowSelectContract
-        'FogBugz 13319 - CONTRACT DATA IMPORT FUNCTION
+        'CONTRACT DATA IMPORT FUNCTION
         Dim arrSectionNodes() As QUAVOVEXNavigatorNodeTag = ShowSelectContractDialogAndGetWorkSections(frmSelectContract.SelectContractDialogType.AddPreliminCacheProgress,
                                                                                                   strContractCode)
 
@@ -671,7 +671,6 @@ Partial Public Class QUAVOVEXFatController
             Dim objParentClassificationItem As ClassificationItem
             objParentClassificationItem = objEntity.PrimaryClassificationItem.ParentClassificationItem
             If (Not objParentClassificationItem Is Nothing) Then
-                'FB 5494
                 Me.m_objDocumentTabManager.SelectPrelimEntity(objParentClassificationItem.ClassificationItemID, objEntity)
             End If
         Else
