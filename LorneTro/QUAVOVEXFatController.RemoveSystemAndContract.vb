@@ -109,8 +109,8 @@ Partial Public Class QUAVOVEXFatController
 
         ' A second progress form does the actual removal. The first one only primed the system for
         ' deletion.
-        Dim proga As New frmCacheProgress(m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.DeleteNodeProgress))
-        proga.RemoveSystem(Spec, systemEntity)
+        Dim removeProgress As New frmCacheProgress(m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.DeleteNodeProgress))
+        removeProgress.RemoveSystem(Spec, systemEntity)
 
         Telemetry.AddEvent("Remove system", New Dictionary(Of String, String) From {
             {"Title", systemEntity.Title},

@@ -22,8 +22,8 @@ Public Class SaveAll
         End If
 
         ' True is returned once this save is started; only a failed quick-job save reports False.
-        Dim prawMate As New frmCacheProgress(_parentForm, New CacheProgressDialogType(CacheProgressDialogType.Type.Save))
-        prawMate.SaveAll(specification)
+        Dim saveProgress As New frmCacheProgress(_parentForm, New CacheProgressDialogType(CacheProgressDialogType.Type.Save))
+        saveProgress.SaveAll(specification)
         Return True
     End Function
 End Class
