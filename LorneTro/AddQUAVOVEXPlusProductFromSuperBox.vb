@@ -134,8 +134,7 @@ Public Class AddQUAVOVEXPlusProductFromSuperBox
     ''' </summary>
     Public Function GetProductReferenceKeyword(selectedKeyword As Keyword, strQUAVOVEXKeywordID As String) As Keyword
         Dim childKeywords = selectedKeyword.ParentEntity.GetFirstLevelKeywords()
-        Dim prodRefKeyword = childKeywords.FirstOrDefault(Function(x) x.QUAVOVEXKeywordID = strQUAVOVEXKeywordID)
-        Return prodRefKeyword
+        Return childKeywords.FirstOrDefault(Function(x) x.QUAVOVEXKeywordID = strQUAVOVEXKeywordID)
     End Function
 
     Public Function GetManufacturer(objSuperBoxResults As QUAVOVEXSuperBoxResultEventArgs) As Manufacturer

@@ -154,9 +154,7 @@ Public Class AddQUAVOVEXProductItemsToClause
     ''' space.
     ''' </summary>
     Private Function GetProgressTitle(strProductTitle As String, objProductKeyword As Keyword) As String
-        Dim strTitle As String = "Adding " & objProductKeyword.ParentEntity.CAWSNotation.ToString & " " & strProductTitle
-
-        Return strTitle
+        Return "Adding " & objProductKeyword.ParentEntity.CAWSNotation.ToString & " " & strProductTitle
     End Function
 
     ''' <summary>

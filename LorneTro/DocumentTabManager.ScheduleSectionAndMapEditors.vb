@@ -22,9 +22,7 @@ Partial Class DocumentTabManager
     Public Function GetTabFromEditorID(editorId As String) As DockContainerItem
         ' Tab names must be unique across all bars. SingleOrDefault throws if two tabs share
         ' editorId, and returns Nothing when none matches.
-        Dim objTab As DockContainerItem = (From bar In m_objDockManager.Bars.OfType(Of Bar)() From tab In bar.Items.OfType(Of DockContainerItem)() Where tab.Name = editorId Select tab).SingleOrDefault()
-
-        Return objTab
+        Return (From bar In m_objDockManager.Bars.OfType(Of Bar)() From tab In bar.Items.OfType(Of DockContainerItem)() Where tab.Name = editorId Select tab).SingleOrDefault()
     End Function
 
 #Region " Schedule Editing "

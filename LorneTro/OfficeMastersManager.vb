@@ -1574,8 +1574,7 @@ Public Class OfficeMastersManager
     End Sub
 
     Private Function EntitiesHaveOutstandingChanges(entities As List(Of Entity), saveListManager As SaveListManager) As List(Of Entity)
-        Dim entitiesThatHaveChanges = entities.Where(Function(e) saveListManager.IsInSaveList(e)).ToList()
-        Return entitiesThatHaveChanges
+        Return entities.Where(Function(e) saveListManager.IsInSaveList(e)).ToList()
     End Function
 
     Private Function EntityCollectionContainsSuperSystem(allEntities As List(Of Entity), primaryEntity As Entity) As Boolean
@@ -1985,8 +1984,7 @@ Public Class OfficeMastersManager
     Private Function GetDoesAddCauseDuplicateResult(clauseClassification As String, clauseNumber As String, clauseTitle As String, existingTags As String(), idToIgnore As Guid) As QUAVOVEXOnlineServiceOfficeMastersResult
         Dim omClient As New OfficeMastersClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
         Dim token As String = LicensingManager.GetObfuscatedWebServiceToken(m_objLicenceInfo)
-        Dim result As QUAVOVEXOnlineServiceOfficeMastersResult = omClient.DoesAddCauseDuplicate(clauseClassification, clauseNumber, clauseTitle, existingTags, token, idToIgnore)
-        Return result
+        Return omClient.DoesAddCauseDuplicate(clauseClassification, clauseNumber, clauseTitle, existingTags, token, idToIgnore)
     End Function
 
     Private Function AddTagToEntity(entity As Entity, clauseClassification As String, clauseNumber As String) As Boolean

@@ -725,9 +725,7 @@ Partial Public Class QUAVOVEXFatController
     Private Function GetBinaryName(specPath As String) As String
         Dim specFileName As String = IO.Path.GetFileNameWithoutExtension(specPath)
         Dim strDirectory As String = IO.Path.GetDirectoryName(specPath)
-        Dim strBakFile As String = $"{strDirectory}\{specFileName}.binary"
-
-        Return strBakFile
+        Return $"{strDirectory}\{specFileName}.binary"
     End Function
 
     ''' <summary>

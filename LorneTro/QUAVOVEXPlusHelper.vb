@@ -123,8 +123,7 @@ Public Class QUAVOVEXPlusHelper
         ' Encoding.Default is the machine's ANSI code page, so non-ASCII IDs may hash differently
         ' on another machine.
         Dim bytes = md5Hasher.ComputeHash(Encoding.Default.GetBytes(QUAVOVEXPlusId))
-        Dim productReferenceNoteId = New Guid(bytes)
-        Return productReferenceNoteId
+        Return New Guid(bytes)
     End Function
 
     Public Sub UpdateCurrentProductReferenceKeyword(prodRefKeyword As Keyword, strSelectedProductRef As String, objManufacturer As Manufacturer, xmlProductXML As XmlNode,Optional saveListType As SaveListItemType = SaveListItemType.AddUpdateContentElements)

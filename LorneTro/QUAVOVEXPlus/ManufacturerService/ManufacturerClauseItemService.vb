@@ -42,8 +42,7 @@ Public Class ManufacturerClauseItemService
         Dim universalClauseItems = clause.GetUniversalAndRelational()
         ' Last throws if no item has SortOrder below 1 (a missing value counts as 0), so the
         ' clause needs at least one.
-        Dim lastUniversalClauseItem = universalClauseItems.Last(Function(ci) ci.SortOrder.GetValueOrDefault < 1)
-        Return lastUniversalClauseItem
+        Return universalClauseItems.Last(Function(ci) ci.SortOrder.GetValueOrDefault < 1)
     End Function
 
     Private Sub RaiseAddNotification(siblingId As Guid, clauseItem As Keyword)
