@@ -55,8 +55,8 @@ Partial Public Class DocumentTabManager
                 If objContainer.Name.Contains("Sched") Then
 
                     ' Most schedule changes are saved immediately but not these
-                    If Not DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).IsPersisted OrElse (DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).Changes _
-                            .ContainsKey("Excluded") And DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).Changes("Excluded") = True) Then
+                    If Not spcEditor.Schedule.IsPersisted OrElse (spcEditor.Schedule.Changes _
+                            .ContainsKey("Excluded") And spcEditor.Schedule.Changes("Excluded") = True) Then
 
                         ' The field is switched to DiscardOnlySpecific only while UnscheduleAll
                         ' runs, then put back. Code after this still sees the caller's dialog

@@ -64,7 +64,7 @@ Partial Class DocumentTabManager
                 End If
             End If
 
-            Dim objTabTitle As String = FormatDockTabTitle(objSchedule.Title, CType(objSchedule, QUAVOVEXSpecObject).IsDirty)
+            Dim objTabTitle As String = FormatDockTabTitle(objSchedule.Title, objSchedule.IsDirty)
             Dim newTab As DockContainerItem = New DockContainerItem("Sched_" & objSchedule.ScheduleID.ToString(), objTabTitle)
 
             newTab.Image = My.Resources.schedule_16x16
@@ -195,7 +195,7 @@ Partial Class DocumentTabManager
             ' For an entity titled "Brickwork" the title is "Brickwork schedule".
             objSchedule.Title = objEntity.Title & " schedule"
 
-            DirectCast(objSchedule, QUAVOVEXSpecObject).Add(False, New List(Of Guid) From {objSchedule.ScheduleID}, SaveListItemType.None)
+            objSchedule.Add(False, New List(Of Guid) From {objSchedule.ScheduleID}, SaveListItemType.None)
         Else
             'Ensure that the existing schedule is marked as not excluded before updating.
             objSchedule.IsExcluded = False
@@ -249,7 +249,7 @@ Partial Class DocumentTabManager
             ' Only persisted sections go through the progress dialog. For unpersisted ones
             ' objProgressDialog stays Nothing, so the cancel and exclusion checks below are
             ' skipped.
-            If CType(objWorkSection, QUAVOVEXSpecObject).IsPersisted Then
+            If objWorkSection.IsPersisted Then
                 m_objSpecification.SuppressEmptyValueUpdate = True
                 objProgressDialog = New frmCacheProgress(QUAVOVEXFatController.SharedController.OwningForm, New CacheProgressDialogType(CacheProgressDialogType.Type.OpenSection))
                 objProgressDialog.OpenSection(m_objSpecification, objWorkSection)
@@ -260,7 +260,7 @@ Partial Class DocumentTabManager
             ' title is built from this fetched copy, even if the dialog result replaces
             ' objWorkSection afterwards.
             objWorkSection = m_objSpecification.GetClassificationItemByID(objWorkSection.ClassificationItemID)
-            strTabTitle = FormatDockTabTitle(objWorkSection.Title, CType(objWorkSection, QUAVOVEXSpecObject).IsDirty)
+            strTabTitle = FormatDockTabTitle(objWorkSection.Title, objWorkSection.IsDirty)
 
             If objProgressDialog IsNot Nothing Then
                 If CBool(objProgressDialog.Cancel) Then

@@ -241,8 +241,8 @@ Partial Public Class DocumentTabManager
 
     Public Sub OpenSpecification(objSpecification As Specification) Implements INBSUIManager.OpenSpecification
         m_objSpecification = objSpecification
-        AddHandler DirectCast(m_objSpecification, QUAVOVEXSpecObject).IsDirtyChanged, AddressOf Editor_IsDirtyChanged
-        AddHandler DirectCast(m_objSpecification, QUAVOVEXSpecObject).TitleOrSuffixChanged, AddressOf Editor_TitleOrSuffixChangd
+        AddHandler m_objSpecification.IsDirtyChanged, AddressOf Editor_IsDirtyChanged
+        AddHandler m_objSpecification.TitleOrSuffixChanged, AddressOf Editor_TitleOrSuffixChangd
 
         ' The start page closes on open only when its HideOnDocOpen setting is on.
         If m_objStartPage Is Nothing = False Then

@@ -1423,7 +1423,7 @@ Public Class OfficeMastersManager
                     End If
                     Dim prelimEntity As PreliminaryEntity = CType(entity, PreliminaryEntity)
 
-                    Dim frmNewSheet = New frmNewOMPMClause(specification, DorvaBex.Entity.enumEntityType.PrelimStandardProject, CType(prelimEntity, Entity), Nothing, m_objLicenceInfo, True)
+                    Dim frmNewSheet = New frmNewOMPMClause(specification, DorvaBex.Entity.enumEntityType.PrelimStandardProject, prelimEntity, Nothing, m_objLicenceInfo, True)
                     If frmNewSheet.ShowDialog(m_objOwningForm) = DialogResult.OK Then
                         Dim prelimEntityTitle As String = frmNewSheet.ClauseTitle
                         Dim prelimEntityNumber As String = frmNewSheet.ClauseNumber

@@ -567,7 +567,7 @@ Partial Public Class QUAVOVEXFatController
         If objSelectedKeyword IsNot Nothing Then
             Dim xActions As XElement = ValidateActionMinimiser.MinimiseActions(objSelectedKeyword.GetOutstandingValidateActions())
             If xActions Is Nothing Then Exit Sub
-            ValidateActionHelper.CurrentActionHelper.Init(CType(objSelectedKeyword, QUAVOVEXSpecObject).ParentSpec, objSelectedKeyword.KeywordID, GetParentSystemOrPrelimIDs(objSelectedEntity), False, True, False)
+            ValidateActionHelper.CurrentActionHelper.Init(objSelectedKeyword.ParentSpec, objSelectedKeyword.KeywordID, GetParentSystemOrPrelimIDs(objSelectedEntity), False, True, False)
             If HasMinimisedAction(xActions, 10) Then
                 objSelectedKeyword.RejectKeywordAdded()
             ElseIf HasMinimisedAction(xActions, 12) Then
@@ -577,11 +577,11 @@ Partial Public Class QUAVOVEXFatController
             Else
                 objSelectedKeyword.RejectAndSwitchToUserCreated()
             End If
-            CType(objSelectedKeyword, QUAVOVEXSpecObject).ParentSpec.SaveListManager.SaveStructure()
+            objSelectedKeyword.ParentSpec.SaveListManager.SaveStructure()
         ElseIf objSelectedEntity IsNot Nothing Then
             Dim xActions As XElement = ValidateActionMinimiser.MinimiseActions(objSelectedEntity.GetOutstandingValidateActions(False))
             If xActions Is Nothing Then Exit Sub
-            Dim pSpec As Specification = CType(objSelectedEntity, QUAVOVEXSpecObject).ParentSpec
+            Dim pSpec As Specification = objSelectedEntity.ParentSpec
             ValidateActionHelper.CurrentActionHelper.Init(pSpec, objSelectedEntity.EntityID, GetParentSystemOrPrelimIDs(objSelectedEntity), False, True, False)
             If HasMinimisedAction(xActions, 5) Then
                 objSelectedEntity.RejectClauseRename()

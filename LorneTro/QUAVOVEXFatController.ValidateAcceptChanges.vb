@@ -29,7 +29,7 @@ Partial Public Class QUAVOVEXFatController
     ''' </summary>
     Private Sub ValidateAcceptClauseChange(ByVal selectedEntity As Entity, ByVal xActions As XElement, ByVal objCurrentEditor As Object, Optional ByVal bSuppressNotificationToUI As Boolean = False)
         Try
-            Dim pSpec As Specification = CType(selectedEntity, QUAVOVEXSpecObject).ParentSpec
+            Dim pSpec As Specification = selectedEntity.ParentSpec
 
             ' Init must come first; it records the item and the flags the later accept steps use.
             ValidateActionHelper.CurrentActionHelper.Init(pSpec, selectedEntity.EntityID, GetParentSystemOrPrelimIDs(selectedEntity), True, False, False, bSuppressNotificationToUI)
@@ -81,7 +81,7 @@ Partial Public Class QUAVOVEXFatController
                 Dim objRestructureEngine As LorneRen.RestructureEngine
 
                 If Not objCurrentEditor Is Nothing Then
-                    Dim frmPreview As New LorneRen.frmPreviewClauseChanges(CType(selectedEntity, QUAVOVEXSpecObject).ParentSpec, selectedEntity, xUpdatedParagraph)
+                    Dim frmPreview As New LorneRen.frmPreviewClauseChanges(selectedEntity.ParentSpec, selectedEntity, xUpdatedParagraph)
 
                     ' Only Cancel aborts, before anything is written; any other result carries on.
                     Dim previewResult As DialogResult = frmPreview.ShowDialog
@@ -183,7 +183,7 @@ Partial Public Class QUAVOVEXFatController
                         'We need to reassign object reference here as the reference has changed when switching types
                         If bIsEntityConverted Then
                             'CacheAccessor query to target object
-                            selectedEntity = pSpec.CacheAccessor.Read(Of Entity)(CType(selectedEntity, QUAVOVEXSpecObject).GetEntityKey)
+                            selectedEntity = pSpec.CacheAccessor.Read(Of Entity)(selectedEntity.GetEntityKey)
                         End If
                     End If
                 End If
@@ -220,7 +220,7 @@ Partial Public Class QUAVOVEXFatController
         ' system link is recorded as removed. Every other path returns True, even when
         ' HandleClauseChanges fails.
         Try
-            Dim pSpec As Specification = CType(selectedEntity, QUAVOVEXSpecObject).ParentSpec
+            Dim pSpec As Specification = selectedEntity.ParentSpec
 
             ValidateActionHelper.CurrentActionHelper.Init(pSpec, selectedEntity.EntityID, GetParentSystemOrPrelimIDs(selectedEntity), True, False, False, bSuppressNotificationToUI)
 
@@ -308,7 +308,7 @@ Partial Public Class QUAVOVEXFatController
     ''' </summary>
     Private Sub ValidateAcceptKeywordChange(ByVal objSelectedKeyword As Keyword, ByVal objSelectedEntity As Entity, ByVal xActions As XElement, ByVal objCurrentEditor As Object, ByVal objOwningForm As Control, Optional ByVal bSuppressNotificationToUI As Boolean = False)
         Try
-            ValidateActionHelper.CurrentActionHelper.Init(CType(objSelectedKeyword, QUAVOVEXSpecObject).ParentSpec, objSelectedKeyword.KeywordID, GetParentSystemOrPrelimIDs(objSelectedEntity), True, False, False, bSuppressNotificationToUI)
+            ValidateActionHelper.CurrentActionHelper.Init(objSelectedKeyword.ParentSpec, objSelectedKeyword.KeywordID, GetParentSystemOrPrelimIDs(objSelectedEntity), True, False, False, bSuppressNotificationToUI)
 
             Dim sNewClassificationID As String = ""
             Dim sClassificationTitle As String = ""

@@ -24,7 +24,7 @@ Partial Public Class QUAVOVEXFatController
     Private Function ValidateAcceptKeywordDeletion(objSelectedKeyword As Keyword, objSelectedEntity As Entity, objCurrentEditor As Object, Optional bSuppressNotificationToUI As Boolean = False) As Boolean
         Try
             'Initialise the action helper
-            Dim objSpec As Specification = CType(objSelectedKeyword, QUAVOVEXSpecObject).ParentSpec
+            Dim objSpec As Specification = objSelectedKeyword.ParentSpec
             ' Init must run before either branch, because the no-editor branch ends by marking the
             ' helper's items as accepted.
             ValidateActionHelper.CurrentActionHelper.Init(objSpec, objSelectedKeyword.KeywordID, GetParentSystemOrPrelimIDs(objSelectedEntity), True, False, True, bSuppressNotificationToUI)
@@ -190,7 +190,7 @@ Partial Public Class QUAVOVEXFatController
                 'ClausesToDownload
                 ea.ClausesToDownload = lstEntityClassificationToDelete.ToArray
                 'ClausesToRemove
-                ea.ClausesToRemove = Entity.GetClausesToRemove(CType(objSelectedKeyword, QUAVOVEXSpecObject).ParentSpec, lstEntityLinksToRemove.ToArray)
+                ea.ClausesToRemove = Entity.GetClausesToRemove(objSelectedKeyword.ParentSpec, lstEntityLinksToRemove.ToArray)
                 'ClauseLinksToRemove
                 ea.ClauseLinksToRemove = lstEntityLinksToRemove.ToArray
                 ea.ClausesToLinkTo = Nothing
