@@ -596,7 +596,7 @@ Public Class ProjectNavigatorManager
         Dim objEntityInfoTmp As ElteNex.QUAVOVEXOnlineService.EntityInfo = objEntityInfo
 
         With objEntityInfoTmp
-            .IsClassificationVisible = CBool(Not (objAddNewClauseForm.HideNumber))
+            .IsClassificationVisible = Not (objAddNewClauseForm.HideNumber)
             .Notation = objNodeTagInfo.ClauseGuidanceID
             .SortOrder = intMaxSortOrder
             .Suffix = objAddNewClauseForm.ClauseSuffix
@@ -708,7 +708,7 @@ Public Class ProjectNavigatorManager
             With objNodeTagInfo
                 ' The fourth underscore-separated part of the downloaded notation becomes the
                 ' clause number, so the notation needs at least four parts.
-                .ClauseNumber = CStr(objEntityInfo.Notation.Split("_"c)(3))
+                .ClauseNumber = objEntityInfo.Notation.Split("_"c)(3)
                 .ClauseGuidanceID = objEntityInfo.Notation
                 .NodeType = FenneTro.QUAVOVEXNavigatorNodeTag.NodeTypes.EditableWorkSectionItemClause
             End With
@@ -797,7 +797,7 @@ Public Class ProjectNavigatorManager
             objNodeTagInfo = FenneTro.QUAVOVEXNavigatorNodeTag.CreateWorkSectionTag(objWorkSection)
 
             With objNodeTagInfo
-                .ClauseNumber = CStr(objEntityInfo.Notation.Split("_"c)(3))
+                .ClauseNumber = objEntityInfo.Notation.Split("_"c)(3)
                 .ClauseGuidanceID = objEntityInfo.Notation
                 .NodeType = FenneTro.QUAVOVEXNavigatorNodeTag.NodeTypes.EditableWorkSectionItemClause
             End With
