@@ -63,8 +63,8 @@ Partial Public Class DocumentTabManager
                 ' made distinct. The clause stays under Changes while a technical (type-1) change
                 ' is pending and under New changes while a type-0 one is, with all its changes.
                 Dim intChanges = entityGroup.Select(Function(a) a.ItemID).Distinct().Count()
-                changedClausesCount = If(outstandingActions.Any(Function(a) a.ValidateGuidanceLink.TechnicalChangeType = 1), intChanges, 0)
-                addedClausesCount = If(outstandingActions.Any(Function(a) a.ValidateGuidanceLink.TechnicalChangeType.GetValueOrDefault() = 0), intChanges, 0)
+                changedClausesCount = If(outstandingActions.Any(Function(a) a.ValidateGuidanceLink.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical), intChanges, 0)
+                addedClausesCount = If(outstandingActions.Any(Function(a) a.ValidateGuidanceLink.TechnicalChangeType.GetValueOrDefault() = ValidateUtil.TechnicalChangeType.Presentation), intChanges, 0)
             End If
 
             objSummaryReportControl.UpdateChangeCount(objEntity.EntityID, changedClausesCount, addedClausesCount)
