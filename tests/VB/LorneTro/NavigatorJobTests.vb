@@ -113,7 +113,7 @@ Public Class NavigatorJobTests
         ' A schedule of the system's clauses, as the editor's Create Schedule makes it.
         Dim schedule = DorvaBex.Schedule.CreateSchedule(spec, DorvaBex.Schedule.ScheduleTypes.Product)
         schedule.Title = "Roof schedule"
-        DirectCast(schedule, QUAVOVEXSpecObject).Add(False, New List(Of Guid) From {schedule.ScheduleID}, SaveListItemType.None)
+        schedule.Add(False, New List(Of Guid) From {schedule.ScheduleID}, SaveListItemType.None)
         schedule.LinkWithAllEntities(ws, False)
         spec.SaveListManager.SaveAll(Nothing)
 
@@ -237,7 +237,7 @@ Public Class NavigatorJobTests
                 ' The job keeps the kinds the library gave; the editable section opens from the job navigator.
                 SelectInJob(frm, "Project particulars")
                 Dim strBefore = String.Join(",", Tabs(controller))
-                Dim tvSpec = DirectCast(frm.UcProjectNavigator1.Controls.Find("tvSpec", True).Single(), Control)
+                Dim tvSpec = frm.UcProjectNavigator1.Controls.Find("tvSpec", True).Single()
                 GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tvSpec, {EventArgs.Empty})
                 Return String.Join("|", bSectionAddable, spec.ContractNumber,
                                    String.Join(",", {"25_10_30", "00_10_10"}.Select(Function(n) n & " " & CInt(spec.GetClassificationItemByNotation(n).Type))),

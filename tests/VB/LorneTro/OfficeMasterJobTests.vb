@@ -294,7 +294,7 @@ Public Class OfficeMasterJobTests
                 Return "ok"
             End Function)
         Dim kept = Reopen(spec)
-        kept.CacheAccessor.LoadEntityIntoCache(CType(kept.GetSystems().Single(), Entity))
+        kept.CacheAccessor.LoadEntityIntoCache(kept.GetSystems().Single())
         strResult &= "|" & XElement.Parse(kept.GetKeywordByID(item.KeywordID).KeywordValue).Value
         kept.Close()
         Assert.True(strResult = "ok|Red & white.", strResult)

@@ -60,7 +60,7 @@ Public Class SuperBoxJobTests
     Private Function Kept(spec As Specification, item As Keyword, strNotation As String) As String
         Dim reopened = Reopen(spec)
         Try
-            reopened.CacheAccessor.LoadEntityIntoCache(CType(reopened.GetSystems().Single(), Entity))
+            reopened.CacheAccessor.LoadEntityIntoCache(reopened.GetSystems().Single())
             Dim clause = reopened.GetEntitiesByCawsNotation(strNotation).Single()
             Dim kw = reopened.GetKeywordByID(item.KeywordID)
             Return String.Join("|", clause.Title, String.Join(",", kw.GetChildEntityLinks().Select(Function(l) l.LinkTitle)),
@@ -119,7 +119,7 @@ Public Class SuperBoxJobTests
                 Return XElement.Parse(spec.GetKeywordByID(item.KeywordID).KeywordValue).Value
             End Function)
         Dim kept = Reopen(spec)
-        kept.CacheAccessor.LoadEntityIntoCache(CType(kept.GetSystems().Single(), Entity))
+        kept.CacheAccessor.LoadEntityIntoCache(kept.GetSystems().Single())
         strResult &= "|" & XElement.Parse(kept.GetKeywordByID(item.KeywordID).KeywordValue).Value
         kept.Close()
         Assert.True(strResult = "Designation (iii).|Designation (iii).", strResult)
@@ -144,7 +144,7 @@ Public Class SuperBoxJobTests
                 Return spec.GetKeywordByID(item.KeywordID).SelectionMode & "|" & choice().Checked
             End Function)
         Dim kept = Reopen(spec)
-        kept.CacheAccessor.LoadEntityIntoCache(CType(kept.GetSystems().Single(), Entity))
+        kept.CacheAccessor.LoadEntityIntoCache(kept.GetSystems().Single())
         strResult &= "|" & kept.GetKeywordByID(item.KeywordID).SelectionMode
         ' The reports of contractor's choices and of other special values list it, and the items with none are left out.
         Dim content As New SollaZa.ReportContent With {.AllContent = True}
@@ -175,7 +175,7 @@ Public Class SuperBoxJobTests
                 Return ""
             End Function)
         Dim kept = Reopen(spec)
-        kept.CacheAccessor.LoadEntityIntoCache(CType(kept.GetSystems().Single(), Entity))
+        kept.CacheAccessor.LoadEntityIntoCache(kept.GetSystems().Single())
         strResult &= kept.GetKeywordByID(item.KeywordID).SelectionMode
         kept.Close()
         Assert.True(strResult = "2", strResult)
