@@ -1225,7 +1225,7 @@ Public Class ProjectNavigatorManager
                 'Clause Importer will now handle all clause imports and new admin clause downloads
                 Dim clauseImporter As New FenneTro.clsClauseImporter(objSpec, objListener, m_objLicenceInfo)
                 'So we know which value to pass to clause importer referencing it's parent being an office master
-                Dim officeMasterEditor As Boolean = Not objSpec.IsOfficeMasterEditor
+                Dim bCheckOut As Boolean = Not objSpec.IsOfficeMasterEditor
                 Dim isAddAdminClause As Boolean = False
                 ' The single-admin-clause path is taken only when a reset clause is named and
                 ' there is exactly one download. That download must have Type 0, and a null Type
@@ -1235,7 +1235,7 @@ Public Class ProjectNavigatorManager
                     Dim nodeTag = FenneTro.QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(objSuperBoxResults.ClausesToDownload(0))
                     clauseImporter.DownloadSystemClauseSync(nodeTag, False, 0, True)
                 Else
-                    Dim idsSelectedClauses As List(Of Guid) = clauseImporter.DownloadSuperBoxClausesSync(objSuperBoxResults.ClausesToDownload, objSuperBoxResults.Keyword, objClauseLookup, intCurrentStep, intStepCount, officeMasterEditor, isSaveItemTypeUpdateKeywordValue, objSuperBoxResults.CurrentSystemOrPrelimID, activeEditorIds)
+                    Dim idsSelectedClauses As List(Of Guid) = clauseImporter.DownloadSuperBoxClausesSync(objSuperBoxResults.ClausesToDownload, objSuperBoxResults.Keyword, objClauseLookup, intCurrentStep, intStepCount, bCheckOut, isSaveItemTypeUpdateKeywordValue, objSuperBoxResults.CurrentSystemOrPrelimID, activeEditorIds)
                 End If
             Else
                 intCurrentStep += 1
