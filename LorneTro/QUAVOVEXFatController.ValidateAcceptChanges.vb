@@ -259,11 +259,11 @@ Partial Public Class QUAVOVEXFatController
                     ' current system or prelim.
                     Dim parentSystemOrPrelimIDs = DorvaBex.ValidateActionHelper.CurrentActionHelper.ParentSystemOrPrelimIDs.ToList
 
-                    Dim tmp As New QUAVOVEXSuperBoxResultEventArgs With {.ClausesToRemove = New String() {selectedEntity.EntityID.ToString()}, .CurrentSystemOrPrelimID = parentSystemOrPrelimIDs.FirstOrDefault, .ClauseLinksToRemove = New String() {}, .TargetKeywords = lstParentKeywords}
+                    Dim objSuperBoxResults As New QUAVOVEXSuperBoxResultEventArgs With {.ClausesToRemove = New String() {selectedEntity.EntityID.ToString()}, .CurrentSystemOrPrelimID = parentSystemOrPrelimIDs.FirstOrDefault, .ClauseLinksToRemove = New String() {}, .TargetKeywords = lstParentKeywords}
 
                     Dim bOk = True
 
-                    If Not m_objProjectNavigatorManager.HandleClauseChanges(objOwningForm, tmp, True) Then bOk = False
+                    If Not m_objProjectNavigatorManager.HandleClauseChanges(objOwningForm, objSuperBoxResults, True) Then bOk = False
 
                     ' The clause is removed only when HandleClauseChanges succeeded, but the items
                     ' are marked accepted either way.
