@@ -593,9 +593,8 @@ Public Class ProjectNavigatorManager
         End If
 
         objEntityInfo = New ElteNex.QUAVOVEXOnlineService.EntityInfo
-        Dim objEntityInfoTmp As ElteNex.QUAVOVEXOnlineService.EntityInfo = objEntityInfo
 
-        With objEntityInfoTmp
+        With objEntityInfo
             .IsClassificationVisible = Not (objAddNewClauseForm.HideNumber)
             .Notation = objNodeTagInfo.ClauseGuidanceID
             .SortOrder = intMaxSortOrder
