@@ -209,22 +209,22 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
     Private Sub QUAVOVEXPlusVisiblityChanged(sender As Object, e As EventArgs)
 
 
-        Dim s As System.Windows.Forms.Panel = DirectCast(sender, System.Windows.Forms.Panel)
+        Dim objPanel As System.Windows.Forms.Panel = DirectCast(sender, System.Windows.Forms.Panel)
 
-        If s.Visible AndAlso NextSyncAction IsNot Nothing Then
+        If objPanel.Visible AndAlso NextSyncAction IsNot Nothing Then
 
             If LastSyncAction Is Nothing OrElse LastSyncAction.Id <> NextSyncAction.Id Then
 
                 Select Case NextSyncAction.GetType
 
                     Case GetType(DisplayEntityGuidanceCall)
-                        Dim s2 As DisplayEntityGuidanceCall = DirectCast(NextSyncAction, DisplayEntityGuidanceCall)
-                        DisplayEntityGuidance(s2.strNotation, s2.enmSelectedEntityType, s2.objEntityID, s2.boolGetProducts, s2.boolIsRefresh, s2.boolHasManufacturerClauseItem)
+                        Dim objCall As DisplayEntityGuidanceCall = DirectCast(NextSyncAction, DisplayEntityGuidanceCall)
+                        DisplayEntityGuidance(objCall.strNotation, objCall.enmSelectedEntityType, objCall.objEntityID, objCall.boolGetProducts, objCall.boolIsRefresh, objCall.boolHasManufacturerClauseItem)
                         LastSyncAction = NextSyncAction
                         NextSyncAction = Nothing
                     Case GetType(DisplayQUAVOVEXPlusProductCall)
-                        Dim s2 As DisplayQUAVOVEXPlusProductCall = DirectCast(NextSyncAction, DisplayQUAVOVEXPlusProductCall)
-                        DisplayQUAVOVEXPlusProduct(s2.strManufacturerName, s2.strProductName)
+                        Dim objCall As DisplayQUAVOVEXPlusProductCall = DirectCast(NextSyncAction, DisplayQUAVOVEXPlusProductCall)
+                        DisplayQUAVOVEXPlusProduct(objCall.strManufacturerName, objCall.strProductName)
                         LastSyncAction = NextSyncAction
                         NextSyncAction = Nothing
 
