@@ -252,10 +252,10 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
 
         For Each NodeTag As FenneTro.QUAVOVEXNavigatorNodeTag In objClassificationItemNodeInfo
 
-            Dim objTempClauseTag As DorvaBex.ClassificationItem = m_objSpec.GetClassificationItemByCawsNotation(NodeTag.WorkSectionGuidanceID)
+            Dim objExistingSection As DorvaBex.ClassificationItem = m_objSpec.GetClassificationItemByCawsNotation(NodeTag.WorkSectionGuidanceID)
 
             ' A failed status check on any one section ends the whole add, not just that section.
-            If CheckClassificationItemStatus(objTempClauseTag, PostRemoveAction.DropReferencedSection) = False Then
+            If CheckClassificationItemStatus(objExistingSection, PostRemoveAction.DropReferencedSection) = False Then
                 retVal = False
                 GoTo DoExit
 
@@ -263,16 +263,16 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
 
             ' This branch handles sections already present and not excluded. The Else covers
             ' sections that are absent or excluded.
-            If objTempClauseTag IsNot Nothing AndAlso Not objTempClauseTag.Excluded Then
+            If objExistingSection IsNot Nothing AndAlso Not objExistingSection.Excluded Then
                 ' Here we should check that Section is being checked out by another user
                 ' If the section is checked out, display a dialog accordingly and only re-add if the user selects it
 
-                Dim objItemToCheck As ICheckoutItem = m_objSpec.MultiplayerManager.GetAllCheckoutsForOtherUsers(objTempClauseTag.Notation).FirstOrDefault
+                Dim objItemToCheck As ICheckoutItem = m_objSpec.MultiplayerManager.GetAllCheckoutsForOtherUsers(objExistingSection.Notation).FirstOrDefault
 
                 If objItemToCheck IsNot Nothing Then ' clause is checked out by another user
                     ' Answering No ends the whole add. Any other answer keeps the section in the
                     ' list without removing the existing one.
-                    If ElteNex.QUAVOVEXGenericMessageBox.ShowSectionCheckedOutToAnotherUser(objTempClauseTag, objItemToCheck, PostRemoveAction.DropReferencedSection) = QUAVOVEXDialogResult.No Then
+                    If ElteNex.QUAVOVEXGenericMessageBox.ShowSectionCheckedOutToAnotherUser(objExistingSection, objItemToCheck, PostRemoveAction.DropReferencedSection) = QUAVOVEXDialogResult.No Then
                         retVal = False
                         GoTo DoExit
 
@@ -281,8 +281,8 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
                 Else
                     ' Yes removes the existing section so it is downloaded fresh. The removal is
                     ' saved at once, so it persists even if a later section ends the add.
-                    If ElteNex.QUAVOVEXGenericMessageBox.ShowSectionAlreadyExists(objTempClauseTag.Title) = QUAVOVEXDialogResult.Yes Then
-                        objTempClauseTag.CascadeRemoveClassificationItem(False, Nothing, 0, 0D)
+                    If ElteNex.QUAVOVEXGenericMessageBox.ShowSectionAlreadyExists(objExistingSection.Title) = QUAVOVEXDialogResult.Yes Then
+                        objExistingSection.CascadeRemoveClassificationItem(False, Nothing, 0, 0D)
                         m_objSpec.SaveListManager.SaveStructure()
                     Else
                         objFilteredSections.Remove(NodeTag)
