@@ -92,9 +92,9 @@ Partial Public Class QUAVOVEXFatController
 
     Public Function AreYouSureAcceptAll() As Boolean
         Dim bOK As Boolean = True
-        Dim txt As String = "<font face=""Segoe UI"">Accepting all changes may delete clauses from this job</font>"
-        Dim txt2 As String = "<font face=""Segoe UI"">Do you wish to continue?</font>"
-        Dim tdi As New TaskDialogInfo("Accept all updates", CType(7, eTaskDialogIcon), txt, txt2, eTaskDialogButton.Yes Or eTaskDialogButton.No)
+        Dim strHeader As String = "<font face=""Segoe UI"">Accepting all changes may delete clauses from this job</font>"
+        Dim strText As String = "<font face=""Segoe UI"">Do you wish to continue?</font>"
+        Dim tdi As New TaskDialogInfo("Accept all updates", CType(7, eTaskDialogIcon), strHeader, strText, eTaskDialogButton.Yes Or eTaskDialogButton.No)
 
         ' Resets the cursor so the dialog does not appear under a busy cursor set by the caller.
         System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -109,9 +109,9 @@ Partial Public Class QUAVOVEXFatController
 
     Public Function ServiceLevelAcceptAll() As Boolean
         Dim bOK As Boolean = True
-        Dim txt As String = "<font face=""Segoe UI"">Not all updates will be accepted as some fall outside of your current service level</font>"
-        Dim txt2 As String = "<font face=""Segoe UI"">Do you wish to continue?</font>"
-        Dim tdi As New TaskDialogInfo("Accept All Updates", CType(7, eTaskDialogIcon), txt, txt2, eTaskDialogButton.Yes Or eTaskDialogButton.No)
+        Dim strHeader As String = "<font face=""Segoe UI"">Not all updates will be accepted as some fall outside of your current service level</font>"
+        Dim strText As String = "<font face=""Segoe UI"">Do you wish to continue?</font>"
+        Dim tdi As New TaskDialogInfo("Accept All Updates", CType(7, eTaskDialogIcon), strHeader, strText, eTaskDialogButton.Yes Or eTaskDialogButton.No)
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
         Dim ans As eTaskDialogResult = TaskDialog.Show(m_objOwner, tdi)
