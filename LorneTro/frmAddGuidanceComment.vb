@@ -532,10 +532,10 @@ Public Class frmAddGuidanceComment
         Dim sy As Single = Me.lblOptions.Location.Y + Me.lblOptions.Height / 2
         ' This is the end x coordinate, not a length. For a form width of 640 and sx of 16 it is
         ' 614.
-        Dim w As Single = Me.Width - (sx + 10)
-        g.DrawLine(pen, sx, sy, w, sy)
+        Dim endX As Single = Me.Width - (sx + 10)
+        g.DrawLine(pen, sx, sy, endX, sy)
         ' A highlight line one pixel below the shadow line gives an etched look.
-        g.DrawLine(penH, sx + 1, sy + 1, w + 1, sy + 1)
+        g.DrawLine(penH, sx + 1, sy + 1, endX + 1, sy + 1)
         pen.Dispose()
         penH.Dispose()
 
