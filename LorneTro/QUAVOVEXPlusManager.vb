@@ -629,7 +629,7 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
             ' manufacturers in the collection
             Dim objManufacturerHashtables As New Hashtable
             Dim intProductCounter As Integer = 0
-            Dim d As Date = Nothing
+            Dim dtModified As Date = Nothing
 
             For Each objXMLNode As XmlNode In objXMLDocument.SelectNodes("//ProductInfo")
                 objListViewItem = New ListViewItem(objXMLNode.SelectSingleNode("Name").InnerText)
@@ -650,8 +650,8 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
 
                     objListViewItem.SubItems.Add(objXMLNode.SelectSingleNode("ManufacturerName").InnerText)
                     objListViewItem.SubItems.Add(objXMLNode.SelectSingleNode("RangeText").InnerText)
-                    If Date.TryParse(objXMLNode.SelectSingleNode("DateModified").InnerText, d) Then
-                        objListViewItem.SubItems.Add(d.ToShortDateString)
+                    If Date.TryParse(objXMLNode.SelectSingleNode("DateModified").InnerText, dtModified) Then
+                        objListViewItem.SubItems.Add(dtModified.ToShortDateString)
                     Else
                         objListViewItem.SubItems.Add(objXMLNode.SelectSingleNode("DateModified").InnerText)
                     End If
