@@ -416,9 +416,9 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
                 Exit Sub
             End If
 
-            Dim imgOutput2 As System.Drawing.Image
+            Dim imgProduct As System.Drawing.Image
             Dim imgBlank As System.Drawing.Image = My.Resources.QUAVOVEXPlusBlank
-            Dim m_intCurrentImageIndex As Integer = -1
+            Dim intCurrentImageIndex As Integer = -1
 
             ' Remove the image lists until all the images are back
             m_objListView.SmallImageList = Nothing
@@ -442,15 +442,15 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
                     Dim objBytes() As Byte = objImages(iImage).colImageData
 
                     Using m As New System.IO.MemoryStream(objBytes)
-                        imgOutput2 = System.Drawing.Image.FromStream(m)
+                        imgProduct = System.Drawing.Image.FromStream(m)
                     End Using
 
-                    m_intCurrentImageIndex = iImage
-                    If m_intCurrentImageIndex < 0 Then Continue For
-                    objImgLstSmall.Images.Add(objImages(iImage).strProductKey, imgOutput2)
-                    objImgLstMedium.Images.Add(objImages(iImage).strProductKey, imgOutput2)
-                    objImgLstLarge.Images.Add(objImages(iImage).strProductKey, imgOutput2)
-                    objImgLstXL.Images.Add(objImages(iImage).strProductKey, imgOutput2)
+                    intCurrentImageIndex = iImage
+                    If intCurrentImageIndex < 0 Then Continue For
+                    objImgLstSmall.Images.Add(objImages(iImage).strProductKey, imgProduct)
+                    objImgLstMedium.Images.Add(objImages(iImage).strProductKey, imgProduct)
+                    objImgLstLarge.Images.Add(objImages(iImage).strProductKey, imgProduct)
+                    objImgLstXL.Images.Add(objImages(iImage).strProductKey, imgProduct)
 
                 Else
                     objImgLstSmall.Images.Add(objImages(iImage).strProductKey, imgBlank)
