@@ -118,13 +118,13 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
 
         Dim retVal As Boolean
 
-        Dim m_objSectionDownloadProgress As frmCacheProgress
+        Dim objSectionDownloadProgress As frmCacheProgress
 
         If isNewSpec Then
-            m_objSectionDownloadProgress = New frmCacheProgress(Me.m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.CreateNewSpecification))
-            m_objSectionDownloadProgress.Worker.ReportProgress(0, New String() {String.Format("Creating {0} {1}", m_objSpec.ProjectNumber, m_objSpec.Title), "Creating Job…"})
+            objSectionDownloadProgress = New frmCacheProgress(Me.m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.CreateNewSpecification))
+            objSectionDownloadProgress.Worker.ReportProgress(0, New String() {String.Format("Creating {0} {1}", m_objSpec.ProjectNumber, m_objSpec.Title), "Creating Job…"})
         Else
-            m_objSectionDownloadProgress = New frmCacheProgress(Me.m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.AddingSection))
+            objSectionDownloadProgress = New frmCacheProgress(Me.m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.AddingSection))
         End If
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -327,9 +327,9 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
         End If
 
         objClassificationItemNodeInfo = objFilteredSections.ToArray
-        m_objSectionDownloadProgress.AddSection(m_objSpec, m_objLicenceInfo, objClassificationItemNodeInfo, isNewSpec, False)
+        objSectionDownloadProgress.AddSection(m_objSpec, m_objLicenceInfo, objClassificationItemNodeInfo, isNewSpec, False)
 
-        If m_objSectionDownloadProgress.Cancel Then
+        If objSectionDownloadProgress.Cancel Then
             retVal = False
         Else
             For Each item As FenneTro.QUAVOVEXNavigatorNodeTag In objClassificationItemNodeInfo
@@ -338,9 +338,9 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
 
             ' A lost connection or licensing problem is reported, but the add still counts as done
             ' because it was not cancelled.
-            If m_objSectionDownloadProgress.LostConnection Then
+            If objSectionDownloadProgress.LostConnection Then
                 LostConnectionShown()
-            ElseIf m_objSectionDownloadProgress.LicencingProblem Then
+            ElseIf objSectionDownloadProgress.LicencingProblem Then
                 m_objLicensingManager.ForceTimedPing()
             End If
             retVal = True

@@ -570,8 +570,8 @@ Public Class ValidateManager
                     End If
                     'Technically we don't need to revalidate those WRITTEN sections no longer backed by the Office Master
                     If objItem.ItemType = ValidateItemWrapper.ItemWrapperType.Written Then
-                        Dim _guidSourceItemID As Guid = objItem.SourceItemID
-                        If Not lstAllItemsSoFar.Where(Function(v) v.SourceItemID = _guidSourceItemID).Any Then
+                        Dim guidSourceItemID As Guid = objItem.SourceItemID
+                        If Not lstAllItemsSoFar.Where(Function(v) v.SourceItemID = guidSourceItemID).Any Then
                             'Error state would be for the else case
                             If Not dicOfficeMasterItemIDsOnly.ContainsKey(objItem.SourceItemID) Then
                                 dicOfficeMasterItemIDsOnly.Add(objItem.SourceItemID, objItem)
@@ -583,8 +583,8 @@ Public Class ValidateManager
                 Else
                     Dim guidOfficeMasterItemID As Guid = objItem.OfficeMasterItemID
                     If guidOfficeMasterItemID = Guid.Empty Then
-                        Dim _guidSourceItemID As Guid = objItem.SourceItemID
-                        If Not lstAllItemsSoFar.Where(Function(v) v.SourceItemID = _guidSourceItemID).Any Then
+                        Dim guidSourceItemID As Guid = objItem.SourceItemID
+                        If Not lstAllItemsSoFar.Where(Function(v) v.SourceItemID = guidSourceItemID).Any Then
                             'Error state would be for the else case
                             If Not dicOfficeMasterItemIDsOnly.ContainsKey(objItem.SourceItemID) Then
                                 dicOfficeMasterItemIDsOnly.Add(objItem.SourceItemID, objItem)
