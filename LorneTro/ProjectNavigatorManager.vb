@@ -321,8 +321,8 @@ Public Class ProjectNavigatorManager
         ' it back in, except a confirmed delete, where the progress dialog carries on with the
         ' item still checked out. The earlier exit after the other-users prompt comes before the
         ' checkout and needs no checkin.
-        Dim item1 = m_objSpecification.MultiplayerManager.CreateCheckoutItem(classificationItem.ClassificationItemID, classificationItem.Notation)
-        Dim checkoutItems = New List(Of ICheckoutItem) From {item1}
+        Dim checkoutItem = m_objSpecification.MultiplayerManager.CreateCheckoutItem(classificationItem.ClassificationItemID, classificationItem.Notation)
+        Dim checkoutItems = New List(Of ICheckoutItem) From {checkoutItem}
         m_objSpecification.MultiplayerManager.DoCheckout(checkoutItems)
 
         If classificationItem.IsPrelimOrEditableWorksection Then 'is top level prelim clauses/notes/etc
