@@ -257,8 +257,6 @@ Imports QuadaTix
 
                 'Also refresh Technical Content News? Need to wait for start page to load
 
-                Dim iWaitTime2 As Integer = 0
-
                 ' The feed is filtered by the licence's libraries. RefreshRSSFeed passes none,
                 ' which counts only "General" stories.
                 RefreshTechnicalContentFeed(ServiceLevelUtil.GetLicenceLibraryForNewFeed(CType(objLicenceInfo.TechnicalContent, ContentTrans.nTechContent)))
