@@ -733,10 +733,10 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
 
                 ' Get the size of image we need for the current view
                 Dim intSize As Integer = GetImageSizeForCurrentView()
-                Dim objQUAVOVEXPlusService2 As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
-                objQUAVOVEXPlusService2.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
-                AddHandler objQUAVOVEXPlusService2.ReturnImagesForClauseAndSize_NewCAWSCompleted, AddressOf Me.ReturnImagesForClauseAndSize_NewCAWSCompleted
-                objQUAVOVEXPlusService2.ReturnImagesForClauseAndSize_NewCAWSAsync(m_strLastNotation, intSize)
+                Dim objQUAVOVEXPlusService As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
+                objQUAVOVEXPlusService.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
+                AddHandler objQUAVOVEXPlusService.ReturnImagesForClauseAndSize_NewCAWSCompleted, AddressOf Me.ReturnImagesForClauseAndSize_NewCAWSCompleted
+                objQUAVOVEXPlusService.ReturnImagesForClauseAndSize_NewCAWSAsync(m_strLastNotation, intSize)
 
             Else
                 ' Return as there are no manufacturers at all, so nothing to display
@@ -1170,10 +1170,10 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
 
         Me.m_objListView.View = ilListViewSetting
         Dim intSize As Integer = GetImageSizeForCurrentView()
-        Dim objQUAVOVEXPlusService2 As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
-        objQUAVOVEXPlusService2.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
-        AddHandler objQUAVOVEXPlusService2.ReturnImagesForClauseAndSize_NewCAWSCompleted, AddressOf Me.ReturnImagesForClauseAndSize_NewCAWSCompleted
-        objQUAVOVEXPlusService2.ReturnImagesForClauseAndSize_NewCAWSAsync(m_strLastNotation, intSize)
+        Dim objQUAVOVEXPlusService As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
+        objQUAVOVEXPlusService.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
+        AddHandler objQUAVOVEXPlusService.ReturnImagesForClauseAndSize_NewCAWSCompleted, AddressOf Me.ReturnImagesForClauseAndSize_NewCAWSCompleted
+        objQUAVOVEXPlusService.ReturnImagesForClauseAndSize_NewCAWSAsync(m_strLastNotation, intSize)
 
 
     End Sub
@@ -1657,10 +1657,10 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
 
                 ' If Cancel button wasn't clicked when adding to the job
                 If Not AddToJobCancelled Then
-                    Dim objQUAVOVEXPlusService2 As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
-                    objQUAVOVEXPlusService2.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
-                    AddHandler objQUAVOVEXPlusService2.ReturnClauseXMLForManufactuerAndProductIDCompleted, AddressOf Me.ReturnClauseXMLForManufactuerAndProductIDCompleted
-                    objQUAVOVEXPlusService2.ReturnClauseXMLForManufactuerAndProductIDAsync(strManufacturerID, strSelectedProductID, Nothing)
+                    Dim objQUAVOVEXPlusService As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
+                    objQUAVOVEXPlusService.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
+                    AddHandler objQUAVOVEXPlusService.ReturnClauseXMLForManufactuerAndProductIDCompleted, AddressOf Me.ReturnClauseXMLForManufactuerAndProductIDCompleted
+                    objQUAVOVEXPlusService.ReturnClauseXMLForManufactuerAndProductIDAsync(strManufacturerID, strSelectedProductID, Nothing)
                 End If
 
             End If
