@@ -152,7 +152,7 @@ Public Class frmBrokenLinks
     End Sub
 
 
-    Private Sub btn3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
+    Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
         ' The event is raised before the dialog closes, so handlers run while the form is still
         ' open. The result is Cancel, so the publish step does not go ahead.
         OnShowMissingLinksReportEvent()
@@ -160,13 +160,13 @@ Public Class frmBrokenLinks
         Me.Close()
     End Sub
 
-    Private Sub btn1_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         ' OK is the only result that lets the publish step go ahead.
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 
-    Private Sub btn0_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub

@@ -120,13 +120,13 @@ Public Class frmDelete
 
     End Sub
 
-    Private Sub btn1_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         ' The caller takes OK as confirmation to delete.
         DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 
-    Private Sub btn0_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub

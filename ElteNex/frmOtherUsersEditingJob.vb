@@ -258,7 +258,7 @@ Public Class frmOtherUsersEditingJob
     ''' Button2 is the proceed button, so it returns OK. Callers go ahead with the action only on
     ''' OK.
     ''' </summary>
-    Private Sub btn1_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         'continue...
         Me.DialogResult = DialogResult.OK
         Me.Close()
@@ -268,7 +268,7 @@ Public Class frmOtherUsersEditingJob
     ''' <summary>
     ''' Button1 is Cancel, or Close in the delete cases, and always returns Cancel.
     ''' </summary>
-    Private Sub btn0_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Me.DialogResult = DialogResult.Cancel
         Me.Close()
     End Sub

@@ -240,13 +240,13 @@ Public Class frmSaveAll
     ''' Save and Don't save both return DialogResult.OK. Callers must read SaveDialogResult to tell
     ''' them apart.
     ''' </summary>
-    Private Sub btn3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         SaveDialogResult = SaveDialogResult.Save
         DialogResult = DialogResult.OK
         Close()
     End Sub
 
-    Private Sub btn1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         SaveDialogResult = SaveDialogResult.DontSave
         DialogResult = DialogResult.OK
         Close()
@@ -255,7 +255,7 @@ Public Class frmSaveAll
     ''' <summary>
     ''' Cancel and Later both land here, returning DialogResult.Cancel with SaveDialogResult.Cancel.
     ''' </summary>
-    Private Sub btn0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         SaveDialogResult = SaveDialogResult.Cancel
         DialogResult = DialogResult.Cancel
         Close()

@@ -173,12 +173,12 @@ Public Class frmUnlinkFromOM
     ''' <summary>
     ''' OK tells the caller to go ahead with the unlink. Any other result means nothing is unlinked.
     ''' </summary>
-    Private Sub btn1_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Close()
     End Sub
 
-    Private Sub btn0_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Me.DialogResult = DialogResult.Cancel
         Close()
     End Sub
