@@ -294,7 +294,7 @@ Public Class frmAddGuidanceLink
             Return ComboItem.LinkType.None
         End If
     End Function
-    Private Sub frmNew_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmAddGuidanceLink_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview is set, so F1 reaches the form even when a child control has focus.
         If e.KeyCode = Keys.F1 Then
             HelpManager.ShowSupportWebsite(Me.Name)
