@@ -132,8 +132,8 @@ Public Class frmAddGuidanceLink
             Me.DisplayText = Me.txtDisplayText.Text
         End If
 
-        Dim ciSelectedItem As ComboItem.LinkType = GetSelectedLinkType(Me.cboLinkTo)
-        Select Case ciSelectedItem
+        Dim selectedLinkType As ComboItem.LinkType = GetSelectedLinkType(Me.cboLinkTo)
+        Select Case selectedLinkType
             Case ComboItem.LinkType.None
                 MessageBox.Show("Please select a type of hyperlink to add.", "Select hyperlink type", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 ' btnOK has DialogResult OK. Resetting it to None keeps the dialog open for
@@ -169,10 +169,10 @@ Public Class frmAddGuidanceLink
     End Sub
 
     Private Sub btnFileBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLinkorBrowse.Click
-        Dim ciSelectedLinkType As ComboItem.LinkType = GetSelectedLinkType(Me.cboLinkTo)
-        If ciSelectedLinkType = ComboItem.LinkType.File Then
+        Dim selectedLinkType As ComboItem.LinkType = GetSelectedLinkType(Me.cboLinkTo)
+        If selectedLinkType = ComboItem.LinkType.File Then
             Me.txtLink.Text = GetDocumentPath(Me.txtLink.Text)
-        ElseIf ciSelectedLinkType = ComboItem.LinkType.WebPage Then
+        ElseIf selectedLinkType = ComboItem.LinkType.WebPage Then
             TestLink(Me.txtLink.Text)
         End If
     End Sub
