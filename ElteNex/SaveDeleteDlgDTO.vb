@@ -155,11 +155,11 @@ Public Class SaveDeleteDlgDTO
                         s = _spec.CacheAccessor.Read(Of Schedule)().Where(Function(x) x.ScheduleID = I).FirstOrDefault
 
                         If s IsNot Nothing Then
-                            Dim liststem As New SaveDeleteDlgItems(s.Title, GetType(Schedule))
-                            liststem.ChildNumber = 3
-                            liststem.ChildNotation = s.CAWSNotation
+                            Dim listItem As New SaveDeleteDlgItems(s.Title, GetType(Schedule))
+                            listItem.ChildNumber = 3
+                            listItem.ChildNotation = s.CAWSNotation
 
-                            l.Add(liststem)
+                            l.Add(listItem)
                         Else
                             ci = _spec.CacheAccessor.Read(Of ClassificationItem)().Where(Function(x) x.ClassificationItemID = I).FirstOrDefault
 
@@ -217,9 +217,9 @@ Public Class SaveDeleteDlgDTO
                         If mapOfNoSystemIdEntityToChildKeywords.ContainsKey(parentSystemEntity) Then
                             mapOfNoSystemIdEntityToChildKeywords(parentSystemEntity).Add(k)
                         Else
-                            Dim newL As New List(Of Entity)
-                            newL.Add(k)
-                            mapOfNoSystemIdEntityToChildKeywords.Add(parentSystemEntity, newL)
+                            Dim childEntities As New List(Of Entity)
+                            childEntities.Add(k)
+                            mapOfNoSystemIdEntityToChildKeywords.Add(parentSystemEntity, childEntities)
                         End If
                     End If
                 End If
