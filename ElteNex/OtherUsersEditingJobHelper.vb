@@ -8,7 +8,6 @@ Public Class OtherUsersEditingJobHelper
     ''' </summary>
     Public Shared Function GetMultiUserEditors(objSpec As Specification) As List(Of SaveDeleteDlgItems)
 
-        Dim multiplayerManager As IMultiplayerManager = objSpec.MultiplayerManager
         ' Flags and checkouts are copied into lists once here, and both helper functions then work
         ' on those copies.
         Dim flags As List(Of IFlagItem) = objSpec.MultiplayerManager.GetAllFlagsForOtherUsers().ToList()

@@ -111,7 +111,6 @@ Public Class SaveDeleteDlgDTO
 
         For Each I In _idsToRemove
             If _spec.SaveListManager.HasSaveItems(I) Then
-                Dim lG As New Dictionary(Of Guid, String)
                 Dim e As Entity
                 Dim s As Schedule
                 Dim ci As ClassificationItem
@@ -185,7 +184,6 @@ Public Class SaveDeleteDlgDTO
         
         ' A Nothing keyword list gives an empty result.
         If keywords IsNot Nothing Then
-            Dim sb As New Text.StringBuilder
 
             'Get list of parents whose keywords have been deleted
             Dim listOfParents As New List(Of Entity)
