@@ -8,9 +8,7 @@ Namespace Settings
 
         Public Shared ReadOnly Property QUAVOVEXPlusURL As String
             Get
-                Dim _QUAVOVEXPlusURL As String
-                _QUAVOVEXPlusURL = _configurationManager.GetUrl("QUAVOVEXPlusURL")
-                Return _QUAVOVEXPlusURL
+                Return _configurationManager.GetUrl("QUAVOVEXPlusURL")
             End Get
         End Property
 

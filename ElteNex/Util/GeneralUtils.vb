@@ -270,7 +270,6 @@ Public Class GeneralUtils
     Public Shared Function GetUniqueFileNameFromDuplicate(ByVal strPathName As String, ByVal strFilename As String, ByVal strExtension As String) As String
         Dim intNameIndex As Integer
         Dim strTempFileName As String
-        Dim strNewFileName As String
 
         strTempFileName = strFilename
         'Loop until the file name is not found in the directory.
@@ -282,8 +281,7 @@ Public Class GeneralUtils
                                              strExtension)
         End While
 
-        strNewFileName = strTempFileName
-        Return strNewFileName
+        Return strTempFileName
     End Function
 
 End Class
