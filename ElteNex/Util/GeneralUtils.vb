@@ -218,17 +218,17 @@ Public Class GeneralUtils
     ''' Returns False with a message when the folder is missing or fails the access check. Any inner
     ''' failure reports the permissions text and replaces the inner message.
     ''' </summary>
-    Public Shared Function CanWritetoDestination(ByVal strPathName As String, ByRef m_strErrorString As String) As Boolean
+    Public Shared Function CanWritetoDestination(ByVal strPathName As String, ByRef strErrorString As String) As Boolean
 
         Dim blnReturnValue As Boolean = True
 
         If Not Directory.Exists(strPathName) Then
             blnReturnValue = False
-            m_strErrorString = "The selected location cannot be found on the file system, please select a different location."
+            strErrorString = "The selected location cannot be found on the file system, please select a different location."
         Else
-            If Not CanWritetoDestination(New System.IO.DirectoryInfo(strPathName), m_strErrorString) Then
+            If Not CanWritetoDestination(New System.IO.DirectoryInfo(strPathName), strErrorString) Then
                 blnReturnValue = False
-                m_strErrorString = "You do not have sufficient permissions to the selected location, please select a different location."
+                strErrorString = "You do not have sufficient permissions to the selected location, please select a different location."
             End If
         End If
 
@@ -236,12 +236,12 @@ Public Class GeneralUtils
 
     End Function
 
-    Private Shared Function CanWritetoDestination(ByVal objDestinationDirectoryInfo As DirectoryInfo, ByRef m_strErrorString As String) As Boolean
+    Private Shared Function CanWritetoDestination(ByVal objDestinationDirectoryInfo As DirectoryInfo, ByRef strErrorString As String) As Boolean
 
         Dim blnReturnValue As Boolean = True
 
         If (objDestinationDirectoryInfo.Attributes = FileAttributes.ReadOnly) Then
-            m_strErrorString = "Unable to file to the selected location the folder is read only, please select a different location for filing."
+            strErrorString = "Unable to file to the selected location the folder is read only, please select a different location for filing."
             blnReturnValue = False
         End If
 
@@ -253,7 +253,7 @@ Public Class GeneralUtils
             objDestinationDirectoryInfo.GetAccessControl()
         Catch ex As System.UnauthorizedAccessException
             WriteLogEntry(enumItemSeverity.Exception_Error, ex.Message)
-            m_strErrorString = "You do not have sufficient permissions to the selected location, please select a different location."
+            strErrorString = "You do not have sufficient permissions to the selected location, please select a different location."
             blnReturnValue = False
         Catch ex As Exception
             WriteLogEntry(enumItemSeverity.Exception_Error, ex.Message)
