@@ -110,20 +110,20 @@ Public Class frmSaveAll
     Protected Overrides Sub PopulateListView()
         Try
             ' Sort the list into short Child Number order before use
-            Dim _namedItems As IOrderedEnumerable(Of SaveDeleteDlgItems)
+            Dim sortedItems As IOrderedEnumerable(Of SaveDeleteDlgItems)
             ' Items are ordered by child number, then notation, suffix and name. The sorted list
             ' replaces _listItems, so later use sees the same order as the rows.
-            _namedItems = _listItems.
+            sortedItems = _listItems.
                 OrderBy(Function(item) item.ChildNumber).
                 ThenBy(Function(item) item.ChildNotation).
                 ThenBy(Function(item) item.ChildSuffix).
                 ThenBy(Function(item) item.ChildName)
-            _listItems = _namedItems.ToList
+            _listItems = sortedItems.ToList
 
             If Not _listItems Is Nothing AndAlso _listItems.Count > 0 Then
-                For Each _listItem As SaveDeleteDlgItems In _listItems
-                    Dim imageKey As String = GetImageKey(_listItem.ListItemType)
-                    Dim itemLabel As String = $"{_listItem.ChildName} {_listItem.ChildSuffix}"
+                For Each saveItem As SaveDeleteDlgItems In _listItems
+                    Dim imageKey As String = GetImageKey(saveItem.ListItemType)
+                    Dim itemLabel As String = $"{saveItem.ChildName} {saveItem.ChildSuffix}"
                     Dim listItem As New ListViewItem(itemLabel)
                     listItem.ImageKey = imageKey
                     ListView1.Items.Add(listItem)
@@ -183,11 +183,11 @@ Public Class frmSaveAll
         Button2.TabStop = True
 
         Button3.Width = buttonWidth
-        Dim _newLocation As Point = Button2.Location
+        Dim newLocation As Point = Button2.Location
         ' Shifting left by the extra width puts the right edge where a 75-pixel button at
         ' Button2's spot would end. A width of 130 moves it 55 left, and 150 moves it 75.
-        _newLocation.Offset(-(buttonWidth - 75), 0)
-        Button3.Location = _newLocation
+        newLocation.Offset(-(buttonWidth - 75), 0)
+        Button3.Location = newLocation
 
         Button3.Text = saveButtonText
         Button3.Visible = True
