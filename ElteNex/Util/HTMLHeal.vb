@@ -100,7 +100,7 @@ Public MustInherit Class HTMLHeal
         Dim strTagClosingNeeded As String
         Dim strTmp As String
         Dim intTagFromIndex As Integer
-        Dim varTmp As String
+        Dim strWorkingEntry As String
         'Loop through the source tag list.
         For Each strTmp In m_objSplitSource
 
@@ -138,15 +138,15 @@ Public MustInherit Class HTMLHeal
 
                         ' Currently this does a reverse-iterate. Another equally valid way would be to iterate forwards, then add elements to the appendList And 
                         ' flip at the end (instead of removing them here). 
-                        varTmp = m_objWorkings(intTagMatchIndex)
+                        strWorkingEntry = m_objWorkings(intTagMatchIndex)
 
                         ' If appendList contains a tag not of the appendText type (i.e. a dangling start tag, e.g. this is the first iteration of "</b>...</i><b>"), 
                         ' then remove it; otherwise you end up with "<i></i></b>" for input of "</b></i><b>"). 
 
-                        If IsTag(varTmp) AndAlso Not IsWellFormedAndClosed(varTmp) Then
+                        If IsTag(strWorkingEntry) AndAlso Not IsWellFormedAndClosed(strWorkingEntry) Then
 
                             ' Check the tag matches by anchoring to the start of the text. This finds "<i " and "<i>" when looking for "<i", but not "<ii>". 
-                            If IsTagPair(varTmp, strTmp) Then
+                            If IsTagPair(strWorkingEntry, strTmp) Then
 
                                 intTagFromIndex = intTagMatchIndex
                                 Exit For
@@ -167,9 +167,9 @@ Public MustInherit Class HTMLHeal
                         ' Everything from the start tag onward becomes one entry ending with the
                         ' end tag: "<b>", "x" and "</b>" give "<b>x</b>". That entry counts as
                         ' closed, so later end tags never match it again.
-                        For Each varTmp2 In m_objWorkings.GetRange(intTagFromIndex, m_objWorkings.Count - intTagFromIndex)
+                        For Each strEntryToJoin In m_objWorkings.GetRange(intTagFromIndex, m_objWorkings.Count - intTagFromIndex)
 
-                            strTagClosingNeeded = strTagClosingNeeded & varTmp2
+                            strTagClosingNeeded = strTagClosingNeeded & strEntryToJoin
                         Next
 
                         strTagClosingNeeded = strTagClosingNeeded & strTmp
