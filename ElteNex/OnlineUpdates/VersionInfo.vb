@@ -138,10 +138,10 @@ Public Class VersionInfo
         Get
             ' The Version constructor throws if CurrentVersionNo is empty or is not a dotted
             ' version string.
-            Dim v As New Version((System.Windows.Forms.Application.ProductVersion))
-            Dim vo As New Version(Me.CurrentVersionNo)
+            Dim runningVersion As New Version((System.Windows.Forms.Application.ProductVersion))
+            Dim onlineVersion As New Version(Me.CurrentVersionNo)
 
-            Return v.CompareTo(vo) < 0
+            Return runningVersion.CompareTo(onlineVersion) < 0
         End Get
     End Property
 
