@@ -18,26 +18,19 @@ Namespace Settings
 
         Public Shared ReadOnly Property SupportEmailAddress As String
             Get
-                Dim strQUAVOVEXSupportEmailAddress As String = String.Empty
-                strQUAVOVEXSupportEmailAddress = My.Settings.QUAVOVEXSupportEmailAddress
-
-                Return strQUAVOVEXSupportEmailAddress
+                Return My.Settings.QUAVOVEXSupportEmailAddress
             End Get
         End Property
 
         ''' <summary>Dynamically Return Application Data\QUAVOVEX\QUAVOVEX Create path for current running user</summary>
         Public Shared ReadOnly Property AppDataFolder As String
             Get
-                Dim strAppDataFolder As String = ""
-                strAppDataFolder = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "QUAVOVEX\QUAVOVEX Create")
-                Return strAppDataFolder
+                Return System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "QUAVOVEX\QUAVOVEX Create")
             End Get
         End Property
         Public Shared ReadOnly Property LocalAppDataFolder As String
             Get
-                Dim strAppDataFolder As String = ""
-                strAppDataFolder = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "QUAVOVEX\QUAVOVEX Create")
-                Return strAppDataFolder
+                Return System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "QUAVOVEX\QUAVOVEX Create")
             End Get
         End Property
 

@@ -20,9 +20,7 @@ Namespace Settings
 
         Public Shared Property TrackingDomain As String
             Get
-                Dim strTrackingDomain As String = RegistryUtilities.ReadRegistry(Microsoft.Win32.Registry.CurrentUser, StatSettings.REGLOC_STATS_SETTINGS, StatSettings.REGNAME_STATS_TRACKINGDOMAIN, "")
-
-                Return strTrackingDomain
+                Return RegistryUtilities.ReadRegistry(Microsoft.Win32.Registry.CurrentUser, StatSettings.REGLOC_STATS_SETTINGS, StatSettings.REGNAME_STATS_TRACKINGDOMAIN, "")
             End Get
             Set(value As String)
                 'store tracking domain as string (so domain can be changed after deployment)
