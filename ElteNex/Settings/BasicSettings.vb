@@ -16,7 +16,6 @@ Public MustInherit Class BasicSettings
 
     Public Shared Property HideStartPageOnDocOpen() As Boolean
         Get
-            Dim strValue As String = False
             Dim blnValue As Boolean
             ' A missing value defaults to True. Text that does not parse as a Boolean yields
             ' False.
@@ -30,7 +29,6 @@ Public MustInherit Class BasicSettings
 
     Public Shared Property ShowStartPageOnDocClose() As Boolean
         Get
-            Dim strValue As String = False
             Dim blnValue As Boolean
             ' A missing value defaults to True. Text that does not parse as a Boolean yields
             ' False.

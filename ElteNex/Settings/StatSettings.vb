@@ -31,7 +31,6 @@ Namespace Settings
         Public Shared ReadOnly Property DoubleTrack As Boolean
             Get
                 Dim bDoubleTrack As Boolean
-                Dim strDoubleTrack = String.Empty
                 Dim DefaultValue As String = Boolean.TrueString
 
                 Boolean.TryParse(IIf(String.IsNullOrEmpty(My.Settings.DoubleTrack), DefaultValue, My.Settings.DoubleTrack), bDoubleTrack)
