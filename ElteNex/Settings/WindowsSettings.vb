@@ -13,7 +13,7 @@ Namespace Settings
             Get
                 Dim bHideFileEXt As Boolean = False
 
-                If CInt(RegistryUtilities.ReadRegistry(Registry.CurrentUser, REGLOC_EXPLORER_ADVANCED, REGNAME_EXPLORER_ADVANCED_HIDE_FILE_EXT, 1)) = 1 Then bHideFileEXt = True
+                If RegistryUtilities.ReadRegistry(Registry.CurrentUser, REGLOC_EXPLORER_ADVANCED, REGNAME_EXPLORER_ADVANCED_HIDE_FILE_EXT, 1) = 1 Then bHideFileEXt = True
                 Return bHideFileEXt
             End Get
 
