@@ -25,14 +25,14 @@ Public Class frmSaveChanges
         ' This call is required by the designer.
         InitializeComponent()
 
-        Dim tt As New ToolTip()
-        tt.AutoPopDelay = 5000
-        tt.InitialDelay = 1000
-        tt.ReshowDelay = 500
-        tt.ShowAlways = True
+        Dim messageToolTip As New ToolTip()
+        messageToolTip.AutoPopDelay = 5000
+        messageToolTip.InitialDelay = 1000
+        messageToolTip.ReshowDelay = 500
+        messageToolTip.ShowAlways = True
 
         ' The tooltip gets the untrimmed full name, because the label text below may be shortened.
-        tt.SetToolTip(SaveDialogMessage, systemName) 'ToolTip for long names
+        messageToolTip.SetToolTip(SaveDialogMessage, systemName) 'ToolTip for long names
 
         systemName = systemName.Trim()
 
