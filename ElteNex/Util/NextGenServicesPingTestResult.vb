@@ -80,12 +80,10 @@ Public Class NextGenServicesPingTestResult
         Try
             objCAWSService = New CAWSServiceClient(OnlineResourceSettings.WebServiceEndpointName_CAWSService)
             Dim objPingTestResult As WebServiceInfo = objCAWSService.PingWebService2()
-            Dim objReturnValue As New NextGenServicesPingTestResult(objPingTestResult.ServiceVersion, objPingTestResult.MinimumClientVersion)
-            Return objReturnValue
+            Return New NextGenServicesPingTestResult(objPingTestResult.ServiceVersion, objPingTestResult.MinimumClientVersion)
         Catch ex As Exception
             WriteLogEntry(enumItemSeverity.Exception_Error, ex.Message)
-            Dim objReturnValue As New NextGenServicesPingTestResult(ex)
-            Return objReturnValue
+            Return New NextGenServicesPingTestResult(ex)
         Finally
             If objCAWSService IsNot Nothing Then
                 Try
