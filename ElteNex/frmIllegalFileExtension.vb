@@ -19,8 +19,8 @@ Public Class frmIllegalFileExtension
         ' documents.
         Dim labelText As String = String.Format("Cant add ""{0}"" files as documents", extension)
         Me.IllegalFileDialogMessage.Text = labelText
-        Dim msg As Icon = System.Drawing.SystemIcons.[Error]
-        Me.PictureBox1.Image = msg.ToBitmap()
+        Dim errorIcon As Icon = System.Drawing.SystemIcons.[Error]
+        Me.PictureBox1.Image = errorIcon.ToBitmap()
     End Sub
 
     Private Sub Close_Click(sender As Object, e As EventArgs) Handles Close.Click
