@@ -38,11 +38,11 @@ Namespace Settings
 
         Public Shared Property BypassProxy() As Boolean
             Get
-                Dim bTemp As Boolean = False
+                Dim bBypassProxy As Boolean = False
                 ' The value is stored as "True" or "False" text. A missing or unparseable value
                 ' reads as False.
-                Boolean.TryParse(RegistryUtilities.ReadRegistry(Microsoft.Win32.Registry.CurrentUser, REGLOC_PROXY_SETTINGS, REGNAME_PROXY_BYPASS, Boolean.FalseString), bTemp)
-                Return bTemp
+                Boolean.TryParse(RegistryUtilities.ReadRegistry(Microsoft.Win32.Registry.CurrentUser, REGLOC_PROXY_SETTINGS, REGNAME_PROXY_BYPASS, Boolean.FalseString), bBypassProxy)
+                Return bBypassProxy
             End Get
             Set(ByVal value As Boolean)
                 RegistryUtilities.WriteRegistry(Registry.CurrentUser, REGLOC_PROXY_SETTINGS, REGNAME_PROXY_BYPASS, value.ToString)
@@ -55,9 +55,9 @@ Namespace Settings
         ''' </summary>
         Public Shared Property DoNotUseProxy() As Boolean
             Get
-                Dim bTemp As Boolean = False
-                Boolean.TryParse(RegistryUtilities.ReadRegistry(Microsoft.Win32.Registry.CurrentUser, REGLOC_PROXY_SETTINGS, REGNAME_PROXY_DONT_USE, Boolean.FalseString), bTemp)
-                Return bTemp
+                Dim bDoNotUseProxy As Boolean = False
+                Boolean.TryParse(RegistryUtilities.ReadRegistry(Microsoft.Win32.Registry.CurrentUser, REGLOC_PROXY_SETTINGS, REGNAME_PROXY_DONT_USE, Boolean.FalseString), bDoNotUseProxy)
+                Return bDoNotUseProxy
             End Get
             Set(ByVal value As Boolean)
                 RegistryUtilities.WriteRegistry(Registry.CurrentUser, REGLOC_PROXY_SETTINGS, REGNAME_PROXY_DONT_USE, value.ToString)
