@@ -236,10 +236,10 @@ Namespace Settings
         Private Shared Sub AddRecentPlace(ByVal strNewFolderPath As String)
             Dim iIndex As Integer = -1
             Dim bIsAtTop As Boolean = False
-            Dim objMRUDocuments As New List(Of String)
-            objMRUDocuments.AddRange(MRUPlaces)
-            For I As Integer = 0 To objMRUDocuments.Count - 1
-                If String.Compare(objMRUDocuments.Item(I), strNewFolderPath, True) = 0 Then
+            Dim objMRUPlaces As New List(Of String)
+            objMRUPlaces.AddRange(MRUPlaces)
+            For I As Integer = 0 To objMRUPlaces.Count - 1
+                If String.Compare(objMRUPlaces.Item(I), strNewFolderPath, True) = 0 Then
                     iIndex = I
                     Exit For
                 End If
@@ -247,18 +247,18 @@ Namespace Settings
 
             If iIndex = -1 Then
                 'object was not found
-                objMRUDocuments.Insert(0, strNewFolderPath)
+                objMRUPlaces.Insert(0, strNewFolderPath)
 
             ElseIf iIndex = 0 Then
                 'if found at top of the list, we are done
                 bIsAtTop = True
             Else
-                objMRUDocuments.RemoveAt(iIndex)
-                objMRUDocuments.Insert(0, strNewFolderPath)
+                objMRUPlaces.RemoveAt(iIndex)
+                objMRUPlaces.Insert(0, strNewFolderPath)
             End If
 
             If Not bIsAtTop Then
-                UpdateMRUPlaces(objMRUDocuments.ToArray)
+                UpdateMRUPlaces(objMRUPlaces.ToArray)
             End If
         End Sub
 
@@ -279,10 +279,10 @@ Namespace Settings
                     objRegKey = Registry.CurrentUser.CreateSubKey(REGLOC_MRU_SETTINGS_PLACES, RegistryKeyPermissionCheck.ReadWriteSubTree)
                 End If
                 'write the new values
-                For Each strMRUDoc As String In objMRUPlaces
+                For Each strMRUPlace As String In objMRUPlaces
                     ' No count limit applies to the folder list; every entry passed in is written.
                     iCount += 1
-                    objRegKey.SetValue(ITEM_PREFIX & iCount.ToString, strMRUDoc)
+                    objRegKey.SetValue(ITEM_PREFIX & iCount.ToString, strMRUPlace)
                 Next
             Catch ex As Exception
                 QUAVOVEXLogging.Logging.WriteLogEntry(ex)
