@@ -97,10 +97,10 @@ Namespace Help
         '''---------------------------------------------------------------------------------------------------
         ''' <summary>   Timer event processor. </summary>
         '''
-        ''' <param name="myObject">     The object. </param>
-        ''' <param name="myEventArgs">  Event information to send to registered event handlers. </param>
+        ''' <param name="sender">       The timer. </param>
+        ''' <param name="e">            Event information to send to registered event handlers. </param>
         '''---------------------------------------------------------------------------------------------------
-        Private Shared Sub TimerEventProcessor(ByVal myObject As Object, ByVal myEventArgs As EventArgs) Handles m_tmrTimer.Tick
+        Private Shared Sub TimerEventProcessor(ByVal sender As Object, ByVal e As EventArgs) Handles m_tmrTimer.Tick
             ' Stopping on the first tick makes the timer one-shot, so the flag clears once per
             ' launch.
             m_tmrTimer.Stop()
