@@ -12,7 +12,7 @@ Public MustInherit Class BaseDialog
     ''' </summary>
     Private ReadOnly _maxSize As New Size(540, 420)
     Private ReadOnly _minSize As New Size(540, 256)
-    Private Property HelpPageUrl As String
+    Private Property HelpPageName As String
 
     Private ReadOnly _columnSorter As ListViewColumnSorter
 
@@ -116,15 +116,15 @@ Public MustInherit Class BaseDialog
         listView.Sort()
     End Sub
 
-    Protected Sub InitHelpLink(helpMessageText As String, url As String)
-        HelpPageUrl = url
+    Protected Sub InitHelpLink(helpMessageText As String, pageName As String)
+        HelpPageName = pageName
         LinkLabelHelp.LinkBehavior = LinkBehavior.HoverUnderline
         LinkLabelHelp.Text = helpMessageText
     End Sub
 
     Private Sub LinkLabelHelp_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabelHelp.LinkClicked
-        ' HelpPageUrl stays Nothing until InitHelpLink is called.
-        HelpManager.ShowSupportWebsite(HelpPageUrl)
+        ' HelpPageName stays Nothing until InitHelpLink is called.
+        HelpManager.ShowSupportWebsite(HelpPageName)
     End Sub
 
     Protected Function AddEllipsis(value As String) As String

@@ -8,7 +8,7 @@ Namespace UI.Deadstops
         Inherits BaseDialog
         Private Const HelpLinkText As String = "More about parked items"
         Private Const FormTitle As String = "Add to Office Master"
-        Private Const HelpPageUrl = "ParkKeyword"
+        Private Const HelpPageName = "ParkKeyword"
 
         Public Sub New(primaryClauseTitle As String, clauseItems As List(Of ClauseItemDialog))
             MyBase.New(FormTitle)
@@ -16,7 +16,7 @@ Namespace UI.Deadstops
             ' the parked items.
             SetMainMessage(primaryClauseTitle, clauseItems.Count)
             AddListViewItems(clauseItems)
-            InitHelpLink(HelpLinkText, HelpPageUrl)
+            InitHelpLink(HelpLinkText, HelpPageName)
         End Sub
 
         Protected Sub SetMainMessage(parentSystemTitle As String, parkedCount As Integer)

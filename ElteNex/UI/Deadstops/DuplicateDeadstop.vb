@@ -6,14 +6,14 @@ Namespace UI.Deadstops
 
         Private Const HelpLinkText As String = "More about duplicating clauses"
         Private Const FormTitle = "Duplicate Clause"
-        Private Const HelpPageUrl = "DuplicateClause"
+        Private Const HelpPageName = "DuplicateClause"
 
         Public Sub New(parentSystemTitle As String, clauseItems As List(Of ClauseItemDialog))
             ' Unlike the Office Master dialog, this one shows the error icon.
             MyBase.New(FormTitle, SystemIcons.Error)
             SetMainMessage(parentSystemTitle, clauseItems)
             AddListViewItems(clauseItems)
-            InitHelpLink(HelpLinkText, HelpPageUrl)
+            InitHelpLink(HelpLinkText, HelpPageName)
         End Sub
 
         Protected Sub SetMainMessage(parentSystemTitle As String, clauseItems As List(Of ClauseItemDialog))
