@@ -22,14 +22,14 @@ Partial Public Class clsClauseImporter
         Dim objSecondLevel As New List(Of Keyword)
         Dim objlstNewReports As New List(Of Report)
         Dim suffx As String = ""
-        ' Despite the name this is a SaveListItemType, passed to every Add below.
-        Dim bIsStructural As SaveListItemType = If(isStructural, SaveListItemType.Structural, SaveListItemType.NonStructural)
+        ' The save-list type passed to every Add below.
+        Dim objSaveListItemType As SaveListItemType = If(isStructural, SaveListItemType.Structural, SaveListItemType.NonStructural)
 
         Dim objNewEntity As Entity
         ' Type 7 and any value outside 0 to 6 and 8 throw.
         Select Case objClause.Type
             Case 0
-                bIsStructural = SaveListItemType.Structural
+                objSaveListItemType = SaveListItemType.Structural
                 ' A type 0 clause is always structural and passes no editor IDs, so every Add
                 ' below gets Nothing and the binary entry gets Guid.Empty.
                 editorIds = Nothing
@@ -172,7 +172,7 @@ Partial Public Class clsClauseImporter
                                 report.ReportID = Guid.NewGuid
                                 report.ReportEnum = DorvaBex.Report.enumReportTypes.OfficeMasterTag
                                 report.ReportName = Tag
-                                report.Add(True, editorIds, bIsStructural)
+                                report.Add(True, editorIds, objSaveListItemType)
                                 objlstNewReports.Add(report)
                             Next
                         End If
@@ -191,18 +191,18 @@ Partial Public Class clsClauseImporter
             .PrimaryClassificationItemID = objNewCI.ClassificationItemID
             ' The entity is added before its classification and report links, which refer to its
             ' EntityID.
-            objNewEntity.Add(True, editorIds, bIsStructural)
+            objNewEntity.Add(True, editorIds, objSaveListItemType)
             Dim objClassItemEntityLink As New ClassificationItemEntityLinkInfo With {
                     .ClassificationItemID = objNewCI.ClassificationItemID,
                     .EntityID = objNewEntity.EntityID}
             objClassItemEntityLink.ParentSpec = m_objUserSpecification
-            objClassItemEntityLink.Add(True, editorIds, bIsStructural)
+            objClassItemEntityLink.Add(True, editorIds, objSaveListItemType)
             For Each objItemReport In objlstNewReports
                 Dim objEntityReportLink As New EntityReportLinkInfo With {
                         .EntityID = objNewEntity.EntityID,
                         .ReportID = objItemReport.ReportID}
                 objEntityReportLink.ParentSpec = m_objUserSpecification
-                objEntityReportLink.Add(True, editorIds, bIsStructural)
+                objEntityReportLink.Add(True, editorIds, objSaveListItemType)
             Next objItemReport
         End With
 
@@ -217,7 +217,7 @@ Partial Public Class clsClauseImporter
                         .Title = objDoc.Title,
                         .ServiceLevel = objDoc.ServiceLevel}
                     newDoc.ParentSpec = m_objUserSpecification
-                    newDoc.Add(True, editorIds, bIsStructural)
+                    newDoc.Add(True, editorIds, objSaveListItemType)
 
                 End If
                 Dim objSourceDocEntityLink As New SourceDocumentEntityLinkInfo With {
@@ -225,7 +225,7 @@ Partial Public Class clsClauseImporter
                         .Level = 0, .ParentEntityID = objNewEntity.EntityID}
                 objSourceDocEntityLink.ParentSpec = m_objUserSpecification
                 objSourceDocEntityLink.SourceID = objDoc.SourceID
-                objSourceDocEntityLink.Add(True, editorIds, bIsStructural)
+                objSourceDocEntityLink.Add(True, editorIds, objSaveListItemType)
             Next
         End If
 
@@ -233,9 +233,9 @@ Partial Public Class clsClauseImporter
         'check for a checkin. 0= Checkin 1 = Check out. No other means was found as this is the only way that the commandNew
         'or New entity status is set so it was decided that this 1 should be kept and checked against
         Dim bCheckoutClause As Boolean? = If(bCheckOut, objClause.Type <> 0, False) AndAlso objClause.Type <> 8
-        ' Despite its name this holds the suffix requested for the new clause; "A" is used when
-        ' there are no existing clauses or the type is 8.
-        Dim bIsUserClause As String = "A"
+        ' The suffix requested for the new clause; "A" is used when there are no existing
+        ' clauses or the type is 8.
+        Dim strRequestedSuffix As String = "A"
         'If part of a user import and clauses exist in an OM import get the sort value
         If existingClauses.Any AndAlso objClause.Type <> 8 Then
             ' Picks the highest existing suffix, longest first and then greatest by string order.
@@ -245,7 +245,7 @@ Partial Public Class clsClauseImporter
                 OrderByDescending(Function(i) i.Length).
                 ThenByDescending(Function(i) i).FirstOrDefault
 
-            bIsUserClause = m_objUserSpecification.MultiplayerManager.
+            strRequestedSuffix = m_objUserSpecification.MultiplayerManager.
                                 GetNextSuffix(strLastSuffix)
         End If
         Dim assignedEditorId As Guid = Guid.Empty
@@ -253,9 +253,9 @@ Partial Public Class clsClauseImporter
             assignedEditorId = editorIds.FirstOrDefault
         End If
         ' bCheckoutClause is True only when bCheckOut is set and the type is neither 0 nor 8.
-        Dim listBinaryItems As IQueryable(Of ICheckoutItem) = objNewEntity.AddToBinary(assignedEditorId, bCheckoutClause, bIsUserClause)
+        Dim listBinaryItems As IQueryable(Of ICheckoutItem) = objNewEntity.AddToBinary(assignedEditorId, bCheckoutClause, strRequestedSuffix)
         ' Later steps read TypeIdentifier from this Add item, so AddToBinary must return one.
-        Dim isNewFile = listBinaryItems.Where(Function(x) x.ActionType = CheckoutAction.Add).FirstOrDefault
+        Dim objAddItem = listBinaryItems.Where(Function(x) x.ActionType = CheckoutAction.Add).FirstOrDefault
 
         With objNewEntity
             If bCheckoutClause Then
@@ -273,7 +273,7 @@ Partial Public Class clsClauseImporter
         ' When AddToBinary assigns a type identifier other than the requested suffix, the full
         ' path is created. That marks the U_Tpe keyword as existing and is passed to SetSuffix, so
         ' it must be known before the keyword loops.
-        If isNewFile.TypeIdentifier <> bIsUserClause Then
+        If objAddItem.TypeIdentifier <> strRequestedSuffix Then
             bCreatesFullPath = True
         End If
 
@@ -451,7 +451,7 @@ Partial Public Class clsClauseImporter
             Else
                 objNoParent.Add(newKeyword)
             End If
-            newKeyword.Add(True, editorIds, bIsStructural)
+            newKeyword.Add(True, editorIds, objSaveListItemType)
             ' Cancelling returns Nothing, but the entity, its links and the keywords added so far
             ' stay in the specification.
             If m_objListener.Worker.CancellationPending Then
@@ -516,9 +516,9 @@ Partial Public Class clsClauseImporter
                             ' The level comes from the count of non-empty underscore-separated
                             ' parts: 6 parts is first level and 7 is second. Any other count puts
                             ' the keyword in no list.
-                            Dim idCollBySecondary As Integer = newKWD.QUAVOVEXKeywordID.
+                            Dim intIDPartCount As Integer = newKWD.QUAVOVEXKeywordID.
                                         Split(New Char() {"_"c}, StringSplitOptions.RemoveEmptyEntries).Length
-                            Select Case idCollBySecondary
+                            Select Case intIDPartCount
                                 Case 6
                                     objFirstLevel.Add(newKWD)
                                 Case 7
@@ -532,7 +532,7 @@ Partial Public Class clsClauseImporter
 
                 ' Added again once ParentKeywordID is set; the first Add happened in the first
                 ' pass.
-                newKWD.Add(True, editorIds, bIsStructural)
+                newKWD.Add(True, editorIds, objSaveListItemType)
             Next objKeyword
 
         End If
@@ -604,7 +604,7 @@ Partial Public Class clsClauseImporter
 
                     .ParentEntityID = objNewEntity.EntityID
                 End With
-                newKeyword.Add(True, editorIds, bIsStructural)
+                newKeyword.Add(True, editorIds, objSaveListItemType)
             Next universalKeyword
 
 
@@ -619,9 +619,9 @@ Partial Public Class clsClauseImporter
         If m_objUserSpecification.IsOfficeMasterEditor = False AndAlso objNewEntity.Type <> Entity.enumEntityType.PreliminariesData Then
             ' Suffixes are not set in the office master editor or for preliminaries.
             objNewEntity.SetSuffix(existingClause,
-                                   isNewFile.TypeIdentifier,
+                                   objAddItem.TypeIdentifier,
                                    bCreatesFullPath,
-                                   bIsStructural,
+                                   objSaveListItemType,
                                    editorIds)
 
         End If
@@ -643,7 +643,7 @@ Partial Public Class clsClauseImporter
             ' 1, e.g. 3 existing links give 4.
             intNewEntitySortOrder += 1
             newLink.SortOrder = intNewEntitySortOrder
-            newLink.Add(True, editorIds, bIsStructural)
+            newLink.Add(True, editorIds, objSaveListItemType)
 
         End If
 
@@ -661,7 +661,7 @@ Partial Public Class clsClauseImporter
                 exdoc.Tpe2 = doc.Tpe2
                 exdoc.VisibleText = doc.VisibleText
                 exdoc.WorkSectionKey = doc.WorksectionKey
-                exdoc.Add(True, editorIds, bIsStructural)
+                exdoc.Add(True, editorIds, objSaveListItemType)
             Next doc
 
         End If
@@ -678,13 +678,13 @@ Partial Public Class clsClauseImporter
                             m_objUserSpecification,
                             objClause.ContractInfo(0).ContractNumber,
                             objClause.ContractInfo(0).ContractName)
-                objContract.Add(True, editorIds, bIsStructural)
+                objContract.Add(True, editorIds, objSaveListItemType)
             End If
 
             For Each contractInfoItem In objClause.ContractInfo
                 Dim newContractLink = ContractLinkInfo.CreateContractLinkInfo(objNewEntity, objContract)
                 newContractLink.AlternativeNum = contractInfoItem.AlternativeNumber
-                newContractLink.Add(True, editorIds, bIsStructural)
+                newContractLink.Add(True, editorIds, objSaveListItemType)
             Next
         End If
         ' Runs last so that everything of this clause exists before linked clauses are imported.
@@ -698,8 +698,8 @@ Partial Public Class clsClauseImporter
                         'The entity is only saved if it has not been saved already
                         If newKeyword IsNot Nothing Then
 
-                            Dim clsClassItemInfo = GetClassificationItemInfo(objAppearsWith.ClassificationItem)
-                            Dim objAppUserStateWrapper As New UserStateWrapper(newKeyword, objAppearsWith.ClassificationItem.LinkTitle, clsClassItemInfo)
+                            Dim objClassItemInfo = GetClassificationItemInfo(objAppearsWith.ClassificationItem)
+                            Dim objAppUserStateWrapper As New UserStateWrapper(newKeyword, objAppearsWith.ClassificationItem.LinkTitle, objClassItemInfo)
                             objAppUserStateWrapper.IfExistsDontCreate = True
                             If objUserStateWrapper.IsOfficeMaster Then
                                 objAppUserStateWrapper.IsOfficeMaster = True
@@ -715,7 +715,7 @@ Partial Public Class clsClauseImporter
                             If objClauseLookup Is Nothing Then
                                 objClauseLookup = New ClauseImportLookup
                             End If
-                            ImportClause(objAppearsWith, clsClassItemInfo, objClauseLookup, bSuppressFeedback, bCheckOut, objAppUserStateWrapper, isStructural, False, editorIds, True)
+                            ImportClause(objAppearsWith, objClassItemInfo, objClauseLookup, bSuppressFeedback, bCheckOut, objAppUserStateWrapper, isStructural, False, editorIds, True)
                         End If
 
                     Next

@@ -244,7 +244,7 @@ Partial Public Class clsClauseImporter
                                            objImportRoute As enumImportClauseRoute,
                                            objNewEnt As DorvaBex.Entity)
 
-        Dim [When] As String = If(m_objUserSpecification.IsOfficeMasterEditor, "OfficeMaster", "Job")
+        Dim ImportTo As String = If(m_objUserSpecification.IsOfficeMasterEditor, "OfficeMaster", "Job")
         Dim ImportRoute As String = [Enum].GetName(GetType(enumImportClauseRoute), objImportRoute)
         Dim ImportFrom As String = If(objUserStateWrapper.IsOfficeMaster, "Office Master", "QUAVOVEX")
         Dim ClauseName As String = objNodeTagInfo.ClauseName
@@ -252,7 +252,7 @@ Partial Public Class clsClauseImporter
         Dim ClauseNotation As String = objNewEnt?.FormatedNotation
 
         Client.Telemetry.AddEvent(
-            $"Add {ImportFrom} clause to {[When]}",
+            $"Add {ImportFrom} clause to {ImportTo}",
             New Dictionary(Of String, String) From {{"Import type", ImportRoute}, {"Clause Name", ClauseName}, {"Clause Notation", ClauseNotation}},
             Nothing)
     End Sub

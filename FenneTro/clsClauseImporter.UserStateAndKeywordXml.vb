@@ -63,8 +63,8 @@ Partial Public Class clsClauseImporter
 
             'Childkeyword
             Dim elm As XElement = objXElem
-            Dim k = New KeywordInfo
-            With k
+            Dim objKeywordInfo = New KeywordInfo
+            With objKeywordInfo
                 Dim outInt As Integer
 
                 'original keyword type will be used as a definitive type to pass in to handle keyword update when importing updates to the same clause that was imported from UPDB originally.
@@ -146,21 +146,21 @@ Partial Public Class clsClauseImporter
                 '2 options possible. One could be child issues, one could be child entities.
 
                 Dim lstEnts As New List(Of QUAVOVEXOnlineService.EntityInfo)
-                For Each eAEnt As XElement In elm.Elements(XName.Get("PrV")).Elements(XName.Get("SEnts")).Elements(XName.Get("RlEnt"))
+                For Each rlEntElement As XElement In elm.Elements(XName.Get("PrV")).Elements(XName.Get("SEnts")).Elements(XName.Get("RlEnt"))
                     Dim outGuid As Guid
                     ' Every RlEnt must contain an OfficeMasterID element, even an empty one, or
                     ' FirstOrDefault.Value throws.
-                    If Guid.TryParse(eAEnt.Elements(XName.Get("OfficeMasterID")).FirstOrDefault.Value, outGuid) Then
+                    If Guid.TryParse(rlEntElement.Elements(XName.Get("OfficeMasterID")).FirstOrDefault.Value, outGuid) Then
 
                         Dim boolFound As Boolean = False
 
-                        For Each iOMENt As OfficeMasterInfoCompressed In objOMI.ChildOfficeMasters
+                        For Each objChildOfficeMaster As OfficeMasterInfoCompressed In objOMI.ChildOfficeMasters
                             ' There is no early exit, so duplicate office masters with the same ID
                             ' are each added.
-                            If iOMENt._OfficeMaster_ID.Equals(outGuid) Then
+                            If objChildOfficeMaster._OfficeMaster_ID.Equals(outGuid) Then
                                 'this activity has an office master ID, that matches a parent office master ID of this clause
 
-                                lstEnts.Add(MapOfficeMasterInfoCompressedToEntityInfo(iOMENt))
+                                lstEnts.Add(MapOfficeMasterInfoCompressedToEntityInfo(objChildOfficeMaster))
 
                                 boolFound = True
                             End If
@@ -168,16 +168,16 @@ Partial Public Class clsClauseImporter
                         Next
                         ' An OfficeMasterID that parses but matches no child office master falls
                         ' back to matching by SourceID.
-                        If Not boolFound AndAlso Guid.TryParse(eAEnt.Elements(XName.Get("SourceID")).FirstOrDefault.Value, outGuid) Then
-                            For Each iQUAVOVEXEnt As EntityInfo In objOMI.ChildQUAVOVEX
-                                If iQUAVOVEXEnt.EntityID.Equals(outGuid) Then
+                        If Not boolFound AndAlso Guid.TryParse(rlEntElement.Elements(XName.Get("SourceID")).FirstOrDefault.Value, outGuid) Then
+                            For Each objChildEntity As EntityInfo In objOMI.ChildQUAVOVEX
+                                If objChildEntity.EntityID.Equals(outGuid) Then
                                     ' The count and ID list only grow for QUAVOVEX entities, not
                                     ' office master matches. m_LstID must already be non-null
                                     ' here.
                                     m_intOMTotalCount += 1
                                     m_LstID.Add(outGuid)
 
-                                    lstEnts.Add(iQUAVOVEXEnt)
+                                    lstEnts.Add(objChildEntity)
                                 End If
 
                             Next
@@ -185,24 +185,24 @@ Partial Public Class clsClauseImporter
                         End If
 
 
-                    ElseIf Guid.TryParse(eAEnt.Elements(XName.Get("SourceID")).FirstOrDefault.Value, outGuid) Then
+                    ElseIf Guid.TryParse(rlEntElement.Elements(XName.Get("SourceID")).FirstOrDefault.Value, outGuid) Then
                         'Find the Entity Name and ID in the office master?
-                        For Each iQUAVOVEXEnt As EntityInfo In objOMI.ChildQUAVOVEX
-                            If iQUAVOVEXEnt.EntityID.Equals(outGuid) Then
+                        For Each objChildEntity As EntityInfo In objOMI.ChildQUAVOVEX
+                            If objChildEntity.EntityID.Equals(outGuid) Then
                                 'found the child node, now set the XElement on the parent
 
                                 Dim newElm As New XElement(XName.Get("LinkOMEntID"))
                                 ' The RlEnt must have a childEntityID element. Appending to
                                 ' BodyXml changes the shared entity in objOMI, so importing it
                                 ' again appends another LinkOMEntID.
-                                newElm.Add(eAEnt.Elements(XName.Get("childEntityID")).FirstOrDefault.Value)
+                                newElm.Add(rlEntElement.Elements(XName.Get("childEntityID")).FirstOrDefault.Value)
 
-                                iQUAVOVEXEnt.BodyXml &= newElm.ToString()
+                                objChildEntity.BodyXml &= newElm.ToString()
 
                                 m_intOMTotalCount += 1
                                 m_LstID.Add(outGuid)
 
-                                lstEnts.Add(iQUAVOVEXEnt)
+                                lstEnts.Add(objChildEntity)
                             End If
                         Next
                     End If
@@ -274,9 +274,9 @@ Partial Public Class clsClauseImporter
 
             ' This runs after tpe has been read, so for user guidance codes the corrected type
             ' replaces the parsed one.
-            Call CorrectGuidanceIdAndKeywordType(k)
+            Call CorrectGuidanceIdAndKeywordType(objKeywordInfo)
 
-            lstReturnLSTKeywordInfo.Add(k)
+            lstReturnLSTKeywordInfo.Add(objKeywordInfo)
 
             Return lstReturnLSTKeywordInfo
         Catch ex As Exception

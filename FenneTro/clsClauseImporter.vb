@@ -609,7 +609,7 @@ Partial Public Class clsClauseImporter
 
 
     Private Sub GetWorkSection(ByVal workSectionInfo() As QUAVOVEXNavigatorNodeTag)
-        Dim entityInfoCachingDictionary As New List(Of clsWorksectionToEntityInfoWrapper)
+        Dim lstWorksectionEntityInfos As New List(Of clsWorksectionToEntityInfoWrapper)
 
         ' Progress restarts at 0 for each call. By contrast, DownloadSystemClauseSync adds 10
         ' without resetting.
@@ -631,7 +631,7 @@ Partial Public Class clsClauseImporter
             Dim entityInfos As List(Of QUAVOVEXOnlineService.EntityInfo) = ProcessWorksectionTag(objWorksectionClauseInfo, clausedownLoadClient, officeMastersClient)
             ' Each worksection adds one step per clause it returned.
             _progressMessageItemsCount += entityInfos.Count
-            entityInfoCachingDictionary.Add(New clsWorksectionToEntityInfoWrapper(objWorksectionClauseInfo, entityInfos))
+            lstWorksectionEntityInfos.Add(New clsWorksectionToEntityInfoWrapper(objWorksectionClauseInfo, entityInfos))
         Next
         Finally
             CloseServiceClient(officeMastersClient)
@@ -639,7 +639,7 @@ Partial Public Class clsClauseImporter
         End Try
 
         ' Perform actual clause import
-        For Each workSection As clsWorksectionToEntityInfoWrapper In entityInfoCachingDictionary
+        For Each workSection As clsWorksectionToEntityInfoWrapper In lstWorksectionEntityInfos
             _progTitle = String.Format("Adding {0}-{1}-{2} {3}", workSection.WorkSectionInfo.Group,
                                       workSection.WorkSectionInfo.SubGroup, workSection.WorkSectionInfo.WorkSection, workSection.WorkSectionInfo.WorkSectionName)
             ImportWorksection(workSection.WorkSectionInfo, workSection.EntityInfos.ToArray)
