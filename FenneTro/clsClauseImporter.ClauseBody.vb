@@ -542,7 +542,6 @@ Partial Public Class clsClauseImporter
         ' systems, and U_Quant only to manufacturer products and system performance.
         If Not objUserStateWrapper.UniversalKeywordsOverriden Then
             'Assign the U_kwd fields 
-            Dim tmpNotation As String = objClause.Notation
             Dim universalKeywordList = UniversalKeyword.DefaultUniversalKeywordList(objNewEntity.Type)
             For Each universalKeyword In universalKeywordList
 
@@ -573,7 +572,7 @@ Partial Public Class clsClauseImporter
                     ' The notation prefix ties the ID to this clause, e.g. "X10" and "U_Tpe" give
                     ' "X10_U_Tpe". GuidanceID keeps the bare ID, which the office master check
                     ' above and the U_Tpe check below match.
-                    .QUAVOVEXKeywordID = tmpNotation & "_" & universalKeyword.QUAVOVEXKeywordID
+                    .QUAVOVEXKeywordID = objClause.Notation & "_" & universalKeyword.QUAVOVEXKeywordID
                     .KeywordType = Keyword.KeywordTypes.NamedUniversal
                     .NumericValue = universalKeyword.NumericValue
                     .GuidanceID = universalKeyword.QUAVOVEXKeywordID

@@ -282,11 +282,10 @@ Partial Public Class clsClauseImporter
 
 	Private Sub ImportOfficeMasterClause(officeMaster As QUAVOVEXOnlineService.OfficeMasterInfoCompressed, userState As UserStateWrapper, isStructural As Boolean)
 		Try
-			Dim objOfficeMaster As QUAVOVEXOnlineService.OfficeMasterInfoCompressed = officeMaster
 			Dim objEntityInfo As QUAVOVEXOnlineService.EntityInfo
 			With userState
 				Dim objNodeTagInfo As QUAVOVEXNavigatorNodeTag = .ClauseInfo
-				If objOfficeMaster Is Nothing Then Return
+				If officeMaster Is Nothing Then Return
 				' Any missing group, subgroup or worksection name is fetched by joining the codes
 				' with "_", e.g. group "X", subgroup "Y" gives "X_Y". An empty title leaves the
 				' name as it was.
@@ -314,7 +313,7 @@ Partial Public Class clsClauseImporter
 				' The total is taken from whatever m_LstID holds after mapping, so the list is
 				' cleared first.
 				m_LstID.Clear()
-				objEntityInfo = MapOfficeMasterInfoCompressedToEntityInfo(objOfficeMaster)
+				objEntityInfo = MapOfficeMasterInfoCompressedToEntityInfo(officeMaster)
 				m_intOMTotalCount = m_LstID.Count
 				m_intOMProgress = 0
 				' The count starts at 1 to include this office master clause itself, before the
@@ -334,14 +333,14 @@ Partial Public Class clsClauseImporter
 					End If
 					' An executive-summary office master with no body uses its contract XML as the
 					' body.
-					If objEntityInfo.GuidanceID.StartsWith("00_") AndAlso objEntityInfo.BodyXml Is Nothing AndAlso Not String.IsNullOrEmpty(CStr(objOfficeMaster._PMContract)) Then objEntityInfo.BodyXml = CStr(objOfficeMaster._PMContract)
+					If objEntityInfo.GuidanceID.StartsWith("00_") AndAlso objEntityInfo.BodyXml Is Nothing AndAlso Not String.IsNullOrEmpty(CStr(officeMaster._PMContract)) Then objEntityInfo.BodyXml = CStr(officeMaster._PMContract)
 				End If
 				If m_objUserSpecification.IsOfficeMasterEditor Then
 					Dim objClauseLookup As New ClauseImportLookup
 					ImportClause(objEntityInfo, objNodeTagInfo, objClauseLookup, True, False, userState, isStructural, True, Nothing, False)
 					m_UseOfficeMasterFeedback = False
 					Dim lstOnlineWrapper As New List(Of QUAVOVEXOnlineService.ValidateResult)
-					lstOnlineWrapper.AddRange(objOfficeMaster.ValResult)
+					lstOnlineWrapper.AddRange(officeMaster.ValResult)
 					Dim lstSpecWrapper = ElteNex.ValidateMappers.MapOnlineValidateResultsToWrapper(lstOnlineWrapper)
 					' Value requires the mapped entity to carry an office master ID; if it is
 					' Nothing, this throws and falls through to the error handler.

@@ -504,7 +504,6 @@ Partial Public Class clsClauseImporter
                                                       isStructural As Boolean, _
                                                       editorIds As List(Of Guid)) As Entity
 
-        Dim objReturnedEntity As Entity = objExistingClause
         Dim primaryCI_Existing = objExistingClause.PrimaryClassificationItem
         Dim saveListType = If(isStructural, SaveListItemType.Structural, SaveListItemType.NonStructural)
         'this is an existing CI and entity
@@ -552,7 +551,7 @@ Partial Public Class clsClauseImporter
         End If
         'no need to import data
         strCawsNotation = primaryCI_Existing.Notation
-        Return objReturnedEntity
+        Return objExistingClause
 
     End Function
 

@@ -171,8 +171,7 @@ Partial Public Class clsClauseImporter
                     ' Timeouts reach the listener as AddToJobTimeOutException. Any other exception
                     ' is passed on unchanged. In both cases nothing is imported or committed.
                     If TypeOf ex Is TimeoutException Then
-                        Dim objTimeoutException As New AddToJobTimeOutException
-                        m_objListener.ErrorHandler(objTimeoutException)
+                        m_objListener.ErrorHandler(New AddToJobTimeOutException)
                     Else
                         m_objListener.ErrorHandler(ex)
                     End If
@@ -489,9 +488,8 @@ Partial Public Class clsClauseImporter
         _progressMessageItemsCount += numChildEntities
         _progressEntitiesCount = numChildEntities
 
-        Dim objIdArray As QUAVOVEXOnlineService.EntityClassificationItem() = entityClassificationItems
         Dim lstIDs = New List(Of Guid)
-        For Each objIdentifier As QUAVOVEXOnlineService.EntityClassificationItem In objIdArray
+        For Each objIdentifier As QUAVOVEXOnlineService.EntityClassificationItem In entityClassificationItems
             If entitiesByClassifications.ContainsKey(objIdentifier) Then
                 Dim entity As QUAVOVEXOnlineService.EntityInfo = entitiesByClassifications(objIdentifier)
                 m_objUserSpecification.SuppressEmptyValueUpdate = True

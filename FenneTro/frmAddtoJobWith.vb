@@ -273,7 +273,6 @@ Public Class frmAddtoJobWith
 
         Dim items As New List(Of ListViewItem)()
 
-        Dim objSpec As Specification = m_objSpec
         Dim lstUsedSystems As New List(Of String)
 
 
@@ -282,7 +281,7 @@ Public Class frmAddtoJobWith
             ' job entity would be listed once per variant.
             If lstUsedSystems.Contains(objSystem.QUAVOVEXSystemNotation) = False Then
                 lstUsedSystems.Add(objSystem.QUAVOVEXSystemNotation)
-                Dim lstJobEntities As List(Of Entity) = objSpec.GetEntitiesByCawsNotation(objSystem.QUAVOVEXSystemNotation)
+                Dim lstJobEntities As List(Of Entity) = m_objSpec.GetEntitiesByCawsNotation(objSystem.QUAVOVEXSystemNotation)
                 For Each objEntity As Entity In lstJobEntities
                     If objEntity.IsExcluded Then
                         Continue For

@@ -424,8 +424,7 @@ Partial Public Class ucQUAVOVEXNavigator
         Using oQUAVOVEXOnlineService As New ElteNex.QUAVOVEXOnlineService.SuggestedEntitiesClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_SuggestedEntities)
 
 
-            Dim results = oQUAVOVEXOnlineService.GetSearchResultsForString(searchTerm, filters, strobfuscatedToken, includeOfficeMasters)
-            Return results
+            Return oQUAVOVEXOnlineService.GetSearchResultsForString(searchTerm, filters, strobfuscatedToken, includeOfficeMasters)
         End Using
 
     End Function
