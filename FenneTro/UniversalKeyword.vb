@@ -112,7 +112,7 @@ Public Class UniversalKeyword
             .KeywordName = KeywordName,
             .KeywordValue = KeywordValue,
             .QUAVOVEXKeywordID = "_KWDID_USR_" & QUAVOVEXKeywordID,
-            .KeywordType = 1,
+            .KeywordType = Keyword.KeywordTypes.Universal,
             .SortOrder = SortOrder,
             .IsHidden = IsHidden}
     End Function

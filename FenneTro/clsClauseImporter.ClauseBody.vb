@@ -463,7 +463,7 @@ Partial Public Class clsClauseImporter
         If dictNewKeywords.Count > 0 Then
             For Each objKeyword In objClause.Keywords
                 If m_objUserSpecification.IsOfficeMasterEditor Then
-                    If objKeyword.KeywordType Is Nothing OrElse objKeyword.KeywordType = 1 Then
+                    If objKeyword.KeywordType Is Nothing OrElse objKeyword.KeywordType = Keyword.KeywordTypes.Universal Then
                         Continue For
                     End If
                 End If

@@ -296,29 +296,29 @@ Partial Public Class clsClauseImporter
             '' Added condition for u keywords so that corresponding master keyword is imported instead of u keywords
             Case "U_Tpe_USR"
                 kwi.GuidanceID = "U_Tpe"
-                kwi.KeywordType = 1
+                kwi.KeywordType = Keyword.KeywordTypes.Universal
             Case "U_Des_USR"
                 kwi.GuidanceID = "U_Des"
-                kwi.KeywordType = 1
+                kwi.KeywordType = Keyword.KeywordTypes.Universal
             Case "U_Fun_USR"
                 kwi.GuidanceID = "U_Fun"
-                kwi.KeywordType = 1
+                kwi.KeywordType = Keyword.KeywordTypes.Universal
             Case "U_Loc_USR"
                 kwi.GuidanceID = "U_Loc"
-                kwi.KeywordType = 1
+                kwi.KeywordType = Keyword.KeywordTypes.Universal
             Case "U_EC_USR"
                 kwi.GuidanceID = "U_EC"
-                kwi.KeywordType = 1
+                kwi.KeywordType = Keyword.KeywordTypes.Universal
             Case "U_Quant_USR"
                 kwi.GuidanceID = "U_Quant"
-                kwi.KeywordType = 1
+                kwi.KeywordType = Keyword.KeywordTypes.Universal
             Case Else
                 ' This is a substring match, unlike the exact cases above. Replace strips every
                 ' "_USR", so "R_Per_USR" becomes "R_Per" with type 3, whereas exact U_ codes get
                 ' type 1.
                 If kwi.GuidanceID.Contains("R_Per_USR") OrElse kwi.GuidanceID.Contains("R_Exe_USR") OrElse kwi.GuidanceID.Contains("R_Com_USR") OrElse kwi.GuidanceID.Contains("R_FM_USR") Then
                     kwi.GuidanceID = kwi.GuidanceID.Replace("_USR", "")  'These are real issues. Title them as real issues
-                    kwi.KeywordType = 3
+                    kwi.KeywordType = Keyword.KeywordTypes.Relational
                 End If
         End Select
     End Sub

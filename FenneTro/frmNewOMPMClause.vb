@@ -1056,7 +1056,7 @@ Partial Public Class frmNewOMPMClause
         With objKeyword
             .HasSVals = True
             .IsComponent = False
-            .KeywordType = 5
+            .KeywordType = Keyword.KeywordTypes.UserAuthored
 
             ' Set default value
             Select Case objKeywordType
