@@ -39,10 +39,10 @@ Partial Public Class ucProjectNavigator
         If ProjectNavigatorModes.ListViewOnly = Me.NavigatorMode Then
             InitialiseListView()
             lvwSystems.Visible = True
-        ElseIf ElteNex.Settings.DisplaySettings.DefaultViewType = 0 Then
+        ElseIf ElteNex.Settings.DisplaySettings.DefaultViewType = ProjectNavigatorModes.TreeView Then
             InitialiseProjectTreeView(False)
             tvSpec.Visible = True
-        ElseIf 1 = ElteNex.Settings.DisplaySettings.DefaultViewType Then
+        ElseIf ProjectNavigatorModes.ListView = ElteNex.Settings.DisplaySettings.DefaultViewType Then
             InitialiseListView()
             lvwSystems.Visible = True
         Else

@@ -528,21 +528,21 @@ Partial Public Class ucQUAVOVEXNavigator
             Dim nType As Integer
             Select Case objType
                 Case DorvaBex.Entity.enumEntityType.cawsSystem
-                    nType = 1
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.SystemOutline
                 Case DorvaBex.Entity.enumEntityType.cawsPerformance
-                    nType = 2
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.SystemPerformance
                 Case DorvaBex.Entity.enumEntityType.cawsProduct
-                    nType = 4
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.Product
                 Case DorvaBex.Entity.enumEntityType.cawsCustomMade
-                    nType = 8
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.Fabrication
                 Case DorvaBex.Entity.enumEntityType.cawsExecution
-                    nType = 16
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.Execution
                 Case DorvaBex.Entity.enumEntityType.cawsCompletion
-                    nType = 32
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.SystemCompletion
                 Case DorvaBex.Entity.enumEntityType.cawsFM
-                    nType = 64
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.FacilitiesManagement
                 Case DorvaBex.Entity.enumEntityType.Preliminary
-                    nType = 256
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.Prelim
             End Select
             If (objBitMask And nType) = nType Then
                 Return True
