@@ -40,25 +40,25 @@ Public Class frmAddtoJobWith
         End Sub
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
             Dim returnVal As Integer = -1
-            Dim Item1 As String = DirectCast(x, ListViewItem).SubItems(Col).Text
-            Dim Item2 As String = DirectCast(y, ListViewItem).SubItems(Col).Text
+            Dim strTextX As String = DirectCast(x, ListViewItem).SubItems(Col).Text
+            Dim strTextY As String = DirectCast(y, ListViewItem).SubItems(Col).Text
             ' Underscores are removed and both notations are compared as integers, so "9_10" (910)
             ' sorts before "10_05" (1005).
             If Col = 1 Then
-                Dim X1 As KeywordToSystemWrapper = DirectCast(DirectCast(x, ListViewItem).Tag, KeywordToSystemWrapper)
-                Dim X2 As KeywordToSystemWrapper = DirectCast(DirectCast(y, ListViewItem).Tag, KeywordToSystemWrapper)
-                Dim IntX1 As Integer
-                Dim IntX2 As Integer
+                Dim objSystemX As KeywordToSystemWrapper = DirectCast(DirectCast(x, ListViewItem).Tag, KeywordToSystemWrapper)
+                Dim objSystemY As KeywordToSystemWrapper = DirectCast(DirectCast(y, ListViewItem).Tag, KeywordToSystemWrapper)
+                Dim intNotationX As Integer
+                Dim intNotationY As Integer
                 ' If either value fails to parse, the displayed text is compared instead. That
                 ' happens with non-digits or with more than Int32.MaxValue (2147483647), for
                 ' example a 12-digit notation.
-                If Int32.TryParse(X1.QUAVOVEXSystemNotation.Replace("_", ""), IntX1) AndAlso Int32.TryParse(X2.QUAVOVEXSystemNotation.Replace("_", ""), IntX2) Then
-                    returnVal = IntX1.CompareTo(IntX2)
+                If Int32.TryParse(objSystemX.QUAVOVEXSystemNotation.Replace("_", ""), intNotationX) AndAlso Int32.TryParse(objSystemY.QUAVOVEXSystemNotation.Replace("_", ""), intNotationY) Then
+                    returnVal = intNotationX.CompareTo(intNotationY)
                 Else
-                    returnVal = [String].Compare(Item1, Item2)
+                    returnVal = [String].Compare(strTextX, strTextY)
                 End If
             Else
-                returnVal = [String].Compare(Item1, Item2)
+                returnVal = [String].Compare(strTextX, strTextY)
             End If
             ' Determine whether the sort order is descending.
             If order = SortOrder.Descending Then
@@ -185,7 +185,7 @@ Public Class frmAddtoJobWith
                 AddHandler .RunWorkerCompleted, AddressOf bw_RunWorkerCompleted
                 .RunWorkerAsync()
             Else
-                AddHandler .RunWorkerCompleted, AddressOf bw_RunWorkerCompleted2
+                AddHandler .RunWorkerCompleted, AddressOf bw_RunWorkerCompletedInJob
                 .RunWorkerAsync()
             End If
         End With
@@ -204,7 +204,7 @@ Public Class frmAddtoJobWith
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub bw_RunWorkerCompleted2()
+    Private Sub bw_RunWorkerCompletedInJob()
         PopulateListView(True)
         Me.Cursor = Cursors.Default
     End Sub
@@ -392,22 +392,22 @@ Public Class frmAddtoJobWith
                 caws = caws.Replace("-", "_")
                 ' Draft office masters never match, and only the first keyword with that notation
                 ' is used.
-                Dim jobASystem = (keywords.Where(Function(objSystem) (objSystem.Value.Notation = caws) And OfficeMaster._IsDraft = False)).Select(Function(objSystem) objSystem.Value).FirstOrDefault()
+                Dim objMatchingSystem = (keywords.Where(Function(objSystem) (objSystem.Value.Notation = caws) And OfficeMaster._IsDraft = False)).Select(Function(objSystem) objSystem.Value).FirstOrDefault()
 
                 'Office Masters
-                If jobASystem IsNot Nothing Then
-                    jobASystem.IsOfficeMaster = True
+                If objMatchingSystem IsNot Nothing Then
+                    objMatchingSystem.IsOfficeMaster = True
                     Dim objSystemID As System.Guid
-                    ' jobASystem came from keywords, so a key is found. If several entries share
+                    ' objMatchingSystem came from keywords, so a key is found. If several entries share
                     ' the clause ID, the first one's key is used.
                     For Each objSystem As KeyValuePair(Of Guid, ElteNex.QUAVOVEXOnlineService.EntityClassificationItem) In keywords
-                        If objSystem.Value.ClauseID = jobASystem.ClauseID Then
+                        If objSystem.Value.ClauseID = objMatchingSystem.ClauseID Then
                             objSystemID = objSystem.Key
                             Exit For
                         End If
                     Next
 
-                    parentnode = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(jobASystem)
+                    parentnode = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(objMatchingSystem)
                     Dim HasServiceLevel As Boolean = HasServiceLevelToAddNode(parentnode, objLicenceInfo)
 
                     Dim strTitle As String = OfficeMaster._Title
@@ -422,7 +422,7 @@ Public Class frmAddtoJobWith
 
                     ' The office-master ID passed here is what gives the row the office-master
                     ' icon and the longer Name.
-                    parents.Add(New KeywordToSystemWrapper(objSystemID, jobASystem.ClauseID, strTitle, jobASystem.Notation, OfficeMaster._OfficeMaster_ID, HasServiceLevel))
+                    parents.Add(New KeywordToSystemWrapper(objSystemID, objMatchingSystem.ClauseID, strTitle, objMatchingSystem.Notation, OfficeMaster._OfficeMaster_ID, HasServiceLevel))
                 End If
             Next
 

@@ -163,9 +163,9 @@ Partial Public Class ucProjectNavigator
                 ' clause-level CAWS notation, or has the same one and a lower Identifier. The new node
                 ' goes directly after that system's node when that node is already in the tree.
                 Dim strSystemNodeNameAbove As String = systemsOfWorkSection.Where(Function(f As SystemEntity)
-                                                                                      Dim circa = f.CAWSNotation(ClassificationItem.enumCawsLevel.Clause) > objSystem.CAWSNotation(ClassificationItem.enumCawsLevel.Clause)
-                                                                                      Dim incomplete = (f.CAWSNotation(ClassificationItem.enumCawsLevel.Clause) = objSystem.CAWSNotation(ClassificationItem.enumCawsLevel.Clause)) AndAlso (f.IdentifierTextValue < objSystem.IdentifierTextValue)
-                                                                                      Return circa OrElse incomplete
+                                                                                      Dim hasGreaterClauseNotation = f.CAWSNotation(ClassificationItem.enumCawsLevel.Clause) > objSystem.CAWSNotation(ClassificationItem.enumCawsLevel.Clause)
+                                                                                      Dim hasSameClauseNotationAndLowerIdentifier = (f.CAWSNotation(ClassificationItem.enumCawsLevel.Clause) = objSystem.CAWSNotation(ClassificationItem.enumCawsLevel.Clause)) AndAlso (f.IdentifierTextValue < objSystem.IdentifierTextValue)
+                                                                                      Return hasGreaterClauseNotation OrElse hasSameClauseNotationAndLowerIdentifier
                                                                                   End Function).Select(Function(f) f.EntityID.ToString()).LastOrDefault()
 
                 Dim objSystemNodeAbove As Node = objWorkSectionNode.Nodes.Find(strSystemNodeNameAbove, False).FirstOrDefault()
