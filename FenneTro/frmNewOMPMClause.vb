@@ -280,8 +280,8 @@ Partial Public Class frmNewOMPMClause
 
         'set up sort order for visible keywords
         For I As Integer = 0 To m_objKeywords.Count - 1
-            Dim objKeyword As QUAVOVEXSpecificationOnlineServices.KeywordInfo = CType(m_objKeywords(I), QUAVOVEXSpecificationOnlineServices.KeywordInfo)
-            Dim objKeywordListItem As KeywordListItem = CType(m_objKeywordNames(I), KeywordListItem)
+            Dim objKeyword As QUAVOVEXSpecificationOnlineServices.KeywordInfo = m_objKeywords(I)
+            Dim objKeywordListItem As KeywordListItem = m_objKeywordNames(I)
 
             objKeyword.SortOrder = objSortOrder
             objKeyword.QUAVOVEXKeywordID = "_KWDID_USR"
@@ -1074,7 +1074,7 @@ Partial Public Class frmNewOMPMClause
 
     Private Sub clbUniversalKeywords_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbUniversalKeywords.ItemCheck
         ' ItemCheck fires before the check changes, so NewValue is the state being set.
-        Dim objUniversalKeyword As UniversalKeyword = CType(m_objVisibleUniversalKeywords(e.Index), UniversalKeyword)
+        Dim objUniversalKeyword As UniversalKeyword = m_objVisibleUniversalKeywords(e.Index)
         If e.NewValue = CheckState.Checked Then
             objUniversalKeyword.IsHidden = False
         Else
@@ -1084,7 +1084,7 @@ Partial Public Class frmNewOMPMClause
 
     Private Sub clbRelationships_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles clbRelationships.ItemCheck
         ' Every relational keyword is listed, so list box indices match m_objRelationalKeywords.
-        Dim objRelationalKeyword As RelationalKeyword = CType(m_objRelationalKeywords(e.Index), RelationalKeyword)
+        Dim objRelationalKeyword As RelationalKeyword = m_objRelationalKeywords(e.Index)
         If e.NewValue = CheckState.Checked Then
             objRelationalKeyword.IsHidden = False
         Else

@@ -350,7 +350,7 @@ Partial Public Class ucQUAVOVEXNavigator
             If newTag.Group.Equals("00") OrElse newTag.Group.Equals("05") Then
 
                 ' The last argument is True only for group "05".
-                Dim frmQUAVOVEXAddOMPMClauseToSpec As frmNewOMPMClause = New frmNewOMPMClause(Nothing, Entity.enumEntityType.clsCAWSClause, newTag, _licenceInfo, CBool(newTag.Group.Equals("05")))
+                Dim frmQUAVOVEXAddOMPMClauseToSpec As frmNewOMPMClause = New frmNewOMPMClause(Nothing, Entity.enumEntityType.clsCAWSClause, newTag, _licenceInfo, newTag.Group.Equals("05"))
 
                 If frmQUAVOVEXAddOMPMClauseToSpec.ShowDialog = Windows.Forms.DialogResult.OK Then
                     newTag.ClauseTypes = CInt(frmQUAVOVEXAddOMPMClauseToSpec.ContractCode)
