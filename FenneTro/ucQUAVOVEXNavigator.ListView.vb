@@ -20,12 +20,12 @@ Partial Public Class ucQUAVOVEXNavigator
                 ' For QUAVOVEX and office-master rows, subitem 6 holds the source key. Any value
                 ' other than "OM" gets the resources icon. The text is cleared afterwards so only
                 ' the icon shows in that column.
-                If obj.SubItems(6).Text.Equals("OM") Then
-                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, 6, lvwSystems.SmallImageList.Images.IndexOfKey("OM"), True)
-                    obj.SubItems(6).Text = ""
+                If obj.SubItems(ImageColumnIndex).Text.Equals("OM") Then
+                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, ImageColumnIndex, lvwSystems.SmallImageList.Images.IndexOfKey("OM"), True)
+                    obj.SubItems(ImageColumnIndex).Text = ""
                 Else
-                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, 6, lvwSystems.SmallImageList.Images.IndexOfKey("quavovex-resources"), True)
-                    obj.SubItems(6).Text = ""
+                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, ImageColumnIndex, lvwSystems.SmallImageList.Images.IndexOfKey("quavovex-resources"), True)
+                    obj.SubItems(ImageColumnIndex).Text = ""
                 End If
             End If
         Next
