@@ -235,11 +235,11 @@ Partial Public Class ucQUAVOVEXNavigator
         Dim lviItems As New List(Of ListViewItem)
         For Each omItem As OfficeMasterInfoLite In officeMasters
             Dim omInfoLite As New OMCacheItem(omItem)
-            Dim classificationItems = GetEntityClassificationItemFromOfficeMasterItem(omInfoLite)
-            classificationItems.IsOfficeMaster = True
+            Dim classificationItem = GetEntityClassificationItemFromOfficeMasterItem(omInfoLite)
+            classificationItem.IsOfficeMaster = True
 
             Dim strTitle = omItem._Title
-            Dim navTag = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(classificationItems)
+            Dim navTag = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(classificationItem)
             Dim strKey = strTitle
             ' The service level from the office master replaces whatever the tag factory set, and
             ' it drives the licence check further down.

@@ -17,14 +17,14 @@ Namespace Services
         End Sub
 
         Public Function GetSourceIdForNotation(notation As String) As Guid
-            Using clsCAWSService As New CAWSServiceClient(_cawsEndpoint)
-                Return clsCAWSService.GetNBSIDFromNotation(notation)
+            Using cawsClient As New CAWSServiceClient(_cawsEndpoint)
+                Return cawsClient.GetNBSIDFromNotation(notation)
             End Using
         End Function
 
         Public Function CheckForParentSystems(clauseId As Guid) As Boolean
-            Using clsCAWSService As New CAWSServiceClient(_cawsEndpoint)
-                Return clsCAWSService.HasParentSystems(clauseId)
+            Using cawsClient As New CAWSServiceClient(_cawsEndpoint)
+                Return cawsClient.HasParentSystems(clauseId)
             End Using
         End Function
 
