@@ -39,9 +39,9 @@ Partial Public Class frmNewOMPMClause
                 ' Numeric comparison puts "95" before "101". If either text is not an integer, the
                 ' pair falls back to a culture-sensitive string comparison, under which "101"
                 ' comes first.
-                Dim x1, y1 As Integer
-                If Integer.TryParse(stringX, x1) AndAlso Integer.TryParse(stringY, y1) Then
-                    returnVal = x1.CompareTo(y1)
+                Dim intNumberX, intNumberY As Integer
+                If Integer.TryParse(stringX, intNumberX) AndAlso Integer.TryParse(stringY, intNumberY) Then
+                    returnVal = intNumberX.CompareTo(intNumberY)
                 Else
                     returnVal = [String].Compare(stringX, stringY)
                 End If

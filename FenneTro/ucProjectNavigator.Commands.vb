@@ -342,22 +342,22 @@ Partial Public Class ucProjectNavigator
 
         ' get a list of nodes that are expanded
         Dim arrExpandedNodes As New List(Of String)
-        Dim contd As Boolean = True
-        Dim si As Integer = 0
-        Dim tvnodes As Node
+        Dim bMoreNodes As Boolean = True
+        Dim intFlatIndex As Integer = 0
+        Dim objFlatNode As Node
 
         ' GetNodeByFlatIndex returns Nothing once the index passes the last node, which ends the
         ' loop. Only node names are kept, because the nodes are rebuilt below and the old Node
         ' objects are discarded.
-        Do While contd
-            tvnodes = tvSpec.GetNodeByFlatIndex(si)
-            If Not tvnodes Is Nothing Then
-                If tvnodes.Expanded Then
-                    arrExpandedNodes.Add(tvnodes.Name)
+        Do While bMoreNodes
+            objFlatNode = tvSpec.GetNodeByFlatIndex(intFlatIndex)
+            If Not objFlatNode Is Nothing Then
+                If objFlatNode.Expanded Then
+                    arrExpandedNodes.Add(objFlatNode.Name)
                 End If
-                si += 1
+                intFlatIndex += 1
             Else
-                contd = False
+                bMoreNodes = False
             End If
         Loop
 

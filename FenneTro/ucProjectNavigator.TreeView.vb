@@ -532,23 +532,23 @@ Partial Public Class ucProjectNavigator
                 newNode.Name = cltItem.Notation
                 newNode.Tag = newNodeTag
 
-                Dim s As String = "folder"
-                Me.AppendValidateIcon(hasPermissionToSeeNotifications, newNodeTag.ValidateActionsOutstanding, s)
-                newNode.ImageKey = s
+                Dim strImageKey As String = "folder"
+                Me.AppendValidateIcon(hasPermissionToSeeNotifications, newNodeTag.ValidateActionsOutstanding, strImageKey)
+                newNode.ImageKey = strImageKey
                 newNode.ExpandVisibility = eNodeExpandVisibility.Visible
                 tvSpec.Nodes.Add(newNode)
             ElseIf cltItem.IsEditableWorksection AndAlso cltItem.GetEditableWorksections Then
                 newNode = New Node(cltItem.CAWSNotation & " " & cltItem.Title, ElementStyleNormal)
                 newNode.Name = cltItem.Notation
                 newNode.Tag = newNodeTag
-                Dim s As String = ""
+                Dim strImageKey As String = ""
                 If cltItem.IsPrelim Then
-                    s = "project-management"
+                    strImageKey = "project-management"
                 Else
-                    s = "folder"
+                    strImageKey = "folder"
                 End If
-                Me.AppendValidateIcon(hasPermissionToSeeNotifications, newNodeTag.ValidateActionsOutstanding, s)
-                newNode.ImageKey = s
+                Me.AppendValidateIcon(hasPermissionToSeeNotifications, newNodeTag.ValidateActionsOutstanding, strImageKey)
+                newNode.ImageKey = strImageKey
                 newNode.ExpandVisibility = eNodeExpandVisibility.Visible
                 tvSpec.Nodes.Add(newNode)
             End If

@@ -55,11 +55,11 @@ Partial Public Class ucQUAVOVEXNavigator
                 Dim strType = GetTypeFriendlyText(entJob.Type)
                 lviNodeJob.ImageKey = strImageKey
                 lviNodeJob.SubItems.Add(strType)
-                Dim arr = entJob.Notation.Split("_"c)
+                Dim arrNotationParts = entJob.Notation.Split("_"c)
                 ' Notation must split on "_" into at least three parts, or indexing throws; for
                 ' example "F_10_20_30" becomes "F-10-20" and anything after the third part is
                 ' dropped.
-                lviNodeJob.SubItems.Add($"{arr(0)}-{arr(1)}-{arr(2)}")
+                lviNodeJob.SubItems.Add($"{arrNotationParts(0)}-{arrNotationParts(1)}-{arrNotationParts(2)}")
                 lviNodeJob.SubItems.Add(entJob.CAWSNotationShort)
 
                 If entJob.LastModifiedDate.HasValue Then
