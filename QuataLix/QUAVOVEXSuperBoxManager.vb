@@ -121,7 +121,6 @@ Public Class QUAVOVEXSuperBoxManager
                     ' GetExistingClauses reads it.
                     m_objSuggestedClauses = New List(Of String)
 
-                    'ZD 59837 start
                     If objKeyword.KeywordType = Keyword.KeywordTypes.VisibleOptionToSystemAddClause AndAlso objKeyword.GuidanceID = "U_Loc" Then
                         ' Location keywords get only the spaces, contractor and document
                         ' cross-reference sections. DisplayLocationKeywordSuperBox relies on the
@@ -129,7 +128,6 @@ Public Class QUAVOVEXSuperBoxManager
                         DisplayLocationKeywordSuperBox(objPosition, intPreferredWidth)
                         Exit Sub
                     End If
-                    'ZD 59837 END
                     Select Case objKeyword.KeywordType
                         Case Keyword.KeywordTypes.VisibleOptionToSystemAddClause, Keyword.KeywordTypes.OptionToDeleteClause, Keyword.KeywordTypes.MustIncludeClause, Keyword.KeywordTypes.OptionToSystemAddClause
                             ' Keywords without a QUAVOVEXKeywordID get none of these sections,
@@ -559,13 +557,13 @@ Public Class QUAVOVEXSuperBoxManager
                         If objProdRef IsNot Nothing Then
                             objQUAVOVEXPlusProductRefXML = XElement.Parse(objProdRef.OuterXml.ToString(), LoadOptions.PreserveWhitespace)
                         Else
-                            'MMaster 9160 - if for some reason the web service is unable to find the product XML, then do nothing (for now at least)
+                            'If for some reason the web service is unable to find the product XML, then do nothing (for now at least)
                             Exit Sub
                         End If
                     End If
 
                 Case QUAVOVEXSuperBoxItemTag.TagTypes.DrawingAndDocument
-                    'SBOX-1257 (GA 1.4.1) Need to hide superbox when double clicking on related doc link
+                    'Need to hide superbox when double clicking on related doc link
                     If Not willHideSuperBox Then willHideSuperBox = True
 
                     lstNewDrawingAndDocs.Add(CType(objselectedItem, DrawingAndDocumentItemTag).DrawingAndDocument)
@@ -585,7 +583,7 @@ Public Class QUAVOVEXSuperBoxManager
         If lstItems.Count > 0 Then
             If willHideSuperBox Then
                 Dim DocId As Guid
-                'SBOX-1257 (GA 1.4.1) Change the Prefix of Related Docs
+                'Change the Prefix of Related Docs
                 For index As Int16 = 0 To lstItems.Count - 1
                     Dim xmlItem As String = lstItems(index)
                     ' Only the first item starting with "<Doc" gets a prefix, so a drawing's "<Doc
@@ -655,7 +653,6 @@ Public Class QUAVOVEXSuperBoxManager
                 ' Links are primed only when some are being removed, and this happens before
                 ' GetClausesToRemove is called below.
                 If objClausesToDelete.Any Then
-                    '130815
                     Me.m_objSpecification.CacheAccessor.PrimeSystemAndKeywordLinksForEditor(objEditor.GetCurrentSystemID())
 
                 End If
@@ -667,7 +664,6 @@ Public Class QUAVOVEXSuperBoxManager
             ' GetClausesToRemove derives from the same ids.
             objArgs.ClausesToRemove = DorvaBex.Entity.GetClausesToRemove(Me.m_objSpecification, objClausesToDelete.ToArray())
 
-            'ZD 45536
             objArgs.ClauseLinksToRemove = objClausesToDelete.ToArray()
 
             objArgs.ClausesToLinkTo = objClausesToLinkTo.ToArray()
@@ -784,7 +780,7 @@ Public Class QUAVOVEXSuperBoxManager
                         ' A chosen clause that is already linked is dropped from the link list and
                         ' its id is kept, so it is neither linked twice nor deleted.
                         If objEntity.EntityID.ToString() = objChilEntityLink.@id Then
-                            'ZD 0941 -- to show already added clause
+                            'To show already added clause
                             If (i < objClausesToLinkTo.Count) Then
                                 objClausesToLinkTo.RemoveAt(i)
                             End If
@@ -1072,7 +1068,7 @@ Public Class QUAVOVEXSuperBoxManager
 
             Dim objParentClause As DorvaBex.Entity = objKeyword.ParentEntity
 
-            '130187, one XML call to the web service for every clause
+            'One XML call to the web service for every clause
             Dim objCurrentProducts As System.Xml.XmlElement = m_objQUAVOVEXPlusService.ReturnProductsByClauseNotation(objParentClause.Notation, CStr(objManufacturerNode.@quavovexPlusID), Settings.QUAVOVEXPlus.ClientName, Application.ProductVersion, Me.m_objLicenceInfo.CurrentUser.UserAccountID, Me.m_objLicenceInfo.CompanyName)
 
             If objCurrentProducts Is Nothing Then
@@ -1559,7 +1555,7 @@ Public Class QUAVOVEXSuperBoxManager
         Return objAllowedValues.ToArray
     End Function
 
-    'MMaster.436 Create EntityClassificationItem for saving Office Master-----------
+    'Create EntityClassificationItem for saving Office Master-----------
     Public Function MapOfficeMasterInfoToEntityClassificationItem(ByVal objOMI As QUAVOVEXOnlineService.OfficeMasterInfoCompressed) As QUAVOVEXOnlineService.EntityClassificationItem
         Dim objECI As New QUAVOVEXOnlineService.EntityClassificationItem
         objECI.IsOfficeMaster = True
@@ -2782,7 +2778,6 @@ Public Class QUAVOVEXSuperBoxManager
                 ' Contracts that the licence's service level does not cover are left out but still
                 ' numbered, so button names can skip.
                 Dim objSuggestedContractsItemTag As SuggestedContractItemTag = SuggestedContractItemTag.CreateItemTag(oncontract)
-                'ZD 102821
                 If (NorleZo.ServiceLevelUtil.HasServiceLevel(m_objLicenceInfo.TechnicalContent, objSuggestedContractsItemTag.ServiceLevel, False)) Then
                     objContractBtn = New DotNetBar.ButtonItem("SuggestedContract" & intCtr.ToString, objSuggestedContractsItemTag.DisplayTitle)
                     objContractBtn.AutoCheckOnClick = True

@@ -1192,7 +1192,7 @@ Public Class clsUIManager
                         objElement.InnerText = ""
                     End If
                 Else
-                    ' Bug fix 3794 - set top attribute if the textual entity is the first item
+                    ' Set top attribute if the textual entity is the first item
                     '                       otherwise it could be incorrectly ordered
                     If String.IsNullOrEmpty(strInsertAfterElementID) Then
                         ' Check if we are adding as the first item

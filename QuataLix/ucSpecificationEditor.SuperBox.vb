@@ -141,7 +141,7 @@ Partial Public Class ucSpecificationEditor
 
         'QUAVOVEXSuperBoxResultEventArgs (used by superbox and superbox dropdown)
         'object and interface might not contain the same information 
-        'so superbox updates are resides as functionality to this class ( QUAVOVEX 4451) 
+        'so superbox updates are resides as functionality to this class
 
         'but, we will continue to use the interface  which is consumed by other editors
 
@@ -156,7 +156,7 @@ Partial Public Class ucSpecificationEditor
         ' This is set before the branch below, so the host also receives it set.
         objSuperBoxResults.IsFromSuperboxDropdown = True
 
-        'QUAVOVEX 4451 determine the current context. 
+        'Determine the current context. 
         objSuperBoxResults.CurrentSystemOrPrelimID = Guid.Empty
 
         ' Context precedence is the open system, then the classification item, then the system

@@ -159,7 +159,7 @@ Partial Public Class ucSpecificationEditor
                     Me.biSystemEditorKeywordMove.Visible = True
                     Me.biSystemEditorKeywordMove.Enabled = True
 
-                    'set once more per K07999
+                    'set once more
                     If Me.m_objParkKeywordCommand.Enabled Then
                         ' The ribbon Park button follows the context-menu Park item. It has to run
                         ' after the status Select that decides that item.
@@ -363,7 +363,7 @@ Partial Public Class ucSpecificationEditor
             m_objKeywordSetAsIdentifierCommand.Visible = False
             m_objKeywordSetAsIdentifierCommand.Enabled = False
 
-            'set once more per K07999
+            'set once more
             If Me.m_objParkClauseCommand.Enabled Then
                 ' As with keywords, the ribbon Park button follows the clause Park item. It has to
                 ' come after the status and group handling above.
