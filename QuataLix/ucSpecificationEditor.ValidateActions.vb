@@ -2,7 +2,7 @@
 
 Imports QUAVOVEXSpecificationUtil.QUAVOVEXSpecificationUtil
 Imports System.Xml
-Imports xmldiffpatch
+Imports Microsoft.XmlDiffPatch
 Imports System.Linq
 Imports DevComponents.AdvTree
 Imports DevComponents.DotNetBar
