@@ -894,9 +894,9 @@ Public Class clsUIManager
     End Sub
 
     Public Sub WB_ATagEntityLink(ByVal strId As String, ByVal strDisplayText As String)
-        ' Editor type value 0 forwards every entity link. System editors only act on links
+        ' The Scope editor type forwards every entity link. System editors only act on links
         ' whose id starts with "Sched_"; other editor types ignore links.
-        If CInt(m_objEditorType) = 0 Then
+        If m_objEditorType = ucSpecificationEditor.EditorTypes.Scope Then
             'scroll to clause in another type of editor
             RaiseEvent ScrollToEntityInAnotherEditor(strId)
         ElseIf m_objEditorType = ucSpecificationEditor.EditorTypes.System _
@@ -1166,8 +1166,8 @@ Public Class clsUIManager
 
             ' Get insertion orientation
             ' Fixing clause block rando addition
-            If CInt(m_objEditorType) = 0 Then
-                ' Editor type value 0 inserts at the start of mainDiv when no anchor id is
+            If m_objEditorType = ucSpecificationEditor.EditorTypes.Scope Then
+                ' The Scope editor type inserts at the start of mainDiv when no anchor id is
                 ' given. It inserts after the anchor in both other cases.
                 If String.IsNullOrEmpty(strInsertAfterElementID) Then
                     hInsert = HtmlElementInsertionOrientation.AfterBegin
@@ -1223,10 +1223,10 @@ Public Class clsUIManager
                 objElemNew.InnerHtml = strHtml
                 Dim el As HtmlElement
 
-                ' Editor type value 0 inserts the whole wrapper span. Other types insert only
+                ' The Scope editor type inserts the whole wrapper span. Other types insert only
                 ' its first child, so only the first top-level node of the converted HTML is
                 ' added.
-                If CInt(m_objEditorType) = 0 Then
+                If m_objEditorType = ucSpecificationEditor.EditorTypes.Scope Then
                     el = objElemNew
                     objElement.InsertAdjacentElement(hInsert, el)
                 Else

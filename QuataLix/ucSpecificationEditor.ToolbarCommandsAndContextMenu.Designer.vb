@@ -638,8 +638,8 @@ Partial Class ucSpecificationEditor
             biValidateAccept.Enabled = True
             biValidateReject.Enabled = True
 
-            'Not the ideal place for this check: the validate buttons are hidden for editor type 0.
-            If m_EditorType = 0 Then
+            'Not the ideal place for this check: the validate buttons are hidden for the Scope editor type.
+            If m_EditorType = EditorTypes.Scope Then
                 biValidateAccept.Visible = False
                 biValidateReject.Visible = False
             Else
