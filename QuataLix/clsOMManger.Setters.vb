@@ -187,14 +187,12 @@ Partial Public Class clsOMManger
                 If noChanges = False Then
                     ''' if we have removed clauses, we need to remove the old clauses
                     Dim arlRemovedLinks As New List(Of String)
-                    Dim leftRemoved As XDocument = xmlBuilder
-                    Dim strRemovedLinks = (From el In leftRemoved.Descendants(XName.Get("RlEnt", "")) Select el.@LnkLk).ToArray()
+                    Dim strRemovedLinks = (From el In xmlBuilder.Descendants(XName.Get("RlEnt", "")) Select el.@LnkLk).ToArray()
                     arlRemovedLinks.AddRange(strRemovedLinks)
 
-                    Dim test As XDocument = xmlBuilder
                     ' Only xd:add nodes that have child elements are examined. Their nested xd:add
                     ' entries whose Href contains "/RlEnt/@LnkLk" carry a removed clause link.
-                    Dim diffRemovedLinks = test.Descendants(XName.Get("add", "http://schemas.microsoft.com/xmltools/2002/xmldiff")).Where(Function(el) el.HasElements)
+                    Dim diffRemovedLinks = xmlBuilder.Descendants(XName.Get("add", "http://schemas.microsoft.com/xmltools/2002/xmldiff")).Where(Function(el) el.HasElements)
                     For Each diffRemovedNode In diffRemovedLinks.ToList
                         ' Value takes the first matching nested element, so a node with no match
                         ' adds Nothing to the list.
@@ -207,7 +205,7 @@ Partial Public Class clsOMManger
                     arlArgs.ClauseLinksToRemove = arlRemovedLinks.ToArray
                     ' check for complicated moved clauses
 
-                    Dim movedClauses = test.Descendants(XName.Get("add", "http://schemas.microsoft.com/xmltools/2002/xmldiff")).Where(Function(el) el.@Href.Contains("/RlEnt/@LnkLk"))
+                    Dim movedClauses = xmlBuilder.Descendants(XName.Get("add", "http://schemas.microsoft.com/xmltools/2002/xmldiff")).Where(Function(el) el.@Href.Contains("/RlEnt/@LnkLk"))
                     ' Any changed link resets the selection mode on both the arguments and the
                     ' keyword. This happens before SimpleChange is read.
                     If movedClauses.Any Then
