@@ -39,7 +39,7 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="keyword">The new keyword values.</param>
 
     Private Sub m_objOM_UpdatedKeyword(keyword As Keyword, isStatusChanged As Boolean, isComponentChanged As Boolean) Handles m_objOM.UpdatedKeyword
-        Dim x As XElement
+        Dim xmlValue As XElement
         Dim strValue As String = keyword.KeywordValue
 
         'We will treat null or empty keyword values like empty text fields.
@@ -51,8 +51,8 @@ Partial Public Class ucSpecificationEditor
 
         ' XElement.Parse throws XmlException on malformed keyword XML. Nothing here catches it, so
         ' it propagates to whoever raised the OM event.
-        x = XElement.Parse(strValue, LoadOptions.PreserveWhitespace)
-        If x IsNot Nothing Then _uiManager.UpdatedKeyword(x, keyword.KeywordID.ToString(), keyword.UpdateInfoText, False, False)
+        xmlValue = XElement.Parse(strValue, LoadOptions.PreserveWhitespace)
+        If xmlValue IsNot Nothing Then _uiManager.UpdatedKeyword(xmlValue, keyword.KeywordID.ToString(), keyword.UpdateInfoText, False, False)
 
         If isStatusChanged Then
             _uiManager.SetKeywordVisibility(keyword.KeywordID.ToString(), keyword.KeywordStatus)
@@ -81,9 +81,9 @@ Partial Public Class ucSpecificationEditor
                 If keyword.KeywordValue.Equals("<Txt />") Then
                     _uiManager.UpdateEntityFromQUAVOVEXPlus(keyword.ParentEntity.EntityID.ToString())
                 Else
-                    If x IsNot Nothing Then
+                    If xmlValue IsNot Nothing Then
                         'Ignoring "Other" Manufacturer Here.  Doing Other Manufacturer Separate...
-                        If x.Elements("Man") IsNot Nothing AndAlso Not String.IsNullOrEmpty(x.Elements("Man").@quavovexPlusID) Then
+                        If xmlValue.Elements("Man") IsNot Nothing AndAlso Not String.IsNullOrEmpty(xmlValue.Elements("Man").@quavovexPlusID) Then
                             _uiManager.UpdateEntityToQUAVOVEXPlus(keyword.ParentEntity.EntityID.ToString())
                         End If
                     End If

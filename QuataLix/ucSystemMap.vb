@@ -191,8 +191,8 @@ Public Class ucSystemMap
             ' Notifications can arrive on other threads. The call is re-sent to the UI thread, and
             ' the tree is only touched there.
             If Me.InvokeRequired Then
-                Dim x As New NotificationCentre.NotificationReceivedDelegate(AddressOf NotificationReceived)
-                Me.Invoke(x, New Object() {strNotificationName, objSender, objUserInfo})
+                Dim objInvokeDelegate As New NotificationCentre.NotificationReceivedDelegate(AddressOf NotificationReceived)
+                Me.Invoke(objInvokeDelegate, New Object() {strNotificationName, objSender, objUserInfo})
             Else
                 ' A notification without a "Specification" key is always handled. One with the key
                 ' is handled only if it names this map's spec.
