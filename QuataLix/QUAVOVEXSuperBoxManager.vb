@@ -1856,7 +1856,7 @@ Public Class QUAVOVEXSuperBoxManager
             Dim objExistingClauseItemTag As ExistingClauseItemTag
             Dim dicCurrentLinkedClauses As New Dictionary(Of String, Object)
             Dim dicClauseTracking As New Dictionary(Of Guid, Object)
-            Dim notFetchedystSuggestedClauses As New Dictionary(Of String, Object)
+            Dim linkedClausesNotSuggested As New Dictionary(Of String, Object)
 
             If Not String.IsNullOrEmpty(objKeyword.KeywordValue) Then
 
@@ -1869,7 +1869,7 @@ Public Class QUAVOVEXSuperBoxManager
                 For Each objChildEntityLink As XElement In parsedchildlinks
                     If Guid.TryParse(objChildEntityLink.@id, lnkID) AndAlso lstCurrentLinks.Contains(lnkID) AndAlso Not dicCurrentLinkedClauses.ContainsKey(objChildEntityLink.@id) Then
                         dicCurrentLinkedClauses.Add(objChildEntityLink.@id, Nothing)
-                        notFetchedystSuggestedClauses.Add(objChildEntityLink.@id, Nothing)
+                        linkedClausesNotSuggested.Add(objChildEntityLink.@id, Nothing)
                     End If
                 Next
             End If
@@ -1897,11 +1897,11 @@ Public Class QUAVOVEXSuperBoxManager
                     btnSuggestedEntities.Checked = True
                 End If
 
-                ' Whatever remains in notFetchedystSuggestedClauses after this loop is a current
+                ' Whatever remains in linkedClausesNotSuggested after this loop is a current
                 ' link that the suggestions did not cover. Those links are listed after the
                 ' suggested clauses.
-                If notFetchedystSuggestedClauses.ContainsKey(objEnt.EntityID.ToString()) Then
-                    notFetchedystSuggestedClauses.Remove(objEnt.EntityID.ToString())
+                If linkedClausesNotSuggested.ContainsKey(objEnt.EntityID.ToString()) Then
+                    linkedClausesNotSuggested.Remove(objEnt.EntityID.ToString())
                 End If
 
                 AddHandler btnSuggestedEntities.CheckedChanged, AddressOf OtherItemCheckChanged
@@ -1911,8 +1911,8 @@ Public Class QUAVOVEXSuperBoxManager
             Next
 
             'Added clauses are not displayed in Superbox
-            If notFetchedystSuggestedClauses.Any Then
-                For Each strClauseId As String In notFetchedystSuggestedClauses.Keys
+            If linkedClausesNotSuggested.Any Then
+                For Each strClauseId As String In linkedClausesNotSuggested.Keys
                     Dim clauseId As Guid
                     If Guid.TryParse(strClauseId, clauseId) Then
                         Dim objEnt As Entity = m_objSpecification.GetEntityByID(clauseId)
