@@ -91,10 +91,10 @@ Partial Public Class clsOMManger
                         ' The checkout check covers every entity that uses this document, not the
                         ' document alone. A checkout by anyone on any of them blocks the whole
                         ' edit.
-                        Dim uc_objects As List(Of ICheckoutItem) = m_objSpec.MultiplayerManager.GetCheckedOutItems(guid_list).ToList()
+                        Dim checkedOutItems As List(Of ICheckoutItem) = m_objSpec.MultiplayerManager.GetCheckedOutItems(guid_list).ToList()
 
                         'Is the object checked out to another user?
-                        If Not uc_objects.Any() Then
+                        If Not checkedOutItems.Any() Then
                             'No check out, make the change
 
                             Select Case strSubType
@@ -164,7 +164,7 @@ Partial Public Class clsOMManger
                             Dim objSaveDeleteList As New List(Of SaveDeleteDlgItems)
                             Dim obj As Entity
 
-                            For Each item As ICheckoutItem In uc_objects
+                            For Each item As ICheckoutItem In checkedOutItems
                                 ' A checkout may refer to an entity that is not loaded, so the
                                 ' dialog item is then built from the checkout record itself.
                                 obj = m_objSpec.GetEntityByID(item.ID)
@@ -219,10 +219,10 @@ Partial Public Class clsOMManger
                     If String.Compare(CStr(objData("innerText")), dataItem.Title) <> 0 Then
                         'Something has changed
                         Dim guid_list As List(Of Guid) = dataItem.GetEntitiesUsingThisSpace()
-                        Dim uc_objects As List(Of ICheckoutItem) = m_objSpec.MultiplayerManager.GetCheckedOutItems(guid_list).ToList()
+                        Dim checkedOutItems As List(Of ICheckoutItem) = m_objSpec.MultiplayerManager.GetCheckedOutItems(guid_list).ToList()
 
                         'Is the object checked out to another user?
-                        If Not uc_objects.Any() Then
+                        If Not checkedOutItems.Any() Then
                             'No check out, make the change
                             If strSubType = "title" Then
                                 dataItem.Title = CStr(objData("innerText"))
@@ -266,7 +266,7 @@ Partial Public Class clsOMManger
                             Dim objSaveDeleteList As New List(Of SaveDeleteDlgItems)
                             Dim obj As Entity
 
-                            For Each item As ICheckoutItem In uc_objects
+                            For Each item As ICheckoutItem In checkedOutItems
                                 obj = m_objSpec.GetEntityByID(item.ID)
                                 If Not obj Is Nothing Then
                                     objSaveDeleteList.Add(New SaveDeleteDlgItems(obj, item.User))
