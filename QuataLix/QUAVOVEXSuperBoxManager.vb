@@ -555,7 +555,7 @@ Public Class QUAVOVEXSuperBoxManager
                         Dim objProdRef As System.Xml.XmlNode = m_objQUAVOVEXPlusService.ReturnClauseXMLForManufactuerAndProductID(strQUAVOVEXPlusManID, strQUAVOVEXPlusProdID)
 
                         If objProdRef IsNot Nothing Then
-                            objQUAVOVEXPlusProductRefXML = XElement.Parse(objProdRef.OuterXml.ToString(), LoadOptions.PreserveWhitespace)
+                            objQUAVOVEXPlusProductRefXML = XElement.Parse(objProdRef.OuterXml, LoadOptions.PreserveWhitespace)
                         Else
                             'If for some reason the web service is unable to find the product XML, then do nothing (for now at least)
                             Exit Sub

@@ -287,7 +287,7 @@ Partial Public Class clsOMManger
 
         Try
             ' The search covers only the current system entity, not the whole specification.
-            Dim entityInProject = CType(m_objSystem, Entity).GetEntityByID(entityGuid)
+            Dim entityInProject = m_objSystem.GetEntityByID(entityGuid)
 
             If entityInProject IsNot Nothing Then
                 hasGuidance = entityInProject.GetUserGuidance.Count > 0
@@ -316,7 +316,7 @@ Partial Public Class clsOMManger
         End If
 
         Try
-            Dim entity As Entity = CType(m_objSystem, Entity).GetEntityByID(entityGuid)
+            Dim entity As Entity = m_objSystem.GetEntityByID(entityGuid)
 
             If entity IsNot Nothing Then
                 Dim objKeyword = entity.GetKeywordByID(keywordGuid)

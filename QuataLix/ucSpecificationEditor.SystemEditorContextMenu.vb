@@ -239,7 +239,7 @@ Partial Public Class ucSpecificationEditor
             If m_objSelectedEntity IsNot Nothing Then 'New keywords such as special variables can add new keywords here to show up.
                 ' DirectCast does no conversion, so the system entity must already be an Entity or
                 ' this throws.
-                Dim objExistingEntity As DorvaBex.Entity = DirectCast(m_objOM.GetSystemEntity(), DorvaBex.Entity).GetEntityByID(m_objSelectedEntity.EntityID)
+                Dim objExistingEntity As DorvaBex.Entity = m_objOM.GetSystemEntity().GetEntityByID(m_objSelectedEntity.EntityID)
                 If objExistingEntity IsNot Nothing Then
                     m_objSelectedEntity = objExistingEntity
                 End If

@@ -851,9 +851,9 @@ Partial Class ucSpecificationEditor
     Private Sub SpellCheck(sender As Object, e As EventArgs)
         Cursor.Current = Cursors.WaitCursor
 
-        If CType(wbEditor, WebBrowser).Document Is Nothing Then GoTo ExitProc
+        If wbEditor.Document Is Nothing Then GoTo ExitProc
 
-        Dim collAllElems As HtmlElementCollection = CType(wbEditor, WebBrowser).Document.All
+        Dim collAllElems As HtmlElementCollection = wbEditor.Document.All
         Dim lstEditableElems As New List(Of HtmlElement)
 
         'iterate all the elements

@@ -155,7 +155,7 @@ Partial Public Class ucSpecificationEditor
         Dim objSpec As Specification = m_objOM.GetSpecification()
         Try
             If Not m_objSystem Is Nothing Then
-                HasOutstandingValidateActions = CType(m_objSystem, Entity).HasOutstandingValidateActions(False)
+                HasOutstandingValidateActions = m_objSystem.HasOutstandingValidateActions(False)
             ElseIf Not m_objClassificationItem Is Nothing Then
                 HasOutstandingValidateActions = m_objClassificationItem.HasOutstandingValidateActions()
             ElseIf Not m_objSchedule Is Nothing Then
