@@ -509,7 +509,7 @@ Public Class QUAVOVEXSuperBoxManager
         Dim objQUAVOVEXPlusdProdRef As DorvaBex.ManufacturerLinkInfo = Nothing
         Dim objQUAVOVEXPlusProductRefXML As XElement = Nothing
         Dim lstQUAVOVEXPlusToDelete As New List(Of String)
-        Dim strClauseValue As XElement = Nothing
+        Dim xmlClauseValue As XElement = Nothing
         Dim lstItems As New List(Of String)
         Dim willHideSuperBox As Boolean = False
         Dim lstNewDrawingAndDocs As New List(Of DrawingAndDocument)
@@ -614,8 +614,8 @@ Public Class QUAVOVEXSuperBoxManager
                 Next
             End If
 
-            ' strClauseValue stays Nothing when nothing was selected.
-            strClauseValue = XElement.Parse(KeywordXmlHelper.CreateXmlForKeyword(lstItems), LoadOptions.PreserveWhitespace)
+            ' xmlClauseValue stays Nothing when nothing was selected.
+            xmlClauseValue = XElement.Parse(KeywordXmlHelper.CreateXmlForKeyword(lstItems), LoadOptions.PreserveWhitespace)
         End If
 
         ' After this call, objClausesToLinkTo holds only clauses that are not yet linked, and
@@ -636,11 +636,11 @@ Public Class QUAVOVEXSuperBoxManager
             If Not boolWillKeywordChange Then
                 'If no products or manufacturers are seelcted but we still have everything else, need to make
                 'sure that the keyword value is still updated with the new items
-                strClauseValue = XElement.Parse(m_objKeyword.KeywordValue)
+                xmlClauseValue = XElement.Parse(m_objKeyword.KeywordValue)
             End If
             Dim strOverrideClause As String = String.Empty
 
-            Dim objArgs As New QUAVOVEXSuperBoxResultEventArgs(m_objKeyword, strClauseValue)
+            Dim objArgs As New QUAVOVEXSuperBoxResultEventArgs(m_objKeyword, xmlClauseValue)
             If Me.Owner IsNot Nothing AndAlso TypeOf Me.Owner Is ucSpecificationEditor Then
                 Dim objEditor As ucSpecificationEditor = TryCast(Me.Owner, ucSpecificationEditor)
 
@@ -1875,8 +1875,8 @@ Public Class QUAVOVEXSuperBoxManager
             End If
 
             Dim intCtr As Integer = 0
-            Dim dicAll As List(Of DorvaBex.Entity) = DorvaBex.Entity.GetEntitiesByNotations(m_objSpecification, m_objSuggestedClauses)
-            For Each objEnt As DorvaBex.Entity In dicAll
+            Dim lstSuggestedEntities As List(Of DorvaBex.Entity) = DorvaBex.Entity.GetEntitiesByNotations(m_objSpecification, m_objSuggestedClauses)
+            For Each objEnt As DorvaBex.Entity In lstSuggestedEntities
 
                 ' Excluded entities and repeats of the same entity are left out.
                 If objEnt.IsExcluded Then Continue For

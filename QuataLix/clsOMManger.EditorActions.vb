@@ -131,10 +131,10 @@ Partial Public Class clsOMManger
             objNewDoc.Add(False, Nothing, SaveListItemType.Structure)
             ' The XML row is read after Add so that it includes the new document, and the
             ' structure is saved only after that.
-            Dim strReturn As XElement = m_objSpec.GetProjectInfoDrawingAndDocumentNewestRowXML(objNewDoc.DocumentID)
+            Dim xmlNewRow As XElement = m_objSpec.GetProjectInfoDrawingAndDocumentNewestRowXML(objNewDoc.DocumentID)
 
             m_objSpec.SaveListManager.SaveStructure()
-            Return strReturn
+            Return xmlNewRow
         Catch ex As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.FAIL, ex.Message)
             Return Nothing
@@ -216,9 +216,9 @@ Partial Public Class clsOMManger
             Dim objNewSpace As Space = Space.CreateSpace(m_objSpec)
             objNewSpace.Add(False, Nothing, SaveListItemType.Structure)
             ' Read after Add so that the returned row includes the new space.
-            Dim strReturn As XElement = m_objSpec.ProjectInfoSpacesNewestRowXML(objNewSpace.SpaceID)
+            Dim xmlNewRow As XElement = m_objSpec.ProjectInfoSpacesNewestRowXML(objNewSpace.SpaceID)
             m_objSpec.SaveListManager.SaveStructure()
-            Return strReturn
+            Return xmlNewRow
         Catch ex As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.FAIL, ex.Message)
             Return Nothing

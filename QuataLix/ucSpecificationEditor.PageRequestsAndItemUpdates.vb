@@ -348,11 +348,11 @@ Partial Class ucSpecificationEditor
         End If
 
         If (m_EditorType = EditorTypes.System) Then
-            Dim strSystemGuid As Guid
+            Dim objSystemGuid As Guid
             Dim objSystem As DorvaBex.SystemEntity = m_objOM.GetSystemEntity()
 
             ' Raised only when the removed ID parses as the GUID of this editor's own system.
-            If (Guid.TryParse(id, strSystemGuid) AndAlso strSystemGuid.Equals(objSystem.EntityID)) Then
+            If (Guid.TryParse(id, objSystemGuid) AndAlso objSystemGuid.Equals(objSystem.EntityID)) Then
 
                 RaiseEvent SystemDeleted(Me, objSystem)
             End If
