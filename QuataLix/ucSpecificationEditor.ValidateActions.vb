@@ -396,14 +396,14 @@ Partial Public Class ucSpecificationEditor
     End Sub
 
     Private Function GetPreviewAddedClauseHTML(ByVal xPreviewAddedClause As System.Xml.Linq.XElement) As String
-        Dim strTransformedXml As String = xPreviewAddedClause.ToString
+        Dim strClauseXml As String = xPreviewAddedClause.ToString
         Dim htParameters As New Dictionary(Of String, String)
         ' The stylesheet receives string parameters, so the flag is the text "true"; the preview
         ' is rendered read-only.
         htParameters.Add("bIsReadOnly", "true")
         ' The stylesheet receives the selected clause's ID as strEntID.
         htParameters.Add("strEntID", m_selectedEntityGUID)
-        Return XslUtility.TransformXml(strTransformedXml, My.Resources.AddedClausePreviewXmlToHtml, htParameters)
+        Return XslUtility.TransformXml(strClauseXml, My.Resources.AddedClausePreviewXmlToHtml, htParameters)
     End Function
 
 #End Region 'Insert Added Clause (from Export As Modified) Comparison
