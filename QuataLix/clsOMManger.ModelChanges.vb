@@ -400,8 +400,8 @@ Implements IDisposable
 			Dim xmlDesc As XElement = Nothing
                Dim xmldoc As New XDocument
 			' We check that the classification item is not in the list first
-			Dim s As ScopeEditorItemSorter = CType(m_objSorter, ScopeEditorItemSorter)
-			s.GetClassificationItemInsertionPoint(objClassificationItem, intIndex, strPreviousSiblingID)
+			Dim objScopeSorter As ScopeEditorItemSorter = CType(m_objSorter, ScopeEditorItemSorter)
+			objScopeSorter.GetClassificationItemInsertionPoint(objClassificationItem, intIndex, strPreviousSiblingID)
 			' An index of -1 or less means the item is not yet listed. An item already in the
 			' editor is left as it is.
 			If intIndex <= -1 Then
@@ -430,11 +430,11 @@ Implements IDisposable
                    End With
 				Dim xmlPreamble As XmlReader = xmldocToReturn.CreateReader
 				xmlPreamble.MoveToContent()
-				intIndex = s.AddClassificationItemToList(objClassificationItem)
+				intIndex = objScopeSorter.AddClassificationItemToList(objClassificationItem)
 
 				If intIndex = -1 Then
 					'Now get the previous sibling in which to insert this xml into
-                       s.GetClassificationItemInsertionPoint(objClassificationItem, intIndex, strPreviousSiblingID)
+                       objScopeSorter.GetClassificationItemInsertionPoint(objClassificationItem, intIndex, strPreviousSiblingID)
                        RaiseEvent AddItem(xmlPreamble, objClassificationItem.ClassificationItemID.ToString, strPreviousSiblingID, ElementTypes.ClassificationItem, False, True)
 				End If
 			End If
@@ -449,8 +449,8 @@ Implements IDisposable
 	Private Sub RemoveClassificationItem(ByVal objClassificationItem As DorvaBex.ClassificationItem)
 		' Same cast as in AddClassificationItem, so removal also needs a scope editor's
 		' sorter.
-		Dim s As ScopeEditorItemSorter = CType(m_objSorter, ScopeEditorItemSorter)
-		s.RemoveClassificationItemFromList(objClassificationItem)
+		Dim objScopeSorter As ScopeEditorItemSorter = CType(m_objSorter, ScopeEditorItemSorter)
+		objScopeSorter.RemoveClassificationItemFromList(objClassificationItem)
 		' The element is removed by CAWSNotation, matching the cde attribute written when it
 		' was added.
 		RaiseEvent RemoveClassificationItemElement(objClassificationItem.CAWSNotation)
@@ -463,8 +463,8 @@ Implements IDisposable
 	''' <param name="strNotation">The notation of the classification item to remove</param>
 	''' <remarks></remarks>
 	Private Sub RemoveClassificationItem(ByVal strNotation As String)
-		Dim s As ScopeEditorItemSorter = CType(m_objSorter, ScopeEditorItemSorter)
-		s.RemoveClassificationItemFromList(strNotation)
+		Dim objScopeSorter As ScopeEditorItemSorter = CType(m_objSorter, ScopeEditorItemSorter)
+		objScopeSorter.RemoveClassificationItemFromList(strNotation)
 		RaiseEvent RemoveClassificationItemElement(strNotation)
 	End Sub
 
