@@ -938,7 +938,7 @@ Public Class QUAVOVEXSuperBoxManager
         ' get an empty array without even a label. The same three values pick the manufacturer
         ' keyword in GetSuggestedQUAVOVEXPlusProducts and the custom manufacturer button in
         ' GetCrossReferenceItems, so all three lists must change together.
-        If String.Compare(objKeyword.AuthEnvID, "30") <> 0 AndAlso String.Compare(objKeyword.AuthEnvID, "1") <> 0 AndAlso String.Compare(objKeyword.AuthEnvID, "20260") <> 0 Then
+        If String.Compare(objKeyword.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) <> 0 AndAlso String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) <> 0 AndAlso String.Compare(objKeyword.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) <> 0 Then
             Return objAllowedValues.ToArray()
         End If
         Try
@@ -1023,7 +1023,7 @@ Public Class QUAVOVEXSuperBoxManager
         ' Only keywords with AuthEnvID "1191" or "16692" get products.
         Try
             'Dont run the call if this is not relevant
-            If String.Compare(objKeyword.AuthEnvID, "1191") <> 0 And String.Compare(objKeyword.AuthEnvID, "16692") <> 0 Then
+            If String.Compare(objKeyword.AuthEnvID, Keyword.PRODUCT_REFERENCE_KEYWORD_ID) <> 0 And String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_REFERENCE_KEYWORD_ID) <> 0 Then
                 Return objAllowedValues.ToArray
             End If
 
@@ -1040,7 +1040,7 @@ Public Class QUAVOVEXSuperBoxManager
             ' has one of the manufacturer AuthEnvIDs. Without such a keyword, or without a Man
             ' node in it, no products are listed.
             For Each objKeywordIter As DorvaBex.Keyword In objKeyword.ParentEntity.GetFirstLevelKeywords
-                If String.Compare(objKeywordIter.AuthEnvID, "30") = 0 OrElse String.Compare(objKeywordIter.AuthEnvID, "1") = 0 OrElse String.Compare(objKeywordIter.AuthEnvID, "20260") = 0 Then
+                If String.Compare(objKeywordIter.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeywordIter.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeywordIter.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) = 0 Then
                     objKeywordFromParent = objKeywordIter
                     Exit For
                 End If
@@ -2065,7 +2065,7 @@ Public Class QUAVOVEXSuperBoxManager
 
                 ' In the normal editor, manufacturer keywords get only the Custom manufacturer
                 ' button and return here, without As clause, New clause or documents.
-                If String.Compare(objKeyword.AuthEnvID, "30") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "1") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "20260") = 0 Then
+                If String.Compare(objKeyword.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) = 0 Then
                     Dim objCustomManuButton As DotNetBar.ButtonItem = Nothing
                     objCustomManuButton = New DotNetBar.ButtonItem("QUAVOVEXPlusManufacturerCustomManufacturer", "Custom manufacturer...")
                     objCustomManuButton.Image = My.Resources.manufacturer_icon_16x16
@@ -2273,14 +2273,14 @@ Public Class QUAVOVEXSuperBoxManager
                 objSpecialItem = QUAVOVEXSpecialItemTag.CreateItemTag(ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorsChoice, strItemName)
                 ' Contractor's choice needs a parent, and on a clause entity it is offered only
                 ' when AuthEnvID is "1".
-                If objParentEntity Is Nothing OrElse (objParentEntity.Type = DorvaBex.Entity.enumEntityType.ClauseEntity AndAlso objKeyword.AuthEnvID <> "1") Then
+                If objParentEntity Is Nothing OrElse (objParentEntity.Type = DorvaBex.Entity.enumEntityType.ClauseEntity AndAlso objKeyword.AuthEnvID <> Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) Then
                     Return Nothing
                 End If
             Case "Contractor's design"
                 objSpecialItem = QUAVOVEXSpecialItemTag.CreateItemTag(ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorsDesign, strItemName)
                 ' Contractor's design is offered only on clause entities and never when AuthEnvID
                 ' is "1", the opposite of Contractor's choice.
-                If objParentEntity Is Nothing OrElse objParentEntity.Type <> DorvaBex.Entity.enumEntityType.ClauseEntity OrElse objKeyword.AuthEnvID = "1" Then
+                If objParentEntity Is Nothing OrElse objParentEntity.Type <> DorvaBex.Entity.enumEntityType.ClauseEntity OrElse objKeyword.AuthEnvID = Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID Then
                     Return Nothing
                 End If
             Case "Existing"
@@ -2295,7 +2295,7 @@ Public Class QUAVOVEXSuperBoxManager
                 End If
                 ' Manufacturer's standard is offered only on associated entities, and not for the
                 ' manufacturer and product AuthEnvIDs.
-                If String.Compare(objKeyword.AuthEnvID, "30") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "1") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "1191") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "16692") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "20260") = 0 Then
+                If String.Compare(objKeyword.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.PRODUCT_REFERENCE_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_REFERENCE_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) = 0 Then
                     Return Nothing
                 End If
             Case Else

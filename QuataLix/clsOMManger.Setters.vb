@@ -67,17 +67,17 @@ Partial Public Class clsOMManger
             ' "Manufacturer" and "Supplied by".
             If Not objEntity.Type = Entity.enumEntityType.NotUsed Then
                 If String.Compare(strData, "Manufacturer", True) = 0 Then
-                    objKeyword.AuthEnvID = "30"
+                    objKeyword.AuthEnvID = Keyword.MANUFACTURER_KEYWORD_ID
                     strData = "Manufacturer"
                     boolUpdateKeyword = True
                 ElseIf String.Compare(strData, "Supplied by", True) = 0 Then
-                    objKeyword.AuthEnvID = "20260"
+                    objKeyword.AuthEnvID = Keyword.SUPPLIED_BY_KEYWORD_ID
                     strData = "Supplied by"
                     boolUpdateKeyword = True
                 End If
             Else
                 If String.Compare(strData, "System manufacturer", True) = 0 Then
-                    objKeyword.AuthEnvID = "1"
+                    objKeyword.AuthEnvID = Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID
                     strData = "System manufacturer"
                     boolUpdateKeyword = True
                 End If

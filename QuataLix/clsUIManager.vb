@@ -1310,7 +1310,7 @@ Public Class clsUIManager
             ' Only keywords whose AuthEnvID is one of these two values switch the entity icon.
             ' An exactly empty Txt value switches it away from the plus icon; a Man child with
             ' a quavovexPlusID restores it.
-            If (objKeyword.AuthEnvID = "1191" OrElse objKeyword.AuthEnvID = "16692") AndAlso
+            If (objKeyword.AuthEnvID = Keyword.PRODUCT_REFERENCE_KEYWORD_ID OrElse objKeyword.AuthEnvID = Keyword.SYSTEM_REFERENCE_KEYWORD_ID) AndAlso
                 objKeyword.KeywordValue IsNot Nothing Then
                 If objKeyword.KeywordValue.Equals("<Txt />") Then
                     UpdateEntityFromQUAVOVEXPlus(objKeyword.ParentEntity.EntityID.ToString)

@@ -73,7 +73,7 @@ Partial Public Class ucSpecificationEditor
         End If
 
         'Manufacturer
-        If keyword.AuthEnvID = "1191" OrElse keyword.AuthEnvID = "16692" Then
+        If keyword.AuthEnvID = DorvaBex.Keyword.PRODUCT_REFERENCE_KEYWORD_ID OrElse keyword.AuthEnvID = DorvaBex.Keyword.SYSTEM_REFERENCE_KEYWORD_ID Then
             If keyword.KeywordValue IsNot Nothing Then
                 ' This checks the raw KeywordValue, not strValue. A null value skips this block
                 ' even though it was shown as an empty Txt above. Only the exact string "<Txt />"
@@ -512,9 +512,9 @@ Partial Public Class ucSpecificationEditor
                             '' This is the Manufacturer List Keyword
                             'Changing the below line as it is no longer part of the Manufacturer Table in BMS.
                             'Find 1st level keywords AND "30" filter so only 1st or 2d level children
-                            If String.Compare(objKeyword.AuthEnvID, "30") = 0 OrElse
-                               String.Compare(objKeyword.AuthEnvID, "1") = 0 OrElse
-                               String.Compare(objKeyword.AuthEnvID, "20260") = 0 Then
+                            If String.Compare(objKeyword.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) = 0 OrElse
+                               String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) = 0 OrElse
+                               String.Compare(objKeyword.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) = 0 Then
 
                                 'There should only be one Manufacturer List Keyword, so exit
                                 'once we've found any of the 3

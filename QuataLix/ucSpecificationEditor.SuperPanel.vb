@@ -236,7 +236,7 @@ Partial Public Class ucSpecificationEditor
 
             ' Only keywords with these AuthEnvID values clear dependent product content. Any other
             ' keyword goes straight to the value update further down.
-            If objKeyword.AuthEnvID = "30" OrElse objKeyword.AuthEnvID = "1" OrElse objKeyword.AuthEnvID = "20260" OrElse objKeyword.AuthEnvID = "16692" OrElse objKeyword.AuthEnvID = "1191" Then
+            If objKeyword.AuthEnvID = Keyword.MANUFACTURER_KEYWORD_ID OrElse objKeyword.AuthEnvID = Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID OrElse objKeyword.AuthEnvID = Keyword.SUPPLIED_BY_KEYWORD_ID OrElse objKeyword.AuthEnvID = Keyword.SYSTEM_REFERENCE_KEYWORD_ID OrElse objKeyword.AuthEnvID = Keyword.PRODUCT_REFERENCE_KEYWORD_ID Then
                 Dim objBaseExprKeyword As Keyword = Nothing
                 Dim lst As New List(Of Guid)
                 Dim lstParked As New List(Of Guid)
@@ -246,7 +246,7 @@ Partial Public Class ucSpecificationEditor
                 ' winning. Substitution keywords are queued for removal. Parked keywords are
                 ' queued along with their children and grandchildren, two levels deep only.
                 For Each objKey As Keyword In objKeyword.ParentEntity.GetFirstLevelKeywords
-                    If objKey.AuthEnvID = "1191" OrElse objKey.AuthEnvID = "16692" Then
+                    If objKey.AuthEnvID = Keyword.PRODUCT_REFERENCE_KEYWORD_ID OrElse objKey.AuthEnvID = Keyword.SYSTEM_REFERENCE_KEYWORD_ID Then
                         objBaseExprKeyword = objKey
                     ElseIf objKey.KeywordType = Keyword.KeywordTypes.Substitutions Then
                         lst.Add(objKey.KeywordID)
@@ -294,7 +294,7 @@ Partial Public Class ucSpecificationEditor
 
 
                 ' Manufacturers are only removed for these three IDs, not for "1191" or "16692".
-                If objKeyword.AuthEnvID = "30" OrElse objKeyword.AuthEnvID = "1" OrElse objKeyword.AuthEnvID = "20260" Then
+                If objKeyword.AuthEnvID = Keyword.MANUFACTURER_KEYWORD_ID OrElse objKeyword.AuthEnvID = Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID OrElse objKeyword.AuthEnvID = Keyword.SUPPLIED_BY_KEYWORD_ID Then
                     If objKeyword.GetManufacturers.Any Then
                         ' The loop walks backwards so the indexes still to visit stay valid if
                         ' each removal shortens the list GetManufacturers returns.

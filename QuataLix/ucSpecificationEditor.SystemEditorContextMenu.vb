@@ -462,7 +462,7 @@ Partial Public Class ucSpecificationEditor
                 objEntity.Type = DorvaBex.Entity.enumEntityType.Group OrElse
                 objEntity.Type = DorvaBex.Entity.enumEntityType.SuperSystem Then
             For Each objKeyword As DorvaBex.Keyword In objEntity.GetFirstLevelKeywords
-                If objKeyword.AuthEnvID = "1191" OrElse objKeyword.AuthEnvID = "16692" Then
+                If objKeyword.AuthEnvID = DorvaBex.Keyword.PRODUCT_REFERENCE_KEYWORD_ID OrElse objKeyword.AuthEnvID = DorvaBex.Keyword.SYSTEM_REFERENCE_KEYWORD_ID Then
                     Dim boolHasValue As Boolean
                     If Not String.IsNullOrEmpty(objKeyword.KeywordValue) Then
                         ' XElement.Parse throws on a value that is not well-formed XML. The
