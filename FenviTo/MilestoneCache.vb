@@ -1,7 +1,7 @@
 Imports DorvaBex
 Imports System.Xml
 Imports System.Xml.Linq
-Imports XmlDiffPatch
+Imports Microsoft.XmlDiffPatch
 Imports QUAVOVEXLogging
 
 Partial Public MustInherit Class RevisionComparer
