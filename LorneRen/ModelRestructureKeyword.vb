@@ -78,8 +78,8 @@ Public Class ModelRestructureKeyword
         ' The keyword is pending delete if any outstanding validate action has flag type 8 or
         ' 29.
         _pendingDelete = keyword.GetOutstandingValidateActions.Where(Function(f)
-                                                                         Return f.ValidateGuidanceLink.ValidateFlagType = 8 _
-                                                                                OrElse f.ValidateGuidanceLink.ValidateFlagType = 29
+                                                                         Return f.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_REMOVED _
+                                                                                OrElse f.ValidateGuidanceLink.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CI_TEMP_DELETED
                                                                      End Function).Any
 
         ' Keeps a reference to the source keyword, and UpdatePayload writes the changed values

@@ -51,47 +51,47 @@ Public Class ValidateAcceptAllPlanItem
         ' Nothing.
         Try
             ' Descendants matches Action elements at any depth, not just direct children.
-            If (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 4).Any Then
+            If (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CLS_REMOVED).Any Then
                 ItemType = ItemTypes.ClauseDeleted
                 SpecObjectType = SpecObjectTypes.Clause
                 Title = "Removing clause"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 27).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED).Any Then
                 ItemType = ItemTypes.ClauseRestructured
                 SpecObjectType = SpecObjectTypes.Clause
                 Title = "Restructuring clause"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 8 Or CDbl(x.@type) = 29).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CI_REMOVED Or CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CI_TEMP_DELETED).Any Then
                 ItemType = ItemTypes.ClauseItemDeleted
                 SpecObjectType = SpecObjectTypes.ClauseItem
                 Title = "Removing clause item"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 13 Or CDbl(x.@type) = 14 Or CDbl(x.@type) = 15).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_DVAL_ADDED Or CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_DVAL_UPDATED Or CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_DVAL_REMOVED).Any Then
                 ItemType = ItemTypes.DefaultValueChanged
                 SpecObjectType = SpecObjectTypes.ClauseItem
                 Title = "Updating clause item default value"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 6 Or CDbl(x.@type) = 26).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED Or CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CLS_RECLASSIFIED_NEW).Any Then
                 ItemType = ItemTypes.ClauseRenumbered
                 SpecObjectType = SpecObjectTypes.Clause
                 Title = "Renumbering/reclassifying clause"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 5).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CLS_RENAMED).Any Then
                 ItemType = ItemTypes.ClauseRenamed
                 SpecObjectType = SpecObjectTypes.Clause
                 Title = "Renaming clause"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 24).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CLS_NEW).Any Then
                 ItemType = ItemTypes.ClauseAdded
                 SpecObjectType = SpecObjectTypes.Clause
                 Title = "Adding clause"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 10).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CI_ADDED).Any Then
                 ItemType = ItemTypes.ClauseItemAdded
                 SpecObjectType = SpecObjectTypes.ClauseItem
                 Title = "Adding clause item"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 12).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CI_MOVED).Any Then
                 ItemType = ItemTypes.ClauseItemMoved
                 SpecObjectType = SpecObjectTypes.ClauseItem
                 Title = "Moving clause item"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 16).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_SVAL_MODIFIED).Any Then
                 ItemType = ItemTypes.SuggestedValueChanged
                 SpecObjectType = SpecObjectTypes.ClauseItem
                 Title = "Acknowledging clause item suggested value"
-            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = 30).Any Then
+            ElseIf (From x In MinimisedActionsXML.Descendants("Action") Where CDbl(x.@type) = ValidateUtil.ActionType.UPDATE_CI_RENAMED_QUAVOVEX).Any Then
                 ItemType = ItemTypes.ClauseItemRenamed
                 SpecObjectType = SpecObjectTypes.ClauseItem
                 ' Unlike the other titles, this one keeps an unfilled {0} placeholder.

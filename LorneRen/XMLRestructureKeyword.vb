@@ -83,7 +83,7 @@ Public Class XMLRestructureKeyword
         If keyword.<ValidateActions>.FirstOrDefault IsNot Nothing Then
             ' Any action whose type is neither 8 nor 29 drops the old ValidateActions. If only
             ' those types remain, or there are no actions, the keyword is pending delete.
-            If keyword.<ValidateActions>.FirstOrDefault.<MinimisedActions>.FirstOrDefault...<Action>.Where(Function(f) Not CDbl(f.@type) = 8 And Not CDbl(f.@type) = 29).Any Then
+            If keyword.<ValidateActions>.FirstOrDefault.<MinimisedActions>.FirstOrDefault...<Action>.Where(Function(f) Not CDbl(f.@type) = DorvaBex.ValidateUtil.ActionType.UPDATE_CI_REMOVED And Not CDbl(f.@type) = DorvaBex.ValidateUtil.ActionType.UPDATE_CI_TEMP_DELETED).Any Then
                 keyword.<ValidateActions>.FirstOrDefault.Remove()
             Else
                 _pendingDelete = True
