@@ -23,7 +23,7 @@ Public Class ucSystems
             ' Last takes the newest Version; it throws if a system has no Version or Notation
             ' element.
             Dim item As New ListViewItem(s.Elements("Version").Elements("Notation").Last.Value)
-            item.Name = CStr(s.@id)
+            item.Name = s.@id
             item.Tag = s
 
             'Create the subItems

@@ -884,7 +884,7 @@ Partial Public Class ObjectModelManager
                 ' The new fragment is the source and the stored value is the target. Only
                 ' whitespace is ignored here, and only literal RlEnt and Spc elements in the
                 ' diffgram are picked up.
-                Dim isEqual As Boolean = diff.Compare(CType(objNewData, XmlNode), CType(currentKeywordValue, XmlNode), writer)
+                Dim isEqual As Boolean = diff.Compare(objNewData, currentKeywordValue, writer)
 
                 If isEqual = False Then
                     '''Remove clauses or clause links to be removed.

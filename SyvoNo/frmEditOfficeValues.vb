@@ -158,7 +158,7 @@ Public Class frmEditOfficeValues
         ElseIf m_objKeyword.SourceKeywordID.HasValue Then
             oGuid = CType(m_objKeyword.SourceKeywordID, Guid)
         Else
-            oGuid = CType(m_objKeyword.KeywordID, Guid)
+            oGuid = m_objKeyword.KeywordID
         End If
 
         ' The remove call is made only when the service still reports the value as in use.

@@ -27,9 +27,9 @@ Partial Public Class ucOfficeMasterEditor
             If objClauseGuid = Guid.Empty Then
                 Throw New Exception("Selected entity ID could not be parsed from string to guid")
             End If
-            ' The CType cast throws if m_objEntity is not a QUAVOVEXSpecObject. That exception is
-            ' caught and logged like the two checks here.
-            Dim objClause As Entity = Entity.GetEntityByID(CType(m_objEntity, QUAVOVEXSpecObject).ParentSpec, objClauseGuid)
+            ' Reading ParentSpec throws if m_objEntity is Nothing. That exception is caught and
+            ' logged like the two checks here.
+            Dim objClause As Entity = Entity.GetEntityByID(m_objEntity.ParentSpec, objClauseGuid)
             If objClause Is Nothing Then
                 Throw New Exception("Entity does not exist in cache")
             End If
