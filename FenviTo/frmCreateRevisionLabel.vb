@@ -471,7 +471,7 @@ Public Class frmCreateRevisionLabel
         End If
     End Sub
 
-    Private Sub frmNew_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmCreateRevisionLabel_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F1 Then
             ElteNex.Help.HelpManager.ShowSupportWebsite(Me.Name)
         End If

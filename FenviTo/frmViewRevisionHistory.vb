@@ -221,7 +221,7 @@ Public Class frmViewRevisionHistory
         End If
     End Sub
 
-    Private Sub frmNew_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmViewRevisionHistory_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F1 Then HelpManager.ShowSupportWebsite(Name)
     End Sub
 

@@ -493,7 +493,7 @@ Public Class frmSpelling
 
     End Sub
 
-    Private Sub frmNew_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmSpelling_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
 
         ' KeyPreview is on, so F1 reaches the form even when a child control has focus.
         If e.KeyCode = Keys.F1 Then

@@ -229,7 +229,7 @@ Public Class frmWordList
         End If
     End Sub
 
-    Private Sub frmNew_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmWordList_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' Reaches the form because KeyPreview is set.
         If e.KeyCode = Keys.F1 Then
             ElteNex.Help.HelpManager.ShowSupportWebsite(Name)

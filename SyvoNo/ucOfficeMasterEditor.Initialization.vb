@@ -345,7 +345,7 @@ Partial Public Class ucOfficeMasterEditor
 
     End Sub
 
-    Private Sub ucSpecificationEditor_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub ucOfficeMasterEditor_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         If (Not Me.m_objOM Is Nothing) AndAlso (Not Me.m_objUI Is Nothing) AndAlso
             Me.m_EditorInit Then
 
@@ -376,7 +376,7 @@ Partial Public Class ucOfficeMasterEditor
         Me.UpdateValidateRibbonItems(m_enmValidateActionType)
     End Sub
 
-    Private Sub ucSpecificationEditor_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
+    Private Sub ucOfficeMasterEditor_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
         ' Leaving the editor disables formatting and clipboard buttons so they do not act on a
         ' control without focus.
         Me.UpdateFormattingItems(False)
