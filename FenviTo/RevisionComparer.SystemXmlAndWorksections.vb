@@ -162,15 +162,15 @@ Partial Public MustInherit Class RevisionComparer
                                                bIncludeEntityContent As Boolean, lstCurrentWorksections As List(Of ClassificationItem), progress As ICompareMilestoneProgress) As XElement
         Dim xComparison As XElement
 
-        Dim bmain As Boolean = True
+        Dim bIncludeAllWorksections As Boolean = True
 
-        Dim lstFirstLabelWorksections As Generic.List(Of ClassificationItem) = GetUniqueListOfWorksectionsInLabel(objFirstLabel, bmain)
+        Dim lstFirstLabelWorksections As Generic.List(Of ClassificationItem) = GetUniqueListOfWorksectionsInLabel(objFirstLabel, bIncludeAllWorksections)
         Dim lstSecondLabelWorksections As New Generic.List(Of ClassificationItem)
 
         ' Without a second label, the second list stays empty and the current worksections are
         ' used as the second side instead.
         If Not objSecondLabel Is Nothing Then
-            lstSecondLabelWorksections = GetUniqueListOfWorksectionsInLabel(objSecondLabel, bmain)
+            lstSecondLabelWorksections = GetUniqueListOfWorksectionsInLabel(objSecondLabel, bIncludeAllWorksections)
         End If
 
         Dim xAllWorksectionComparisons As New XElement("WorkSections", "")

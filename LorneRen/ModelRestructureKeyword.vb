@@ -211,21 +211,21 @@ Public Class ModelRestructureKeyword
 
         'retrieve the keyword information
         If _isRestructureFromOfficeMaster AndAlso parentEntity.OfficeMasterID.HasValue AndAlso parentEntity.OfficeMasterID <> Guid.Empty Then
-            Dim officeMastersClient24 = New OfficeMastersClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
+            Dim objOfficeMastersClient = New OfficeMastersClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_OfficeMasters)
             Try
-                keywordInfo = officeMastersClient24.GetOfficeMasterKeywordForValidate(Me.KeywordId, parentEntity.OfficeMasterID.Value, False, obfuscatedToken)
-                officeMastersClient24.Close()
+                keywordInfo = objOfficeMastersClient.GetOfficeMasterKeywordForValidate(Me.KeywordId, parentEntity.OfficeMasterID.Value, False, obfuscatedToken)
+                objOfficeMastersClient.Close()
             Catch
-                officeMastersClient24.Abort()
+                objOfficeMastersClient.Abort()
                 Throw
             End Try
         Else
-            Dim clauseDownloadService24 = New ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
+            Dim objClauseDownloadClient = New ClauseDownloadServiceClient(ElteNex.Settings.OnlineResourceSettings.WebServiceEndpointName_ClauseDownloadService)
             Try
-                keywordInfo = clauseDownloadService24.GetKeywordForValidate(Me.KeywordId, obfuscatedToken)
-                clauseDownloadService24.Close()
+                keywordInfo = objClauseDownloadClient.GetKeywordForValidate(Me.KeywordId, obfuscatedToken)
+                objClauseDownloadClient.Close()
             Catch
-                clauseDownloadService24.Abort()
+                objClauseDownloadClient.Abort()
                 Throw
             End Try
         End If

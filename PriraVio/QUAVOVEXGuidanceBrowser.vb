@@ -368,15 +368,15 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Function AppendUserPracticeCommentHTML(ByVal strClassificationID As String, ByVal strHTML As String, ByVal bJumpTo As Boolean, ByVal strNewCommentID As String) As Object
 
-        Dim ob = Me.Document
-        If ob IsNot Nothing Then
+        Dim objDocument = Me.Document
+        If objDocument IsNot Nothing Then
 
             'Escape any . characters in the ID
             Dim strEscapedClassificationId = EscapeID(strClassificationID)
 
             ' The script's return value is passed back to the caller. False means no document
             ' is loaded.
-            Return ob.InvokeScript("AppendUserPracticeCommentHTML", New Object() {strEscapedClassificationId, strHTML, bJumpTo, strNewCommentID})
+            Return objDocument.InvokeScript("AppendUserPracticeCommentHTML", New Object() {strEscapedClassificationId, strHTML, bJumpTo, strNewCommentID})
 
         Else
 
@@ -389,13 +389,13 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Function AppendUserProjectCommentHTML(ByVal strClassificationID As String, ByVal strHTML As String, ByVal bJumpTo As Boolean, ByVal strNewCommentID As String) As Object
 
-        Dim ob = Me.Document
-        If ob IsNot Nothing Then
+        Dim objDocument = Me.Document
+        If objDocument IsNot Nothing Then
 
             'Escape any . characters in the ID
             Dim strEscapedClassificationId = EscapeID(strClassificationID)
 
-            Return ob.InvokeScript("AppendUserProjectCommentHTML", New Object() {strEscapedClassificationId, strHTML, bJumpTo, strNewCommentID})
+            Return objDocument.InvokeScript("AppendUserProjectCommentHTML", New Object() {strEscapedClassificationId, strHTML, bJumpTo, strNewCommentID})
 
         Else
 
@@ -407,10 +407,10 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Function UpdateUserPracticeCommentHTML(ByVal strID As String, ByVal strHTML As String) As Object
 
-        Dim ob = Me.Document
-        If ob IsNot Nothing Then
+        Dim objDocument = Me.Document
+        If objDocument IsNot Nothing Then
 
-            Return ob.InvokeScript("UpdateUserPracticeCommentHTML", New String() {strID, strHTML})
+            Return objDocument.InvokeScript("UpdateUserPracticeCommentHTML", New String() {strID, strHTML})
 
         Else
 
@@ -422,10 +422,10 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Function UpdateUserProjectCommentHTML(ByVal strID As String, ByVal strHTML As String) As Object
 
-        Dim ob = Me.Document
-        If ob IsNot Nothing Then
+        Dim objDocument = Me.Document
+        If objDocument IsNot Nothing Then
 
-            Return ob.InvokeScript("UpdateUserProjectCommentHTML", New String() {strID, strHTML})
+            Return objDocument.InvokeScript("UpdateUserProjectCommentHTML", New String() {strID, strHTML})
 
         Else
 
@@ -437,10 +437,10 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Function DeleteUserPracticeComment(ByVal strID As String) As Object
 
-        Dim ob = Me.Document
-        If ob IsNot Nothing Then
+        Dim objDocument = Me.Document
+        If objDocument IsNot Nothing Then
 
-            Return ob.InvokeScript("DeleteUserPracticeCommentHTML", New String() {strID})
+            Return objDocument.InvokeScript("DeleteUserPracticeCommentHTML", New String() {strID})
 
         Else
 
@@ -452,10 +452,10 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Function DeleteUserProjectComment(ByVal strID As String) As Object
 
-        Dim ob = Me.Document
-        If ob IsNot Nothing Then
+        Dim objDocument = Me.Document
+        If objDocument IsNot Nothing Then
 
-            Return ob.InvokeScript("DeleteUserProjectCommentHTML", New String() {strID})
+            Return objDocument.InvokeScript("DeleteUserProjectCommentHTML", New String() {strID})
 
         Else
 
@@ -467,10 +467,10 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Function SetUserProjectCommentTitle(ByVal strTitle As String) As Object
 
-        Dim ob = Me.Document
-        If ob IsNot Nothing Then
+        Dim objDocument = Me.Document
+        If objDocument IsNot Nothing Then
 
-            Return ob.InvokeScript("SetUserProjectCommentTitle", New Object() {strTitle})
+            Return objDocument.InvokeScript("SetUserProjectCommentTitle", New Object() {strTitle})
 
         Else
 
@@ -483,10 +483,10 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Function SetUserPracticeCommentTitle(ByVal strTitle As String) As Object
 
-        Dim ob = Me.Document
-        If ob IsNot Nothing Then
+        Dim objDocument = Me.Document
+        If objDocument IsNot Nothing Then
 
-            Return ob.InvokeScript("SetUserPracticeCommentTitle", New Object() {strTitle})
+            Return objDocument.InvokeScript("SetUserPracticeCommentTitle", New Object() {strTitle})
 
         Else
 
@@ -497,14 +497,14 @@ Partial Public Class QUAVOVEXGuidanceBrowser
     End Function
 
     Public Function RenderQUAVOVEXPlusContent(isJobOpen As Boolean, hasQUAVOVEXPlusProducts As Boolean) As Object
-        Dim ob = Me.Document
+        Dim objDocument = Me.Document
 
-        If ob IsNot Nothing Then
+        If objDocument IsNot Nothing Then
 
             ' True only reports that a document existed; it does not mean either script
             ' succeeded.
-            Call ob.InvokeScript("ToggleAddManufacturer", New Object() {isJobOpen})
-            Call ob.InvokeScript("ToggleShowQUAVOVEXPlusProds", New Object() {hasQUAVOVEXPlusProducts})
+            Call objDocument.InvokeScript("ToggleAddManufacturer", New Object() {isJobOpen})
+            Call objDocument.InvokeScript("ToggleShowQUAVOVEXPlusProds", New Object() {hasQUAVOVEXPlusProducts})
 
             Return True
         End If
@@ -513,11 +513,11 @@ Partial Public Class QUAVOVEXGuidanceBrowser
     End Function
 
     Public Function RenderAddToJobContent(isJobOpen As Boolean) As Object
-        Dim ob = Me.Document
+        Dim objDocument = Me.Document
 
-        If ob IsNot Nothing Then
+        If objDocument IsNot Nothing Then
 
-            Call ob.InvokeScript("ToggleAddToJob", New Object() {isJobOpen})
+            Call objDocument.InvokeScript("ToggleAddToJob", New Object() {isJobOpen})
 
             Return True
         End If
@@ -527,16 +527,16 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Sub JumpTo(ByVal strID As String)
 
-        Dim ob = Me.Document
+        Dim objDocument = Me.Document
 
-        If ob IsNot Nothing Then
+        If objDocument IsNot Nothing Then
 
             ' The validate flag for the target is shown first, subject to suppression. The
             ' page then scrolls to it, and the page's current notation is recorded last.
             ToggleValidateFlagByNotation(strID, True)
 
-            ob.InvokeScript("JumpTo", New String() {strID})
-            ob.InvokeScript("SetNotation", New String() {strID})
+            objDocument.InvokeScript("JumpTo", New String() {strID})
+            objDocument.InvokeScript("SetNotation", New String() {strID})
 
         End If
 
@@ -544,11 +544,11 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Function GetNotation() As String
 
-        Dim ob = Me.Document
+        Dim objDocument = Me.Document
 
-        If ob IsNot Nothing Then
+        If objDocument IsNot Nothing Then
 
-            Return CStr(ob.InvokeScript("GetNotation"))
+            Return CStr(objDocument.InvokeScript("GetNotation"))
 
         Else
 
@@ -560,11 +560,11 @@ Partial Public Class QUAVOVEXGuidanceBrowser
 
     Public Sub Print()
 
-        Dim ob = Me.Document
+        Dim objDocument = Me.Document
 
-        If ob IsNot Nothing Then
+        If objDocument IsNot Nothing Then
 
-            ob.ExecCommand("print", True, "")
+            objDocument.ExecCommand("print", True, "")
 
         End If
 
@@ -660,9 +660,9 @@ Partial Public Class QUAVOVEXGuidanceBrowser
         ' Same rule as ToggleValidateFlagByNotation: a hide always goes through, and a show
         ' only goes through when flags are not suppressed.
         If (bShow And ValidateSuppressedOrHidden) = False Then
-            Dim ob = Document
-            If ob IsNot Nothing Then
-                ob.InvokeScript("ToggleValidateFlagByGUID", New Object() {objGUID.ToString, bShow})
+            Dim objDocument = Document
+            If objDocument IsNot Nothing Then
+                objDocument.InvokeScript("ToggleValidateFlagByGUID", New Object() {objGUID.ToString, bShow})
             End If
         End If
     End Sub
@@ -686,9 +686,9 @@ Partial Public Class QUAVOVEXGuidanceBrowser
     ''' Hide validate flags
     ''' </summary>
     Public Sub HideAllValidateFlags()
-        Dim ob = Document
-        If ob IsNot Nothing Then
-            ob.InvokeScript("HideAllValidateFlags")
+        Dim objDocument = Document
+        If objDocument IsNot Nothing Then
+            objDocument.InvokeScript("HideAllValidateFlags")
         End If
     End Sub
 

@@ -145,9 +145,9 @@ Public Class frmOMClauseTag
                 Dim inputTags As List(Of String) = TaggingUtilities.ParseDelimitedTagInput(tbTag.Text)
 
                 'Check the tags from the text input
-                For Each manipulator As ListViewItem In lvValues.Items
+                For Each objListItem As ListViewItem In lvValues.Items
                     ' Matching ignores case, so typing "Steel" checks an item shown as "steel".
-                    manipulator.Checked = inputTags.Contains(manipulator.Text, StringComparer.CurrentCultureIgnoreCase)
+                    objListItem.Checked = inputTags.Contains(objListItem.Text, StringComparer.CurrentCultureIgnoreCase)
                 Next
             Catch ex As Exception
                 'Just continue
