@@ -11,15 +11,12 @@ Partial Public MustInherit Class RevisionComparer
     ''' system.
     ''' </summary>
     Public Shared Function CompareEntities(objSpecification As Specification, objSystem As SystemEntity, objFirstLabel As Label, Optional objSecondLabel As Label = Nothing) As XElement
-        Dim arL As List(Of XElement)
-
         ' Only Ent elements found under Ents inside Ents are compared, so this list sets which
         ' entities can appear in the report at all.
         Dim lst = From x In objSystem.GetSystemXMLForRevision.Root.Elements("Ents").Elements("Ents").Elements("Ent") _
                   Select x
 
-        arL = lst.ToList
-        Return CompareEntities(objSpecification, arL, objFirstLabel, objSecondLabel)
+        Return CompareEntities(objSpecification, lst.ToList, objFirstLabel, objSecondLabel)
 
     End Function
 

@@ -160,8 +160,6 @@ Partial Public MustInherit Class RevisionComparer
     ''' <remarks>This function is identical to 'CompareSectionsClassificationOnly' except for the function is uses to retrieve XElement of the classification to compare</remarks>
     Public Shared Function CompareWorksections(objSpecification As DorvaBex.Specification, objFirstLabel As DorvaBex.Label, objSecondLabel As DorvaBex.Label,
                                                bIncludeEntityContent As Boolean, lstCurrentWorksections As List(Of ClassificationItem), progress As ICompareMilestoneProgress) As XElement
-        Dim xComparison As XElement
-
         Dim bIncludeAllWorksections As Boolean = True
 
         Dim lstFirstLabelWorksections As Generic.List(Of ClassificationItem) = GetUniqueListOfWorksectionsInLabel(objFirstLabel, bIncludeAllWorksections)
@@ -232,8 +230,7 @@ Partial Public MustInherit Class RevisionComparer
             End If
         Next
 
-        xComparison = xAllWorksectionComparisons
-        Return xComparison
+        Return xAllWorksectionComparisons
     End Function
 
     ''' <summary>

@@ -371,15 +371,13 @@ Partial Public Class ucOfficeMasterEditor
     End Sub
 
     Private Function GetPreviewAddedClauseHTML(ByVal xPreviewAddedClause As XElement) As String
-        Dim strHTML As String
         Dim strModalClass As String = ""
         Dim dicFormParams As New Dictionary(Of String, String)
         ' These are passed to the XSLT as parameters, rendering the preview read-only and tied to
         ' the selected entity.
         dicFormParams.Add("bIsReadOnly", "true")
         dicFormParams.Add("strEntID", m_selectedEntityGUID)
-        strHTML = XslUtility.TransformXml(xPreviewAddedClause.ToString, My.Resources.Resources.AddedClausePreviewXmlToHtml, dicFormParams)
-        Return strHTML
+        Return XslUtility.TransformXml(xPreviewAddedClause.ToString, My.Resources.Resources.AddedClausePreviewXmlToHtml, dicFormParams)
     End Function
 
     Public Function GetCurrentSourceID() As String Implements IEditorToolbar.GetCurrentSourceID
