@@ -740,7 +740,7 @@ Partial Public Class ObjectModelManager
                 Dim xCurrent As XElement = XElement.Parse(objKeyword.KeywordValue)
                 Dim xNew As XElement = XElement.Parse(objNewData.OuterXml)
 
-                Dim xDplyData As New XDocument
+                Dim xDiffgram As New XDocument
 
                 ' The previous value is recorded before the diff, whatever the outcome.
                 If Not objData.ContainsKey("oldData") Then
@@ -751,7 +751,7 @@ Partial Public Class ObjectModelManager
 
                 Dim objResult As QUAVOVEXSuperBoxResultEventArgs
 
-                Using objWriter As XmlWriter = xDplyData.CreateWriter
+                Using objWriter As XmlWriter = xDiffgram.CreateWriter
                     ' XmlDiff.Compare(source, changed, writer) writes a diffgram that turns
                     ' the first document into the second. Here the new value is the source and
                     ' the stored value is the target, so every xd:add in the diffgram names
@@ -768,14 +768,14 @@ Partial Public Class ObjectModelManager
                     ' This catches RlEnt elements that the diffgram writes out literally
                     ' inside an added subtree. Ids can repeat, because the loop below may add
                     ' the same id a second time.
-                    lstClauseGuidances.AddRange((From f In xDplyData.Descendants(XName.Get("RlEnt", ""))
+                    lstClauseGuidances.AddRange((From f In xDiffgram.Descendants(XName.Get("RlEnt", ""))
                                                  Select f.@id).ToArray())
 
                     ' The diffgram can also express an RlEnt as an xd:add with name="RlEnt",
                     ' with its id in a nested xd:add name="id". This collects that second
                     ' form.
                     Dim ClausesNeedToBeRestructured As IEnumerable(Of XElement) =
-                        From f In xDplyData.Descendants(XName.Get("add", "http://schemas.microsoft.com/xmltools/2002/xmldiff"))
+                        From f In xDiffgram.Descendants(XName.Get("add", "http://schemas.microsoft.com/xmltools/2002/xmldiff"))
                         Where f.@name = "RlEnt"
 
                     For Each cls As XElement In ClausesNeedToBeRestructured.ToList()
@@ -795,7 +795,7 @@ Partial Public Class ObjectModelManager
 
                     ' An xd:add named Spc means the stored value has a Spc element that the
                     ' new value lacks.
-                    Dim specChangesInKeywordValue = xDplyData.Descendants(XName.Get("add", "http://schemas.microsoft.com/xmltools/2002/xmldiff")) _
+                    Dim specChangesInKeywordValue = xDiffgram.Descendants(XName.Get("add", "http://schemas.microsoft.com/xmltools/2002/xmldiff")) _
                                 .Where(Function(f) f.@name = "Spc")
 
                     If specChangesInKeywordValue.Any() Then
@@ -888,15 +888,15 @@ Partial Public Class ObjectModelManager
 
                 If isEqual = False Then
                     '''Remove clauses or clause links to be removed.
-                    Dim xDplyData As XDocument = XDocument.Parse(result.ToString())
-                    Dim lstClauseGuidances() As String = (From f As XElement In xDplyData.Descendants(XName.Get("RlEnt", "")) Select f.@id).ToArray()
+                    Dim xDiffgram As XDocument = XDocument.Parse(result.ToString())
+                    Dim lstClauseGuidances() As String = (From f As XElement In xDiffgram.Descendants(XName.Get("RlEnt", "")) Select f.@id).ToArray()
                     Dim xNew As XElement = XElement.Parse(objNewData.OuterXml, LoadOptions.PreserveWhitespace)
 
                     objResult = New QUAVOVEXSuperBoxResultEventArgs(objKeyword, xNew)
                     objResult.ClausesToRemove = Entity.GetClausesToRemove(m_objSpec, lstClauseGuidances)
                     objResult.ClauseLinksToRemove = lstClauseGuidances.ToArray()
 
-                    Dim QUAVOVEXChanged = xDplyData.Descendants(XName.Get("Spc", "")) _
+                    Dim QUAVOVEXChanged = xDiffgram.Descendants(XName.Get("Spc", "")) _
                                         .Select(Function(c) c)
 
                     If QUAVOVEXChanged.Any() Then
