@@ -380,14 +380,14 @@ namespace IxroTec
                             #region FOREACH Action Node
                             foreach (XElement actionNode in actionNodes)
                             {
-                                var quickNodes = from elTemp in actionNode.Elements(XML_ELEMENT_TEXT_TRANSACTION)
-                                                 select elTemp;
+                                var transactionNodes = from el in actionNode.Elements(XML_ELEMENT_TEXT_TRANSACTION)
+                                                       select el;
                                 
                                 // If there are transactions run them
-                                if (quickNodes.Any())
+                                if (transactionNodes.Any())
                                 {
                                     #region FOREACH child node
-                                    foreach (XElement xChild in quickNodes)
+                                    foreach (XElement transactionNode in transactionNodes)
                                     {
                                         // Values are reset for each transaction element, so one
                                         // element's rowsAffected or desc never carries over to the
@@ -399,24 +399,24 @@ namespace IxroTec
 
 
                                         // Check for the rows affected attribute
-                                        if (xChild.Attribute(XML_ELEMENT_TEXT_ROWSAFFECTED) != null)
+                                        if (transactionNode.Attribute(XML_ELEMENT_TEXT_ROWSAFFECTED) != null)
                                         {
                                             // A non-numeric value throws here, outside the try
                                             // below, so it is handled by the outer "Failed to
                                             // process XML" catch.
-                                            iRowsAffected = int.Parse(xChild.Attribute(XML_ELEMENT_TEXT_ROWSAFFECTED).Value);
+                                            iRowsAffected = int.Parse(transactionNode.Attribute(XML_ELEMENT_TEXT_ROWSAFFECTED).Value);
                                             blnRowsAffectedPresent = true;
                                         }
 
                                         // Check if the description attribute is present
-                                        if (xChild.Attribute(XML_ELEMENT_TEXT_DESC) != null)
+                                        if (transactionNode.Attribute(XML_ELEMENT_TEXT_DESC) != null)
                                         {
-                                            strDesc = xChild.Attribute(XML_ELEMENT_TEXT_DESC).Value;
+                                            strDesc = transactionNode.Attribute(XML_ELEMENT_TEXT_DESC).Value;
                                         }
 
 
                                         // Set the SQL command
-                                        strSQLCommand = xChild.Value;
+                                        strSQLCommand = transactionNode.Value;
 
                                             
                                         try
