@@ -82,13 +82,13 @@ namespace ExportMDB32
 
                 string sql = "UPDATE Fingerprint SET [GUID]=?, DisplayName=?, Description=? WHERE ID=1";
             
-                var cmd0 = new OleDbCommand(sql, myConn);
+                var fingerprintCommand = new OleDbCommand(sql, myConn);
                 // Yields a braced upper-case identifier, e.g.
                 // "{3F2504E0-4F89-11D3-9A0C-0305E82C3301}".
-                cmd0.Parameters.Add(new OleDbParameter("GUID", "{" + Guid.NewGuid().ToString().ToUpper() + "}"));
-                cmd0.Parameters.Add(new OleDbParameter("DisplayName", keyNoteName));
-                cmd0.Parameters.Add(new OleDbParameter("Description", keyNoteDescr));
-                cmd0.ExecuteNonQuery();
+                fingerprintCommand.Parameters.Add(new OleDbParameter("GUID", "{" + Guid.NewGuid().ToString().ToUpper() + "}"));
+                fingerprintCommand.Parameters.Add(new OleDbParameter("DisplayName", keyNoteName));
+                fingerprintCommand.Parameters.Add(new OleDbParameter("Description", keyNoteDescr));
+                fingerprintCommand.ExecuteNonQuery();
             
 
                 ///   Work on Keynote File
@@ -99,7 +99,7 @@ namespace ExportMDB32
                 foreach (var group in newGroups.ToArray().Elements()) {
                     int ID = int.Parse(group.Element("ID").Value);
                     int Parent = int.Parse(group.Element("Parent").Value);
-                    string Groupx = group.Element("Group").Value;
+                    string GroupName = group.Element("Group").Value;
                     string Description = group.Element("Description").Value;
                     bool bmodified;
                     // Only the exact text "True" sets the flag; "true" or "1" give false.
@@ -113,13 +113,13 @@ namespace ExportMDB32
                 
                     // OLE DB binds parameters by position, not by name, so the Add order must
                     // match the placeholder order in the SQL text.
-                    var cmd1 = new OleDbCommand(sqlGroup, myConn);
-                    cmd1.Parameters.Add(new OleDbParameter("ID", ID));
-                    cmd1.Parameters.Add(new OleDbParameter("Parent", Parent));
-                    cmd1.Parameters.Add(new OleDbParameter("Group", Groupx));
-                    cmd1.Parameters.Add(new OleDbParameter("Description", Description));
-                    cmd1.Parameters.Add(new OleDbParameter("MODIFIED", bmodified));
-                    cmd1.ExecuteNonQuery();
+                    var groupCommand = new OleDbCommand(sqlGroup, myConn);
+                    groupCommand.Parameters.Add(new OleDbParameter("ID", ID));
+                    groupCommand.Parameters.Add(new OleDbParameter("Parent", Parent));
+                    groupCommand.Parameters.Add(new OleDbParameter("Group", GroupName));
+                    groupCommand.Parameters.Add(new OleDbParameter("Description", Description));
+                    groupCommand.Parameters.Add(new OleDbParameter("MODIFIED", bmodified));
+                    groupCommand.ExecuteNonQuery();
 
 
                 }
@@ -134,12 +134,12 @@ namespace ExportMDB32
                     string Note = node.Element("Note").Value;
                     int ParentGroup = int.Parse(node.Element("ParentGroup").Value);
 
-                    var cmd2 = new OleDbCommand(sqlNote, myConn);
-                    cmd2.Parameters.Add(new OleDbParameter("ID", ID));
-                    cmd2.Parameters.Add(new OleDbParameter("Key", Key));
-                    cmd2.Parameters.Add(new OleDbParameter("Note", Note));
-                    cmd2.Parameters.Add(new OleDbParameter("Parent Group", ParentGroup));
-                    cmd2.ExecuteNonQuery();
+                    var keynoteCommand = new OleDbCommand(sqlNote, myConn);
+                    keynoteCommand.Parameters.Add(new OleDbParameter("ID", ID));
+                    keynoteCommand.Parameters.Add(new OleDbParameter("Key", Key));
+                    keynoteCommand.Parameters.Add(new OleDbParameter("Note", Note));
+                    keynoteCommand.Parameters.Add(new OleDbParameter("Parent Group", ParentGroup));
+                    keynoteCommand.ExecuteNonQuery();
 
                 }
             
