@@ -25,7 +25,6 @@ namespace ExportMDB32
             string pathTemplate = args[2].Replace("[Space]", " ");
 
 
-            string mdbPathName = pathDest;
             FileInfo dbTemplateFile = new FileInfo(System.IO.Path.Combine(pathTemplate,"KeynotesTemplate.mdb"));
 
 
@@ -44,7 +43,7 @@ namespace ExportMDB32
                 try{
                     // Overwrites any existing destination file, so each run starts from an empty
                     // template.
-                    System.IO.File.Copy(dbTemplateFile.FullName, mdbPathName, true);
+                    System.IO.File.Copy(dbTemplateFile.FullName, pathDest, true);
 
                 }
                 catch {
@@ -58,7 +57,7 @@ namespace ExportMDB32
 
 
             OleDbConnection myConn = null;
-            string connectString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" + mdbPathName + ";";
+            string connectString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" + pathDest + ";";
             
             myConn = new OleDbConnection(connectString);
 
@@ -77,7 +76,7 @@ namespace ExportMDB32
 
                 ///   Update Fingerprint
 
-                string keyNoteName = Path.GetFileNameWithoutExtension(mdbPathName) + " keynotes";
+                string keyNoteName = Path.GetFileNameWithoutExtension(pathDest) + " keynotes";
                 string keyNoteDescr = keyNoteName + " created using NBS Create " + DateTime.Now.ToShortDateString();
 
                 string sql = "UPDATE Fingerprint SET [GUID]=?, DisplayName=?, Description=? WHERE ID=1";
