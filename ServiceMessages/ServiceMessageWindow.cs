@@ -15,13 +15,13 @@ namespace ServiceMessages
         /// <summary>
         /// Chains to the parameterless constructor so wbMessage exists before its content is set.
         /// </summary>
-        public ServiceMessageWindow(string strHTML, bool boolCanBlock = false)
+        public ServiceMessageWindow(string strHTML, bool blnOfferUpdate = false)
             : this()
         { 
             wbMessage.DocumentText = strHTML;
 
             // The flag only reveals the Get Update button.
-            if(boolCanBlock)
+            if(blnOfferUpdate)
             { 
                 btnGetUpdates.Visible = true;
             }
