@@ -35,8 +35,7 @@ namespace TallaRex.Transport.ServiceClient
         {
             try
             {
-                var response = await _client.GetAsync(requestUri);
-                return response;
+                return await _client.GetAsync(requestUri);
             }
             catch (Exception ex)
             {
@@ -50,8 +49,7 @@ namespace TallaRex.Transport.ServiceClient
         {
             // Serializes value as JSON; the status code is not checked, so callers must inspect
             // it.
-            var response = await HttpClientExtensions.PostAsJsonAsync(_client, requestUri, value);
-            return response;
+            return await HttpClientExtensions.PostAsJsonAsync(_client, requestUri, value);
         }
 
         public void Dispose()

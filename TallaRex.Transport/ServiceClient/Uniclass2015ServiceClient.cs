@@ -35,9 +35,7 @@ namespace TallaRex.Transport.ServiceClient
             {
                 // On success the body is read through the Web API formatters as a list of
                 // Uniclass2015Dto.
-                List<Uniclass2015Dto> uniClass2015Mappings = await result.Content.ReadAsAsync<List<Uniclass2015Dto>>();
-
-                return uniClass2015Mappings;
+                return await result.Content.ReadAsAsync<List<Uniclass2015Dto>>();
             }
 
             // Any non-success status returns an empty list, so callers cannot tell a failed call
