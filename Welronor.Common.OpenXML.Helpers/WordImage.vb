@@ -62,7 +62,7 @@ Public Class WordImage
                                             .BottomEdge = 0L
                                             },
                                         New DW.DocProperties() With {
-                                            .Id = CType(1UI, System.UInt32),
+                                            .Id = 1UI,
                                             .Name = _imageName},
                                         New DW.NonVisualGraphicFrameDrawingProperties(
                                             New GraphicFrameLocks() With {.NoChangeAspect = True}),
@@ -71,7 +71,7 @@ Public Class WordImage
                                                 New PIC.Picture(
                                                     New PIC.NonVisualPictureProperties(
                                                         New PIC.NonVisualDrawingProperties() With {
-                                                            .Id = CType(0UI, System.UInt32),
+                                                            .Id = 0UI,
                                                             .Name = _imageName},
                                                         New PIC.NonVisualPictureDrawingProperties()
                                                         ),
@@ -119,10 +119,10 @@ Public Class WordImage
              New DW.Anchor() With {
                 .DistanceFromTop = 0UI,
                 .DistanceFromBottom = 0UI,
-                .DistanceFromLeft = CType(114300, System.UInt32),
-                .DistanceFromRight = CType(114300, System.UInt32),
+                .DistanceFromLeft = 114300UI,
+                .DistanceFromRight = 114300UI,
                 .SimplePos = False,
-                .RelativeHeight = CType(251658240, System.UInt32),
+                .RelativeHeight = 251658240UI,
                 .BehindDoc = False,
                 .Locked = False,
                 .LayoutInCell = True,
@@ -175,7 +175,7 @@ Public Class WordImage
 
         Dim element8 =
             New DW.DocProperties() With {
-               .Id = CType(1UI, System.UInt32),
+               .Id = 1UI,
                .Name = _imageName
             }
 
@@ -205,7 +205,7 @@ Public Class WordImage
 
         Dim element14 =
              New PIC.NonVisualDrawingProperties() With {
-                .Id = CType(0UI, System.UInt32),
+                .Id = 0UI,
                  .Name = _imageName}
 
         Dim element15 = New PIC.NonVisualPictureDrawingProperties()
