@@ -113,9 +113,9 @@ Public Class WordImage
     Private Function CreateWrappedImage() As WORD.Drawing
         ' The anchor keeps 114300 EMU (0.3175 cm at 914400 EMU per inch) between the image and
         ' the wrapped text on the left and right, and none above or below.
-        Dim element = New WORD.Drawing()
+        Dim drawing = New WORD.Drawing()
         ' Create the Drawing.
-        Dim element1 =
+        Dim anchor =
              New DW.Anchor() With {
                 .DistanceFromTop = 0UI,
                 .DistanceFromBottom = 0UI,
@@ -133,11 +133,11 @@ Public Class WordImage
 
         ' SimplePos is False, so Word ignores this element and uses positionH and positionV.
         ' The schema still requires it to be present.
-        Dim element2 =
+        Dim simplePosition =
             New DW.SimplePosition With {.X = 0L, .Y = 0L}
 
         ' X is measured from the left edge of the text column, not from the page.
-        Dim element3 =
+        Dim horizontalPosition =
              New DW.HorizontalPosition(
                  New DW.PositionOffset() With {
                     .Text = _positionInfo.XinEMU.ToString()
@@ -145,7 +145,7 @@ Public Class WordImage
 
         ' Y is measured from the top of the paragraph that holds the anchor, so the image
         ' moves with that paragraph.
-        Dim element4 =
+        Dim verticalPosition =
             New DW.VerticalPosition(
                     New DW.PositionOffset() With {.Text = _positionInfo.YinEMU.ToString()}
                                     ) With {.RelativeFrom = DW.VerticalRelativePositionValues.Paragraph}
@@ -153,7 +153,7 @@ Public Class WordImage
 
         ' This outer extent sets the laid-out size. It must match the shape extents below, or
         ' the picture is scaled.
-        Dim element5 =
+        Dim extent =
         New DW.Extent() With {
              .Cx = _width,
              .Cy = _height
@@ -161,7 +161,7 @@ Public Class WordImage
 
         ' Unlike the inline case, the right and bottom edges reserve 9525 EMU beyond the
         ' extent.
-        Dim element6 =
+        Dim effectExtent =
             New DW.EffectExtent() With {
                 .LeftEdge = 0L,
                 .TopEdge = 0L,
@@ -170,16 +170,16 @@ Public Class WordImage
               }
 
         ' Text flows around the image's bounding box on both sides.
-        Dim element7 =
+        Dim wrapSquare =
             New DW.WrapSquare() With {.WrapText = DW.WrapTextValues.BothSides}
 
-        Dim element8 =
+        Dim docProperties =
             New DW.DocProperties() With {
                .Id = 1UI,
                .Name = _imageName
             }
 
-        Dim element9 = New DW.NonVisualGraphicFrameDrawingProperties()
+        Dim frameProperties = New DW.NonVisualGraphicFrameDrawingProperties()
 
         ' Locks the aspect ratio when the picture is resized in Word. It has no effect on the
         ' size set here.
@@ -187,139 +187,139 @@ Public Class WordImage
 
         frameLocks.AddNamespaceDeclaration("a", "http://schemas.openxmlformats.org/drawingml/2006/main")
 
-        element9.Append(frameLocks)
+        frameProperties.Append(frameLocks)
 
-        Dim element10 = New D.Graphic()
+        Dim graphic = New D.Graphic()
 
-        element10.AddNamespaceDeclaration("a", "http://schemas.openxmlformats.org/drawingml/2006/main")
+        graphic.AddNamespaceDeclaration("a", "http://schemas.openxmlformats.org/drawingml/2006/main")
 
-        Dim element11 =
+        Dim graphicData =
             New D.GraphicData() With {.Uri = "http://schemas.openxmlformats.org/drawingml/2006/picture"}
 
-        Dim element12 = New PIC.Picture()
+        Dim picture = New PIC.Picture()
 
-        element12.AddNamespaceDeclaration("pic", "http://schemas.openxmlformats.org/drawingml/2006/picture")
+        picture.AddNamespaceDeclaration("pic", "http://schemas.openxmlformats.org/drawingml/2006/picture")
 
-        Dim element13 = New PIC.NonVisualPictureProperties()
+        Dim pictureProperties = New PIC.NonVisualPictureProperties()
 
 
-        Dim element14 =
+        Dim drawingProperties =
              New PIC.NonVisualDrawingProperties() With {
                 .Id = 0UI,
                  .Name = _imageName}
 
-        Dim element15 = New PIC.NonVisualPictureDrawingProperties()
+        Dim pictureDrawingProperties = New PIC.NonVisualPictureDrawingProperties()
 
-        element13.Append(element14)
+        pictureProperties.Append(drawingProperties)
 
-        element13.Append(element15)
+        pictureProperties.Append(pictureDrawingProperties)
 
-        Dim element16 = New PIC.BlipFill()
+        Dim blipFill = New PIC.BlipFill()
 
-        Dim element17 = New D.Blip() With {.Embed = _relationshipID}
+        Dim blip = New D.Blip() With {.Embed = _relationshipID}
 
-        Dim element18 = New D.BlipExtensionList()
+        Dim blipExtensions = New D.BlipExtensionList()
 
-        Dim element19 =
+        Dim blipExtension =
             New D.BlipExtension() With {.Uri = "{28A0092B-C50C-407E-A947-70E740481C1C}"}
 
-        Dim element20 =
+        Dim useLocalDpi =
             New OFFICE2010.Drawing.UseLocalDpi() With {.Val = False}
 
-        element20.AddNamespaceDeclaration("a14", "http://schemas.microsoft.com/office/drawing/2010/main")
+        useLocalDpi.AddNamespaceDeclaration("a14", "http://schemas.microsoft.com/office/drawing/2010/main")
 
-        element19.Append(element20)
+        blipExtension.Append(useLocalDpi)
 
-        element18.Append(element19)
+        blipExtensions.Append(blipExtension)
 
-        element17.Append(element18)
+        blip.Append(blipExtensions)
 
         ' The image is stretched to fill the extents, so a width and height that don't match
         ' the source ratio distort it.
-        Dim element21 = New D.Stretch()
+        Dim stretch = New D.Stretch()
 
-        Dim element22 = New D.FillRectangle()
+        Dim fillRectangle = New D.FillRectangle()
 
-        element21.Append(element22)
+        stretch.Append(fillRectangle)
 
-        element16.Append(element17)
+        blipFill.Append(blip)
 
-        element16.Append(element21)
+        blipFill.Append(stretch)
 
-        Dim element23 = New PIC.ShapeProperties()
+        Dim shapeProperties = New PIC.ShapeProperties()
 
-        Dim element24 = New D.Transform2D()
+        Dim transform = New D.Transform2D()
 
-        Dim element25 =
+        Dim offset =
              New D.Offset() With {.X = 0L, .Y = 0L}
 
-        Dim element26 =
+        Dim extents =
              New D.Extents() With {.Cx = _width, .Cy = _height}
 
-        element24.Append(element25)
+        transform.Append(offset)
 
-        element24.Append(element26)
+        transform.Append(extents)
 
-        Dim element27 = New D.PresetGeometry() With {.Preset = D.ShapeTypeValues.Rectangle}
+        Dim presetGeometry = New D.PresetGeometry() With {.Preset = D.ShapeTypeValues.Rectangle}
 
-        Dim element28 = New D.AdjustValueList()
+        Dim adjustValues = New D.AdjustValueList()
 
-        element27.Append(element28)
+        presetGeometry.Append(adjustValues)
 
-        element23.Append(element24)
+        shapeProperties.Append(transform)
 
-        element23.Append(element27)
+        shapeProperties.Append(presetGeometry)
 
-        element12.Append(element13)
+        picture.Append(pictureProperties)
 
-        element12.Append(element16)
+        picture.Append(blipFill)
 
-        element12.Append(element23)
+        picture.Append(shapeProperties)
 
-        element11.Append(element12)
+        graphicData.Append(picture)
 
-        element10.Append(element11)
+        graphic.Append(graphicData)
 
-        Dim element29 =
+        Dim relativeWidth =
             New OFFICE2010.Word.Drawing.RelativeWidth() With {.ObjectId = OFFICE2010.Word.Drawing.SizeRelativeHorizontallyValues.Page}
 
-        Dim element30 =
+        Dim percentageWidth =
             New OFFICE2010.Word.Drawing.PercentageWidth() With {.Text = "0"}
 
-        element29.Append(element30)
+        relativeWidth.Append(percentageWidth)
 
-        Dim element31 =
+        Dim relativeHeight =
             New OFFICE2010.Word.Drawing.RelativeHeight() With {.RelativeFrom = OFFICE2010.Word.Drawing.SizeRelativeVerticallyValues.Page}
 
-        Dim element32 =
+        Dim percentageHeight =
              New OFFICE2010.Word.Drawing.PercentageHeight() With {.Text = "0"}
 
-        element31.Append(element32)
+        relativeHeight.Append(percentageHeight)
 
         ' wp:anchor is a schema sequence: simplePos, positionH, positionV, extent,
         ' effectExtent, wrap, docPr, cNvGraphicFramePr, then graphic. Appending in another order yields a
         ' document Word may refuse to open.
-        element1.Append(element2)
+        anchor.Append(simplePosition)
 
-        element1.Append(element3)
+        anchor.Append(horizontalPosition)
 
-        element1.Append(element4)
+        anchor.Append(verticalPosition)
 
-        element1.Append(element5)
+        anchor.Append(extent)
 
-        element1.Append(element6)
+        anchor.Append(effectExtent)
 
-        element1.Append(element7)
+        anchor.Append(wrapSquare)
 
-        element1.Append(element8)
+        anchor.Append(docProperties)
 
-        element1.Append(element9)
+        anchor.Append(frameProperties)
 
-        element1.Append(element10)
+        anchor.Append(graphic)
 
 
-        element.Append(element1)
-        Return element
+        drawing.Append(anchor)
+        Return drawing
     End Function
 
 End Class
