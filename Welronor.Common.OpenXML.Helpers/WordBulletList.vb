@@ -33,20 +33,20 @@ Public Class WordBulletList
     ''' outside the Short range throw OverflowException.
     ''' </summary>
     Private Function CreateNumbering(bulletCharacters As String(), indentationSize As Short) As Numbering
-        Dim numbering1 As Numbering = New Numbering()
-        numbering1.MCAttributes = New DocumentFormat.OpenXml.MarkupCompatibilityAttributes()
+        Dim numbering As Numbering = New Numbering()
+        numbering.MCAttributes = New DocumentFormat.OpenXml.MarkupCompatibilityAttributes()
 
-        Dim abstractNum1 As AbstractNum = New AbstractNum(New MultiLevelType() With {.Val = MultiLevelValues.HybridMultilevel}) With {.AbstractNumberId = 0}
+        Dim abstractNum As AbstractNum = New AbstractNum(New MultiLevelType() With {.Val = MultiLevelValues.HybridMultilevel}) With {.AbstractNumberId = 0}
 
         ' Character i becomes level i, so array order sets nesting depth. An empty array yields a
         ' definition with no levels.
         For i As Integer = 0 To bulletCharacters.Count - 1
-            abstractNum1.Append(CreateBulletListLevel(i, bulletCharacters(i), indentationSize))
+            abstractNum.Append(CreateBulletListLevel(i, bulletCharacters(i), indentationSize))
         Next
 
-        numbering1.Append(abstractNum1)
+        numbering.Append(abstractNum)
 
-        Return numbering1
+        Return numbering
     End Function
 
     Private Function CreateBulletListLevel(levelNumber As Short, bulletCharacter As String, indentationSize As Integer) As DocumentFormat.OpenXml.Wordprocessing.Level

@@ -200,25 +200,25 @@ Public Class WordDefinedFontStyle
                                 styleName As String,
                                 Optional linkedTo As String = Nothing) As DocumentFormat.OpenXml.Wordprocessing.Style
 
-        Dim style1 As DocumentFormat.OpenXml.Wordprocessing.Style = New DocumentFormat.OpenXml.Wordprocessing.Style()
-        style1.StyleParagraphProperties = New DocumentFormat.OpenXml.Wordprocessing.StyleParagraphProperties()
+        Dim style As DocumentFormat.OpenXml.Wordprocessing.Style = New DocumentFormat.OpenXml.Wordprocessing.Style()
+        style.StyleParagraphProperties = New DocumentFormat.OpenXml.Wordprocessing.StyleParagraphProperties()
 
-        style1.StyleId = styleID
-        style1.StyleName = New StyleName() With {.Val = styleName}
-        style1.Type = type
-        style1.[Default] = Me.IsDefaultStyle
+        style.StyleId = styleID
+        style.StyleName = New StyleName() With {.Val = styleName}
+        style.Type = type
+        style.[Default] = Me.IsDefaultStyle
 
-        style1.CustomStyle = Me.CustomStyle
+        style.CustomStyle = Me.CustomStyle
 
         If BasedOn IsNot Nothing Then
-            style1.BasedOn = New BasedOn() With {.Val = BasedOn}
+            style.BasedOn = New BasedOn() With {.Val = BasedOn}
         End If
 
         ' Append adds after existing children, so the order of the blocks below sets the element
         ' order in the output. The written priority is one lower than the property: UIPriority 10
         ' gives 9.
         If UIPriority IsNot Nothing Then
-            style1.Append(
+            style.Append(
                 New OpenXmlElement() {
                     New UIPriority() With {.Val = UIPriority - 1}
                 }
@@ -226,7 +226,7 @@ Public Class WordDefinedFontStyle
         End If
 
         If QuickStyle Then
-            style1.Append(
+            style.Append(
                 New OpenXmlElement() {
                     New PrimaryStyle()
                 }
@@ -234,7 +234,7 @@ Public Class WordDefinedFontStyle
         End If
 
         If NextParagraphStyle IsNot Nothing Then
-            style1.Append(
+            style.Append(
                 New OpenXmlElement() {
                     New NextParagraphStyle() With {.Val = NextParagraphStyle}
                 }
@@ -244,7 +244,7 @@ Public Class WordDefinedFontStyle
         ' Line alone writes nothing. Spacing is emitted only when SpacingBefore or SpacingAfter is
         ' set.
         If (Me.SpacingAfter IsNot Nothing) OrElse (Me.SpacingBefore IsNot Nothing) Then
-            style1.StyleParagraphProperties.Append(
+            style.StyleParagraphProperties.Append(
                 New OpenXmlElement() {
                     Me.GetSpacing()
                 }
@@ -252,7 +252,7 @@ Public Class WordDefinedFontStyle
         End If
 
         If UnhideWhenUsed Then
-            style1.Append(
+            style.Append(
                 New OpenXmlElement() {
                     New UnhideWhenUsed()
                 }
@@ -260,7 +260,7 @@ Public Class WordDefinedFontStyle
         End If
 
         If ContextualSpacing Then
-            style1.StyleParagraphProperties.Append(
+            style.StyleParagraphProperties.Append(
                 New OpenXmlElement() {
                     New ContextualSpacing()
                 }
@@ -268,7 +268,7 @@ Public Class WordDefinedFontStyle
         End If
 
         If linkedTo IsNot Nothing Then
-            style1.Append(
+            style.Append(
                 New OpenXmlElement() {
                     New LinkedStyle() With {.Val = linkedTo}
                 }
@@ -276,7 +276,7 @@ Public Class WordDefinedFontStyle
         End If
 
         If KeepNext Then
-            style1.StyleParagraphProperties.Append(
+            style.StyleParagraphProperties.Append(
                 New OpenXmlElement() {
                     New KeepNext()
                 }
@@ -284,7 +284,7 @@ Public Class WordDefinedFontStyle
         End If
 
         If KeepLines Then
-            style1.StyleParagraphProperties.Append(
+            style.StyleParagraphProperties.Append(
                 New OpenXmlElement() {
                     New KeepLines()
                 }
@@ -293,7 +293,7 @@ Public Class WordDefinedFontStyle
 
         ' Outline levels count from 0, so 0 is the top heading level.
         If OutlineLevel IsNot Nothing Then
-            style1.StyleParagraphProperties.Append(
+            style.StyleParagraphProperties.Append(
                 New OpenXmlElement() {
                     New OutlineLevel() With {.Val = OutlineLevel}
                 }
@@ -301,7 +301,7 @@ Public Class WordDefinedFontStyle
         End If
 
         If (Me.IndentationLeft IsNot Nothing) OrElse (Me.Indentation IsNot Nothing) OrElse (Me.IndentationHanging IsNot Nothing) Then
-            style1.StyleParagraphProperties.Append(
+            style.StyleParagraphProperties.Append(
                 New OpenXmlElement() {
                     Me.GetIndentation()
                 }
@@ -311,7 +311,7 @@ Public Class WordDefinedFontStyle
         ' Refers to a numbering instance id, such as the 1 written by
         ' WordBulletList.CreateOpenXMLBulletList.
         If NumberingReference IsNot Nothing Then
-            style1.StyleParagraphProperties.Append(
+            style.StyleParagraphProperties.Append(
                         New OpenXmlElement() {
                             New Wordprocessing.NumberingProperties(
                             New OpenXmlElement() {
@@ -323,7 +323,7 @@ Public Class WordDefinedFontStyle
         End If
 
         If PageBreakBefore Then
-            style1.StyleParagraphProperties.Append(
+            style.StyleParagraphProperties.Append(
                 New OpenXmlElement() {
                     New PageBreakBefore()
                 }
@@ -332,18 +332,18 @@ Public Class WordDefinedFontStyle
 
         ' Cloning is needed because an element can have only one parent. Appending the stored
         ' instance to a second style would throw.
-        Me._additionalElements.ForEach(Sub(el) style1.Append(el.Clone()))
+        Me._additionalElements.ForEach(Sub(el) style.Append(el.Clone()))
 
         ' Run properties go in last, after any appended elements.
         Dim rp As RunProperties = _wordFontStyle.GetRunProperties()
 
-        style1.Append(
+        style.Append(
             New OpenXmlElement() {
                 rp
             }
         )
 
-        Return style1
+        Return style
 
     End Function
 

@@ -157,10 +157,10 @@ Partial Public MustInherit Class WordExporter
 
     Protected Function GetDocDefaults() As DocDefaults
 
-        Dim runPropertiesDefault4 As RunPropertiesDefault = New RunPropertiesDefault()
+        Dim runPropertiesDefault As RunPropertiesDefault = New RunPropertiesDefault()
 
-        Dim runPropertiesBaseStyle3 As RunPropertiesBaseStyle = New RunPropertiesBaseStyle()
-        Dim runFonts3 As RunFonts = New RunFonts() With {
+        Dim runPropertiesBaseStyle As RunPropertiesBaseStyle = New RunPropertiesBaseStyle()
+        Dim runFonts As RunFonts = New RunFonts() With {
             .AsciiTheme = ThemeFontValues.MinorHighAnsi,
             .HighAnsiTheme = ThemeFontValues.MinorHighAnsi,
             .EastAsiaTheme = ThemeFontValues.MinorEastAsia,
@@ -168,47 +168,47 @@ Partial Public MustInherit Class WordExporter
             }
 
         ' Font size is in half-points: 22 gives 11pt.
-        Dim fontSize10 As FontSize = New FontSize() With {
+        Dim fontSize As FontSize = New FontSize() With {
             .Val = "22"
         }
 
-        Dim fontSizeComplexScript9 As FontSizeComplexScript = New FontSizeComplexScript() With {
+        Dim fontSizeComplexScript As FontSizeComplexScript = New FontSizeComplexScript() With {
             .Val = "22"
         }
 
         ' Latin text is tagged en-GB, East Asian text en-US and complex-script text ar-SA.
-        Dim languages3 As Languages = New Languages() With {
+        Dim languages As Languages = New Languages() With {
             .Val = "en-GB",
             .EastAsia = "en-US",
             .Bidi = "ar-SA"
             }
 
-        runPropertiesBaseStyle3.Append(runFonts3)
-        runPropertiesBaseStyle3.Append(fontSize10)
-        runPropertiesBaseStyle3.Append(fontSizeComplexScript9)
-        runPropertiesBaseStyle3.Append(languages3)
+        runPropertiesBaseStyle.Append(runFonts)
+        runPropertiesBaseStyle.Append(fontSize)
+        runPropertiesBaseStyle.Append(fontSizeComplexScript)
+        runPropertiesBaseStyle.Append(languages)
 
-        runPropertiesDefault4.Append(runPropertiesBaseStyle3)
+        runPropertiesDefault.Append(runPropertiesBaseStyle)
 
-        Dim paragraphPropertiesDefault4 As ParagraphPropertiesDefault = New ParagraphPropertiesDefault()
+        Dim paragraphPropertiesDefault As ParagraphPropertiesDefault = New ParagraphPropertiesDefault()
 
-        Dim paragraphPropertiesBaseStyle3 As ParagraphPropertiesBaseStyle = New ParagraphPropertiesBaseStyle()
+        Dim paragraphPropertiesBaseStyle As ParagraphPropertiesBaseStyle = New ParagraphPropertiesBaseStyle()
         ' After is in twentieths of a point: 200 gives 10pt. With the Auto rule, Line is in
         ' 240ths of a line: 276 / 240 gives 1.15 line spacing.
-        Dim spacingBetweenLines11 As SpacingBetweenLines = New SpacingBetweenLines() With {
+        Dim spacingBetweenLines As SpacingBetweenLines = New SpacingBetweenLines() With {
              .After = "200",
              .Line = "276",
              .LineRule = LineSpacingRuleValues.Auto
              }
 
-        paragraphPropertiesBaseStyle3.Append(spacingBetweenLines11)
+        paragraphPropertiesBaseStyle.Append(spacingBetweenLines)
 
-        paragraphPropertiesDefault4.Append(paragraphPropertiesBaseStyle3)
+        paragraphPropertiesDefault.Append(paragraphPropertiesBaseStyle)
 
         Dim documentDefaults As DocDefaults = New DocDefaults()
 
-        documentDefaults.Append(runPropertiesDefault4)
-        documentDefaults.Append(paragraphPropertiesDefault4)
+        documentDefaults.Append(runPropertiesDefault)
+        documentDefaults.Append(paragraphPropertiesDefault)
 
         Return documentDefaults
 
