@@ -41,7 +41,7 @@ Public Class QUAVOVEXDefaultWordStyles
             .KeepNext = True,
             .KeepLines = True,
             .OutlineLevel = 0,
-            .SpacingBefore = CInt(240 * 2),
+            .SpacingBefore = 240 * 2,
             .SpacingAfter = 0,
             .PageBreakBefore = PageBreakBeforeValue
         }
@@ -69,7 +69,7 @@ Public Class QUAVOVEXDefaultWordStyles
             .KeepNext = True,
             .KeepLines = True,
             .OutlineLevel = 0,
-            .SpacingBefore = CInt(240 * 2),
+            .SpacingBefore = 240 * 2,
             .SpacingAfter = 0,
             .PageBreakBefore = PageBreakBeforeValue
             }
