@@ -83,7 +83,7 @@ Namespace StartPage
         ''' <summary>
         ''' Initialise the start page when its loaded
         ''' </summary>
-        Private Sub UserControl1_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
+        Private Sub ucStartPage_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
             m_bInitialising = True
 
             chkCloseOnLoad.IsChecked = Settings.DisplaySettings.StartPageCloseOnLoad
