@@ -27,7 +27,7 @@ Public Class frmInputAlias
 
     Private DisplayNameEmptyField As Boolean
 
-    Private Sub lblLicCodeWhatIs_Click(sender As Object, e As EventArgs) Handles lblMoreOnDisplayNames.Click
+    Private Sub lblMoreOnDisplayNames_Click(sender As Object, e As EventArgs) Handles lblMoreOnDisplayNames.Click
         ElteNex.Help.HelpManager.ShowSupportWebsite(Me.Name)
     End Sub
 
