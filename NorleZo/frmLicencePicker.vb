@@ -59,7 +59,7 @@ Public Class frmLicencePicker
 
 #End Region
 
-    Private Sub frmQUAVOVEXAccSignIn_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmLicencePicker_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview lets F1 reach here whichever control has focus.
         If e.KeyCode = Keys.F1 Then
             ElteNex.Help.HelpManager.ShowSupportWebsite(Me.Name)

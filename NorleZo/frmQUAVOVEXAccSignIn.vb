@@ -274,7 +274,7 @@ Partial Public Class frmQUAVOVEXAccSignIn
         End If
     End Sub
 
-    Private Sub frmNew_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmQUAVOVEXAccSignIn_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F1 Then
             ElteNex.Help.HelpManager.ShowSupportWebsite(Me.Name)
         End If
