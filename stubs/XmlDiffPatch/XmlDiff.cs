@@ -1,6 +1,6 @@
 // Stand-in for Microsoft.XmlDiffPatch (the library is not served): XmlDiff compares two XML
 // trees and writes the differences as an xmldiff diffgram (xd:node, xd:add, xd:change, xd:remove).
-// Only the members that DorvaBex, QuataLix and SyvoNo call are here.
+// Only the members that FenviTo, QuataLix and SyvoNo call are here.
 using System;
 using System.Linq;
 using System.Xml;
