@@ -173,7 +173,7 @@ Partial Public Class CacheAccessor
             End Using
 
             ' A missing ID returns Nothing, and then nothing is cached.
-            If objStore IsNot Nothing Then AddToCache(Of ObjectStore)(objStore.GetEntityKey, CType(objStore, QUAVOVEXSpecObject), True)
+            If objStore IsNot Nothing Then AddToCache(Of ObjectStore)(objStore.GetEntityKey, objStore, True)
 
             Return objStore
 
@@ -198,7 +198,7 @@ Partial Public Class CacheAccessor
 
             For Each obj In objList
                 ' Every returned item is cached after the connection has been disposed.
-                AddToCache(Of ObjectStore)(obj.GetEntityKey, CType(obj, QUAVOVEXSpecObject), True)
+                AddToCache(Of ObjectStore)(obj.GetEntityKey, obj, True)
             Next
 
             Return objList

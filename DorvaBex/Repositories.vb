@@ -71,7 +71,7 @@ Public Class ScheduleLinkInfoRepository
                 Dim dr = cmd.ExecuteReader
 
                 While dr.Read
-                    Dim sLInfo = CType(Me.m_bizObjMapperFactory.MapScheduleLinkInfo(dr), ScheduleLinkInfo)
+                    Dim sLInfo = Me.m_bizObjMapperFactory.MapScheduleLinkInfo(dr)
                     ' Each mapped row is tied to this specification and flagged as already stored
                     ' before it is added to the result.
                     sLInfo.ParentSpec = Me.m_objSpec
@@ -224,7 +224,7 @@ Public Class UserGuidanceRepository
             Using objCommand As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, strSQL, m_objConnection)
                 Dim dr = objCommand.ExecuteReader
                 While dr.Read
-                    Dim uG = CType(Me.m_bizObjMapperFactory.MapUserGuidance(dr), UserGuidance)
+                    Dim uG = Me.m_bizObjMapperFactory.MapUserGuidance(dr)
                     ' Each row is given this specification as parent and marked persisted, as in
                     ' the other readers.
                     uG.ParentSpec = Me.m_objSpec
@@ -272,7 +272,7 @@ Public Class ScheduleRepository
                 objCommand.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@id", (id)))
                 Dim reader As IDataReader = objCommand.ExecuteReader
                 While reader.Read
-                    Dim schedule = CType(Me.m_bizObjMapperFactory.MapSchedule(reader), Schedule)
+                    Dim schedule = Me.m_bizObjMapperFactory.MapSchedule(reader)
                     ' The mapped schedule is bound to this specification and marked as stored
                     ' before it replaces any earlier match.
                     schedule.ParentSpec = Me.m_objSpec
@@ -464,7 +464,7 @@ Public Class ExternalDocumentRepository
                 Dim dr = cmd.ExecuteReader()
 
                 While dr.Read
-                    Dim edLink = CType(Me.m_bizObjMapperFactory.MapExternalDocument(dr), ExternalDocument)
+                    Dim edLink = Me.m_bizObjMapperFactory.MapExternalDocument(dr)
                     edLink.ParentSpec = Me.m_objSpec
                     edLink.IsPersisted = True
                     items.Add(edLink)
@@ -503,7 +503,7 @@ Public Class ExternalDocumentRepository
                 Dim dr = cmd.ExecuteReader()
 
                 While dr.Read
-                    Dim edLink = CType(Me.m_bizObjMapperFactory.MapExternalDocument(dr), ExternalDocument)
+                    Dim edLink = Me.m_bizObjMapperFactory.MapExternalDocument(dr)
                     edLink.ParentSpec = Me.m_objSpec
                     edLink.IsPersisted = True
                     items.Add(edLink)

@@ -354,8 +354,8 @@ Partial Public Class Specification
 
             ' isRenumbered is True if any guidance for the clause is a renumbering or a
             ' reclassification as new. It is assigned before the dictionary is built.
-            isRenumbered = validateGuidancesForClause.Any(Function(vg) vg.ValidateFlagType = CType(actionTypeFilterArgs(0), ValidateUtil.ActionType) OrElse
-                                                              vg.ValidateFlagType = CType(actionTypeFilterArgs(1), ValidateUtil.ActionType))
+            isRenumbered = validateGuidancesForClause.Any(Function(vg) vg.ValidateFlagType = actionTypeFilterArgs(0) OrElse
+                                                              vg.ValidateFlagType = actionTypeFilterArgs(1))
 
             ' Each source item maps to its distinct guidance IDs. Distinct is deferred, so it runs
             ' each time a value is enumerated. A clause with no actions gives an empty dictionary
