@@ -261,7 +261,7 @@ namespace DevComponents.DotNetBar
         }
         internal virtual ToolStripItem CreateView(bool inMenu)
         {
-            return inMenu ? (ToolStripItem)new ToolStripMenuItem() : new ToolStripLabel();
+            return inMenu ? new ToolStripMenuItem() : new ToolStripLabel();
         }
         internal void Attach(ToolStripItem v)
         {
@@ -397,7 +397,7 @@ namespace DevComponents.DotNetBar
             {
                 if (_checked == value) return;
                 // The group is the item's siblings: the sub-items of its parent, or the items of its host.
-                IEnumerable<BaseItem> siblings = Parent != null ? Parent.SubItems : (IEnumerable<BaseItem>)Host?.Items;
+                IEnumerable<BaseItem> siblings = Parent != null ? Parent.SubItems : Host?.Items;
                 if (value && !string.IsNullOrEmpty(OptionGroup) && siblings != null)
                 {
                     ButtonItem old = null;
