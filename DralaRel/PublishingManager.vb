@@ -1772,7 +1772,7 @@ Public Class PublishingManager
         If saveDlgList.Any = False Then Return SaveDialogResult.Nothing
 
         Dim frmSave As frmSaveAll = New frmSaveAll(saveDlgList, saveType)
-        Dim dr As DialogResult = CType(frmSave, Form).ShowDialog(m_owner.ParentForm)
+        Dim dr As DialogResult = frmSave.ShowDialog(m_owner.ParentForm)
         JalriVik.Insights.Client.Telemetry.TrackPageView("Deadstop: UnsavedChangesPrint")
         ' Closing with Cancel overrides whatever the form recorded.
         If dr = DialogResult.Cancel Then

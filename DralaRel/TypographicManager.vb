@@ -128,7 +128,7 @@ Public Class TypographicManager
             If Not PublishingManager.SharedManager.Spec Is Nothing Then
                 For Each g As XElement In xmlCurrent.Descendants("HFImg")
                     If Not xmlNew.ToString.Contains(g.@guid.ToString) Then
-                        DirectCast(PublishingManager.SharedManager.Spec.GetObjectStoreByID(Guid.Parse(g.@guid)), DorvaBex.QUAVOVEXSpecObject).Remove(Nothing, True, True, True)
+                        PublishingManager.SharedManager.Spec.GetObjectStoreByID(Guid.Parse(g.@guid)).Remove(Nothing, True, True, True)
                     End If
                 Next
                 ' The structure is saved once, after all removals in this panel.
