@@ -831,7 +831,7 @@ Public Class QUAVOVEXSuperBoxManager
             If objQUAVOVEXPlusProdRef IsNot Nothing Then
                 ' The old node is replaced when either its quavovexPlusID or its first Txt value
                 ' differs from the new product.
-                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, objQUAVOVEXPlusProdRef.QUAVOVEXPlusProductXml.ToString()) <> 0 Or String.Compare(objExistingQUAVOVEXPlusManXML.Descendants(XName.Get("Txt", "")).FirstOrDefault(), CStr(objQUAVOVEXPlusProdRef.ProductReference)) <> 0 Then
+                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, objQUAVOVEXPlusProdRef.QUAVOVEXPlusProductXml.ToString()) <> 0 Or String.Compare(objExistingQUAVOVEXPlusManXML.Descendants(XName.Get("Txt", "")).FirstOrDefault(), objQUAVOVEXPlusProdRef.ProductReference) <> 0 Then
                     objQUAVOVEXPlusToDelete.Add(objExistingQUAVOVEXPlusManXML.@id)
                     Return True
                 Else
@@ -844,7 +844,7 @@ Public Class QUAVOVEXSuperBoxManager
                 End If
 
             ElseIf objQUAVOVEXPlusManufacturer IsNot Nothing Then
-                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, CStr(objQUAVOVEXPlusManufacturer.QUAVOVEXPlusID)) <> 0 Then
+                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, objQUAVOVEXPlusManufacturer.QUAVOVEXPlusID) <> 0 Then
                     objQUAVOVEXPlusToDelete.Add(objExistingQUAVOVEXPlusManXML.@id)
                     Return True
                 Else
@@ -1069,7 +1069,7 @@ Public Class QUAVOVEXSuperBoxManager
             Dim objParentClause As DorvaBex.Entity = objKeyword.ParentEntity
 
             'One XML call to the web service for every clause
-            Dim objCurrentProducts As System.Xml.XmlElement = m_objQUAVOVEXPlusService.ReturnProductsByClauseNotation(objParentClause.Notation, CStr(objManufacturerNode.@quavovexPlusID), Settings.QUAVOVEXPlus.ClientName, Application.ProductVersion, Me.m_objLicenceInfo.CurrentUser.UserAccountID, Me.m_objLicenceInfo.CompanyName)
+            Dim objCurrentProducts As System.Xml.XmlElement = m_objQUAVOVEXPlusService.ReturnProductsByClauseNotation(objParentClause.Notation, objManufacturerNode.@quavovexPlusID, Settings.QUAVOVEXPlus.ClientName, Application.ProductVersion, Me.m_objLicenceInfo.CurrentUser.UserAccountID, Me.m_objLicenceInfo.CompanyName)
 
             If objCurrentProducts Is Nothing Then
                 Return objAllowedValues.ToArray
@@ -1106,7 +1106,7 @@ Public Class QUAVOVEXSuperBoxManager
 
             For Each objProd As System.Xml.XmlElement In objCurrentProducts.SelectNodes("//ProductInfo")
                 ' Products that belong to other manufacturers in the reply are ignored.
-                If String.Compare(objProd.SelectSingleNode("ManufacturerID").InnerText, CStr(objManufacturerNode.@quavovexPlusID)) = 0 Then
+                If String.Compare(objProd.SelectSingleNode("ManufacturerID").InnerText, objManufacturerNode.@quavovexPlusID) = 0 Then
                     intCtr += 1
                     Dim objTag As QUAVOVEXPlusProducRefItemTag
                     objTag = QUAVOVEXPlusProducRefItemTag.CreateItemTag(objKeyword.KeywordID, objManufacturerNode.@id, objProd)
@@ -2327,7 +2327,7 @@ Public Class QUAVOVEXSuperBoxManager
             For Each objItem As DevComponents.DotNetBar.BaseItem In Me.m_objSuperBox.SubItems
                 If TypeOf objItem Is DevComponents.DotNetBar.ButtonItem Then
                     Dim objButton As DevComponents.DotNetBar.ButtonItem = CType(objItem, DevComponents.DotNetBar.ButtonItem)
-                    If objButton.Checked AndAlso CObj(objButton) IsNot objBtn Then
+                    If objButton.Checked AndAlso objButton IsNot objBtn Then
                         objButton.Checked = False
                     End If
 
@@ -2335,7 +2335,7 @@ Public Class QUAVOVEXSuperBoxManager
                         For Each objSubItem As DevComponents.DotNetBar.BaseItem In objButton.SubItems
                             If TypeOf objSubItem Is DevComponents.DotNetBar.ButtonItem Then
                                 Dim objSubButton As DevComponents.DotNetBar.ButtonItem = CType(objSubItem, DevComponents.DotNetBar.ButtonItem)
-                                If objSubButton.Checked AndAlso CObj(objSubButton) IsNot objBtn Then
+                                If objSubButton.Checked AndAlso objSubButton IsNot objBtn Then
                                     objSubButton.Checked = False
                                 End If
                             End If
@@ -2376,14 +2376,14 @@ Public Class QUAVOVEXSuperBoxManager
             For Each objItem As DevComponents.DotNetBar.BaseItem In Me.m_objSuperBox.SubItems
                 If TypeOf objItem Is DevComponents.DotNetBar.ButtonItem Then
                     Dim objButton As DevComponents.DotNetBar.ButtonItem = DirectCast(objItem, DevComponents.DotNetBar.ButtonItem)
-                    If objButton.Checked AndAlso CObj(objButton) IsNot objBtn Then
+                    If objButton.Checked AndAlso objButton IsNot objBtn Then
                         objButton.Checked = False
                     End If
                     If objButton.SubItems.Count > 0 Then
                         For Each objSubItem As DevComponents.DotNetBar.BaseItem In objButton.SubItems
                             If TypeOf objSubItem Is DevComponents.DotNetBar.ButtonItem Then
                                 Dim objSubButton As DevComponents.DotNetBar.ButtonItem = DirectCast(objSubItem, DevComponents.DotNetBar.ButtonItem)
-                                If objSubButton.Checked AndAlso CObj(objSubButton) IsNot objBtn Then
+                                If objSubButton.Checked AndAlso objSubButton IsNot objBtn Then
                                     objSubButton.Checked = False
                                 End If
                             End If

@@ -201,15 +201,15 @@ Public Class QUAVOVEXSuperPanelManager
 
             Me.m_objWindow.LabelText = strLinkText
 
-            Me.m_objWindow.Width = CInt(objTextLength.ToSize.Width) + 30
+            Me.m_objWindow.Width = objTextLength.ToSize.Width + 30
 
             If objTextLength.ToSize.Height > 30 Then
-                Me.m_objWindow.Height = CInt(objTextLength.ToSize.Height) + 15
+                Me.m_objWindow.Height = objTextLength.ToSize.Height + 15
             Else
                 Me.m_objWindow.Height = 30
                 If bMissingFlag Then
                     Me.m_objWindow.Height = CInt(objTextLength.Height + 30)
-                    Me.m_objWindow.Width = CInt(objTextLength.ToSize.Width) + 60
+                    Me.m_objWindow.Width = objTextLength.ToSize.Width + 60
                 End If
             End If
 

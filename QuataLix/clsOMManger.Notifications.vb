@@ -527,7 +527,7 @@ Partial Public Class clsOMManger
                     ' skipped.
                     If Me.m_objSorter.ContainsEntity(objGuid.ToString) Then
                         'Go to data source and get original data 
-                        Dim objSysEntity As DorvaBex.Entity = CType(m_objSystem, DorvaBex.SystemEntity).GetEntityByID(objGuid)
+                        Dim objSysEntity As DorvaBex.Entity = m_objSystem.GetEntityByID(objGuid)
 
                         If Not objSysEntity Is Nothing Then
                             Dim strInsertionPointID As String = ""

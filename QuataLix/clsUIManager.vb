@@ -708,7 +708,7 @@ Public Class clsUIManager
 
         Dim rectObject As Rectangle = ctrlExludeDropLeft.OffsetRectangle
         ' The popup rectangle is 20 pixels wider than the control.
-        rectObject.Width = CInt(rectObject.Width) + 20
+        rectObject.Width = rectObject.Width + 20
         ' Page coordinates become visible coordinates by subtracting scrollTop. With scrollTop
         ' "150", the point above becomes (110, 90). scrollTop must be an integer string;
         ' Integer.Parse throws otherwise, and nothing here catches it.
@@ -803,7 +803,7 @@ Public Class clsUIManager
             End While
 
             Dim rectObject As Rectangle = valueBox.OffsetRectangle
-            rectObject.Width = CInt(rectObject.Width) + 20
+            rectObject.Width = rectObject.Width + 20
 
             iLocation.Y = iLocation.Y - Integer.Parse(scrollTop)
             iLocation.X = iLocation.X - Integer.Parse(scrollLeft)
@@ -833,7 +833,7 @@ Public Class clsUIManager
         End While
 
         Dim rectObject As Rectangle = valueBox.OffsetRectangle
-        rectObject.Width = CInt(rectObject.Width) + 20
+        rectObject.Width = rectObject.Width + 20
 
         iLocation.Y = iLocation.Y - Integer.Parse(scrollTop)
         rectObject.Location = iLocation
@@ -884,7 +884,7 @@ Public Class clsUIManager
             End While
 
             Dim rectObject As Rectangle = objElement.OffsetRectangle
-            rectObject.Width = CInt(rectObject.Width) + 20
+            rectObject.Width = rectObject.Width + 20
 
             iLocation.Y = iLocation.Y - Integer.Parse(strScrollTop)
             rectObject.Location = iLocation
@@ -1832,7 +1832,7 @@ Public Class clsUIManager
         End While
 
         Dim rectObject As Rectangle = ctrlExludeDropLeft.OffsetRectangle
-        rectObject.Width = CInt(rectObject.Width) + 20
+        rectObject.Width = rectObject.Width + 20
         iLocation.Y = iLocation.Y - Integer.Parse(scrollTop)
         rectObject.Location = iLocation
 

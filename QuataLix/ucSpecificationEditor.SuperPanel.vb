@@ -299,7 +299,7 @@ Partial Public Class ucSpecificationEditor
                         ' The loop walks backwards so the indexes still to visit stay valid if
                         ' each removal shortens the list GetManufacturers returns.
                         For intIndex As Integer = objKeyword.GetManufacturers.Count - 1 To 0 Step -1
-                            DirectCast(objKeyword.GetManufacturers()(intIndex), QUAVOVEXSpecObject).Remove(clauseGUIDs, False, True, True)
+                            objKeyword.GetManufacturers()(intIndex).Remove(clauseGUIDs, False, True, True)
                         Next
                     End If
                 End If
