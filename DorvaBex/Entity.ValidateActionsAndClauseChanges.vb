@@ -360,10 +360,10 @@ Partial Public MustInherit Class Entity
         Me.Title = newTitle
         If Me.ParentSpec.IsOfficeMasterEditor Then
           Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-          objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RENAMED)
+          objValidateGuidance.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RENAMED
           objValidateGuidance.LastModifiedDate = Date.Now()
           objValidateGuidance.SourceItemID = EntityID
-          objValidateGuidance.TechnicalChangeType = 1
+          objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
           lstReclassifyValidateGuidance.Add(objValidateGuidance)
         End If
       End If
@@ -386,10 +386,10 @@ Partial Public MustInherit Class Entity
         clauseRestructured = True
         If Me.ParentSpec.IsOfficeMasterEditor Then
           Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-          objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED)
+          objValidateGuidance.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RESTRUCTURED
           objValidateGuidance.LastModifiedDate = Date.Now()
           objValidateGuidance.SourceItemID = EntityID
-          objValidateGuidance.TechnicalChangeType = 1
+          objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
           lstReclassifyValidateGuidance.Add(objValidateGuidance)
         End If
       End If
@@ -417,17 +417,17 @@ Partial Public MustInherit Class Entity
 
           If strOldNumberPartsForRes <> strNewNumberPartsForRes Then
             Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-            objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RECLASSIFIED_NEW)
+            objValidateGuidance.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RECLASSIFIED_NEW
             objValidateGuidance.LastModifiedDate = Date.Now()
             objValidateGuidance.SourceItemID = EntityID
-            objValidateGuidance.TechnicalChangeType = 1
+            objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
             lstReclassifyValidateGuidance.Add(objValidateGuidance)
           Else
             Dim objValidateGuidance As ValidateGuidance = ValidateGuidance.CreateNewValidateGuidance(Me.ParentSpec)
-            objValidateGuidance.ValidateFlagType = CInt(ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED)
+            objValidateGuidance.ValidateFlagType = ValidateUtil.ActionType.UPDATE_CLS_RENUMBERED
             objValidateGuidance.LastModifiedDate = Date.Now()
             objValidateGuidance.SourceItemID = EntityID
-            objValidateGuidance.TechnicalChangeType = 1
+            objValidateGuidance.TechnicalChangeType = ValidateUtil.TechnicalChangeType.Technical
             lstReclassifyValidateGuidance.Add(objValidateGuidance)
           End If
 

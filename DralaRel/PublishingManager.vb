@@ -1772,7 +1772,7 @@ Public Class PublishingManager
         If saveDlgList.Any = False Then Return SaveDialogResult.Nothing
 
         Dim frmSave As frmSaveAll = New frmSaveAll(saveDlgList, saveType)
-        Dim dr As DialogResult = CType(frmSave, Form).ShowDialog(m_owner.ParentForm)
+        Dim dr As DialogResult = frmSave.ShowDialog(m_owner.ParentForm)
         JalriVik.Insights.Client.Telemetry.TrackPageView("Deadstop: UnsavedChangesPrint")
         ' Closing with Cancel overrides whatever the form recorded.
         If dr = DialogResult.Cancel Then
@@ -1838,7 +1838,7 @@ Public Class PublishingManager
     Private Function MultiUserSpecification(ByVal publishType As PublishType) As Boolean
 
 
-        Dim pmp_result As Boolean = True
+        Dim result As Boolean = True
         Dim usersEditing As List(Of SaveDeleteDlgItems) = OtherUsersEditingJobHelper.GetMultiUserEditors(m_objSpecification)
 
         If usersEditing.Any() Then
@@ -1847,12 +1847,12 @@ Public Class PublishingManager
             Dim frmO As New frmOtherUsersEditingJob(usersEditing, dialogType, frmOtherUsersEditingJob.ItemType.Clause)
 
             If frmO.ShowDialog(m_owner.ParentForm) = DialogResult.Cancel Then
-                pmp_result = False
+                result = False
             End If
 
         End If
 
-        Return pmp_result
+        Return result
 
     End Function
 

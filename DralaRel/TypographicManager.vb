@@ -128,7 +128,7 @@ Public Class TypographicManager
             If Not PublishingManager.SharedManager.Spec Is Nothing Then
                 For Each g As XElement In xmlCurrent.Descendants("HFImg")
                     If Not xmlNew.ToString.Contains(g.@guid.ToString) Then
-                        DirectCast(PublishingManager.SharedManager.Spec.GetObjectStoreByID(Guid.Parse(g.@guid)), DorvaBex.QUAVOVEXSpecObject).Remove(Nothing, True, True, True)
+                        PublishingManager.SharedManager.Spec.GetObjectStoreByID(Guid.Parse(g.@guid)).Remove(Nothing, True, True, True)
                     End If
                 Next
                 ' The structure is saved once, after all removals in this panel.
@@ -181,51 +181,51 @@ Public Class TypographicManager
         ' Nothing is treated as empty input. The new content then holds no guid, so every image in
         ' the old panel is deleted.
         If strHeaderHTML Is Nothing Then strHeaderHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
-        CleanUpUnwantedImages(m_XHeader.Elements("Left").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
+        CleanUpUnwantedImages(m_XHeader.Elements("Left").FirstOrDefault, contentElement)
         ' Only the child nodes go. The Left element and its align attribute stay, so alignment
         ' survives a content update.
         m_XHeader.Elements("Left").Descendants().Remove()
 
-        m_XHeader.Elements("Left").FirstOrDefault.Add(dummyXelement)
+        m_XHeader.Elements("Left").FirstOrDefault.Add(contentElement)
     End Sub
     Friend Sub UpdateHeaderCenter(strHeaderHTML As String)
         If strHeaderHTML Is Nothing Then strHeaderHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
-        CleanUpUnwantedImages(m_XHeader.Elements("Center").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
+        CleanUpUnwantedImages(m_XHeader.Elements("Center").FirstOrDefault, contentElement)
         m_XHeader.Elements("Center").Descendants().Remove()
 
-        m_XHeader.Elements("Center").FirstOrDefault.Add(dummyXelement)
+        m_XHeader.Elements("Center").FirstOrDefault.Add(contentElement)
     End Sub
     Friend Sub UpdateHeaderRight(strHeaderHTML As String)
         If strHeaderHTML Is Nothing Then strHeaderHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
-        CleanUpUnwantedImages(m_XHeader.Elements("Right").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strHeaderHTML)
+        CleanUpUnwantedImages(m_XHeader.Elements("Right").FirstOrDefault, contentElement)
         m_XHeader.Elements("Right").Descendants().Remove()
 
-        m_XHeader.Elements("Right").FirstOrDefault.Add(dummyXelement)
+        m_XHeader.Elements("Right").FirstOrDefault.Add(contentElement)
     End Sub
 
     Friend Sub UpdateFooterLeft(strFooterHTML As String)
         If strFooterHTML Is Nothing Then strFooterHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
-        CleanUpUnwantedImages(m_XFooter.Elements("Left").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
+        CleanUpUnwantedImages(m_XFooter.Elements("Left").FirstOrDefault, contentElement)
         m_XFooter.Elements("Left").Descendants().Remove()
-        m_XFooter.Elements("Left").FirstOrDefault.Add(dummyXelement)
+        m_XFooter.Elements("Left").FirstOrDefault.Add(contentElement)
     End Sub
     Friend Sub UpdateFooterCenter(strFooterHTML As String)
         If strFooterHTML Is Nothing Then strFooterHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
-        CleanUpUnwantedImages(m_XFooter.Elements("Center").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
+        CleanUpUnwantedImages(m_XFooter.Elements("Center").FirstOrDefault, contentElement)
         m_XFooter.Elements("Center").Descendants().Remove()
-        m_XFooter.Elements("Center").FirstOrDefault.Add(dummyXelement)
+        m_XFooter.Elements("Center").FirstOrDefault.Add(contentElement)
     End Sub
     Friend Sub UpdateFooterRight(strFooterHTML As String)
         If strFooterHTML Is Nothing Then strFooterHTML = ""
-        Dim dummyXelement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
-        CleanUpUnwantedImages(m_XFooter.Elements("Right").FirstOrDefault, dummyXelement)
+        Dim contentElement As XElement = HtmlValidator.convertHTMLtoXML(strFooterHTML)
+        CleanUpUnwantedImages(m_XFooter.Elements("Right").FirstOrDefault, contentElement)
         m_XFooter.Elements("Right").Descendants().Remove()
-        m_XFooter.Elements("Right").FirstOrDefault.Add(dummyXelement)
+        m_XFooter.Elements("Right").FirstOrDefault.Add(contentElement)
     End Sub
 
     ''' <summary>
@@ -1068,7 +1068,7 @@ Public Class TypographicManager
     ''' The error flag on Obsolete makes any call fail to compile.
     ''' </summary>
     <Obsolete("", True)>
-    Friend Sub GenerateSeparatorPage2(ByRef doc As MigraDocCore.DocumentObjectModel.Document, pageToRender As enSeperatorPages, Optional bShowConstructionLines As Boolean = False)
+    Friend Sub GenerateSeparatorPageInTable(ByRef doc As MigraDocCore.DocumentObjectModel.Document, pageToRender As enSeperatorPages, Optional bShowConstructionLines As Boolean = False)
         Dim sect As MigraDocCore.DocumentObjectModel.Section = doc.AddSection
         sect.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Portrait
         sect.PageSetup.PageFormat = MigraDocCore.DocumentObjectModel.PageFormat.A4
@@ -1373,7 +1373,7 @@ Public Class TypographicManager
                         txt.AddText(xtt.Value)
                     End If
                 Else
-                    If CType(xTxt, XElement).Value.ToString.Contains("[!Details of amended sections]") Then
+                    If CType(xTxt, XElement).Value.Contains("[!Details of amended sections]") Then
                         ' Stays 0 when the chapter title matches none of the four names, when the
                         ' section is neither a chapter nor a group page, or when the lookup
                         ' throws.
@@ -1384,21 +1384,21 @@ Public Class TypographicManager
                             If para.Section.Comment.Contains("Chapter") Then
                                 Select Case AutosDictionary.GetValue("ChapterTitle")
                                     Case "Project Management"
-                                        intGroup = 0
+                                        intGroup = RevisonManager.RevisionsListChapterTitle.ProjectManagement
                                     Case "Outline Specification"
-                                        intGroup = 1
+                                        intGroup = RevisonManager.RevisionsListChapterTitle.OutlineSpecification
                                     Case "Specification"
-                                        intGroup = 2
+                                        intGroup = RevisonManager.RevisionsListChapterTitle.Specification
                                     Case "Schedules"
-                                        intGroup = 3
+                                        intGroup = RevisonManager.RevisionsListChapterTitle.Schedules
                                 End Select
                             ElseIf para.Section.Comment.Contains("Group") Then
                                 ' A group title starting with "00" selects group 0. Every other
                                 ' group title selects group 2.
                                 If AutosDictionary.GetValue("GroupTitle").StartsWith("00") Then
-                                    intGroup = 0
+                                    intGroup = RevisonManager.RevisionsListChapterTitle.ProjectManagement
                                 Else
-                                    intGroup = 2
+                                    intGroup = RevisonManager.RevisionsListChapterTitle.Specification
                                 End If
                             End If
 
@@ -1406,7 +1406,7 @@ Public Class TypographicManager
                             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Warning, ex.Message)
                         End Try
                         RevisonManager.SharedManager.GenerateCoverPageRevisionTable(para.Section, intGroup)
-                    ElseIf CType(xTxt, XElement).Value.ToString.Contains("[!Details of amended clauses]") Then
+                    ElseIf CType(xTxt, XElement).Value.Contains("[!Details of amended clauses]") Then
                         ' Only SystemPage and SectionPage sections get a type. Other separator
                         ' pages pass an empty string.
                         Dim strSecType As String = ""

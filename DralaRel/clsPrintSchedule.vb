@@ -19,7 +19,7 @@ Public Class clsPrintSchedule
     Private m_colDark As MigraDocCore.DocumentObjectModel.Color
     Private m_colLight As MigraDocCore.DocumentObjectModel.Color
 
-    Private m_boolAreAddingCandyPadding As Boolean
+    Private m_boolAreAddingGroupPadding As Boolean
 
     '*********************************************************************************************************
     '*********************************************************************************************************
@@ -252,9 +252,9 @@ Public Class clsPrintSchedule
 
         ' The spare padding row after each top-level group is switched on here, and both vertical
         ' fill methods read this flag.
-        m_boolAreAddingCandyPadding = True
+        m_boolAreAddingGroupPadding = True
 
-        If m_boolAreAddingCandyPadding = True Then
+        If m_boolAreAddingGroupPadding = True Then
             For k As Integer = 1 To intParentKeywordCount + intAllKeywordCount
                 tbl.AddRow()
             Next
@@ -415,7 +415,7 @@ Public Class clsPrintSchedule
                     Exit Sub
                 End If
 
-                If m_boolAreAddingCandyPadding = True Then
+                If m_boolAreAddingGroupPadding = True Then
                     ' The padding row is merged across the table and painted white, overriding the
                     ' column shading, so it shows as a gap between groups.
                     cll = tbl.Rows(intRowNo).Cells(0)
@@ -506,7 +506,7 @@ Public Class clsPrintSchedule
                 ' After the child loops, intRowNo is on the last row this group wrote. Adding 2
                 ' steps over the padding row added by V_AddFirstColumn, so the next group's values
                 ' land on its keyword name.
-                If m_boolAreAddingCandyPadding = True Then
+                If m_boolAreAddingGroupPadding = True Then
                     intRowNo += 2
                 Else
                     intRowNo += 1
@@ -930,8 +930,7 @@ Public Class clsPrintSchedule
             Try
                 ' Takes the first Title element anywhere in the document. An exception is logged
                 ' and gives an empty title.
-                Dim strtitle As String = XMLHelper.Value(m_xElemSchedule.Descendants(XName.Get("Title", "")))
-                Return strtitle
+                Return XMLHelper.Value(m_xElemSchedule.Descendants(XName.Get("Title", "")))
             Catch ex As Exception
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, ex.Message)
                 Return ""
@@ -982,7 +981,7 @@ Public Class clsPrintSchedule
         ' Every descendant element is written, nested ones included, each followed by a comma, so
         ' the line ends with a trailing comma.
         For Each xelemcl As XElement In xelem.Descendants
-            tOut.Write(xelemcl.Value.ToString & ",")
+            tOut.Write(xelemcl.Value & ",")
         Next
 
         tOut.WriteLine()

@@ -111,7 +111,6 @@ Public Class SaveDeleteDlgDTO
 
         For Each I In _idsToRemove
             If _spec.SaveListManager.HasSaveItems(I) Then
-                Dim lG As New Dictionary(Of Guid, String)
                 Dim e As Entity
                 Dim s As Schedule
                 Dim ci As ClassificationItem
@@ -155,11 +154,11 @@ Public Class SaveDeleteDlgDTO
                         s = _spec.CacheAccessor.Read(Of Schedule)().Where(Function(x) x.ScheduleID = I).FirstOrDefault
 
                         If s IsNot Nothing Then
-                            Dim liststem As New SaveDeleteDlgItems(s.Title, GetType(Schedule))
-                            liststem.ChildNumber = 3
-                            liststem.ChildNotation = s.CAWSNotation
+                            Dim listItem As New SaveDeleteDlgItems(s.Title, GetType(Schedule))
+                            listItem.ChildNumber = 3
+                            listItem.ChildNotation = s.CAWSNotation
 
-                            l.Add(liststem)
+                            l.Add(listItem)
                         Else
                             ci = _spec.CacheAccessor.Read(Of ClassificationItem)().Where(Function(x) x.ClassificationItemID = I).FirstOrDefault
 
@@ -185,7 +184,6 @@ Public Class SaveDeleteDlgDTO
         
         ' A Nothing keyword list gives an empty result.
         If keywords IsNot Nothing Then
-            Dim sb As New Text.StringBuilder
 
             'Get list of parents whose keywords have been deleted
             Dim listOfParents As New List(Of Entity)
@@ -217,9 +215,9 @@ Public Class SaveDeleteDlgDTO
                         If mapOfNoSystemIdEntityToChildKeywords.ContainsKey(parentSystemEntity) Then
                             mapOfNoSystemIdEntityToChildKeywords(parentSystemEntity).Add(k)
                         Else
-                            Dim newL As New List(Of Entity)
-                            newL.Add(k)
-                            mapOfNoSystemIdEntityToChildKeywords.Add(parentSystemEntity, newL)
+                            Dim childEntities As New List(Of Entity)
+                            childEntities.Add(k)
+                            mapOfNoSystemIdEntityToChildKeywords.Add(parentSystemEntity, childEntities)
                         End If
                     End If
                 End If

@@ -171,8 +171,7 @@ Partial Public Class clsClauseImporter
                     ' Timeouts reach the listener as AddToJobTimeOutException. Any other exception
                     ' is passed on unchanged. In both cases nothing is imported or committed.
                     If TypeOf ex Is TimeoutException Then
-                        Dim objTimeoutException As New AddToJobTimeOutException
-                        m_objListener.ErrorHandler(objTimeoutException)
+                        m_objListener.ErrorHandler(New AddToJobTimeOutException)
                     Else
                         m_objListener.ErrorHandler(ex)
                     End If
@@ -489,9 +488,8 @@ Partial Public Class clsClauseImporter
         _progressMessageItemsCount += numChildEntities
         _progressEntitiesCount = numChildEntities
 
-        Dim objIdArray As QUAVOVEXOnlineService.EntityClassificationItem() = entityClassificationItems
         Dim lstIDs = New List(Of Guid)
-        For Each objIdentifier As QUAVOVEXOnlineService.EntityClassificationItem In objIdArray
+        For Each objIdentifier As QUAVOVEXOnlineService.EntityClassificationItem In entityClassificationItems
             If entitiesByClassifications.ContainsKey(objIdentifier) Then
                 Dim entity As QUAVOVEXOnlineService.EntityInfo = entitiesByClassifications(objIdentifier)
                 m_objUserSpecification.SuppressEmptyValueUpdate = True
@@ -609,7 +607,7 @@ Partial Public Class clsClauseImporter
 
 
     Private Sub GetWorkSection(ByVal workSectionInfo() As QUAVOVEXNavigatorNodeTag)
-        Dim entityInfoCachingDictionary As New List(Of clsWorksectionToEntityInfoWrapper)
+        Dim lstWorksectionEntityInfos As New List(Of clsWorksectionToEntityInfoWrapper)
 
         ' Progress restarts at 0 for each call. By contrast, DownloadSystemClauseSync adds 10
         ' without resetting.
@@ -631,7 +629,7 @@ Partial Public Class clsClauseImporter
             Dim entityInfos As List(Of QUAVOVEXOnlineService.EntityInfo) = ProcessWorksectionTag(objWorksectionClauseInfo, clausedownLoadClient, officeMastersClient)
             ' Each worksection adds one step per clause it returned.
             _progressMessageItemsCount += entityInfos.Count
-            entityInfoCachingDictionary.Add(New clsWorksectionToEntityInfoWrapper(objWorksectionClauseInfo, entityInfos))
+            lstWorksectionEntityInfos.Add(New clsWorksectionToEntityInfoWrapper(objWorksectionClauseInfo, entityInfos))
         Next
         Finally
             CloseServiceClient(officeMastersClient)
@@ -639,7 +637,7 @@ Partial Public Class clsClauseImporter
         End Try
 
         ' Perform actual clause import
-        For Each workSection As clsWorksectionToEntityInfoWrapper In entityInfoCachingDictionary
+        For Each workSection As clsWorksectionToEntityInfoWrapper In lstWorksectionEntityInfos
             _progTitle = String.Format("Adding {0}-{1}-{2} {3}", workSection.WorkSectionInfo.Group,
                                       workSection.WorkSectionInfo.SubGroup, workSection.WorkSectionInfo.WorkSection, workSection.WorkSectionInfo.WorkSectionName)
             ImportWorksection(workSection.WorkSectionInfo, workSection.EntityInfos.ToArray)

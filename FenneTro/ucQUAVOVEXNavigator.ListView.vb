@@ -20,12 +20,12 @@ Partial Public Class ucQUAVOVEXNavigator
                 ' For QUAVOVEX and office-master rows, subitem 6 holds the source key. Any value
                 ' other than "OM" gets the resources icon. The text is cleared afterwards so only
                 ' the icon shows in that column.
-                If obj.SubItems(6).Text.Equals("OM") Then
-                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, 6, lvwSystems.SmallImageList.Images.IndexOfKey("OM"), True)
-                    obj.SubItems(6).Text = ""
+                If obj.SubItems(ImageColumnIndex).Text.Equals("OM") Then
+                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, ImageColumnIndex, lvwSystems.SmallImageList.Images.IndexOfKey("OM"), True)
+                    obj.SubItems(ImageColumnIndex).Text = ""
                 Else
-                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, 6, lvwSystems.SmallImageList.Images.IndexOfKey("quavovex-resources"), True)
-                    obj.SubItems(6).Text = ""
+                    objGeneral.SetLVSubImages(lvwSystems, obj.Index, ImageColumnIndex, lvwSystems.SmallImageList.Images.IndexOfKey("quavovex-resources"), True)
+                    obj.SubItems(ImageColumnIndex).Text = ""
                 End If
             End If
         Next
@@ -55,11 +55,11 @@ Partial Public Class ucQUAVOVEXNavigator
                 Dim strType = GetTypeFriendlyText(entJob.Type)
                 lviNodeJob.ImageKey = strImageKey
                 lviNodeJob.SubItems.Add(strType)
-                Dim arr = entJob.Notation.Split("_"c)
+                Dim arrNotationParts = entJob.Notation.Split("_"c)
                 ' Notation must split on "_" into at least three parts, or indexing throws; for
                 ' example "F_10_20_30" becomes "F-10-20" and anything after the third part is
                 ' dropped.
-                lviNodeJob.SubItems.Add($"{arr(0)}-{arr(1)}-{arr(2)}")
+                lviNodeJob.SubItems.Add($"{arrNotationParts(0)}-{arrNotationParts(1)}-{arrNotationParts(2)}")
                 lviNodeJob.SubItems.Add(entJob.CAWSNotationShort)
 
                 If entJob.LastModifiedDate.HasValue Then
@@ -235,11 +235,11 @@ Partial Public Class ucQUAVOVEXNavigator
         Dim lviItems As New List(Of ListViewItem)
         For Each omItem As OfficeMasterInfoLite In officeMasters
             Dim omInfoLite As New OMCacheItem(omItem)
-            Dim classificationItems = GetEntityClassificationItemFromOfficeMasterItem(omInfoLite)
-            classificationItems.IsOfficeMaster = True
+            Dim classificationItem = GetEntityClassificationItemFromOfficeMasterItem(omInfoLite)
+            classificationItem.IsOfficeMaster = True
 
             Dim strTitle = omItem._Title
-            Dim navTag = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(classificationItems)
+            Dim navTag = QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(classificationItem)
             Dim strKey = strTitle
             ' The service level from the office master replaces whatever the tag factory set, and
             ' it drives the licence check further down.
@@ -528,21 +528,21 @@ Partial Public Class ucQUAVOVEXNavigator
             Dim nType As Integer
             Select Case objType
                 Case DorvaBex.Entity.enumEntityType.cawsSystem
-                    nType = 1
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.SystemOutline
                 Case DorvaBex.Entity.enumEntityType.cawsPerformance
-                    nType = 2
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.SystemPerformance
                 Case DorvaBex.Entity.enumEntityType.cawsProduct
-                    nType = 4
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.Product
                 Case DorvaBex.Entity.enumEntityType.cawsCustomMade
-                    nType = 8
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.Fabrication
                 Case DorvaBex.Entity.enumEntityType.cawsExecution
-                    nType = 16
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.Execution
                 Case DorvaBex.Entity.enumEntityType.cawsCompletion
-                    nType = 32
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.SystemCompletion
                 Case DorvaBex.Entity.enumEntityType.cawsFM
-                    nType = 64
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.FacilitiesManagement
                 Case DorvaBex.Entity.enumEntityType.Preliminary
-                    nType = 256
+                    nType = ElteNex.Enums.ClauseTypesWithinClassificationItem.Prelim
             End Select
             If (objBitMask And nType) = nType Then
                 Return True

@@ -55,8 +55,8 @@ Partial Public Class DocumentTabManager
                 If objContainer.Name.Contains("Sched") Then
 
                     ' Most schedule changes are saved immediately but not these
-                    If Not DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).IsPersisted OrElse (DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).Changes _
-                            .ContainsKey("Excluded") And DirectCast(spcEditor.Schedule, QUAVOVEXSpecObject).Changes("Excluded") = True) Then
+                    If Not spcEditor.Schedule.IsPersisted OrElse (spcEditor.Schedule.Changes _
+                            .ContainsKey("Excluded") And spcEditor.Schedule.Changes("Excluded") = True) Then
 
                         ' The field is switched to DiscardOnlySpecific only while UnscheduleAll
                         ' runs, then put back. Code after this still sees the caller's dialog
@@ -78,7 +78,6 @@ Partial Public Class DocumentTabManager
                     ' Generator editors skip the title and suffix checks and the final per-editor
                     ' discard. They still go through the restore branches.
                     If spcEditor.EditorType <> ucSpecificationEditor.EditorTypes.TTgGeneratorEditor Then
-                        ' code change for 5111
                         Dim lstValidData As List(Of Entity) = (From itm As SaveListItem In m_objSpecification.SaveListManager.GetEditorSaveItems(activeEditorGuid)
                                                                Where TypeOf itm.Item Is Entity AndAlso
                                                                    (itm.Item.Changes.ContainsKey("Title") Or itm.Item.Changes.ContainsKey("Suffix")) AndAlso

@@ -321,8 +321,8 @@ Public Class ProjectNavigatorManager
         ' it back in, except a confirmed delete, where the progress dialog carries on with the
         ' item still checked out. The earlier exit after the other-users prompt comes before the
         ' checkout and needs no checkin.
-        Dim item1 = m_objSpecification.MultiplayerManager.CreateCheckoutItem(classificationItem.ClassificationItemID, classificationItem.Notation)
-        Dim checkoutItems = New List(Of ICheckoutItem) From {item1}
+        Dim checkoutItem = m_objSpecification.MultiplayerManager.CreateCheckoutItem(classificationItem.ClassificationItemID, classificationItem.Notation)
+        Dim checkoutItems = New List(Of ICheckoutItem) From {checkoutItem}
         m_objSpecification.MultiplayerManager.DoCheckout(checkoutItems)
 
         If classificationItem.IsPrelimOrEditableWorksection Then 'is top level prelim clauses/notes/etc
@@ -593,10 +593,9 @@ Public Class ProjectNavigatorManager
         End If
 
         objEntityInfo = New ElteNex.QUAVOVEXOnlineService.EntityInfo
-        Dim objEntityInfoTmp As ElteNex.QUAVOVEXOnlineService.EntityInfo = objEntityInfo
 
-        With objEntityInfoTmp
-            .IsClassificationVisible = CBool(Not (objAddNewClauseForm.HideNumber))
+        With objEntityInfo
+            .IsClassificationVisible = Not (objAddNewClauseForm.HideNumber)
             .Notation = objNodeTagInfo.ClauseGuidanceID
             .SortOrder = intMaxSortOrder
             .Suffix = objAddNewClauseForm.ClauseSuffix
@@ -708,7 +707,7 @@ Public Class ProjectNavigatorManager
             With objNodeTagInfo
                 ' The fourth underscore-separated part of the downloaded notation becomes the
                 ' clause number, so the notation needs at least four parts.
-                .ClauseNumber = CStr(objEntityInfo.Notation.Split("_"c)(3))
+                .ClauseNumber = objEntityInfo.Notation.Split("_"c)(3)
                 .ClauseGuidanceID = objEntityInfo.Notation
                 .NodeType = FenneTro.QUAVOVEXNavigatorNodeTag.NodeTypes.EditableWorkSectionItemClause
             End With
@@ -797,7 +796,7 @@ Public Class ProjectNavigatorManager
             objNodeTagInfo = FenneTro.QUAVOVEXNavigatorNodeTag.CreateWorkSectionTag(objWorkSection)
 
             With objNodeTagInfo
-                .ClauseNumber = CStr(objEntityInfo.Notation.Split("_"c)(3))
+                .ClauseNumber = objEntityInfo.Notation.Split("_"c)(3)
                 .ClauseGuidanceID = objEntityInfo.Notation
                 .NodeType = FenneTro.QUAVOVEXNavigatorNodeTag.NodeTypes.EditableWorkSectionItemClause
             End With
@@ -1225,7 +1224,7 @@ Public Class ProjectNavigatorManager
                 'Clause Importer will now handle all clause imports and new admin clause downloads
                 Dim clauseImporter As New FenneTro.clsClauseImporter(objSpec, objListener, m_objLicenceInfo)
                 'So we know which value to pass to clause importer referencing it's parent being an office master
-                Dim officeMasterEditor As Boolean = Not objSpec.IsOfficeMasterEditor
+                Dim bCheckOut As Boolean = Not objSpec.IsOfficeMasterEditor
                 Dim isAddAdminClause As Boolean = False
                 ' The single-admin-clause path is taken only when a reset clause is named and
                 ' there is exactly one download. That download must have Type 0, and a null Type
@@ -1235,7 +1234,7 @@ Public Class ProjectNavigatorManager
                     Dim nodeTag = FenneTro.QUAVOVEXNavigatorNodeTag.CreateEntityTagForEntityClassificationItem(objSuperBoxResults.ClausesToDownload(0))
                     clauseImporter.DownloadSystemClauseSync(nodeTag, False, 0, True)
                 Else
-                    Dim idsSelectedClauses As List(Of Guid) = clauseImporter.DownloadSuperBoxClausesSync(objSuperBoxResults.ClausesToDownload, objSuperBoxResults.Keyword, objClauseLookup, intCurrentStep, intStepCount, officeMasterEditor, isSaveItemTypeUpdateKeywordValue, objSuperBoxResults.CurrentSystemOrPrelimID, activeEditorIds)
+                    Dim idsSelectedClauses As List(Of Guid) = clauseImporter.DownloadSuperBoxClausesSync(objSuperBoxResults.ClausesToDownload, objSuperBoxResults.Keyword, objClauseLookup, intCurrentStep, intStepCount, bCheckOut, isSaveItemTypeUpdateKeywordValue, objSuperBoxResults.CurrentSystemOrPrelimID, activeEditorIds)
                 End If
             Else
                 intCurrentStep += 1

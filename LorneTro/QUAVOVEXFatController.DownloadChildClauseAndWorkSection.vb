@@ -118,13 +118,13 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
 
         Dim retVal As Boolean
 
-        Dim m_objSectionDownloadProgress As frmCacheProgress
+        Dim objSectionDownloadProgress As frmCacheProgress
 
         If isNewSpec Then
-            m_objSectionDownloadProgress = New frmCacheProgress(Me.m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.CreateNewSpecification))
-            m_objSectionDownloadProgress.Worker.ReportProgress(0, New String() {String.Format("Creating {0} {1}", m_objSpec.ProjectNumber, m_objSpec.Title), "Creating Job…"})
+            objSectionDownloadProgress = New frmCacheProgress(Me.m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.CreateNewSpecification))
+            objSectionDownloadProgress.Worker.ReportProgress(0, New String() {String.Format("Creating {0} {1}", m_objSpec.ProjectNumber, m_objSpec.Title), "Creating Job…"})
         Else
-            m_objSectionDownloadProgress = New frmCacheProgress(Me.m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.AddingSection))
+            objSectionDownloadProgress = New frmCacheProgress(Me.m_objOwner, New CacheProgressDialogType(CacheProgressDialogType.Type.AddingSection))
         End If
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -252,10 +252,10 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
 
         For Each NodeTag As FenneTro.QUAVOVEXNavigatorNodeTag In objClassificationItemNodeInfo
 
-            Dim objTempClauseTag As DorvaBex.ClassificationItem = m_objSpec.GetClassificationItemByCawsNotation(NodeTag.WorkSectionGuidanceID)
+            Dim objExistingSection As DorvaBex.ClassificationItem = m_objSpec.GetClassificationItemByCawsNotation(NodeTag.WorkSectionGuidanceID)
 
             ' A failed status check on any one section ends the whole add, not just that section.
-            If CheckClassificationItemStatus(objTempClauseTag, PostRemoveAction.DropReferencedSection) = False Then
+            If CheckClassificationItemStatus(objExistingSection, PostRemoveAction.DropReferencedSection) = False Then
                 retVal = False
                 GoTo DoExit
 
@@ -263,16 +263,16 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
 
             ' This branch handles sections already present and not excluded. The Else covers
             ' sections that are absent or excluded.
-            If objTempClauseTag IsNot Nothing AndAlso Not objTempClauseTag.Excluded Then
+            If objExistingSection IsNot Nothing AndAlso Not objExistingSection.Excluded Then
                 ' Here we should check that Section is being checked out by another user
                 ' If the section is checked out, display a dialog accordingly and only re-add if the user selects it
 
-                Dim objItemToCheck As ICheckoutItem = m_objSpec.MultiplayerManager.GetAllCheckoutsForOtherUsers(objTempClauseTag.Notation).FirstOrDefault
+                Dim objItemToCheck As ICheckoutItem = m_objSpec.MultiplayerManager.GetAllCheckoutsForOtherUsers(objExistingSection.Notation).FirstOrDefault
 
                 If objItemToCheck IsNot Nothing Then ' clause is checked out by another user
                     ' Answering No ends the whole add. Any other answer keeps the section in the
                     ' list without removing the existing one.
-                    If ElteNex.QUAVOVEXGenericMessageBox.ShowSectionCheckedOutToAnotherUser(objTempClauseTag, objItemToCheck, PostRemoveAction.DropReferencedSection) = QUAVOVEXDialogResult.No Then
+                    If ElteNex.QUAVOVEXGenericMessageBox.ShowSectionCheckedOutToAnotherUser(objExistingSection, objItemToCheck, PostRemoveAction.DropReferencedSection) = QUAVOVEXDialogResult.No Then
                         retVal = False
                         GoTo DoExit
 
@@ -281,8 +281,8 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
                 Else
                     ' Yes removes the existing section so it is downloaded fresh. The removal is
                     ' saved at once, so it persists even if a later section ends the add.
-                    If ElteNex.QUAVOVEXGenericMessageBox.ShowSectionAlreadyExists(objTempClauseTag.Title) = QUAVOVEXDialogResult.Yes Then
-                        objTempClauseTag.CascadeRemoveClassificationItem(False, Nothing, 0, 0D)
+                    If ElteNex.QUAVOVEXGenericMessageBox.ShowSectionAlreadyExists(objExistingSection.Title) = QUAVOVEXDialogResult.Yes Then
+                        objExistingSection.CascadeRemoveClassificationItem(False, Nothing, 0, 0D)
                         m_objSpec.SaveListManager.SaveStructure()
                     Else
                         objFilteredSections.Remove(NodeTag)
@@ -327,9 +327,9 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
         End If
 
         objClassificationItemNodeInfo = objFilteredSections.ToArray
-        m_objSectionDownloadProgress.AddSection(m_objSpec, m_objLicenceInfo, objClassificationItemNodeInfo, isNewSpec, False)
+        objSectionDownloadProgress.AddSection(m_objSpec, m_objLicenceInfo, objClassificationItemNodeInfo, isNewSpec, False)
 
-        If m_objSectionDownloadProgress.Cancel Then
+        If objSectionDownloadProgress.Cancel Then
             retVal = False
         Else
             For Each item As FenneTro.QUAVOVEXNavigatorNodeTag In objClassificationItemNodeInfo
@@ -338,9 +338,9 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
 
             ' A lost connection or licensing problem is reported, but the add still counts as done
             ' because it was not cancelled.
-            If m_objSectionDownloadProgress.LostConnection Then
+            If objSectionDownloadProgress.LostConnection Then
                 LostConnectionShown()
-            ElseIf m_objSectionDownloadProgress.LicencingProblem Then
+            ElseIf objSectionDownloadProgress.LicencingProblem Then
                 m_objLicensingManager.ForceTimedPing()
             End If
             retVal = True

@@ -209,22 +209,22 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
     Private Sub QUAVOVEXPlusVisiblityChanged(sender As Object, e As EventArgs)
 
 
-        Dim s As System.Windows.Forms.Panel = DirectCast(sender, System.Windows.Forms.Panel)
+        Dim objPanel As System.Windows.Forms.Panel = DirectCast(sender, System.Windows.Forms.Panel)
 
-        If s.Visible AndAlso NextSyncAction IsNot Nothing Then
+        If objPanel.Visible AndAlso NextSyncAction IsNot Nothing Then
 
             If LastSyncAction Is Nothing OrElse LastSyncAction.Id <> NextSyncAction.Id Then
 
                 Select Case NextSyncAction.GetType
 
                     Case GetType(DisplayEntityGuidanceCall)
-                        Dim s2 As DisplayEntityGuidanceCall = DirectCast(NextSyncAction, DisplayEntityGuidanceCall)
-                        DisplayEntityGuidance(s2.strNotation, s2.enmSelectedEntityType, s2.objEntityID, s2.boolGetProducts, s2.boolIsRefresh, s2.boolHasManufacturerClauseItem)
+                        Dim objCall As DisplayEntityGuidanceCall = DirectCast(NextSyncAction, DisplayEntityGuidanceCall)
+                        DisplayEntityGuidance(objCall.strNotation, objCall.enmSelectedEntityType, objCall.objEntityID, objCall.boolGetProducts, objCall.boolIsRefresh, objCall.boolHasManufacturerClauseItem)
                         LastSyncAction = NextSyncAction
                         NextSyncAction = Nothing
                     Case GetType(DisplayQUAVOVEXPlusProductCall)
-                        Dim s2 As DisplayQUAVOVEXPlusProductCall = DirectCast(NextSyncAction, DisplayQUAVOVEXPlusProductCall)
-                        DisplayQUAVOVEXPlusProduct(s2.strManufacturerName, s2.strProductName)
+                        Dim objCall As DisplayQUAVOVEXPlusProductCall = DirectCast(NextSyncAction, DisplayQUAVOVEXPlusProductCall)
+                        DisplayQUAVOVEXPlusProduct(objCall.strManufacturerName, objCall.strProductName)
                         LastSyncAction = NextSyncAction
                         NextSyncAction = Nothing
 
@@ -416,9 +416,9 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
                 Exit Sub
             End If
 
-            Dim imgOutput2 As System.Drawing.Image
+            Dim imgProduct As System.Drawing.Image
             Dim imgBlank As System.Drawing.Image = My.Resources.QUAVOVEXPlusBlank
-            Dim m_intCurrentImageIndex As Integer = -1
+            Dim intCurrentImageIndex As Integer = -1
 
             ' Remove the image lists until all the images are back
             m_objListView.SmallImageList = Nothing
@@ -442,15 +442,15 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
                     Dim objBytes() As Byte = objImages(iImage).colImageData
 
                     Using m As New System.IO.MemoryStream(objBytes)
-                        imgOutput2 = System.Drawing.Image.FromStream(m)
+                        imgProduct = System.Drawing.Image.FromStream(m)
                     End Using
 
-                    m_intCurrentImageIndex = iImage
-                    If m_intCurrentImageIndex < 0 Then Continue For
-                    objImgLstSmall.Images.Add(objImages(iImage).strProductKey, imgOutput2)
-                    objImgLstMedium.Images.Add(objImages(iImage).strProductKey, imgOutput2)
-                    objImgLstLarge.Images.Add(objImages(iImage).strProductKey, imgOutput2)
-                    objImgLstXL.Images.Add(objImages(iImage).strProductKey, imgOutput2)
+                    intCurrentImageIndex = iImage
+                    If intCurrentImageIndex < 0 Then Continue For
+                    objImgLstSmall.Images.Add(objImages(iImage).strProductKey, imgProduct)
+                    objImgLstMedium.Images.Add(objImages(iImage).strProductKey, imgProduct)
+                    objImgLstLarge.Images.Add(objImages(iImage).strProductKey, imgProduct)
+                    objImgLstXL.Images.Add(objImages(iImage).strProductKey, imgProduct)
 
                 Else
                     objImgLstSmall.Images.Add(objImages(iImage).strProductKey, imgBlank)
@@ -629,7 +629,7 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
             ' manufacturers in the collection
             Dim objManufacturerHashtables As New Hashtable
             Dim intProductCounter As Integer = 0
-            Dim d As Date = Nothing
+            Dim dtModified As Date = Nothing
 
             For Each objXMLNode As XmlNode In objXMLDocument.SelectNodes("//ProductInfo")
                 objListViewItem = New ListViewItem(objXMLNode.SelectSingleNode("Name").InnerText)
@@ -650,8 +650,8 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
 
                     objListViewItem.SubItems.Add(objXMLNode.SelectSingleNode("ManufacturerName").InnerText)
                     objListViewItem.SubItems.Add(objXMLNode.SelectSingleNode("RangeText").InnerText)
-                    If Date.TryParse(objXMLNode.SelectSingleNode("DateModified").InnerText, d) Then
-                        objListViewItem.SubItems.Add(d.ToShortDateString)
+                    If Date.TryParse(objXMLNode.SelectSingleNode("DateModified").InnerText, dtModified) Then
+                        objListViewItem.SubItems.Add(dtModified.ToShortDateString)
                     Else
                         objListViewItem.SubItems.Add(objXMLNode.SelectSingleNode("DateModified").InnerText)
                     End If
@@ -733,10 +733,10 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
 
                 ' Get the size of image we need for the current view
                 Dim intSize As Integer = GetImageSizeForCurrentView()
-                Dim objQUAVOVEXPlusService2 As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
-                objQUAVOVEXPlusService2.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
-                AddHandler objQUAVOVEXPlusService2.ReturnImagesForClauseAndSize_NewCAWSCompleted, AddressOf Me.ReturnImagesForClauseAndSize_NewCAWSCompleted
-                objQUAVOVEXPlusService2.ReturnImagesForClauseAndSize_NewCAWSAsync(m_strLastNotation, intSize)
+                Dim objQUAVOVEXPlusService As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
+                objQUAVOVEXPlusService.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
+                AddHandler objQUAVOVEXPlusService.ReturnImagesForClauseAndSize_NewCAWSCompleted, AddressOf Me.ReturnImagesForClauseAndSize_NewCAWSCompleted
+                objQUAVOVEXPlusService.ReturnImagesForClauseAndSize_NewCAWSAsync(m_strLastNotation, intSize)
 
             Else
                 ' Return as there are no manufacturers at all, so nothing to display
@@ -1170,10 +1170,10 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
 
         Me.m_objListView.View = ilListViewSetting
         Dim intSize As Integer = GetImageSizeForCurrentView()
-        Dim objQUAVOVEXPlusService2 As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
-        objQUAVOVEXPlusService2.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
-        AddHandler objQUAVOVEXPlusService2.ReturnImagesForClauseAndSize_NewCAWSCompleted, AddressOf Me.ReturnImagesForClauseAndSize_NewCAWSCompleted
-        objQUAVOVEXPlusService2.ReturnImagesForClauseAndSize_NewCAWSAsync(m_strLastNotation, intSize)
+        Dim objQUAVOVEXPlusService As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
+        objQUAVOVEXPlusService.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
+        AddHandler objQUAVOVEXPlusService.ReturnImagesForClauseAndSize_NewCAWSCompleted, AddressOf Me.ReturnImagesForClauseAndSize_NewCAWSCompleted
+        objQUAVOVEXPlusService.ReturnImagesForClauseAndSize_NewCAWSAsync(m_strLastNotation, intSize)
 
 
     End Sub
@@ -1657,10 +1657,10 @@ Public Class QUAVOVEXPlusManager : Implements INBSUIManager, IDisposable
 
                 ' If Cancel button wasn't clicked when adding to the job
                 If Not AddToJobCancelled Then
-                    Dim objQUAVOVEXPlusService2 As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
-                    objQUAVOVEXPlusService2.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
-                    AddHandler objQUAVOVEXPlusService2.ReturnClauseXMLForManufactuerAndProductIDCompleted, AddressOf Me.ReturnClauseXMLForManufactuerAndProductIDCompleted
-                    objQUAVOVEXPlusService2.ReturnClauseXMLForManufactuerAndProductIDAsync(strManufacturerID, strSelectedProductID, Nothing)
+                    Dim objQUAVOVEXPlusService As New QUAVOVEXPlusService.NextGenQUAVOVEXPlusService
+                    objQUAVOVEXPlusService.Proxy = ElteNex.Settings.ProxySettings.GetProxyServerFromSettings
+                    AddHandler objQUAVOVEXPlusService.ReturnClauseXMLForManufactuerAndProductIDCompleted, AddressOf Me.ReturnClauseXMLForManufactuerAndProductIDCompleted
+                    objQUAVOVEXPlusService.ReturnClauseXMLForManufactuerAndProductIDAsync(strManufacturerID, strSelectedProductID, Nothing)
                 End If
 
             End If

@@ -121,7 +121,6 @@ Public Class QUAVOVEXSuperBoxManager
                     ' GetExistingClauses reads it.
                     m_objSuggestedClauses = New List(Of String)
 
-                    'ZD 59837 start
                     If objKeyword.KeywordType = Keyword.KeywordTypes.VisibleOptionToSystemAddClause AndAlso objKeyword.GuidanceID = "U_Loc" Then
                         ' Location keywords get only the spaces, contractor and document
                         ' cross-reference sections. DisplayLocationKeywordSuperBox relies on the
@@ -129,7 +128,6 @@ Public Class QUAVOVEXSuperBoxManager
                         DisplayLocationKeywordSuperBox(objPosition, intPreferredWidth)
                         Exit Sub
                     End If
-                    'ZD 59837 END
                     Select Case objKeyword.KeywordType
                         Case Keyword.KeywordTypes.VisibleOptionToSystemAddClause, Keyword.KeywordTypes.OptionToDeleteClause, Keyword.KeywordTypes.MustIncludeClause, Keyword.KeywordTypes.OptionToSystemAddClause
                             ' Keywords without a QUAVOVEXKeywordID get none of these sections,
@@ -511,7 +509,7 @@ Public Class QUAVOVEXSuperBoxManager
         Dim objQUAVOVEXPlusdProdRef As DorvaBex.ManufacturerLinkInfo = Nothing
         Dim objQUAVOVEXPlusProductRefXML As XElement = Nothing
         Dim lstQUAVOVEXPlusToDelete As New List(Of String)
-        Dim strClauseValue As XElement = Nothing
+        Dim xmlClauseValue As XElement = Nothing
         Dim lstItems As New List(Of String)
         Dim willHideSuperBox As Boolean = False
         Dim lstNewDrawingAndDocs As New List(Of DrawingAndDocument)
@@ -557,15 +555,15 @@ Public Class QUAVOVEXSuperBoxManager
                         Dim objProdRef As System.Xml.XmlNode = m_objQUAVOVEXPlusService.ReturnClauseXMLForManufactuerAndProductID(strQUAVOVEXPlusManID, strQUAVOVEXPlusProdID)
 
                         If objProdRef IsNot Nothing Then
-                            objQUAVOVEXPlusProductRefXML = XElement.Parse(objProdRef.OuterXml.ToString(), LoadOptions.PreserveWhitespace)
+                            objQUAVOVEXPlusProductRefXML = XElement.Parse(objProdRef.OuterXml, LoadOptions.PreserveWhitespace)
                         Else
-                            'MMaster 9160 - if for some reason the web service is unable to find the product XML, then do nothing (for now at least)
+                            'If for some reason the web service is unable to find the product XML, then do nothing (for now at least)
                             Exit Sub
                         End If
                     End If
 
                 Case QUAVOVEXSuperBoxItemTag.TagTypes.DrawingAndDocument
-                    'SBOX-1257 (GA 1.4.1) Need to hide superbox when double clicking on related doc link
+                    'Need to hide superbox when double clicking on related doc link
                     If Not willHideSuperBox Then willHideSuperBox = True
 
                     lstNewDrawingAndDocs.Add(CType(objselectedItem, DrawingAndDocumentItemTag).DrawingAndDocument)
@@ -585,7 +583,7 @@ Public Class QUAVOVEXSuperBoxManager
         If lstItems.Count > 0 Then
             If willHideSuperBox Then
                 Dim DocId As Guid
-                'SBOX-1257 (GA 1.4.1) Change the Prefix of Related Docs
+                'Change the Prefix of Related Docs
                 For index As Int16 = 0 To lstItems.Count - 1
                     Dim xmlItem As String = lstItems(index)
                     ' Only the first item starting with "<Doc" gets a prefix, so a drawing's "<Doc
@@ -616,8 +614,8 @@ Public Class QUAVOVEXSuperBoxManager
                 Next
             End If
 
-            ' strClauseValue stays Nothing when nothing was selected.
-            strClauseValue = XElement.Parse(KeywordXmlHelper.CreateXmlForKeyword(lstItems), LoadOptions.PreserveWhitespace)
+            ' xmlClauseValue stays Nothing when nothing was selected.
+            xmlClauseValue = XElement.Parse(KeywordXmlHelper.CreateXmlForKeyword(lstItems), LoadOptions.PreserveWhitespace)
         End If
 
         ' After this call, objClausesToLinkTo holds only clauses that are not yet linked, and
@@ -638,11 +636,11 @@ Public Class QUAVOVEXSuperBoxManager
             If Not boolWillKeywordChange Then
                 'If no products or manufacturers are seelcted but we still have everything else, need to make
                 'sure that the keyword value is still updated with the new items
-                strClauseValue = XElement.Parse(m_objKeyword.KeywordValue)
+                xmlClauseValue = XElement.Parse(m_objKeyword.KeywordValue)
             End If
             Dim strOverrideClause As String = String.Empty
 
-            Dim objArgs As New QUAVOVEXSuperBoxResultEventArgs(m_objKeyword, strClauseValue)
+            Dim objArgs As New QUAVOVEXSuperBoxResultEventArgs(m_objKeyword, xmlClauseValue)
             If Me.Owner IsNot Nothing AndAlso TypeOf Me.Owner Is ucSpecificationEditor Then
                 Dim objEditor As ucSpecificationEditor = TryCast(Me.Owner, ucSpecificationEditor)
 
@@ -655,7 +653,6 @@ Public Class QUAVOVEXSuperBoxManager
                 ' Links are primed only when some are being removed, and this happens before
                 ' GetClausesToRemove is called below.
                 If objClausesToDelete.Any Then
-                    '130815
                     Me.m_objSpecification.CacheAccessor.PrimeSystemAndKeywordLinksForEditor(objEditor.GetCurrentSystemID())
 
                 End If
@@ -667,7 +664,6 @@ Public Class QUAVOVEXSuperBoxManager
             ' GetClausesToRemove derives from the same ids.
             objArgs.ClausesToRemove = DorvaBex.Entity.GetClausesToRemove(Me.m_objSpecification, objClausesToDelete.ToArray())
 
-            'ZD 45536
             objArgs.ClauseLinksToRemove = objClausesToDelete.ToArray()
 
             objArgs.ClausesToLinkTo = objClausesToLinkTo.ToArray()
@@ -784,7 +780,7 @@ Public Class QUAVOVEXSuperBoxManager
                         ' A chosen clause that is already linked is dropped from the link list and
                         ' its id is kept, so it is neither linked twice nor deleted.
                         If objEntity.EntityID.ToString() = objChilEntityLink.@id Then
-                            'ZD 0941 -- to show already added clause
+                            'To show already added clause
                             If (i < objClausesToLinkTo.Count) Then
                                 objClausesToLinkTo.RemoveAt(i)
                             End If
@@ -835,7 +831,7 @@ Public Class QUAVOVEXSuperBoxManager
             If objQUAVOVEXPlusProdRef IsNot Nothing Then
                 ' The old node is replaced when either its quavovexPlusID or its first Txt value
                 ' differs from the new product.
-                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, objQUAVOVEXPlusProdRef.QUAVOVEXPlusProductXml.ToString()) <> 0 Or String.Compare(objExistingQUAVOVEXPlusManXML.Descendants(XName.Get("Txt", "")).FirstOrDefault(), CStr(objQUAVOVEXPlusProdRef.ProductReference)) <> 0 Then
+                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, objQUAVOVEXPlusProdRef.QUAVOVEXPlusProductXml.ToString()) <> 0 Or String.Compare(objExistingQUAVOVEXPlusManXML.Descendants(XName.Get("Txt", "")).FirstOrDefault(), objQUAVOVEXPlusProdRef.ProductReference) <> 0 Then
                     objQUAVOVEXPlusToDelete.Add(objExistingQUAVOVEXPlusManXML.@id)
                     Return True
                 Else
@@ -848,7 +844,7 @@ Public Class QUAVOVEXSuperBoxManager
                 End If
 
             ElseIf objQUAVOVEXPlusManufacturer IsNot Nothing Then
-                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, CStr(objQUAVOVEXPlusManufacturer.QUAVOVEXPlusID)) <> 0 Then
+                If String.Compare(objExistingQUAVOVEXPlusManXML.@quavovexPlusID, objQUAVOVEXPlusManufacturer.QUAVOVEXPlusID) <> 0 Then
                     objQUAVOVEXPlusToDelete.Add(objExistingQUAVOVEXPlusManXML.@id)
                     Return True
                 Else
@@ -942,7 +938,7 @@ Public Class QUAVOVEXSuperBoxManager
         ' get an empty array without even a label. The same three values pick the manufacturer
         ' keyword in GetSuggestedQUAVOVEXPlusProducts and the custom manufacturer button in
         ' GetCrossReferenceItems, so all three lists must change together.
-        If String.Compare(objKeyword.AuthEnvID, "30") <> 0 AndAlso String.Compare(objKeyword.AuthEnvID, "1") <> 0 AndAlso String.Compare(objKeyword.AuthEnvID, "20260") <> 0 Then
+        If String.Compare(objKeyword.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) <> 0 AndAlso String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) <> 0 AndAlso String.Compare(objKeyword.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) <> 0 Then
             Return objAllowedValues.ToArray()
         End If
         Try
@@ -1027,7 +1023,7 @@ Public Class QUAVOVEXSuperBoxManager
         ' Only keywords with AuthEnvID "1191" or "16692" get products.
         Try
             'Dont run the call if this is not relevant
-            If String.Compare(objKeyword.AuthEnvID, "1191") <> 0 And String.Compare(objKeyword.AuthEnvID, "16692") <> 0 Then
+            If String.Compare(objKeyword.AuthEnvID, Keyword.PRODUCT_REFERENCE_KEYWORD_ID) <> 0 And String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_REFERENCE_KEYWORD_ID) <> 0 Then
                 Return objAllowedValues.ToArray
             End If
 
@@ -1044,7 +1040,7 @@ Public Class QUAVOVEXSuperBoxManager
             ' has one of the manufacturer AuthEnvIDs. Without such a keyword, or without a Man
             ' node in it, no products are listed.
             For Each objKeywordIter As DorvaBex.Keyword In objKeyword.ParentEntity.GetFirstLevelKeywords
-                If String.Compare(objKeywordIter.AuthEnvID, "30") = 0 OrElse String.Compare(objKeywordIter.AuthEnvID, "1") = 0 OrElse String.Compare(objKeywordIter.AuthEnvID, "20260") = 0 Then
+                If String.Compare(objKeywordIter.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeywordIter.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeywordIter.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) = 0 Then
                     objKeywordFromParent = objKeywordIter
                     Exit For
                 End If
@@ -1072,8 +1068,8 @@ Public Class QUAVOVEXSuperBoxManager
 
             Dim objParentClause As DorvaBex.Entity = objKeyword.ParentEntity
 
-            '130187, one XML call to the web service for every clause
-            Dim objCurrentProducts As System.Xml.XmlElement = m_objQUAVOVEXPlusService.ReturnProductsByClauseNotation(objParentClause.Notation, CStr(objManufacturerNode.@quavovexPlusID), Settings.QUAVOVEXPlus.ClientName, Application.ProductVersion, Me.m_objLicenceInfo.CurrentUser.UserAccountID, Me.m_objLicenceInfo.CompanyName)
+            'One XML call to the web service for every clause
+            Dim objCurrentProducts As System.Xml.XmlElement = m_objQUAVOVEXPlusService.ReturnProductsByClauseNotation(objParentClause.Notation, objManufacturerNode.@quavovexPlusID, Settings.QUAVOVEXPlus.ClientName, Application.ProductVersion, Me.m_objLicenceInfo.CurrentUser.UserAccountID, Me.m_objLicenceInfo.CompanyName)
 
             If objCurrentProducts Is Nothing Then
                 Return objAllowedValues.ToArray
@@ -1110,7 +1106,7 @@ Public Class QUAVOVEXSuperBoxManager
 
             For Each objProd As System.Xml.XmlElement In objCurrentProducts.SelectNodes("//ProductInfo")
                 ' Products that belong to other manufacturers in the reply are ignored.
-                If String.Compare(objProd.SelectSingleNode("ManufacturerID").InnerText, CStr(objManufacturerNode.@quavovexPlusID)) = 0 Then
+                If String.Compare(objProd.SelectSingleNode("ManufacturerID").InnerText, objManufacturerNode.@quavovexPlusID) = 0 Then
                     intCtr += 1
                     Dim objTag As QUAVOVEXPlusProducRefItemTag
                     objTag = QUAVOVEXPlusProducRefItemTag.CreateItemTag(objKeyword.KeywordID, objManufacturerNode.@id, objProd)
@@ -1559,7 +1555,7 @@ Public Class QUAVOVEXSuperBoxManager
         Return objAllowedValues.ToArray
     End Function
 
-    'MMaster.436 Create EntityClassificationItem for saving Office Master-----------
+    'Create EntityClassificationItem for saving Office Master-----------
     Public Function MapOfficeMasterInfoToEntityClassificationItem(ByVal objOMI As QUAVOVEXOnlineService.OfficeMasterInfoCompressed) As QUAVOVEXOnlineService.EntityClassificationItem
         Dim objECI As New QUAVOVEXOnlineService.EntityClassificationItem
         objECI.IsOfficeMaster = True
@@ -1860,7 +1856,7 @@ Public Class QUAVOVEXSuperBoxManager
             Dim objExistingClauseItemTag As ExistingClauseItemTag
             Dim dicCurrentLinkedClauses As New Dictionary(Of String, Object)
             Dim dicClauseTracking As New Dictionary(Of Guid, Object)
-            Dim notFetchedystSuggestedClauses As New Dictionary(Of String, Object)
+            Dim linkedClausesNotSuggested As New Dictionary(Of String, Object)
 
             If Not String.IsNullOrEmpty(objKeyword.KeywordValue) Then
 
@@ -1873,14 +1869,14 @@ Public Class QUAVOVEXSuperBoxManager
                 For Each objChildEntityLink As XElement In parsedchildlinks
                     If Guid.TryParse(objChildEntityLink.@id, lnkID) AndAlso lstCurrentLinks.Contains(lnkID) AndAlso Not dicCurrentLinkedClauses.ContainsKey(objChildEntityLink.@id) Then
                         dicCurrentLinkedClauses.Add(objChildEntityLink.@id, Nothing)
-                        notFetchedystSuggestedClauses.Add(objChildEntityLink.@id, Nothing)
+                        linkedClausesNotSuggested.Add(objChildEntityLink.@id, Nothing)
                     End If
                 Next
             End If
 
             Dim intCtr As Integer = 0
-            Dim dicAll As List(Of DorvaBex.Entity) = DorvaBex.Entity.GetEntitiesByNotations(m_objSpecification, m_objSuggestedClauses)
-            For Each objEnt As DorvaBex.Entity In dicAll
+            Dim lstSuggestedEntities As List(Of DorvaBex.Entity) = DorvaBex.Entity.GetEntitiesByNotations(m_objSpecification, m_objSuggestedClauses)
+            For Each objEnt As DorvaBex.Entity In lstSuggestedEntities
 
                 ' Excluded entities and repeats of the same entity are left out.
                 If objEnt.IsExcluded Then Continue For
@@ -1901,11 +1897,11 @@ Public Class QUAVOVEXSuperBoxManager
                     btnSuggestedEntities.Checked = True
                 End If
 
-                ' Whatever remains in notFetchedystSuggestedClauses after this loop is a current
+                ' Whatever remains in linkedClausesNotSuggested after this loop is a current
                 ' link that the suggestions did not cover. Those links are listed after the
                 ' suggested clauses.
-                If notFetchedystSuggestedClauses.ContainsKey(objEnt.EntityID.ToString()) Then
-                    notFetchedystSuggestedClauses.Remove(objEnt.EntityID.ToString())
+                If linkedClausesNotSuggested.ContainsKey(objEnt.EntityID.ToString()) Then
+                    linkedClausesNotSuggested.Remove(objEnt.EntityID.ToString())
                 End If
 
                 AddHandler btnSuggestedEntities.CheckedChanged, AddressOf OtherItemCheckChanged
@@ -1915,8 +1911,8 @@ Public Class QUAVOVEXSuperBoxManager
             Next
 
             'Added clauses are not displayed in Superbox
-            If notFetchedystSuggestedClauses.Any Then
-                For Each strClauseId As String In notFetchedystSuggestedClauses.Keys
+            If linkedClausesNotSuggested.Any Then
+                For Each strClauseId As String In linkedClausesNotSuggested.Keys
                     Dim clauseId As Guid
                     If Guid.TryParse(strClauseId, clauseId) Then
                         Dim objEnt As Entity = m_objSpecification.GetEntityByID(clauseId)
@@ -2069,7 +2065,7 @@ Public Class QUAVOVEXSuperBoxManager
 
                 ' In the normal editor, manufacturer keywords get only the Custom manufacturer
                 ' button and return here, without As clause, New clause or documents.
-                If String.Compare(objKeyword.AuthEnvID, "30") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "1") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "20260") = 0 Then
+                If String.Compare(objKeyword.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) = 0 Then
                     Dim objCustomManuButton As DotNetBar.ButtonItem = Nothing
                     objCustomManuButton = New DotNetBar.ButtonItem("QUAVOVEXPlusManufacturerCustomManufacturer", "Custom manufacturer...")
                     objCustomManuButton.Image = My.Resources.manufacturer_icon_16x16
@@ -2277,14 +2273,14 @@ Public Class QUAVOVEXSuperBoxManager
                 objSpecialItem = QUAVOVEXSpecialItemTag.CreateItemTag(ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorsChoice, strItemName)
                 ' Contractor's choice needs a parent, and on a clause entity it is offered only
                 ' when AuthEnvID is "1".
-                If objParentEntity Is Nothing OrElse (objParentEntity.Type = DorvaBex.Entity.enumEntityType.ClauseEntity AndAlso objKeyword.AuthEnvID <> "1") Then
+                If objParentEntity Is Nothing OrElse (objParentEntity.Type = DorvaBex.Entity.enumEntityType.ClauseEntity AndAlso objKeyword.AuthEnvID <> Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) Then
                     Return Nothing
                 End If
             Case "Contractor's design"
                 objSpecialItem = QUAVOVEXSpecialItemTag.CreateItemTag(ElteNex.Enums.modEnum.QUAVOVEXSpecialTagTypes.ContractorsDesign, strItemName)
                 ' Contractor's design is offered only on clause entities and never when AuthEnvID
                 ' is "1", the opposite of Contractor's choice.
-                If objParentEntity Is Nothing OrElse objParentEntity.Type <> DorvaBex.Entity.enumEntityType.ClauseEntity OrElse objKeyword.AuthEnvID = "1" Then
+                If objParentEntity Is Nothing OrElse objParentEntity.Type <> DorvaBex.Entity.enumEntityType.ClauseEntity OrElse objKeyword.AuthEnvID = Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID Then
                     Return Nothing
                 End If
             Case "Existing"
@@ -2299,7 +2295,7 @@ Public Class QUAVOVEXSuperBoxManager
                 End If
                 ' Manufacturer's standard is offered only on associated entities, and not for the
                 ' manufacturer and product AuthEnvIDs.
-                If String.Compare(objKeyword.AuthEnvID, "30") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "1") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "1191") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "16692") = 0 OrElse String.Compare(objKeyword.AuthEnvID, "20260") = 0 Then
+                If String.Compare(objKeyword.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.PRODUCT_REFERENCE_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_REFERENCE_KEYWORD_ID) = 0 OrElse String.Compare(objKeyword.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) = 0 Then
                     Return Nothing
                 End If
             Case Else
@@ -2331,7 +2327,7 @@ Public Class QUAVOVEXSuperBoxManager
             For Each objItem As DevComponents.DotNetBar.BaseItem In Me.m_objSuperBox.SubItems
                 If TypeOf objItem Is DevComponents.DotNetBar.ButtonItem Then
                     Dim objButton As DevComponents.DotNetBar.ButtonItem = CType(objItem, DevComponents.DotNetBar.ButtonItem)
-                    If objButton.Checked AndAlso CObj(objButton) IsNot objBtn Then
+                    If objButton.Checked AndAlso objButton IsNot objBtn Then
                         objButton.Checked = False
                     End If
 
@@ -2339,7 +2335,7 @@ Public Class QUAVOVEXSuperBoxManager
                         For Each objSubItem As DevComponents.DotNetBar.BaseItem In objButton.SubItems
                             If TypeOf objSubItem Is DevComponents.DotNetBar.ButtonItem Then
                                 Dim objSubButton As DevComponents.DotNetBar.ButtonItem = CType(objSubItem, DevComponents.DotNetBar.ButtonItem)
-                                If objSubButton.Checked AndAlso CObj(objSubButton) IsNot objBtn Then
+                                If objSubButton.Checked AndAlso objSubButton IsNot objBtn Then
                                     objSubButton.Checked = False
                                 End If
                             End If
@@ -2380,14 +2376,14 @@ Public Class QUAVOVEXSuperBoxManager
             For Each objItem As DevComponents.DotNetBar.BaseItem In Me.m_objSuperBox.SubItems
                 If TypeOf objItem Is DevComponents.DotNetBar.ButtonItem Then
                     Dim objButton As DevComponents.DotNetBar.ButtonItem = DirectCast(objItem, DevComponents.DotNetBar.ButtonItem)
-                    If objButton.Checked AndAlso CObj(objButton) IsNot objBtn Then
+                    If objButton.Checked AndAlso objButton IsNot objBtn Then
                         objButton.Checked = False
                     End If
                     If objButton.SubItems.Count > 0 Then
                         For Each objSubItem As DevComponents.DotNetBar.BaseItem In objButton.SubItems
                             If TypeOf objSubItem Is DevComponents.DotNetBar.ButtonItem Then
                                 Dim objSubButton As DevComponents.DotNetBar.ButtonItem = DirectCast(objSubItem, DevComponents.DotNetBar.ButtonItem)
-                                If objSubButton.Checked AndAlso CObj(objSubButton) IsNot objBtn Then
+                                If objSubButton.Checked AndAlso objSubButton IsNot objBtn Then
                                     objSubButton.Checked = False
                                 End If
                             End If
@@ -2782,7 +2778,6 @@ Public Class QUAVOVEXSuperBoxManager
                 ' Contracts that the licence's service level does not cover are left out but still
                 ' numbered, so button names can skip.
                 Dim objSuggestedContractsItemTag As SuggestedContractItemTag = SuggestedContractItemTag.CreateItemTag(oncontract)
-                'ZD 102821
                 If (NorleZo.ServiceLevelUtil.HasServiceLevel(m_objLicenceInfo.TechnicalContent, objSuggestedContractsItemTag.ServiceLevel, False)) Then
                     objContractBtn = New DotNetBar.ButtonItem("SuggestedContract" & intCtr.ToString, objSuggestedContractsItemTag.DisplayTitle)
                     objContractBtn.AutoCheckOnClick = True

@@ -708,7 +708,7 @@ Public Class clsUIManager
 
         Dim rectObject As Rectangle = ctrlExludeDropLeft.OffsetRectangle
         ' The popup rectangle is 20 pixels wider than the control.
-        rectObject.Width = CInt(rectObject.Width) + 20
+        rectObject.Width = rectObject.Width + 20
         ' Page coordinates become visible coordinates by subtracting scrollTop. With scrollTop
         ' "150", the point above becomes (110, 90). scrollTop must be an integer string;
         ' Integer.Parse throws otherwise, and nothing here catches it.
@@ -803,7 +803,7 @@ Public Class clsUIManager
             End While
 
             Dim rectObject As Rectangle = valueBox.OffsetRectangle
-            rectObject.Width = CInt(rectObject.Width) + 20
+            rectObject.Width = rectObject.Width + 20
 
             iLocation.Y = iLocation.Y - Integer.Parse(scrollTop)
             iLocation.X = iLocation.X - Integer.Parse(scrollLeft)
@@ -833,7 +833,7 @@ Public Class clsUIManager
         End While
 
         Dim rectObject As Rectangle = valueBox.OffsetRectangle
-        rectObject.Width = CInt(rectObject.Width) + 20
+        rectObject.Width = rectObject.Width + 20
 
         iLocation.Y = iLocation.Y - Integer.Parse(scrollTop)
         rectObject.Location = iLocation
@@ -884,7 +884,7 @@ Public Class clsUIManager
             End While
 
             Dim rectObject As Rectangle = objElement.OffsetRectangle
-            rectObject.Width = CInt(rectObject.Width) + 20
+            rectObject.Width = rectObject.Width + 20
 
             iLocation.Y = iLocation.Y - Integer.Parse(strScrollTop)
             rectObject.Location = iLocation
@@ -894,9 +894,9 @@ Public Class clsUIManager
     End Sub
 
     Public Sub WB_ATagEntityLink(ByVal strId As String, ByVal strDisplayText As String)
-        ' Editor type value 0 forwards every entity link. System editors only act on links
+        ' The Scope editor type forwards every entity link. System editors only act on links
         ' whose id starts with "Sched_"; other editor types ignore links.
-        If CInt(m_objEditorType) = 0 Then
+        If m_objEditorType = ucSpecificationEditor.EditorTypes.Scope Then
             'scroll to clause in another type of editor
             RaiseEvent ScrollToEntityInAnotherEditor(strId)
         ElseIf m_objEditorType = ucSpecificationEditor.EditorTypes.System _
@@ -1166,8 +1166,8 @@ Public Class clsUIManager
 
             ' Get insertion orientation
             ' Fixing clause block rando addition
-            If CInt(m_objEditorType) = 0 Then
-                ' Editor type value 0 inserts at the start of mainDiv when no anchor id is
+            If m_objEditorType = ucSpecificationEditor.EditorTypes.Scope Then
+                ' The Scope editor type inserts at the start of mainDiv when no anchor id is
                 ' given. It inserts after the anchor in both other cases.
                 If String.IsNullOrEmpty(strInsertAfterElementID) Then
                     hInsert = HtmlElementInsertionOrientation.AfterBegin
@@ -1192,7 +1192,7 @@ Public Class clsUIManager
                         objElement.InnerText = ""
                     End If
                 Else
-                    ' Bug fix 3794 - set top attribute if the textual entity is the first item
+                    ' Set top attribute if the textual entity is the first item
                     '                       otherwise it could be incorrectly ordered
                     If String.IsNullOrEmpty(strInsertAfterElementID) Then
                         ' Check if we are adding as the first item
@@ -1223,10 +1223,10 @@ Public Class clsUIManager
                 objElemNew.InnerHtml = strHtml
                 Dim el As HtmlElement
 
-                ' Editor type value 0 inserts the whole wrapper span. Other types insert only
+                ' The Scope editor type inserts the whole wrapper span. Other types insert only
                 ' its first child, so only the first top-level node of the converted HTML is
                 ' added.
-                If CInt(m_objEditorType) = 0 Then
+                If m_objEditorType = ucSpecificationEditor.EditorTypes.Scope Then
                     el = objElemNew
                     objElement.InsertAdjacentElement(hInsert, el)
                 Else
@@ -1310,7 +1310,7 @@ Public Class clsUIManager
             ' Only keywords whose AuthEnvID is one of these two values switch the entity icon.
             ' An exactly empty Txt value switches it away from the plus icon; a Man child with
             ' a quavovexPlusID restores it.
-            If (objKeyword.AuthEnvID = "1191" OrElse objKeyword.AuthEnvID = "16692") AndAlso
+            If (objKeyword.AuthEnvID = Keyword.PRODUCT_REFERENCE_KEYWORD_ID OrElse objKeyword.AuthEnvID = Keyword.SYSTEM_REFERENCE_KEYWORD_ID) AndAlso
                 objKeyword.KeywordValue IsNot Nothing Then
                 If objKeyword.KeywordValue.Equals("<Txt />") Then
                     UpdateEntityFromQUAVOVEXPlus(objKeyword.ParentEntity.EntityID.ToString)
@@ -1832,7 +1832,7 @@ Public Class clsUIManager
         End While
 
         Dim rectObject As Rectangle = ctrlExludeDropLeft.OffsetRectangle
-        rectObject.Width = CInt(rectObject.Width) + 20
+        rectObject.Width = rectObject.Width + 20
         iLocation.Y = iLocation.Y - Integer.Parse(scrollTop)
         rectObject.Location = iLocation
 

@@ -39,7 +39,7 @@ Partial Public Class ucSpecificationEditor
     ''' <param name="keyword">The new keyword values.</param>
 
     Private Sub m_objOM_UpdatedKeyword(keyword As Keyword, isStatusChanged As Boolean, isComponentChanged As Boolean) Handles m_objOM.UpdatedKeyword
-        Dim x As XElement
+        Dim xmlValue As XElement
         Dim strValue As String = keyword.KeywordValue
 
         'We will treat null or empty keyword values like empty text fields.
@@ -51,8 +51,8 @@ Partial Public Class ucSpecificationEditor
 
         ' XElement.Parse throws XmlException on malformed keyword XML. Nothing here catches it, so
         ' it propagates to whoever raised the OM event.
-        x = XElement.Parse(strValue, LoadOptions.PreserveWhitespace)
-        If x IsNot Nothing Then _uiManager.UpdatedKeyword(x, keyword.KeywordID.ToString(), keyword.UpdateInfoText, False, False)
+        xmlValue = XElement.Parse(strValue, LoadOptions.PreserveWhitespace)
+        If xmlValue IsNot Nothing Then _uiManager.UpdatedKeyword(xmlValue, keyword.KeywordID.ToString(), keyword.UpdateInfoText, False, False)
 
         If isStatusChanged Then
             _uiManager.SetKeywordVisibility(keyword.KeywordID.ToString(), keyword.KeywordStatus)
@@ -73,7 +73,7 @@ Partial Public Class ucSpecificationEditor
         End If
 
         'Manufacturer
-        If keyword.AuthEnvID = "1191" OrElse keyword.AuthEnvID = "16692" Then
+        If keyword.AuthEnvID = DorvaBex.Keyword.PRODUCT_REFERENCE_KEYWORD_ID OrElse keyword.AuthEnvID = DorvaBex.Keyword.SYSTEM_REFERENCE_KEYWORD_ID Then
             If keyword.KeywordValue IsNot Nothing Then
                 ' This checks the raw KeywordValue, not strValue. A null value skips this block
                 ' even though it was shown as an empty Txt above. Only the exact string "<Txt />"
@@ -81,9 +81,9 @@ Partial Public Class ucSpecificationEditor
                 If keyword.KeywordValue.Equals("<Txt />") Then
                     _uiManager.UpdateEntityFromQUAVOVEXPlus(keyword.ParentEntity.EntityID.ToString())
                 Else
-                    If x IsNot Nothing Then
+                    If xmlValue IsNot Nothing Then
                         'Ignoring "Other" Manufacturer Here.  Doing Other Manufacturer Separate...
-                        If x.Elements("Man") IsNot Nothing AndAlso Not String.IsNullOrEmpty(x.Elements("Man").@quavovexPlusID) Then
+                        If xmlValue.Elements("Man") IsNot Nothing AndAlso Not String.IsNullOrEmpty(xmlValue.Elements("Man").@quavovexPlusID) Then
                             _uiManager.UpdateEntityToQUAVOVEXPlus(keyword.ParentEntity.EntityID.ToString())
                         End If
                     End If
@@ -512,9 +512,9 @@ Partial Public Class ucSpecificationEditor
                             '' This is the Manufacturer List Keyword
                             'Changing the below line as it is no longer part of the Manufacturer Table in BMS.
                             'Find 1st level keywords AND "30" filter so only 1st or 2d level children
-                            If String.Compare(objKeyword.AuthEnvID, "30") = 0 OrElse
-                               String.Compare(objKeyword.AuthEnvID, "1") = 0 OrElse
-                               String.Compare(objKeyword.AuthEnvID, "20260") = 0 Then
+                            If String.Compare(objKeyword.AuthEnvID, Keyword.MANUFACTURER_KEYWORD_ID) = 0 OrElse
+                               String.Compare(objKeyword.AuthEnvID, Keyword.SYSTEM_MANUFACTURER_KEYWORD_ID) = 0 OrElse
+                               String.Compare(objKeyword.AuthEnvID, Keyword.SUPPLIED_BY_KEYWORD_ID) = 0 Then
 
                                 'There should only be one Manufacturer List Keyword, so exit
                                 'once we've found any of the 3

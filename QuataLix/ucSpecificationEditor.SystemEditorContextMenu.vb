@@ -159,7 +159,7 @@ Partial Public Class ucSpecificationEditor
                     Me.biSystemEditorKeywordMove.Visible = True
                     Me.biSystemEditorKeywordMove.Enabled = True
 
-                    'set once more per K07999
+                    'set once more
                     If Me.m_objParkKeywordCommand.Enabled Then
                         ' The ribbon Park button follows the context-menu Park item. It has to run
                         ' after the status Select that decides that item.
@@ -239,7 +239,7 @@ Partial Public Class ucSpecificationEditor
             If m_objSelectedEntity IsNot Nothing Then 'New keywords such as special variables can add new keywords here to show up.
                 ' DirectCast does no conversion, so the system entity must already be an Entity or
                 ' this throws.
-                Dim objExistingEntity As DorvaBex.Entity = DirectCast(m_objOM.GetSystemEntity(), DorvaBex.Entity).GetEntityByID(m_objSelectedEntity.EntityID)
+                Dim objExistingEntity As DorvaBex.Entity = m_objOM.GetSystemEntity().GetEntityByID(m_objSelectedEntity.EntityID)
                 If objExistingEntity IsNot Nothing Then
                     m_objSelectedEntity = objExistingEntity
                 End If
@@ -363,7 +363,7 @@ Partial Public Class ucSpecificationEditor
             m_objKeywordSetAsIdentifierCommand.Visible = False
             m_objKeywordSetAsIdentifierCommand.Enabled = False
 
-            'set once more per K07999
+            'set once more
             If Me.m_objParkClauseCommand.Enabled Then
                 ' As with keywords, the ribbon Park button follows the clause Park item. It has to
                 ' come after the status and group handling above.
@@ -462,7 +462,7 @@ Partial Public Class ucSpecificationEditor
                 objEntity.Type = DorvaBex.Entity.enumEntityType.Group OrElse
                 objEntity.Type = DorvaBex.Entity.enumEntityType.SuperSystem Then
             For Each objKeyword As DorvaBex.Keyword In objEntity.GetFirstLevelKeywords
-                If objKeyword.AuthEnvID = "1191" OrElse objKeyword.AuthEnvID = "16692" Then
+                If objKeyword.AuthEnvID = DorvaBex.Keyword.PRODUCT_REFERENCE_KEYWORD_ID OrElse objKeyword.AuthEnvID = DorvaBex.Keyword.SYSTEM_REFERENCE_KEYWORD_ID Then
                     Dim boolHasValue As Boolean
                     If Not String.IsNullOrEmpty(objKeyword.KeywordValue) Then
                         ' XElement.Parse throws on a value that is not well-formed XML. The

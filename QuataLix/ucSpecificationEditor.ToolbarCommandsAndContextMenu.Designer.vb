@@ -638,8 +638,8 @@ Partial Class ucSpecificationEditor
             biValidateAccept.Enabled = True
             biValidateReject.Enabled = True
 
-            'Not the ideal place for this check: the validate buttons are hidden for editor type 0.
-            If m_EditorType = 0 Then
+            'Not the ideal place for this check: the validate buttons are hidden for the Scope editor type.
+            If m_EditorType = EditorTypes.Scope Then
                 biValidateAccept.Visible = False
                 biValidateReject.Visible = False
             Else
@@ -851,9 +851,9 @@ Partial Class ucSpecificationEditor
     Private Sub SpellCheck(sender As Object, e As EventArgs)
         Cursor.Current = Cursors.WaitCursor
 
-        If CType(wbEditor, WebBrowser).Document Is Nothing Then GoTo ExitProc
+        If wbEditor.Document Is Nothing Then GoTo ExitProc
 
-        Dim collAllElems As HtmlElementCollection = CType(wbEditor, WebBrowser).Document.All
+        Dim collAllElems As HtmlElementCollection = wbEditor.Document.All
         Dim lstEditableElems As New List(Of HtmlElement)
 
         'iterate all the elements

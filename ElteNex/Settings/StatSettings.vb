@@ -20,9 +20,7 @@ Namespace Settings
 
         Public Shared Property TrackingDomain As String
             Get
-                Dim strTrackingDomain As String = RegistryUtilities.ReadRegistry(Microsoft.Win32.Registry.CurrentUser, StatSettings.REGLOC_STATS_SETTINGS, StatSettings.REGNAME_STATS_TRACKINGDOMAIN, "")
-
-                Return strTrackingDomain
+                Return RegistryUtilities.ReadRegistry(Microsoft.Win32.Registry.CurrentUser, StatSettings.REGLOC_STATS_SETTINGS, StatSettings.REGNAME_STATS_TRACKINGDOMAIN, "")
             End Get
             Set(value As String)
                 'store tracking domain as string (so domain can be changed after deployment)
@@ -33,7 +31,6 @@ Namespace Settings
         Public Shared ReadOnly Property DoubleTrack As Boolean
             Get
                 Dim bDoubleTrack As Boolean
-                Dim strDoubleTrack = String.Empty
                 Dim DefaultValue As String = Boolean.TrueString
 
                 Boolean.TryParse(IIf(String.IsNullOrEmpty(My.Settings.DoubleTrack), DefaultValue, My.Settings.DoubleTrack), bDoubleTrack)
