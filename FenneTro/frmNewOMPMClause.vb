@@ -1175,7 +1175,7 @@ Partial Public Class frmNewOMPMClause
 
     End Sub
 
-    Private Sub frmNew_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmNewOMPMClause_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
 
         ' KeyPreview, set in the designer, lets the form see F1 before any control, giving a topic
         ' such as "frmNewOMPMClause_System".

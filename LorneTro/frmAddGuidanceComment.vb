@@ -638,7 +638,7 @@ Public Class frmAddGuidanceComment
         Me.wbAddComment.Document.GetElementById("mainDiv").Focus()
     End Sub
 
-    Private Sub frmNew_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmAddGuidanceComment_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview is set in the designer, so F1 reaches the form even while a child control has
         ' focus.
         If (e.KeyCode = Keys.F1) Then

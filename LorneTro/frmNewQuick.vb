@@ -105,7 +105,7 @@ Public Class frmNewQuick
     ''' <summary>
     ''' KeyPreview is on, so F1 reaches the form even when a child control has focus.
     ''' </summary>
-    Private Sub frmNew_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmNewQuick_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F1 Then
             ElteNex.Help.HelpManager.ShowSupportWebsite(Me.Name)
         End If

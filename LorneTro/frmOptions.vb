@@ -665,7 +665,7 @@ Public Class frmOptions
 
 #End Region
 
-    Private Sub frmNew_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmOptions_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview is set in the designer, so F1 reaches here whichever control has focus. The
         ' form name selects the help topic.
         If e.KeyCode = Keys.F1 Then
