@@ -58,7 +58,7 @@ Public Class frmManageManufacturer
 
     End Sub
 
-    Private Sub frmNewManufacturer_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmManageManufacturer_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         Me.StyleForm(m_enmMode,)
 

@@ -355,7 +355,7 @@ Partial Public Class ucQUAVOVEXNavigator
 
     End Sub
 
-    Private Sub TextBoxX1_ButtonCustomClick(sender As Object, e As System.EventArgs) Handles txtSearch.ButtonCustomClick
+    Private Sub txtSearch_ButtonCustomClick(sender As Object, e As System.EventArgs) Handles txtSearch.ButtonCustomClick
         Search()
     End Sub
 

@@ -5,7 +5,7 @@ Public Class frmNewQuick
     Public Property JobTitle As String
     Public Property FileLocation As String
 
-    Private Sub frmNew_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmNewQuick_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.JobRef = "001"
         Me.JobTitle = "BlankSpec"
         ' GetTempFileName creates an empty file on disk and returns its path.

@@ -275,7 +275,7 @@ Public Class ucGenericEditor
     ''' Toolbar and context menu commands are cleaned up only once the document has completed at
     ''' least once.
     ''' </summary>
-    Private Sub ucSpecificationEditor_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub ucGenericEditor_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         m_objOM.Dispose()
         m_objOM = Nothing
 
