@@ -112,7 +112,7 @@ Public Class EntityParentSystemLinkInfo
 		End Get
 	End Property
 
-	''' <summary>The name of the editor that holds the link, as 014's clause deletion matches it; Nothing until an editor sets it.</summary>
+	''' <summary>The name of the editor that holds the link; Nothing until an editor sets it.</summary>
 	Public Property KeywordLinkID As String
 
 End Class

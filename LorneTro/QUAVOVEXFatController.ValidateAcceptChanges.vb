@@ -225,9 +225,9 @@ Partial Public Class QUAVOVEXFatController
             ValidateActionHelper.CurrentActionHelper.Init(pSpec, selectedEntity.EntityID, GetParentSystemOrPrelimIDs(selectedEntity), True, False, False, bSuppressNotificationToUI)
 
             If Not objCurrentEditor Is Nothing Then
-                ' The editor is late-bound. Its runtime type name is matched against KeywordLinkID
-                ' to find the system link it owns.
-                Dim parentSystemLinks = selectedEntity.GetParentSystemLinks.Where(Function(f) f.KeywordLinkID = objCurrentEditor.GetType().Name)
+                ' The editor is late-bound. Its EditorID (a system editor's system) is matched
+                ' against SystemID to find the system link it owns.
+                Dim parentSystemLinks = selectedEntity.GetParentSystemLinks.Where(Function(f) f.SystemID = CType(objCurrentEditor.EditorID, Guid))
                 Dim objEntitySystemLink = parentSystemLinks.Select(Function(ln) ln).FirstOrDefault
 
                 ' The save list is checked after this call, so the checks see whatever this call
