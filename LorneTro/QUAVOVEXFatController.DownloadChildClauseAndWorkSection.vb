@@ -55,9 +55,9 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
         ' If cancelled after the download, the keyword value is left as it was, but the keyword is
         ' still updated and the structure saved below.
         If Not objWorker.Worker.CancellationPending Then
-            ' ClauseTitleFull is placed into the markup as it stands, and Parse turns it into a
-            ' Txt element wrapping one RlEnt link, with the clause ID in the id attribute.
-            Dim xTitle As System.Xml.Linq.XElement = System.Xml.Linq.XElement.Parse(String.Format("<Txt><RlEnt id=""{0}""><Txt>{1}</Txt></RlEnt></Txt>", objRelatedClauseID.ToString(), objChildClause.ClauseTitleFull))
+            ' ClauseTitleFull is escaped into the markup, and Parse turns it into a Txt element
+            ' wrapping one RlEnt link, with the clause ID in the id attribute.
+            Dim xTitle As System.Xml.Linq.XElement = System.Xml.Linq.XElement.Parse(String.Format("<Txt><RlEnt id=""{0}""><Txt>{1}</Txt></RlEnt></Txt>", objRelatedClauseID.ToString(), System.Security.SecurityElement.Escape(objChildClause.ClauseTitleFull)))
 
             If Not String.IsNullOrEmpty(objKeyword.KeywordValue) Then
 
@@ -73,7 +73,7 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
                     Dim strCurrentClauseTitle As String = objKwdChildClause.ClauseTitleFull
                     Dim xklink As System.Xml.Linq.XElement = xlink.Element("Txt")
                     If xklink.Value <> strCurrentClauseTitle Then
-                        Dim xReplace As String = objKeyword.KeywordValue.Replace(xklink.ToString(), String.Format("<Txt>{0}</Txt>", strCurrentClauseTitle))
+                        Dim xReplace As String = objKeyword.KeywordValue.Replace(xklink.ToString(), String.Format("<Txt>{0}</Txt>", System.Security.SecurityElement.Escape(strCurrentClauseTitle)))
                         xDoc = System.Xml.Linq.XElement.Parse(xReplace)
                     End If
                 End If
