@@ -753,12 +753,6 @@ Public Class KeywordRepository
     Dim lst As List(Of Keyword) = New List(Of Keyword)
 
     Try
-      'Generate Byte array look alike list
-      Dim strBuilder As New Text.StringBuilder
-      Dim strVal As String = BitConverter.ToString(documentID.ToByteArray())
-      strVal = strVal.Replace("-", "")
-
-      'SQL uses data masking on incoming Guids(the 8-4-4-16[-] format) so it looks like a byte array
       Dim sql As String =
       "SELECT ""Keyword"".""KeywordID"", ""Keyword"".""QUAVOVEXKeywordID"", ""Keyword"".""KeywordName"", ""Keyword"".""KeywordValue"", ""Keyword"".""SortOrder"", ""Keyword"".""SelectionMode"", ""Keyword"".""IsEditableByDefault"", ""Keyword"".""GuidanceID"", ""Keyword"".""Constraint"", ""Keyword"".""ParentEntityID"", ""Keyword"".""ParentKeywordID"", " &
       """Keyword"".""HasSVals"", ""Keyword"".""IsComponent"", ""Keyword"".""KeywordType"", ""Keyword"".""LastModifiedQUAVOVEXAuthorID"", ""Keyword"".""LastModifiedQUAVOVEXEditorID"", ""Keyword"".""LastModifiedUserID"", ""Keyword"".""LastModifiedDate"", ""Keyword"".""NumericValue"", ""Keyword"".""DateValue"", ""Keyword"".""IsIdentifier"", ""Keyword"".""CheckedOutUserId"", ""Keyword"".""CheckedOutTime"", " &
@@ -773,7 +767,7 @@ Public Class KeywordRepository
       ' than once appears once per link row.
       Using objCmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, sql, m_objConnection)
 
-        objCmd.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@documentID", strVal))
+        objCmd.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@documentID", documentID))
 
         Dim objReader As IDataReader = objCmd.ExecuteReader()
         While objReader.Read()

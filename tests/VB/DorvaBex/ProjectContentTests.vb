@@ -123,4 +123,26 @@ Public Class ProjectContentTests
         reopened.Close()
     End Sub
 
+    <Fact>
+    Public Sub AnIdentifierItemLinkedToADocumentIsFoundByThatDocument()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
+        item.IsIdentifier = True
+        item.Update()
+        Dim drawing = DrawingAndDocument.CreateDrawingAndDocument(spec)
+        drawing.Title = "Roof plan"
+        drawing.Add()
+        DrawingAndDocumentLinkInfo.CreateDrawingAndDocumentLinkInfo(item, drawing).Add()
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Using conn = Factories.ConnectionFactory.GetIDBConnection(spec.URL)
+            conn.Open()
+            Using repo As New KeywordRepository(spec, conn)
+                Assert.Equal({item.KeywordID}, repo.GetKeywordsByDocumentID(drawing.DocumentID).Select(Function(k) k.KeywordID))
+            End Using
+        End Using
+        spec.Close()
+    End Sub
+
 End Class
