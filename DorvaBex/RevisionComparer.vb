@@ -881,7 +881,7 @@ Public MustInherit Class RevisionComparer
             lstEntities.Add(Guid.Parse(x.Elements("ID").Value))
         Next
 
-        Dim lstFirstVersonEntitiesInfo As New List(Of LabelLinkInfo)
+        Dim lstFirstVersonEntitiesInfo As List(Of LabelLinkInfo) = (From x In objFirstLabel.Entities() Where lstEntities.Contains(x.EntityID) Select x).ToList
         Dim lstFirstVersonEntitiesInfoXML As New List(Of XElement)
         For Each objEntity As LabelLinkInfo In lstFirstVersonEntitiesInfo
             lstFirstVersonEntitiesInfoXML.Add(XElement.Parse(objEntity.BodyXML))
@@ -890,6 +890,7 @@ Public MustInherit Class RevisionComparer
         Dim lstSecondVersonEntitiesInfo As List(Of LabelLinkInfo) = Nothing
         Dim lstSecondVersonEntitiesInfoXML As New List(Of XElement)
         If Not objSecondLabel Is Nothing Then
+            lstSecondVersonEntitiesInfo = (From x In objSecondLabel.Entities() Where lstEntities.Contains(x.EntityID) Select x).ToList
             For Each objEntity As LabelLinkInfo In lstSecondVersonEntitiesInfo
                 lstSecondVersonEntitiesInfoXML.Add(XElement.Parse(objEntity.BodyXML))
             Next
