@@ -287,8 +287,8 @@ Partial Public Class clsClauseImporter
     End Function
 
     ''' <summary>
-    ''' Maps user-specific guidance codes to their master codes. GuidanceID must be non-null, or
-    ''' Contains in Case Else throws; that exception is caught by the caller's Try.
+    ''' Maps user-specific guidance codes to their master codes. A keyword without a guidance ID
+    ''' keeps it unset.
     ''' </summary>
     Private Sub CorrectGuidanceIdAndKeywordType(ByVal kwi As KeywordInfo)
 
@@ -316,7 +316,7 @@ Partial Public Class clsClauseImporter
                 ' This is a substring match, unlike the exact cases above. Replace strips every
                 ' "_USR", so "R_Per_USR" becomes "R_Per" with type 3, whereas exact U_ codes get
                 ' type 1.
-                If kwi.GuidanceID.Contains("R_Per_USR") OrElse kwi.GuidanceID.Contains("R_Exe_USR") OrElse kwi.GuidanceID.Contains("R_Com_USR") OrElse kwi.GuidanceID.Contains("R_FM_USR") Then
+                If kwi.GuidanceID IsNot Nothing AndAlso (kwi.GuidanceID.Contains("R_Per_USR") OrElse kwi.GuidanceID.Contains("R_Exe_USR") OrElse kwi.GuidanceID.Contains("R_Com_USR") OrElse kwi.GuidanceID.Contains("R_FM_USR")) Then
                     kwi.GuidanceID = kwi.GuidanceID.Replace("_USR", "")  'These are real issues. Title them as real issues
                     kwi.KeywordType = Keyword.KeywordTypes.Relational
                 End If
