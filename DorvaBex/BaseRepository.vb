@@ -316,22 +316,21 @@ Public Class BaseRepository(Of T As Class)
     End Function
 
     ''' <summary>
-    ''' Converts a String() to a string that can be used in a SQL IN clause
+    ''' Converts a String() to the parameter names of a SQL IN clause, @p0 for the first value,
+    ''' @p1 for the next and so on; the caller binds each value under its name.
     ''' </summary>
     Protected Function ConvertCollectionToSQLString(collection As String()) As String
 
         Dim stringBuilder = New StringBuilder()
         Dim [stop] = String.Empty
 
-        For Each bit As String In collection
-            stringBuilder.Append("'")
-            stringBuilder.Append(bit.ToString())
-            stringBuilder.Append("'")
+        For i As Integer = 0 To collection.Length - 1
+            stringBuilder.Append("@p" & i)
             stringBuilder.Append(",")
         Next
 
-        ' For {"a","b"} the builder holds 'a','b', with a trailing comma that is removed here,
-        ' giving 'a','b'. An empty array gives an empty string.
+        ' For {"a","b"} the builder holds @p0,@p1, with a trailing comma that is removed here,
+        ' giving @p0,@p1. An empty array gives an empty string.
         Return stringBuilder.ToString().Trim().TrimEnd(","c)
     End Function
 

@@ -87,9 +87,9 @@ Public Class ClassificationItemRepository
 
 
     ''' <summary>
-    ''' Returns every item whose GuidanceID is in the list. ConvertCollectionToSQLString formats
-    ''' the IDs straight into the IN clause of the SQL text. If reading fails part way, the
-    ''' items mapped before the failure are still returned.
+    ''' Returns every item whose GuidanceID is in the list, each bound as a parameter under the
+    ''' name ConvertCollectionToSQLString gives it. If reading fails part way, the items mapped
+    ''' before the failure are still returned.
     ''' </summary>
     Public Function GetByGuidanceIds(guidanceIds As List(Of String)) As List(Of ClassificationItem)
         Dim classificationItemList As New List(Of ClassificationItem)
@@ -100,6 +100,9 @@ Public Class ClassificationItemRepository
             sbSql = String.Format(sbSql, commaSeparatedList)
 
             Using cmd As IDbCommand = ConnectionFactory.GetIDBCommand(m_objSpec.URL, sbSql, m_objConnection)
+                For i As Integer = 0 To guidanceIds.Count - 1
+                    cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@p" & i, guidanceIds(i)))
+                Next
                 Dim reader As IDataReader = cmd.ExecuteReader()
 
                 ' Read the first one.  We only expect one record in the result

@@ -234,6 +234,9 @@ Public Class EntityRepository
                                                     String.Format("WHERE ClassificationItem.Notation IN ({0})", strNotations)
 
             Using idbCommand As IDbCommand = Factories.ConnectionFactory.GetIDBCommand(m_objSpec.URL, sqlStatement, m_objConnection)
+                For i As Integer = 0 To notations.Length - 1
+                    idbCommand.Parameters.Add(Factories.ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@p" & i, notations(i)))
+                Next
                 'create the reader that will receive data from the selected table.
 
                 Dim dataReader As IDataReader = idbCommand.ExecuteReader
