@@ -302,7 +302,7 @@ Partial Public Class CacheAccessor
                 For Each eID In entitiesLinkedIDs.ToList()
                     Dim entitySystems = From e In Read(Of EntityParentSystemLinkInfo)()
                                         Where e.EntityID = eID
-                                        Select e.EntityID
+                                        Select e.SystemID
 
                     For Each sysEntityID In entitySystems.ToList()
                         ' Keep the ID list free of duplicates.

@@ -23,6 +23,29 @@ Public Class ProjectContentTests
     End Sub
 
     <Fact>
+    Public Sub LoadingAScheduleAlsoLoadsTheSystemsOfItsClauses()
+        Dim systemId As Guid
+        Dim reopened = ReopenedJobWithSchedule(systemId)
+        ' As the schedule's tab checks the schedule before it opens.
+        reopened.CacheAccessor.LoadScheduleIntoCache(reopened.GetSchedules().Single())
+        Assert.Contains("Performance", reopened.CacheAccessor.Read(Of Keyword)().Where(Function(k) systemId.Equals(k.ParentEntityID)).Select(Function(k) k.KeywordName))
+        reopened.Close()
+    End Sub
+
+    ''' <summary>A saved job whose schedule holds the clause of a system, opened again.</summary>
+    Private Function ReopenedJobWithSchedule(ByRef systemId As Guid) As Specification
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        systemId = clause.GetParentSystemIDs().Single()
+        Dim schedule = DorvaBex.Schedule.CreateSchedule(spec, DorvaBex.Schedule.ScheduleTypes.Product)
+        schedule.Title = "Roof schedule"
+        DirectCast(schedule, QUAVOVEXSpecObject).Add(False, New List(Of Guid) From {schedule.ScheduleID}, SaveListItemType.Editor)
+        schedule.LinkWithAllEntities(clause.PrimaryClassificationItem)
+        spec.SaveListManager.SaveAll(Nothing)
+        Return Reopen(spec)
+    End Function
+
+    <Fact>
     Public Sub ProjectDetailsAndDocumentsAreWrittenAsTheProjectDetailsXml()
         Dim spec = NewJob()
         spec.JobDetails.BuildingLocation = "Leeds"
