@@ -47,7 +47,7 @@ Partial Public Class CacheAccessor
             ' This loop walks a snapshot because EntList can grow inside it, and adding to a
             ' list while enumerating that same list would throw.
             For Each eid In EntList.ToList
-                Dim SysList = Read(Of EntityParentSystemLinkInfo)().Where(Function(e) e.EntityID = eid).Select(Function(e) e.EntityID).ToList
+                Dim SysList = Read(Of EntityParentSystemLinkInfo)().Where(Function(e) e.EntityID = eid).Select(Function(e) e.SystemID).ToList
                 For Each sysid In SysList
                     If EntList.Contains(sysid) = False Then
                         EntList.Add(sysid)

@@ -32,6 +32,17 @@ Public Class ProjectContentTests
         reopened.Close()
     End Sub
 
+    <Fact>
+    Public Sub OpeningAScheduleThroughItsProgressDialogAlsoLoadsTheSystemsOfItsClauses()
+        Dim systemId As Guid
+        Dim reopened = ReopenedJobWithSchedule(systemId)
+        Dim progress As New SollaZa.ControlForms.frmCacheProgress(Nothing, New ElteNex.CacheProgressDialogType(ElteNex.CacheProgressDialogType.Type.CacheSchedule))
+        progress.CacheSchedule(reopened, reopened.GetSchedules().Single())
+        Assert.False(progress.Cancel)
+        Assert.Contains("Performance", reopened.CacheAccessor.Read(Of Keyword)().Where(Function(k) systemId.Equals(k.ParentEntityID)).Select(Function(k) k.KeywordName))
+        reopened.Close()
+    End Sub
+
     ''' <summary>A saved job whose schedule holds the clause of a system, opened again.</summary>
     Private Function ReopenedJobWithSchedule(ByRef systemId As Guid) As Specification
         Dim spec = NewJob()
