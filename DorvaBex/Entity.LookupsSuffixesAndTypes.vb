@@ -298,7 +298,7 @@ Partial Public MustInherit Class Entity
 
         If lastTypeKeyword IsNot Nothing Then
             If lastTypeKeyword.KeywordValue IsNot Nothing Then
-                newIdentifier = CStr(TypeIdentifierFromSuffix(CInt(lastTypeKeyword.KeywordValueInnerText)))
+                newIdentifier = lastTypeKeyword.KeywordValueInnerText
             Else
                 ' A type keyword with no value counts as "A".
                 newIdentifier = "A"
@@ -319,7 +319,7 @@ Partial Public MustInherit Class Entity
 
         ' If the cache contains higher identifiers, return that.
         If lastKeywordInCache IsNot Nothing Then
-            Dim typeInCache As String = CStr(TypeIdentifierFromSuffix(CInt(lastKeywordInCache.KeywordValueInnerText)))
+            Dim typeInCache As String = lastKeywordInCache.KeywordValueInnerText
             If typeInCache IsNot Nothing AndAlso Entity.CompareSuffix(newIdentifier, typeInCache) < 0 Then
                 newIdentifier = typeInCache
             End If

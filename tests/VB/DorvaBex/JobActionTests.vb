@@ -112,6 +112,25 @@ Public Class JobActionTests
     End Sub
 
     <Fact>
+    Public Sub TheLastSuffixOfAClauseIsTheLetterOfItsTypeItem()
+        Dim spec = NewJob()
+        Dim clause As Entity = AddSystemWithClause(spec)
+        ' The type item as the clause importer writes it, here of type B.
+        Dim kw = Keyword.CreateKeyword(spec)
+        kw.ParentEntityID = clause.EntityID
+        kw.GuidanceID = "U_Tpe"
+        kw.QUAVOVEXKeywordID = clause.Notation & "_U_Tpe"
+        kw.KeywordName = "Type"
+        kw.KeywordValue = "<Txt>B</Txt>"
+        kw.KeywordType = Keyword.KeywordTypes.NamedUniversal
+        kw.Add(False, Nothing, SaveListItemType.Structural)
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Assert.Equal("B", clause.GetLastSuffix())
+        spec.Close()
+    End Sub
+
+    <Fact>
     Public Sub SavingAClauseIndexesItAndRemovingItDropsItFromTheIndex()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
