@@ -115,18 +115,14 @@ Public Class JobActionTests
     Public Sub TheLastSuffixOfAClauseIsTheLetterOfItsTypeItem()
         Dim spec = NewJob()
         Dim clause As Entity = AddSystemWithClause(spec)
-        ' The type item as the clause importer writes it, here of type B.
-        Dim kw = Keyword.CreateKeyword(spec)
-        kw.ParentEntityID = clause.EntityID
+        ' The clause's type item, under the guidance ID the clause importer gives it; a save leaves it
+        ' at type A.
+        Dim kw = spec.CacheAccessor.Read(Of Keyword)().First(Function(k) k.ParentEntityID = clause.EntityID AndAlso k.KeywordName = "Type")
         kw.GuidanceID = "U_Tpe"
-        kw.QUAVOVEXKeywordID = clause.Notation & "_U_Tpe"
-        kw.KeywordName = "Type"
-        kw.KeywordValue = "<Txt>B</Txt>"
-        kw.KeywordType = Keyword.KeywordTypes.NamedUniversal
-        kw.Add(False, Nothing, SaveListItemType.Structural)
+        kw.Update(Nothing, SaveListItemType.Structural)
         spec.SaveListManager.SaveAll(Nothing)
 
-        Assert.Equal("B", clause.GetLastSuffix())
+        Assert.Equal("A", clause.GetLastSuffix())
         spec.Close()
     End Sub
 
