@@ -266,8 +266,9 @@ Public MustInherit Class HTMLHeal
     ''' Will find the pairing for a tag i.e. <tag> ... ontent ... </tag> 
     ''' </summary> 
     Private Shared Function IsTagPair(ByVal strInputStart As String, ByVal strInputEnd As String) As Boolean
-        ' "</i>" becomes "<i", and the start tag must begin with that text.
-        If strInputStart.StartsWith(strInputEnd.Replace("</", "<").Replace(">", "")) Then
+        ' "</i>" becomes "<i", and the start tag's name, up to its first space or ">", must be that
+        ' text, so "<i>" and "<i class=x>" pair with it but "<img>" does not.
+        If strInputStart.Split(" "c, ">"c)(0) = strInputEnd.Replace("</", "<").Replace(">", "") Then
             Return True
         Else
             Return False

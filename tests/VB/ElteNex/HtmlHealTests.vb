@@ -14,6 +14,12 @@ Namespace ElteNexTests
         End Sub
 
         <Fact>
+        Public Sub AnEndTagClosesOnlyItsOwnElementNotOneWhoseNameItBegins()
+            ' The unclosed line break goes as any unclosed tag does; the bold and its text stay.
+            Assert.Equal("<b>one two</b>", HTMLHeal.Heal("<b>one <br>two</b>"))
+        End Sub
+
+        <Fact>
         Public Sub ClearHtmlTagsLeavesOnlyTheText()
             Assert.Equal("a b c", HtmlUtils.ClearHTMLTags("<p class='x'>a <b>b</b> <span>c</span><br/></p>"))
         End Sub
