@@ -100,6 +100,10 @@ Public Class clsWorkSectionSorter
             strNumber &= SUFFIX_SEPARATOR & objEntity.DisplaySuffix
             suffix = SUFFIX_SEPARATOR & objEntity.DisplaySuffix
         End If
+        If objEntity.OfficeMasterID.HasValue Then
+            ' The same key as New gives an office master clause read from the work section XML.
+            suffix &= "OM"
+        End If
 
         Dim key = New WorkSectionSorterKey(intNumber, suffix)
         Return Me.AddItemToList(m_objClauses, key, "ClauseContentBlock_" & objEntity.EntityID.ToString())
@@ -124,6 +128,10 @@ Public Class clsWorkSectionSorter
         If Not String.IsNullOrEmpty(objEntity.DisplaySuffix) Then
             strNumber &= SUFFIX_SEPARATOR & objEntity.DisplaySuffix
             suffix = SUFFIX_SEPARATOR & objEntity.DisplaySuffix
+        End If
+        If objEntity.OfficeMasterID.HasValue Then
+            ' The same key as New gives an office master clause read from the work section XML.
+            suffix &= "OM"
         End If
 
         Dim key = New WorkSectionSorterKey(intNumber, suffix)

@@ -102,6 +102,39 @@ Namespace QuataLixTests
             spec.Close()
         End Sub
 
+        <Fact>
+        Public Sub AnOfficeMasterClauseAddedToTheWorkSectionGoesAfterTheClauseOfItsNumber()
+            Dim spec = NewJob()
+            Dim caws = Classification.GetCAWSClassification(spec)
+            Dim ws = ClassificationItem.CreateCAWSWorkSection(spec, "A", "B", "C", "Roofs")
+            ws.ClassificationID = caws.ClassificationID
+            ws.Add(False, Nothing, SaveListItemType.Structural)
+            Dim clauseCI = ClassificationItem.CreateCAWSClause(spec, "A", "B", "C", "110")
+            clauseCI.ClassificationID = caws.ClassificationID
+            clauseCI.ParentClassificationItemID = ws.ClassificationItemID
+            clauseCI.Add(False, Nothing, SaveListItemType.Structural)
+            Dim AddClause = Function(omID As Guid?) As Entity
+                                Dim c = FabricationEntity.CreateNewEntity(spec)
+                                c.Title = "Roof coverings"
+                                c.GuidanceID = "A_B_C_110"
+                                c.PrimaryClassificationItemID = clauseCI.ClassificationItemID
+                                c.OfficeMasterID = omID
+                                c.Add(False, Nothing, SaveListItemType.Structural)
+                                Return c
+                            End Function
+            Dim clause = AddClause(Nothing)
+            Dim om As New clsOMManger(New Windows.Forms.Panel(), _licence)
+            om.InitForWorkSection(ws)
+            om.GetWorkSectionXMLReader(False)
+            Dim strPrevious As String = Nothing
+            AddHandler om.AddItem, Sub(xml, strID, strPrev, type, bSkip, bReplace) strPrevious = strPrev
+
+            ' The practice's own copy of the clause comes in beside it.
+            AddClause(Guid.NewGuid())
+            Assert.Equal("ClauseContentBlock_" & clause.EntityID.ToString(), strPrevious)
+            spec.Close()
+        End Sub
+
         ''' <summary>Selects a clause item in the editor as the page does when it is clicked.</summary>
         Private Shared Sub SelectItem(editor As ucSpecificationEditor, item As Keyword)
             GetType(ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
