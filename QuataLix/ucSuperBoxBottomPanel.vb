@@ -62,6 +62,9 @@ Public Class ucSuperBoxBottomPanel
 
     Private Sub btnOK_PreviewKeyDown(sender As Object, e As PreviewKeyDownEventArgs) Handles btnOK.PreviewKeyDown
         If e.KeyCode = Keys.Enter Then
+            ' Handled here only: as an input key, Enter goes on to the button alone and clicks
+            ' nothing else, such as the button itself as its form's default button.
+            e.IsInputKey = True
             ' Handlers receive the PreviewKeyDownEventArgs here, not the EventArgs of a click.
             RaiseEvent OKClicked(sender, e)
         End If
@@ -69,6 +72,7 @@ Public Class ucSuperBoxBottomPanel
 
     Private Sub btnCancel_PreviewKeyDown(sender As Object, e As PreviewKeyDownEventArgs) Handles btnCancel.PreviewKeyDown
         If e.KeyCode = Keys.Enter Then
+            e.IsInputKey = True
             RaiseEvent CancelClicked(sender, e)
         End If
     End Sub
