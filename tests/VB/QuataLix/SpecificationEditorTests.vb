@@ -135,6 +135,25 @@ Namespace QuataLixTests
             spec.Close()
         End Sub
 
+        <Fact>
+        Public Sub AScheduleWhoseClausesAreAllExcludedIsNotRefreshedWhenItChanges()
+            Dim spec = NewJob()
+            Dim schedule = ScheduleOf(spec, AddSystemWithClause(spec))
+            Dim om As New clsOMManger(New Windows.Forms.Panel(), _licence)
+            om.InitForSchedule(schedule)
+            Dim link = schedule.GetScheduleLinks().Single()
+            link.IsExcluded = True
+            link.Update()
+            Dim intRefreshes = 0
+            AddHandler om.RefreshSchedule, Sub(sender, info) intRefreshes += 1
+
+            ' The user renames the schedule.
+            schedule.Title = "Window schedule"
+            schedule.Update()
+            Assert.Equal(0, intRefreshes)
+            spec.Close()
+        End Sub
+
         ''' <summary>Selects a clause item in the editor as the page does when it is clicked.</summary>
         Private Shared Sub SelectItem(editor As ucSpecificationEditor, item As Keyword)
             GetType(ucSpecificationEditor).GetMethod("m_objUI_ElementSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
