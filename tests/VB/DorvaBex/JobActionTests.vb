@@ -112,6 +112,21 @@ Public Class JobActionTests
     End Sub
 
     <Fact>
+    Public Sub TheLastSuffixOfAClauseIsTheLetterOfItsTypeItem()
+        Dim spec = NewJob()
+        Dim clause As Entity = AddSystemWithClause(spec)
+        ' The clause's type item, under the guidance ID the clause importer gives it; a save leaves it
+        ' at type A.
+        Dim kw = spec.CacheAccessor.Read(Of Keyword)().First(Function(k) k.ParentEntityID = clause.EntityID AndAlso k.KeywordName = "Type")
+        kw.GuidanceID = "U_Tpe"
+        kw.Update(Nothing, SaveListItemType.Structural)
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Assert.Equal("A", clause.GetLastSuffix())
+        spec.Close()
+    End Sub
+
+    <Fact>
     Public Sub SavingAClauseIndexesItAndRemovingItDropsItFromTheIndex()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)

@@ -23,6 +23,40 @@ Public Class ProjectContentTests
     End Sub
 
     <Fact>
+    Public Sub LoadingAScheduleAlsoLoadsTheSystemsOfItsClauses()
+        Dim systemId As Guid
+        Dim reopened = ReopenedJobWithSchedule(systemId)
+        ' As the schedule's tab checks the schedule before it opens.
+        reopened.CacheAccessor.LoadScheduleIntoCache(reopened.GetSchedules().Single())
+        Assert.Contains("Performance", reopened.CacheAccessor.Read(Of Keyword)().Where(Function(k) systemId.Equals(k.ParentEntityID)).Select(Function(k) k.KeywordName))
+        reopened.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAScheduleThroughItsProgressDialogAlsoLoadsTheSystemsOfItsClauses()
+        Dim systemId As Guid
+        Dim reopened = ReopenedJobWithSchedule(systemId)
+        Dim progress As New SollaZa.ControlForms.frmCacheProgress(Nothing, New ElteNex.CacheProgressDialogType(ElteNex.CacheProgressDialogType.Type.CacheSchedule))
+        progress.CacheSchedule(reopened, reopened.GetSchedules().Single())
+        Assert.False(progress.Cancel)
+        Assert.Contains("Performance", reopened.CacheAccessor.Read(Of Keyword)().Where(Function(k) systemId.Equals(k.ParentEntityID)).Select(Function(k) k.KeywordName))
+        reopened.Close()
+    End Sub
+
+    ''' <summary>A saved job whose schedule holds the clause of a system, opened again.</summary>
+    Private Function ReopenedJobWithSchedule(ByRef systemId As Guid) As Specification
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        systemId = clause.GetParentSystemIDs().Single()
+        Dim schedule = DorvaBex.Schedule.CreateSchedule(spec, DorvaBex.Schedule.ScheduleTypes.Product)
+        schedule.Title = "Roof schedule"
+        DirectCast(schedule, QUAVOVEXSpecObject).Add(False, New List(Of Guid) From {schedule.ScheduleID}, SaveListItemType.Editor)
+        schedule.LinkWithAllEntities(clause.PrimaryClassificationItem)
+        spec.SaveListManager.SaveAll(Nothing)
+        Return Reopen(spec)
+    End Function
+
+    <Fact>
     Public Sub ProjectDetailsAndDocumentsAreWrittenAsTheProjectDetailsXml()
         Dim spec = NewJob()
         spec.JobDetails.BuildingLocation = "Leeds"
@@ -121,6 +155,28 @@ Public Class ProjectContentTests
         Assert.Null(reopened.GetObjectStoreByID(stored(1).ObjectID))
         Assert.Equal("logo.png", reopened.GetObjectStoreByID(stored(0).ObjectID).Title)
         reopened.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AnIdentifierItemLinkedToADocumentIsFoundByThatDocument()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim item = clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1")
+        item.IsIdentifier = True
+        item.Update()
+        Dim drawing = DrawingAndDocument.CreateDrawingAndDocument(spec)
+        drawing.Title = "Roof plan"
+        drawing.Add()
+        DrawingAndDocumentLinkInfo.CreateDrawingAndDocumentLinkInfo(item, drawing).Add()
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Using conn = Factories.ConnectionFactory.GetIDBConnection(spec.URL)
+            conn.Open()
+            Using repo As New KeywordRepository(spec, conn)
+                Assert.Equal({item.KeywordID}, repo.GetKeywordsByDocumentID(drawing.DocumentID).Select(Function(k) k.KeywordID))
+            End Using
+        End Using
+        spec.Close()
     End Sub
 
 End Class
