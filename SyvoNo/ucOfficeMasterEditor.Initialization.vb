@@ -393,7 +393,7 @@ Partial Public Class ucOfficeMasterEditor
         ' Any type not listed throws before managers, toolbars or the document are created.
         ' ProjectDetails loads an empty document.
         Select Case Me.m_EditorType
-            Case EditorTypes.System, EditorTypes.Clause
+            Case EditorTypes.System, EditorTypes.Clause, EditorTypes.Schedule
                 strEditorHTML = My.Resources.SpecEditor
             Case EditorTypes.WorkSection
                 strEditorHTML = My.Resources.WorksectionEditor

@@ -121,6 +121,24 @@ Public Class OfficeMasterEditorTests
     End Sub
 
     <Fact>
+    Public Sub OpeningAScheduleSetsUpAnEditableEditor()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim objSchedule = Schedule.CreateSchedule(spec, Schedule.ScheduleTypes.Product)
+        objSchedule.Add(False, Nothing, SaveListItemType.Structural)
+        ScheduleLinkInfo.CreateScheduleLinkInfo(clause, objSchedule).Add(False, Nothing, SaveListItemType.Structural)
+
+        Dim objLicence As New LicenceInfo With {.ReadOnlyMode = False, .State = LicenceInfo.LicenceState.Ok, .CurrentUser = New SeatInfo With {.EmailAddress = "user@example.com"}}
+        Dim objEditor As New ucOfficeMasterEditor(objLicence)
+        m_frmHost.Controls.Add(objEditor)
+        m_frmHost.Show()
+        objEditor.InitializeScheduleEditor(objSchedule, False)
+
+        Assert.False(objEditor.IsPublished())
+        Assert.True(objEditor.Controls.Find("btnSaveDraft", True).Single().Enabled)
+    End Sub
+
+    <Fact>
     Public Sub DeletingAClauseThatAnotherSystemAlsoNamesDropsOnlyThisSystemsLink()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
