@@ -191,8 +191,8 @@ Partial Public Class ucOfficeMasterEditor
                         m_objParkRibbonCommand.Enabled = True
                     End If
 
-                    'Check for the set as identifier command (Nothing but not set as keyword)
-                    If m_objSelectedKeyword.KeywordType = Keyword.KeywordTypes.Clause _
+                    'Check for the set as identifier command (a universal keyword not yet the identifier)
+                    If m_objSelectedKeyword.KeywordType = Keyword.KeywordTypes.Universal _
                         AndAlso Not m_objSelectedKeyword.IsIdentifier.GetValueOrDefault() Then
                         ' Only the content check below shows and enables Set As Identifier.
                         If m_objSelectedKeyword.KeywordStatus = Keyword.KeywordStatuses.Normal Then

@@ -139,6 +139,21 @@ Public Class OfficeMasterEditorTests
     End Sub
 
     <Fact>
+    Public Sub SelectingAUniversalClauseItemOffersSetAsIdentifier()
+        Dim clause = AddSystemWithClause(NewJob())
+        Dim objEditor = OpenEditor(clause, False)
+        Dim objTypeKeyword = clause.GetLatestTypeKeyword()
+
+        ' The user clicks the clause's type item in the page.
+        GetType(ucOfficeMasterEditor).GetMethod("m_objUI_ElementSelected", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objEditor,
+            {clause.EntityID.ToString(), objTypeKeyword.KeywordID.ToString(), "", ucOfficeMasterEditor.ValidateActionAcceptType.None})
+
+        Dim objSetAsIdentifier = Member(Of DevComponents.DotNetBar.Command)(objEditor, "m_objKeywordSetAsIdentifierCommand")
+        Assert.True(objSetAsIdentifier.Enabled AndAlso objSetAsIdentifier.Visible)
+        Assert.True(objEditor.m_objSetClauseSuffixRibbonCommand.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub DeletingAClauseThatAnotherSystemAlsoNamesDropsOnlyThisSystemsLink()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
