@@ -256,7 +256,7 @@ Public MustInherit Class RevisionComparer
             'Add work section comparison XML
             If Not xChangedWorkSection Is Nothing Then
                 Dim xWorksectionComparisonXML As XElement = Nothing
-                If Not lstSecondLabelUniqueWorksections Is Nothing Then
+                If Not objSecondLabel Is Nothing Then
                     'Compare between two revisions
                     xWorksectionComparisonXML = CompareWorksectionRevisionLabels(objSpecification, objWorkSection, objFirstLabel, objSecondLabel)
                 Else
@@ -461,7 +461,7 @@ Public MustInherit Class RevisionComparer
             'Add work section comparison XML
             If Not xChangedWorkSection Is Nothing Then
                 Dim xWorksectionComparisonXML As XElement = Nothing
-                If Not lstSecondLabelUniqueWorksections Is Nothing Then
+                If Not objSecondLabel Is Nothing Then
                     'Compare between two revisions
                     xWorksectionComparisonXML = ComparePrelimRevisionLabels(objSpecification, objWorkSection, objFirstLabel, objSecondLabel)
                 Else
