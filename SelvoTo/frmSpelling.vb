@@ -301,10 +301,7 @@ Public Class frmSpelling
 
         lbSuggestions.SelectionMode = SelectionMode.One
 
-        ' Ignore and Ignore All do the same thing: the word is accepted for this Hunspell object,
-        ' so later occurrences are skipped as well.
-        m_objSpell.Add(m_objBrowserWrongWord.InnerText)
-        m_ignorelist.Add(m_objBrowserWrongWord.InnerText)
+        ' Only this occurrence is skipped; later occurrences are still shown.
 
         'Show the next wrong word, after this one, in this div,if there is one and it still wrong.
         MoveToTheNextWrongWord()
