@@ -9,10 +9,10 @@ Imports DocumentFormat.OpenXml
 Public Class WordParagraph
     Private _openXmlParagraph As Paragraph
     ''' <summary>
-    ''' Bookmark ids count from 0 within this paragraph instance only, and each AddBookmark call
-    ''' uses the next one.
+    ''' Bookmark ids count from 0 across all paragraphs, and each AddBookmark call uses the next
+    ''' one, so no two bookmarks of a document share an id.
     ''' </summary>
-    Private _bookmarkCount As Integer = 0
+    Private Shared _bookmarkCount As Integer = 0
     Private _style As String
     Private _FollowOnStyle As Boolean = True
 

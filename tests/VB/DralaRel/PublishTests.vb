@@ -181,7 +181,7 @@ Namespace DralaRelTests
             Assert.Contains("Item 2,Value 2", File.ReadAllText(Path.Combine(_folder, "jobRoof_schedule.csv")))
         End Sub
 
-        ''' <summary>Word: the export writes a .docx that Open XML reads back, holding the job's clauses.</summary>
+        ''' <summary>Word: the export writes a .docx that Open XML reads back, holding the job's clauses, each bookmark with an id of its own.</summary>
         <Fact>
         Public Sub WordExportWritesADocumentOpenXmlReadsBack()
             Dim spec = NewJob()
@@ -192,6 +192,8 @@ Namespace DralaRelTests
                 Dim text = doc.MainDocumentPart.Document.InnerText
                 Assert.Contains("310 Roof performance", text)
                 Assert.Contains("Item 2: Value 2", text)
+                Dim ids = doc.MainDocumentPart.Document.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.BookmarkStart)().Select(Function(b) b.Id.Value).ToList()
+                Assert.Equal(ids.Distinct(), ids)
             End Using
         End Sub
 
