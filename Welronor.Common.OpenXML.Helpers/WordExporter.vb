@@ -255,8 +255,8 @@ Partial Public MustInherit Class WordExporter
         ' given.
         indentationSize = If(indentationSize = 0, DefaultBulletIndentation, indentationSize)
 
-        ' Each call adds another numbering definitions part.
-        Dim numberingPart As NumberingDefinitionsPart = _wordProcessingDocument.MainDocumentPart.AddNewPart(Of NumberingDefinitionsPart)()
+        ' The document holds one numbering definitions part; a later call replaces its numbering.
+        Dim numberingPart As NumberingDefinitionsPart = If(_wordProcessingDocument.MainDocumentPart.NumberingDefinitionsPart, _wordProcessingDocument.MainDocumentPart.AddNewPart(Of NumberingDefinitionsPart)())
 
         Dim bullet As New WordBulletList(bulletCharacters, indentationSize)
 

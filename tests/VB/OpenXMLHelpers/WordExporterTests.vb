@@ -99,6 +99,22 @@ Namespace OpenXMLHelpers
             End Try
         End Sub
 
+        <Fact>
+        Public Sub BulletListDefinedAgain_ReplacesTheFirst()
+            Dim export As New WordExport(_path)
+            export.DefineBulletList({ChrW(&HB7)})
+            export.DefineBulletList({"o"})
+            export.Finish()
+
+            Try
+                Using doc = WordprocessingDocument.Open(_path, False)
+                    Assert.Equal("o", doc.MainDocumentPart.NumberingDefinitionsPart.Numbering.Descendants(Of LevelText)().Single().Val.Value)
+                End Using
+            Finally
+                File.Delete(_path)
+            End Try
+        End Sub
+
         ''' <summary>
         ''' Two sections parted by a page break, as the publishing part writes them: the break sits
         ''' in a run of its own paragraph and the section properties close the body, as Word needs.
