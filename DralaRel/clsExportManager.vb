@@ -464,9 +464,9 @@ Public Class clsExportManager
             Return Nothing
         End Try
 
-        ' Nothing is returned rather than an empty list, so callers must allow for Nothing.
+        ' A body with no keywords gives an empty list, so the system is still exported.
         If xPrOnlyEls Is Nothing OrElse xPrOnlyEls.Length = 0 Then
-            Return Nothing
+            Return retList
         End If
 
         For Each objChildK As XElement In xPrOnlyEls
@@ -483,8 +483,8 @@ Public Class clsExportManager
     End Function
 
     ''' <summary>
-    ''' Only the direct Pr children of the clause's first EBdy are read. A clause with no EBdy, or
-    ''' an EBdy with no Pr, gives Nothing rather than an empty list.
+    ''' Only the direct Pr children of the clause's first EBdy are read. A clause with no EBdy gives
+    ''' Nothing, and an EBdy with no Pr gives an empty list.
     ''' </summary>
     Public Function GetKeywordsForClause(ByVal objParentClause As clsExportClause, ByVal strKeywordTree As String) As List(Of clsExportKeyword)
         Dim retList As New List(Of clsExportKeyword)
@@ -506,7 +506,7 @@ Public Class clsExportManager
         End Try
 
         If xEBdyEls Is Nothing OrElse xEBdyEls.Length = 0 Then
-            Return Nothing
+            Return retList
         End If
 
         For Each objChildK As XElement In xEBdyEls

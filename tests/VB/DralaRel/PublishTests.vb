@@ -547,6 +547,27 @@ Namespace DralaRelTests
                 Return New FolderPickerResult With {.ShowDialog = DialogResult.OK, .SelectedPath = Path.GetDirectoryName(_fileName)}
             End Function
         End Class
+
+        ''' <summary>CSV: a clause with no items but its type is written all the same.</summary>
+        <Fact>
+        Public Sub CsvHoldsAClauseWithoutItems()
+            Dim spec = NewJob()
+            AddSectionWithClause(spec)
+            Dim clauseCI = ClassificationItem.CreateCAWSClause(spec, "A", "B", "C", "320")
+            clauseCI.ParentClassificationItemID = spec.GetClassificationItemByNotation("A_B_C").ClassificationItemID
+            clauseCI.ClassificationID = Classification.GetCAWSClassification(spec).ClassificationID
+            clauseCI.Add(False, Nothing, SaveListItemType.Structural)
+            Dim clause = SystemPerformanceEntity.CreateNewEntity(spec)
+            clause.Title = "Roof drainage"
+            clause.GuidanceID = "A_B_C_320"
+            clause.PrimaryClassificationItemID = clauseCI.ClassificationItemID
+            clause.Add(True, Nothing, SaveListItemType.Structural)
+            AddTypeKeyword(spec, clause)
+            spec.SaveListManager.SaveAll(Nothing)
+            Dim target As String = Path.Combine(_folder, "job.csv")
+            Export(spec, modCommon.ExportType.CSV, target)
+            Assert.Contains("""A-B-C/320"",""A-B-C"","""",""Roof drainage"",""""", File.ReadAllText(target))
+        End Sub
     End Class
 
 End Namespace
