@@ -154,8 +154,8 @@ Friend Class clsQUAVOVEXMigraDoc
             UpdatePublishOrder(systlst)
         End If
 
-        ' Only this constructor sets _listener. BuildRtfDoc reports progress through it, and
-        ' PreparePDFDoc cancels through it on failure.
+        ' BuildRtfDoc reports progress through _listener, and PreparePDFDoc cancels through it on
+        ' failure.
         _listener = listener
 
     End Sub
@@ -163,9 +163,13 @@ Friend Class clsQUAVOVEXMigraDoc
     ''' <summary>
     ''' Creates a new instance of Content for the MigraDoc object when cloning a project
     ''' </summary>
-    Friend Sub New(ByVal content As List(Of XDocument), lstAppendix As List(Of mdAppendix))
+    Friend Sub New(ByVal content As List(Of XDocument), lstAppendix As List(Of mdAppendix), ByVal listener As ICacheProgress)
+        m_prlmLst = New List(Of iSectionRootItem)
+        m_lstSchedules = New List(Of clsPrintSchedule)
         Dim sect As iSectionRootItem
         Dim systlst As New List(Of iSectionRootItem)
+        m_strLastSectionCode = "--"
+        _listener = listener
 
         'Save the appendices
         m_lstAppendix = lstAppendix
