@@ -36,7 +36,7 @@ Public Class ExportBase
     End Function
 
     Private Sub SetOuputDestinationType(exportType As ExportType)
-        ContentManager.SharedManager.ReportOutputDestination = ContentManager.OutputDestination.PDF
+        ContentManager.SharedManager.ReportOutputDestination = If(exportType = ExportType.Excel, ContentManager.OutputDestination.Excel, ContentManager.OutputDestination.PDF)
     End Sub
 
     Private Sub SetFileExtension(saveDialog As SaveFileDialog,
