@@ -18,8 +18,9 @@ Public Class oxKeyword
         'Ignore any parked or excluded keywords.
         If (xKeyword.Elements("isParked").Value = "true" OrElse
             xKeyword.Elements("isExcluded").Value = "true" OrElse
-            xKeyword.Elements("isIdentifier").Value = "true") Then
-            ' Only the exact lowercase text "true" excludes an item. Fields stay unset, so callers
+            (xKeyword.Elements("isIdentifier").Value = "true" AndAlso Not (fromOutlineSpec AndAlso If(xKeyword.@id, "").EndsWith("U_Tpe")))) Then
+            ' Only the exact lowercase text "true" excludes an item; an outline specification keeps
+            ' an identifier type keyword for its section to list. Fields stay unset, so callers
             ' must check ShouldInclude before generating.
             Me.ShouldInclude = False
             Exit Sub

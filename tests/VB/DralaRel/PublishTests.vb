@@ -547,6 +547,32 @@ Namespace DralaRelTests
                 Return New FolderPickerResult With {.ShowDialog = DialogResult.OK, .SelectedPath = Path.GetDirectoryName(_fileName)}
             End Function
         End Class
+
+        ''' <summary>
+        ''' Word: the general description lists a system's type where the type is the system's identifier,
+        ''' as giving the system its suffix makes it.
+        ''' </summary>
+        <Fact>
+        Public Sub WordOutlineSpecificationListsTheIdentifierType()
+            Dim spec = NewJob()
+            AddSectionWithClause(spec)
+            spec.CacheAccessor.Read(Of SystemEntity)().Single().SetSuffix(Nothing, "B", True, SaveListItemType.Structural)
+            spec.SaveListManager.SaveAll(Nothing)
+            OutlineSpecViewModel.RemoveInstance() ' as opening a job does
+            Dim target As String = Path.Combine(_folder, "job.docx")
+            Dim model As New clsExportObject With {.FilePathSuggest = _folder, .FileNameSuggest = "job", .Specification = spec}
+            Publish(spec, Sub(m, l)
+                              ContentManager.SharedManager.OutlineSpecIncluded = True ' the publish tab's general description option
+                              m.DoExport(l.Worker, New DoWorkEventArgs(New Object() {l, model, modCommon.ExportType.Docx}))
+                          End Sub, target)
+            spec.Close()
+            Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(target, False)
+                Dim text = doc.MainDocumentPart.Document.InnerText
+                Dim outline = text.Substring(0, text.IndexOf("System outline")).Substring(text.IndexOf("Outline Specification"))
+                Assert.Contains("Type: B", outline)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
