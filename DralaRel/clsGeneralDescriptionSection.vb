@@ -132,7 +132,7 @@ Friend Class clsGeneralDescriptionSection
 
         Dim oKwd As clsKeyword
         For Each k In lstKwds
-            oKwd = clsKeyword.Create(k, 1) ' level 1 = BULLETS
+            oKwd = clsKeyword.Create(k, 1, True) ' level 1 = BULLETS
             If Not oKwd Is Nothing Then
                 ' Keywords ending in "U_Des" are inserted at the front, so a later one lands ahead
                 ' of an earlier one. All other keywords keep document order.

@@ -21,16 +21,16 @@ Public Class clsKeyword
 
     ''' <summary>
     ''' Builds the keyword tree from a Pr element. It returns Nothing for parked, excluded,
-    ''' identifier or [[AppearsWith]] entries. intLevel is 1 at the top and grows by one per
-    ''' nesting.
+    ''' identifier or [[AppearsWith]] entries, but keeps an outline specification's identifier type
+    ''' keyword. intLevel is 1 at the top and grows by one per nesting.
     ''' </summary>
-    Friend Shared Function Create(xKeyword As XElement, Optional intLevel As Integer = 1) As clsKeyword
+    Friend Shared Function Create(xKeyword As XElement, Optional intLevel As Integer = 1, Optional fromOutlineSpec As Boolean = False) As clsKeyword
 
         ' Elements(...).Value reads the first matching element and gives Nothing when the flag is
         ' absent, so a missing flag keeps the keyword.
         If xKeyword.Elements("isParked").Value = "true" Then Return Nothing
         If xKeyword.Elements("isExcluded").Value = "true" Then Return Nothing
-        If xKeyword.Elements("isIdentifier").Value = "true" Then Return Nothing
+        If xKeyword.Elements("isIdentifier").Value = "true" AndAlso Not (fromOutlineSpec AndAlso If(xKeyword.@id, "").EndsWith("U_Tpe")) Then Return Nothing
 
         Dim newKeyword As New clsKeyword
         newKeyword.m_intLevel = intLevel

@@ -573,6 +573,34 @@ Namespace DralaRelTests
             End Using
         End Sub
 
+        ''' <summary>PDF: the general description lists a system's type where the type is the system's identifier.</summary>
+        <Fact>
+        Public Sub PdfOutlineSpecificationListsTheIdentifierType()
+            ' As in PdfHoldsTheJobsClauses: the telemetry's key, and the search index's library started first.
+            Dim config = XDocument.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
+            config.Root.Element("appSettings").Add(<add key="InstrumentationKey" value=<%= ElteNexTests.ConfiguredDomain.TELEMETRY_KEY %>/>)
+            Dim first = NewJob("first.spex")
+            AddSectionWithClause(first)
+            first.Close()
+            Dim text = ElteNexTests.ConfiguredDomain.Run(Of String)(config.ToString(), AddressOf PublishPdfWithIdentifierType)
+            Assert.Contains("Type : B", text.Substring(0, text.IndexOf("System outline")))
+        End Sub
+
+        Private Shared Function PublishPdfWithIdentifierType() As String
+            Using test As New PublishTests()
+                Dim spec = test.NewJob()
+                AddSectionWithClause(spec)
+                spec.CacheAccessor.Read(Of SystemEntity)().Single().SetSuffix(Nothing, "B", True, SaveListItemType.Structural)
+                spec.SaveListManager.SaveAll(Nothing)
+                Dim target As String = Path.Combine(test._folder, "job.pdf")
+                test.Publish(spec, Sub(m, l)
+                                       ContentManager.SharedManager.OutlineSpecIncluded = True ' the publish tab's general description option
+                                       m.CreatePDF(l.Worker, New DoWorkEventArgs(New Object() {l, target}))
+                                   End Sub, target)
+                spec.Close()
+                Return PdfText(target)
+            End Using
+        End Function
     End Class
 
 End Namespace
