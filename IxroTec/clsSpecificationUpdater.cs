@@ -517,9 +517,8 @@ namespace IxroTec
                             {
                                 Logging.WriteLogEntry(ex);
                                 Logging.WriteLogEntry(Logging.enumItemSeverity.Information, "Failed to commit");
-                                // A failed commit is reported as SUCCEEDED_WITH_WARNINGS rather
-                                // than FAILED.
-                                eResult = UpdateResult.SUCCEEDED_WITH_WARNINGS;
+                                strUpdateInfo = "Failed to commit";
+                                eResult = UpdateResult.FAILED;
                             }
                         }
                         #endregion

@@ -73,6 +73,23 @@ namespace Enterprise.Tests.CSharp.IxroTec
         }
 
         [Fact]
+        public void AnUpgradeThatCannotCommitWhileTheJobIsBeingReadFails()
+        {
+            using (var reader = new SQLiteConnection("Data Source=" + _job + ";Version=3;"))
+            {
+                reader.Open();
+                using (SQLiteDataReader rows = new SQLiteCommand("SELECT Title FROM Document;", reader).ExecuteReader())
+                {
+                    Assert.True(rows.Read());
+                    var result = Update("<updateActions>" +
+                        "<action version=\"1.1.0\"><transaction>UPDATE Document SET Title = 'New';</transaction></action>" +
+                        "</updateActions>", out string title);
+                    Assert.Equal(clsSpecificationUpdater.UpdateResult.FAILED, result);
+                }
+            }
+        }
+
+        [Fact]
         public void EmbeddedUpdateActionsBringAnOlderJobUpToTheSchema()
         {
             var updater = new clsSpecificationUpdater();
