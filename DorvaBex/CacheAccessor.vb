@@ -69,9 +69,12 @@ Partial Public Class CacheAccessor
                 objConn.Close()
             End Using
         Catch Ex As Exception
-            ' The inner load rethrows after sending telemetry. Its errors end up here and are only
-            ' logged, so neither Commit nor Discard runs and e.Cancel stays False.
+            ' The inner load rethrows after sending telemetry. A failed load is dropped, as a
+            ' cancelled one is, and the error reaches the caller.
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("PrimeCache | {0}", Ex.Message))
+            ClearCache()
+            Discard()
+            Throw
         End Try
 
     End Sub
@@ -99,6 +102,9 @@ Partial Public Class CacheAccessor
 
         Catch Ex As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("PrimeCache | {0}", Ex.Message))
+            ClearCache()
+            Discard()
+            Throw
         End Try
     End Sub
 
