@@ -326,7 +326,7 @@ Public Class SourceDocumentRepository
     End Sub
 
     ''' <summary>
-    ''' Errors are logged as warnings and not rethrown, so a failed insert looks to the caller the
+    ''' Errors are logged and not rethrown, so a failed insert looks to the caller the
     ''' same as a skipped one. This method does not change the item's IsPersisted flag.
     ''' </summary>
     Public Overloads Sub Add(item As SourceDocument, trans As IDbTransaction)
@@ -351,6 +351,8 @@ Public Class SourceDocumentRepository
                 WriteLogEntry(enumItemSeverity.Warning, String.Format("SourceDocumentRepository.Add() - Database is locked{0}{1}", Environment.NewLine, ex.StackTrace))
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 WriteLogEntry(enumItemSeverity.Warning, String.Format("SourceDocumentRepository.Add() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
+            Else
+                WriteLogEntry(ex)
             End If
         Catch ex As Exception
             WriteLogEntry(enumItemSeverity.Warning, String.Format("SourceDocumentRepository.Add() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
