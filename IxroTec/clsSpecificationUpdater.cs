@@ -519,6 +519,10 @@ namespace IxroTec
                                 Logging.WriteLogEntry(Logging.enumItemSeverity.Information, "Failed to commit");
                                 strUpdateInfo = "Failed to commit";
                                 eResult = UpdateResult.FAILED;
+                                // A commit refused as busy leaves the transaction open, holding
+                                // the file's lock until it is ended; any other failure has ended it.
+                                try { new SQLiteCommand("ROLLBACK;", m_sqlConn).ExecuteNonQuery(); }
+                                catch { }
                             }
                         }
                         #endregion

@@ -73,7 +73,7 @@ namespace Enterprise.Tests.CSharp.IxroTec
         }
 
         [Fact]
-        public void AnUpgradeThatCannotCommitWhileTheJobIsBeingReadFails()
+        public void AnUpgradeThatCannotCommitWhileTheJobIsBeingReadFailsAndLeavesTheJobAsItWas()
         {
             using (var reader = new SQLiteConnection("Data Source=" + _job + ";Version=3;"))
             {
@@ -86,6 +86,7 @@ namespace Enterprise.Tests.CSharp.IxroTec
                         "</updateActions>", out string title);
                     Assert.Equal(clsSpecificationUpdater.UpdateResult.FAILED, result);
                 }
+                Assert.Equal("Old", new SQLiteCommand("SELECT Title FROM Document;", reader).ExecuteScalar());
             }
         }
 
