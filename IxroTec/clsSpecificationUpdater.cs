@@ -517,9 +517,12 @@ namespace IxroTec
                             {
                                 Logging.WriteLogEntry(ex);
                                 Logging.WriteLogEntry(Logging.enumItemSeverity.Information, "Failed to commit");
-                                // A failed commit is reported as SUCCEEDED_WITH_WARNINGS rather
-                                // than FAILED.
-                                eResult = UpdateResult.SUCCEEDED_WITH_WARNINGS;
+                                strUpdateInfo = "Failed to commit";
+                                eResult = UpdateResult.FAILED;
+                                // A commit refused as busy leaves the transaction open, holding
+                                // the file's lock until it is ended; any other failure has ended it.
+                                try { new SQLiteCommand("ROLLBACK;", m_sqlConn).ExecuteNonQuery(); }
+                                catch { }
                             }
                         }
                         #endregion

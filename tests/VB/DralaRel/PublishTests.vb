@@ -181,7 +181,7 @@ Namespace DralaRelTests
             Assert.Contains("Item 2,Value 2", File.ReadAllText(Path.Combine(_folder, "jobRoof_schedule.csv")))
         End Sub
 
-        ''' <summary>Word: the export writes a .docx that Open XML reads back, holding the job's clauses.</summary>
+        ''' <summary>Word: the export writes a .docx that Open XML reads back, holding the job's clauses, each bookmark with an id of its own.</summary>
         <Fact>
         Public Sub WordExportWritesADocumentOpenXmlReadsBack()
             Dim spec = NewJob()
@@ -192,6 +192,8 @@ Namespace DralaRelTests
                 Dim text = doc.MainDocumentPart.Document.InnerText
                 Assert.Contains("310 Roof performance", text)
                 Assert.Contains("Item 2: Value 2", text)
+                Dim ids = doc.MainDocumentPart.Document.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.BookmarkStart)().Select(Function(b) b.Id.Value).ToList()
+                Assert.Equal(ids.Distinct(), ids)
             End Using
         End Sub
 
@@ -547,6 +549,81 @@ Namespace DralaRelTests
                 Return New FolderPickerResult With {.ShowDialog = DialogResult.OK, .SelectedPath = Path.GetDirectoryName(_fileName)}
             End Function
         End Class
+
+        ''' <summary>CSV: a clause with no items but its type is written all the same.</summary>
+        <Fact>
+        Public Sub CsvHoldsAClauseWithoutItems()
+            Dim spec = NewJob()
+            AddSectionWithClause(spec)
+            Dim clauseCI = ClassificationItem.CreateCAWSClause(spec, "A", "B", "C", "320")
+            clauseCI.ParentClassificationItemID = spec.GetClassificationItemByNotation("A_B_C").ClassificationItemID
+            clauseCI.ClassificationID = Classification.GetCAWSClassification(spec).ClassificationID
+            clauseCI.Add(False, Nothing, SaveListItemType.Structural)
+            Dim clause = SystemPerformanceEntity.CreateNewEntity(spec)
+            clause.Title = "Roof drainage"
+            clause.GuidanceID = "A_B_C_320"
+            clause.PrimaryClassificationItemID = clauseCI.ClassificationItemID
+            clause.Add(True, Nothing, SaveListItemType.Structural)
+            AddTypeKeyword(spec, clause)
+            spec.SaveListManager.SaveAll(Nothing)
+            Dim target As String = Path.Combine(_folder, "job.csv")
+            Export(spec, modCommon.ExportType.CSV, target)
+            Assert.Contains("""A-B-C/320"",""A-B-C"","""",""Roof drainage"",""""", File.ReadAllText(target))
+        End Sub
+
+        ''' <summary>
+        ''' Word: the general description lists a system's type where the type is the system's identifier,
+        ''' as giving the system its suffix makes it.
+        ''' </summary>
+        <Fact>
+        Public Sub WordOutlineSpecificationListsTheIdentifierType()
+            Dim spec = NewJob()
+            AddSectionWithClause(spec)
+            spec.CacheAccessor.Read(Of SystemEntity)().Single().SetSuffix(Nothing, "B", True, SaveListItemType.Structural)
+            spec.SaveListManager.SaveAll(Nothing)
+            OutlineSpecViewModel.RemoveInstance() ' as opening a job does
+            Dim target As String = Path.Combine(_folder, "job.docx")
+            Dim model As New clsExportObject With {.FilePathSuggest = _folder, .FileNameSuggest = "job", .Specification = spec}
+            Publish(spec, Sub(m, l)
+                              ContentManager.SharedManager.OutlineSpecIncluded = True ' the publish tab's general description option
+                              m.DoExport(l.Worker, New DoWorkEventArgs(New Object() {l, model, modCommon.ExportType.Docx}))
+                          End Sub, target)
+            spec.Close()
+            Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(target, False)
+                Dim text = doc.MainDocumentPart.Document.InnerText
+                Dim outline = text.Substring(0, text.IndexOf("System outline")).Substring(text.IndexOf("Outline Specification"))
+                Assert.Contains("Type: B", outline)
+            End Using
+        End Sub
+
+        ''' <summary>PDF: the general description lists a system's type where the type is the system's identifier.</summary>
+        <Fact>
+        Public Sub PdfOutlineSpecificationListsTheIdentifierType()
+            ' As in PdfHoldsTheJobsClauses: the telemetry's key, and the search index's library started first.
+            Dim config = XDocument.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
+            config.Root.Element("appSettings").Add(<add key="InstrumentationKey" value=<%= ElteNexTests.ConfiguredDomain.TELEMETRY_KEY %>/>)
+            Dim first = NewJob("first.spex")
+            AddSectionWithClause(first)
+            first.Close()
+            Dim text = ElteNexTests.ConfiguredDomain.Run(Of String)(config.ToString(), AddressOf PublishPdfWithIdentifierType)
+            Assert.Contains("Type : B", text.Substring(0, text.IndexOf("System outline")))
+        End Sub
+
+        Private Shared Function PublishPdfWithIdentifierType() As String
+            Using test As New PublishTests()
+                Dim spec = test.NewJob()
+                AddSectionWithClause(spec)
+                spec.CacheAccessor.Read(Of SystemEntity)().Single().SetSuffix(Nothing, "B", True, SaveListItemType.Structural)
+                spec.SaveListManager.SaveAll(Nothing)
+                Dim target As String = Path.Combine(test._folder, "job.pdf")
+                test.Publish(spec, Sub(m, l)
+                                       ContentManager.SharedManager.OutlineSpecIncluded = True ' the publish tab's general description option
+                                       m.CreatePDF(l.Worker, New DoWorkEventArgs(New Object() {l, target}))
+                                   End Sub, target)
+                spec.Close()
+                Return PdfText(target)
+            End Using
+        End Function
     End Class
 
 End Namespace

@@ -121,6 +121,39 @@ Public Class OfficeMasterEditorTests
     End Sub
 
     <Fact>
+    Public Sub OpeningAScheduleSetsUpAnEditableEditor()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim objSchedule = Schedule.CreateSchedule(spec, Schedule.ScheduleTypes.Product)
+        objSchedule.Add(False, Nothing, SaveListItemType.Structural)
+        ScheduleLinkInfo.CreateScheduleLinkInfo(clause, objSchedule).Add(False, Nothing, SaveListItemType.Structural)
+
+        Dim objLicence As New LicenceInfo With {.ReadOnlyMode = False, .State = LicenceInfo.LicenceState.Ok, .CurrentUser = New SeatInfo With {.EmailAddress = "user@example.com"}}
+        Dim objEditor As New ucOfficeMasterEditor(objLicence)
+        m_frmHost.Controls.Add(objEditor)
+        m_frmHost.Show()
+        objEditor.InitializeScheduleEditor(objSchedule, False)
+
+        Assert.False(objEditor.IsPublished())
+        Assert.True(objEditor.Controls.Find("btnSaveDraft", True).Single().Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SelectingAUniversalClauseItemOffersSetAsIdentifier()
+        Dim clause = AddSystemWithClause(NewJob())
+        Dim objEditor = OpenEditor(clause, False)
+        Dim objTypeKeyword = clause.GetLatestTypeKeyword()
+
+        ' The user clicks the clause's type item in the page.
+        GetType(ucOfficeMasterEditor).GetMethod("m_objUI_ElementSelected", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objEditor,
+            {clause.EntityID.ToString(), objTypeKeyword.KeywordID.ToString(), "", ucOfficeMasterEditor.ValidateActionAcceptType.None})
+
+        Dim objSetAsIdentifier = Member(Of DevComponents.DotNetBar.Command)(objEditor, "m_objKeywordSetAsIdentifierCommand")
+        Assert.True(objSetAsIdentifier.Enabled AndAlso objSetAsIdentifier.Visible)
+        Assert.True(objEditor.m_objSetClauseSuffixRibbonCommand.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub DeletingAClauseThatAnotherSystemAlsoNamesDropsOnlyThisSystemsLink()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
