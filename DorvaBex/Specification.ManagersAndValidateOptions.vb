@@ -39,7 +39,7 @@ Partial Public Class Specification
             'Iterate each uncleaned keyword and get a parent item that uses this keyword
             For Each validateAction In actionsByItemId
                 Dim keywordId = validateAction.Key
-                ' False when the resolved item is Parked, True otherwise; the value is copied
+                ' True when the resolved item is Parked, False otherwise; the value is copied
                 ' into IsParked as it stands. Nothing means no state could be resolved, and
                 ' the group is then skipped.
                 Dim entityStatus As Boolean? = Nothing
@@ -50,9 +50,9 @@ Partial Public Class Specification
                 If keywordEntity IsNot Nothing Then
                     'Keyword is a primary type
                     If keywordEntity.Status = Entity.EntityStatus.Parked Then
-                        entityStatus = False
-                    Else
                         entityStatus = True
+                    Else
+                        entityStatus = False
                     End If
                 Else
                     'Else, the keyword is an associative type
@@ -60,9 +60,9 @@ Partial Public Class Specification
                     If keyword IsNot Nothing Then
                         'Keyword is a secondary type
                         If keyword.KeywordStatus = Keyword.KeywordStatuses.Parked Then
-                            entityStatus = False
-                        Else
                             entityStatus = True
+                        Else
+                            entityStatus = False
                         End If
                     Else
                         'All recipient primary item should have the same park status
@@ -81,14 +81,14 @@ Partial Public Class Specification
                                 ' the group is skipped.
                                 If primaryKeywordEntity IsNot Nothing Then
                                     If primaryKeywordEntity.Status = Entity.EntityStatus.Parked Then
-                                        entityStatus = False
-                                    Else
                                         entityStatus = True
+                                    Else
+                                        entityStatus = False
                                     End If
                                 End If
                             Else
                                 ' An action with no parent entity is treated as not Parked.
-                                entityStatus = True
+                                entityStatus = False
                             End If
 
                         End If

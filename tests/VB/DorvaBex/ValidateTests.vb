@@ -75,6 +75,21 @@ Public Class ValidateTests
         reopened.Close()
     End Sub
 
+    <Fact>
+    Public Sub AStageChangeLeavesTheFlagOfAClauseThatIsNotParkedUnparked()
+        Dim clause As Entity = Nothing
+        Dim spec = NewJobWithFlaggedClause(clause)
+        ' As the job's stage is set from the ribbon.
+        spec.Stage = Specification.enumStages.Full
+        spec.Update(Nothing, SaveListItemType.Update)
+        spec.UpdateValidateActionForCurrentStage()
+        spec.SaveListManager.SaveStructure()
+
+        Dim reopened = Reopen(spec)
+        Assert.False(reopened.CacheAccessor.Read(Of ValidateAction)().Single().IsParked)
+        reopened.Close()
+    End Sub
+
     ''' <summary>
     ''' A poll aborted by a Close while it reads the job's items (its thread held at an item value it reads):
     ''' the Close's save of the structure then finds the file free and ends.
