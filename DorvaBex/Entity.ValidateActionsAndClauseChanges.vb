@@ -253,7 +253,7 @@ Partial Public MustInherit Class Entity
     Dim arrSourceDocumentEntityLinks() As SourceDocumentEntityLinkInfo = Me.GetSourceDocumentLinks
     ' Source document links are removed for the given editors before the identity changes.
     For indx As Integer = 0 To arrSourceDocumentEntityLinks.Length - 1
-      arrSourceDocumentEntityLinks(indx).Remove(editorIds, False, False, False)
+      arrSourceDocumentEntityLinks(indx).Remove(editorIds, saveListItemType = SaveListItemType.Structural, False, False)
     Next
 
     '' 2) Remove OBCs
@@ -291,7 +291,7 @@ Partial Public MustInherit Class Entity
 
     '' 6) Finallay update all editors' identistampId to include user created guid clause
     '' It handles handling both XML s and QUAVOVEXObjects
-    Me.Update(editorIds, SaveListItemType.Editor)
+    Me.Update(editorIds, saveListItemType)
 
 
     ' The notification tables carry the spec and new number. Accepted or Rejected is posted only
