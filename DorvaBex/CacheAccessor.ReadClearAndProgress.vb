@@ -22,8 +22,9 @@ Partial Public Class CacheAccessor
     ''' <param name="key">The primary key of the object to be retrieved int format.</param>
     ''' <returns>A generic object of type <c>T</c>if nothing found nothing is returned</returns>
     Public Function Read(Of T)(ByVal key As Integer) As T
-        'Attempt to resolve specification object by type and key.
-        Dim objType As Type = GetType(T)
+        'Attempt to resolve specification object by type and key; a direct subclass of Entity is
+        'stored under Entity.
+        Dim objType As Type = GetBaseType(GetType(T))
 
         ' The add queue is checked first, so a pending added or modified object with the same key
         ' takes the place of the cached copy.
