@@ -361,8 +361,8 @@ Public MustInherit Class RevisionComparer
 
     ''' <summary>
     ''' Only fills a Change that is still empty. Added entries keep their status. The status is
-    ''' removed when every inspected entity change is removed, changed when any is not unchanged,
-    ''' and unchanged otherwise.
+    ''' removed when there are entity changes and every one is removed, changed when any is not
+    ''' unchanged, and unchanged otherwise.
     ''' </summary>
     Private Shared Sub SetWorksectionChangedStatus(ByRef xComparison As XElement, objWorksectionID As Guid)
 
@@ -380,10 +380,9 @@ Public MustInherit Class RevisionComparer
                 Dim xEntityChanges = xComparison.Elements("Worksection").Elements("Comparison").Where(Function(e) e.Elements("Worksection").Elements("ID").Value = objWorksectionID.ToString()).ToList.Elements("Entities").Elements("Entity").Elements("Change")
 
                 Dim lstEntityChangeStatus = (From c In xEntityChanges Select c).ToList()
-                ' The loop stops at the first entry that is not unchanged, so bIsRemoved reflects
-                ' only the entries up to that one. Example: [unchanged, removed] gives bIsRemoved
-                ' False at the first entry, then stops at the second, so the result is changed.
-                ' With no entries, bIsRemoved stays True and the status becomes removed.
+                ' The loop stops at an entry that is not unchanged once removed is ruled out. With
+                ' no entries, the status is unchanged.
+                bIsRemoved = lstEntityChangeStatus.Count > 0
                 For Each objChange In lstEntityChangeStatus
                     If bIsRemoved Then
                         If CStr(objChange) <> CHANGE_REMOVED_TEXT Then
@@ -393,7 +392,7 @@ Public MustInherit Class RevisionComparer
                     End If
                     If objChange.Value <> CHANGE_UNCHANGED_TEXT Then
                         bolIsChanged = True
-                        Exit For
+                        If Not bIsRemoved Then Exit For
                     End If
                 Next
                 If bIsRemoved Then
@@ -645,8 +644,9 @@ Public MustInherit Class RevisionComparer
                 Dim xEntityChanges = xComparison.Elements("Prelim").Elements("Comparison").Where(Function(e) e.Elements("Prelim").Elements("ID").Value = objPrelimID.ToString()).ToList.Elements("Entities").Elements("Entity").Elements("Change")
 
                 Dim lstEntityChangeStatus = (From c In xEntityChanges Select c).ToList()
-                ' As in the worksection version, this stops at the first entry that is not
-                ' unchanged. With no entries, the status becomes removed.
+                ' As in the worksection version, this stops at an entry that is not unchanged once
+                ' removed is ruled out. With no entries, the status is unchanged.
+                bIsRemoved = lstEntityChangeStatus.Count > 0
                 For Each objChange In lstEntityChangeStatus
                     If bIsRemoved Then
                         If CStr(objChange) <> CHANGE_REMOVED_TEXT Then
@@ -656,7 +656,7 @@ Public MustInherit Class RevisionComparer
                     End If
                     If objChange.Value <> CHANGE_UNCHANGED_TEXT Then
                         bolIsChanged = True
-                        Exit For
+                        If Not bIsRemoved Then Exit For
                     End If
                 Next
                 If bIsRemoved Then
