@@ -65,16 +65,15 @@ Partial Public Class QUAVOVEXFatController : Implements IDisposable, INBSUIManag
                 Dim kXml As System.Xml.Linq.XElement = Nothing
                 Dim xDoc As System.Xml.Linq.XElement = System.Xml.Linq.XElement.Parse(objKeyword.KeywordValue, Xml.Linq.LoadOptions.PreserveWhitespace)
                 ' Only the first existing link is checked. If its shown text differs from its
-                ' clause's current full title, the stored value is rewritten with the current
-                ' title before the links are collected.
+                ' clause's current full title, that text is set to the current title before the
+                ' links are collected.
                 If xDoc.Descendants("RlEnt").Any Then
                     Dim xlink As System.Xml.Linq.XElement = xDoc.Descendants("RlEnt").First
                     Dim objKwdChildClause As Entity = m_objSpec.GetEntityByID(System.Guid.Parse(xlink.Attribute("id")))
                     Dim strCurrentClauseTitle As String = objKwdChildClause.ClauseTitleFull
                     Dim xklink As System.Xml.Linq.XElement = xlink.Element("Txt")
                     If xklink.Value <> strCurrentClauseTitle Then
-                        Dim xReplace As String = objKeyword.KeywordValue.Replace(xklink.ToString(), String.Format("<Txt>{0}</Txt>", System.Security.SecurityElement.Escape(strCurrentClauseTitle)))
-                        xDoc = System.Xml.Linq.XElement.Parse(xReplace)
+                        xklink.Value = strCurrentClauseTitle
                     End If
                 End If
 
