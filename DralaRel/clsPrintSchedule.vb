@@ -718,9 +718,9 @@ Public Class clsPrintSchedule
                                 cll.MergeRight = xelemSch2.Descendants(XName.Get("Keyword", "")).Count - 1
                                 ''-- count columns heading - component heading
                             Else
-                                cll = tbl.Rows(0).Cells(intColNo)
                                 Dim intRepeat As Integer = xelemSch2.Descendants(XName.Get("Keyword", "")).Count - 1
                                 If intRepeat > 0 Then
+                                    cll = tbl.Rows(1).Cells(intColNo + 1)
                                     cll.MergeRight = xelemSch2.Descendants(XName.Get("Keyword", "")).Count - 1
                                 End If
                             End If

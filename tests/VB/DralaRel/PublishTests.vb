@@ -181,6 +181,46 @@ Namespace DralaRelTests
             Assert.Contains("Item 2,Value 2", File.ReadAllText(Path.Combine(_folder, "jobRoof_schedule.csv")))
         End Sub
 
+        ''' <summary>
+        ''' Print: a horizontal schedule of the job heads an item's sub-items with one band, and a
+        ''' sub-item's own sub-items with a band in the row below.
+        ''' </summary>
+        <Fact>
+        Public Sub PrintedHorizontalScheduleBandsEachHeadingOverItsSubItems()
+            Dim spec = NewJob()
+            Dim clause = AddSystemWithClause(spec)
+            Dim parent = clause.GetKeywords().Single(Function(k) k.KeywordName = "Item 1")
+            For Each name In {"Colour", "Red", "Blue"}
+                Dim kw = Keyword.CreateKeyword(spec)
+                kw.ParentEntityID = clause.EntityID
+                kw.ParentKeywordID = parent.KeywordID
+                kw.KeywordName = name
+                kw.KeywordValue = "<Txt>" & name & "</Txt>"
+                kw.KeywordType = Keyword.KeywordTypes.UserAuthored
+                kw.Add(False, Nothing, SaveListItemType.Structural)
+                If name = "Colour" Then parent = kw
+            Next
+            For Each kw In clause.GetKeywords().Where(Function(k) k.QUAVOVEXKeywordID Is Nothing) : kw.QUAVOVEXKeywordID = "KW_" & kw.KeywordName : Next
+            Dim schedule = DorvaBex.Schedule.CreateSchedule(spec, DorvaBex.Schedule.ScheduleTypes.Product)
+            schedule.Title = "Roof schedule"
+            schedule.IsVertical = False
+            schedule.Add(False, Nothing, SaveListItemType.Structural)
+            ScheduleLinkInfo.CreateScheduleLinkInfo(clause, schedule).Add(False, Nothing, SaveListItemType.Structural)
+            spec.SaveListManager.SaveAll(Nothing)
+            Dim table As MigraDocCore.DocumentObjectModel.Tables.Table = Nothing
+            Publish(spec, Sub(m, l)
+                              ContentManager.SharedManager.SchedulesIncluded = True
+                              AddHandler l.Worker.ProgressChanged, Sub(s, a)
+                                                                       If CType(a.UserState, String())(1) = "Printing…" Then table = Application.OpenForms.OfType(Of frmPreview).Single().docPreview.Document.LastSection.Elements.OfType(Of MigraDocCore.DocumentObjectModel.Tables.Table)().Single()
+                                                                   End Sub
+                              m.CreatePrintedVersion(l.Worker, New DoWorkEventArgs(New Object() {l, New System.Drawing.Printing.PrinterSettings With {.PrintToFile = True, .PrintFileName = Path.Combine(_folder, "job.prn")}}))
+                          End Sub)
+            spec.Close()
+            Dim merges = Function(row As Integer) Enumerable.Range(0, table.Columns.Count).Select(Function(c) table.Rows(row).Cells(c).MergeRight).Where(Function(n) n > 0)
+            Assert.Equal({2}, merges(0))
+            Assert.Equal({1}, merges(1))
+        End Sub
+
         ''' <summary>Word: the export writes a .docx that Open XML reads back, holding the job's clauses, each bookmark with an id of its own.</summary>
         <Fact>
         Public Sub WordExportWritesADocumentOpenXmlReadsBack()
