@@ -57,12 +57,11 @@ Public Class WordParagraph
     ''' <summary>
     ''' ParagraphProperties must be the paragraph's first child. It only comes first because the
     ''' constructor calls this before anything else is appended. Later calls take the first
-    ''' branch and only replace the style id.
+    ''' branch and only replace the style id, kept first among the properties; no style removes it.
     ''' </summary>
     Private Sub SetParagraphProperties(ByVal style As String)
         If _openXmlParagraph.ParagraphProperties IsNot Nothing Then
-            _openXmlParagraph.ParagraphProperties.RemoveAllChildren(Of ParagraphStyleId)()
-            _openXmlParagraph.ParagraphProperties.Append(New ParagraphStyleId() With {.Val = style})
+            _openXmlParagraph.ParagraphProperties.ParagraphStyleId = If(style Is Nothing, Nothing, New ParagraphStyleId() With {.Val = style})
         Else
 
             Dim pProperties = New ParagraphProperties()

@@ -139,6 +139,29 @@ Namespace OpenXMLHelpers
             End Try
         End Sub
 
+        ''' <summary>A style set on a paragraph after its bullet and spacing, or taken off it, leaves a document Word reads as valid.</summary>
+        <Fact>
+        Public Sub StyleSetAfterBulletAndSpacing_KeepsTheDocumentValid()
+            Dim export As New WordExport(_path)
+            export.DefineBulletList({ChrW(&HB7)})
+            Dim bulleted = New WordParagraph("Normal").MakeBulleted(0)
+            bulleted.SetSpaceAfter(120)
+            export.AddParagraph(bulleted.SetStyle("Heading 1").AppendText("Facing bricks"))
+            Dim plain = New WordParagraph("Normal")
+            plain.SetSpaceAfter(120)
+            export.AddParagraph(plain.SetStyle(Nothing).AppendText("Mortar"))
+            export.Finish()
+
+            Try
+                Using doc = WordprocessingDocument.Open(_path, False)
+                    Assert.Empty(New DocumentFormat.OpenXml.Validation.OpenXmlValidator().Validate(doc.MainDocumentPart).Select(Function(e) e.Description))
+                    Assert.Equal("Heading 1", doc.MainDocumentPart.Document.Body.Elements(Of Paragraph)().First().ParagraphProperties.ParagraphStyleId.Val.Value)
+                End Using
+            Finally
+                File.Delete(_path)
+            End Try
+        End Sub
+
         <Fact>
         Public Sub HeaderImageAndHyperlink_PointAtTheirParts()
             Dim png = Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAIAAACQd1PeAAAADElEQVR4nGP4z8AAAAMBAQDJ/pLvAAAAAElFTkSuQmCC")
