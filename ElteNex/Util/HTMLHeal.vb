@@ -65,6 +65,13 @@ Public MustInherit Class HTMLHeal
                 Continue For
             End If
 
+            ' A "<" that starts no tag, end tag or comment, as in "a < b", is text: it is given
+            ' back escaped, so the text stays.
+            If Not Char.IsLetter(strTmp(0)) AndAlso Not "/!?".Contains(strTmp(0)) Then
+                m_objSplitSource.Add("&lt;" & strTmp)
+                Continue For
+            End If
+
             strTmp = "<" & strTmp
 
             If strTmp.EndsWith(">") Then

@@ -20,6 +20,11 @@ Namespace ElteNexTests
         End Sub
 
         <Fact>
+        Public Sub ALessThanSignThatStartsNoTagIsKeptAsText()
+            Assert.Equal("a &lt; b <b>c</b>", HTMLHeal.Heal("a < b <b>c</b>"))
+        End Sub
+
+        <Fact>
         Public Sub ClearHtmlTagsLeavesOnlyTheText()
             Assert.Equal("a b c", HtmlUtils.ClearHTMLTags("<p class='x'>a <b>b</b> <span>c</span><br/></p>"))
         End Sub
