@@ -343,7 +343,7 @@ Public Class SqlLiteBusinessObjectMapperFactory
         Try
 
             'Determine which object to create based on the type field.
-            If objDALObject("Type") IsNot Nothing Then
+            If Not IsDBNull(objDALObject("Type")) Then
                 ' The Type column holds an enumEntityType member name, or its number as text.
                 ' Enum.Parse is case sensitive and throws ArgumentException on an unknown name,
                 ' which the Catch logs and wraps. Number text always parses, even for an undefined

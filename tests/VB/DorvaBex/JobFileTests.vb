@@ -47,6 +47,26 @@ Public Class JobFileTests
     End Sub
 
     <Fact>
+    Public Sub AClauseWithNoTypeInTheFileIsReadAsAGenericClause()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        spec.Close()
+        Using conn = Factories.ConnectionFactory.GetIDBConnection(spec.URL)
+            conn.Open()
+            Using cmd = Factories.ConnectionFactory.GetIDBCommand(spec.URL, "UPDATE Entity SET Type = NULL WHERE Title = 'Roof performance'", conn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+
+        Dim reopened = _specMan.OpenSpecification(spec.URL)
+        Dim system As Entity = reopened.GetSystems().Single()
+        reopened.CacheAccessor.LoadEntityIntoCache(system)
+        Assert.IsType(Of GenericEntity)(reopened.GetEntityByID(clause.EntityID))
+        reopened.Close()
+    End Sub
+
+    <Fact>
     Public Sub RemovingASystemRemovesItsClausesAndItems()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
