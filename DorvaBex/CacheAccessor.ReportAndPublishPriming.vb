@@ -434,14 +434,14 @@ Partial Public Class CacheAccessor
     Public Sub PrimeDrawingAndDocumentLinks(ByVal docID As Guid)
 
         Try
-            ' Only links whose KeywordID equals docID are removed and reloaded; all other links
+            ' Only links whose DocumentID equals docID are removed and reloaded; all other links
             ' stay as they are.
-            ClearCache(Of DrawingAndDocumentLinkInfo)(Function(l) l.KeywordID = docID)
+            ClearCache(Of DrawingAndDocumentLinkInfo)(Function(l) l.DocumentID = docID)
 
             Using conn = Factories.ConnectionFactory.GetIDBConnection(_objSpec.URL)
                 conn.Open()
 
-                PrimeCacheUsingRepository(Of DrawingAndDocumentLinkInfo)(conn, predicate:=Function(f) f.KeywordID = docID)
+                PrimeCacheUsingRepository(Of DrawingAndDocumentLinkInfo)(conn, predicate:=Function(f) f.DocumentID = docID)
 
                 conn.Close()
             End Using

@@ -179,4 +179,18 @@ Public Class ProjectContentTests
         spec.Close()
     End Sub
 
+    <Fact>
+    Public Sub ADocumentFindsTheClausesWhoseItemsLinkToIt()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        Dim drawing = DrawingAndDocument.CreateDrawingAndDocument(spec)
+        drawing.Add()
+        DrawingAndDocumentLinkInfo.CreateDrawingAndDocumentLinkInfo(clause.GetKeywords().First(Function(k) k.KeywordName = "Item 1"), drawing).Add()
+        spec.SaveListManager.SaveAll(Nothing)
+
+        Dim reopened = Reopen(spec)
+        Assert.Equal({clause.EntityID}, reopened.GetDrawingsAndDocument(drawing.DocumentID).GetEntitiesUsingThisDocument())
+        reopened.Close()
+    End Sub
+
 End Class
