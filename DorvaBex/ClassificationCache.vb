@@ -103,7 +103,7 @@ Public Class ClassificationItemRepository
                 For i As Integer = 0 To guidanceIds.Count - 1
                     cmd.Parameters.Add(ConnectionFactory.GetIDBParameter(m_objSpec.URL, "@p" & i, guidanceIds(i)))
                 Next
-                Dim reader As IDataReader = cmd.ExecuteReader()
+                Using reader As IDataReader = cmd.ExecuteReader()
 
                 ' Read the first one.  We only expect one record in the result
                 While (reader.Read())
@@ -115,6 +115,7 @@ Public Class ClassificationItemRepository
                     item.IsPersisted = True
                     classificationItemList.Add(item)
                 End While
+                End Using
             End Using
 
         Catch ex As SQLiteException
