@@ -214,7 +214,7 @@ Partial Public Class Specification
 
     Public Function GetSpecObjectsBasedOnStringSearch(searchTerm As Object) As Keyword()
 
-        Return CacheAccessor.Read(Of Keyword).Where(Function(k) k Is searchTerm).Select(Function(k) CType(k, Keyword)).ToArray()
+        Return CacheAccessor.Read(Of Keyword).Where(Function(k) k.ClauseItemValueForIndexing.Contains(CStr(searchTerm))).Select(Function(k) CType(k, Keyword)).ToArray()
     End Function
 
     Public Sub GetKeywordsWithBrokenLinksAsync(sender As Object, e As DoWorkEventArgs)
