@@ -141,12 +141,12 @@ Public Class WordParagraph
 
     ''' <summary>
     ''' Preserve keeps leading and trailing spaces. Without it, the single-space runs from
-    ''' AddSpace would be dropped.
+    ''' AddSpace would be dropped. With no style, the run is written with no run properties.
     ''' </summary>
     Private Function NewRun(ByVal text As String, ByVal style As String) As Run
-        Return New Run(New RunProperties(New RunStyle() With {
+        Return New Run(If(style Is Nothing, Nothing, New RunProperties(New RunStyle() With {
          .Val = style
-        }), New Text(text) With {
+        })), New Text(text) With {
          .Space = SpaceProcessingModeValues.Preserve
         })
     End Function

@@ -162,6 +162,25 @@ Namespace OpenXMLHelpers
             End Try
         End Sub
 
+        ''' <summary>Links appended with no style name no run style, as a run given no font style names none.</summary>
+        <Fact>
+        Public Sub HyperlinksWithNoStyle_NameNoRunStyle()
+            Dim export As New WordExport(_path)
+            export.AddParagraph(New WordParagraph().AddBookmark("F10").AppendInternalHyperlink("F10 Brick walling", "F10") _
+                                .AppendExternalHyperlink("Guidance", export.CreateHyperlinkRelationship("http://127.0.0.1/guidance")))
+            export.Finish()
+
+            Try
+                Using doc = WordprocessingDocument.Open(_path, False)
+                    Dim links = doc.MainDocumentPart.Document.Body.Descendants(Of Hyperlink)().ToList()
+                    Assert.Equal({"F10 Brick walling", "Guidance"}, links.Select(Function(l) l.InnerText).ToArray())
+                    Assert.Empty(links.SelectMany(Function(l) l.Descendants(Of RunStyle)()).Select(Function(r) r.OuterXml))
+                End Using
+            Finally
+                File.Delete(_path)
+            End Try
+        End Sub
+
         <Fact>
         Public Sub HeaderImageAndHyperlink_PointAtTheirParts()
             Dim png = Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAIAAACQd1PeAAAADElEQVR4nGP4z8AAAAMBAQDJ/pLvAAAAAElFTkSuQmCC")
