@@ -422,10 +422,10 @@ Partial Public Class CacheAccessor
             End Using
 
         Catch ex As Exception
-            ' Errors are tracked but not rethrown, so the worker completes without an error even
-            ' when the refresh stopped partway.
+            ' Errors are tracked and rethrown, so a refresh that stopped partway ends the worker
+            ' with its error.
             JalriVik.Insights.Client.Telemetry.TrackException(ex, NameOf(PrimeCacheForProjectNavigatorRefresh), Microsoft.ApplicationInsights.DataContracts.SeverityLevel.Error, Nothing)
-
+            Throw
         End Try
 
     End Sub

@@ -43,6 +43,28 @@ Public Class ProjectContentTests
         reopened.Close()
     End Sub
 
+    <Fact>
+    Public Sub ARefreshThatCannotRebuildTheSearchIndexIsShownAsFailed()
+        ' The program's App.config gives the telemetry its key; the test host's has none.
+        Dim fldKey = GetType(JalriVik.Insights.Client.Telemetry).GetField("Key", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        If fldKey.GetValue(Nothing) Is Nothing Then fldKey.SetValue(Nothing, XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LorneTro.exe.config")).Descendants("add").Single(Function(x) x.@key = "InstrumentationKey").@value)
+        Dim spec = NewJob()
+        AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        Dim progress As New SollaZa.ControlForms.frmCacheProgress(Nothing, New ElteNex.CacheProgressDialogType(ElteNex.CacheProgressDialogType.Type.RefresProjectNavigator))
+        ' Another copy of the program is writing the search index that all jobs share.
+        Using writer As New Lucene.Net.Index.IndexWriter(Lucene.Net.Store.FSDirectory.Open(New DirectoryInfo(JalriVik.Search.Services.IndexerService.IndexLocation)), New Lucene.Net.Index.IndexWriterConfig(Lucene.Net.Util.LuceneVersion.LUCENE_48, Nothing)),
+              answers As New FormAnswers()
+            ' The failure is shown in a message box (a form of its own under Mono).
+            GetType(FormAnswers).GetMethod("Answer").MakeGenericMethod(GetType(Windows.Forms.MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)).
+                Invoke(answers, {New Action(Of Windows.Forms.Form)(Sub(box) box.Close())})
+            progress.RefreshProjectNavigator(spec, New List(Of Guid))
+            Assert.True(answers.AllAnswered)
+        End Using
+        Assert.True(progress.Cancel)
+        spec.Close()
+    End Sub
+
     ''' <summary>A saved job whose schedule holds the clause of a system, opened again.</summary>
     Private Function ReopenedJobWithSchedule(ByRef systemId As Guid) As Specification
         Dim spec = NewJob()
