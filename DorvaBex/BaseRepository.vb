@@ -4,8 +4,10 @@ Imports QUAVOVEXLogging
 Imports DorvaBex.Factories
 
 ''' <summary>
-''' Generic repository for one item type T. Every public method logs failures instead of raising
-''' them, so callers cannot tell a failed query from a missing row or an empty table.
+''' Generic repository for one item type T. Get and GetAll log failures instead of raising them, so
+''' their callers cannot tell a failed query from a missing row or an empty table. Add, Update and
+''' Delete log a failed write and pass an SQLite error on, so the caller's transaction is not
+''' committed.
 ''' </summary>
 Public Class BaseRepository(Of T As Class)
     Implements IRepository(Of T), IDisposable
@@ -167,6 +169,7 @@ Public Class BaseRepository(Of T As Class)
 
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Add() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
+            If TypeOf ex Is SQLiteException Then Throw
         End Try
 
     End Sub
@@ -194,6 +197,7 @@ Public Class BaseRepository(Of T As Class)
 
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Update() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
+            If TypeOf ex Is SQLiteException Then Throw
         End Try
 
     End Sub
@@ -217,6 +221,7 @@ Public Class BaseRepository(Of T As Class)
 
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Delete() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
+            If TypeOf ex Is SQLiteException Then Throw
         End Try
     End Sub
 #End Region
@@ -224,8 +229,7 @@ Public Class BaseRepository(Of T As Class)
 #Region "Private Methods"
 
     ''' <summary>
-    ''' Exceptions other than SQLiteException propagate to the calling Add, Update or Delete, which
-    ''' logs them.
+    ''' Every exception propagates to the calling Add, Update or Delete, which logs it.
     ''' </summary>
     Private Sub ExecuteWithExistingCmd(existingCmd As IDbCommand, queryObject As QueryObject)
 
@@ -253,6 +257,7 @@ Public Class BaseRepository(Of T As Class)
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Delete() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
             End If
+            Throw
 
         End Try
 
@@ -279,6 +284,7 @@ Public Class BaseRepository(Of T As Class)
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Delete() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
             End If
+            Throw
 
         End Try
 

@@ -125,6 +125,34 @@ Public Class JobFileTests
     End Sub
 
     <Fact>
+    Public Sub ASaveThatCannotWriteTheJobFailsAndKeepsTheChangesToSave()
+        Dim spec = NewJob()
+        Dim clause = AddSystemWithClause(spec)
+        spec.SaveListManager.SaveAll(Nothing)
+        AddThirdItem(spec, clause)
+
+        ' The job's folder stops taking new files while the job is open (its share's rights
+        ' changed), so the save can make no journal beside the job and its writes fail.
+        Dim save As New System.ComponentModel.DoWorkEventArgs(Nothing)
+        SetFolderTakesNewFiles(False)
+        Try
+            spec.SaveListManager.SaveAllAsync(Nothing, save)
+        Finally
+            SetFolderTakesNewFiles(True)
+        End Try
+        Assert.Equal(SaveListManager.TransactionState.Failed, CType(save.Result, SaveListManager.TransactionState))
+        Assert.True(spec.SaveListManager.HasSaveItems())
+
+        spec.SaveListManager.SaveAll(Nothing)
+        Assert.Contains("Item 3", ReopenedItemNames(spec, clause))
+    End Sub
+
+    ''' <summary>The tests run as root, whom no file mode stops: the folder's immutable attribute does.</summary>
+    Private Sub SetFolderTakesNewFiles(takes As Boolean)
+        Process.Start("chattr", If(takes, "-i ", "+i ") & _folder).WaitForExit()
+    End Sub
+
+    <Fact>
     Public Sub DiscardingAnEditorKeepsTheChangesToSaveOfNoEditor()
         Dim spec = NewJob()
         Dim clause = AddSystemWithClause(spec)
