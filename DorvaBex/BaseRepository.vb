@@ -79,12 +79,13 @@ Public Class BaseRepository(Of T As Class)
             End Using
 
         Catch ex As SQLiteException
-            ' Only Locked and Busy get a log entry. Any other SQLite error is absorbed without
-            ' one, and Nothing is returned.
+            ' Every SQLite error gets a log entry, and Nothing is returned.
             If ex.ResultCode = SQLiteErrorCode.Locked Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Get() - Database is locked{0}{1}", Environment.NewLine, ex.StackTrace))
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Get() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
+            Else
+                QUAVOVEXLogging.Logging.WriteLogEntry(ex)
             End If
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Get() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
@@ -135,6 +136,8 @@ Public Class BaseRepository(Of T As Class)
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.GetAll() - Database is locked{0}{1}", Environment.NewLine, ex.StackTrace))
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.GetAll() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
+            Else
+                QUAVOVEXLogging.Logging.WriteLogEntry(ex)
             End If
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.GetAll() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))

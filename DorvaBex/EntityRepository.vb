@@ -48,12 +48,14 @@ Public Class EntityRepository
             End Using
         Catch sqlliteExp As SQLiteException
             ' The SQLiteException handler must stay before the general one, or the general
-            ' handler would take every error. Result codes other than Locked and Busy match
-            ' neither branch and leave no log entry; the method still returns normally.
+            ' handler would take every error. Any result code gets a log entry; the method still
+            ' returns normally.
             If sqlliteExp.ResultCode = SQLiteErrorCode.Locked Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.Get() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.Get() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.Get() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -113,6 +115,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotationAndSuffix() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotationAndSuffix() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotationAndSuffix() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -155,6 +159,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotationAndSuffix() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotationAndSuffix() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotationAndSuffix() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -200,6 +206,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetParentSystems() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetParentSystems() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetParentSystems() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -254,6 +262,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotations() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotations() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotations() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -298,6 +308,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotation() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotation() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetByNotation() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -333,6 +345,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetEntityIdsByNotation() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetEntityIdsByNotation() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetEntityIdsByNotation() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -402,6 +416,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetChildEntityIds() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetChildEntityIds() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetChildEntityIds() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -445,6 +461,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetAll() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetAll() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetAll() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -489,6 +507,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetEntityTitles() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetEntityTitles() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetEntityTitles() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -525,6 +545,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetEntityTitle() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetEntityTitle() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetEntityTitle() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -574,6 +596,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetExcluedFlags() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetExcluedFlags() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetExcluedFlags() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -612,6 +636,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetExcluedFlags() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetExcluedFlags() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetExcluedFlags() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -651,6 +677,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.FindOrphanEntities() - Database is locked{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
             ElseIf sqlliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.FindOrphanEntities() - Database is busy{0}{1}", Environment.NewLine, sqlliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqlliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.FindOrphanEntities() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -696,6 +724,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetParentEntities() - Database is locked{0}{1}", Environment.NewLine, sqliteExp.StackTrace))
             ElseIf sqliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetParentEntities() - Database is busy{0}{1}", Environment.NewLine, sqliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetParentEntities() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
@@ -742,6 +772,8 @@ Public Class EntityRepository
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetOrphanedEntities() - Database is locked{0}{1}", Environment.NewLine, sqliteExp.StackTrace))
             ElseIf sqliteExp.ResultCode = SQLiteErrorCode.Busy Then
                 Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetOrphanedEntities() - Database is busy{0}{1}", Environment.NewLine, sqliteExp.StackTrace))
+            Else
+                Logging.WriteLogEntry(sqliteExp)
             End If
         Catch exp As Exception
             Logging.WriteLogEntry(Logging.enumItemSeverity.Error, String.Format("EntityRepository.GetOrphanedEntities() - Exception thrown{0}{1}", Environment.NewLine, exp.StackTrace))
