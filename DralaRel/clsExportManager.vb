@@ -909,7 +909,7 @@ Public Class clsExportManager
                         If Not objS.IsExcluded Then
                             sbWriter.WriteLine(objS.ItemNotation & vbTab & objS.Name)
                             For Each objSys As clsExportSystem In objS.ChildSystems
-                                If Not objSys.IsExcluded OrElse objSys.IsVisible Then
+                                If Not objSys.IsExcluded AndAlso objSys.IsVisible Then
                                     OutputRevitSystem(sbWriter, objSys)
                                 End If
                             Next
@@ -976,7 +976,7 @@ Public Class clsExportManager
                 strParentSysNotn = objClause.ParentSystem.ItemNotation & objClause.ParentSystem.DisplayType
             End If
 
-            If objClause.IsExcluded = False OrElse objClause.IsVisible Then
+            If objClause.IsExcluded = False AndAlso objClause.IsVisible Then
                 If String.IsNullOrEmpty(objClause.Type) Then
                     sbWriter.WriteLine(objClause.ItemNotation & vbTab & objClause.Name & vbTab & strParentSysNotn)
                 Else
@@ -1740,7 +1740,7 @@ Public Class clsExportManager
                         End If
 
                         For Each objSys As clsExportSystem In objS.ChildSystems
-                            If objSys.IsExcluded = False OrElse objSys.IsVisible Then
+                            If objSys.IsExcluded = False AndAlso objSys.IsVisible Then
                                 OutputBentleySystem(sbWriter, objSys, bIsOrderedBySystems)
                             End If
                         Next
@@ -1808,7 +1808,7 @@ Public Class clsExportManager
                     bIsSystem = True
                 End If
 
-                If bIsSystem = True AndAlso (objSystem.IsExcluded = False OrElse objSystem.IsVisible) Then
+                If bIsSystem = True AndAlso (objSystem.IsExcluded = False AndAlso objSystem.IsVisible) Then
                     Dim sZones As String
                     Try
                         sZones = objSystem.ItemNotation.Split(New Char() {"/"c})(1)

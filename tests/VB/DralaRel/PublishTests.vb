@@ -164,6 +164,26 @@ Namespace DralaRelTests
             Assert.Contains(expected, File.ReadAllText(target))
         End Sub
 
+        ''' <summary>The keynote formats: a clause parked in the work section editor is left out, as the other formats leave it.</summary>
+        <Theory>
+        <InlineData(modCommon.ExportType.AutoDeskRevit, "job.txt")>
+        <InlineData(modCommon.ExportType.Bentley, "job.spc")>
+        Public Sub KeynoteExportLeavesOutAParkedClause(type As modCommon.ExportType, name As String)
+            Dim spec = NewJob()
+            AddSectionWithClause(spec)
+            AddClauseWithoutItems(spec) ' left shown, so the work section is written
+            Dim om As New QuataLix.clsOMManger(spec, Nothing)
+            om.InitForWorkSection(spec.GetClassificationItemByNotation("A_B_C"))
+            Assert.True(om.SetEntityStatus(spec.CacheAccessor.Read(Of SystemPerformanceEntity)().Single(Function(c) c.Title = "Roof performance").EntityID.ToString(), Entity.EntityStatus.Parked))
+            spec.SaveListManager.SaveAll(Nothing)
+            Dim target As String = Path.Combine(_folder, name)
+            Dim boxes = Export(spec, type, target)
+            Assert.All(boxes, Sub(b) Assert.StartsWith("Specification succesfully exported", b))
+            Dim text = File.ReadAllText(target)
+            Assert.Contains("Roof drainage", text)
+            Assert.DoesNotContain("Roof performance", text)
+        End Sub
+
         ''' <summary>Schedules: each of the job's schedules becomes a CSV file in the chosen folder.</summary>
         <Fact>
         Public Sub ScheduleExportWritesEachScheduleAsCsv()
@@ -595,6 +615,14 @@ Namespace DralaRelTests
         Public Sub CsvHoldsAClauseWithoutItems()
             Dim spec = NewJob()
             AddSectionWithClause(spec)
+            AddClauseWithoutItems(spec)
+            Dim target As String = Path.Combine(_folder, "job.csv")
+            Export(spec, modCommon.ExportType.CSV, target)
+            Assert.Contains("""A-B-C/320"",""A-B-C"","""",""Roof drainage"",""""", File.ReadAllText(target))
+        End Sub
+
+        ''' <summary>A second product clause in the work section of AddSectionWithClause, with no items but its type, named by an item of the system as the first is; saved.</summary>
+        Private Shared Sub AddClauseWithoutItems(spec As DorvaBex.Specification)
             Dim clauseCI = ClassificationItem.CreateCAWSClause(spec, "A", "B", "C", "320")
             clauseCI.ParentClassificationItemID = spec.GetClassificationItemByNotation("A_B_C").ClassificationItemID
             clauseCI.ClassificationID = Classification.GetCAWSClassification(spec).ClassificationID
@@ -605,10 +633,16 @@ Namespace DralaRelTests
             clause.PrimaryClassificationItemID = clauseCI.ClassificationItemID
             clause.Add(True, Nothing, SaveListItemType.Structural)
             AddTypeKeyword(spec, clause)
+            Dim systemItem = Keyword.CreateKeyword(spec)
+            systemItem.ParentEntityID = spec.GetSystems().Single().EntityID
+            systemItem.KeywordName = "Drainage"
+            systemItem.KeywordValue = "<Txt><RlEnt id=""" & clause.EntityID.ToString() & """ /></Txt>"
+            systemItem.KeywordType = Keyword.KeywordTypes.Relational
+            systemItem.SortOrder = 2
+            systemItem.Add(False, Nothing, SaveListItemType.Structural)
+            KeywordLinkInfo.CreateKeywordLinkInfo(systemItem, clause, clause.Title).Add(False, Nothing, SaveListItemType.Structural)
+            Entity.SyncLinkEntityToParentSystem(spec, {CType(clause, Entity)}.ToList(), Nothing, True)
             spec.SaveListManager.SaveAll(Nothing)
-            Dim target As String = Path.Combine(_folder, "job.csv")
-            Export(spec, modCommon.ExportType.CSV, target)
-            Assert.Contains("""A-B-C/320"",""A-B-C"","""",""Roof drainage"",""""", File.ReadAllText(target))
         End Sub
 
         ''' <summary>
