@@ -4,8 +4,10 @@ Imports QUAVOVEXLogging
 Imports DorvaBex.Factories
 
 ''' <summary>
-''' Generic repository for one item type T. Every public method logs failures instead of raising
-''' them, so callers cannot tell a failed query from a missing row or an empty table.
+''' Generic repository for one item type T. Get and GetAll log failures instead of raising them, so
+''' their callers cannot tell a failed query from a missing row or an empty table. Add, Update and
+''' Delete log a failed write and pass an SQLite error on, so the caller's transaction is not
+''' committed.
 ''' </summary>
 Public Class BaseRepository(Of T As Class)
     Implements IRepository(Of T), IDisposable
@@ -77,12 +79,13 @@ Public Class BaseRepository(Of T As Class)
             End Using
 
         Catch ex As SQLiteException
-            ' Only Locked and Busy get a log entry. Any other SQLite error is absorbed without
-            ' one, and Nothing is returned.
+            ' Every SQLite error gets a log entry, and Nothing is returned.
             If ex.ResultCode = SQLiteErrorCode.Locked Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Get() - Database is locked{0}{1}", Environment.NewLine, ex.StackTrace))
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Get() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
+            Else
+                QUAVOVEXLogging.Logging.WriteLogEntry(ex)
             End If
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Get() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
@@ -133,6 +136,8 @@ Public Class BaseRepository(Of T As Class)
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.GetAll() - Database is locked{0}{1}", Environment.NewLine, ex.StackTrace))
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.GetAll() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
+            Else
+                QUAVOVEXLogging.Logging.WriteLogEntry(ex)
             End If
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.GetAll() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
@@ -167,6 +172,7 @@ Public Class BaseRepository(Of T As Class)
 
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Add() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
+            If TypeOf ex Is SQLiteException Then Throw
         End Try
 
     End Sub
@@ -194,6 +200,7 @@ Public Class BaseRepository(Of T As Class)
 
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Update() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
+            If TypeOf ex Is SQLiteException Then Throw
         End Try
 
     End Sub
@@ -217,6 +224,7 @@ Public Class BaseRepository(Of T As Class)
 
         Catch ex As Exception
             QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Delete() - Exception thrown{0}{1}", Environment.NewLine, ex.StackTrace))
+            If TypeOf ex Is SQLiteException Then Throw
         End Try
     End Sub
 #End Region
@@ -224,8 +232,7 @@ Public Class BaseRepository(Of T As Class)
 #Region "Private Methods"
 
     ''' <summary>
-    ''' Exceptions other than SQLiteException propagate to the calling Add, Update or Delete, which
-    ''' logs them.
+    ''' Every exception propagates to the calling Add, Update or Delete, which logs it.
     ''' </summary>
     Private Sub ExecuteWithExistingCmd(existingCmd As IDbCommand, queryObject As QueryObject)
 
@@ -253,6 +260,7 @@ Public Class BaseRepository(Of T As Class)
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Delete() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
             End If
+            Throw
 
         End Try
 
@@ -279,6 +287,7 @@ Public Class BaseRepository(Of T As Class)
             ElseIf ex.ResultCode = SQLiteErrorCode.Busy Then
                 QUAVOVEXLogging.Logging.WriteLogEntry(QUAVOVEXLogging.Logging.enumItemSeverity.Error, String.Format("BaseRepository.Delete() - Database is busy{0}{1}", Environment.NewLine, ex.StackTrace))
             End If
+            Throw
 
         End Try
 
